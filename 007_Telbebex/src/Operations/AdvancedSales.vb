@@ -1,0 +1,269 @@
+Imports Telbebex.Common.CommonModule
+Imports Telbebex.Resources
+Imports Telbebex.Common
+
+Namespace Operations
+
+#Region "Class Advanced"
+
+    ''' <summary>
+    ''' Represents an advanced refund operation.
+    ''' </summary>
+    Public Class AdvancedRefund
+        Inherits Refund
+
+#Region "Constructors"
+
+        Public Sub New(ByVal dbApp As Data.Database, ByVal dbRepl As Data.Database, ByVal currentConfig As Setup.Configuration)
+            MyBase.New(dbApp, dbRepl, currentConfig)
+            m_operType = TOperType.OtAdvancedRefund
+            InitOSS()
+        End Sub
+
+#End Region
+
+#Region "Public Methods"
+
+        Public Overrides Function GetSpecificColumns() As String()
+            Return New String() {"PriceOut", "Discount", "OSSVATName"}
+        End Function
+
+        Protected Overrides Function GetExpressionRowSum() As String
+            Dim sReturn As String
+
+            ' The row sum is converted by CurrencyRate after the percent discount, e.g. quantity
+            ' 2, rate 1.5, price 10, discount 5 gives 2 * 1.5 * 9.5 = 28.5.
+            sReturn = "Quantity * CurrencyRate * (PriceOut - (PriceOut * (Discount / 100)))"
+
+            Return sReturn
+        End Function
+
+        ''' <summary>
+        ''' Initializes operation and details tables
+        ''' </summary>
+        Protected Overrides Sub InitOperationTables()
+            MyBase.InitOperationTables()
+
+            ' OSS VAT
+            Dim columnOSSVATPercent As New DataColumn("OSSVATPercent", GetType(Double))
+            columnOSSVATPercent.DefaultValue = 0
+            OperationTable.Columns.Add(columnOSSVATPercent)
+
+            Dim columnOSSVATName As New DataColumn("OSSVATName", GetType(String))
+            columnOSSVATName.DefaultValue = String.Empty
+            OperationTable.Columns.Add(columnOSSVATName)
+        End Sub
+
+        Protected Overrides Sub FillSpecificDataInOperationRow(ByRef dr As DataRow, ByVal opData As OperationData)
+            dr("OSSVATPercent") = opData.OSSVATPercent
+            dr("OSSVATName") = opData.OSSVATName
+        End Sub
+
+        Protected Overrides Sub OperationTable_OnColumnChanged(ByVal sender As Object, ByVal e As System.Data.DataColumnChangeEventArgs)
+            ' The edit is ended before recalculation so the total includes the changed value.
+            e.Row.EndEdit()
+            CalculateTotal()
+        End Sub
+
+        Protected Overrides Sub OnPartnerChanged(ByVal partnerID As Integer)
+            Dim ISOCode As String = CStr(dbOperations.ExecuteScalar("SELECT Note2 FROM partners WHERE ID = ?", partnerID))
+            ISOCode = IIf(ISOCode Is Nothing, String.Empty, ISOCode)
+            Dim countryFromNote2 As String = ""
+            ' Note2 must be exactly "OSS=" followed by two word characters. Group 2 is the country
+            ' code, e.g. "OSS=DE" gives "DE". Any other value leaves the code empty.
+            If System.Text.RegularExpressions.Regex.IsMatch(ISOCode, "^(OSS=(\w\w))$") Then
+                countryFromNote2 = _
+                     Text.RegularExpressions.Regex.Matches(ISOCode, "^(OSS=(\w\w))$")(0).Result("$2")
+            End If
+            Dim dv As DataView = VATGroupsByCountries.DefaultView
+            dv.RowFilter = String.Empty
+            dv.RowFilter = String.Format("ISOCode = '{0}'", countryFromNote2)
+            ' ToTable copies the filtered rows, so OSSVATGroups does not follow later filter
+            ' changes on the shared country view.
+            Dim dt As DataTable = dv.ToTable.Copy
+            ' Without a matching country row, all VAT groups are offered, each named by its
+            ' percent, e.g. 20 becomes "20%".
+            If dt.Rows.Count = 0 Then
+                dt = dbOperations.ExecuteDataset("SELECT VATValue AS VATPercent FROM VATGroups").Tables(0)
+                dt.Columns.Add("Name")
+                For Each row As DataRow In dt.Rows
+                    row("Name") = CStr(row("VATPercent")) & "%"
+                Next
+            End If
+            ' Every reader of OSSVATGroups(0) requires this view to hold at least one row.
+            OSSVATGroups = dt.DefaultView
+            ' A partner change resets every existing row to the first group's rate. VATValue holds
+            ' it as a fraction, e.g. 20 becomes 0.2.
+            For Each loopDataRow As DataRow In OperationTable.Rows
+                Dim opData As OperationData = GetOperationRow(loopDataRow)
+                opData.VATValue = CDbl(OSSVATGroups(0)("VATPercent")) / 100
+                opData.OSSVATPercent = CDbl(OSSVATGroups(0)("VATPercent"))
+                opData.OSSVATName = CStr(OSSVATGroups(0)("Name"))
+                ModifyOperationRow(opData, loopDataRow)
+            Next
+
+        End Sub
+
+#Region "OperationData Retrieval"
+        Public Overrides Function GetOperationRow(ByVal rowToGet As DataRow) As OperationData
+            Dim returnValue As OperationData
+            returnValue = MyBase.GetOperationRow(rowToGet)
+
+            returnValue.OSSVATPercent = IIf(IsDBNull(rowToGet("OSSVATPercent")), 0, rowToGet("OSSVATPercent"))
+            returnValue.OSSVATName = IIf(IsDBNull(rowToGet("OSSVATName")), String.Empty, rowToGet("OSSVATName"))
+
+            ' VATValue is always derived from the OSS percent, replacing what the base class read.
+            ' A missing percent gives 0.
+            returnValue.VATValue = CDbl(IIf(IsDBNull(rowToGet("OSSVATPercent")), 0, rowToGet("OSSVATPercent"))) / 100
+            Return returnValue
+        End Function
+
+        Protected Overrides Function GetDataForOperation(ByVal operType As TOperType, ByVal acct As Integer) As ArrayList
+            Dim al As ArrayList = MyBase.GetDataForOperation(operType, acct)
+            For Each opData As OperationData In al
+                ' Matches the stored fractional rate to an OSS group by percent. Rounding to 2
+                ' places absorbs floating error, e.g. 0.07 * 100 gives 7.000000000000001, which
+                ' becomes 7.
+                OSSVATGroups.RowFilter = String.Format("VATPercent = '{0}'", Math.Round(opData.VATValue * 100, 2))
+                ' When no group has that percent, the filter is cleared and the first group is
+                ' used, so every loaded row ends up with some OSS rate.
+                If OSSVATGroups.Count = 0 Then OSSVATGroups.RowFilter = String.Empty
+                opData.OSSVATPercent = CDbl(OSSVATGroups(0)("VATPercent"))
+                opData.OSSVATName = CStr(OSSVATGroups(0)("Name"))
+                opData.VATValue = opData.OSSVATPercent / 100
+                ' The filter is reset after each row so later readers of OSSVATGroups see every
+                ' group.
+                OSSVATGroups.RowFilter = String.Empty
+            Next
+            Return al
+        End Function
+
+
+        Public Overrides Function GetOperationData(ByVal rowToGet As DataRow) As OperationData
+            Dim returnValue As OperationData
+            returnValue = MyBase.GetOperationData(rowToGet)
+
+            returnValue.OSSVATPercent = IIf(IsDBNull(rowToGet("OSSVATPercent")), 0, rowToGet("OSSVATPercent"))
+            returnValue.OSSVATName = IIf(IsDBNull(rowToGet("OSSVATName")), String.Empty, rowToGet("OSSVATName"))
+
+            Return returnValue
+
+        End Function
+#End Region
+
+#End Region
+
+#Region "UI-dependent code"
+
+        Public Overrides Function GetCaptionText() As String
+            Dim returnValue As String
+
+            Select Case OperState
+                Case TOperationState.OsNew, TOperationState.OsAdd
+                    returnValue = Dictionary.GetResource("strAdvancedRefund")
+                Case TOperationState.OsEdit
+                    ' The document number is padded to ten digits, e.g. 42 shows as 0000000042,
+                    ' followed by the date in short format.
+                    returnValue = Dictionary.GetResource("strEditAdvancedRefund") + " " + Dictionary.GetResource("strNo") + Format(m_docNumber, "0000000000") + " / " + m_docDate.ToString("d", SystemDTFI)
+                Case Else
+                    returnValue = Dictionary.GetResource("strAdvancedRefund")
+            End Select
+            Return returnValue
+        End Function
+
+        Public Overrides Function GetOperationIcon() As Icon
+            Return DirectCast(RM.GetObject("IconAdvanced", System.Globalization.CultureInfo.InvariantCulture), Icon)
+        End Function
+
+        Friend Overrides Function GetSerializationFileName() As String
+            Return "AdvancedRefundForm"
+        End Function
+
+        Public Overrides Function GetHelpKeyword() As String
+            Dim sReturn As String
+
+            Select Case OperState
+                Case TOperationState.OsNew, TOperationState.OsAdd
+                    sReturn = Dictionary.GetResource("strAdvancedRefund")
+                Case TOperationState.OsEdit
+                    sReturn = Dictionary.GetResource("strEditAdvancedRefund")
+                Case Else
+                    sReturn = Dictionary.GetResource("strAdvancedRefund")
+            End Select
+
+            Return sReturn
+        End Function
+
+#End Region
+
+    End Class
+
+#End Region
+
+#Region "Class AdvancedForm"
+
+    ''' <summary>
+    ''' Represents the main window of an advanced operation
+    ''' </summary>
+    Partial Public Class AdvancedRefundForm
+
+#Region "Constructor - Destructor"
+
+        Public Sub New(ByVal opAdvanced As AdvancedRefund)
+            MyBase.New(opAdvanced, 0)
+
+            'This call is required by the Windows Form Designer.
+            InitializeComponent()
+        End Sub
+
+#End Region
+
+#Region "Helper Functions"
+
+        Protected Overrides Sub OnOperationsFormLoad()
+            MyBase.OnOperationsFormLoad()
+            ' The options button is shown only when the operation is not being edited.
+            If m_operation.OperState <> TOperationState.OsEdit Then
+                btnOptions.Visible = True
+            End If
+
+            ' Receipt printing is hidden, disabled and unchecked, so it is neither offered nor
+            ' left selected.
+            mnuPrintReceipt.Visible = False
+            mnuPrintReceipt.Enabled = False
+            mnuPrintReceipt.Checked = False
+            mnuPrintBarcodes.Visible = False
+            mnuCaluclatePriceByVAT.Visible = False
+
+        End Sub
+
+        Protected Overrides Sub SetSpecificOperationDataValues(ByRef opData As OperationData)
+            ' New rows take the first OSS group, the same default that a partner change applies.
+            opData.OSSVATName = CStr(m_operation.OSSVATGroups(0)("Name"))
+            opData.OSSVATPercent = CDbl(m_operation.OSSVATGroups(0)("VATPercent"))
+            opData.VATValue = CDbl(m_operation.OSSVATGroups(0)("VATPercent")) / 100
+        End Sub
+
+        ''' <summary>
+        ''' Returns zero-indexed data source of OSS-VAT groups by country
+        ''' </summary>
+        Protected Overrides Function OSSVATDataSource() As DataView
+            Return m_operation.OSSVATGroups
+        End Function
+
+        Protected Overrides Sub SetPrintReceiptFlag()
+            ' Sets the flag to its type's default value.
+            MustPrintReceipt = Nothing
+        End Sub
+
+        Protected Overrides Sub IssueInvoice()
+            MyBase.IssueInvoice()
+        End Sub
+
+#End Region
+
+    End Class
+
+#End Region
+
+End Namespace

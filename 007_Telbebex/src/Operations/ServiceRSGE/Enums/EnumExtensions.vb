@@ -1,0 +1,34 @@
+Imports Telbebex.Common.CommonModule
+
+Namespace Operations.ServiceRSGE.Enums
+
+	Friend Module EnumExtensions
+		''' <summary>
+		''' CByte throws OverflowException for values outside 0 to 255.
+		''' </summary>
+		Public Function ToStringAsIndex(ByVal myEnum As WaybillTypes) As String
+			Return CByte(myEnum).ToString()
+		End Function
+
+		Public Function ToStringAsIndex(ByVal myEnum As WaybillTransports) As String
+			Return CInt(myEnum).ToString()
+		End Function
+
+		''' <summary>
+		''' CSByte keeps negative values negative; values outside -128 to 127 throw
+		''' OverflowException.
+		''' </summary>
+		Public Function ToStringAsIndex(ByVal myEnum As WaybillStatuses) As String
+			Return CSByte(myEnum).ToString()
+		End Function
+
+        ''' <summary>
+        ''' Convert a waybill type to Common.TOperType.
+        ''' </summary>
+		Public Function AsOperType(ByVal myEnum As WaybillTypes) As TOperType
+			Return CType(TOperType.otWaybillRSGE, TOperType)
+		End Function
+
+	End Module
+
+End Namespace

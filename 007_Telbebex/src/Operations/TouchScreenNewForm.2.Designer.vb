@@ -1,0 +1,6 @@
+Namespace Operations
+Partial Class TouchScreenNewForm
+    Inherits Telbebex.Operations.OperationsForm
+
+End Class
+End Namespace

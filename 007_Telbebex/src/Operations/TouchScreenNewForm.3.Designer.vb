@@ -1,0 +1,6 @@
+Namespace Operations
+Partial Class TouchScreenNewForm
+    Inherits OperationsForm
+
+End Class
+End Namespace

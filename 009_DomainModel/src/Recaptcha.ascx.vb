@@ -1,0 +1,4 @@
+Partial Class Controls_Recaptcha
+    Inherits System.Web.UI.UserControl
+
+End Class

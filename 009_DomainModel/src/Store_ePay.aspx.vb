@@ -1,0 +1,68 @@
+Imports System.Resources
+
+Public Class Store_ePay
+    Inherits PageBase
+    Implements System.Web.SessionState.IRequiresSessionState
+
+    Private res As New ResourceManager("Resources.Dictionary", GetType(Resources.Dictionary).Assembly)
+
+#Region "Profiling Information"
+
+    Protected ReadOnly Property Profile() As Web.Profile.DefaultProfile
+        Get
+            Return CType(Context.Profile, Web.Profile.DefaultProfile)
+        End Get
+    End Property
+
+#End Region
+
+#Region "Page Properties"
+    Protected ReadOnly Property ApplicationInstance() As ASP.global_asax
+        Get
+            Return CType(Context.ApplicationInstance(), ASP.global_asax)
+        End Get
+    End Property
+
+#End Region
+
+    ''' <summary>
+    ''' Writes the whole payment form straight to the response instead of rendering the page's own
+    ''' markup.
+    ''' </summary>
+    Protected Overrides Sub Render(ByVal writer As System.Web.UI.HtmlTextWriter)
+        Dim mText As String = ""
+        Dim paymentData As DomainModel.PaymentData = New DomainModel.PaymentData(True)
+        ' Without a KIN there is nothing to put in the MIN field, so this throws before anything
+        ' is written.
+        If String.IsNullOrEmpty(paymentData.KIN) Then
+            Throw New ECommerceProExceptions.PaymentDataInitializationExceptionException()
+        End If
+        ' Return links use plain http and the bare host, so both URL_OK and URL_CANCEL lead to the
+        ' site root.
+        Dim ln As String = "http://" & Request.Url.Host
+        mText = "<center>"
+        mText += "<fieldset style='width:300px'><legend>" & res.GetString("Payment") & "</legend>"
+        mText += "<label>" & res.GetString("strOrderCode") & ": <b>" & paymentData.OrderCode & "</b></label><br />"
+        mText += "<label>" & res.GetString("Sum") & ": <b>" & Format(paymentData.Total, "0.00") & " " & paymentData.Currency & "</b></label><br />"
+        mText += "<form action=""https://www.epay.bg/"" method=post>"
+        mText += "<input type=hidden name=PAGE value=""paylogin"">"
+        mText += "<input type=hidden name=MIN value=""" & paymentData.KIN & """>"
+        mText += "<input type=hidden name=INVOICE value="""">"
+        ' TOTAL uses the default string conversion of Total, not the "0.00" format shown to the
+        ' visitor above.
+        mText += "<input type=hidden name=TOTAL value=""" & paymentData.Total & """>"
+        mText += "<input type=hidden name=DESCR value=""" & ln & " | Order code: " & paymentData.OrderCode & """>"
+        mText += "<input type=hidden name=URL_OK value=""" & ln & """>"
+        mText += "<input type=hidden name=URL_CANCEL value=""" & ln & """>"
+        mText += "<input class=epay-button type=submit name=BUTTON:PAY value=""" & res.GetString("Payment") & """>"
+        mText += "</form>"
+        mText += "</fieldset>"
+        mText += "</center>"
+
+        Response.Write(mText)
+        ' Ending the response stops the rest of the page lifecycle, so only the form above reaches
+        ' the client.
+        Response.End()
+    End Sub
+
+End Class

@@ -1,0 +1,47 @@
+Imports System
+Imports System.Drawing
+Imports System.Drawing.Imaging
+Imports Microsoft.VisualBasic
+
+Namespace Tools
+Public Class ImageTransform
+
+    ''' <summary>
+    ''' An image within WebCommon.ImageWidth by ImageHeight is returned as the same object. A larger
+    ''' image is scaled to keep its aspect ratio. With 100x100 limits, 400x200 becomes 100x50.
+    ''' </summary>
+    Public Function GetImageThumbnail(ByVal img As Image) As Image
+        Dim oThumbNail As Image
+
+        If (img.Width <= WebCommon.ImageWidth And img.Height <= WebCommon.ImageHeight) Then
+            oThumbNail = img
+        Else
+
+            Dim h As Integer
+            Dim w As Integer
+
+            If img.Height > img.Width Then
+                w = CInt(Math.Ceiling(WebCommon.ImageWidth * (img.Width / img.Height)))
+                h = WebCommon.ImageHeight
+                If w > WebCommon.ImageWidth Then
+                    w = WebCommon.ImageWidth
+                End If
+                oThumbNail = img.GetThumbnailImage(w, h, Nothing, IntPtr.Zero)
+            ElseIf img.Height = img.Width Then
+                ' A square image uses ImageHeight for both sides.
+                oThumbNail = img.GetThumbnailImage(WebCommon.ImageHeight, WebCommon.ImageHeight, Nothing, IntPtr.Zero)
+            Else
+                w = WebCommon.ImageWidth
+                h = CInt(Math.Ceiling(WebCommon.ImageHeight / (img.Width / img.Height)))
+                If h > WebCommon.ImageHeight Then
+                    h = WebCommon.ImageHeight
+                End If
+                oThumbNail = img.GetThumbnailImage(w, h, Nothing, IntPtr.Zero)
+            End If
+        End If
+
+        Return oThumbNail
+    End Function
+
+End Class
+End Namespace

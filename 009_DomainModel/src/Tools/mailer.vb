@@ -1,0 +1,42 @@
+Imports Telbebex.Common
+
+Namespace Tools
+Public Class Mailer
+    Public Function SendAdminEmail(ByVal _emailConfiguration As EmailConfiguration) As Boolean
+
+        Dim to_mail As String() = _
+         _emailConfiguration.Recipients.Split(","c)
+
+        For i = 0 To to_mail.Length - 1
+            _emailConfiguration.Recipients = to_mail(i)
+            SendAdminEmail = SendMail(_emailConfiguration)
+        Next
+
+    End Function
+
+    Public Function SendCustommerEmail(ByVal _emailConfiguration As EmailConfiguration) As Boolean
+
+        SendCustommerEmail = SendMail(_emailConfiguration)
+
+    End Function
+
+    Private Function SendMail(ByVal _emailConfiguration As EmailConfiguration) As Boolean
+        Dim smtp_client As New Net.Mail.SmtpClient
+        Try
+            Dim SMTPUserInfo As New _
+             System.Net.NetworkCredential(_emailConfiguration.SmtpUser, _emailConfiguration.SmtpPassword)
+
+            smtp_client.Host = _emailConfiguration.SmtpHost
+            smtp_client.UseDefaultCredentials = False
+            smtp_client.Credentials = SMTPUserInfo
+            smtp_client.Port = _emailConfiguration.SmtpPort
+            smtp_client.Send(_emailConfiguration.SmtpSender, _emailConfiguration.Recipients, _
+             _emailConfiguration.SmtpSubject, _emailConfiguration.Message)
+            Return True
+        Catch ex As System.Exception
+            SendMail = False
+            ErrorReport.LogErrorEx(ex, "mailer:SendMail")
+        End Try
+    End Function
+End Class
+End Namespace
