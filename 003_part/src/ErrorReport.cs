@@ -39,8 +39,7 @@ public static string LogFilePath
         {
             fs = new FileStream(logFilePath, FileMode.Append);
             sw = new StreamWriter(fs);
-            // "hh" is a 12-hour clock with no AM/PM marker, so 09:00 and 21:00 print alike.
-            sw.WriteLine("--------------------------  " + DateTime.Now.ToString("dd.MM.yyyy hh:mm:ss") + " ----------------------");
+            sw.WriteLine("--------------------------  " + DateTime.Now.ToString("dd.MM.yyyy HH:mm:ss") + " ----------------------");
             sw.WriteLine("WebLog: ");
             sw.WriteLine(message); 
             sw.WriteLine("---------------------------------------------------------------------------------------");
@@ -76,7 +75,7 @@ public static string LogFilePath
                 fs = new FileStream(logFilePath, FileMode.Create);
             }
             sw = new StreamWriter(fs);
-            sw.WriteLine("--------------------------  " + DateTime.Now.ToString("dd.MM.yyyy hh:mm:ss") + " ----------------------");
+            sw.WriteLine("--------------------------  " + DateTime.Now.ToString("dd.MM.yyyy HH:mm:ss") + " ----------------------");
             sw.WriteLine("WebLog: ");
             sw.WriteLine("");
             sw.WriteLine("Exception: " + ex.Message.ToString()+System.Environment.NewLine);

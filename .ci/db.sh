@@ -1,0 +1,20 @@
+#!/bin/bash
+# Starts MariaDB (if it is not running), creates the warehouse database and its user, and loads the schema.
+# Usage: bash .ci/db.sh [database-name]   (defaults: database telbebex, user telbebex / telbebex at 127.0.0.1)
+set -e
+HERE="$(cd "$(dirname "$0")/.." && pwd)"
+DB="${1:-${TELBEBEX_DB_NAME:-telbebex}}"
+if ! mysqladmin ping --silent 2>/dev/null; then
+  (service mariadb start || service mysql start) >/dev/null 2>&1 || { mkdir -p /run/mysqld; chown mysql:mysql /run/mysqld 2>/dev/null || true; (mysqld_safe >/dev/null 2>&1 &); }
+  for i in $(seq 1 60); do mysqladmin ping --silent 2>/dev/null && break; sleep 1; done
+fi
+mysql -uroot <<SQL
+CREATE DATABASE IF NOT EXISTS \`$DB\` CHARACTER SET utf8mb4;
+CREATE USER IF NOT EXISTS 'telbebex'@'localhost' IDENTIFIED BY 'telbebex';
+CREATE USER IF NOT EXISTS 'telbebex'@'127.0.0.1' IDENTIFIED BY 'telbebex';
+GRANT ALL PRIVILEGES ON *.* TO 'telbebex'@'localhost';
+GRANT ALL PRIVILEGES ON *.* TO 'telbebex'@'127.0.0.1';
+FLUSH PRIVILEGES;
+SQL
+mysql -uroot "$DB" < "$HERE/010_TelbebexCommon/src/Data/warehouse.sql"
+echo "database $DB ready"
