@@ -105,7 +105,7 @@ Partial Class ChooseDocumentForm
         Me.Controls.Add(Me.btnPreview)
         Me.Controls.Add(Me.btnPrint)
         Me.Controls.Add(Me.tvDocuments)
-        Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.bg_BG
+        Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.Bulgarian
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.MaximizeBox = False

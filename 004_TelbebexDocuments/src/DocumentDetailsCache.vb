@@ -393,10 +393,10 @@ Public Class DocumentDetailsCache
 
                 If m_cacheTable.Columns.Contains("DatabaseType") Then
                     documentDetailsX.DatabaseType = CType(CInt(row("DatabaseType")), _
-                                                          CommonModule.DatabaseType)
+                                                          CommonModule.TDBAccessType)
                 Else
                     documentDetailsX.DatabaseType = CType(-1, _
-                                              CommonModule.DatabaseType)
+                                              CommonModule.TDBAccessType)
 
                 End If
 
@@ -778,7 +778,7 @@ Public Class DocumentDetailsCache
         val.VisualStyle = value.VisualStyle
         ' Excel and Crystal documents carry no database type or user level, so they get the same
         ' defaults DocumentDetails uses.
-        val.DatabaseType = CType(-1, CommonModule.DatabaseType)
+        val.DatabaseType = CType(-1, CommonModule.TDBAccessType)
         val.UserLevel = 0
         val.ID = 0
         val.Author = value.Author
@@ -796,7 +796,7 @@ Public Class DocumentDetailsCache
         val.DocumentType = PrintCenter.TExternalElementType.CrystalDocument
         val.Country = value.Country
         val.VisualStyle = value.VisualStyle
-        val.DatabaseType = CType(-1, CommonModule.DatabaseType)
+        val.DatabaseType = CType(-1, CommonModule.TDBAccessType)
         val.UserLevel = 0
         val.ID = 0
         val.Author = value.Author

@@ -262,7 +262,7 @@ Partial Class DocumentSelectionForm
         Me.Controls.Add(Me.btnCancel)
         Me.Controls.Add(Me.btnLoad)
         Me.Controls.Add(Me.ctrlTabDocuments)
-        Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.CultureBG
+        Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.Bulgarian
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.KeyPreview = True

@@ -69,11 +69,11 @@ Public Class DocumentsSource
     ' The default repeats operType so that the IN (?, ?) form also serves single-type lookups.
     ' Sales and debit notes given share one number range, so both types are searched together.
     params = New Object() {CInt(operType), CInt(operType), docNumber, 0, 1, 2}
-    If operType = CommonModule.TOperType.otGoodVoucherSale Or
-       operType = CommonModule.TOperType.otDebitNoteGiven Then
+    If operType = CommonModule.TOperType.Sale Or
+       operType = CommonModule.TOperType.DebitNote Then
 
-      params = New Object() {CInt(CommonModule.TOperType.otGoodVoucherSale),
-                             CInt(CommonModule.TOperType.otDebitNoteGiven),
+      params = New Object() {CInt(CommonModule.TOperType.Sale),
+                             CInt(CommonModule.TOperType.DebitNote),
                              docNumber, 0, 1, 2}
     End If
     ' Only documents rows with DocumentType 0, 1 or 2 are matched.
@@ -92,11 +92,11 @@ Public Class DocumentsSource
       reader.Close()
       For Each docNo As Integer In docNumbers
         params = New Object() {CInt(operType), CInt(operType), docNo}
-        If operType = CommonModule.TOperType.otGoodVoucherSale Or
-           operType = CommonModule.TOperType.otDebitNoteGiven Then
+        If operType = CommonModule.TOperType.Sale Or
+           operType = CommonModule.TOperType.DebitNote Then
 
-          params = New Object() {CInt(CommonModule.TOperType.otGoodVoucherSale),
-                                 CInt(CommonModule.TOperType.otDebitNoteGiven),
+          params = New Object() {CInt(CommonModule.TOperType.Sale),
+                                 CInt(CommonModule.TOperType.DebitNote),
                                  docNo}
         End If
 
@@ -173,11 +173,11 @@ Public Class DocumentsSource
         ' The date and partner lookup pairs sales with debit notes given, while the document
         ' search above matched operType exactly.
         params = New Object() {CInt(operType), CInt(operType), docNo}
-        If operType = CommonModule.TOperType.otGoodVoucherSale Or
-           operType = CommonModule.TOperType.otDebitNoteGiven Then
+        If operType = CommonModule.TOperType.Sale Or
+           operType = CommonModule.TOperType.DebitNote Then
 
-          params = New Object() {CInt(CommonModule.TOperType.otGoodVoucherSale),
-                                 CInt(CommonModule.TOperType.otDebitNoteGiven),
+          params = New Object() {CInt(CommonModule.TOperType.Sale),
+                                 CInt(CommonModule.TOperType.DebitNote),
                                  docNo}
         End If
 
@@ -220,7 +220,7 @@ Public Class DocumentsSource
     ' common layout, with date, partner and operator read from the operation.
     Dim data As DataSet
     Select Case config.Country
-      Case CommonModule.TCountry.ctUSA, CommonModule.TCountry.ctNone
+      Case CommonModule.TCountry.USA, CommonModule.TCountry.None
         data = GetUSADocumentData(operType, docNumber)
       Case Else
         Dim date_ As DateTime = CDate(dbConnection.ExecuteScalar("SELECT [Date] FROM operations WHERE OperType = ? AND Acct = ?", CInt(operType), docNumber))
@@ -248,7 +248,7 @@ Public Class DocumentsSource
     Me.paymentDocNo = paymentDocNo
     Dim data As DataSet
     Select Case config.Country
-      Case CommonModule.TCountry.ctUSA, CommonModule.TCountry.ctNone
+      Case CommonModule.TCountry.USA, CommonModule.TCountry.None
         data = GetUSADocumentData(operType, docNumber)
       Case Else
         Dim date_ As DateTime = CDate(dbConnection.ExecuteScalar("SELECT [Date] FROM operations WHERE OperType = ? AND Acct = ?", CInt(operType), docNumber))
@@ -274,11 +274,11 @@ Public Class DocumentsSource
     Me.paidAmount = paidAmount
     ' The partner is read from payments, matching how GetDocumentData selects the partner for
     ' advance payments.
-    Dim partnerID As Integer = CInt(dbConnection.ExecuteScalar("SELECT PartnerID FROM payments WHERE OperType = ? AND Acct = ?", CInt(TOperType.otAdvancePayment), docNumber))
-    Dim date_ As Date = CDate(dbConnection.ExecuteScalar("SELECT [Date] FROM operations WHERE OperType = ? AND Acct = ?", CInt(TOperType.otAdvancePayment), docNumber))
-    Dim operatorID As Integer? = CInt(dbConnection.ExecuteScalar("SELECT OperatorID FROM operations WHERE OperType = ? AND Acct = ?", CInt(TOperType.otAdvancePayment), docNumber))
+    Dim partnerID As Integer = CInt(dbConnection.ExecuteScalar("SELECT PartnerID FROM payments WHERE OperType = ? AND Acct = ?", CInt(TOperType.AdvancePayment), docNumber))
+    Dim date_ As Date = CDate(dbConnection.ExecuteScalar("SELECT [Date] FROM operations WHERE OperType = ? AND Acct = ?", CInt(TOperType.AdvancePayment), docNumber))
+    Dim operatorID As Integer? = CInt(dbConnection.ExecuteScalar("SELECT OperatorID FROM operations WHERE OperType = ? AND Acct = ?", CInt(TOperType.AdvancePayment), docNumber))
 
-    Return GetDocumentData(TOperType.otAdvancePayment, New Integer() {docNumber}, New Date() {date_}, New Integer() {partnerID}, False, False, String.Empty, operatorID)
+    Return GetDocumentData(TOperType.AdvancePayment, New Integer() {docNumber}, New Date() {date_}, New Integer() {partnerID}, False, False, String.Empty, operatorID)
   End Function
 
   '''--------------------------------------------------------------------------------
@@ -591,7 +591,7 @@ Public Class DocumentsSource
                        "BankCode, BankName, BankAcct AS BankAccount, BankVATAcct, Note1, Note2 FROM registration WHERE " & condition
     dbConnection.FillDataset(sqlSelect, data, New String() {"MyCompany"})
     ' Partner
-    If (operType = TOperType.otAdvancePayment) Then
+    If (operType = TOperType.AdvancePayment) Then
       sqlSelect = "SELECT p.Code, p.Company, p.Company2 AS DisplayCompany, p.City, p.City2 AS DisplayCity, p.MOL, p.MOL2 AS DisplayMOL, " &
                          "p.Address, p.Address2 AS DisplayAddress, p.Phone, p.Phone2 AS DisplayPhone, p.Fax, p.Email, p.Bulstat, p.TaxNo AS VatID, " &
                          "p.BankCode, p.BankName, p.BankAcct AS BankAccount, p.BankVatName AS BankVatName, p.BankVatAcct AS BankVATAcct, " &
@@ -628,11 +628,11 @@ Public Class DocumentsSource
     ' one. The sign shows only in Total.
     Dim resultToWords As String = NumberToText.Convert(Math.Abs(resultTotal), config.Language, config.Country)
     Dim resultVATToWords As String = String.Empty
-    If Not (operType = TOperType.otAdvancePayment) Then
+    If Not (operType = TOperType.AdvancePayment) Then
       resultVATToWords = NumberToText.Convert(Math.Abs(VATSum(operType, params)), config.Language, config.Country)
     End If
     ' The English wording always uses US rules, whatever language and country are configured.
-    Dim resultToWordsEnglish As String = NumberToText.Convert(Math.Abs(resultTotal), TLanguage.lngEnglish, TCountry.ctUSA)
+    Dim resultToWordsEnglish As String = NumberToText.Convert(Math.Abs(resultTotal), TLanguage.English, TCountry.USA)
 
     ' Each entry is written as "number / dd.MM.yyyy", separated by ", " with no trailing
     ' separator.
@@ -652,7 +652,7 @@ Public Class DocumentsSource
     ' keeps its default.
     Try
       Select Case operType
-        Case TOperType.otStoreMovement
+        Case TOperType.TransferOut
           ' For store movements, Place is the name of the source object, quoted as a SQL
           ' literal.
           placeExpression = GetObjectFromStatement(docNumbers(0))
@@ -662,7 +662,7 @@ Public Class DocumentsSource
           Dim user As String = CStr(dbConnection.ExecuteScalar("SELECT Name FROM users WHERE ID = ?", config.ActiveUserID)).Trim
           iissuedByExpression = "'" & dbConnection.ParseInputParameter(user, False) & "'"
       End Select
-      If config.Country = TCountry.ctUSA AndAlso paymentDocNo > -1 Then
+      If config.Country = TCountry.USA AndAlso paymentDocNo > -1 Then
         srcDocID = paymentDocNo.ToString
       End If
     Catch ex As Exception
@@ -711,7 +711,7 @@ Public Class DocumentsSource
       headerParams(params.Length) = invoiceNumber
       dbConnection.FillDataset(sqlSelect, data, New String() {"OperationHeader"}, headerParams)
     Else
-      If operType <> TOperType.otAdvancePayment Then
+      If operType <> TOperType.AdvancePayment Then
         ' Left joins keep the header even when the operation has no user, object or documents
         ' row.
         sqlSelect = String.Format("{0} FROM ((operations o LEFT JOIN users u ON o.OperatorID = u.ID) LEFT JOIN objects obj ON o.ObjectID = obj.ID) " &
@@ -756,7 +756,7 @@ Public Class DocumentsSource
     dbConnection.FillDataset(sqlSelect, data, New String() {"VatGroups"}, params)
 
     ' Configuration for PartnersDoc.rpt region
-    If config.Country = TCountry.ctBulgaria Then
+    If config.Country = TCountry.Bulgaria Then
       ' The If gives 0 or 1, which becomes False or True. CInt(True) is -1, so Math.Abs turns it
       ' into 1. IsVATIncluded is therefore 0 only when VATPrice is off and VATRegistration is
       ' on.
@@ -776,7 +776,7 @@ Public Class DocumentsSource
     dbConnection.FillDataset(sqlSelect, data, New String() {"Configuration"})
 
     ' Production protocols use their own grouped query that keeps materials and products apart.
-    If (operType = TOperType.otProductionProtocol) Then
+    If (operType = TOperType.Production) Then
       sqlSelect = GetProductionDetailsSQL(operType, params)
     Else
       sqlSelect = GetOperationDetailsSQL(operType, groupInvoiceData, params)
@@ -804,7 +804,7 @@ Public Class DocumentsSource
     Dim isPrValue As Boolean
 
     Select Case operType
-      Case CommonModule.TOperType.otGoodVoucherDelivery, CommonModule.TOperType.otReceivedDebitNote, CommonModule.TOperType.otReceivedCreditNote
+      Case CommonModule.TOperType.Delivery, CommonModule.TOperType.ReceivedDebitNote, CommonModule.TOperType.ReceivedCreditNote
         isPrValue = True
       Case Else
         isPrValue = False
@@ -864,7 +864,7 @@ Public Class DocumentsSource
                                   "g.PriceOut1, g.Priceout2, g.PriceOut3, g.PriceOut4, g.PriceOut5, g.PriceOut6, g.PriceOut7, " &
                                   "g.PriceOut8, g.PriceOut9, g.PriceOut10, g.MinQtty, g.NormalQtty, vatgroups.Code, vatgroups.VATValue ORDER BY MIN(o.ID) ASC", groupBy)
     Else
-      If operType = CommonModule.TOperType.otRevision Then
+      If operType = CommonModule.TOperType.Revision Then
         ' Avoid returning both origin and next record quantity
         sqlSelect = "SELECT CASE o.SrcDocID WHEN 0 THEN NULL ELSE -o.Qtty END AS ActualQtty, " &
                           "CASE o.SrcDocID WHEN 0 THEN NULL ELSE (SELECT Qtty FROM operations o2 WHERE o2.OperType = o.OperType AND o2.Acct = o.Acct AND " &
@@ -1098,7 +1098,7 @@ Public Class DocumentsSource
     End If
 
     ' *********** Get advance payment
-    Dim advancePaymentSum As Object = dbConnection.ExecuteScalar("SELECT SUM(Qtty) FROM payments WHERE OperType = " & CStr(TOperType.otAdvancePayment) &
+    Dim advancePaymentSum As Object = dbConnection.ExecuteScalar("SELECT SUM(Qtty) FROM payments WHERE OperType = " & CStr(TOperType.AdvancePayment) &
                         " AND Acct IN (" & GetParamsStatement(objNumbers) & ") AND Mode = -1", objNumbers)
     Dim advancePaymentStatement As String
     If Not advancePaymentSum Is Nothing AndAlso Not (advancePaymentSum Is System.DBNull.Value) Then
@@ -1107,7 +1107,7 @@ Public Class DocumentsSource
       advancePaymentStatement = "0.00 AS AdvancePayment, "
     End If
     '************** Partner advance balance
-    Dim partnerAdvanceBalanceSum As Object = dbConnection.ExecuteScalar("SELECT SUM(Qtty * Mode) FROM payments WHERE OperType = " & CStr(TOperType.otAdvancePayment) &
+    Dim partnerAdvanceBalanceSum As Object = dbConnection.ExecuteScalar("SELECT SUM(Qtty * Mode) FROM payments WHERE OperType = " & CStr(TOperType.AdvancePayment) &
                         " AND PartnerID IN (" & GetParamsStatement(objPartnerID) & ")", objPartnerID)
     Dim partnerAdvanceBalanceStatement As String
     If Not partnerAdvanceBalanceSum Is Nothing AndAlso Not (partnerAdvanceBalanceSum Is System.DBNull.Value) Then
@@ -1162,7 +1162,7 @@ Public Class DocumentsSource
   Private Function GetObjectFromStatement(ByVal docNumber As Integer) As String
     Dim Obj As String
     Dim sqlSelect As String = "SELECT obj.Name2 FROM objects obj, operations o WHERE obj.ID = o.ObjectID AND o.OperType = ? AND o.Acct = ? GROUP BY obj.Name2"
-    Obj = CStr(dbConnection.ExecuteScalar(sqlSelect, CInt(TOperType.otStoreMovement), docNumber))
+    Obj = CStr(dbConnection.ExecuteScalar(sqlSelect, CInt(TOperType.TransferOut), docNumber))
     ' The name is returned already quoted, ready to be embedded as a SQL literal.
     Return "'" & dbConnection.ParseInputParameter(Obj, False) & "'"
   End Function
@@ -1183,16 +1183,16 @@ Public Class DocumentsSource
     Dim paramsStr As String
     Dim sqlSelect As String = String.Empty
     Select Case operType
-      Case TOperType.otGoodVoucherDelivery, TOperType.otGoodVoucherReturn, TOperType.otReceiptVoucher,
-           TOperType.otReceivedDebitNote, TOperType.otReceivedCreditNote
+      Case TOperType.Delivery, TOperType.otGoodVoucherReturn, TOperType.otReceiptVoucher,
+           TOperType.ReceivedDebitNote, TOperType.ReceivedCreditNote
         If config.VATPrice Then
           selectedPriceColumn = "PriceIn"
         Else
           selectedPriceColumn = "(PriceIn + VATIn)"
         End If
-      Case TOperType.otRevision
+      Case TOperType.Revision
         Select Case config.RevisionPaymentType
-          Case Configuration.TRevisionPaymentType.rpByPriceIn
+          Case Configuration.TRevisionPaymentType.REVISION_PAYMENT_PURCHASE
             If config.VATPrice Then
               selectedPriceColumn = "PriceIn"
             Else
@@ -1205,7 +1205,7 @@ Public Class DocumentsSource
               selectedPriceColumn = "(PriceOut + VATOut)"
             End If
         End Select
-      Case TOperType.otGoodVoucherTransfer, TOperType.otStoreMovement
+      Case TOperType.Transfer, TOperType.TransferOut
         If config.TransferPriceOut = True Then
           If config.VATPrice Then
             selectedPriceColumn = "PriceOut"
@@ -1219,7 +1219,7 @@ Public Class DocumentsSource
             selectedPriceColumn = "(PriceIn + VATIn)"
           End If
         End If
-      Case TOperType.otWriteOff
+      Case TOperType.WriteOut
         If config.WriteOffByPriceOut Then
 
           If config.VATPrice Then
@@ -1234,7 +1234,7 @@ Public Class DocumentsSource
             selectedPriceColumn = "(PriceIn + VATIn)"
           End If
         End If
-      Case TOperType.otProductionProtocol, TOperType.otOutputFromProduction, TOperType.otComplexProductionProtocol, TOperType.otComplexProductionOutput
+      Case TOperType.Production, TOperType.ProductionOut, TOperType.ComplexProduction, TOperType.ComplexProductionOut
         If config.VATPrice Then
           selectedPriceColumn = "PriceIn"
         Else
@@ -1255,25 +1255,25 @@ Public Class DocumentsSource
       ' Check if we have hide delivery prices and skip the total taking in account -
       ' it is used for partners only
       Select Case operType
-        Case TOperType.otGoodVoucherDelivery, TOperType.otGoodVoucherReturn, TOperType.otReceiptVoucher,
-             TOperType.otReceivedDebitNote, TOperType.otReceivedCreditNote
+        Case TOperType.Delivery, TOperType.otGoodVoucherReturn, TOperType.otReceiptVoucher,
+             TOperType.ReceivedDebitNote, TOperType.ReceivedCreditNote
           If config.HideDeliveryPrices Then
             Return 0
           End If
-        Case TOperType.otGoodVoucherTransfer, TOperType.otStoreMovement
+        Case TOperType.Transfer, TOperType.TransferOut
           If config.HideDeliveryPrices Then
             If Not config.TransferPriceOut Then
               Return 0
             End If
           End If
-        Case TOperType.otWriteOff
+        Case TOperType.WriteOut
           If config.HideDeliveryPrices Then
             If Not config.WriteOffByPriceOut Then
               Return 0
             End If
           End If
-        Case TOperType.otRevision
-          If config.HideDeliveryPrices AndAlso config.RevisionPaymentType = Configuration.TRevisionPaymentType.rpByPriceIn Then
+        Case TOperType.Revision
+          If config.HideDeliveryPrices AndAlso config.RevisionPaymentType = Configuration.TRevisionPaymentType.REVISION_PAYMENT_PURCHASE Then
             Return 0
           End If
       End Select
@@ -1306,7 +1306,7 @@ Public Class DocumentsSource
     Dim sqlSelect As String
     Try
       Select Case operType
-        Case TOperType.otReceivedDebitNote, TOperType.otReceivedCreditNote
+        Case TOperType.ReceivedDebitNote, TOperType.ReceivedCreditNote
           If config.VATPrice Then
             sqlSelect = "SELECT SUM(Qtty * PriceIn)"
           Else
@@ -1321,10 +1321,10 @@ Public Class DocumentsSource
       End Select
 
       Select Case operType
-        Case TOperType.otGoodVoucherSale, TOperType.otDebitNoteGiven
+        Case TOperType.Sale, TOperType.DebitNote
           sqlSelect &= String.Format(" FROM operations WHERE OperType IN ({0}, {1}) AND Acct IN (" &
-                                     GetParamsStatement(objNumbers) & ")", CInt(TOperType.otGoodVoucherSale),
-                                     CInt(TOperType.otDebitNoteGiven))
+                                     GetParamsStatement(objNumbers) & ")", CInt(TOperType.Sale),
+                                     CInt(TOperType.DebitNote))
         Case Else
           sqlSelect &= String.Format(" FROM operations WHERE OperType = {0} AND Acct IN ({1})", CInt(operType), GetParamsStatement(objNumbers))
       End Select
@@ -1351,27 +1351,27 @@ Public Class DocumentsSource
     Dim statement As String
     If isGroup Then
       Select Case operType
-        Case TOperType.otGoodVoucherSale, TOperType.otDebitNoteGiven
-          statement = String.Format("{0}.OperType IN ({1}, {2})", tableName, CStr(TOperType.otGoodVoucherSale),
-                                  CStr(TOperType.otDebitNoteGiven))
-        Case TOperType.otGoodVoucherTransfer, TOperType.otStoreMovement
-          statement = String.Format("{0}.OperType = {1}", tableName, CStr(TOperType.otGoodVoucherTransfer))
+        Case TOperType.Sale, TOperType.DebitNote
+          statement = String.Format("{0}.OperType IN ({1}, {2})", tableName, CStr(TOperType.Sale),
+                                  CStr(TOperType.DebitNote))
+        Case TOperType.Transfer, TOperType.TransferOut
+          statement = String.Format("{0}.OperType = {1}", tableName, CStr(TOperType.Transfer))
         Case Else
           statement = String.Format("{0}.OperType = {1}", tableName, CStr(operType))
       End Select
     Else
       Select Case operType
-        Case TOperType.otProductionProtocol, TOperType.otOutputFromProduction
-          statement = String.Format("{0}.OperType IN ({1}, {2})", tableName, CStr(TOperType.otProductionProtocol),
-                                    CStr(TOperType.otOutputFromProduction))
-        Case TOperType.otComplexProductionProtocol, TOperType.otComplexProductionOutput
-          statement = String.Format("{0}.OperType IN ({1}, {2})", tableName, CStr(TOperType.otComplexProductionOutput),
-                                    CStr(TOperType.otComplexProductionProtocol))
-        Case TOperType.otGoodVoucherTransfer, TOperType.otStoreMovement
-          statement = String.Format("{0}.OperType = {1}", tableName, CStr(TOperType.otGoodVoucherTransfer))
-        Case TOperType.otGoodVoucherSale, TOperType.otDebitNoteGiven
-          statement = String.Format("{0}.OperType IN ({1}, {2})", tableName, CStr(TOperType.otGoodVoucherSale),
-                                    CStr(TOperType.otDebitNoteGiven))
+        Case TOperType.Production, TOperType.ProductionOut
+          statement = String.Format("{0}.OperType IN ({1}, {2})", tableName, CStr(TOperType.Production),
+                                    CStr(TOperType.ProductionOut))
+        Case TOperType.ComplexProduction, TOperType.ComplexProductionOut
+          statement = String.Format("{0}.OperType IN ({1}, {2})", tableName, CStr(TOperType.ComplexProductionOut),
+                                    CStr(TOperType.ComplexProduction))
+        Case TOperType.Transfer, TOperType.TransferOut
+          statement = String.Format("{0}.OperType = {1}", tableName, CStr(TOperType.Transfer))
+        Case TOperType.Sale, TOperType.DebitNote
+          statement = String.Format("{0}.OperType IN ({1}, {2})", tableName, CStr(TOperType.Sale),
+                                    CStr(TOperType.DebitNote))
         Case Else
           statement = String.Format("{0}.OperType = {1}", tableName, CStr(operType))
       End Select
@@ -1462,17 +1462,17 @@ Public Class DocumentsSource
   Private Function GetCalculationPrice(ByVal operType As CommonModule.TOperType, Optional ByVal isVat As Boolean = False) As String
     ' With isVat set, this returns the VAT column on the same side as the price column.
     Select Case operType
-      Case TOperType.otGoodVoucherDelivery, TOperType.otGoodVoucherReturn, TOperType.otProductionProtocol,
-           TOperType.otOutputFromProduction, TOperType.otReceiptVoucher, TOperType.otReceivedDebitNote,
-           TOperType.otReceivedCreditNote
+      Case TOperType.Delivery, TOperType.otGoodVoucherReturn, TOperType.Production,
+           TOperType.ProductionOut, TOperType.otReceiptVoucher, TOperType.ReceivedDebitNote,
+           TOperType.ReceivedCreditNote
         If isVat Then
           Return "VatIn"
         Else
           Return "PriceIn"
         End If
-      Case TOperType.otRevision
+      Case TOperType.Revision
         Select Case config.RevisionPaymentType
-          Case Configuration.TRevisionPaymentType.rpByPriceIn
+          Case Configuration.TRevisionPaymentType.REVISION_PAYMENT_PURCHASE
             If isVat Then
               Return "VatIn"
             Else
@@ -1485,7 +1485,7 @@ Public Class DocumentsSource
               Return "PriceOut"
             End If
         End Select
-      Case TOperType.otGoodVoucherTransfer, TOperType.otStoreMovement
+      Case TOperType.Transfer, TOperType.TransferOut
         If config.TransferPriceOut = True Then
           If isVat Then
             Return "VatOut"
@@ -1499,7 +1499,7 @@ Public Class DocumentsSource
             Return "PriceIn"
           End If
         End If
-      Case TOperType.otWriteOff
+      Case TOperType.WriteOut
         If config.WriteOffByPriceOut Then
           If isVat Then
             Return "VatOut"
@@ -1530,13 +1530,13 @@ Public Class DocumentsSource
   '''--------------------------------------------------------------------------------
   Private Function GetOperationName(ByVal operType As CommonModule.TOperType) As String
     Select Case operType
-      Case TOperType.otProductionProtocol
+      Case TOperType.Production
         ' Output rows are labelled as products and all other rows of the protocol as materials,
         ' with the localized texts embedded as literals.
-        Return "CASE o.Opertype WHEN " & CStr(TOperType.otOutputFromProduction) & " THEN '" & Dictionary.GetResource("strProducts") &
+        Return "CASE o.Opertype WHEN " & CStr(TOperType.ProductionOut) & " THEN '" & Dictionary.GetResource("strProducts") &
                         "' ELSE '" & Dictionary.GetResource("strMaterials") & "' END"
-      Case TOperType.otComplexProductionProtocol
-        Return "CASE o.Opertype WHEN " & CStr(TOperType.otComplexProductionOutput) & " THEN '" & Dictionary.GetResource("strProducts") &
+      Case TOperType.ComplexProduction
+        Return "CASE o.Opertype WHEN " & CStr(TOperType.ComplexProductionOut) & " THEN '" & Dictionary.GetResource("strProducts") &
                         "' ELSE '" & Dictionary.GetResource("strMaterials") & "' END"
       Case Else
         ' Types other than production get a single-space literal.
@@ -1552,21 +1552,21 @@ Public Class DocumentsSource
   '''--------------------------------------------------------------------------------
   Private Function GetOperDescription(ByVal operType As CommonModule.TOperType) As String
     Select Case operType
-      Case TOperType.otConsigmentGiveProtocol
+      Case TOperType.ConsignationGiving
         Return Dictionary.GetResource("strRPTConsigGiveProtocol")
-      Case TOperType.otConsigmentReturnProtocol
+      Case TOperType.ConsignationReturn
         Return Dictionary.GetResource("strRPTConsigReturnProtocol")
-      Case TOperType.otGoodVoucherSale, TOperType.otDebitNoteGiven
+      Case TOperType.Sale, TOperType.DebitNote
         Return Dictionary.GetResource("strGoodVoucherSale")
-      Case TOperType.otGoodVoucherDelivery
+      Case TOperType.Delivery
         Return Dictionary.GetResource("strGoodVoucherDelivery")
-      Case TOperType.otRevision
+      Case TOperType.Revision
         Return Dictionary.GetResource("strRevisionProtocol")
-      Case TOperType.otGoodVoucherTransfer, TOperType.otStoreMovement
+      Case TOperType.Transfer, TOperType.TransferOut
         Return Dictionary.GetResource("strRPTGoodVoucherTransfer")
-      Case TOperType.otReceivedDebitNote
+      Case TOperType.ReceivedDebitNote
         Return Dictionary.GetResource("strReceivedDebitNote")
-      Case TOperType.otReceivedCreditNote
+      Case TOperType.ReceivedCreditNote
         Return Dictionary.GetResource("strReceivedCreditNote")
       Case Else
         ' Types not listed get no description.
@@ -1588,9 +1588,9 @@ Public Class DocumentsSource
     ' of the header SELECT.
     Dim result As String = "MIN(o.Note) AS [Note],"
 
-    If isInvoice AndAlso config.Country = TCountry.ctBulgaria Then
+    If isInvoice AndAlso config.Country = TCountry.Bulgaria Then
       Select Case operType
-        Case TOperType.otReceivedDebitNote, TOperType.otReceivedCreditNote
+        Case TOperType.ReceivedDebitNote, TOperType.ReceivedCreditNote
         Case Else
           result = String.Format("'{0}|{1}' AS [Note],", GetInvoiceRowsCount(operType, objNumbers), GetQuantitySum(operType, objNumbers))
       End Select
@@ -1614,8 +1614,8 @@ Public Class DocumentsSource
     Try
       Dim sqlSelect As String = String.Empty
       sqlSelect &= " SELECT COUNT(1) FROM operations"
-      If operType = CommonModule.TOperType.otGoodVoucherSale Or operType = CommonModule.TOperType.otDebitNoteGiven Then
-        sqlSelect &= " WHERE (OperType = " & CommonModule.TOperType.otGoodVoucherSale & " OR OperType = " & CommonModule.TOperType.otDebitNoteGiven & ")"
+      If operType = CommonModule.TOperType.Sale Or operType = CommonModule.TOperType.DebitNote Then
+        sqlSelect &= " WHERE (OperType = " & CommonModule.TOperType.Sale & " OR OperType = " & CommonModule.TOperType.DebitNote & ")"
       Else
         sqlSelect &= " WHERE OperType = " & operType
       End If
@@ -1625,7 +1625,7 @@ Public Class DocumentsSource
       ' The number is spelled with Bulgarian settings, and a unit fragment is then swapped for a
       ' count word. The replaced fragments must match NumberToText's output exactly; if none
       ' matches, the text stays unchanged.
-      result = NumberToText.Convert(rows, TLanguage.lngBGL, TCountry.ctBulgaria)
+      result = NumberToText.Convert(rows, TLanguage.Bulgarian, TCountry.Bulgaria)
       Dim revisedResult As Integer = rows \ 10
 
       ' Only rows \ 10 = 1 takes the teen branch, so 10 to 19 use it. 21 and 111 go by their
@@ -1660,8 +1660,8 @@ Public Class DocumentsSource
     Try
       Dim sqlSelect As String = String.Empty
       sqlSelect &= " SELECT SUM(qtty) FROM operations"
-      If operType = CommonModule.TOperType.otGoodVoucherSale Or operType = CommonModule.TOperType.otDebitNoteGiven Then
-        sqlSelect &= " WHERE (OperType = " & CommonModule.TOperType.otGoodVoucherSale & " OR OperType = " & CommonModule.TOperType.otDebitNoteGiven & ")"
+      If operType = CommonModule.TOperType.Sale Or operType = CommonModule.TOperType.DebitNote Then
+        sqlSelect &= " WHERE (OperType = " & CommonModule.TOperType.Sale & " OR OperType = " & CommonModule.TOperType.DebitNote & ")"
       Else
         sqlSelect &= " WHERE OperType = " & operType
       End If
@@ -1670,7 +1670,7 @@ Public Class DocumentsSource
       ' CInt rounds to even, so a quantity sum of 2.5 is counted as 2. A DBNull sum raises and
       ' gives " ".
       Dim quantitySum As Integer = CInt((dbConnection.ExecuteScalar(sqlSelect, objNumbers)))
-      result = NumberToText.Convert(quantitySum, TLanguage.lngBGL, TCountry.ctBulgaria)
+      result = NumberToText.Convert(quantitySum, TLanguage.Bulgarian, TCountry.Bulgaria)
       Dim revisedResult As Integer = quantitySum \ 10
 
       If revisedResult = 1 Then

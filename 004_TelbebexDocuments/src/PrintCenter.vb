@@ -60,7 +60,7 @@ Public Class PrintCenter
         Public Country As String
         Public VisualStyle As TDocStyles
         Public UserLevel As Integer
-        Public DatabaseType As CommonModule.DatabaseType
+        Public DatabaseType As CommonModule.TDBAccessType
         Public Author As String
     End Structure
 
@@ -139,7 +139,7 @@ Public Class PrintCenter
             ' Both USA country settings use the US sample source. All other countries share
             ' the general one.
             Select Case m_config.Country
-                Case Common.CommonModule.TCountry.USADollar, TCountry.USAEuro
+                Case Common.CommonModule.TCountry.USA, TCountry.USAEuro
                     myStream = Me.GetType().Assembly.GetManifestResourceStream("Telbebex.Documents.DummySourceUS.xml")
                 Case Else
                     myStream = Me.GetType().Assembly.GetManifestResourceStream("Telbebex.Documents.DummySource.xml")

@@ -26,7 +26,7 @@ Public Class UserReport
         Public Type As String
         Public FilePath As String
         Public Country As String
-        Public DatabaseType As DatabaseType
+        Public DatabaseType As TDBAccessType
         Public UserLevel As Integer
         Public ViewType As ReportResultViewType
         Public Author As String
@@ -102,10 +102,10 @@ Public Class UserReport
             End If
 
             If .Table.Columns.Contains("DatabaseType") Then
-                info.DatabaseType = CType(.Item("DatabaseType"), DatabaseType)
+                info.DatabaseType = CType(.Item("DatabaseType"), TDBAccessType)
             Else
                 ' -1 marks a definition without a DatabaseType column.
-                info.DatabaseType = CType(-1, DatabaseType)
+                info.DatabaseType = CType(-1, TDBAccessType)
             End If
 
             If .Table.Columns.Contains("UserLevel") Then
@@ -196,7 +196,7 @@ Public Class UserReportsDocument
         Public FilePath As String
         Public Country As String
         Public VisualStyle As TDocStyles
-        Public DatabaseType As DatabaseType
+        Public DatabaseType As TDBAccessType
         Public UserLevel As Integer
         Public ViewType As ReportResultViewType
     End Structure

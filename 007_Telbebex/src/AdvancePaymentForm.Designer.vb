@@ -240,7 +240,7 @@ Partial Class AdvancePaymentForm
         Me.Controls.Add(Me.lblPartner)
         Me.Controls.Add(Me.tbPartner)
         Me.Controls.Add(Me.btnDeleteDoc)
-        Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.Bg_bg
+        Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.Bulgarian
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
         Me.MaximizeBox = False
         Me.MinimizeBox = False

@@ -383,7 +383,7 @@ Public Class AdvancePaymentForm
             End If
 
             'button Delete
-            btnDeleteDoc.Visible = (Security.UserSecurity.Security.GetControlSetting(Security.UserSecurity.Security.ActiveUserID, "mnuEditPaysbtnDeleteDoc") = PermisionType.Enabled)
+            btnDeleteDoc.Visible = (Security.UserSecurity.Security.GetControlSetting(Security.UserSecurity.Security.ActiveUserID, "mnuEditPaysbtnDeleteDoc") = PermisionType.Available)
 
             ' Показва се номер на данъчния документ, ако е активен ФУ и е сменена държавата с България
             If m_config.isRegulation18 Then
@@ -392,7 +392,7 @@ Public Class AdvancePaymentForm
                 Dim rcp As New WarehousePro.ECRReceipt()
                 Dim src As New WarehousePro.ReceiptSource()
                 src.Acct = 0 'Temp source acct
-                src.OperType = TOperType.OPER_PRO_AV_PAY  'True OperType
+                src.OperType = TOperType.AdvancePayment  'True OperType
                 src.Total = 0
                 rcp.ReceiptType = 1
                 rcp.SourceDocs.Add(src)
@@ -400,11 +400,11 @@ Public Class AdvancePaymentForm
                 ' If FPPrintSource matches no case, fp stays Nothing, and the IsConnected call
                 ' below throws into the generic handler.
                 Select Case m_config.FPPrintSource
-                    Case Setup.Configuration.TPrintReceiptSource.PrintToFPServer
+                    Case Setup.Configuration.TPrintReceiptSource.PrintToFPServerOld
                         fp = New WarehousePro.PrintToFPServerOld(dbApplication, m_config)
-                    Case Setup.Configuration.TPrintReceiptSource.PrintToFPManager
+                    Case Setup.Configuration.TPrintReceiptSource.PrintToFPManagerNew
                         fp = New WarehousePro.PrintToFPManagerNew(dbApplication, m_config)
-                    Case Setup.Configuration.TPrintReceiptSource.PrintToDeviceManagerServer
+                    Case Setup.Configuration.TPrintReceiptSource.PrintToDeviceManager
                         fp = New WarehousePro.PrintToDeviceManager(dbApplication, m_config)
                     Case Setup.Configuration.TPrintReceiptSource.PrintToSmartPrinter
                         fp = New WarehousePro.PrintToSmartPrinter(dbApplication, m_config)
@@ -611,17 +611,17 @@ Public Class AdvancePaymentForm
         ' This takes the account of the payment just written by btnOK_Click, so m_payments must
         ' hold that instance when this function is called.
         src.Acct = m_payments.AdvancePaymentAcct
-        src.OperType = TOperType.OPER_PRO_AV_PAY  'True OperType
+        src.OperType = TOperType.AdvancePayment  'True OperType
         src.Total = amount
         OFFrcp.ReceiptType = 1
         OFFrcp.SourceDocs.Add(src)
 
         Select Case m_config.FPPrintSource
-            Case Setup.Configuration.TPrintReceiptSource.PrintToFPServer
+            Case Setup.Configuration.TPrintReceiptSource.PrintToFPServerOld
                 fp = New WarehousePro.PrintToFPServerOld(dbApplication, m_config)
-            Case Setup.Configuration.TPrintReceiptSource.PrintToFPManager
+            Case Setup.Configuration.TPrintReceiptSource.PrintToFPManagerNew
                 fp = New WarehousePro.PrintToFPManagerNew(dbApplication, m_config)
-            Case Setup.Configuration.TPrintReceiptSource.PrintToDeviceManagerServer
+            Case Setup.Configuration.TPrintReceiptSource.PrintToDeviceManager
                 fp = New WarehousePro.PrintToDeviceManager(dbApplication, m_config)
             Case Setup.Configuration.TPrintReceiptSource.PrintToSmartPrinter
                 fp = New WarehousePro.PrintToSmartPrinter(dbApplication, m_config)
@@ -652,7 +652,7 @@ Public Class AdvancePaymentForm
 
         ' Bank transfers never produce a receipt line, and a zero amount produces one only when
         ' PrintZeroPayment is on.
-        If paymentType <> TPaymentType.Payment_BankTransfer AndAlso
+        If paymentType <> TPaymentType.Bank AndAlso
             (m_config.PrintZeroPayment OrElse amount <> 0.0) Then
 
             Dim line As New WarehousePro.ReceiptLine()
@@ -681,23 +681,23 @@ Public Class AdvancePaymentForm
 
             ' Обхождане на бъг с неработеща функционалност Платено с банка в Datecs DP-25
             Select Case paymentType
-                Case TPaymentType.Payment_Cash
+                Case TPaymentType.Cash
                     rcp.PaidCash = amount
-                Case TPaymentType.Payment_BankTransfer
+                Case TPaymentType.Bank
                     rcp.PaidBank = amount
-                Case TPaymentType.Payment_Card
+                Case TPaymentType.Card
                     rcp.PaidCard = amount
-                Case TPaymentType.Payment_Voucher
+                Case TPaymentType.Voucher
                     rcp.PaidVoucher = amount
-                Case TPaymentType.Payment_ElectronicPoints
+                Case TPaymentType.ElectronicPoints
                     rcp.PaidElectronicPoints = amount
-                Case TPaymentType.Payment_Other1
+                Case TPaymentType.Other1
                     rcp.PaidOther1 = amount
-                Case TPaymentType.Payment_Other2
+                Case TPaymentType.Other2
                     rcp.PaidOther2 = amount
-                Case TPaymentType.Payment_Other3
+                Case TPaymentType.Other3
                     rcp.PaidOther3 = amount
-                Case TPaymentType.Payment_Other4
+                Case TPaymentType.Other4
                     rcp.PaidOther4 = amount
             End Select
             receiptPrinted = fp.PrintReceipt(rcp, OFFrcp, False)
@@ -713,7 +713,7 @@ Public Class AdvancePaymentForm
         ' ExecuteScalar yields Nothing when no row matches. A matching row counts even if its Qtty
         ' is NULL.
         Dim sql As String = "SELECT Qtty FROM payments WHERE PartnerID = ? AND OperType = ? AND Mode = -1"
-        Dim value As Object = dbApplication.ExecuteScalar(sql, New Object() {partnerID, CInt(TOperType.OPER_PRO_AV_PAY)})
+        Dim value As Object = dbApplication.ExecuteScalar(sql, New Object() {partnerID, CInt(TOperType.AdvancePayment)})
         Return value IsNot Nothing
 
     End Function
@@ -728,7 +728,7 @@ Public Class AdvancePaymentForm
         ' accounts of every partner, not only the selected one. The accounts are read through
         ' dbReplication and deleted through dbApplication.
         command = "SELECT Acct FROM payments WHERE OperType = ? GROUP BY Acct"
-        Dim dt As DataTable = dbReplication.ExecuteDataset(command, New Object() {CInt(TOperType.OPER_PRO_AV_PAY)}).Tables(0)
+        Dim dt As DataTable = dbReplication.ExecuteDataset(command, New Object() {CInt(TOperType.AdvancePayment)}).Tables(0)
         For Each row As DataRow In dt.Rows
             command = "DELETE FROM nextacct WHERE NextAcct = ?"
             If Not IsDBNull(row("Acct")) Then
@@ -742,7 +742,7 @@ Public Class AdvancePaymentForm
         ' with Mode 1 and 30 with Mode -1 give 70. SUM returns NULL when the partner has no
         ' advance rows, so nothing is posted in that case.
         command = "SELECT SUM(Qtty*Mode) FROM payments WHERE PartnerID = ? AND OperType = ?"
-        value = dbApplication.ExecuteScalar(command, New Object() {partnerID, CInt(TOperType.OPER_PRO_AV_PAY)})
+        value = dbApplication.ExecuteScalar(command, New Object() {partnerID, CInt(TOperType.AdvancePayment)})
 
         If Not IsDBNull(value) Then
             Dim paymentID As Integer = CInt(cbPaymentType.SelectedValue)

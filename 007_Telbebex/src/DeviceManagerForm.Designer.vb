@@ -265,7 +265,7 @@ Partial Class DeviceManagerForm
         Me.Controls.Add(Me.btnPayIn)
         Me.Controls.Add(Me.tbSum)
         Me.Controls.Add(Me.tbState)
-        Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.CULTURE_BG
+        Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.Bulgarian
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
         Me.KeyPreview = True
         Me.MaximizeBox = False

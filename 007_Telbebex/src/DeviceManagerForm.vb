@@ -23,7 +23,7 @@ Partial Public Class DeviceManagerForm
     ''' <summary>
     ''' Source of the Total shown for X, Z and electronic-journal report entries.
     ''' </summary>
-    Private receipt As DeviceManagerSettings.ReceiptResult
+    Private receipt As WarehousePro.ReceiptResult
 
     ''' <summary>
     ''' Set this to True before Close to let the form close instead of hiding. While it is False,
@@ -56,7 +56,7 @@ Partial Public Class DeviceManagerForm
         ' printController handles the connection check, the serial number, reports and
         ' pay-in/pay-out on the printer.
         printController = New FiscalPrinterController(m_Database, m_Config)
-        receipt = New DeviceManagerSettings.ReceiptResult
+        receipt = New WarehousePro.ReceiptResult
     End Sub
 
     ''' <summary>
@@ -295,7 +295,7 @@ Partial Public Class DeviceManagerForm
 
         ' Passing a description here skips the receipt-type lookup in UpdateTextBox. The log line
         ' then shows the chosen report name and the date range.
-        UpdateTextBox(New DeviceManagerSettings.ReceiptResult With {.Total = total, .ReceiptType = 6, .ECRID = printManager.ECRID, .ReceiptID = printManager.ReceiptID.ToString(), .ReceiptDate = printManager.ReceiptDate}, cmbReportType.Text & ": " & tbDateFrom.Text & " - " & tbDateTo.Text)
+        UpdateTextBox(New WarehousePro.ReceiptResult With {.Total = total, .ReceiptType = 6, .ECRID = printManager.ECRID, .ReceiptID = printManager.ReceiptID.ToString(), .ReceiptDate = printManager.ReceiptDate}, cmbReportType.Text & ": " & tbDateFrom.Text & " - " & tbDateTo.Text)
     End Sub
 
     Private Sub btnPrintAgain_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPrintAgain.Click
@@ -305,7 +305,7 @@ Partial Public Class DeviceManagerForm
         End If
 
         Dim fpSerialNumber = printController.GetFPSerialNumber()
-        PrintXZReports(DeviceManagerSettings.CommonEnums.TReports.PrintAgain, String.Empty, String.Empty)
+        PrintXZReports(DeviceManagerSettings.CommonEnums.TReports.LastReceiptDuplicate, String.Empty, String.Empty)
     End Sub
 
     Private Sub tbSum_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles tbSum.KeyUp
@@ -417,7 +417,7 @@ Partial Public Class DeviceManagerForm
     ''' </summary>
     Private Sub PrintReport(ByVal reportType As DeviceManagerSettings.CommonEnums.TReports, ByVal receiptType As DeviceManagerSettings.CommonEnums.ReceiptTypes)
         Dim total As Double = receipt.Total
-        UpdateTextBox(New DeviceManagerSettings.ReceiptResult With {.Total = total, .ReceiptType = receiptType, .ECRID = printManager.ECRID, .ReceiptID = printManager.ReceiptID.ToString(), .ReceiptDate = printManager.ReceiptDate})
+        UpdateTextBox(New WarehousePro.ReceiptResult With {.Total = total, .ReceiptType = receiptType, .ECRID = printManager.ECRID, .ReceiptID = printManager.ReceiptID.ToString(), .ReceiptDate = printManager.ReceiptDate})
     End Sub
 
     ''' <summary>
@@ -434,7 +434,7 @@ Partial Public Class DeviceManagerForm
     ''' type; for PrintReport it is looked up by ExtendedReportType instead. Types with no matching
     ''' case leave the description empty.
     ''' </summary>
-    Private Sub UpdateTextBox(ByVal result As DeviceManagerSettings.ReceiptResult, Optional ByVal description As String = "")
+    Private Sub UpdateTextBox(ByVal result As WarehousePro.ReceiptResult, Optional ByVal description As String = "")
         Dim state As String
         Dim formatError As String = " ---------- {0}  ---------- " & vbCrLf & " Error: {1} " & vbCrLf & " " & vbCrLf
         Dim formatMessage As String = " ---------- {0}  ----------" & vbCrLf & " Receipt Type: {1} " & vbCrLf & " Receipt No:   {2} " & vbCrLf & " ECR No:       {3} " & vbCrLf & " Receipt Date: {4} " & vbCrLf & " Total:        {5} " & vbCrLf & " " & vbCrLf
@@ -491,7 +491,7 @@ Partial Public Class DeviceManagerForm
             ' optional cash book row, then the ecrreceipts row. A database failure below does not
             ' undo what the printer already did.
             printController.PayInOut(Val(tbSum.Text), True)
-            UpdateTextBox(New DeviceManagerSettings.ReceiptResult With {.Total = CDbl(tbSum.Text), .ReceiptType = 0, .ECRID = printManager.ECRID, .ReceiptID = printManager.ReceiptID.ToString(), .ReceiptDate = printManager.ReceiptDate}, btnPayIn.Text)
+            UpdateTextBox(New WarehousePro.ReceiptResult With {.Total = CDbl(tbSum.Text), .ReceiptType = 0, .ECRID = printManager.ECRID, .ReceiptID = printManager.ReceiptID.ToString(), .ReceiptDate = printManager.ReceiptDate}, btnPayIn.Text)
 
             Dim cmdText As String
             Dim fpSerialNumber As String = printController.GetFPSerialNumber()
@@ -556,7 +556,7 @@ Partial Public Class DeviceManagerForm
             ' Val always reads '.' as the decimal point and stops at the first character it cannot
             ' use.
             printController.PayInOut(Val(tbSum.Text), False)
-            UpdateTextBox(New DeviceManagerSettings.ReceiptResult With {.Total = Val(tbSum.Text), .ReceiptType = 0, .ECRID = printManager.ECRID, .ReceiptID = printManager.ReceiptID.ToString(), .ReceiptDate = printManager.ReceiptDate}, btnPayOut.Text)
+            UpdateTextBox(New WarehousePro.ReceiptResult With {.Total = Val(tbSum.Text), .ReceiptType = 0, .ECRID = printManager.ECRID, .ReceiptID = printManager.ReceiptID.ToString(), .ReceiptDate = printManager.ReceiptDate}, btnPayOut.Text)
 
             Dim cmdText As String
             Dim fpSerialNumber As String = printController.GetFPSerialNumber()

@@ -2,7 +2,7 @@ Imports Telbebex.Common.CommonModule
 Imports DomainModel
 Imports System.Configuration
 
-Partial Class PageProductsNomenclature
+Partial Public Class PageProductsNomenclature
     Inherits PageBase
 
 #Region "Protected variables"

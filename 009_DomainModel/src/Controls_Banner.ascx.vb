@@ -47,7 +47,7 @@ Partial Public Class Controls_Banner
     Protected Sub StandartBannerPanel_ItemDataBound(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.RepeaterItemEventArgs) Handles StandartBannerPanel.ItemDataBound
         Dim pb As New PageModel.Banners
 
-        Dim bnsDV As DataView = pb.Item(Me._currentBannerPosition)
+        Dim bnsDV As DataView = pb(Me._currentBannerPosition)
 
         If bnsDV.Count > 0 Then
             Dim AdRot As System.Web.UI.WebControls.AdRotator = CType(e.Item.FindControl("StandartBannerRotator"), System.Web.UI.WebControls.AdRotator)

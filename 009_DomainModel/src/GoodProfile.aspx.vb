@@ -44,13 +44,13 @@ Partial Public Class Store_GoodProfile
                 If WebCommon.ImageExtensions.Contains(fileImg.Extension) Then
                     ' Image.FromFile keeps the file locked until disposed, so the Using block
                     ' releases it after each cell.
-                    Using imgThumb As Image = Image.FromFile(Server.MapPath("~/Store/images/" + itemID.ToString + "/" + fileImg.Name))
+                    Using imgThumb As System.Drawing.Image = System.Drawing.Image.FromFile(Server.MapPath("~/Store/images/" + itemID.ToString + "/" + fileImg.Name))
                         ' This relative URL resolves against the page's /Store/ folder, matching
                         ' the physical path read above.
                         Dim pathImg As String = "./images/" + itemID.ToString + "/" + fileImg.Name
 
                         'Generate thumbnails
-                        Dim imgThumbnail As Image = imageTransform.GetImageThumbnail(imgThumb)
+                        Dim imgThumbnail As System.Drawing.Image = imageTransform.GetImageThumbnail(imgThumb)
 
                         'Recording cell in the table
                         strGallery.Append("<td><a rel=""prettyPhoto"" href='" & pathImg & "'>" & "<img width='" & imgThumbnail.Width & "' height='" & imgThumbnail.Height & "'" & " src='" & pathImg & "' alt='' class='thumbnailImage' /></a></td>")

@@ -24,7 +24,7 @@ Public Class PageBase
 
         m_usrData = New UserData
         Select Case (m_usrData.userConfiguration.Language)
-            Case TLanguage.langDefault, TLanguage.langBulgarian, TLanguage.langEnglish
+            Case TLanguage.langDefault, TLanguage.Bulgarian, TLanguage.English
                 Dim sCulture As String = GetCultureName(m_usrData.userConfiguration.Language, False)
                 Dim culture As New CultureInfo(sCulture)
                 culture.NumberFormat.NumberDecimalSeparator = "."

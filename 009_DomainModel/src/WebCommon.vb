@@ -169,10 +169,10 @@ Public Class UserData
     Private Function LoadBase() As Boolean
         Try
             Select Case m_config.DatabaseType
-                Case TDBAccessType.DBAccess
+                Case TDBAccessType.Access
                     m_dbApplication = New Database(m_config.DatabasePath)
 
-                Case TDBAccessType.SQL_SERVER, TDBAccessType.SQL_SERVER_x
+                Case TDBAccessType.ODBC, TDBAccessType.OLE
                     m_dbApplication = New Database(m_config.ServerName, m_config.UserName,
                                             m_config.UserPassword, m_config.DatabaseName, DatabaseTypes.SqlServer)
 

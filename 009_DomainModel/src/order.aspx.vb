@@ -15,6 +15,7 @@ Imports System.Data
 Imports MySql.Data.MySqlClient
 Imports Telbebex.CommonTools.Tools
 Imports Telbebex.Common
+Imports Tools
 Imports System.Collections.Generic
 
 Public Class Store_order

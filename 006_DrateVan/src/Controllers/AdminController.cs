@@ -1,6 +1,6 @@
 namespace DrateVan.Controllers
 {
-    using Telbebex.Common.CommonModule;
+    using static Telbebex.Common.CommonModule;
     using DrateVan.Infrastructure;
     using DrateVan.Infrastructure.Factories;
     using DrateVan.Infrastructure.Services;
@@ -75,7 +75,7 @@ namespace DrateVan.Controllers
             G.WarehouseProItemsGroups = this.nomenclaturesService.ItemGroupsList;
             // Each item's gallery is initialised so the view can list its images; a groupID of -1
             // is passed unchanged to GetAllItemsInGroup.
-            List<StoreItem> items = this.storeService.GetAllItemsInGroup(id: groupID).ToList();
+            List<StoreItem> items = this.storeService.GetAllItemsInGroup(itemsGroupId: groupID).ToList();
             foreach (var item in items)
             {
                 mediaService.InitializeItemGallery(item);
@@ -94,7 +94,7 @@ namespace DrateVan.Controllers
                 //Check if item exists in current database. If not - get first item referenced.
                 if (!storeService.ItemExists(itemId))
                 {
-                    var firstReference = storeService.GetSingleItem(itemId);
+                    var firstReference = storeService.GetSingleItem(itemId, GoodPriceGroup.PriceOut1);
                     itemId = firstReference.ID;
                 }
                 storeItemRed = storeService.AddStoreItemReference(itemId);
@@ -127,7 +127,7 @@ namespace DrateVan.Controllers
         {
             // Item images are stored in a folder named after the item ID, for example item 42 uses
             // "~/Content/Gallery/42/".
-            var status = mediaService.AddImage(imageFile, Server.MapPath("~/Content/Gallery/" + itemID.ToString() + "/"), isPreview: false);
+            var status = mediaService.AddImage(imageFile, Server.MapPath("~/Content/Gallery/" + itemID.ToString() + "/"));
             ViewData["Message"] = status.Message;
             return View("Galleries", InitGaleryDataHelper(itemID, groupID));
         }
@@ -170,7 +170,7 @@ namespace DrateVan.Controllers
         [HttpPost]
         public ActionResult AddCommonImage(HttpPostedFileBase imageFile)
         {
-            var status = mediaService.AddImage(imageFile, Server.MapPath("~/Content/Gallery/StaticContent/"), isPreview: false);
+            var status = mediaService.AddImage(imageFile, Server.MapPath("~/Content/Gallery/StaticContent/"));
             TempData["message"] = status.Message;
             return PartialView("GalleryPanel", mediaService.GetCommonGalleryFolderStructure());
         }
@@ -219,7 +219,7 @@ namespace DrateVan.Controllers
             }
             // Unique names are turned off, so a file with the same name replaces the one already
             // in the directory.
-            var status = mediaService.AddImage(imageFile, targetDir, isPreview: false, useUniqueName: false);    //add file to the current directory and do not use unique name as the names of all files should be the same.
+            var status = mediaService.AddImage(imageFile, targetDir, replaceOldFiles: true, rename: false);    //add file to the current directory and do not use unique name as the names of all files should be the same.
             var javascriptSerializer = new JavaScriptSerializer();
             return javascriptSerializer.Serialize(status);
         }
@@ -486,7 +486,7 @@ namespace DrateVan.Controllers
             };
 
             var mailConf = mailer.Init(conf, title: message, message: message, attachment: null, systemSend: true);
-            if (mailer.SendMail(mailConf, VelvaZo.Mailer.MailTextFormat.Plain))
+            if (mailer.SendMail(mailConf, VelvaZo.Mailer.MailTextFormat.Text))
             {
                 return Resources.Dictionary.strAlertSMTPTestMessage;
             }
@@ -513,7 +513,7 @@ namespace DrateVan.Controllers
             // A missing group falls back to -1, the same value the gallery pages use for no
             // selected group.
             var group = groupID.HasValue ? groupID.Value : -1;
-            return View(storeService.GetAllItemsInGroup(id: group));
+            return View(storeService.GetAllItemsInGroup(itemsGroupId: group));
         }
 
         public ActionResult Products()

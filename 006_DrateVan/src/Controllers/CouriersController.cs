@@ -3,7 +3,6 @@ using DrateVan.Infrastructure.Services.Shipping;
 using DrateVan.Models.Binders;
 using DrateVan.Models.Configuration;
 using DrateVan.Models.Couriers;
-using DrateVan.Models.Items;
 using DrateVan.Models.Orders;
 using DrateVan.Models.ViewModels;
 using ShippingDetails.Models;

@@ -7,7 +7,6 @@ using DrateVan.Infrastructure.Services;
 using DrateVan.Infrastructure.Services.Payments;
 using DrateVan.Models.Configuration;
 using DrateVan.Models.Payments;
-using DrateVan.Infrastructure.Repository;
 using DrateVan.Infrastructure.Factories;
 using DrateVan.Models.Shopping_Cart;
 using DrateVan.Models.DBContext;

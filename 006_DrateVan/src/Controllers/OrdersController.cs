@@ -1,5 +1,4 @@
 using DrateVan.Filters;
-using DrateVan.Infrastructure.Reports;
 using DrateVan.Infrastructure.Services;
 using DrateVan.Infrastructure.Services.Payments;
 using DrateVan.Models.ViewModels;
@@ -11,7 +10,7 @@ using System.Web;
 using System.Web.Mvc;
 using System.Web.Script.Serialization;
 using WebMatrix.WebData;
-using Telbebex.Common.CommonModule;
+using static Telbebex.Common.CommonModule;
 using DrateVan.Models.Orders;
 using DrateVan.Models.Shopping_Cart;
 using DrateVan.Models.Configuration;

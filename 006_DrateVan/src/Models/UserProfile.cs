@@ -1,4 +1,3 @@
-using DrateVan.Controllers.Models.ViewModels;
 using DrateVan.Infrastructure.Validators;
 using System.Collections.Generic;
 using System.ComponentModel.DataAnnotations;

@@ -3,7 +3,6 @@ namespace DrateVan.Models
     using System.ComponentModel.DataAnnotations;
     using System.ComponentModel.DataAnnotations.Schema;
     using System.Web;
-    using Microsoft.Web.WebPages.OAuth;
     using Resources;
     using System.Web.Security;
 

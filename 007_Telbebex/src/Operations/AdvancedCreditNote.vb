@@ -18,7 +18,7 @@ Namespace Operations
 #Region "Constructors"
         Public Sub New(ByVal dbApp As Data.Database, ByVal dbRepl As Data.Database, ByVal currentConfig As Setup.Configuration, ByVal isBySum As Boolean)
             MyBase.New(dbApp, dbRepl, currentConfig, isBySum)
-            m_operType = TOperType.OtAdvancedCreditNote
+            m_operType = TOperType.AdvancedCreditNote
             InitOSS()
         End Sub
 #End Region
@@ -175,9 +175,9 @@ Namespace Operations
             Dim returnValue As String
 
             Select Case OperState
-                Case TOperationState.OsNew, TOperationState.OsAdd
+                Case TOperationState.New, TOperationState.New
                     returnValue = Dictionary.GetResource("strAdvancedCreditNote")
-                Case TOperationState.OsEdit
+                Case TOperationState.Edit
                     ' The document number is padded to ten digits, e.g. 42 shows as 0000000042,
                     ' followed by the date in short format.
                     returnValue = Dictionary.GetResource("strEditAdvancedCreditNote") + " " + Dictionary.GetResource("strNo") + Format(m_docNumber, "0000000000") + " / " + m_docDate.ToString("d", SystemDTFI)
@@ -199,9 +199,9 @@ Namespace Operations
             Dim sReturn As String
 
             Select Case OperState
-                Case TOperationState.OsNew, TOperationState.OsAdd
+                Case TOperationState.New, TOperationState.New
                     sReturn = Dictionary.GetResource("strAdvancedCreditNote")
-                Case TOperationState.OsEdit
+                Case TOperationState.Edit
                     sReturn = Dictionary.GetResource("strEditAdvancedCreditNote")
                 Case Else
                     sReturn = Dictionary.GetResource("strAdvancedCreditNote")
@@ -234,13 +234,13 @@ Namespace Operations
 #Region "Helper Functions"
 
         Protected Overrides Sub SetPrintAction()
-            PrintAction = PrintAction.printUndefined
+            PrintAction = PrintAction.None
         End Sub
 
         Protected Overrides Sub OnOperationsFormLoad()
             MyBase.OnOperationsFormLoad()
             ' The options button is shown only when the operation is not being edited.
-            If m_operation.OperState <> TOperationState.OsEdit Then
+            If m_operation.OperState <> TOperationState.Edit Then
                 btnOptions.Visible = True
             End If
             ' Receipt printing is hidden, disabled and unchecked. Barcode printing, price-by-VAT
@@ -256,7 +256,7 @@ Namespace Operations
             ' full access to this menu item. The permission is looked up under "mnuOperSales" plus
             ' the menu name.
             mnuIncludeVAT.Enabled = CType(m_operation.Config, Setup.Configuration).VATRegistration AndAlso _
-                UserSecurity.Security.GetControlSetting("mnuOperSales" + mnuIncludeVAT.Name) = PermisionType.FullAccess
+                UserSecurity.Security.GetControlSetting("mnuOperSales" + mnuIncludeVAT.Name) = PermisionType.Available
             ' A disabled item is also unchecked, so VAT is not included through a setting the user
             ' cannot change.
             If Not mnuIncludeVAT.Enabled Then mnuIncludeVAT.Checked = False
@@ -305,7 +305,7 @@ Namespace Operations
                 tmpDoc.Recipient = String.Empty
                 tmpDoc.PaymentTypeName = String.Empty
                 ' Marks the document as a credit note. The remaining text fields start empty.
-                tmpDoc.Type = TDocumentType.dtCreditNote
+                tmpDoc.Type = TDocumentType.CreditNote
 
                 doc.Details = tmpDoc
 
@@ -315,8 +315,8 @@ Namespace Operations
                     ' leaves the transaction uncommitted.
                     docForm.IsCommitTransaction = _
                         Not m_operation.Config.isRegulation18 OrElse _
-                        (m_operation.OperType <> TOperType.OtAdvancedCreditNote AndAlso _
-                         m_operation.OperType <> TOperType.OtCreditNote)
+                        (m_operation.OperType <> TOperType.AdvancedCreditNote AndAlso _
+                         m_operation.OperType <> TOperType.CreditNote)
                     docForm.ShowDialog()
                 End Using
 

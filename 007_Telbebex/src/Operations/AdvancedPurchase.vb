@@ -131,8 +131,8 @@ Public Class AdvancedPurchase
     ''' <returns>Dictionary, containing the data for specific context menu when working with columns.</returns>
     Public Overrides Function GetSpecificContextMenuColumn() As Dictionary(Of Configuration.TAdditionalColumns, String)
         Dim dReturn As New Dictionary(Of Configuration.TAdditionalColumns, String)
-        dReturn.Add(Configuration.TAdditionalColumns.Storequantity, GetResourceString("strStoreQtty"))
-        dReturn.Add(Configuration.TAdditionalColumns.VATPercent, GetResourceString("strVAT"))
+        dReturn.Add(Configuration.TAdditionalColumns.acStdQuantity, GetResourceString("strStoreQtty"))
+        dReturn.Add(Configuration.TAdditionalColumns.acStdVATPercent, GetResourceString("strVAT"))
         Return dReturn
     End Function
 
@@ -141,7 +141,7 @@ Public Class AdvancedPurchase
     ''' </summary>
     ''' <returns>Array of column types.</returns>
     Public Overrides Function GetSpecificAdditionalColumn() As Configuration.TAdditionalColumns()
-        Return New Configuration.TAdditionalColumns() {Configuration.TAdditionalColumns.Storequantity, Configuration.TAdditionalColumns.VATPercent}
+        Return New Configuration.TAdditionalColumns() {Configuration.TAdditionalColumns.acStdQuantity, Configuration.TAdditionalColumns.acStdVATPercent}
     End Function
 
     ''' <summary>
@@ -153,11 +153,11 @@ Public Class AdvancedPurchase
         ' Each case is the inverse of the DisplaySum formula for the same discount mode in
         ' FillSpecificDataInOperationRow.
         Select Case Me.discountMode
-            Case Configuration.TDiscountMethod.dmInPrice
+            Case Configuration.TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                 ' Quantity 0 or a 100% discount gives 0 instead of dividing by zero. Example: a
                 ' total of 90 with quantity 2 and a 10% discount gives 90*100/(2*90) = 50.
                 s = "IIF(Quantity = 0 OR Discount = 100, 0, (DisplaySum * 100) / (Quantity * (100 - Discount)))"
-            Case Configuration.TDiscountMethod.dmWithAdding
+            Case Configuration.TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                 ' Example: a total of 100 with quantity 2 and a 25% discount gives 100*125/200 =
                 ' 62.5.
                 s = "IIF(Quantity = 0, 0, (DisplaySum * (100 + Discount)) / (Quantity * 100))"
@@ -294,7 +294,7 @@ Public Class AdvancedPurchase
         Select Case m_operState
             ' A zero quantity is rejected only while creating, documenting or importing. When
             ' editing, a zero-quantity line passes.
-            Case TOperationState.osCreating, TOperationState.osDocumenting, TOperationState.osImporting
+            Case TOperationState.New, TOperationState.Transformation, TOperationState.Import
 
                 ' Quantity
                 If CDbl(rowData.Item("Quantity")) = 0 Then
@@ -352,9 +352,9 @@ Public Class AdvancedPurchase
     ''' <param name="rowIndex">Index of the row.</param>
     Protected Overrides Sub UpdatePrices(ByVal rowIndex As Integer)
         Select Case OperState
-            Case TOperationState.osCreating, TOperationState.osDocumenting, TOperationState.osImporting
+            Case TOperationState.New, TOperationState.Transformation, TOperationState.Import
                 MyBase.UpdatePrices(rowIndex)
-            Case TOperationState.osEditing
+            Case TOperationState.Edit
                 ' When editing, the line's sale price is written back to the good only if sale
                 ' price updates are enabled.
                 If Me.UpdateSalePrices Then
@@ -371,25 +371,25 @@ Public Class AdvancedPurchase
                     ' To get price for bulk form
                     salePrice = salePrice / ratio
                     Select Case m_priceGroupToUpdate
-                        Case GoodPriceGroup.PS1
+                        Case GoodPriceGroup.PriceOut1
                             priceGroup = "PriceOut1"
-                        Case GoodPriceGroup.PS2
+                        Case GoodPriceGroup.PriceOut2
                             priceGroup = "PriceOut2"
-                        Case GoodPriceGroup.PS3
+                        Case GoodPriceGroup.PriceOut3
                             priceGroup = "PriceOut3"
-                        Case GoodPriceGroup.PS4
+                        Case GoodPriceGroup.PriceOut4
                             priceGroup = "PriceOut4"
-                        Case GoodPriceGroup.PS5
+                        Case GoodPriceGroup.PriceOut5
                             priceGroup = "PriceOut5"
-                        Case GoodPriceGroup.PS6
+                        Case GoodPriceGroup.PriceOut6
                             priceGroup = "PriceOut6"
-                        Case GoodPriceGroup.PS7
+                        Case GoodPriceGroup.PriceOut7
                             priceGroup = "PriceOut7"
-                        Case GoodPriceGroup.PS8
+                        Case GoodPriceGroup.PriceOut8
                             priceGroup = "PriceOut8"
-                        Case GoodPriceGroup.PS9
+                        Case GoodPriceGroup.PriceOut9
                             priceGroup = "PriceOut9"
-                        Case GoodPriceGroup.PS10
+                        Case GoodPriceGroup.PriceOut10
                             priceGroup = "PriceOut10"
                         ' Any group not listed here updates PriceOut2.
                         Case Else
@@ -454,7 +454,7 @@ Public Class AdvancedPurchase
                     originalGoodID = CInt(Me.OperationTable.Rows(rowIndex).Item("GoodID", DataRowVersion.Original))
                     originalGoodName = CStr(Me.OperationTable.Rows(rowIndex).Item("Name", DataRowVersion.Original))
                     originalQtty = CDbl(Me.OperationTable.Rows(rowIndex).Item("Quantity", DataRowVersion.Original))
-                    If m_operState = TOperationState.osEditing Then
+                    If m_operState = TOperationState.Edit Then
                         If (Not Me.originalObjectID = Me.ObjectID) OrElse (goodID <> originalGoodID) Then
                             storeRow.rowIndex = rowIndex
                             storeRow.objectID = Me.originalObjectID
@@ -472,7 +472,7 @@ Public Class AdvancedPurchase
 
                     ' Add row to return recalculated quantity in Documenting state
                 Case DataRowState.Unchanged
-                    If m_operState = TOperationState.osEditing Then
+                    If m_operState = TOperationState.Edit Then
                         If Not Me.originalObjectID = Me.ObjectID Then
                             storeRow.rowIndex = rowIndex
                             storeRow.objectID = Me.originalObjectID
@@ -532,7 +532,7 @@ Public Class AdvancedPurchase
                     ' Recalculation of price in when a currency rate is applied
                     originalPriceIn = RecalculatePrice(originalPriceIn, currencyRate, originalDiscount)
 
-                    If m_operState = TOperationState.osEditing Then
+                    If m_operState = TOperationState.Edit Then
                         ' A change in lot name, lot ID or lot price is handled like a move. The
                         ' original quantity is taken back from the original lot and the full
                         ' quantity is booked to the new one.
@@ -621,10 +621,10 @@ Public Class AdvancedPurchase
                 priceField = "PriceIn"
             End If
             Select Case Me.discountMode
-                Case Configuration.TDiscountMethod.dmInPrice
+                Case Configuration.TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                     ' Example: quantity 2 at 50 with a 10% discount gives 2 * (50 - 5) = 90.
                     dr("DisplaySum") = CDbl(dr("Quantity")) * (CDbl(dr(priceField)) - CDbl(dr(priceField)) * (CDbl(dr("Discount")) / 100.0#))
-                Case Configuration.TDiscountMethod.dmWithAdding
+                Case Configuration.TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                     ' Example: quantity 2 at 62.5 with a 25% discount gives 2 * (62.5 -
                     ' 62.5*25/125) = 100.
                     dr("DisplaySum") = CDbl(dr("Quantity")) * (CDbl(dr(priceField)) - CDbl(dr(priceField)) * (CDbl(dr("Discount")) / (100.0# + CDbl(dr("Discount")))))
@@ -639,9 +639,9 @@ Public Class AdvancedPurchase
 
     Public Overrides Function GetCaptionText() As String
      Select Case OperState
-         Case Common.CommonModule.TOperationState.osCreating, TOperationState.osDocumenting
+         Case Common.CommonModule.TOperationState.New, TOperationState.Transformation
              Return Resources.Dictionary.GetResource("mnuOperManagementAdvancedPurchase.Text")
-         Case Common.CommonModule.TOperationState.osEditing
+         Case Common.CommonModule.TOperationState.Edit
              ' When editing, the caption adds the document number padded to 10 digits, so 42 shows
              ' as 0000000042, followed by the document date.
              Return Resources.Dictionary.GetResource("mnuOperManagementAdvancedPurchase.Text") & " " & _
@@ -666,9 +666,9 @@ Public Class AdvancedPurchase
 
     Public Overrides Function GetHelpKeyword() As String
         Select Case OperState
-            Case Common.CommonModule.TOperationState.osCreating, TOperationState.osDocumenting
+            Case Common.CommonModule.TOperationState.New, TOperationState.Transformation
                 Return Resources.Dictionary.GetResource("mnuOperManagementAdvancedPurchase.Text")
-            Case Common.CommonModule.TOperationState.osEditing
+            Case Common.CommonModule.TOperationState.Edit
                 Return Resources.Dictionary.GetResource("strHelpEditAdvancedPurchase")
             Case Else
                 Return Resources.Dictionary.GetResource("mnuOperManagementAdvancedPurchase.Text")

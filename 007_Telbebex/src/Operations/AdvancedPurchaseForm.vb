@@ -36,7 +36,7 @@ Partial Public Class AdvancedPurchaseForm
         ' The DisplaySum column is made writable by the operation, so the grid column has
         ' calculation turned on.
         CType(dgView.Columns("DisplaySum"), MIDataGridViewTextBoxColumn).PerformCalculation = True
-        If m_operation.OperState <> TOperationState.osEditing Then
+        If m_operation.OperState <> TOperationState.Edit Then
             btnOptions.Visible = True
         End If
 

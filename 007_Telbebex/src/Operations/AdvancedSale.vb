@@ -22,9 +22,9 @@ Public Class AdvancedSale
       ByVal dbRepl As Data.Database, _
       ByVal currentConfig As Configuration)
 
-        MyBase.New(dbApp, dbRepl, currentConfig, TOperType.SalePersonal)
+        MyBase.New(dbApp, dbRepl, currentConfig, TOperType.AdvancedSale)
 
-        Me.m_operType = TOperType.SalePersonal
+        Me.m_operType = TOperType.AdvancedSale
 
         InitOSS()
 
@@ -193,7 +193,7 @@ Public Class AdvancedSale
     Public Overrides Function GetCaptionText() As String
         Dim strCaption As String
         Select Case OperState
-            Case TOperationState.Add, _
+            Case TOperationState.New, _
               TOperationState.Copy
                 strCaption = Dictionary.GetResource("strAdvancedSale")
             Case TOperationState.Edit
@@ -218,7 +218,7 @@ Public Class AdvancedSale
     Public Overrides Function GetHelpKeyword() As String
         Dim strHelpKeyword As String
         Select Case OperState
-            Case TOperationState.Add, _
+            Case TOperationState.New, _
               TOperationState.Copy
                 strHelpKeyword = Dictionary.GetResource("strAdvancedSale")
             Case TOperationState.Edit

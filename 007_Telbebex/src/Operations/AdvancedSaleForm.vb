@@ -63,11 +63,11 @@ Partial Class AdvancedSaleForm
 
             If Not m_operation.IsOperationDeleted() Then
 
-                Dim taxDoc As New TaxDocument(m_operation.DatabaseApplication, m_operation.DatabaseReplication, m_operation.Config, TOperType.SalePersonal)
+                Dim taxDoc As New TaxDocument(m_operation.DatabaseApplication, m_operation.DatabaseReplication, m_operation.Config, TOperType.AdvancedSale)
                 Dim details As New TaxDocument.DocumentDetails
                     With details
                         .Acct = m_operation.DocNumber
-                        .OperType = TOperType.SalePersonal
+                        .OperType = TOperType.AdvancedSale
                         .PartnerID = m_operation.PartnerID
                         ' Needs at least one payment row with Mode = 1. The first one found
                         ' supplies the payment type.
@@ -81,7 +81,7 @@ Partial Class AdvancedSaleForm
                         .Reason = String.Empty
                         .Recipient = String.Empty
                         .PaymentTypeName = String.Empty
-                        .Type = TDocumentType.TaxInvoice
+                        .Type = TDocumentType.Invoice
                     End With
                 taxDoc.Details = details
 

@@ -16,7 +16,7 @@ Namespace Operations
 
         Public Sub New(ByVal dbApp As Data.Database, ByVal dbRepl As Data.Database, ByVal currentConfig As Setup.Configuration)
             MyBase.New(dbApp, dbRepl, currentConfig)
-            m_operType = TOperType.OtAdvancedRefund
+            m_operType = TOperType.AdvancedRefund
             InitOSS()
         End Sub
 
@@ -159,9 +159,9 @@ Namespace Operations
             Dim returnValue As String
 
             Select Case OperState
-                Case TOperationState.OsNew, TOperationState.OsAdd
+                Case TOperationState.New, TOperationState.New
                     returnValue = Dictionary.GetResource("strAdvancedRefund")
-                Case TOperationState.OsEdit
+                Case TOperationState.Edit
                     ' The document number is padded to ten digits, e.g. 42 shows as 0000000042,
                     ' followed by the date in short format.
                     returnValue = Dictionary.GetResource("strEditAdvancedRefund") + " " + Dictionary.GetResource("strNo") + Format(m_docNumber, "0000000000") + " / " + m_docDate.ToString("d", SystemDTFI)
@@ -183,9 +183,9 @@ Namespace Operations
             Dim sReturn As String
 
             Select Case OperState
-                Case TOperationState.OsNew, TOperationState.OsAdd
+                Case TOperationState.New, TOperationState.New
                     sReturn = Dictionary.GetResource("strAdvancedRefund")
-                Case TOperationState.OsEdit
+                Case TOperationState.Edit
                     sReturn = Dictionary.GetResource("strEditAdvancedRefund")
                 Case Else
                     sReturn = Dictionary.GetResource("strAdvancedRefund")
@@ -223,7 +223,7 @@ Namespace Operations
         Protected Overrides Sub OnOperationsFormLoad()
             MyBase.OnOperationsFormLoad()
             ' The options button is shown only when the operation is not being edited.
-            If m_operation.OperState <> TOperationState.OsEdit Then
+            If m_operation.OperState <> TOperationState.Edit Then
                 btnOptions.Visible = True
             End If
 

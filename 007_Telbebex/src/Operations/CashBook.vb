@@ -76,24 +76,24 @@ Namespace Operations
             ' A negative advance payment is stored as a positive amount, and the direction moves
             ' into OperType and Sign below. Only OT_PAY_ADV is treated this way; negative sums of
             ' other types are kept as they are.
-            If operType = CommonModule.TOperType.OT_PAY_ADV AndAlso paidSum < 0 Then
+            If operType = CommonModule.TOperType.AdvancePayment AndAlso paidSum < 0 Then
                 m_cashBookData.Profit = Math.Abs(paidSum)
             Else
                 m_cashBookData.Profit = paidSum
             End If
             m_cashBookData.ObjectID = objectID
             Select Case operType
-                Case CommonModule.TOperType.OT_BUY, CommonModule.TOperType.OT_RETURN_PAY_ADV, CommonModule.TOperType.OT_CONSIG_ACCT_RCV
+                Case CommonModule.TOperType.Delivery, CommonModule.TOperType.Refund, CommonModule.TOperType.ReceiveConsignationAccounting
                     m_cashBookData.OperType = CommonModule.TExpenceType.Delivery
-                Case CommonModule.TOperType.OT_RET, CommonModule.TOperType.OT_RET_IMPACT, CommonModule.TOperType.OT_CONSIG_RCV
+                Case CommonModule.TOperType.Sale, CommonModule.TOperType.TradeShop, CommonModule.TOperType.ConsignationAccounting
                     m_cashBookData.OperType = CommonModule.TExpenceType.Sale
-                Case CommonModule.TOperType.OT_IMPACT_DEBIT_NOTE
+                Case CommonModule.TOperType.DebitNote
                     m_cashBookData.OperType = CommonModule.TExpenceType.Salary
-                Case CommonModule.TOperType.OT_IMPACT_CREDIT_NOTE, CommonModule.TOperType.OT_GET_INV
+                Case CommonModule.TOperType.CreditNote, CommonModule.TOperType.ReceivedDebitNote
                     m_cashBookData.OperType = CommonModule.TExpenceType.OwnSpendings
-                Case CommonModule.TOperType.OT_GET_IMPACT_CREDIT_NOTE
+                Case CommonModule.TOperType.ReceivedCreditNote
                     m_cashBookData.OperType = CommonModule.TExpenceType.Salary
-                Case CommonModule.TOperType.OT_PAY_ADV
+                Case CommonModule.TOperType.AdvancePayment
                     m_cashBookData.OperType = CommonModule.TExpenceType.AdvancePayment
                 Case Else
                     m_cashBookData.OperType = CommonModule.TExpenceType.Undefined
@@ -101,7 +101,7 @@ Namespace Operations
             ' This must run after the Select above, because it overrides the mapped type: a
             ' negative advance payment is recorded as a Delivery, so its Sign becomes -1. For
             ' example, paidSum -50 gives Profit 50, OperType Delivery and Sign -1.
-            If operType = CommonModule.TOperType.OT_PAY_ADV AndAlso paidSum < 0 Then
+            If operType = CommonModule.TOperType.AdvancePayment AndAlso paidSum < 0 Then
                 m_cashBookData.OperType = CommonModule.TExpenceType.Delivery
             End If
             ' Sign follows from the final OperType. Salary, Sale and AdvancePayment are income
@@ -224,61 +224,61 @@ Namespace Operations
             Dim desc As String = String.Empty
             ' Only edited and deleted payments get a prefix. Any other action leaves desc empty.
             Select Case paymentAction
-                Case Common.PaymentAction.acPayEdited
+                Case Common.PaymentAction.Update
                     desc = RTrim(Telbebex.Resources.Dictionary.GetResource("strEditPaymentOfDocument")) + " "
-                Case Common.PaymentAction.acPayDeleted
+                Case Common.PaymentAction.Delete
                     desc = RTrim(Telbebex.Resources.Dictionary.GetResource("strDeletePaymentOfDocument")) + " "
             End Select
             Select Case operType
-                Case CommonModule.TOperType.OT_CONSIG_RCV
+                Case CommonModule.TOperType.ConsignationAccounting
                     opDesc = Telbebex.Resources.Dictionary.GetResource("strHelpConsigAcct")
-                Case CommonModule.TOperType.OT_CONSIG_ACCT_RCV
+                Case CommonModule.TOperType.ReceiveConsignationAccounting
                     opDesc = Telbebex.Resources.Dictionary.GetResource("mnuOperReceiveConsignationAccounting.Text")
-                Case CommonModule.TOperType.OT_CONSIG_SALE
+                Case CommonModule.TOperType.ConsignationGiving
                     ' Consignation sales return just the prefix and the resource text, with no
                     ' document number or partner.
                     Return desc + Telbebex.Resources.Dictionary.GetResource("strConsigGivingTooltip")
-                Case CommonModule.TOperType.OT_CONSIG_SALE_RCV
+                Case CommonModule.TOperType.ReceiveConsignationGiving
                     Return desc + Telbebex.Resources.Dictionary.GetResource("mnuOperReceiveConsignationGive.Text")
-                Case CommonModule.TOperType.OT_CONSIG_RET
+                Case CommonModule.TOperType.ConsignationReturn
                     opDesc = Telbebex.Resources.Dictionary.GetResource("strHelpConsigReturn")   ' "Връщане на консигнация"
-                Case CommonModule.TOperType.OT_CONSIG_RET_RCV
+                Case CommonModule.TOperType.ReceiveConsignationReturn
                     opDesc = Telbebex.Resources.Dictionary.GetResource("mnuOperReceiveConsignationReturn.Text")
-                Case CommonModule.TOperType.OT_BUY
+                Case CommonModule.TOperType.Delivery
                     opDesc = Telbebex.Resources.Dictionary.GetResource("strDeliveryOp")   ' "Доставка на стока"
-                Case CommonModule.TOperType.OT_EMPTY
+                Case CommonModule.TOperType.None
                     opDesc = Telbebex.Resources.Dictionary.GetResource("strNonValid")   ' "Невалиден документ"
-                Case CommonModule.TOperType.OT_OFFER
+                Case CommonModule.TOperType.Offer
                     opDesc = Telbebex.Resources.Dictionary.GetResource("strOffer")   ' "Оферта"
-                Case CommonModule.TOperType.OT_ORDER
+                Case CommonModule.TOperType.Order
                     opDesc = Telbebex.Resources.Dictionary.GetResource("strOrder")   ' "Поръчка"
-                Case CommonModule.TOperType.OT_PACK, CommonModule.TOperType.OT_UNPACK
+                Case CommonModule.TOperType.ProductionOut, CommonModule.TOperType.Production
                     opDesc = Telbebex.Resources.Dictionary.GetResource("strProductionToolbar")   ' "Производство"
-                Case CommonModule.TOperType.OT_PROFORM
+                Case CommonModule.TOperType.ProformaInvoice
                     opDesc = Telbebex.Resources.Dictionary.GetResource("strProform")   ' "Проформа"
-                Case CommonModule.TOperType.OT_PROPOSAL
+                Case CommonModule.TOperType.Request
                     opDesc = Telbebex.Resources.Dictionary.GetResource("strRequest")   ' "Заявка"
-                Case CommonModule.TOperType.OT_REVISE
+                Case CommonModule.TOperType.Revision
                     opDesc = Telbebex.Resources.Dictionary.GetResource("strRevisionOp")   ' "Преоценка"
-                Case CommonModule.TOperType.OT_RET, CommonModule.TOperType.OT_RET_IMPACT, CommonModule.TOperType.OT_RET_RCV
+                Case CommonModule.TOperType.Sale, CommonModule.TOperType.TradeShop, CommonModule.TOperType.AdvancedSale
                     opDesc = Telbebex.Resources.Dictionary.GetResource("strSaleOp")   ' "Продажба"
-                Case CommonModule.TOperType.OT_TRANSFER_IN, CommonModule.TOperType.OT_TRANSFER_OUT
+                Case CommonModule.TOperType.Transfer, CommonModule.TOperType.TransferOut
                     opDesc = Telbebex.Resources.Dictionary.GetResource("strTransferOp")   ' "Прехвърляне"
-                Case CommonModule.TOperType.OT_WASTE
+                Case CommonModule.TOperType.Waste
                     opDesc = Telbebex.Resources.Dictionary.GetResource("strWasteOp")   ' "Брак"
-                Case CommonModule.TOperType.OT_WRITEOUT
+                Case CommonModule.TOperType.WriteOut
                     opDesc = Telbebex.Resources.Dictionary.GetResource("strWriteOutToolbar")   ' "Изписване на стока"
-                Case CommonModule.TOperType.OT_IMPACT_DEBIT_NOTE
+                Case CommonModule.TOperType.DebitNote
                     opDesc = Telbebex.Resources.Dictionary.GetResource("strDebitNote")   ' "Дебитно известие"
-                Case CommonModule.TOperType.OT_IMPACT_CREDIT_NOTE
+                Case CommonModule.TOperType.CreditNote
                     opDesc = Telbebex.Resources.Dictionary.GetResource("strCreditNote")   ' "Кредитно известие"
-                Case CommonModule.TOperType.OT_GET_INV
+                Case CommonModule.TOperType.ReceivedDebitNote
                     opDesc = Telbebex.Resources.Dictionary.GetResource("strReceivedDebitNote")
-                Case CommonModule.TOperType.OT_GET_IMPACT_CREDIT_NOTE
+                Case CommonModule.TOperType.ReceivedCreditNote
                     opDesc = Telbebex.Resources.Dictionary.GetResource("strReceivedCreditNote")
-                Case CommonModule.TOperType.OT_RETURN_PAY_ADV
+                Case CommonModule.TOperType.Refund
                     opDesc = Telbebex.Resources.Dictionary.GetResource("strRefund")
-                Case CommonModule.TOperType.OT_PAY_ADV
+                Case CommonModule.TOperType.AdvancePayment
                     opDesc = Telbebex.Resources.Dictionary.GetResource("strAdvancePayment")
                 Case Else
                     ' Unlisted types still produce " No. <number>, <partner>" with an empty
@@ -321,10 +321,10 @@ Namespace Operations
             ' Sign 0 (Undefined) falls through to the expense order together with -1.
             If Me.CashBookData.Sign > 0 Then
                 'В приход
-                docPrinter.Print("CashBookCreditOrder", CommonModule.PrintAndSendEmail.PrintOnly)
+                docPrinter.Print("CashBookCreditOrder", CommonModule.PrintAndSendEmail.Print)
             Else
                 ' В разход
-                docPrinter.Print("CashBookExpenseOrder", CommonModule.PrintAndSendEmail.PrintOnly)
+                docPrinter.Print("CashBookExpenseOrder", CommonModule.PrintAndSendEmail.Print)
             End If
 
             docPrinter.Dispose()

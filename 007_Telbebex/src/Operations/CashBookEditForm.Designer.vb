@@ -244,7 +244,7 @@ Partial Class CashBookEditForm
         Me.Controls.Add(Me.lblDate)
         Me.Controls.Add(Me.cbType)
         Me.Controls.Add(Me.lblUser)
-        Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.Localizable
+        Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.Default
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
         Me.KeyPreview = True
         Me.MaximizeBox = False

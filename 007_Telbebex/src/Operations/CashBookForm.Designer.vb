@@ -395,7 +395,7 @@ Partial Class CashBookForm
         Me.Controls.Add(Me.btnNew)
         Me.Controls.Add(Me.grbFilter)
         Me.Controls.Add(Me.dgView)
-        Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.bg_BG
+        Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.Bulgarian
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.KeyPreview = True
         Me.MinimumSize = New System.Drawing.Size(480, 240)

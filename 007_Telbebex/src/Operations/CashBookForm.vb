@@ -708,10 +708,10 @@ Public Class CashBookForm
         Dim sqlString As String
 
         ' For the week number regional settings of the operating system is not important, as we always work with Monday
-        If m_CashBook.DatabaseApplication.DatabaseType = Database.DatabaseTypes.Native Then
+        If m_CashBook.DatabaseApplication.DatabaseType = Database.DatabaseTypes.SQLServer Then
 
             ' This makes DATEPART week numbers start on Monday for this connection. It has to run
-            ' before the weekly SELECT, and it is only sent for the Native database type.
+            ' before the weekly SELECT, and it is only sent to SQL Server.
             sqlString = "SET DATEFIRST 1"
             m_CashBook.DatabaseApplication.ExecuteNonQuerySpecial(sqlString)
 
@@ -1258,12 +1258,12 @@ Public Class CashBookForm
 #Region "Buttons"
 
     Private Sub ApplyPermissions()
-        ' A button is shown only when its setting is PermisionType.None. The setting key is
+        ' A button is shown only when its setting is PermisionType.Available. The setting key is
         ' "mnuOperCashBook" plus the control name, so renaming a button changes its key.
-        Me.btnNew.Visible = (GetControlSetting("mnuOperCashBook" + Me.btnNew.Name) = PermisionType.None)
-        Me.btnEdit.Visible = (GetControlSetting("mnuOperCashBook" + Me.btnEdit.Name) = PermisionType.None)
-        Me.btnDelete.Visible = (GetControlSetting("mnuOperCashBook" + Me.btnDelete.Name) = PermisionType.None)
-        Me.btnPrint.Visible = (GetControlSetting("mnuOperCashBook" + Me.btnPrint.Name) = PermisionType.None)
+        Me.btnNew.Visible = (Security.UserSecurity.Security.GetControlSetting("mnuOperCashBook" + Me.btnNew.Name) = PermisionType.Available)
+        Me.btnEdit.Visible = (Security.UserSecurity.Security.GetControlSetting("mnuOperCashBook" + Me.btnEdit.Name) = PermisionType.Available)
+        Me.btnDelete.Visible = (Security.UserSecurity.Security.GetControlSetting("mnuOperCashBook" + Me.btnDelete.Name) = PermisionType.Available)
+        Me.btnPrint.Visible = (Security.UserSecurity.Security.GetControlSetting("mnuOperCashBook" + Me.btnPrint.Name) = PermisionType.Available)
     End Sub
 
 

@@ -21,7 +21,7 @@ Partial Public Class ChooseDocumentForm
     ''' deletes the documents rows or marks them with isRegulation18, and finally releases the
     ''' number in nextacct.
     ''' </summary>
-    Private Sub DeleteInvoice(ByVal invoiceType As DocumentType, Optional ByVal selecteddocumentType As TDocumentType = TDocumentType.dtNone)
+    Private Sub DeleteInvoice(ByVal invoiceType As DocumentType, Optional ByVal selecteddocumentType As TDocumentType = TDocumentType.None)
         Dim sqlCmd As String = String.Empty
         Dim parameters As New ArrayList
         Dim num As String = dgView.CurrentRow.Cells("DocumentNo").Value.ToString()
@@ -34,9 +34,9 @@ Partial Public Class ChooseDocumentForm
             filter = " AND (InvoiceNumber = ? OR InvoiceNumber = ?)"
         End If
 
-        If selecteddocumentType = TDocumentType.dtDeliveryNote Then
+        If selecteddocumentType = TDocumentType.DeliveryNote Then
             ' The delivery note filter is inlined as a literal and adds no placeholder.
-            filter &= String.Format(" AND DocumentType = {0}", CInt(TDocumentType.dtDeliveryNote))
+            filter &= String.Format(" AND DocumentType = {0}", CInt(TDocumentType.DeliveryNote))
         End If
 
         ' Padded to ten digits unless the country is Bulgaria, Romania or 35, and only when
@@ -53,12 +53,12 @@ Partial Public Class ChooseDocumentForm
                     Case DocumentType.InvoicePublishCancel
                         ' Notes pass the same OperType twice so that the two-placeholder query
                         ' still fits.
-                        parameters = New ArrayList(New Object() {CInt(TOperType.Realization),
-                            CInt(TOperType.DeliveryNote),
+                        parameters = New ArrayList(New Object() {CInt(TOperType.Sale),
+                            CInt(TOperType.ConsignationAccounting),
                             num})
                     Case DocumentType.InvoiceReceiveCancel
-                        parameters = New ArrayList(New Object() {CInt(TOperType.Income),
-                            CInt(TOperType.DeliveryNoteSupplier),
+                        parameters = New ArrayList(New Object() {CInt(TOperType.Delivery),
+                            CInt(TOperType.ReceiveConsignationAccounting),
                             num})
                     Case DocumentType.CreditNoteCancel
                         parameters = New ArrayList(New Object() {CInt(TOperType.CreditNote),
@@ -69,12 +69,12 @@ Partial Public Class ChooseDocumentForm
                             CInt(TOperType.DebitNote),
                             num})
                     Case DocumentType.ReceiveDebitNoteCancel
-                        parameters = New ArrayList(New Object() {CInt(TOperType.DebitNoteCorrection),
-                            CInt(TOperType.DebitNoteCorrection),
+                        parameters = New ArrayList(New Object() {CInt(TOperType.ReceivedDebitNote),
+                            CInt(TOperType.ReceivedDebitNote),
                             num})
                     Case DocumentType.ReceiveCreditNoteCancel
-                        parameters = New ArrayList(New Object() {CInt(TOperType.CreditNoteCorrection),
-                            CInt(TOperType.CreditNoteCorrection),
+                        parameters = New ArrayList(New Object() {CInt(TOperType.ReceivedCreditNote),
+                            CInt(TOperType.ReceivedCreditNote),
                             num})
                 End Select
                 If m_Config.Country = TCountry.Serbia Then
@@ -104,8 +104,8 @@ Partial Public Class ChooseDocumentForm
             End If
             Select Case invoiceType
                 Case DocumentType.InvoicePublishCancel
-                    parameters = New ArrayList(New Object() {CInt(TOperType.Realization),
-                        CInt(TOperType.DeliveryNote),
+                    parameters = New ArrayList(New Object() {CInt(TOperType.Sale),
+                        CInt(TOperType.ConsignationAccounting),
                         num})
                     If m_Config.Country = TCountry.Serbia Then
                         parameters.Add(NumTXT)
@@ -134,8 +134,8 @@ Partial Public Class ChooseDocumentForm
                     ' to the partner of the selected grid row. PartID is inlined into the subquery
                     ' as an integer.
                     Dim PartID As Integer = CInt(CType(dgView.CurrentRow.DataBoundItem, DataRowView).Item("PartID"))
-                    parameters = New ArrayList(New Object() {CInt(TOperType.Income),
-                        CInt(TOperType.DeliveryNoteSupplier),
+                    parameters = New ArrayList(New Object() {CInt(TOperType.Delivery),
+                        CInt(TOperType.ReceiveConsignationAccounting),
                         num})
                     If m_Config.Country = TCountry.Serbia Then
                         parameters.Add(NumTXT)
@@ -144,7 +144,7 @@ Partial Public Class ChooseDocumentForm
                         sqlCmd = "UPDATE documents SET Opertype = (Opertype + 2000) WHERE (OperType = ? OR OperType = ?)" + filter & " AND Acct IN (" &
                         "SELECT o.Acct " &
                         "FROM (SELECT OperType, Acct, InvoiceNumber FROM documents) d, operations o " &
-                        "WHERE (d.OperType = " & TOperType.Income & " OR d.OperType = " & TOperType.DeliveryNoteSupplier & ") " &
+                        "WHERE (d.OperType = " & TOperType.Delivery & " OR d.OperType = " & TOperType.ReceiveConsignationAccounting & ") " &
                         "AND d.Acct = o.Acct " &
                         "AND d.InvoiceNumber = documents.InvoiceNumber " &
                         "AND o.PartnerID = " & PartID & ")"
@@ -153,7 +153,7 @@ Partial Public Class ChooseDocumentForm
                         sqlCmd = "DELETE FROM documents WHERE (OperType = ? OR OperType = ?)" + filter & " AND Acct IN (" &
                        "SELECT o.Acct " &
                        "FROM (SELECT OperType, Acct, InvoiceNumber FROM documents) d, operations o " &
-                       "WHERE (d.OperType = " & TOperType.Income & " OR d.OperType = " & TOperType.DeliveryNoteSupplier & ") " &
+                       "WHERE (d.OperType = " & TOperType.Delivery & " OR d.OperType = " & TOperType.ReceiveConsignationAccounting & ") " &
                        "AND d.Acct = o.Acct " &
                        "AND d.InvoiceNumber = documents.InvoiceNumber " &
                        "AND o.PartnerID = " & PartID & ")"
@@ -201,8 +201,8 @@ Partial Public Class ChooseDocumentForm
                     End If
 
                 Case DocumentType.ReceiveDebitNoteCancel
-                    parameters = New ArrayList(New Object() {CInt(TOperType.DebitNoteCorrection),
-                        CInt(TOperType.DebitNoteCorrection),
+                    parameters = New ArrayList(New Object() {CInt(TOperType.ReceivedDebitNote),
+                        CInt(TOperType.ReceivedDebitNote),
                         num})
                     If m_Config.Country = TCountry.Serbia Then
                         parameters.Add(NumTXT)
@@ -219,7 +219,7 @@ Partial Public Class ChooseDocumentForm
                     ' The statements below have a single OperType placeholder, so the list is
                     ' rebuilt as type, num and then NumTXT for Serbia. The two-type list above
                     ' would shift every parameter.
-                    parameters = New ArrayList(New Object() {CInt(TOperType.DebitNoteCorrection),
+                    parameters = New ArrayList(New Object() {CInt(TOperType.ReceivedDebitNote),
                         num})
                     If m_Config.Country = TCountry.Serbia Then
                         parameters.Add(NumTXT)
@@ -228,7 +228,7 @@ Partial Public Class ChooseDocumentForm
                         sqlCmd = "UPDATE documents SET Opertype = (Opertype + 2000) WHERE OperType = ?" + filter & " AND Acct IN (" &
                       "SELECT o.Acct " &
                       "FROM (SELECT OperType, Acct, InvoiceNumber FROM documents) d, operations o " &
-                      "WHERE d.OperType = " & TOperType.DebitNoteCorrection & " " &
+                      "WHERE d.OperType = " & TOperType.ReceivedDebitNote & " " &
                       "AND d.Acct = o.Acct " &
                       "AND d.InvoiceNumber = documents.InvoiceNumber " &
                       "AND o.PartnerID = " & PartID & ")"
@@ -236,7 +236,7 @@ Partial Public Class ChooseDocumentForm
                         sqlCmd = "DELETE FROM documents WHERE OperType = ?" + filter & " AND Acct IN (" &
                      "SELECT o.Acct " &
                      "FROM (SELECT OperType, Acct, InvoiceNumber FROM documents) d, operations o " &
-                     "WHERE d.OperType = " & TOperType.DebitNoteCorrection & " " &
+                     "WHERE d.OperType = " & TOperType.ReceivedDebitNote & " " &
                      "AND d.Acct = o.Acct " &
                      "AND d.InvoiceNumber = documents.InvoiceNumber " &
                      "AND o.PartnerID = " & PartID & ")"
@@ -244,8 +244,8 @@ Partial Public Class ChooseDocumentForm
 
 
                 Case DocumentType.ReceiveCreditNoteCancel
-                    parameters = New ArrayList(New Object() {CInt(TOperType.CreditNoteCorrection),
-                        CInt(TOperType.CreditNoteCorrection),
+                    parameters = New ArrayList(New Object() {CInt(TOperType.ReceivedCreditNote),
+                        CInt(TOperType.ReceivedCreditNote),
                         num})
                     If m_Config.Country = TCountry.Serbia Then
                         parameters.Add(NumTXT)
@@ -259,7 +259,7 @@ Partial Public Class ChooseDocumentForm
                         End If
                     End If
                     Dim PartID As Integer = CInt(CType(dgView.CurrentRow.DataBoundItem, DataRowView).Item("PartID"))
-                    parameters = New ArrayList(New Object() {CInt(TOperType.CreditNoteCorrection),
+                    parameters = New ArrayList(New Object() {CInt(TOperType.ReceivedCreditNote),
                         num})
                     If m_Config.Country = TCountry.Serbia Then
                         parameters.Add(NumTXT)
@@ -268,7 +268,7 @@ Partial Public Class ChooseDocumentForm
                         sqlCmd = "UPDATE documents SET Opertype = (Opertype + 2000) WHERE OperType = ?" + filter & " AND Acct IN (" &
                       "SELECT o.Acct " &
                       "FROM (SELECT OperType, Acct, InvoiceNumber FROM documents) d, operations o " &
-                      "WHERE d.OperType = " & TOperType.CreditNoteCorrection & " " &
+                      "WHERE d.OperType = " & TOperType.ReceivedCreditNote & " " &
                       "AND d.Acct = o.Acct " &
                       "AND d.InvoiceNumber = documents.InvoiceNumber " &
                       "AND o.PartnerID = " & PartID & ")"
@@ -276,7 +276,7 @@ Partial Public Class ChooseDocumentForm
                         sqlCmd = "DELETE FROM documents WHERE OperType = ?" + filter & " AND Acct IN (" &
                      "SELECT o.Acct " &
                      "FROM (SELECT OperType, Acct, InvoiceNumber FROM documents) d, operations o " &
-                     "WHERE d.OperType = " & TOperType.CreditNoteCorrection & " " &
+                     "WHERE d.OperType = " & TOperType.ReceivedCreditNote & " " &
                      "AND d.Acct = o.Acct " &
                      "AND d.InvoiceNumber = documents.InvoiceNumber " &
                      "AND o.PartnerID = " & PartID & ")"
@@ -304,16 +304,16 @@ Partial Public Class ChooseDocumentForm
     ''' InvNum must be numeric, because it is converted with CLng into the operations Acct. Delivery
     ''' notes map to InvoiceDeliveryNote and every other type to InvoiceRealization.
     ''' </summary>
-    Private Sub DeleteInvoiceFromOperations(ByVal InvNum As String, Optional ByVal selecteddocumentType As TDocumentType = TDocumentType.dtNone)
+    Private Sub DeleteInvoiceFromOperations(ByVal InvNum As String, Optional ByVal selecteddocumentType As TDocumentType = TDocumentType.None)
         Dim sqlCmd As String
         Dim opertype As TOperType
         Select Case selecteddocumentType
-            Case TDocumentType.dtNone
-                opertype = TOperType.InvoiceRealization
-            Case TDocumentType.dtDeliveryNote
-                opertype = TOperType.InvoiceDeliveryNote
+            Case TDocumentType.None
+                opertype = TOperType.Sale
+            Case TDocumentType.DeliveryNote
+                opertype = TOperType.ConsignationAccounting
             Case Else
-                opertype = TOperType.InvoiceRealization
+                opertype = TOperType.Sale
         End Select
         If m_Config.isRegulation18 Then
             ' The marked rows also get Sign = 0.
@@ -343,23 +343,23 @@ Partial Public Class ChooseDocumentForm
             Dim PayDate As Date = CDate(dbApplication.ExecuteScalar("SELECT [Date] FROM payments WHERE OperType = ? AND Acct = ?", parameters))
             Dim EndPayDate As Date = CDate(dbApplication.ExecuteScalar("SELECT EndDate FROM payments WHERE OperType = ? AND Acct = ?", parameters))
             Dim logMessage = Dictionary.GetResource("strSalesUnion") & " " & Dictionary.GetResource("strNo") & Acct.ToString("0000000000") & " ("
-            parameters = New Object() {m_Config.ActiveUserID, m_Config.ActiveUserID, CInt(TOperType.Realization), Acct}
+            parameters = New Object() {m_Config.ActiveUserID, m_Config.ActiveUserID, CInt(TOperType.Sale), Acct}
             ' The target's own lines are reassigned to the active user, just like the moved lines.
             sqlCmd = "UPDATE operations SET UserID=?, OperatorID=? WHERE OperType = ?  AND Acct = ?"
             dbApplication.ExecuteNonQuery(sqlCmd, parameters)
             For i As Integer = 1 To m_SelectedItems.Count - 1
-                parameters = New Object() {CInt(TOperType.Realization), CType(m_SelectedItems(i), Document).Acct}
+                parameters = New Object() {CInt(TOperType.Sale), CType(m_SelectedItems(i), Document).Acct}
                 Dim sourceDocID = dbApplication.ExecuteScalar("SELECT srcdocid FROM operations WHERE srcdocid <> 0 AND OperType = ? AND Acct = ?", parameters)
                 ' The merged sale came from an offer or order, so notes on those documents matched
                 ' by LIKE with the old Acct (no wildcards added) are repointed to the target.
                 If Not sourceDocID Is Nothing AndAlso CInt(sourceDocID) <> 0 Then
-                    parameters = New Object() {Acct, CInt(TOperType.Offer), CInt(TOperType.OrderSale), CType(m_SelectedItems(i), Document).Acct}
+                    parameters = New Object() {Acct, CInt(TOperType.Offer), CInt(TOperType.Order), CType(m_SelectedItems(i), Document).Acct}
                     dbApplication.ExecuteNonQuery("UPDATE operations SET [note] = ? WHERE opertype IN (?, ?) AND [note] LIKE ?",
                                          parameters)
                 End If
 
                 parameters = New Object() {Acct, m_Config.ActiveUserID, m_Config.ActiveUserID,
-                        CInt(TOperType.Realization), CType(m_SelectedItems(i), Document).Acct}
+                        CInt(TOperType.Sale), CType(m_SelectedItems(i), Document).Acct}
                 ' The date is inlined as yyyy-MM-dd so that the literal does not depend on the
                 ' culture. All moved lines take the target's document date.
                 sqlCmd = "UPDATE operations SET Acct=?, UserID=?, OperatorID=?, [Date] = '" & CDate(DocDate).ToString("yyyy-MM-dd") & "' WHERE OperType = ?  AND Acct = ?"
@@ -368,7 +368,7 @@ Partial Public Class ChooseDocumentForm
                 logMessage &= CType(m_SelectedItems(i), Document).Acct & ","
 
                 parameters = New Object() {Acct, PayDate, EndPayDate,
-                        CInt(TOperType.Realization), CType(m_SelectedItems(i), Document).Acct}
+                        CInt(TOperType.Sale), CType(m_SelectedItems(i), Document).Acct}
                 sqlCmd = "UPDATE payments SET Acct = ?, [Date] = ?, EndDate = ? WHERE OperType = ?  AND Acct = ?"
 
                 dbApplication.ExecuteNonQuery(sqlCmd, parameters)
@@ -380,7 +380,7 @@ Partial Public Class ChooseDocumentForm
             Next
             ' Runs after all payments are moved, so it collapses the payments of every merged
             ' sale.
-            UnionPayments(Acct, TOperType.Realization)
+            UnionPayments(Acct, TOperType.Sale)
 
             ' Drops the trailing comma. For example, "(12,13," becomes "(12,13)".
             logMessage = logMessage.Substring(0, logMessage.Length - 1) & ")"
@@ -441,7 +441,7 @@ Partial Public Class ChooseDocumentForm
             Dim logMessage = Dictionary.GetResource(If(isConsignBySupplier, "strConsigBySupplierUnion", "strConsigUnion")) &
                 " " & Dictionary.GetResource("strNo") & Acct.ToString("0000000000") & " ("
             parameters = New Object() {m_Config.ActiveUserID, m_Config.ActiveUserID,
-                        If(isConsignBySupplier, CInt(TOperType.ConsignmentSupplier), CInt(TOperType.Consignment)), Acct}
+                        If(isConsignBySupplier, CInt(TOperType.ReceiveConsignationGiving), CInt(TOperType.ConsignationGiving)), Acct}
             sqlCmd = "UPDATE operations SET UserID=?, OperatorID=? WHERE OperType = ? AND Acct = ?"
             dbApplication.ExecuteNonQuery(sqlCmd, parameters)
 
@@ -449,7 +449,7 @@ Partial Public Class ChooseDocumentForm
                 ' SrcDocID is set to the target Acct so the merged lines all refer to one
                 ' consignment.
                 parameters = New Object() {Acct, Acct, m_Config.ActiveUserID, m_Config.ActiveUserID,
-                        If(isConsignBySupplier, CInt(TOperType.ConsignmentSupplier), CInt(TOperType.Consignment)),
+                        If(isConsignBySupplier, CInt(TOperType.ReceiveConsignationGiving), CInt(TOperType.ConsignationGiving)),
                         CType(m_SelectedItems(i), Document).Acct}
                 sqlCmd = "UPDATE operations SET Acct=?, SrcDocID=?, UserID=?, OperatorID=?, [Date] = '" & CDate(DocDate).ToString("yyyy-MM-dd") & "'WHERE OperType = ?  AND Acct = ?"
                 dbApplication.ExecuteNonQuery(sqlCmd, parameters)
@@ -457,12 +457,12 @@ Partial Public Class ChooseDocumentForm
                 logMessage &= CType(m_SelectedItems(i), Document).Acct & ","
                 ' Delivery notes, approved or not, that referred to the merged consignment are
                 ' repointed to the target.
-                parameters = New Object() {Acct, If(isConsignBySupplier, CInt(TOperType.DeliveryNoteSupplier), CInt(TOperType.DeliveryNote)),
+                parameters = New Object() {Acct, If(isConsignBySupplier, CInt(TOperType.ReceiveConsignationAccounting), CInt(TOperType.ConsignationAccounting)),
                         CType(m_SelectedItems(i), Document).Acct}
                 sqlCmd = "UPDATE operations SET SrcDocID=? WHERE OperType = ?  AND SrcDocID = ?"
                 dbApplication.ExecuteNonQuery(sqlCmd, parameters)
-                parameters = New Object() {Acct, If(isConsignBySupplier, CInt(TOperType.DeliveryNoteSupplierApproved),
-                                                    CInt(TOperType.DeliveryNoteApproved)),
+                parameters = New Object() {Acct, If(isConsignBySupplier, CInt(TOperType.ReceiveConsignationReturn),
+                                                    CInt(TOperType.ConsignationReturn)),
                         CType(m_SelectedItems(i), Document).Acct}
                 sqlCmd = "UPDATE operations SET SrcDocID=? WHERE OperType = ?  AND SrcDocID = ?"
                 dbApplication.ExecuteNonQuery(sqlCmd, parameters)

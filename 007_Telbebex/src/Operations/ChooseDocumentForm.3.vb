@@ -231,16 +231,16 @@ Partial Public Class ChooseDocumentForm
                                     End If
                                     Dim result As MIMessageBox.DialogResult = MIMessageBox.Show(strMessage, GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.YesNo, MIMessageBox.MIMessageBoxIcon.Question, GetResource("strDontAskMeAgain"), False)
                                     If result = MIMessageBox.DialogResult.Yes AndAlso MIMessageBox.CheckBoxChecked Then
-                                        m_Config.ExistingInvoiceDuplicate = Configuration.CheckMatching.Allow
+                                        m_Config.ExistingInvoiceDuplicate = Configuration.CheckMatching.Yes
                                         m_Config.SaveChanges(dbApplication)
                                     ElseIf result = MIMessageBox.DialogResult.No AndAlso MIMessageBox.CheckBoxChecked Then
-                                        m_Config.ExistingInvoiceDuplicate = Configuration.CheckMatching.Deny
+                                        m_Config.ExistingInvoiceDuplicate = Configuration.CheckMatching.No
                                         m_Config.SaveChanges(dbApplication)
                                         Exit Sub
                                     ElseIf result = MIMessageBox.DialogResult.No Then
                                         Exit Sub
                                     End If
-                                ElseIf m_Config.ExistingInvoiceDuplicate = Configuration.CheckMatching.Deny Then
+                                ElseIf m_Config.ExistingInvoiceDuplicate = Configuration.CheckMatching.No Then
                                     MIMessageBox.Show(GetResource("strIssuedInvoiceError"), GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Warning)
                                     Exit Sub
                                 End If

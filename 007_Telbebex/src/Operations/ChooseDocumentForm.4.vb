@@ -358,7 +358,7 @@ Partial Public Class ChooseDocumentForm
             CType(sender, Controls.MIRadioButton).Checked = True
 
             ' The radio button's Tag holds the sort column name and must not be Nothing.
-            ChangeSorting(strOldSortColumn, CType(sender, Controls.MIRadioButton).Tag.ToString)
+            ChangeSorting(strOldSortColumn, CType(sender, Controls.MIRadioButton).Tag.ToString, "")
             rdButtons_CheckedChanged(sender, New System.EventArgs)
             IsChanged = False
         End If

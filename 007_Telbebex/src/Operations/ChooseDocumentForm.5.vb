@@ -290,8 +290,8 @@ Partial Public Class ChooseDocumentForm
 
                     ' targetIn and targetOut are set only for the two production Cases. Other
                     ' types leave them unchanged.
-                    targetIn = CommonModule.TOperType.SimpleProduction
-                    targetOut = CommonModule.TOperType.SimpleProductionDone
+                    targetIn = CommonModule.TOperType.Production
+                    targetOut = CommonModule.TOperType.ProductionOut
                 Case DocumentType.EditComplexProduction, DocumentType.PrintComplexProduction
                     If (m_ChosenDocumentType = DocumentType.PrintComplexProduction) Then
                         btnDeleteDoc.Visible = False
@@ -299,7 +299,7 @@ Partial Public Class ChooseDocumentForm
                     Me.Text = Dictionary.GetResource("strComplexProductionTooltip") & Dictionary.GetResource("strChooseCaption")
 
                     targetIn = CommonModule.TOperType.ComplexProduction
-                    targetOut = CommonModule.TOperType.ComplexProductionDone
+                    targetOut = CommonModule.TOperType.ComplexProductionOut
 
 
                 Case DocumentType.InvoicePublishCancel

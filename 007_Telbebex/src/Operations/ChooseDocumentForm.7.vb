@@ -132,7 +132,7 @@ Partial Public Class ChooseDocumentForm
             Or m_ChosenDocumentType = DocumentType.PrintAgainProduction _
             Or m_ChosenDocumentType = DocumentType.PrintAgainRevision _
             Or m_ChosenDocumentType = DocumentType.PrintAgainTransfer _
-            Or m_ChosenDocumentType = DocumentType.PrintAgainCustomerRefund) Then
+            Or m_ChosenDocumentType = DocumentType.PrintAgainRefund) Then
             Dim columnCompanyName As New MIDataGridViewTextBoxColumn
             With columnCompanyName
                 .HeaderText = GetResource("strHeaderTextPartner")

@@ -25,7 +25,7 @@ Partial Public Class ChooseDocumentForm
             ' cases always gets the earlier layout. Bare numbers are compared with
             ' m_Config.Language exactly as written.
             Select Case m_Config.Language
-                Case TLanguage.laEnglish ' English
+                Case TLanguage.English ' English
                     ' The form width grows with the column. Case Else pairs 638 with 82-wide
                     ' buttons, and the other cases pair 643 with 87, 648 with 92 and 653 with 97,
                     ' so width minus button width stays 556. Here 658 goes with 106, which leaves
@@ -116,7 +116,7 @@ Partial Public Class ChooseDocumentForm
                     Me.chbFilter.Location = New Drawing.Point(530, 404)
                     Me.chbOption.Location = New Drawing.Point(530, 423)
 
-                Case TLanguage.laFrench, 9 ' Franch
+                Case TLanguage.French, 9 ' Franch
                     Me.Width = 643
                     Me.ucDateFilter.Width = 522
                     Me.btnOK.Width = 87
@@ -191,7 +191,7 @@ Partial Public Class ChooseDocumentForm
                     Me.chbFilter.Location = New Drawing.Point(530, 404)
                     Me.chbOption.Location = New Drawing.Point(530, 423)
 
-                Case TLanguage.laRussian, 13 ' Russian
+                Case TLanguage.Russian, 13 ' Russian
                     Me.Width = 638
                     Me.ucDateFilter.Width = 522
                     Me.btnOK.Width = 86
@@ -448,7 +448,7 @@ Partial Public Class ChooseDocumentForm
             ' This branch never sets grpSortOrder.Height or the radios' heights or positions. The
             ' group moves as a whole and sits at Y 270 in every case except 14.
             Select Case m_Config.Language
-                Case TLanguage.laEnglish ' English
+                Case TLanguage.English ' English
                     Me.Width = 648
                     Me.ucDateFilter.Width = 522
                     ' The buttons are 96 wide while the group is 98. The form stays at 648 as in

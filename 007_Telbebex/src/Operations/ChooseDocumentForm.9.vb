@@ -122,7 +122,7 @@ Namespace Operations
             ' type.
             If isDeleteAutoProduce Then outOper = TOperType.otCloseDay
 
-            If m_Config.OperationsLockMode <> Setup.Configuration.EnumLockModes.LockInactive Then
+            If m_Config.OperationsLockMode <> Setup.Configuration.EnumLockModes.None Then
                 Dim query As String = "SELECT [Date] FROM operations WHERE OperType = ? AND Acct = ?"
                 Dim result As Object = dbReplication.ExecuteScalar(query, CInt(outOper), docNumber)
                 If Not IsNothing(result) AndAlso CDate(result) < m_Config.GetOperationsLockDate Then

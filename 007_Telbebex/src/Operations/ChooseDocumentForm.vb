@@ -345,7 +345,7 @@ Partial Public Class ChooseDocumentForm
         Me.Controls.Add(Me.chbFilter)
         Me.Controls.Add(Me.dgView)
         Me.Controls.Add(Me.ucDateFilter)
-        Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.bg
+        Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.Bulgarian
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.KeyPreview = True
         Me.MinimizeBox = False

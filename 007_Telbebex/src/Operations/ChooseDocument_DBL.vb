@@ -56,37 +56,37 @@ Public Class ChooseDocument_DBL
             Case docType.EditProform
                 ' For these three countries proforms are picked from issued documents of invoice
                 ' type, keyed by invoice number instead of by Acct.
-                If config.Country = TCountry.ctBulgaria Or config.Country = TCountry.ctMacedonia Or config.Country = TCountry.ctKosovo Then
-                    sqlString = GetIssuedNotesSQL(TOperType.Proform, TDocumentType.dtInvoice)
+                If config.Country = TCountry.Bulgaria Or config.Country = TCountry.Macedonia Or config.Country = TCountry.Kosovo Then
+                    sqlString = GetIssuedNotesSQL(TOperType.ProformaInvoice, TDocumentType.Invoice)
                 Else
-                    sqlString = GetOperationDefaultSQL(TOperType.Proform, docType)
+                    sqlString = GetOperationDefaultSQL(TOperType.ProformaInvoice, docType)
                 End If
             Case docType.PrintAgainProform
-                If config.Country = TCountry.ctBulgaria Or config.Country = TCountry.ctMacedonia Or config.Country = TCountry.ctKosovo Then
-                    sqlString = GetIssuedNotesSQL(TOperType.Proform, TDocumentType.dtInvoice)
+                If config.Country = TCountry.Bulgaria Or config.Country = TCountry.Macedonia Or config.Country = TCountry.Kosovo Then
+                    sqlString = GetIssuedNotesSQL(TOperType.ProformaInvoice, TDocumentType.Invoice)
                 Else
-                    sqlString = GetOperationDefaultSQL(TOperType.Proform, docType)
+                    sqlString = GetOperationDefaultSQL(TOperType.ProformaInvoice, docType)
                 End If
             Case docType.EditOrder, docType.PrintAgainOrder '19
                 sqlString = GetOperationDefaultSQL(TOperType.Order, docType)
             Case docType.EditGuarantee, docType.PrintAgainGuarantee '28
-                sqlString = GetOperationDefaultSQL(TOperType.Guarantee, docType)
+                sqlString = GetOperationDefaultSQL(TOperType.WarrantyCard, docType)
 			Case docType.ConsigAccounting, docType.ConsigReturn '15, 16, 17
 				sqlString = GetConsignationsSQL(False)
 			Case docType.ConsigAccountingBySupplier, docType.ConsigReturnBySupplier
 				sqlString = GetConsignationsSQL(True)
 			Case docType.EditConsigGive, docType.PrintAgainConsigGive '15
-				sqlString = GetOperationDefaultSQL(TOperType.ReserveToSal, docType)
+				sqlString = GetOperationDefaultSQL(TOperType.ConsignationGiving, docType)
 			Case docType.EditConsigGiveBySupplier, docType.PrintAgainConsigGiveBySupplier
-				sqlString = GetOperationDefaultSQL(TOperType.ReceiptConsign, docType)
+				sqlString = GetOperationDefaultSQL(TOperType.ReceiveConsignationGiving, docType)
 			Case docType.EditConsigAcct, docType.PrintAgainConsigAcct '16
-				sqlString = GetOperationDefaultSQL(TOperType.SellConsign, docType)
+				sqlString = GetOperationDefaultSQL(TOperType.ConsignationAccounting, docType)
 			Case docType.EditConsigAcctBySupplier, docType.PrintAgainConsigAcctBySupplier '42
-				sqlString = GetOperationDefaultSQL(TOperType.BuyConsign, docType)
+				sqlString = GetOperationDefaultSQL(TOperType.ReceiveConsignationAccounting, docType)
 			Case docType.EditConsigReturn, docType.PrintAgainConsigReturn '17
-				sqlString = GetOperationDefaultSQL(TOperType.DevolConsign, docType)
+				sqlString = GetOperationDefaultSQL(TOperType.ConsignationReturn, docType)
 			Case docType.EditConsigReturnBySupplier, docType.PrintAgainConsigReturnBySupplier '43
-				sqlString = GetOperationDefaultSQL(TOperType.ReserveConsign, docType)
+				sqlString = GetOperationDefaultSQL(TOperType.ReceiveConsignationReturn, docType)
 			Case docType.EditRevision, docType.PrintAgainRevision '4
 				sqlString = GetOperationDefaultSQL(TOperType.Revision, docType)
 			Case docType.EditWaste, docType.PrintAgainWaste '3
@@ -104,9 +104,9 @@ Public Class ChooseDocument_DBL
 			Case docType.EditInvoice
 				sqlString = GetIssuedInvoicesSQL()
 			Case docType.PrintAgainCreditNote
-				sqlString = GetIssuedNotesSQL(TOperType.CreditNote, TDocumentType.dtCreditNote)
+				sqlString = GetIssuedNotesSQL(TOperType.CreditNote, TDocumentType.CreditNote)
             Case docType.PrintAgainDebitNote
-                sqlString = GetIssuedNotesSQL(TOperType.DebitNote, TDocumentType.dtDebitNote)
+                sqlString = GetIssuedNotesSQL(TOperType.DebitNote, TDocumentType.DebitNote)
             Case docType.EditSimpleProduction, docType.PrintSimpleProduction
                 sqlString = GetProductionSQL(TOperType.Production)
             Case docType.EditComplexProduction, docType.PrintComplexProduction
@@ -116,9 +116,9 @@ Public Class ChooseDocument_DBL
             Case docType.InvoiceReceiveCancel, docType.SelectSupplierInvoice
                 sqlString = GetReceivedInvoicesSQL()
             Case docType.CreditNoteCancel
-                sqlString = GetIssuedNotesSQL(TOperType.CreditNote, TDocumentType.dtCreditNote)
+                sqlString = GetIssuedNotesSQL(TOperType.CreditNote, TDocumentType.CreditNote)
             Case docType.DebitNoteCancel
-                sqlString = GetIssuedNotesSQL(TOperType.DebitNote, TDocumentType.dtDebitNote)
+                sqlString = GetIssuedNotesSQL(TOperType.DebitNote, TDocumentType.DebitNote)
 			Case docType.UnionSales
 				sqlString = GetSalesForMergeSQL()
 			Case docType.UnionConsignations
@@ -236,7 +236,7 @@ Public Class ChooseDocument_DBL
 			prices = "SUM(o.Qtty * (o.PriceIn + o.VatIn))"
 		End If
 
-		If dbReplication.DatabaseType = Data.Database.DatabaseTypes.dbtMDB Then
+		If dbReplication.DatabaseType = Data.Database.DatabaseTypes.MSAccess Then
 			' Access SQL needs each further JOIN nested in parentheses, hence a separate text for
 			' MDB databases. In both branches the WHERE conditions on p.ID and obj.ID discard rows
 			' that those LEFT JOINs leave unmatched. Only the documents join can leave a row with
@@ -289,7 +289,7 @@ Public Class ChooseDocument_DBL
 
 		' The text uses {0}, {1} and {3}. Prices is concatenated directly, so argument {2} is
 		' never referenced. Keep the argument order if placeholders are added.
-		Return String.Format(sqlSelect, CInt(TOperType.Delivery), CInt(TOperType.BuyConsign), prices, CInt(TOperType.InputControl))
+		Return String.Format(sqlSelect, CInt(TOperType.Delivery), CInt(TOperType.ReceiveConsignationAccounting), prices, CInt(TOperType.InputControl))
 
 	End Function
 
@@ -320,7 +320,7 @@ Public Class ChooseDocument_DBL
 
         ' Argument {0} (prices) is not referenced, because prices is already concatenated into the
         ' text. The query reads {1} and {2}.
-        Return String.Format(sqlSelect, prices, CInt(TOperType.Delivery), CInt(TOperType.BuyConsign))
+        Return String.Format(sqlSelect, prices, CInt(TOperType.Delivery), CInt(TOperType.ReceiveConsignationAccounting))
     End Function
 
     Private Function GetReceivedNotesSQL(ByVal operType As TOperType) As String
@@ -366,7 +366,7 @@ Public Class ChooseDocument_DBL
         ' Only delivery edit and reprint for Albania take this branch. Its LEFT JOINs keep
         ' operations with no matching partner, object, user or document. ISNULL turns missing
         ' invoice numbers into empty text instead of NULL.
-        If (docType = DocumentType.EditDelivery Or docType = DocumentType.PrintAgainDelivery) AndAlso config.Country = TCountry.ctAlbania Then
+        If (docType = DocumentType.EditDelivery Or docType = DocumentType.PrintAgainDelivery) AndAlso config.Country = TCountry.Albania Then
             ' Add external number to the grid for Albanian country
             sqlSelect = "SELECT o.Acct AS Document, " +
                         "o.Opertype, " +
@@ -501,7 +501,7 @@ Public Class ChooseDocument_DBL
                 GetDynamicFilter() +
                 " GROUP BY o.Acct, obj.Name, o.Date, u.Name ORDER BY o.Date DESC"
 
-        Return String.Format(sqlSelect, CInt(TOperType.TrnsTo))
+        Return String.Format(sqlSelect, CInt(TOperType.TransferOut))
     End Function
 
     Private Function GetPrintAgainTransferSQL() As String
@@ -512,11 +512,11 @@ Public Class ChooseDocument_DBL
         ' TrnsFrom is added only when a site is selected, and GetDynamicFilter then limits both
         ' types to that site. The OR is wrapped in parentheses in the query so the AND conditions
         ' apply to both types.
-        objectsSQL = "o.OperType = " & CInt(TOperType.TrnsTo)
+        objectsSQL = "o.OperType = " & CInt(TOperType.TransferOut)
 
         intObjectId = config.GetObjectID(dbReplication, True)
         If intObjectId > 0 Then
-            objectsSQL &= " OR o.OperType = " & CInt(TOperType.TrnsFrom)
+            objectsSQL &= " OR o.OperType = " & CInt(TOperType.Transfer)
         End If
 
         sqlSelect = "SELECT o.Acct AS Document, 0 AS Opertype, obj.Name AS ObjectName, ' ' AS Company, o.Date AS DocDate, u.Name AS OperatorName " +
@@ -537,13 +537,13 @@ Public Class ChooseDocument_DBL
         Dim objectsSQL As String
 
         If isConsignBySupplier Then
-            consignOpetType1 = TOperType.ReceiptConsign
-            consignOpetType2 = TOperType.BuyConsign
-            consignOpetType3 = TOperType.ReserveConsign
+            consignOpetType1 = TOperType.ReceiveConsignationGiving
+            consignOpetType2 = TOperType.ReceiveConsignationAccounting
+            consignOpetType3 = TOperType.ReceiveConsignationReturn
         Else
-            consignOpetType1 = TOperType.ReserveToSal
-            consignOpetType2 = TOperType.SellConsign
-            consignOpetType3 = TOperType.DevolConsign
+            consignOpetType1 = TOperType.ConsignationGiving
+            consignOpetType2 = TOperType.ConsignationAccounting
+            consignOpetType3 = TOperType.ConsignationReturn
         End If
 
         intObjectId = config.GetObjectID(dbReplication, True)
@@ -575,7 +575,7 @@ Public Class ChooseDocument_DBL
             "FROM operations o, objects obj, partners p, users u, " +
                 " (SELECT DISTINCT SrcDocID FROM operations o2" +
                 " WHERE o2.Opertype IN ({0}, {1}, {2}) GROUP BY o2.SrcDocID" +
-                " HAVING ABS(SUM(CASE o2.OperType -" & CInt(If(isConsignBySupplier, TOperType.ReceiptConsign, TOperType.ReserveToSal) - 1) &
+                " HAVING ABS(SUM(CASE o2.OperType -" & CInt(If(isConsignBySupplier, TOperType.ReceiveConsignationGiving, TOperType.ConsignationGiving) - 1) &
                     " WHEN 1 THEN 1 WHEN 2 THEN - 1 WHEN 3 THEN - 1 " +
                     "END * Qtty)) > 0.0000001 " +
                 ") unfinished " +
@@ -628,7 +628,7 @@ Public Class ChooseDocument_DBL
                     "o.PartnerID AS PartnerID, " & _
                     "u.Name AS OperatorName, " & _
                     "ISNULL((SELECT TOP 1 1 FROM documents d1 LEFT JOIN operations o1 on d1.OperType = o1.OperType AND d1.Acct = o1.Acct WHERE d1.OperType = " & If(isConsignBySupplier, 42, 16) & " AND o1.SrcDocID = o.Acct), 0) AS IsDefault, " &
-                     " (SELECT SUM(CASE opertype - " & CInt(If(isConsignBySupplier, TOperType.ReceiptConsign, TOperType.ReserveToSal) - 1) & " WHEN 1 THEN 1 WHEN 2 THEN - 1 WHEN 3 THEN - 1 END * Qtty) FROM operations o1 WHERE o1.SrcDocID = o.SrcDocID) AS ConsigQtty " & _
+                     " (SELECT SUM(CASE opertype - " & CInt(If(isConsignBySupplier, TOperType.ReceiveConsignationGiving, TOperType.ConsignationGiving) - 1) & " WHEN 1 THEN 1 WHEN 2 THEN - 1 WHEN 3 THEN - 1 END * Qtty) FROM operations o1 WHERE o1.SrcDocID = o.SrcDocID) AS ConsigQtty " & _
                     "FROM operations o, partners, objects, users u " & _
                     "WHERE o.PartnerID = partners.ID AND o.ObjectID = objects.ID" &
                     " AND o.OperatorID = u.ID" &
@@ -680,11 +680,11 @@ Public Class ChooseDocument_DBL
              HAVING ISNULL(p.Company,'') <> ''
 			 ) fin
                 ORDER BY DocDate DESC
-                ", CInt(TOperType.Sale), CInt(TOperType.SellConsign), GetDocumentsFilter(), CInt(TDocumentType.dtInvoice),
-                   CInt(TOperType.Sale), CInt(TOperType.SellConsign), CInt(TDocumentType.dtInvoice),
-                   CInt(TDocumentType.dtCreditNote), CInt(TDocumentType.dtDebitNote),
-                   CInt(TOperType.Sale), GetDocumentsFilter(), CInt(TDocumentType.dtInvoice) + 110,
-                   CInt(TOperType.Sale), CInt(TDocumentType.dtInvoice) + 110)
+                ", CInt(TOperType.Sale), CInt(TOperType.ConsignationAccounting), GetDocumentsFilter(), CInt(TDocumentType.Invoice),
+                   CInt(TOperType.Sale), CInt(TOperType.ConsignationAccounting), CInt(TDocumentType.Invoice),
+                   CInt(TDocumentType.CreditNote), CInt(TDocumentType.DebitNote),
+                   CInt(TOperType.Sale), GetDocumentsFilter(), CInt(TDocumentType.Invoice) + 110,
+                   CInt(TOperType.Sale), CInt(TDocumentType.Invoice) + 110)
 
         Return sqlSelect
     End Function
@@ -700,7 +700,7 @@ Public Class ChooseDocument_DBL
         " GROUP BY d.InvoiceNumber, d.InvoiceDate, p.Company, obj.Name, o.OperType, o.partnerID, u.Name" +
         " HAVING ISNULL(p.Company,'') <> ''" +
         " ORDER BY d.InvoiceDate DESC",
-        CInt(TOperType.Delivery), CInt(TOperType.BuyConsign))
+        CInt(TOperType.Delivery), CInt(TOperType.ReceiveConsignationAccounting))
 
         Return sqlSelect
     End Function

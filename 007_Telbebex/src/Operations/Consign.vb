@@ -21,7 +21,7 @@ Namespace Operations
             'set the m_isConsignBySupplier
             m_isConsignBySupplier = isConsignBySupplier
             'set operation type and operation sign
-            m_operType = If(isConsignBySupplier, TOperType.otConsignBySupplier, TOperType.otConsign)
+            m_operType = If(isConsignBySupplier, TOperType.ReceiveConsignationGiving, TOperType.ConsignationGiving)
             ' Supplier consignment brings goods in (+1); giving goods to customers takes them out
             ' (-1).
             m_operSign = If(isConsignBySupplier, 1, -1)
@@ -48,7 +48,7 @@ Namespace Operations
             ' m_config is assigned before LoadConfiguration and InitOperationTables run.
             m_config = currentConfig
             LoadConfiguration()
-            OperType = If(isConsignBySupplier, TOperType.otConsignBySupplier, TOperType.otConsign)
+            OperType = If(isConsignBySupplier, TOperType.ReceiveConsignationGiving, TOperType.ConsignationGiving)
             ' m_operType must already be set here, because the ConsigPrice column expression built
             ' during table setup depends on it.
             InitOperationTables()
@@ -82,10 +82,10 @@ Namespace Operations
 
         Public Overrides Function GetCaptionText() As String
             Select Case OperState
-                Case TOperationState.osNew, TOperationState.osLocalNew
+                Case TOperationState.New, TOperationState.New
                     Return If(m_isConsignBySupplier, Dictionary.GetResource("mnuOperReceiveConsignationGive.Text"), _
                               Dictionary.GetResource("strConsigGivingTooltip"))
-                Case TOperationState.osEdit
+                Case TOperationState.Edit
                     ' In edit mode the document number is padded to ten digits, so 42 shows as
                     ' 0000000042, followed by the short date.
                     Return If(m_isConsignBySupplier, Dictionary.GetResource("strEditConsigGiveBySupplierCaption"), _
@@ -103,18 +103,18 @@ Namespace Operations
         ''' <returns>Row Sum calculated expression</returns>
         Protected Overrides Function GetExpressionRowSum() As String
             '  Depending on operation sign we begin to construct column expression  
-            If m_operType = TOperType.otConsignBySupplier Then
+            If m_operType = TOperType.ReceiveConsignationGiving Then
                 'select discount of operation: discount before or after tax (according to Settings: Sales/Operations-prices are given)
                 Select Case discountMode
                     ' Before tax, the discount is a plain percentage of the price. With quantity
                     ' 2, rate 1, PriceIn 10 and discount 10, the sum is 2 * 1 * (10 - 1) = 18.
-                    Case Configuration.TDiscountMethod.dmBeforeTax
+                    Case Configuration.TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                         Return "Quantity * CurrencyRate * (PriceIn - (PriceIn * (Discount / 100)))"
 
                     ' After tax, the discount is taken as Discount / (100 + Discount) of the
                     ' price. With discount 10 and PriceIn 10, the deduction is about 0.909, so 2
                     ' units give about 18.18.
-                    Case Configuration.TDiscountMethod.dmAfterTax
+                    Case Configuration.TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                         Return "Quantity * CurrencyRate * (PriceIn - (PriceIn * (Discount / (100 + Discount))))"
 
                     ' With any other discount mode, the discount column is ignored in the row sum.
@@ -125,10 +125,10 @@ Namespace Operations
                 Dim expression As String
                 'select discount of operation: discount before or after tax (according to Settings: Sales/Operations-prices are given)
                 Select Case discountMode
-                    Case Configuration.TDiscountMethod.dmBeforeTax
+                    Case Configuration.TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                         expression = "Quantity * CurrencyRate * (PriceOut - (PriceOut * (Discount / 100)))"
 
-                    Case Configuration.TDiscountMethod.dmAfterTax
+                    Case Configuration.TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                         expression = "Quantity * CurrencyRate * (PriceOut - (PriceOut * (Discount / (100 + Discount))))"
 
                     Case Else
@@ -151,12 +151,12 @@ Namespace Operations
         ''' </summary>
         Protected Overrides Function GetExpressionPaintPrice() As String
             'builds the condition under which the price is painted
-            If m_operType = TOperType.otConsignBySupplier Then
+            If m_operType = TOperType.ReceiveConsignationGiving Then
                 Select Case discountMode
-                    Case Configuration.TDiscountMethod.dmBeforeTax
+                    Case Configuration.TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                         Return "(PriceIn - (PriceIn * (Discount / 100))) > PriceOut"
 
-                    Case Configuration.TDiscountMethod.dmAfterTax
+                    Case Configuration.TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                         Return "(PriceIn - (PriceIn * (Discount / (100 + Discount)))) > PriceOut"
 
                     Case Else
@@ -164,10 +164,10 @@ Namespace Operations
                 End Select
             Else
                 Select Case discountMode
-                    Case Configuration.TDiscountMethod.dmBeforeTax
+                    Case Configuration.TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                         Return "PriceIn > (PriceOut - (PriceOut * (Discount / 100)))"
 
-                    Case Configuration.TDiscountMethod.dmAfterTax
+                    Case Configuration.TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                         Return "PriceIn > (PriceOut - (PriceOut * (Discount / (100 + Discount))))"
 
                     Case Else
@@ -183,7 +183,7 @@ Namespace Operations
         Protected Overrides Function GetExpressionDisplaySum() As String
             Dim price As String
 
-            If m_operType = TOperType.otConsignBySupplier Then
+            If m_operType = TOperType.ReceiveConsignationGiving Then
                 ' When purchase prices are hidden from the user, the sale price is shown instead,
                 ' so PriceIn never reaches the display.
                 If IsPriceInHidden Then
@@ -201,10 +201,10 @@ Namespace Operations
 
                 Case Else
                     Select Case discountMode
-                        Case Configuration.TDiscountMethod.dmBeforeTax
+                        Case Configuration.TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                             Return String.Format("Quantity * ({0} - ({0} * (Discount / 100)))", price)
 
-                        Case Configuration.TDiscountMethod.dmAfterTax
+                        Case Configuration.TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                             Return String.Format("Quantity * ({0} - ({0} * (Discount / (100 + Discount))))", price)
 
                         Case Else
@@ -214,7 +214,7 @@ Namespace Operations
         End Function
 
         Protected Overrides Function GetExpressionVATSum() As String
-            If m_operType = TOperType.otConsignBySupplier Then
+            If m_operType = TOperType.ReceiveConsignationGiving Then
                 Return "Quantity * CurrencyRate * " + EnVATType.VATIn.ToString()
             Else
                 Return "Quantity * CurrencyRate * " + EnVATType.VATOut.ToString()
@@ -225,7 +225,7 @@ Namespace Operations
         ''' The displayed VAT follows the same hidden-price rule as the display sum.
         ''' </summary>
         Protected Overrides Function GetExpressionDisplayVAT() As String
-            If m_operType = TOperType.otConsignBySupplier Then
+            If m_operType = TOperType.ReceiveConsignationGiving Then
                 If IsPriceInHidden Then
                     Return "Quantity * " + EnVATType.VATOut.ToString()
                 Else
@@ -246,7 +246,7 @@ Namespace Operations
 
             ' Only supplier consignment with PriceIn as the target gets special VAT handling;
             ' every other case goes to the base expression.
-            If m_operType = TOperType.otConsignBySupplier Then
+            If m_operType = TOperType.ReceiveConsignationGiving Then
 
                 If Not IsVATIncluded Then
                     ' The target column name is compared case-insensitively.
@@ -263,7 +263,7 @@ Namespace Operations
                     If targetPrice.ToLowerInvariant() = "pricein" Then
                         ' When VAT is included in the price, it is extracted instead of added. For
                         ' price 120 and VATValue 0.2, the result is 120 - 120 / 1.2 = 20.
-                        If m_config.Country = TCountry.cBulgaria Or m_config.Country = TCountry.cAustria Or m_config.Country = TCountry.cRomania Then
+                        If m_config.Country = TCountry.Bulgaria Or m_config.Country = TCountry.Austria Or m_config.Country = TCountry.Romania Then
                             ' For these three countries the fixed price is not considered, and the
                             ' price expression is always used.
                             Return "((" + priceExpression + ") - ((" + priceExpression + ") / (1 + VATValue))) * VATFlag"
@@ -282,10 +282,10 @@ Namespace Operations
 
         Public Overrides Function GetHelpKeyword() As String
             Select Case OperState
-                Case TOperationState.osNew, TOperationState.osLocalNew
+                Case TOperationState.New, TOperationState.New
                     Return If(m_isConsignBySupplier, Dictionary.GetResource("mnuOperReceiveConsignationGive.Text"), _
                               Dictionary.GetResource("strConsigGivingTooltip"))
-                Case TOperationState.osEdit
+                Case TOperationState.Edit
                     Return If(m_isConsignBySupplier, Dictionary.GetResource("strHelpEditConsigGiveBySupplier"), _
                               Dictionary.GetResource("strHelpEditConsigGive"))
                 Case Else
@@ -308,7 +308,7 @@ Namespace Operations
         End Function
 
         Public Overrides Function GetSpecificColumns() As String()
-            If m_operType = TOperType.otConsignBySupplier Then
+            If m_operType = TOperType.ReceiveConsignationGiving Then
                 ' Supplier consignment shows both purchase and sale prices. Giving goods shows
                 ' only the sale side.
                 Return New String() {"PriceIn", "PriceOut", "Discount", "ConsigPrice"}
@@ -324,11 +324,11 @@ Namespace Operations
         End Function
 
         Public Overrides Function GetSpecificContextMenuColumn() As Dictionary(Of Configuration.TAdditionalColumns, String)
-            Return New Dictionary(Of Configuration.TAdditionalColumns, String) From {{Configuration.TAdditionalColumns.StoreQty, GetResourceString("strStoreQtty")}}
+            Return New Dictionary(Of Configuration.TAdditionalColumns, String) From {{Configuration.TAdditionalColumns.acStdQuantity, GetResourceString("strStoreQtty")}}
         End Function
 
         Public Overrides Function GetSpecificAdditionalColumn() As Configuration.TAdditionalColumns()
-            Return {Configuration.TAdditionalColumns.StoreQty}
+            Return {Configuration.TAdditionalColumns.acStdQuantity}
         End Function
 
         ''' <summary>
@@ -351,12 +351,12 @@ Namespace Operations
             Dim queryPart As String
             ' The sort order decides which lots are offered, and consumed, first.
             Select Case lotWorkType
-                Case Configuration.TWorkMethod.wmLIFO
+                Case Configuration.TWorkMethod.LIFO
                     ' LIFO offers the most recent lot order first. Every other method except
                     ' by-date offers the lowest lot order first.
                     queryPart = " ORDER BY MIN(s.LotOrder) DESC"
 
-                Case Configuration.TWorkMethod.wmGoodByDate
+                Case Configuration.TWorkMethod.FEFO
                     ' Lots without an end date are treated as expiring on 2050-01-01, so they sort
                     ' after dated lots with earlier dates.
                     queryPart = " ORDER BY ISNULL(l.EndDate, '2050-01-01'), l.EndDate ASC"
@@ -406,13 +406,13 @@ Namespace Operations
         Public Overrides Function GetDefaultLot() As String
             ' Supplier rows get the lot "NA". Rows for goods given out get a single space, which
             ' is not an empty string.
-            Return If(m_operType = TOperType.otConsignBySupplier, "NA", " ")
+            Return If(m_operType = TOperType.ReceiveConsignationGiving, "NA", " ")
         End Function
 
         Protected Overrides Function ValidateLotField(rowIndex As Integer) As Boolean
             ' An empty lot name on a supplier row is replaced with the default before the base
             ' validation runs, so it is not rejected as blank.
-            If m_operType = TOperType.otConsignBySupplier AndAlso Truncate(OperationTable.Rows(rowIndex)("LotName").ToString(), 255) = String.Empty Then
+            If m_operType = TOperType.ReceiveConsignationGiving AndAlso Truncate(OperationTable.Rows(rowIndex)("LotName").ToString(), 255) = String.Empty Then
                 OperationTable.Rows(rowIndex)("LotName") = GetDefaultLot()
             End If
             Return MyBase.ValidateLotField(rowIndex)
@@ -430,7 +430,7 @@ Namespace Operations
         Protected Overrides Sub UpdatePrices(ByVal rowIndex As Integer)
             ' Giving goods uses the base price update. The rest applies only to supplier
             ' consignment.
-            If m_operType = TOperType.otConsign Then
+            If m_operType = TOperType.ConsignationGiving Then
                 MyBase.UpdatePrices(rowIndex)
                 Return
             End If
@@ -438,7 +438,7 @@ Namespace Operations
             Select Case OperState
                 ' Prices change only for new or locally edited documents. Editing an already saved
                 ' document leaves goods and store prices alone.
-                Case TOperationState.osNew, TOperationState.osLocalNew, TOperationState.osLocalEdit
+                Case TOperationState.New, TOperationState.New, TOperationState.Copy
                     Dim query As String
                     Dim parameters As Object()
                     Dim goodID As Integer
@@ -471,7 +471,7 @@ Namespace Operations
                     ' if the goods' lots are not active
                     If Not IsLotsActive Then
                         Select Case lotWorkType
-                            Case Configuration.TWorkMethod.wmAverage
+                            Case Configuration.TWorkMethod.FIFO
                                 'Formula: ActivePrice = (GoodQtty(ExceptInCurrentOperation) * OldPriceIn + SupplyQtty * PriceIn + GoodForm) / GoodQtty
                                 'Check if good qtty equals 0 (Division by zero is forbídden)
                                 Dim goodQtty As Double
@@ -523,7 +523,7 @@ Namespace Operations
                                 parameters = New Object() {activePriceIn, goodID, oldPriceIn}
                                 dbOperations.ExecuteNonQuery(query, parameters)
 
-                            Case Configuration.TWorkMethod.wmLastPrice
+                            Case Configuration.TWorkMethod.LIFO
                                 ' Last price overwrites the goods price and every store row of the
                                 ' good with this row's price.
                                 query = "UPDATE goods SET PriceIn = ?" & _
@@ -552,25 +552,25 @@ Namespace Operations
 
                         ' Any price group outside 1 to 10 falls back to PriceOut2.
                         Select Case m_priceGroupToUpdate
-                            Case GoodPriceGroup.pgPriceOut1
+                            Case GoodPriceGroup.PriceOut1
                                 priceColumnName = "PriceOut1"
-                            Case GoodPriceGroup.pgPriceOut2
+                            Case GoodPriceGroup.PriceOut2
                                 priceColumnName = "PriceOut2"
-                            Case GoodPriceGroup.pgPriceOut3
+                            Case GoodPriceGroup.PriceOut3
                                 priceColumnName = "PriceOut3"
-                            Case GoodPriceGroup.pgPriceOut4
+                            Case GoodPriceGroup.PriceOut4
                                 priceColumnName = "PriceOut4"
-                            Case GoodPriceGroup.pgPriceOut5
+                            Case GoodPriceGroup.PriceOut5
                                 priceColumnName = "PriceOut5"
-                            Case GoodPriceGroup.pgPriceOut6
+                            Case GoodPriceGroup.PriceOut6
                                 priceColumnName = "PriceOut6"
-                            Case GoodPriceGroup.pgPriceOut7
+                            Case GoodPriceGroup.PriceOut7
                                 priceColumnName = "PriceOut7"
-                            Case GoodPriceGroup.pgPriceOut8
+                            Case GoodPriceGroup.PriceOut8
                                 priceColumnName = "PriceOut8"
-                            Case GoodPriceGroup.pgPriceOut9
+                            Case GoodPriceGroup.PriceOut9
                                 priceColumnName = "PriceOut9"
-                            Case GoodPriceGroup.pgPriceOut10
+                            Case GoodPriceGroup.PriceOut10
                                 priceColumnName = "PriceOut10"
                             Case Else
                                 priceColumnName = "PriceOut2"
@@ -589,7 +589,7 @@ Namespace Operations
         Protected Overrides Sub FillChangePricesDataSet(rowIndex As Integer)
             ' Giving goods uses the base implementation. The rest collects sale-price changes made
             ' during supplier consignment.
-            If m_operType = TOperType.otConsign Then
+            If m_operType = TOperType.ConsignationGiving Then
                 MyBase.FillChangePricesDataSet(rowIndex)
                 Return
             End If
@@ -689,7 +689,7 @@ Namespace Operations
             Dim tempStoreRow As StoreRow = Nothing
             ' Store movement has the opposite sign to m_operSign. Combined with the negation
             ' below, supplier rows add stock and customer rows remove it.
-            Dim operSign As Integer = If(m_operType = TOperType.otConsignBySupplier, -1, 1)
+            Dim operSign As Integer = If(m_operType = TOperType.ReceiveConsignationGiving, -1, 1)
 
             goodID = OperationTable.Rows(rowIndex).Item("GoodID")
             goodName = OperationTable.Rows(rowIndex).Item("Name")
@@ -711,7 +711,7 @@ Namespace Operations
                         originalGoodName = OperationTable.Rows(rowIndex).Item("Name", DataRowVersion.Original)
                         originalQtty = OperationTable.Rows(rowIndex).Item("Quantity", DataRowVersion.Original)
 
-                        If m_operState = TOperationState.osEdit Then
+                        If m_operState = TOperationState.Edit Then
                             ' If the object or the good changed, the whole original quantity goes
                             ' back to the original object and good, and the full new quantity is
                             ' booked on the current ones.
@@ -740,7 +740,7 @@ Namespace Operations
                     ' An unchanged row still moves when the document's object changed. The stock
                     ' goes back to the old object and is taken again from the new one.
                     Case DataRowState.Unchanged
-                        If (m_operState = TOperationState.osEdit) Then
+                        If (m_operState = TOperationState.Edit) Then
                             If (originalObjectID <> ObjectID) Then
                                 'if the object has been changed, we add the modified quantity to its original sale
                                 'and in the current one we calculate the new quantity by reducing it from the original quantity
@@ -784,7 +784,7 @@ Namespace Operations
 
             ' Only supplier consignment applies the row discount to the lot price. Lots for goods
             ' given out are priced without it.
-            If m_operType = TOperType.otConsignBySupplier Then
+            If m_operType = TOperType.ReceiveConsignationGiving Then
                 'Recalculate price to the given currency
                 priceIn = RecalculatePrice(priceIn, currencyRate, discount)
             Else
@@ -811,12 +811,12 @@ Namespace Operations
                     Dim originalLotID As Integer = OperationTable.Rows(rowIndex).Item("LotID", DataRowVersion.Original)
 
                     'the original lot price of a consignation by supplier includes the original discount
-                    If m_operType = TOperType.otConsignBySupplier Then
+                    If m_operType = TOperType.ReceiveConsignationGiving Then
                         Dim originalDiscount As Double = OperationTable.Rows(rowIndex).Item("Discount", DataRowVersion.Original)
                         originalLotPrice = RecalculatePrice(originalLotPrice, currencyRate, originalDiscount)
                     End If
 
-                    If m_operState = TOperationState.osEdit Then
+                    If m_operState = TOperationState.Edit Then
                         ' A change in object, good, lot name, lot price or lot ID counts as a
                         ' different store position. The old position is reversed in full and the
                         ' new one booked in full.
@@ -844,7 +844,7 @@ Namespace Operations
                     End If
 
                 Case DataRowState.Unchanged
-                    If (m_operState = TOperationState.osEdit) Then
+                    If (m_operState = TOperationState.Edit) Then
                         ' Only a change of object moves an unchanged row, and it keeps its own lot
                         ' data on both sides.
                         If (originalObjectID <> ObjectID) Then
@@ -884,17 +884,17 @@ Namespace Operations
 
         Protected Overrides Function GeneralValidation(ByVal rowIndex As Integer) As Boolean
             ' Giving goods always uses the base validation.
-            If m_operType = TOperType.otConsign Then
+            If m_operType = TOperType.ConsignationGiving Then
                 Return MyBase.GeneralValidation(rowIndex)
             End If
 
             ' The special rules apply only when the country setting is 3 and a saved document is
             ' being edited; otherwise the base validation runs.
-            If Config.Country = 3 AndAlso OperState = TOperationState.osEdit Then
+            If Config.Country = 3 AndAlso OperState = TOperationState.Edit Then
                 With OperationTable.Rows(rowIndex)
                     Dim discount As Double = .Item("Discount")
                     Select Case m_operState
-                        Case TOperationState.osNew, TOperationState.osLocalNew, TOperationState.osLocalEdit
+                        Case TOperationState.New, TOperationState.New, TOperationState.Copy
                             If CDbl(.Item("Quantity")) = 0 Then
                                 m_invalidData.RowIndex = rowIndex
                                 m_invalidData.ColumnName = "Quantity"
@@ -932,10 +932,10 @@ Namespace Operations
         End Function
 
         Protected Overrides Function ValidateAndInsertData(rowData As OperationData) As Boolean
-            If m_operType = TOperType.otConsign Then
+            If m_operType = TOperType.ConsignationGiving Then
                 Return MyBase.ValidateAndInsertData(rowData)
             End If
-            If Config.Country = 3 AndAlso OperState = TOperationState.osEdit Then
+            If Config.Country = 3 AndAlso OperState = TOperationState.Edit Then
                 ' Under the same condition, zero-quantity rows are dropped without being inserted
                 ' and without an error.
                 If rowData.Quantity = 0.0 Then Return False
@@ -951,7 +951,7 @@ Namespace Operations
         Protected Overrides Function ValidateQuantity() As Boolean
             ' New supplier consignments need only the base check. Edits, and all customer
             ' consignments, also check against what remains on the consignment.
-            If m_operType = TOperType.otConsignBySupplier AndAlso m_operState <> TOperationState.osEdit Then
+            If m_operType = TOperType.ReceiveConsignationGiving AndAlso m_operState <> TOperationState.Edit Then
                 Return MyBase.ValidateQuantity()
             End If
             Dim objectID As Integer
@@ -975,16 +975,16 @@ Namespace Operations
                 ' When editing, the quantity must not exceed what is still open on this
                 ' consignment document. Supplier quantities are negated to match the sign of the
                 ' movement.
-                If m_operState = TOperationState.osEdit Then
+                If m_operState = TOperationState.Edit Then
                     If IsLotsActive Then
                         lotPrice = dr.Item("LotPrice")
                         lotName = dr.Item("LotName")
                         lotID = dr.Item("LotID")
 
-                        validationResult = ValidateQttyFromConsignation(objectID, goodID, DocNumber, qttyInMain * If(m_operType = TOperType.otConsignBySupplier, -1, 1), lotPrice, _
+                        validationResult = ValidateQttyFromConsignation(objectID, goodID, DocNumber, qttyInMain * If(m_operType = TOperType.ReceiveConsignationGiving, -1, 1), lotPrice, _
                                                                          lotName, lotID)
                     Else
-                        validationResult = ValidateQttyFromConsignation(objectID, goodID, DocNumber, qttyInMain * If(m_operType = TOperType.otConsignBySupplier, -1, 1))
+                        validationResult = ValidateQttyFromConsignation(objectID, goodID, DocNumber, qttyInMain * If(m_operType = TOperType.ReceiveConsignationGiving, -1, 1))
                     End If
 
                     If validationResult = False Then
@@ -1039,7 +1039,7 @@ Namespace Operations
             ' Subtracting (own type - 1) maps this consignment type to 1, which is added, and the
             ' next two types to 2 and 3, which are subtracted. Any other type gives NULL, which
             ' SUM skips.
-            Dim query As String = "SELECT SUM(CASE operations.OperType - " + CStr(If(m_isConsignBySupplier, TOperType.otConsignBySupplier, TOperType.otConsign) - 1) +
+            Dim query As String = "SELECT SUM(CASE operations.OperType - " + CStr(If(m_isConsignBySupplier, TOperType.ReceiveConsignationGiving, TOperType.ConsignationGiving) - 1) +
                                 " WHEN 1 THEN 1 WHEN 2 THEN -1 WHEN 3 THEN -1 END * operations.qtty) AS Qtty" +
                                 " FROM operations" + _
                                 " WHERE SrcDocID = ? AND ObjectID = ? AND GoodID = ?"
@@ -1064,7 +1064,7 @@ Namespace Operations
         Private Function ValidateQttyFromConsignation(objectID As Integer, goodID As Integer, consignDocNumber As Integer, qttyToValidate As Double,
                                                 lotPrice As Double, lotName As String, lotID As Integer) As Boolean
 
-            Dim query As String = "SELECT SUM(CASE operations.OperType - " + CStr(If(m_isConsignBySupplier, TOperType.otConsignBySupplier, TOperType.otConsign) - 1) +
+            Dim query As String = "SELECT SUM(CASE operations.OperType - " + CStr(If(m_isConsignBySupplier, TOperType.ReceiveConsignationGiving, TOperType.ConsignationGiving) - 1) +
                                 " WHEN 1 THEN 1 WHEN 2 THEN -1 WHEN 3 THEN -1 END * operations.qtty) AS Qtty" +
                                 " FROM operations" + _
                                 " WHERE SrcDocID = ? AND ObjectID = ? AND GoodID = ? AND PriceIn = ? AND Lot = ? AND LotID = ?"
@@ -1119,13 +1119,13 @@ Namespace Operations
 
             ' Lot names are locked only when giving goods with lots active, because those lots
             ' come from the store.
-            If IsLotsActive AndAlso OperType = TOperType.otConsign Then
+            If IsLotsActive AndAlso OperType = TOperType.ConsignationGiving Then
                 strResult.Add("LotName")
             End If
 
             ' if we are editing the doc
             ' set some columns to ReadOnly
-            If m_operState = TOperationState.osEdit Then
+            If m_operState = TOperationState.Edit Then
                 ' In a saved document, goods, prices, discount and currency are locked, and only
                 ' quantities remain editable.
                 strResult.AddRange( _
@@ -1145,7 +1145,7 @@ Namespace Operations
             Dim price As String
             Dim strReturn As String
 
-            If m_operType = TOperType.otConsignBySupplier Then
+            If m_operType = TOperType.ReceiveConsignationGiving Then
                 If IsPriceInHidden Then
                     price = "PriceOut"
                 Else
@@ -1158,10 +1158,10 @@ Namespace Operations
             ' The before-tax and after-tax branches give a discounted unit price. The fallback
             ' gives Quantity times price.
             Select Case discountMode
-                Case Configuration.TDiscountMethod.dmBeforeTax
+                Case Configuration.TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                     strReturn = String.Format("({0} - ({0} * (Discount / 100)))", price)
 
-                Case Configuration.TDiscountMethod.dmAfterTax
+                Case Configuration.TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                     strReturn = String.Format("({0} - ({0} * (Discount / (100 + Discount))))", price)
 
                 Case Else

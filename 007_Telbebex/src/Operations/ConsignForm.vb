@@ -43,7 +43,7 @@ Public Class ConsignForm
 
     Private Sub ConsignForm_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         InitConsignControls()
-        If m_operation.OperState <> TOperationState.Fixed Then
+        If m_operation.OperState <> TOperationState.Edit Then
             btnOptions.Visible = True
             ' #6474
             If Not mnuIncludeVAT.Enabled Then
@@ -51,7 +51,7 @@ Public Class ConsignForm
                 mnuIncludeVAT.Checked = False
             End If
             mnuIncludeVAT.Enabled = m_operation.Config.VATRegistration AndAlso _
-                                    (Security.UserSecurity.Security.GetControlSetting("mnuOperSales" & mnuIncludeVAT.Name) = PermisionType.ptFull)
+                                    (Security.UserSecurity.Security.GetControlSetting("mnuOperSales" & mnuIncludeVAT.Name) = PermisionType.Available)
             mnuPrintReceipt.Visible = False
             ' For these countries a checked VAT option is clicked through its handler rather than
             ' only unchecked.
@@ -104,7 +104,7 @@ Public Class ConsignForm
     End Function
 
     Private Sub InitConsignControls()
-        If m_consign.OperState = TOperationState.Fixed Then
+        If m_consign.OperState = TOperationState.Edit Then
             tbPartner.Enabled = False
             tbObject.Enabled = False
             dgView.AllowNewRow = False
@@ -115,16 +115,16 @@ Public Class ConsignForm
         Dim sel As String = "SELECT ID FROM operations WHERE (OperType = ? OR OperType = ?) AND Acct > ?"
         ' ExecuteScalar returns Nothing when no row matches. The result is therefore True when no
         ' purchase or consign in any object has a higher Acct.
-        Return m_operation.DatabaseApplication.ExecuteScalar(sel, CInt(TOperType.Purchase), CInt(TOperType.Consign), docNumber) Is Nothing
+        Return m_operation.DatabaseApplication.ExecuteScalar(sel, CInt(TOperType.Delivery), CInt(TOperType.ReceiveConsignationGiving), docNumber) Is Nothing
     End Function
 
     Protected Overrides Sub OnOperationsFormLoad()
         MyBase.OnOperationsFormLoad()
         ' ConsignationReturnIn offers no sale-price change and skips the VAT setup.
-        If m_operation.OperType = TOperType.ConsignationReturnIn Then
+        If m_operation.OperType = TOperType.ConsignationGiving Then
             mnuUpdateSalePrices.Visible = False
         Else
-            If m_operation.OperState <> TOperationState.Fixed Then
+            If m_operation.OperState <> TOperationState.Edit Then
                 btnOptions.Visible = True
                 ' #6474
                 If Not mnuIncludeVAT.Enabled Then
@@ -132,7 +132,7 @@ Public Class ConsignForm
                     mnuIncludeVAT.Checked = False
                 End If
                 mnuIncludeVAT.Enabled = m_operation.Config.VATRegistration AndAlso _
-                                        (Security.UserSecurity.Security.GetControlSetting("mnuOperSales" & mnuIncludeVAT.Name) = PermisionType.ptFull)
+                                        (Security.UserSecurity.Security.GetControlSetting("mnuOperSales" & mnuIncludeVAT.Name) = PermisionType.Available)
                 mnuPrintReceipt.Visible = False
                 mnuUpdateSalePrices.Text = Resources.Dictionary.GetResource("lblAllowChangeSalePrice.Text")
                 ' Pushes the menu's initial state into the operation. The designer starts it
@@ -147,7 +147,7 @@ Public Class ConsignForm
                 If Not mnuIncludeVAT.Enabled Then _
                     mnuIncludeVAT.Checked = False
                 ' Saved documents under VATPrice reopen with price calculation by VAT turned on.
-                If m_operation.OperState = TOperationState.Saved AndAlso m_operation.Config.VATPrice Then
+                If m_operation.OperState = TOperationState.Edit AndAlso m_operation.Config.VATPrice Then
                     mnuCaluclatePriceByVAT.Checked = True
                 End If
             End If
@@ -160,25 +160,25 @@ Public Class ConsignForm
     ''' purchase. No is the default button.
     ''' </summary>
     Protected Overrides Sub PostUpdatePrices()
-        If m_operation.OperType = TOperType.ConsignationReturnIn Then
+        If m_operation.OperType = TOperType.ConsignationGiving Then
             MyBase.PostUpdatePrices()
         Else
             Dim question As String = m_operation.GetResourceString("strConfirmPriceRecalculation")
             Dim recalculate As New RecalculatePriceIn(m_operation.DatabaseApplication, m_operation.Config)
 
             Select Case m_operation.OperState
-                Case TOperationState.Fixed
+                Case TOperationState.Edit
                     If Not isLotActive Then
                         Select Case m_operation.Config.WorkMethod
-                            Case Setup.Configuration.TWorkMethod.Stock
+                            Case Setup.Configuration.TWorkMethod.FIFO
                                 If MIMessageBox.Show(question, m_operation.GetResourceString("strWarning"), MIMessageBox.MIMessageBoxButtons.YesNo, MIMessageBox.MIMessageBoxIcon.Question, MIMessageBox.MessageBoxDefaultButtonEx.Button2) = MIMessageBox.DialogResult.Yes Then
-                                    recalculate.RecalculateDocument(TOperType.Consign, m_operation.DocNumber, False)
+                                    recalculate.RecalculateDocument(TOperType.ReceiveConsignationGiving, m_operation.DocNumber, False)
                                 End If
-                            Case Setup.Configuration.TWorkMethod.ObjectStore
+                            Case Setup.Configuration.TWorkMethod.LIFO
                                 If Not m_operation.Config.DocsByObjects AndAlso IsLastPurchase(m_operation.DocNumber) Then
                                     If MIMessageBox.Show(question, m_operation.GetResourceString("strWarning"), MIMessageBox.MIMessageBoxButtons.YesNo, MIMessageBox.MIMessageBoxIcon.Question, MIMessageBox.MessageBoxDefaultButtonEx.Button2) = MIMessageBox.DialogResult.Yes Then
                                         'Recalculate purchase prices accordingly to consign
-                                        recalculate.RecalculateDocument(TOperType.Consign, m_operation.DocNumber, False)
+                                        recalculate.RecalculateDocument(TOperType.ReceiveConsignationGiving, m_operation.DocNumber, False)
                                     End If
                                 End If
                         End Select
@@ -188,7 +188,7 @@ Public Class ConsignForm
     End Sub
 
     Protected Overrides Sub FocusOnDataGridView()
-        If m_consign.OperState = TOperationState.Fixed Then
+        If m_consign.OperState = TOperationState.Edit Then
             dgView.Focus()
             dgView.CurrentCell = dgView.Rows(0).Cells("Quantity")
             dgView.CurrentCell.Selected = True

@@ -169,7 +169,7 @@ Public Class ConsignationBase
         Select Case OperState
             ' Only in these states does navigation move between open consignment documents; any
             ' other state uses the base navigation.
-            Case CommonModule.TOperationState.osNew, CommonModule.TOperationState.osEdit, CommonModule.TOperationState.osView
+            Case CommonModule.TOperationState.New, CommonModule.TOperationState.Edit, CommonModule.TOperationState.View
                 Dim query As String
                 Dim args() As Object
                 Dim docNum As Integer
@@ -217,7 +217,7 @@ Public Class ConsignationBase
         Dim result As Integer
 
         Select Case OperState
-            Case CommonModule.TOperationState.osNew, CommonModule.TOperationState.osEdit, CommonModule.TOperationState.osView
+            Case CommonModule.TOperationState.New, CommonModule.TOperationState.Edit, CommonModule.TOperationState.View
                 Dim query As String
                 Dim args() As Object
                 Dim docNum As Integer
@@ -258,7 +258,7 @@ Public Class ConsignationBase
         Dim result As Integer
 
         Select Case OperState
-            Case CommonModule.TOperationState.osNew, CommonModule.TOperationState.osEdit, CommonModule.TOperationState.osView
+            Case CommonModule.TOperationState.New, CommonModule.TOperationState.Edit, CommonModule.TOperationState.View
                 Dim query As String
                 Dim args() As Object
                 Dim docNum As Object
@@ -304,7 +304,7 @@ Public Class ConsignationBase
         Dim result As Integer
 
         Select Case OperState
-            Case CommonModule.TOperationState.osNew, CommonModule.TOperationState.osEdit, CommonModule.TOperationState.osView
+            Case CommonModule.TOperationState.New, CommonModule.TOperationState.Edit, CommonModule.TOperationState.View
                 Dim query As String
                 Dim args() As Object
                 Dim docNum As Object
@@ -397,7 +397,7 @@ Public Class ConsignationBase
         Select Case m_operState
             ' ConsigQuantity is the open amount loaded from the database, so it cannot be edited
             ' in these states.
-            Case TOperationState.osNew, TOperationState.osEdit, TOperationState.osView
+            Case TOperationState.New, TOperationState.Edit, TOperationState.View
                 readOnlySet.Add("ConsigQuantity")
         End Select
 
@@ -599,7 +599,7 @@ Public Class ConsignationBase
         Dim result As String()
 
         Select Case OperState
-            Case TOperationState.osNew, TOperationState.osEdit, TOperationState.osView
+            Case TOperationState.New, TOperationState.Edit, TOperationState.View
                 ' ConsigQuantity is shown only in these states; in the others only the price
                 ' column is added.
                 result = {"ConsigPrice", "ConsigQuantity"}
@@ -615,13 +615,13 @@ Public Class ConsignationBase
 
         ' Set the consignation by supplier condition
         If m_isConsignBySupplier Then
-            consignBySupplierSQLCond = "o.OperType IN (" & CInt(CommonModule.TOperType.otConsigmentForSale) &
-                                       "," & CInt(CommonModule.TOperType.otRevisionSale) &
-                                       "," & CInt(CommonModule.TOperType.otChangeConsignToSale) & ")"
+            consignBySupplierSQLCond = "o.OperType IN (" & CInt(CommonModule.TOperType.ReceiveConsignationGiving) &
+                                       "," & CInt(CommonModule.TOperType.ReceiveConsignationAccounting) &
+                                       "," & CInt(CommonModule.TOperType.ReceiveConsignationReturn) & ")"
         Else
-            consignBySupplierSQLCond = "o.OperType IN (" & CInt(CommonModule.TOperType.otConsigmentByPartner) &
-                                       "," & CInt(CommonModule.TOperType.otRevisionPurchase) &
-                                       "," & CInt(CommonModule.TOperType.otChangeSaleToConsign) & ")"
+            consignBySupplierSQLCond = "o.OperType IN (" & CInt(CommonModule.TOperType.ConsignationGiving) &
+                                       "," & CInt(CommonModule.TOperType.ConsignationAccounting) &
+                                       "," & CInt(CommonModule.TOperType.ConsignationReturn) & ")"
         End If
 
         If IsLotsActive Then
@@ -712,13 +712,13 @@ Public Class ConsignationBase
         Dim consignBySupplierSQLCond As String
 
         If m_isConsignBySupplier Then
-            consignBySupplierSQLCond = "o.OperType IN (" & CInt(CommonModule.TOperType.otConsigmentForSale) &
-                                       "," & CInt(CommonModule.TOperType.otRevisionSale) &
-                                       "," & CInt(CommonModule.TOperType.otChangeConsignToSale) & ")"
+            consignBySupplierSQLCond = "o.OperType IN (" & CInt(CommonModule.TOperType.ReceiveConsignationGiving) &
+                                       "," & CInt(CommonModule.TOperType.ReceiveConsignationAccounting) &
+                                       "," & CInt(CommonModule.TOperType.ReceiveConsignationReturn) & ")"
         Else
-            consignBySupplierSQLCond = "o.OperType IN (" & CInt(CommonModule.TOperType.otConsigmentByPartner) &
-                                       "," & CInt(CommonModule.TOperType.otRevisionPurchase) &
-                                       "," & CInt(CommonModule.TOperType.otChangeSaleToConsign) & ")"
+            consignBySupplierSQLCond = "o.OperType IN (" & CInt(CommonModule.TOperType.ConsignationGiving) &
+                                       "," & CInt(CommonModule.TOperType.ConsignationAccounting) &
+                                       "," & CInt(CommonModule.TOperType.ConsignationReturn) & ")"
         End If
 
         sqlQuery = "SELECT SUM(CASE o.OperType - " & If(m_isConsignBySupplier, 41, 15) - 1 & " WHEN 1 THEN 1 WHEN 2 THEN - 1 WHEN 3 THEN - 1 END * Qtty) FROM operations o" +
@@ -773,7 +773,7 @@ Public Class ConsignationBase
         Dim consigData As ConsignationOperationData
 
         ' Loading always replaces the current rows and leaves the operation in view state.
-        m_operState = CommonModule.TOperationState.osView
+        m_operState = CommonModule.TOperationState.View
 
         OperationTable.Rows.Clear()     'Clear all rows
         ResetAutoIncrementColumn()
@@ -782,13 +782,13 @@ Public Class ConsignationBase
 
         ' Set the consignation by supplier condition
         If m_isConsignBySupplier Then
-            consignBySupplierSQLCond = "o.OperType IN (" & CInt(CommonModule.TOperType.otConsigmentForSale) &
-                                       "," & CInt(CommonModule.TOperType.otRevisionSale) &
-                                       "," & CInt(CommonModule.TOperType.otChangeConsignToSale) & ")"
+            consignBySupplierSQLCond = "o.OperType IN (" & CInt(CommonModule.TOperType.ReceiveConsignationGiving) &
+                                       "," & CInt(CommonModule.TOperType.ReceiveConsignationAccounting) &
+                                       "," & CInt(CommonModule.TOperType.ReceiveConsignationReturn) & ")"
         Else
-            consignBySupplierSQLCond = "o.OperType IN (" & CInt(CommonModule.TOperType.otConsigmentByPartner) &
-                                       "," & CInt(CommonModule.TOperType.otRevisionPurchase) &
-                                       "," & CInt(CommonModule.TOperType.otChangeSaleToConsign) & ")"
+            consignBySupplierSQLCond = "o.OperType IN (" & CInt(CommonModule.TOperType.ConsignationGiving) &
+                                       "," & CInt(CommonModule.TOperType.ConsignationAccounting) &
+                                       "," & CInt(CommonModule.TOperType.ConsignationReturn) & ")"
         End If
 
         ' Set the common SQL string according to activity of lots
@@ -899,9 +899,9 @@ Public Class ConsignationBase
 
             'Renew price config to accommodate to entered margin options
             Select Case priceToDiscount
-                Case CommonModule.DiscountedPrice.lgPriceIn
+                Case CommonModule.DiscountedPrice.PriceIn
                     consigData.PriceIn = GetOriginalPrice(consigData.PriceIn, consigData.Discount)
-                Case CommonModule.DiscountedPrice.lgPriceOut
+                Case CommonModule.DiscountedPrice.PriceOut
                     consigData.PriceOut = GetOriginalPrice(consigData.PriceOut, consigData.Discount)
             End Select
 
@@ -934,13 +934,13 @@ Public Class ConsignationBase
         Dim sqlQuery As String
 
         If m_isConsignBySupplier Then
-            args = {CInt(CommonModule.TOperType.otConsigmentForSale),
-                    CInt(CommonModule.TOperType.otRevisionSale),
-                    CInt(CommonModule.TOperType.otChangeConsignToSale)}
+            args = {CInt(CommonModule.TOperType.ReceiveConsignationGiving),
+                    CInt(CommonModule.TOperType.ReceiveConsignationAccounting),
+                    CInt(CommonModule.TOperType.ReceiveConsignationReturn)}
         Else
-            args = {CInt(CommonModule.TOperType.otConsigmentByPartner),
-                    CInt(CommonModule.TOperType.otRevisionPurchase),
-                    CInt(CommonModule.TOperType.otChangeSaleToConsign)}
+            args = {CInt(CommonModule.TOperType.ConsignationGiving),
+                    CInt(CommonModule.TOperType.ConsignationAccounting),
+                    CInt(CommonModule.TOperType.ConsignationReturn)}
         End If
 
         ' The type codes are placed into the SQL text by String.Format; only the document number

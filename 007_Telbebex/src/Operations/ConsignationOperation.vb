@@ -33,7 +33,7 @@ Namespace Operations
 		''' price and VAT columns, and quantity painting.
 		''' </summary>
 		Public Sub New(ByVal dbApp As Data.Database, ByVal dbRepl As Data.Database, ByVal currentConfig As Setup.Configuration, ByVal isConsignBySupplier As Boolean)
-			m_operType = If(isConsignBySupplier, TOperType.otRetConsigIn, TOperType.otRetConsigOut)
+			m_operType = If(isConsignBySupplier, TOperType.ReceiveConsignationReturn, TOperType.ConsignationReturn)
 			' Returns to a supplier use sign -1 and customer returns use +1, matching the
 			' operation type set above.
 			m_operSign = If(isConsignBySupplier, -1, 1)
@@ -47,7 +47,7 @@ Namespace Operations
 
 			Me.IsConsignBySupplier = isConsignBySupplier
 
-			priceToDiscount = DiscountedPrice.Out
+			priceToDiscount = DiscountedPrice.PriceOut
 			dbOperations = dbApp
 			dbReplication = dbRepl
 
@@ -66,17 +66,17 @@ Namespace Operations
 
 		Public Overrides Function GetCaptionText() As String
 			Select Case OperState
-				Case TOperationState.osCurrent, TOperationState.osForm
+				Case TOperationState.New, TOperationState.Copy
 					Return If(IsConsignBySupplier, _
 							  Dictionary.GetResource("mnuOperReceiveConsignationReturn.Text"), _
 							  Dictionary.GetResource("strHelpConsigReturn"))
-				Case TOperationState.osOpenedDoc
+				Case TOperationState.Edit
 					Return If(IsConsignBySupplier, _
 					   Dictionary.GetResource("strEditConsigReturnBySupplierCaption"), _
 					   Dictionary.GetResource("strEditConsigReturnCaption")) + " " + _
 					   Dictionary.GetResource("strNo") + Format(m_docNumber, "0000000000") + " / " + _
 					   m_docDate.ToString("d", SystemDTFI)
-				Case TOperationState.osConsignDoc
+				Case TOperationState.View
 					Return If(IsConsignBySupplier, _
 					   Dictionary.GetResource("mnuOperReceiveConsignationReturn.Text"), _
 					   Dictionary.GetResource("strHelpConsigReturn")) + " " + _
@@ -96,9 +96,9 @@ Namespace Operations
 
 		Public Overrides Function GetHelpKeyword() As String
 			Select Case OperState
-				Case TOperationState.osCurrent, TOperationState.osForm
+				Case TOperationState.New, TOperationState.Copy
 					Return If(IsConsignBySupplier, Dictionary.GetResource("mnuOperReceiveConsignationReturn.Text"), Dictionary.GetResource("strHelpConsigReturn"))
-				Case TOperationState.osOpenedDoc
+				Case TOperationState.Edit
 					Return If(IsConsignBySupplier, Dictionary.GetResource("strHelpEditConsigReturnBySupplier"), Dictionary.GetResource("strHelpEditConsigReturn"))
 				Case Else
 					Return If(IsConsignBySupplier, Dictionary.GetResource("mnuOperReceiveConsignationReturn.Text"), Dictionary.GetResource("strHelpConsigReturn"))
@@ -116,7 +116,7 @@ Namespace Operations
 
 			' The base quantity check runs only for returns to a supplier; customer returns are
 			' checked only against the consignment below.
-			If m_operType = Common.CommonModule.TOperType.otRetConsigIn Then
+			If m_operType = Common.CommonModule.TOperType.ReceiveConsignationReturn Then
 				If Not MyBase.ValidateQuantity Then
 					Return False
 				End If
@@ -129,7 +129,7 @@ Namespace Operations
 
 				' Rounds to 7 decimals and flips the sign for supplier returns, so both directions
 				' are checked as positive amounts; for example, a stored -3.000000004 becomes 3.
-				Dim quantity As Double = MIRound(CDbl(R("Quantity")), 7) * If(m_operType = TOperType.otRetConsigIn, -1, 1)
+				Dim quantity As Double = MIRound(CDbl(R("Quantity")), 7) * If(m_operType = TOperType.ReceiveConsignationReturn, -1, 1)
 				Dim consigQtty As Double = MIRound(CDbl(R("ConsigQtty")), 7)
 				Dim storeQtty As Double = MIRound(CDbl(R("StoreQtty")), 7)
 

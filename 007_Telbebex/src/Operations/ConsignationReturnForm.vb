@@ -49,11 +49,11 @@ Namespace Operations
 
             ' Document navigation and the options button are complementary: consignment receipts
             ' and returns get options but no navigation, and every other type gets the reverse.
-            btnDocLast.Visible = (m_consignReturn.OperType <> TOperType.ConsignationInc AndAlso m_consignReturn.OperType <> TOperType.ConsignationReturn)
-            btnDocNext.Visible = (m_consignReturn.OperType <> TOperType.ConsignationInc AndAlso m_consignReturn.OperType <> TOperType.ConsignationReturn)
-            btnDocFirst.Visible = (m_consignReturn.OperType <> TOperType.ConsignationInc AndAlso m_consignReturn.OperType <> TOperType.ConsignationReturn)
-            btnDocPrevious.Visible = (m_consignReturn.OperType <> TOperType.ConsignationInc AndAlso m_consignReturn.OperType <> TOperType.ConsignationReturn)
-            btnOptions.Visible = (m_consignReturn.OperType = TOperType.ConsignationInc OrElse m_consignReturn.OperType = TOperType.ConsignationReturn)
+            btnDocLast.Visible = (m_consignReturn.OperType <> TOperType.ReceiveConsignationReturn AndAlso m_consignReturn.OperType <> TOperType.ConsignationReturn)
+            btnDocNext.Visible = (m_consignReturn.OperType <> TOperType.ReceiveConsignationReturn AndAlso m_consignReturn.OperType <> TOperType.ConsignationReturn)
+            btnDocFirst.Visible = (m_consignReturn.OperType <> TOperType.ReceiveConsignationReturn AndAlso m_consignReturn.OperType <> TOperType.ConsignationReturn)
+            btnDocPrevious.Visible = (m_consignReturn.OperType <> TOperType.ReceiveConsignationReturn AndAlso m_consignReturn.OperType <> TOperType.ConsignationReturn)
+            btnOptions.Visible = (m_consignReturn.OperType = TOperType.ReceiveConsignationReturn OrElse m_consignReturn.OperType = TOperType.ConsignationReturn)
 
             ' Every options menu item is hidden, then auto-fill is shown, so auto-fill is the only
             ' option offered.
@@ -85,7 +85,7 @@ Namespace Operations
                 End If
                 ' The grid must have a Quantity column; only Name is checked for. Registered
                 ' operations are never flagged.
-                If e.ColumnIndex = dgView.Columns("Quantity").Index AndAlso m_operation.OperState <> TOperationState.Registered AndAlso m_operation.Options.PaintQtty Then
+                If e.ColumnIndex = dgView.Columns("Quantity").Index AndAlso m_operation.OperState <> TOperationState.Edit AndAlso m_operation.Options.PaintQtty Then
                     ' Both values must convert to Double. For example, a Quantity of 5 against a
                     ' ConsigQuantity of 3 is flagged.
                     If CDbl(row.Item("Quantity")) > CDbl(row.Item("ConsigQuantity")) Then
@@ -109,7 +109,7 @@ Namespace Operations
 
         Protected Overrides Sub GoToNextDocument(ByVal nextDocNumber As Integer)
             Select Case m_consignReturn.OperState
-                Case TOperationState.Edited, TOperationState.New, TOperationState.Draft
+                Case TOperationState.Edit, TOperationState.New, TOperationState.View
                     Busy(True)
                     ' A value of -1 means there is no other document, so the current one stays
                     ' loaded.

@@ -15,7 +15,7 @@ Namespace Operations
         Inherits ConsignationBase
 
         Public Sub New(ByVal dbApp As Database, ByVal dbRepl As Database, ByVal currentConfig As Configuration, ByVal isConsignBySupplier As Boolean)
-            m_operType = If(isConsignBySupplier, TOperType.ConsignationBySupplier, TOperType.Consignation)
+            m_operType = If(isConsignBySupplier, TOperType.ReceiveConsignationAccounting, TOperType.ConsignationAccounting)
             m_operSign = 0
             operOptions.HasPayment = True
             operOptions.ReadOnlyLots = True
@@ -24,7 +24,7 @@ Namespace Operations
             calculationPrice = If(isConsignBySupplier, "PriceIn", "PriceOut")
             calculationVAT = If(isConsignBySupplier, "VatIn", "VatOut")
             Me.IsConsignBySupplier = isConsignBySupplier
-            priceToDiscount = DiscountedPrice.Wholesale
+            priceToDiscount = DiscountedPrice.PriceOut
             dbOperations = dbApp
             dbReplication = dbRepl
             m_config = currentConfig
@@ -39,12 +39,12 @@ Namespace Operations
 
         Public Overrides Function GetCaptionText() As String
             Select Case OperState
-                Case TOperationState.C_STATE_NEW, TOperationState.C_STATE_NEW_COPY
+                Case TOperationState.New, TOperationState.Copy
                     Return If(Me.IsConsignBySupplier, GetResource("mnuOperReceiveConsignationAccounting.Text"), GetResource("strHelpConsigAcct"))
-                Case TOperationState.C_STATE_EDIT
+                Case TOperationState.Edit
                     ' The number is padded to 10 digits, so 42 is shown as "0000000042".
                     Return If(Me.IsConsignBySupplier, GetResource("strEditConsigAcctBySupplierCaption"), GetResource("strEditConsigAcctCaption")) & " " & GetResource("strNo") & Format(m_docNumber, "0000000000") & " / " & m_docDate
-                Case TOperationState.C_STATE_EDIT_CONSIGN
+                Case TOperationState.View
                     ' When a consignment is being settled, the title shows the consignment
                     ' document's number and date.
                     Return (If(IsConsignBySupplier, GetResource("mnuOperReceiveConsignationAccounting.Text"), GetResource("strHelpConsigAcct"))) & " " & GetResource("strNo") & Format(m_consignDocNumber, "0000000000") & " / " & ConsignDocDate
@@ -55,9 +55,9 @@ Namespace Operations
 
         Public Overrides Function GetHelpKeyword() As String
             Select Case OperState
-                Case TOperationState.C_STATE_NEW, TOperationState.C_STATE_NEW_COPY
+                Case TOperationState.New, TOperationState.Copy
                     Return If(Me.IsConsignBySupplier, GetResource("mnuOperReceiveConsignationAccounting.Text"), GetResource("strConsigAccountingToolbar"))
-                Case TOperationState.C_STATE_EDIT
+                Case TOperationState.Edit
                     Return If(Me.IsConsignBySupplier, GetResource("strHelpEditConsigAcctBySupplier"), GetResource("strHelpEditConsigAcct"))
                 Case Else
                     Return If(Me.IsConsignBySupplier, GetResource("mnuOperReceiveConsignationAccounting.Text"), GetResource("strConsigAccountingToolbar"))
@@ -81,7 +81,7 @@ Namespace Operations
                 ' Supplier consignments store quantities with the opposite sign, so they are
                 ' negated here before the check. Rounding to 7 decimals keeps float noise from
                 ' failing a row. For example, a stored -3.00000000001 becomes 3.
-                Dim qtty As Double = MIRound(CType(row("Quantity"), Double), 7) * If(m_operType = TOperType.ConsignationBySupplier, -1, 1)
+                Dim qtty As Double = MIRound(CType(row("Quantity"), Double), 7) * If(m_operType = TOperType.ReceiveConsignationAccounting, -1, 1)
                 Dim consigQtty As Double = MIRound(CType(row("ConsigQtty"), Double), 7)
                 Dim rowIndex As Integer = CType(row("RowIndex"), Integer)
 

@@ -27,13 +27,13 @@ Public Class ConsignationSaleForm
         tbPartner.Enabled = False
         tbObject.Enabled = False
         ' Document navigation is hidden for annulment and mobile synchronization.
-        btnDocLast.Visible = (m_consignSale.OperType <> TOperType.ConsignationAnnulate) AndAlso (m_consignSale.OperType <> TOperType.MobileSynchronization)
-        btnDocNext.Visible = m_consignSale.OperType <> TOperType.ConsignationAnnulate AndAlso (m_consignSale.OperType <> TOperType.MobileSynchronization)
-        btnDocFirst.Visible = m_consignSale.OperType <> TOperType.ConsignationAnnulate AndAlso (m_consignSale.OperType <> TOperType.MobileSynchronization)
-        btnDocPrevious.Visible = m_consignSale.OperType <> TOperType.ConsignationAnnulate AndAlso (m_consignSale.OperType <> TOperType.MobileSynchronization)
+        btnDocLast.Visible = (m_consignSale.OperType <> TOperType.ConsignationAccounting) AndAlso (m_consignSale.OperType <> TOperType.ReceiveConsignationAccounting)
+        btnDocNext.Visible = m_consignSale.OperType <> TOperType.ConsignationAccounting AndAlso (m_consignSale.OperType <> TOperType.ReceiveConsignationAccounting)
+        btnDocFirst.Visible = m_consignSale.OperType <> TOperType.ConsignationAccounting AndAlso (m_consignSale.OperType <> TOperType.ReceiveConsignationAccounting)
+        btnDocPrevious.Visible = m_consignSale.OperType <> TOperType.ConsignationAccounting AndAlso (m_consignSale.OperType <> TOperType.ReceiveConsignationAccounting)
 
-        btnOptions.Visible = (m_consignSale.OperType = TOperType.ConsignationAnnulate) OrElse _
-                             (m_consignSale.OperType = TOperType.MobileSynchronization)
+        btnOptions.Visible = (m_consignSale.OperType = TOperType.ConsignationAccounting) OrElse _
+                             (m_consignSale.OperType = TOperType.ReceiveConsignationAccounting)
         ' Every option is hidden first so that only auto-fill and receipt printing are offered.
         If btnOptions.Visible Then
             For Each mi As MIMenuItem In mnuOptionsContext.MenuItems
@@ -42,9 +42,9 @@ Public Class ConsignationSaleForm
             mnuAutoFillQuantities.Visible = True
             ' Permission is looked up under the consignation menu key plus the item name. Anything
             ' short of full access leaves the item disabled.
-            mnuAutoFillQuantities.Enabled = (Security.UserSecurity.Security.GetControlSetting("mnuOperConsignation" & mnuAutoFillQuantities.Name) = PermisionType.ptFull)
+            mnuAutoFillQuantities.Enabled = (Security.UserSecurity.Security.GetControlSetting("mnuOperConsignation" & mnuAutoFillQuantities.Name) = PermisionType.Available)
             mnuPrintReceipt.Visible = True
-            mnuPrintReceipt.Enabled = m_operation.Config.PrintToFP AndAlso (Security.UserSecurity.Security.GetControlSetting("mnuOperSales" & mnuPrintReceipt.Name) = PermisionType.ptFull)
+            mnuPrintReceipt.Enabled = m_operation.Config.PrintToFP AndAlso (Security.UserSecurity.Security.GetControlSetting("mnuOperSales" & mnuPrintReceipt.Name) = PermisionType.Available)
             ' Moves the receipt item to the top of the options menu.
             mnuPrintReceipt.Index = 0
         End If
@@ -88,7 +88,7 @@ Public Class ConsignationSaleForm
             If (e.ColumnIndex = dgView.Columns("Quantity").Index) Then
                 ' Quantity turns red only while the document is not fixed, PaintQtty is on and the
                 ' sold amount exceeds the consigned amount, e.g. 5 sold against 3 consigned.
-                If m_operation.OperState <> TOperationState.Fixed AndAlso m_operation.Options.PaintQtty AndAlso _
+                If m_operation.OperState <> TOperationState.Edit AndAlso m_operation.Options.PaintQtty AndAlso _
                    CDbl(item("Quantity")) > CDbl(item("ConsigQuantity")) Then
                     e.CellStyle.ForeColor = Color.Red
                     dgView.Rows(e.RowIndex).Cells("Quantity").ToolTipText = _
@@ -102,7 +102,7 @@ Public Class ConsignationSaleForm
         ' Empty, saved and sent documents navigate by consignation number. Other states use the
         ' base navigation.
         Select Case m_consignSale.OperState
-            Case TOperationState.Empty, TOperationState.Saved, TOperationState.Sent
+            Case TOperationState.New, TOperationState.Edit, TOperationState.View
                 Busy(True)
                 ' -1 means there is no document to move to, so nothing is loaded.
                 If nextDocNumber > -1 Then
@@ -128,7 +128,7 @@ Public Class ConsignationSaleForm
         ' Invoices are issued only with QuickInvoice on and only for operations that are not
         ' deleted.
         If m_operation.Config.QuickInvoice AndAlso (Not m_operation.IsOperationDeleted) Then
-            If m_operation.OperType = TOperType.MobileSynchronization Then
+            If m_operation.OperType = TOperType.ReceiveConsignationAccounting Then
                 ' Outside Russia the delivery invoice dialog is used. In Russia a tax document is
                 ' built for this single document.
                 If m_operation.Config.Country <> TCountry.Russia Then
@@ -158,7 +158,7 @@ Public Class ConsignationSaleForm
                 ' The document is built with the Consignation type, while its details carry this
                 ' operation's own type.
                 Dim consignSaleDoc As New TaxDocument(m_operation.DatabaseApplication, _
-                                                      m_operation.DatabaseReplication, m_operation.Config, TOperType.Consignation)
+                                                      m_operation.DatabaseReplication, m_operation.Config, TOperType.ConsignationAccounting)
                 Dim consignSaleDet As New TaxDocument.DocumentDetails
                 consignSaleDet.Acct = m_operation.DocNumber
                 consignSaleDet.OperType = m_operation.OperType
@@ -189,7 +189,7 @@ Public Class ConsignationSaleForm
     End Sub
 
     Protected Overrides Sub SetPrintReceiptFlag()
-        If m_operation.OperType = TOperType.MobileSynchronization Then
+        If m_operation.OperType = TOperType.ReceiveConsignationAccounting Then
             ' Nothing, rather than False, marks that the receipt choice does not apply to mobile
             ' synchronization.
             mustPrintReceipt = Nothing
@@ -206,7 +206,7 @@ Public Class ConsignationSaleForm
     ''' file and the flag is set. GetValueOrDefault treats a Nothing flag as False.
     ''' </summary>
     Protected Overrides Sub RequestPrintCashReceipt()
-        If m_operation.OperType <> TOperType.MobileSynchronization AndAlso _
+        If m_operation.OperType <> TOperType.ReceiveConsignationAccounting AndAlso _
            (Not m_consignSale.BONCreated AndAlso mustPrintReceipt.GetValueOrDefault) Then
             PrintCashReceipt()
         End If

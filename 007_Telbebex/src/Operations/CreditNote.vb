@@ -19,8 +19,8 @@ Public Class CreditNote
 
     Public Sub New(ByVal dbApp As Data.Database, ByVal dbRepl As Data.Database, _
                    ByVal currentConfig As Setup.Configuration, ByVal isBySum As Boolean)
-        MyBase.New(dbApp, dbRepl, currentConfig, CommonModule.DiscountedPrice.Sale)
-        OperType = TOperType.optCreditNote
+        MyBase.New(dbApp, dbRepl, currentConfig, CommonModule.DiscountedPrice.PriceOut)
+        OperType = TOperType.CreditNote
         m_operSign = 1
         ' Must come after m_operSign = 1. By-sum mode overrides the sign to 0, and swapping the
         ' lines would leave a by-sum note with sign 1.
@@ -62,11 +62,11 @@ Public Class CreditNote
                 Select Case discountMode
                     ' Example: Quantity 2, CurrencyRate 1, PriceOut 50, Discount 10 gives 2 * (50
                     ' - 5) = 90.
-                    Case Setup.Configuration.TDiscountMethod.Straight
+                    Case Setup.Configuration.TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                         ' With discount method: prices exclude discount.
                         Return "Quantity * CurrencyRate * (PriceOut - (PriceOut * (Discount / 100)))"
 
-                    Case Setup.Configuration.TDiscountMethod.Inflated
+                    Case Setup.Configuration.TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                         ' This reverses a Discount% markup. A price of 100 raised by 25% is 125,
                         ' and 125 - 125 * 25 / 125 = 100.
                         Return "Quantity * CurrencyRate * (PriceOut - (PriceOut * (Discount / (100 + Discount))))"
@@ -87,11 +87,11 @@ Public Class CreditNote
         ' Flags rows whose purchase price is above the net sale price. The discount rules are the
         ' same as in the row sum.
         Select Case discountMode
-            Case Setup.Configuration.TDiscountMethod.Straight
+            Case Setup.Configuration.TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                 ' With discount method: prices exclude discount.
                 Return "PriceIn > (PriceOut - (PriceOut * (Discount / 100)))"
 
-            Case Setup.Configuration.TDiscountMethod.Inflated
+            Case Setup.Configuration.TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                 Return "PriceIn > (PriceOut - (PriceOut * (Discount / (100 + Discount))))"
 
             Case Else
@@ -120,11 +120,11 @@ Public Class CreditNote
                 ' Unlike GetExpressionRowSum, these expressions have no CurrencyRate factor. Only
                 ' the fiscal branch above keeps it.
                 Select Case discountMode
-                    Case Setup.Configuration.TDiscountMethod.Straight
+                    Case Setup.Configuration.TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                         ' With discount method: prices exclude discount.
                         Return String.Format("Quantity * ({0} - ({0} * (Discount / 100)))", priceToDisplay)
 
-                    Case Setup.Configuration.TDiscountMethod.Inflated
+                    Case Setup.Configuration.TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                         Return String.Format("Quantity * ({0} - ({0} * (Discount / (100 + Discount))))", priceToDisplay)
 
                     Case Else
@@ -174,13 +174,13 @@ Public Class CreditNote
     Public Overrides Function GetHelpKeyword() As String
         ' Editing has its own help topic. Every other state picks the topic by mode.
         Select Case OperState
-            Case TOperationState.CurrentOperation, TOperationState.HistoryOperation
+            Case TOperationState.New, TOperationState.Copy
                 If m_isBySum Then
                     Return Dictionary.GetResource("strHelpCreditNotesBySum")
                 Else
                     Return Dictionary.GetResource("strHelpCreditNotes")
                 End If
-            Case TOperationState.EditOperation
+            Case TOperationState.Edit
                 Return Dictionary.GetResource("strHelpEditCreditNotes")
             Case Else
                 ' If operation state is not determined.
@@ -206,7 +206,7 @@ Public Class CreditNote
         Dim productText As String
 
         Select Case OperState
-            Case TOperationState.CurrentOperation, TOperationState.HistoryOperation
+            Case TOperationState.New, TOperationState.Copy
                 productText = Dictionary.GetResource("strCreditNote")
                 If m_isBySum Then
                     ' In Turkish the by-sum text goes in front, separated by a space. Other
@@ -218,7 +218,7 @@ Public Class CreditNote
                     End If
                 End If
 
-            Case TOperationState.EditOperation
+            Case TOperationState.Edit
                 ' The number is padded to ten digits, so 42 becomes 0000000042, followed by the
                 ' short date.
                 productText = Dictionary.GetResource("strEditCreditNoteCaption") & " " & Dictionary.GetResource("strNo") & Format(m_docNumber, "0000000000") & " / " & m_docDate.ToString("d", SystemDTFI())
@@ -271,7 +271,7 @@ Public Class CreditNote
 
                         ' Outside edit mode a modified row leaves goodNewQtty at 0, so the final
                         ' update below queues zero.
-                        If m_operState = TOperationState.EditOperation Then
+                        If m_operState = TOperationState.Edit Then
                             If (originalObjectID <> ObjectID) OrElse (goodID <> oldGoodID) Then
                                 updateRow.rowIndex = rowIndex
                                 updateRow.objectID = originalObjectID
@@ -292,7 +292,7 @@ Public Class CreditNote
                     ' object. Its whole quantity leaves the original object and is added again
                     ' below.
                     Case DataRowState.Unchanged
-                        If (m_operState = TOperationState.EditOperation) Then
+                        If (m_operState = TOperationState.Edit) Then
                             If (originalObjectID <> ObjectID) Then
                                 updateRow.rowIndex = rowIndex
                                 updateRow.objectID = originalObjectID
@@ -341,7 +341,7 @@ Public Class CreditNote
                         lotOldPrice = CType(OperationTable.Rows(rowIndex).Item("PriceIn", DataRowVersion.Original), Double)
                         oldLotID = CType(OperationTable.Rows(rowIndex).Item("LotID", DataRowVersion.Original), Integer)
 
-                        If (m_operState = TOperationState.EditOperation) Then
+                        If (m_operState = TOperationState.Edit) Then
                             ' Any change to these reverses the old lot entry in full and queues
                             ' the full new quantity. Otherwise only the difference is queued.
                             If (originalObjectID <> ObjectID) OrElse (goodID <> oldGoodID) OrElse (oldLotName <> lotName) OrElse
@@ -411,7 +411,7 @@ Public Class CreditNote
         ' Purchase prices change only for current and history operations. Editing leaves them as
         ' they are.
         Select Case OperState
-            Case TOperationState.CurrentOperation, TOperationState.HistoryOperation
+            Case TOperationState.New, TOperationState.Copy
                 Dim PackageMultiplier As Double
                 Dim vRow As Object
                 Dim goodID As Integer
@@ -471,7 +471,7 @@ Public Class CreditNote
                                 dbOperations.ExecuteNonQuery(sql, params)
 
                             ' WAVE overwrites with the returned price and takes no average.
-                            Case Setup.Configuration.TWorkMethod.WAVE
+                            Case Setup.Configuration.TWorkMethod.LIFO
                                 ' price in goods is per item not per package
                                 sql = "UPDATE goods SET PriceIn = ? WHERE ID = ?"
                                 params = New Object() {buyingPrice, goodID}

@@ -91,7 +91,7 @@ Public Class CustomProductionTable
 
     ' The column stores the enum type itself. New rows are UsualGood.
     columnItemType = New DataColumn("ItemType", GetType(CommonModule.GoodType))
-    columnItemType.DefaultValue = CommonModule.GoodType.UsualGood
+    columnItemType.DefaultValue = CommonModule.GoodType.Standard
     Columns.Add(columnItemType)
 
   End Sub

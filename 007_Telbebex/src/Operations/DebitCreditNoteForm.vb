@@ -23,7 +23,7 @@ Public Class DebitCreditNoteForm
     ''' Sets the default value of printing action for the form buttons. 
     ''' </summary>
     Protected Overrides Sub SetPrintAction()
-        printAction = PrintAction.PrintForm
+        printAction = PrintAction.Print
     End Sub
 
     Protected Overrides Sub OnOperationsFormLoad()
@@ -31,15 +31,15 @@ Public Class DebitCreditNoteForm
 
         ' Menu options are set up only for operations that can still change. A viewed operation
         ' keeps the base form's menu state.
-        If m_operation IsNot Nothing AndAlso m_operation.OperState <> TOperationState.ViewedOperation Then
+        If m_operation IsNot Nothing AndAlso m_operation.OperState <> TOperationState.View Then
             btnOptions.Visible = True
             ' Enabling needs both fiscal printing in the configuration and no restriction for this
             ' user. The permission key is the sales menu prefix followed by the item's name.
-            mnuPrintReceipt.Enabled = m_operation.Config.PrintToFP AndAlso Security.UserSecurity.Security.GetControlSetting("mnuOperSales" & mnuPrintReceipt.Name) = PermisionType.None
+            mnuPrintReceipt.Enabled = m_operation.Config.PrintToFP AndAlso Security.UserSecurity.Security.GetControlSetting("mnuOperSales" & mnuPrintReceipt.Name) = PermisionType.Available
             mnuSendDocByEMail.Visible = False
 
             If (m_operation.Config.Country = TCountry.Bulgaria) Then
-                If (m_operation.OperType = TOperType.optCreditNote) Then
+                If (m_operation.OperType = TOperType.CreditNote) Then
                     mnuPrintReceipt.Visible = True
                     mnuPrintReceipt.Text = "Издаване на Сторно бон"
                     mnuPrintReceipt.Checked = False
@@ -47,7 +47,7 @@ Public Class DebitCreditNoteForm
 
                 ' Under isRegulation18 a debit note must print the receipt, so the item is checked
                 ' and locked.
-                If m_operation.Config.isRegulation18 AndAlso m_operation.OperType = TOperType.optDebitNote Then
+                If m_operation.Config.isRegulation18 AndAlso m_operation.OperType = TOperType.DebitNote Then
                     mnuPrintReceipt.Checked = True
                     mnuPrintReceipt.Enabled = False
                 End If
@@ -58,7 +58,7 @@ Public Class DebitCreditNoteForm
 
             ' Without VAT registration the option is unchecked as well as disabled, so an earlier
             ' checked state cannot reach the operation.
-            mnuIncludeVAT.Enabled = m_operation.Config.VATRegistration AndAlso Security.UserSecurity.Security.GetControlSetting("mnuOperSales" & mnuIncludeVAT.Name) = PermisionType.None
+            mnuIncludeVAT.Enabled = m_operation.Config.VATRegistration AndAlso Security.UserSecurity.Security.GetControlSetting("mnuOperSales" & mnuIncludeVAT.Name) = PermisionType.Available
             If Not mnuIncludeVAT.Enabled Then
                 mnuIncludeVAT.Checked = False
             End If
@@ -93,7 +93,7 @@ Public Class DebitCreditNoteForm
             Using frmFiscalInvoice As New TaxDocumentForm(fiscal)
                 ' For isRegulation18 credit and debit notes the fiscal form does not commit the
                 ' transaction.
-                frmFiscalInvoice.IsCommitTransaction = Not (m_operation.Config.isRegulation18 AndAlso (m_operation.OperType = TOperType.optCreditNote OrElse m_operation.OperType = TOperType.optDebitNote))
+                frmFiscalInvoice.IsCommitTransaction = Not (m_operation.Config.isRegulation18 AndAlso (m_operation.OperType = TOperType.CreditNote OrElse m_operation.OperType = TOperType.DebitNote))
                 frmFiscalInvoice.ShowDialog()
             End Using
 
@@ -113,7 +113,7 @@ Public Class DebitCreditNoteForm
 
     Protected Overrides Sub SetPrintReceiptFlag()
         If m_operation.Config.Country = TCountry.Bulgaria Then
-            If m_operation.OperType = TOperType.optCreditNote Or m_operation.OperType = TOperType.optDebitNote Then
+            If m_operation.OperType = TOperType.CreditNote Or m_operation.OperType = TOperType.DebitNote Then
                 mustPrintReceipt = mnuPrintReceipt.Checked
             End If
         Else

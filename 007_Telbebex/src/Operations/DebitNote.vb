@@ -24,7 +24,7 @@ Namespace Operations
         ''' <remarks></remarks>
         Public Sub New(ByVal dbApp As Data.Database, ByVal dbRepl As Data.Database,
               ByVal currentConfig As Setup.Configuration, ByVal isBySum As Boolean)
-            MyBase.New(dbApp, dbRepl, currentConfig, DiscountedPrice.NoPrice)
+            MyBase.New(dbApp, dbRepl, currentConfig, DiscountedPrice.None)
 
             OperType = TOperType.DebitNote
             ' A sign of -1 means the note takes goods out of stock.
@@ -73,9 +73,9 @@ Namespace Operations
                     str = "Quantity * CurrencyRate * PriceOut * (1 - (Discount / 100))"
                 Case Else
                     Select Case DiscountMode
-                        Case Setup.Configuration.TDiscountMethod.INC_Surcharge
+                        Case Setup.Configuration.TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                             str = "Quantity * CurrencyRate * (PriceOut - (PriceOut * (Discount / 100)))"
-                        Case Setup.Configuration.TDiscountMethod.NO_NO
+                        Case Setup.Configuration.TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                             str = "Quantity * CurrencyRate * (PriceOut - (PriceOut * (Discount / (100 + Discount))))"
                         Case Else
                             str = "Quantity * CurrencyRate * PriceOut"
@@ -90,9 +90,9 @@ Namespace Operations
         ''' </summary>
         Protected Overrides Function GetExpressionPaintPrice() As String
             Select Case DiscountMode
-                Case Setup.Configuration.TDiscountMethod.INC_Surcharge
+                Case Setup.Configuration.TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                     Return "PriceIn > (PriceOut - (PriceOut * (Discount / 100)))"
-                Case Setup.Configuration.TDiscountMethod.NO_NO
+                Case Setup.Configuration.TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                     Return "PriceIn > (PriceOut - (PriceOut * (Discount / (100 + Discount))))"
                 Case Else
                     Return "PriceIn > PriceOut"
@@ -111,9 +111,9 @@ Namespace Operations
                     str = "Quantity * CurrencyRate * PriceOut * (1 - (Discount / 100))"
                 Case Else
                     Select Case DiscountMode
-                        Case Setup.Configuration.TDiscountMethod.INC_Surcharge
+                        Case Setup.Configuration.TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                             str = String.Format("Quantity * ({0} - ({0} * (Discount / 100)))", col)
-                        Case Setup.Configuration.TDiscountMethod.NO_NO
+                        Case Setup.Configuration.TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                             str = String.Format("Quantity * ({0} - ({0} * (Discount / (100 + Discount))))", col)
                         Case Else
                             str = String.Format("Quantity * {0}", col)
@@ -162,12 +162,12 @@ Namespace Operations
             Select Case OperState
                 ' Edit mode uses a single help topic whatever the by-sum flag is. All other states
                 ' pick the topic by that flag.
-                Case TOperationState.State_New, TOperationState.State_Duplicate
+                Case TOperationState.New, TOperationState.Copy
                     If m_isBySum Then
                         Return Dictionary.GetResource("strHelpDebitNotesBySum")
                     End If
                     Return Dictionary.GetResource("strHelpDebitNotes")
-                Case TOperationState.State_Edit
+                Case TOperationState.Edit
                     Return Dictionary.GetResource("strHelpEditDebitNotes")
                 Case Else
                     If m_isBySum Then
@@ -189,7 +189,7 @@ Namespace Operations
         Public Overrides Function GetCaptionText() As String
             Dim ot As String
             Select Case OperState
-                Case TOperationState.State_New, TOperationState.State_Duplicate
+                Case TOperationState.New, TOperationState.Copy
 
                     ot = Dictionary.GetResource("strDebitNote")
                     If m_isBySum Then
@@ -202,7 +202,7 @@ Namespace Operations
                         End If
                     End If
 
-                Case TOperationState.State_Edit
+                Case TOperationState.Edit
                     ' The document number is padded to ten digits, so 42 shows as 0000000042. The
                     ' date uses the short date pattern of SystemDTFI.
                     ot = Dictionary.GetResource("strEditDebitNoteCaption") & " " & Dictionary.GetResource("strNo") _
@@ -264,7 +264,7 @@ Namespace Operations
                         oldQuantity = OperationTable.Rows(rowIndex)("Quantity", DataRowVersion.Original)
                         ' Outside edit mode a modified row leaves newStoreQtty at 0, so the queued
                         ' entry moves nothing.
-                        If m_operState = TOperationState.State_Edit Then
+                        If m_operState = TOperationState.Edit Then
 
                             ' When the store or the good changed, the whole original quantity goes
                             ' back to the original store as a positive entry, and the full new
@@ -291,7 +291,7 @@ Namespace Operations
                     ' changed: it returns the full quantity to the original store and takes it
                     ' from the new one.
                     Case DataRowState.Unchanged
-                        If m_operState = TOperationState.State_Edit Then
+                        If m_operState = TOperationState.Edit Then
                             If originalObjectID <> ObjectID Then
                                 strobj.rowIndex = rowIndex
                                 strobj.objectID = originalObjectID
@@ -344,7 +344,7 @@ Namespace Operations
                         oldLotName = OperationTable.Rows(rowIndex)("LotName", DataRowVersion.Original)
                         oldPriceIn = OperationTable.Rows(rowIndex)("PriceIn", DataRowVersion.Original)
                         oldLotID = OperationTable.Rows(rowIndex)("LotID", DataRowVersion.Original)
-                        If m_operState = TOperationState.State_Edit Then
+                        If m_operState = TOperationState.Edit Then
                             ' With lots, a different lot name, lot price or lot ID counts as a
                             ' different stock line. The old line gets its whole original quantity
                             ' back, instead of being netted against the new one.
@@ -369,7 +369,7 @@ Namespace Operations
                             End If
                         End If
                     Case DataRowState.Unchanged
-                        If m_operState = TOperationState.State_Edit Then
+                        If m_operState = TOperationState.Edit Then
                             If originalObjectID <> ObjectID Then
 
                                 strobj.rowIndex = rowIndex

@@ -52,9 +52,9 @@ Namespace Operations
             ' Coefficient mode divides the price by 1 + Discount / 100: discount 25 gives 10 /
             ' 1.25 = 8. The row sum includes CurrencyRate.
             Select Case discountMode
-                Case Configuration.TDiscountMethod.dmPercent
+                Case Configuration.TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                     ret = "Quantity * CurrencyRate * (PriceIn - (PriceIn * (Discount / 100)))"
-                Case Configuration.TDiscountMethod.dmCoefficient
+                Case Configuration.TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                     ret = "Quantity * CurrencyRate * (PriceIn - (PriceIn * (Discount / (100 + Discount))))"
                 Case Else
                     ret = "Quantity * CurrencyRate * PriceIn"
@@ -73,9 +73,9 @@ Namespace Operations
                 sValuePrice = "PriceIn"
             End If
             Select Case discountMode
-                Case Configuration.TDiscountMethod.dmPercent
+                Case Configuration.TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                     expression = String.Format("Quantity * ({0} - ({0} * (Discount / 100)))", sValuePrice)
-                Case Configuration.TDiscountMethod.dmCoefficient
+                Case Configuration.TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                     expression = String.Format("Quantity * ({0} - ({0} * (Discount / (100 + Discount))))", sValuePrice)
                 Case Else
                     expression = String.Format("Quantity * {0}", sValuePrice)
@@ -87,9 +87,9 @@ Namespace Operations
             Dim ret As String
             ' True when the purchase price after discount is above the sale price.
             Select Case discountMode
-                Case Configuration.TDiscountMethod.dmPercent
+                Case Configuration.TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                     ret = "(PriceIn - (PriceIn * (Discount / 100))) > PriceOut"
-                Case Configuration.TDiscountMethod.dmCoefficient
+                Case Configuration.TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                     ret = "(PriceIn - (PriceIn * (Discount / (100 + Discount)))) > PriceOut"
                 Case Else
                     ret = "PriceIn > PriceOut"
@@ -129,8 +129,8 @@ Namespace Operations
                 ' When prices include VAT, the VAT is taken out of the gross price. Example: 120
                 ' at rate 0.2 gives 120 - 120 / 1.2 = 20.
                 If targetPrice.ToLowerInvariant = "pricein" Then
-                    If m_config.Country = TCountry.ro Or _
-                        m_config.Country = TCountry.rou Or _
+                    If m_config.Country = TCountry.Romania Or _
+                        m_config.Country = TCountry.Romania Or _
                         m_config.Country = TCountry.uk Then
                         ' For these countries a fixed price is not considered. The VAT always
                         ' comes from the price expression.
@@ -168,9 +168,9 @@ Namespace Operations
 
         Public Overrides Function GetHelpKeyword() As String
             Select Case OperState
-                Case TOperationState.osNew, TOperationState.osCopy
+                Case TOperationState.New, TOperationState.Copy
                     Return Lang.GetResource("strDeliveriesTooltip")
-                Case TOperationState.osEdit
+                Case TOperationState.Edit
                     Return Lang.GetResource("strHelpEditDeliveries")
                 Case Else
                     Return Lang.GetResource("strDeliveriesTooltip")
@@ -183,9 +183,9 @@ Namespace Operations
 
         Public Overrides Function GetCaptionText() As String
             Select Case OperState
-                Case TOperationState.osNew, TOperationState.osCopy
+                Case TOperationState.New, TOperationState.Copy
                     Return Lang.GetResource("strDeliveryOp")
-                Case TOperationState.osEdit
+                Case TOperationState.Edit
                     ' The document number is padded to ten digits, for example 42 becomes
                     ' 0000000042.
                     Return Lang.GetResource("strEditDeliveryCaption") & " " & Lang.GetResource("strNo") & _
@@ -232,14 +232,14 @@ Namespace Operations
             ' Only deliveries in this country that are being edited use these checks. Every other
             ' case goes to the base validation.
             If Config.Country = TCountry.tz Then
-                If OperState = TOperationState.osEdit Then
+                If OperState = TOperationState.Edit Then
 
                     Dim row As DataRow = OperationTable.Rows(rowIndex)
                     'validate discount
                     Dim discount As Double = CDbl(row("Discount"))
 
                     Select Case m_operState
-                        Case TOperationState.osCopy, TOperationState.osNew, TOperationState.osCheck
+                        Case TOperationState.Copy, TOperationState.New, TOperationState.osCheck
                             If CDbl(row("Quantity")) = 0 Then
                                 m_invalidData.RowIndex = rowIndex
                                 m_invalidData.ColumnName = "Quantity"
@@ -282,7 +282,7 @@ Namespace Operations
             ' In edit state for this country, zero-quantity rows are dropped without an error. All
             ' other rows are inserted without the base checks.
             If Config.Country = TCountry.tz Then
-                If OperState = TOperationState.osEdit Then
+                If OperState = TOperationState.Edit Then
                     If rowData.Quantity = 0 Then Return False
                     InsertOperationData(rowData)
                     Return True
@@ -392,7 +392,7 @@ Namespace Operations
                         oldQtty = CDbl(OperationTable.Rows(rowIndex).Item("Quantity", DataRowVersion.Original))
 
                         ' Outside edit state a modified row leaves qttyToUpdate at 0.
-                        If m_operState = TOperationState.osEdit Then
+                        If m_operState = TOperationState.Edit Then
                             'THE COMBINATION OF GOOD AND OBJECT MUST BE UNIQUE
                             If originalObjectID <> ObjectID OrElse oldGoodID <> goodID Then
                                 updateData.rowIndex = rowIndex 'index of the row in operation grid
@@ -415,7 +415,7 @@ Namespace Operations
                     ' document's object changed. Otherwise qttyToUpdate stays 0 and a zero change
                     ' is still posted.
                     Case DataRowState.Unchanged
-                        If m_operState = TOperationState.osEdit AndAlso originalObjectID <> ObjectID Then
+                        If m_operState = TOperationState.Edit AndAlso originalObjectID <> ObjectID Then
                             updateData.rowIndex = rowIndex
                             updateData.objectID = originalObjectID
                             updateData.goodID = goodID
@@ -461,7 +461,7 @@ Namespace Operations
                         ' The original price is recalculated with the row's current currency rate,
                         ' not its original one.
                         oldPrice = RecalculatePrice(oldPrice, currentCurrencyRate, oldDiscount)
-                        If m_operState = TOperationState.osEdit Then
+                        If m_operState = TOperationState.Edit Then
                             ' A lot is identified by object, good, lot name, lot ID and price. A
                             ' change in any of them moves the whole old quantity out and the whole
                             ' new quantity in.
@@ -543,7 +543,7 @@ Namespace Operations
             ' Purchase and sale prices are written back only for new, copied and checked
             ' documents. Editing a delivery never changes them.
             Select Case OperState
-                Case TOperationState.osNew, TOperationState.osCopy, TOperationState.osCheck
+                Case TOperationState.New, TOperationState.Copy, TOperationState.osCheck
                     Dim sCmd As String
                     Dim args() As Object
                     Dim goodID As Integer
@@ -581,7 +581,7 @@ Namespace Operations
                         ' Only FIFO and LIFO write prices here. Any other work method leaves goods
                         ' and store prices unchanged.
                         Select Case lotWorkType
-                            Case Configuration.TWorkMethod.wmFIFO
+                            Case Configuration.TWorkMethod.FIFO
                                 Dim dbSum As Double
                                 Dim temp As Object
                                 Dim newPrice As Double
@@ -636,7 +636,7 @@ Namespace Operations
                                 dbOperations.ExecuteNonQuery(sCmd, args)
                             ' LIFO overwrites the purchase price of the good and of every store
                             ' row with the newest delivery price.
-                            Case Configuration.TWorkMethod.wmLIFO
+                            Case Configuration.TWorkMethod.LIFO
                                 sCmd = "UPDATE goods SET PriceIn = ? WHERE ID = ?"
                                 args = New Object() {priceIn, goodID}
                                 dbOperations.ExecuteNonQuery(sCmd, args)
@@ -656,25 +656,25 @@ Namespace Operations
                         Dim priceOutGroup As String
                         ' An unrecognised price group falls back to PriceOut2.
                         Select Case m_priceGroupToUpdate
-                            Case GoodPriceGroup.pgPriceOut1
+                            Case GoodPriceGroup.PriceOut1
                                 priceOutGroup = "PriceOut1"
-                            Case GoodPriceGroup.pgPriceOut2
+                            Case GoodPriceGroup.PriceOut2
                                 priceOutGroup = "PriceOut2"
-                            Case GoodPriceGroup.pgPriceOut3
+                            Case GoodPriceGroup.PriceOut3
                                 priceOutGroup = "PriceOut3"
-                            Case GoodPriceGroup.pgPriceOut4
+                            Case GoodPriceGroup.PriceOut4
                                 priceOutGroup = "PriceOut4"
-                            Case GoodPriceGroup.pgPriceOut5
+                            Case GoodPriceGroup.PriceOut5
                                 priceOutGroup = "PriceOut5"
-                            Case GoodPriceGroup.pgPriceOut6
+                            Case GoodPriceGroup.PriceOut6
                                 priceOutGroup = "PriceOut6"
-                            Case GoodPriceGroup.pgPriceOut7
+                            Case GoodPriceGroup.PriceOut7
                                 priceOutGroup = "PriceOut7"
-                            Case GoodPriceGroup.pgPriceOut8
+                            Case GoodPriceGroup.PriceOut8
                                 priceOutGroup = "PriceOut8"
-                            Case GoodPriceGroup.pgPriceOut9
+                            Case GoodPriceGroup.PriceOut9
                                 priceOutGroup = "PriceOut9"
-                            Case GoodPriceGroup.pgPriceOut10
+                            Case GoodPriceGroup.PriceOut10
                                 priceOutGroup = "PriceOut10"
                             Case Else
                                 priceOutGroup = "PriceOut2"
@@ -715,7 +715,7 @@ Namespace Operations
 
             Busy(True)
 
-            Dim revaluation As New Revaluation(dbOperations, Config)
+            Dim revaluation As New Nomenclatures.Revaluation(dbOperations, Config)
 
             ' The next document number is taken once and used for every row of a new or copied
             ' document. An edited document keeps its own number.
@@ -726,7 +726,7 @@ Namespace Operations
                 If (row.Field(Of Integer)("GoodID") > 0) Then
                     revaluation.SaveRevaluationDate(row.Field(Of Integer)("GoodID"), _
                         row.Field(Of Double)("PriceOut"), _
-                        IIf(m_operState = TOperationState.osEdit, m_docNumber, acctA), _
+                        IIf(m_operState = TOperationState.Edit, m_docNumber, acctA), _
                         ObjectID)
                 End If
             Next

@@ -30,7 +30,7 @@ Partial Class DeliveryForm
         '
         'mnuOptionsContext
         '
-        If m_operation.Config.Country = Telbebex.Common.CommonModule.TCountry.cntMKD Then
+        If m_operation.Config.Country = Telbebex.Common.CommonModule.TCountry.Macedonia Then
             Me.mnuOptionsContext.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuUpdateSalePrices, Me.mnuInboundControl})
         Else
             Me.mnuOptionsContext.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuUpdateSalePrices})
@@ -63,7 +63,7 @@ Partial Class DeliveryForm
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(888, 506)
-        Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.DefaultType
+        Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.Default
         Me.Name = "DeliveryForm"
         Me.ResumeLayout(False)
         Me.PerformLayout()

@@ -53,31 +53,31 @@ Public Class DeliveryForm
         MyBase.OnOperationsFormLoad()
 
         With m_operation
-            If Not m_operation.OperState = TOperationState.osNew Then
+            If Not m_operation.OperState = TOperationState.New Then
                 btnOptions.Visible = True
 
                 ' A VAT option that the base load left disabled is unchecked before its enabled
                 ' state is recomputed.
                 If mnuIncludeVAT.Enabled = False Then mnuIncludeVAT.Checked = False
-                mnuIncludeVAT.Enabled = (.Config.VATRegistration AndAlso (Security.UserSecurity.Security.GetControlSetting("mnuOperSales" + mnuIncludeVAT.Name) = Common.PermisionType.ptAccessible))
+                mnuIncludeVAT.Enabled = (.Config.VATRegistration AndAlso (Security.UserSecurity.Security.GetControlSetting("mnuOperSales" + mnuIncludeVAT.Name) = Common.PermisionType.Available))
                 mnuPrintReceipt.Visible = False
 
                 'Задаване на приоритет на ценовата политика
                 mnuUpdateSalePrices.Text = Resources.Dictionary.GetResource("lblAllowChangeSalePrice.Text")
-                mnuUpdateSalePrices.Enabled = (Security.UserSecurity.Security.GetControlSetting("mnuOperDeliveries" + mnuUpdateSalePrices.Name) = Common.PermisionType.ptAccessible)
+                mnuUpdateSalePrices.Enabled = (Security.UserSecurity.Security.GetControlSetting("mnuOperDeliveries" + mnuUpdateSalePrices.Name) = Common.PermisionType.Available)
                 ' Click handlers run only on user clicks, so the operation takes the initial check
                 ' state here.
                 DirectCast(m_operation, Delivery).UpdateSalePrices = mnuUpdateSalePrices.Checked
 
                 'Задаване на приоритет на входящ контрол
                 mnuInboundControl.Text = Resources.Dictionary.GetResource("lblAllowInboundControl.Text")
-                mnuInboundControl.Enabled = (Security.UserSecurity.Security.GetControlSetting("mnuOperDeliveries" + mnuInboundControl.Name) = Common.PermisionType.ptAccessible)
+                mnuInboundControl.Enabled = (Security.UserSecurity.Security.GetControlSetting("mnuOperDeliveries" + mnuInboundControl.Name) = Common.PermisionType.Available)
                 DirectCast(m_operation, Delivery).InboundControl = mnuInboundControl.Checked
 
 
                 ' PerformClick raises the Click event, so its handler reacts instead of the mark
                 ' simply being cleared.
-                If ((.Config.Country = TCountry.cntBGR) Or (.Config.Country = TCountry.cntSRB) Or (.Config.Country = TCountry.cntBIH)) AndAlso mnuIncludeVAT.Checked Then mnuIncludeVAT.PerformClick()
+                If ((.Config.Country = TCountry.Bulgaria) Or (.Config.Country = TCountry.Serbia) Or (.Config.Country = TCountry.Bosnia)) AndAlso mnuIncludeVAT.Checked Then mnuIncludeVAT.PerformClick()
                 ' A disabled VAT option must never stay checked.
                 If Not mnuIncludeVAT.Enabled Then mnuIncludeVAT.Checked = False
 
@@ -93,7 +93,7 @@ Public Class DeliveryForm
         If mnuOperInvoicePublish.Checked OrElse m_operation.Config.QuickInvoice Then
             If Not m_operation.IsOperationDeleted Then
                 ' For Romania a tax document is produced instead of the purchase invoice form.
-                If (m_operation.Config.Country <> TCountry.cntROU) Then
+                If (m_operation.Config.Country <> TCountry.Romania) Then
                     Dim frmNewInvoiceDelivery As InvoiceDeliveryForm
                     frmNewInvoiceDelivery = New InvoiceDeliveryForm(m_operation.DatabaseApplication,
                                                                   m_operation.DocNumber,
@@ -131,21 +131,21 @@ Public Class DeliveryForm
         ' Only new operations get the offer to recalculate. Edits to saved deliveries never
         ' trigger it.
         Select Case m_operation.OperState
-            Case TOperationState.osNew
+            Case TOperationState.New
                 ' When lots are active, recalculation is skipped entirely.
                 If isLotActive Then Exit Sub
                 Select Case m_operation.Config.WorkMethod
-                    Case TWorkMethod.wmProductMethod
+                    Case TWorkMethod.FIFO
                         ' The second button is the default, so pressing Enter declines the
                         ' recalculation.
-                        If Controls.MIMessageBox.Show(message, m_operation.GetResourceString("strWarning"), Controls.MIMessageBox.MIMessageBoxButtons.mmbYesNo, Controls.MIMessageBox.MIMessageBoxIcon.mmbQuestion, Controls.MIMessageBox.MessageBoxDefaultButtonEx.mmbDefaultButton2) = DialogResult.Yes Then
+                        If Telbebex.Controls.MIMessageBox.Show(message, m_operation.GetResourceString("strWarning"), Telbebex.Controls.MIMessageBox.MIMessageBoxButtons.YesNo, Telbebex.Controls.MIMessageBox.MIMessageBoxIcon.Question, Telbebex.Controls.MIMessageBox.MessageBoxDefaultButtonEx.Button2) = DialogResult.Yes Then
                             recalc.RecalculateDocument(1, m_operation.DocNumber, False)
                         End If
-                    Case TWorkMethod.wmObjectMethod
+                    Case TWorkMethod.LIFO
                         ' With the object method, the offer appears only when documents are not
                         ' kept by objects and this delivery is the latest purchase.
                         If Not m_operation.Config.DocsByObjects AndAlso IsLastPurchase(m_operation.DocNumber) Then
-                            If Controls.MIMessageBox.Show(message, m_operation.GetResourceString("strWarning"), Controls.MIMessageBox.MIMessageBoxButtons.mmbYesNo, Controls.MIMessageBox.MIMessageBoxIcon.mmbQuestion, Controls.MIMessageBox.MessageBoxDefaultButtonEx.mmbDefaultButton2) = DialogResult.Yes Then
+                            If Telbebex.Controls.MIMessageBox.Show(message, m_operation.GetResourceString("strWarning"), Telbebex.Controls.MIMessageBox.MIMessageBoxButtons.YesNo, Telbebex.Controls.MIMessageBox.MIMessageBoxIcon.Question, Telbebex.Controls.MIMessageBox.MessageBoxDefaultButtonEx.Button2) = DialogResult.Yes Then
                                 recalc.RecalculateDocument(1, m_operation.DocNumber, False)
                             End If
                         End If

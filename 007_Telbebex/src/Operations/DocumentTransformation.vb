@@ -88,7 +88,7 @@ Namespace Operations
 			Dim itemIndex As Integer
 			For itemIndex = 0 To ind.GetLength(0) - 1
 				Select Case ind(itemIndex)
-					Case CommonModule.TOperType.OPER_DELIVERY
+					Case CommonModule.TOperType.Delivery
 						cmb.Items.Add(Dictionary.GetResource("strDeliveryOp"))
 						' Only the target list gets the advanced purchase entry, placed right
 						' after delivery. btnOK_Click maps it to OPER_DELIVERY with
@@ -97,39 +97,39 @@ Namespace Operations
 						If cmb.Name = "cbTransformTo" Then
 							cmb.Items.Add(Dictionary.GetResource("mnuEditDocsAdvancedPurchase.Text"))
 						End If
-					Case CommonModule.TOperType.OPER_SALE
+					Case CommonModule.TOperType.Sale
 						cmb.Items.Add(Dictionary.GetResource("strSaleOp"))
-					Case CommonModule.TOperType.OPER_HELPCONSIGNMENT
+					Case CommonModule.TOperType.ConsignationAccounting
 						cmb.Items.Add(Dictionary.GetResource("strHelpConsigAcct"))
-					Case CommonModule.TOperType.OPER_REQUEST
+					Case CommonModule.TOperType.Request
 						cmb.Items.Add(Dictionary.GetResource("strRequest"))
-					Case CommonModule.TOperType.OPER_OFFER
+					Case CommonModule.TOperType.Offer
 						cmb.Items.Add(Dictionary.GetResource("strOffer"))
-					Case CommonModule.TOperType.OPER_PROFORM
+					Case CommonModule.TOperType.ProformaInvoice
 						cmb.Items.Add(Dictionary.GetResource("strProformInvoice"))
-					Case CommonModule.TOperType.OPER_ORDER
+					Case CommonModule.TOperType.Order
 						cmb.Items.Add(Dictionary.GetResource("strOrderOp"))
-					Case CommonModule.TOperType.OPER_GUARANTEE_CARD
+					Case CommonModule.TOperType.WarrantyCard
 						cmb.Items.Add(Dictionary.GetResource("strWarrantyCard"))
-					Case CommonModule.TOperType.OPER_CONSIGNMENT
+					Case CommonModule.TOperType.ConsignationGiving
 						cmb.Items.Add(Dictionary.GetResource("strConsigGivingTooltip"))
-					Case CommonModule.TOperType.OPER_TRANSFER
+					Case CommonModule.TOperType.Transfer
 						cmb.Items.Add(Dictionary.GetResource("strTransferOp"))
-					Case CommonModule.TOperType.OPER_WASTE
+					Case CommonModule.TOperType.Waste
 						cmb.Items.Add(Dictionary.GetResource("strWasteOp"))
-					Case CommonModule.TOperType.OPER_WRITEOFF
+					Case CommonModule.TOperType.WriteOut
 						cmb.Items.Add(Dictionary.GetResource("strWriteOutToolbar"))
-					Case CommonModule.TOperType.OPER_DEBIT_NOTE
+					Case CommonModule.TOperType.DebitNote
 						cmb.Items.Add(Dictionary.GetResource("strDebitNote"))
-					Case CommonModule.TOperType.OPER_CREDIT_NOTE
+					Case CommonModule.TOperType.CreditNote
 						cmb.Items.Add(Dictionary.GetResource("strCreditNote"))
-					Case CommonModule.TOperType.OPER_REFUND
+					Case CommonModule.TOperType.Refund
 						cmb.Items.Add(Dictionary.GetResource("strRefund"))
-					Case CommonModule.TOperType.OPER_PRODUCTION
+					Case CommonModule.TOperType.Production
 						cmb.Items.Add(Dictionary.GetResource("strProductionToolbar"))
-					Case CommonModule.TOperType.OPER_COMPLEX_PRODUCTION
+					Case CommonModule.TOperType.ComplexProduction
 						cmb.Items.Add(Dictionary.GetResource("strComplexProductionTooltip"))
-					Case CommonModule.TOperType.OPER_REVISION
+					Case CommonModule.TOperType.Revision
 						cmb.Items.Add(Dictionary.GetResource("strRevisionOp"))
 					Case Else
 						Debug.Assert(False, "The resource for the target operation is not set!")
@@ -143,12 +143,12 @@ Namespace Operations
 		''' </summary>
 		Private Sub LocalizeControlsByLanguage()
 			Select Case CType(m_config.Language, CommonModule.TLanguage)
-				Case CommonModule.TLanguage.liEnglish
+				Case CommonModule.TLanguage.English
 					lblInto.Width = 36
-				Case CommonModule.TLanguage.liFrench
+				Case CommonModule.TLanguage.French
 					lblInto.Width = 42
 					lblInto.Location = New System.Drawing.Point(lblInto.Location.X - 2, lblInto.Location.Y)
-				Case CommonModule.TLanguage.liBulgarian
+				Case CommonModule.TLanguage.Bulgarian
 					lblTrans.Width -= 10
 					ucDateFilter.Width -= 10
 					dgView.Width -= 10
@@ -173,7 +173,7 @@ Namespace Operations
 					lbSearchText.Location = New System.Drawing.Point(482, 325)
 					lbSearch.Location = New System.Drawing.Point(482, 341)
 					chbFilter.Location = New System.Drawing.Point(482, 357)
-				Case CommonModule.TLanguage.liRussian
+				Case CommonModule.TLanguage.Russian
 					grpSortOrder.Width = 96
 					rdbByDocument.Width = 88
 					rdbByCompany.Width = 88
@@ -190,7 +190,7 @@ Namespace Operations
 					rdbByDate.Location = New System.Drawing.Point(4, 60)
 					rdbByOperator.Location = New System.Drawing.Point(4, 77)
 					rdbBySum.Location = New System.Drawing.Point(4, 94)
-				Case CommonModule.TLanguage.liGerman
+				Case CommonModule.TLanguage.German
 					lbSearchText.Height = 26
 
 					grpSortOrder.Location = New System.Drawing.Point(492, 202)
@@ -212,43 +212,43 @@ Namespace Operations
 			' must be the ones FillCombo adds.
 			Dim operation As String = cbTransformFrom.SelectedItem.ToString()
 			If operation = Dictionary.GetResource("strDeliveryOp") Then
-				LoadOperations(CommonModule.TOperType.OPER_DELIVERY, "PriceIn")
+				LoadOperations(CommonModule.TOperType.Delivery, "PriceIn")
 			ElseIf operation = Dictionary.GetResource("strSaleOp") Then
-				LoadOperations(CommonModule.TOperType.OPER_SALE, "PriceOut")
+				LoadOperations(CommonModule.TOperType.Sale, "PriceOut")
 			ElseIf operation = Dictionary.GetResource("strConsigGivingTooltip") Then
-				LoadOperations(CommonModule.TOperType.OPER_CONSIGNMENT, "PriceOut")
+				LoadOperations(CommonModule.TOperType.ConsignationGiving, "PriceOut")
 			ElseIf operation = Dictionary.GetResource("strHelpConsigAcct") Then
-				LoadOperations(CommonModule.TOperType.OPER_HELPCONSIGNMENT, "PriceOut")
+				LoadOperations(CommonModule.TOperType.ConsignationAccounting, "PriceOut")
 			ElseIf operation = Dictionary.GetResource("strRequest") Then
 				cbModifySourceDoc.Enabled = True
-				LoadOperations(CommonModule.TOperType.OPER_REQUEST, "PriceIn")
+				LoadOperations(CommonModule.TOperType.Request, "PriceIn")
 			ElseIf operation = Dictionary.GetResource("strOffer") Then
 				cbModifySourceDoc.Enabled = True
-				LoadOperations(CommonModule.TOperType.OPER_OFFER, "PriceOut")
+				LoadOperations(CommonModule.TOperType.Offer, "PriceOut")
 			ElseIf operation = Dictionary.GetResource("strProformInvoice") Then
 				cbModifySourceDoc.Enabled = True
-				LoadOperations(CommonModule.TOperType.OPER_PROFORM, "PriceOut")
+				LoadOperations(CommonModule.TOperType.ProformaInvoice, "PriceOut")
 			ElseIf operation = Dictionary.GetResource("strOrderOp") Then
 				cbModifySourceDoc.Enabled = True
-				LoadOperations(CommonModule.TOperType.OPER_ORDER, "PriceOut")
+				LoadOperations(CommonModule.TOperType.Order, "PriceOut")
 			ElseIf operation = Dictionary.GetResource("strWasteOp") Then
-				LoadOperations(CommonModule.TOperType.OPER_WASTE, "PriceIn")
+				LoadOperations(CommonModule.TOperType.Waste, "PriceIn")
 			ElseIf operation = Dictionary.GetResource("strWriteOutToolbar") Then
-				LoadOperations(CommonModule.TOperType.OPER_WRITEOFF, "PriceIn")
+				LoadOperations(CommonModule.TOperType.WriteOut, "PriceIn")
 			ElseIf operation = Dictionary.GetResource("strTransferOp") Then
-				LoadOperations(CommonModule.TOperType.OPER_TRANSFER, "PriceIn")
+				LoadOperations(CommonModule.TOperType.Transfer, "PriceIn")
 			ElseIf operation = Dictionary.GetResource("strDebitNote") Then
-				LoadOperations(CommonModule.TOperType.OPER_DEBIT_NOTE, "PriceOut")
+				LoadOperations(CommonModule.TOperType.DebitNote, "PriceOut")
 			ElseIf operation = Dictionary.GetResource("strCreditNote") Then
-				LoadOperations(CommonModule.TOperType.OPER_CREDIT_NOTE, "PriceIn")
+				LoadOperations(CommonModule.TOperType.CreditNote, "PriceIn")
 			ElseIf operation = Dictionary.GetResource("strRefund") Then
-				LoadOperations(CommonModule.TOperType.OPER_REFUND, "PriceOut")
+				LoadOperations(CommonModule.TOperType.Refund, "PriceOut")
 			ElseIf operation = Dictionary.GetResource("strProductionToolbar") Then
-				LoadOperations(CommonModule.TOperType.OPER_PRODUCTION, "PriceIn")
+				LoadOperations(CommonModule.TOperType.Production, "PriceIn")
 			ElseIf operation = Dictionary.GetResource("strComplexProductionTooltip") Then
-				LoadOperations(CommonModule.TOperType.OPER_COMPLEX_PRODUCTION, "PriceIn")
+				LoadOperations(CommonModule.TOperType.ComplexProduction, "PriceIn")
 			ElseIf operation = Dictionary.GetResource("strRevisionOp") Then
-				LoadOperations(CommonModule.TOperType.OPER_REVISION, "PriceIn")
+				LoadOperations(CommonModule.TOperType.Revision, "PriceIn")
 			Else
 				' An unrecognised source leaves the grid empty.
 				dgView.DataSource = Nothing
@@ -498,7 +498,7 @@ Namespace Operations
 
 			ucDateFilter.DateRangeSelectedIndex = CType(_statePersistency.ReadState("DateFilter", "SelectedIndex", 1), Integer)
 			' Only the range with ID 5 has its stored dates restored and the grid reloaded here.
-			If ucDateFilter.SelectedDateRange.ID = 5 Then
+			If ucDateFilter.SelectedDateRange.Value = 5 Then
 				ucDateFilter.DateFrom = CType(_statePersistency.ReadState("FilterByDate", "DateFrom", Date.Now), Date)
 				ucDateFilter.DateTo = CType(_statePersistency.ReadState("FilterByDate", "DateTo", Date.Now), Date)
 				LoadData()
@@ -730,7 +730,7 @@ Namespace Operations
 				LocalizeControlsByLanguage()
 				CommonModule.SetHelpKeyword(Me, Dictionary.GetResource("strHelpDocTransform"))
 
-				dgView.Type = Controls.MIDataGridView.DataGridViewType.ComboBoxDataGridView
+				dgView.Type = Telbebex.Controls.MIDataGridView.DataGridViewType.ComboBoxDataGridView
 
 				stateFileName = String.Concat("Transformation2_XML.dat")
 
@@ -741,24 +741,24 @@ Namespace Operations
 
 				cbTransformTo.Items.Clear()
 
-				FillCombo(cbTransformFrom, CommonModule.TOperType.OPER_SALE, _
-				  CommonModule.TOperType.OPER_DELIVERY, CommonModule.TOperType.OPER_PRODUCTION, _
-				  CommonModule.TOperType.OPER_COMPLEX_PRODUCTION, CommonModule.TOperType.OPER_TRANSFER, _
-					CommonModule.TOperType.OPER_WASTE, CommonModule.TOperType.OPER_WRITEOFF, _
-				  CommonModule.TOperType.OPER_REFUND, CommonModule.TOperType.OPER_DEBIT_NOTE, CommonModule.TOperType.OPER_CREDIT_NOTE, _
-				  CommonModule.TOperType.OPER_CONSIGNMENT, CommonModule.TOperType.OPER_HELPCONSIGNMENT, _
-				  CommonModule.TOperType.OPER_ORDER, CommonModule.TOperType.OPER_OFFER, _
-				  CommonModule.TOperType.OPER_PROFORM, CommonModule.TOperType.OPER_REQUEST, CommonModule.TOperType.OPER_REVISION)
+				FillCombo(cbTransformFrom, CommonModule.TOperType.Sale, _
+				  CommonModule.TOperType.Delivery, CommonModule.TOperType.Production, _
+				  CommonModule.TOperType.ComplexProduction, CommonModule.TOperType.Transfer, _
+					CommonModule.TOperType.Waste, CommonModule.TOperType.WriteOut, _
+				  CommonModule.TOperType.Refund, CommonModule.TOperType.DebitNote, CommonModule.TOperType.CreditNote, _
+				  CommonModule.TOperType.ConsignationGiving, CommonModule.TOperType.ConsignationAccounting, _
+				  CommonModule.TOperType.Order, CommonModule.TOperType.Offer, _
+				  CommonModule.TOperType.ProformaInvoice, CommonModule.TOperType.Request, CommonModule.TOperType.Revision)
 
 
-				FillCombo(cbTransformTo, CommonModule.TOperType.OPER_SALE, _
-				CommonModule.TOperType.OPER_DELIVERY, CommonModule.TOperType.OPER_TRANSFER, _
-				CommonModule.TOperType.OPER_WASTE, CommonModule.TOperType.OPER_WRITEOFF, _
-				CommonModule.TOperType.OPER_REFUND, CommonModule.TOperType.OPER_DEBIT_NOTE, CommonModule.TOperType.OPER_CREDIT_NOTE, _
-				CommonModule.TOperType.OPER_CONSIGNMENT, CommonModule.TOperType.OPER_ORDER, _
-				CommonModule.TOperType.OPER_OFFER, CommonModule.TOperType.OPER_PROFORM, _
-				CommonModule.TOperType.OPER_REQUEST, CommonModule.TOperType.OPER_GUARANTEE_CARD, _
-				CommonModule.TOperType.OPER_REVISION)
+				FillCombo(cbTransformTo, CommonModule.TOperType.Sale, _
+				CommonModule.TOperType.Delivery, CommonModule.TOperType.Transfer, _
+				CommonModule.TOperType.Waste, CommonModule.TOperType.WriteOut, _
+				CommonModule.TOperType.Refund, CommonModule.TOperType.DebitNote, CommonModule.TOperType.CreditNote, _
+				CommonModule.TOperType.ConsignationGiving, CommonModule.TOperType.Order, _
+				CommonModule.TOperType.Offer, CommonModule.TOperType.ProformaInvoice, _
+				CommonModule.TOperType.Request, CommonModule.TOperType.WarrantyCard, _
+				CommonModule.TOperType.Revision)
 
 				' The modify-source list must be filled before LoadControlsState restores its
 				' index.
@@ -811,106 +811,106 @@ Namespace Operations
 			' have to cover the same source types.
 			Dim srcOp As String = cbTransformFrom.SelectedItem.ToString()
 			If srcOp = Dictionary.GetResource("strDeliveryOp") Then
-				m_srcOperType = CommonModule.TOperType.OPER_DELIVERY
+				m_srcOperType = CommonModule.TOperType.Delivery
 			ElseIf srcOp = Dictionary.GetResource("strSaleOp") Then
-				m_srcOperType = CommonModule.TOperType.OPER_SALE
+				m_srcOperType = CommonModule.TOperType.Sale
 			ElseIf srcOp = Dictionary.GetResource("strConsigGivingTooltip") Then
-				m_srcOperType = CommonModule.TOperType.OPER_CONSIGNMENT
+				m_srcOperType = CommonModule.TOperType.ConsignationGiving
 			ElseIf srcOp = Dictionary.GetResource("strHelpConsigAcct") Then
-				m_srcOperType = CommonModule.TOperType.OPER_HELPCONSIGNMENT
+				m_srcOperType = CommonModule.TOperType.ConsignationAccounting
 			ElseIf srcOp = Dictionary.GetResource("strRequest") Then
-				m_srcOperType = CommonModule.TOperType.OPER_REQUEST
+				m_srcOperType = CommonModule.TOperType.Request
 			ElseIf srcOp = Dictionary.GetResource("strOffer") Then
-				m_srcOperType = CommonModule.TOperType.OPER_OFFER
+				m_srcOperType = CommonModule.TOperType.Offer
 			ElseIf srcOp = Dictionary.GetResource("strProformInvoice") Then
-				m_srcOperType = CommonModule.TOperType.OPER_PROFORM
+				m_srcOperType = CommonModule.TOperType.ProformaInvoice
 			ElseIf srcOp = Dictionary.GetResource("strOrderOp") Then
-				m_srcOperType = CommonModule.TOperType.OPER_ORDER
+				m_srcOperType = CommonModule.TOperType.Order
 			ElseIf srcOp = Dictionary.GetResource("strWasteOp") Then
-				m_srcOperType = CommonModule.TOperType.OPER_WASTE
+				m_srcOperType = CommonModule.TOperType.Waste
 			ElseIf srcOp = Dictionary.GetResource("strWriteOutToolbar") Then
-				m_srcOperType = CommonModule.TOperType.OPER_WRITEOFF
+				m_srcOperType = CommonModule.TOperType.WriteOut
 			ElseIf srcOp = Dictionary.GetResource("strTransferOp") Then
 				m_srcOperType = 7
 			ElseIf srcOp = Dictionary.GetResource("strRefund") Then
-				m_srcOperType = CommonModule.TOperType.OPER_REFUND
+				m_srcOperType = CommonModule.TOperType.Refund
 			ElseIf srcOp = Dictionary.GetResource("strDebitNote") Then
-				m_srcOperType = CommonModule.TOperType.OPER_DEBIT_NOTE
+				m_srcOperType = CommonModule.TOperType.DebitNote
 			ElseIf srcOp = Dictionary.GetResource("strCreditNote") Then
-				m_srcOperType = CommonModule.TOperType.OPER_CREDIT_NOTE
+				m_srcOperType = CommonModule.TOperType.CreditNote
 			ElseIf srcOp = Dictionary.GetResource("strProductionToolbar") Then
-				m_srcOperType = CommonModule.TOperType.OPER_PRODUCTION
+				m_srcOperType = CommonModule.TOperType.Production
 			ElseIf srcOp = Dictionary.GetResource("strComplexProductionTooltip") Then
-				m_srcOperType = CommonModule.TOperType.OPER_COMPLEX_PRODUCTION
+				m_srcOperType = CommonModule.TOperType.ComplexProduction
 			ElseIf srcOp = Dictionary.GetResource("strRevisionOp") Then
-				m_srcOperType = CommonModule.TOperType.OPER_REVISION
+				m_srcOperType = CommonModule.TOperType.Revision
 			Else
 				Debug.Assert(False, "Source OperType for the selected operation is not set!")
 			End If
 
 			Dim destOp As String = cbTransformTo.SelectedItem.ToString()
 			If destOp = Dictionary.GetResource("strDeliveryOp") Then
-				m_ToOperType = CommonModule.TOperType.OPER_DELIVERY
+				m_ToOperType = CommonModule.TOperType.Delivery
 
 				formsToActivate = New String() {"mnuOperations", "mnuOperDeliveries"}
 			ElseIf destOp = Dictionary.GetResource("mnuEditDocsAdvancedPurchase.Text") Then
-				m_ToOperType = CommonModule.TOperType.OPER_DELIVERY
+				m_ToOperType = CommonModule.TOperType.Delivery
 				m_isAdvancedPurchase = True
 
 				formsToActivate = New String() {"mnuOperations", "mnuOperManagement", "mnuOperManagementAdvancedPurchase"}
 			ElseIf destOp = Dictionary.GetResource("strSaleOp") Then
-				m_ToOperType = CommonModule.TOperType.OPER_SALE
+				m_ToOperType = CommonModule.TOperType.Sale
 
 				formsToActivate = New String() {"mnuOperations", "mnuOperSales"}
 			ElseIf destOp = Dictionary.GetResource("strRequest") Then
-				m_ToOperType = CommonModule.TOperType.OPER_REQUEST
+				m_ToOperType = CommonModule.TOperType.Request
 
 				formsToActivate = New String() {"mnuOperations", "mnuOperManagement", "mnuOperManagementRequests"}
 			ElseIf destOp = Dictionary.GetResource("strOffer") Then
-				m_ToOperType = CommonModule.TOperType.OPER_OFFER
+				m_ToOperType = CommonModule.TOperType.Offer
 				formsToActivate = New String() {"mnuOperations", "mnuOperManagement", "mnuOperManagementOffers"}
 			ElseIf destOp = Dictionary.GetResource("strProformInvoice") Then
-				m_ToOperType = CommonModule.TOperType.OPER_PROFORM
+				m_ToOperType = CommonModule.TOperType.ProformaInvoice
 
 				formsToActivate = New String() {"mnuOperations", "mnuOperManagement", "mnuOperManagementProforms"}
 			ElseIf destOp = Dictionary.GetResource("strOrderOp") Then
-				m_ToOperType = CommonModule.TOperType.OPER_ORDER
+				m_ToOperType = CommonModule.TOperType.Order
 
 				formsToActivate = New String() {"mnuOperations", "mnuOperManagement", "mnuOperManagementOrders"}
 			ElseIf destOp = Dictionary.GetResource("strWarrantyCard") Then
-				m_ToOperType = CommonModule.TOperType.OPER_GUARANTEE_CARD
+				m_ToOperType = CommonModule.TOperType.WarrantyCard
 
 				formsToActivate = New String() {"mnuOperations", "mnuOperManagement", "mnuOperManagementGuarantees"}
 			ElseIf destOp = Dictionary.GetResource("strConsigGivingTooltip") Then
-				m_ToOperType = CommonModule.TOperType.OPER_CONSIGNMENT
+				m_ToOperType = CommonModule.TOperType.ConsignationGiving
 
 				formsToActivate = New String() {"mnuOperations", "mnuOperConsignation", "mnuOperConsignationGive"}
 			ElseIf destOp = Dictionary.GetResource("strTransferOp") Then
-				m_ToOperType = CommonModule.TOperType.OPER_TRANSFER
+				m_ToOperType = CommonModule.TOperType.Transfer
 
 				formsToActivate = New String() {"mnuOperations", "mnuOperTransfer"}
 			ElseIf destOp = Dictionary.GetResource("strWasteOp") Then
-				m_ToOperType = CommonModule.TOperType.OPER_WASTE
+				m_ToOperType = CommonModule.TOperType.Waste
 
 				formsToActivate = New String() {"mnuOperations", "mnuOperWaste"}
 			ElseIf destOp = Dictionary.GetResource("strWriteOutToolbar") Then
-				m_ToOperType = CommonModule.TOperType.OPER_WRITEOFF
+				m_ToOperType = CommonModule.TOperType.WriteOut
 
 				formsToActivate = New String() {"mnuOperations", "mnuOperWriteOut"}
 			ElseIf destOp = Dictionary.GetResource("strRefund") Then
-				m_ToOperType = CommonModule.TOperType.OPER_REFUND
+				m_ToOperType = CommonModule.TOperType.Refund
 
 				formsToActivate = New String() {"mnuOperations", "mnuOperRefund"}
 			ElseIf destOp = Dictionary.GetResource("strDebitNote") Then
-				m_ToOperType = CommonModule.TOperType.OPER_DEBIT_NOTE
+				m_ToOperType = CommonModule.TOperType.DebitNote
 
 				formsToActivate = New String() {"mnuOperations", "mnuOperNotes", "mnuOperDebitNote"}
 			ElseIf destOp = Dictionary.GetResource("strCreditNote") Then
-				m_ToOperType = CommonModule.TOperType.OPER_CREDIT_NOTE
+				m_ToOperType = CommonModule.TOperType.CreditNote
 
 				formsToActivate = New String() {"mnuOperations", "mnuOperNotes", "mnuOperCreditNote"}
 			ElseIf destOp = Dictionary.GetResource("strRevision") Then
-				m_ToOperType = CommonModule.TOperType.OPER_REVISION
+				m_ToOperType = CommonModule.TOperType.Revision
 
 				formsToActivate = New String() {"mnuEdit", "mnuEditAdministrate", "mnuEditAdminRevision"}
 			Else
@@ -922,7 +922,7 @@ Namespace Operations
 			' with a warning.
 			Dim allowTransform As Boolean = True
 			For Each pageName In formsToActivate
-				allowTransform = (UserSecurity.Security.GetControlSetting(pageName) = PermisionType.increasing)
+				allowTransform = (UserSecurity.Security.GetControlSetting(pageName) = PermisionType.Available)
 				If Not allowTransform Then
 					Exit For
 				End If

@@ -96,7 +96,7 @@ Partial Public Class DocumentTransformationForm
     Public ReadOnly Property DeleteSourceDocument As TModifySourceDoc
         Get
             If cbModifySourceDoc.Enabled = False Then
-                Return TModifySourceDoc.None
+                Return TModifySourceDoc.NoChange
             End If
             ' SelectedValue comes from the ModifySourceDoc column of the table built in
             ' FillCbModifySourceDoc.
@@ -138,9 +138,9 @@ Partial Public Class DocumentTransformationForm
                     End If
                 Case TOperType.Sale
                     cmb.Items.Add(Resources.Dictionary.GetResource("strSaleOp"))
-                Case TOperType.DeliveryToConsignation
+                Case TOperType.ConsignationAccounting
                     cmb.Items.Add(Resources.Dictionary.GetResource("strHelpConsigAcct"))
-                Case TOperType.ConsignationReceiveAccounting
+                Case TOperType.ReceiveConsignationAccounting
                     cmb.Items.Add(Resources.Dictionary.GetResource("mnuOperReceiveConsignationAccounting.Text"))
                 Case TOperType.Request
                     cmb.Items.Add(Resources.Dictionary.GetResource("strRequest"))
@@ -148,13 +148,13 @@ Partial Public Class DocumentTransformationForm
                     cmb.Items.Add(Resources.Dictionary.GetResource("strOffer"))
                 Case TOperType.ProformaInvoice
                     cmb.Items.Add(Resources.Dictionary.GetResource("strProformInvoice"))
-                Case TOperType.Purchase
+                Case TOperType.Order
                     cmb.Items.Add(Resources.Dictionary.GetResource("strOrderOp"))
                 Case TOperType.WarrantyCard
                     cmb.Items.Add(Resources.Dictionary.GetResource("strWarrantyCard"))
-                Case TOperType.ConsignationGive
+                Case TOperType.ConsignationGiving
                     cmb.Items.Add(Resources.Dictionary.GetResource("strConsigGivingTooltip"))
-                Case TOperType.ConsignationReceiveGive
+                Case TOperType.ReceiveConsignationGiving
                     cmb.Items.Add(Resources.Dictionary.GetResource("mnuOperReceiveConsignationGive.Text"))
                 Case TOperType.Transfer
                     cmb.Items.Add(Resources.Dictionary.GetResource("strTransferOp"))
@@ -174,7 +174,7 @@ Partial Public Class DocumentTransformationForm
                     cmb.Items.Add(Resources.Dictionary.GetResource("strRefund"))
                 Case TOperType.Production
                     cmb.Items.Add(Resources.Dictionary.GetResource("strProductionToolbar"))
-                Case TOperType.RecipeProduction
+                Case TOperType.ComplexProduction
                     cmb.Items.Add(Resources.Dictionary.GetResource("strComplexProductionTooltip"))
                 Case TOperType.Revision
                     cmb.Items.Add(Resources.Dictionary.GetResource("strRevisionOp"))
@@ -249,13 +249,13 @@ Partial Public Class DocumentTransformationForm
             Case Resources.Dictionary.GetResource("strSaleOp")
                 LoadOperations(TOperType.Sale, "PriceOut")
             Case Resources.Dictionary.GetResource("strConsigGivingTooltip")
-                LoadOperations(TOperType.ConsignationGive, "PriceOut")
+                LoadOperations(TOperType.ConsignationGiving, "PriceOut")
             Case Resources.Dictionary.GetResource("mnuOperReceiveConsignationGive.Text")
-                LoadOperations(TOperType.ConsignationReceiveGive, "PriceIn")
+                LoadOperations(TOperType.ReceiveConsignationGiving, "PriceIn")
             Case Resources.Dictionary.GetResource("strHelpConsigAcct")
-                LoadOperations(TOperType.DeliveryToConsignation, "PriceOut")
+                LoadOperations(TOperType.ConsignationAccounting, "PriceOut")
             Case Resources.Dictionary.GetResource("mnuOperReceiveConsignationAccounting.Text")
-                LoadOperations(TOperType.ConsignationReceiveAccounting, "PriceIn")
+                LoadOperations(TOperType.ReceiveConsignationAccounting, "PriceIn")
             Case Resources.Dictionary.GetResource("strRequest")
                 cbModifySourceDoc.Enabled = True
                 LoadOperations(TOperType.Request, "PriceIn")
@@ -267,7 +267,7 @@ Partial Public Class DocumentTransformationForm
                 LoadOperations(TOperType.ProformaInvoice, "PriceOut")
             Case Resources.Dictionary.GetResource("strOrderOp")
                 cbModifySourceDoc.Enabled = True
-                LoadOperations(TOperType.Purchase, "PriceOut")
+                LoadOperations(TOperType.Order, "PriceOut")
             Case Resources.Dictionary.GetResource("strWasteOp")
                 LoadOperations(TOperType.Waste, "PriceIn")
             Case Resources.Dictionary.GetResource("strWriteOutToolbar")
@@ -287,7 +287,7 @@ Partial Public Class DocumentTransformationForm
             Case Resources.Dictionary.GetResource("strProductionToolbar")
                 LoadOperations(TOperType.Production, "PriceIn")
             Case Resources.Dictionary.GetResource("strComplexProductionTooltip")
-                LoadOperations(TOperType.RecipeProduction, "PriceIn")
+                LoadOperations(TOperType.ComplexProduction, "PriceIn")
             Case Resources.Dictionary.GetResource("strRevisionOp")
                 LoadOperations(TOperType.Revision, "PriceIn")
             ' Unknown text clears the grid but leaves viewData on the previous view.
@@ -468,12 +468,12 @@ Partial Public Class DocumentTransformationForm
         Dim dt As New DataTable()
         dt.Columns.AddRange(New DataColumn() {New DataColumn("Text", GetType(String)),
                                               New DataColumn("ModifySourceDoc", GetType(TModifySourceDoc))})
-        dt.Rows.Add(Resources.Dictionary.GetResource("strNoChange"), TModifySourceDoc.None)
+        dt.Rows.Add(Resources.Dictionary.GetResource("strNoChange"), TModifySourceDoc.NoChange)
         If m_config.Lot Then
-            dt.Rows.Add(Resources.Dictionary.GetResource("chbDeleteSourceDoc.Text"), TModifySourceDoc.DeletePartiallyTransformed)
+            dt.Rows.Add(Resources.Dictionary.GetResource("chbDeleteSourceDoc.Text"), TModifySourceDoc.DeleteSourceDoc)
         Else
-            dt.Rows.Add(Resources.Dictionary.GetResource("strDeleteChangeSourceDoc"), TModifySourceDoc.DeleteMarkDeleted)
-            dt.Rows.Add(Resources.Dictionary.GetResource("strDeleteChangeTransformed"), TModifySourceDoc.DeleteTransformed)
+            dt.Rows.Add(Resources.Dictionary.GetResource("strDeleteChangeSourceDoc"), TModifySourceDoc.DeleteChangeSourceDoc)
+            dt.Rows.Add(Resources.Dictionary.GetResource("strDeleteChangeTransformed"), TModifySourceDoc.DeleteChangeTransformed)
         End If
         cbModifySourceDoc.DataSource = dt
         cbModifySourceDoc.DisplayMember = "Text"
@@ -773,16 +773,16 @@ Partial Public Class DocumentTransformationForm
             cbTransformTo.Items.Clear()
 
             FillCombo(cbTransformFrom,
-                      TOperType.Sale, TOperType.Delivery, TOperType.Production, TOperType.RecipeProduction, TOperType.Transfer, TOperType.Waste, TOperType.WriteOut, TOperType.Refund, TOperType.DebitNote, TOperType.CreditNote, TOperType.ReceivedDebitNote, TOperType.ReceivedCreditNote,
-                      TOperType.ConsignationGive, TOperType.DeliveryToConsignation, TOperType.ConsignationReceiveGive, TOperType.ConsignationReceiveAccounting, TOperType.Purchase, TOperType.Offer, TOperType.ProformaInvoice, TOperType.Request, TOperType.Revision)
+                      TOperType.Sale, TOperType.Delivery, TOperType.Production, TOperType.ComplexProduction, TOperType.Transfer, TOperType.Waste, TOperType.WriteOut, TOperType.Refund, TOperType.DebitNote, TOperType.CreditNote, TOperType.ReceivedDebitNote, TOperType.ReceivedCreditNote,
+                      TOperType.ConsignationGiving, TOperType.ConsignationAccounting, TOperType.ReceiveConsignationGiving, TOperType.ReceiveConsignationAccounting, TOperType.Order, TOperType.Offer, TOperType.ProformaInvoice, TOperType.Request, TOperType.Revision)
 
 
             ' The PL country group gets a shorter target list, and saved target indexes refer to
             ' whichever list was built.
-            If CountryGroup(m_config.Country, TCountryGroups.PL) Then
-                FillCombo(cbTransformTo, TOperType.Delivery, TOperType.Transfer, TOperType.Waste, TOperType.WriteOut, TOperType.ReceivedDebitNote, TOperType.ReceivedCreditNote, TOperType.ConsignationReceiveGive, TOperType.Purchase, TOperType.Offer, TOperType.Request, TOperType.WarrantyCard, TOperType.Revision)
+            If CountryGroup(m_config.Country, TCountryGroups.Bulgaria) Then
+                FillCombo(cbTransformTo, TOperType.Delivery, TOperType.Transfer, TOperType.Waste, TOperType.WriteOut, TOperType.ReceivedDebitNote, TOperType.ReceivedCreditNote, TOperType.ReceiveConsignationGiving, TOperType.Order, TOperType.Offer, TOperType.Request, TOperType.WarrantyCard, TOperType.Revision)
             Else
-                FillCombo(cbTransformTo, TOperType.Sale, TOperType.Delivery, TOperType.Transfer, TOperType.Waste, TOperType.WriteOut, TOperType.Refund, TOperType.DebitNote, TOperType.CreditNote, TOperType.ReceivedDebitNote, TOperType.ReceivedCreditNote, TOperType.ConsignationGive, TOperType.ConsignationReceiveGive, TOperType.Purchase, TOperType.Offer, _
+                FillCombo(cbTransformTo, TOperType.Sale, TOperType.Delivery, TOperType.Transfer, TOperType.Waste, TOperType.WriteOut, TOperType.Refund, TOperType.DebitNote, TOperType.CreditNote, TOperType.ReceivedDebitNote, TOperType.ReceivedCreditNote, TOperType.ConsignationGiving, TOperType.ReceiveConsignationGiving, TOperType.Order, TOperType.Offer, _
                           TOperType.ProformaInvoice, TOperType.Request, TOperType.WarrantyCard, TOperType.Revision)
             End If
             FillCbModifySourceDoc()
@@ -907,16 +907,16 @@ Partial Public Class DocumentTransformationForm
                     m_ToOperType = TOperType.ProformaInvoice
                     Permissions = New String() {"mnuOperations", "mnuOperManagement", "mnuOperManagementProforms"}
                 Case Resources.Dictionary.GetResource("strOrderOp")
-                    m_ToOperType = TOperType.Purchase
+                    m_ToOperType = TOperType.Order
                     Permissions = New String() {"mnuOperations", "mnuOperManagement", "mnuOperManagementOrders"}
                 Case Resources.Dictionary.GetResource("strWarrantyCard")
                     m_ToOperType = TOperType.WarrantyCard
                     Permissions = New String() {"mnuOperations", "mnuOperManagement", "mnuOperManagementGuarantees"}
                 Case Resources.Dictionary.GetResource("strConsigGivingTooltip")
-                    m_ToOperType = TOperType.ConsignationGive
+                    m_ToOperType = TOperType.ConsignationGiving
                     Permissions = New String() {"mnuOperations", "mnuOperConsignation", "mnuOperIssueConsign", "mnuOperConsignationGive"}
                 Case Resources.Dictionary.GetResource("mnuOperReceiveConsignationGive.Text")
-                    m_ToOperType = TOperType.ConsignationReceiveGive
+                    m_ToOperType = TOperType.ReceiveConsignationGiving
                     Permissions = New String() {"mnuOperations", "mnuOperConsignation", "mnuOperReceiveConsign", "mnuOperReceiveConsignationGive"}
                 Case Resources.Dictionary.GetResource("strTransferOp")
                     m_ToOperType = TOperType.Transfer
@@ -952,7 +952,7 @@ Partial Public Class DocumentTransformationForm
             ' Stops at the first denied key; an empty list leaves Permited True.
             Dim Permited As Boolean = True
             For Each ControlKey As String In Permissions
-                Permited = UserSecurity.Security.GetControlSetting(ControlKey) = PermisionType.PermisionGranted
+                Permited = UserSecurity.Security.GetControlSetting(ControlKey) = PermisionType.Available
                 If Not Permited Then Exit For
             Next
 

@@ -25,7 +25,7 @@ Namespace Operations
 Partial Public Class DocumentsManagerForm
     Inherits Telbebex.Controls.MIForm
 
-    Private operTypes As New List(Of TOperType) From {TOperType.otSale, TOperType.otPurchase, TOperType.otVendorPayoff,
+    Private operTypes As New List(Of TOperType) From {TOperType.Sale, TOperType.otPurchase, TOperType.otVendorPayoff,
                                                   TOperType.otInvoice, TOperType.otWage, TOperType.otTransformation,
                                                   TOperType.otInventory, TOperType.otPrepayment, TOperType.otOperatePayments,
                                                   TOperType.otCashOutcomeOrder, TOperType.otCashIncomeOrder}
@@ -42,18 +42,6 @@ Partial Public Class DocumentsManagerForm
     Private m_Loaded As Boolean = False
 
 #End Region
-    ''' <summary>
-    ''' Shared, so one flag covers every instance of this form.
-    ''' </summary>
-    Public Shared Property IsWindowOpen() As Boolean
-        Get
-            Return _IsWindowOpen
-        End Get
-        Set(ByVal value As Boolean)
-            _IsWindowOpen = value
-        End Set
-    End Property
-
     Public Sub New(ByVal dbApp As Database, ByVal dbRep As Database, ByVal currentConfig As Configuration)
 
         ' This call is required by the Windows Form Designer.

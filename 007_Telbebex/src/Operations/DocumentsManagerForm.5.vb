@@ -31,7 +31,7 @@ Partial Public Class DocumentsManagerForm
 			Return "VATOut"
 		ElseIf operType = Common.CommonModule.TOperType.Delivery _
 		 OrElse operType = Common.CommonModule.TOperType.Waste _
-		 OrElse operType = Common.CommonModule.TOperType.WriteOff _
+		 OrElse operType = Common.CommonModule.TOperType.WriteOut _
 		 OrElse operType = Common.CommonModule.TOperType.Request Then
 			Return "VATIn"
 		End If
@@ -376,7 +376,7 @@ Partial Public Class DocumentsManagerForm
 					Case Common.CommonModule.TOperType.Waste
 						op = New Waste(dbApplication, dbReplication, m_config)
 						report_string = "Waste"
-					Case Common.CommonModule.TOperType.WriteOff
+					Case Common.CommonModule.TOperType.WriteOut
 						op = New WriteOff(dbApplication, dbReplication, m_config)
 						report_string = "WriteOff"
 					Case Common.CommonModule.TOperType.Order
@@ -429,11 +429,11 @@ Partial Public Class DocumentsManagerForm
 
 				ds_print = (New DocumentsSource(op.DatabaseApplication, op.Config)).GetReceiptData(op.OperType, op.DocNumber)
 				printer = New PrintCenter(ds_print, op.DatabaseApplication, op.Config)
-				printer.Print(report_string, Common.CommonModule.PrintAndSendEmail.No)
+				printer.Print(report_string, Common.CommonModule.PrintAndSendEmail.None)
 				' The lot list is printed only when lots are enabled, lot printing is on, and this
 				' operation does not ignore lots.
 				If op.Config.Lot AndAlso op.Config.PrintLot AndAlso (Not op.Options.IgnoreLots) Then
-					printer.Print("LotList", Common.CommonModule.PrintAndSendEmail.No)
+					printer.Print("LotList", Common.CommonModule.PrintAndSendEmail.None)
 				End If
 				' A new PrintCenter is created and disposed for each document.
 				printer.Dispose()

@@ -44,8 +44,8 @@ Partial Public Class DocumentsManagerForm
                 Busy(True)
 
                 Select Case OperType
-                    Case TOperType.otSale
-                        currentOperation = New Sale(dbApplication, dbReplication, m_config, TOperType.otSale)
+                    Case TOperType.Sale
+                        currentOperation = New Sale(dbApplication, dbReplication, m_config, TOperType.Sale)
                         CType(currentOperation, Sale).DocNumber = Acct
                         If Not currentOperation.IsDocumentEditAllowed(Acct, String.Empty, IgnoreInvoiceCheck()) Then
                             MIMessageBox.Show(currentOperation.InvalidData.Message, Dictionary.GetResource("strWarning"), MIMessageBoxButtons.OK, MIMessageBoxIcon.Warning)
@@ -55,14 +55,14 @@ Partial Public Class DocumentsManagerForm
                         ' Under Regulation 18, a sale with a fiscal receipt (ReceiptType
                         ' frcFiscal) cannot be edited at all. This check runs before the load, so
                         ' no form is ever built for such a sale.
-                        If m_config.isRegulation18 AndAlso OperationHasFiscalReceipt(Acct, TOperType.otSale) Then
+                        If m_config.isRegulation18 AndAlso OperationHasFiscalReceipt(Acct, TOperType.Sale) Then
                             MIMessageBox.Show("Операцията не може да бъде редактирана, тъй като има издаден Фискален бон!", Dictionary.GetResource("strWarning"), MIMessageBoxButtons.OK, MIMessageBoxIcon.Warning)
                             Exit Sub
                         End If
 
                         currentOperation.LoadOperationFromDatabase(Acct)
                         currentForm = New SaleForm(currentOperation)
-                    Case TOperType.otDelivery
+                    Case TOperType.Delivery
                         currentOperation = New Delivery(dbApplication, dbReplication, m_config) With {.DocNumber = Acct}
                         If Not currentOperation.IsDocumentEditAllowed(Acct, String.Empty, IgnoreInvoiceCheck()) Then
                             MIMessageBox.Show(currentOperation.InvalidData.Message, Dictionary.GetResource("strWarning"), MIMessageBoxButtons.OK, MIMessageBoxIcon.Warning)
@@ -72,7 +72,7 @@ Partial Public Class DocumentsManagerForm
                         ' always pass False.
                         currentOperation.LoadOperationFromDatabase(Acct)
                         currentForm = New DeliveryForm(currentOperation)
-                    Case TOperType.otWaste
+                    Case TOperType.Waste
                         currentOperation = New Waste(dbApplication, dbReplication, m_config) With {.DocNumber = Acct}
                         If Not currentOperation.IsDocumentEditAllowed(Acct, String.Empty, False) Then
                             MIMessageBox.Show(currentOperation.InvalidData.Message, Dictionary.GetResource("strWarning"), MIMessageBoxButtons.OK, MIMessageBoxIcon.Warning)
@@ -80,7 +80,7 @@ Partial Public Class DocumentsManagerForm
                         End If
                         currentOperation.LoadOperationFromDatabase(Acct)
                         currentForm = New WasteForm(currentOperation)
-                    Case TOperType.otDebitNote
+                    Case TOperType.DebitNote
                         currentOperation = New DebitNote(dbApplication, dbReplication, m_config, False)
                         Dim DefaultOperationsGroup As String = String.Empty
                         DefaultOperationsGroup = Dictionary.GetResource("mnuOperations.Text") & "/" & Dictionary.GetResource("mnuOperInvoice.Text") & "/" &
@@ -107,7 +107,7 @@ Partial Public Class DocumentsManagerForm
                             Exit Sub
                         End If
                         currentForm = New DebitCreditNoteForm(currentOperation)
-                    Case TOperType.otCreditNote
+                    Case TOperType.CreditNote
                         Dim DefaultOperationsGroup As String = String.Empty
                         currentOperation = New CreditNote(dbApplication, dbReplication, m_config, False)
                         DefaultOperationsGroup = Dictionary.GetResource("mnuOperations.Text") & "/" & Dictionary.GetResource("mnuOperInvoice.Text") & "/" &
@@ -132,7 +132,7 @@ Partial Public Class DocumentsManagerForm
                             Exit Sub
                         End If
                         currentForm = New DebitCreditNoteForm(currentOperation)
-                    Case TOperType.otWriteOff
+                    Case TOperType.WriteOut
                         currentOperation = New WriteOff(dbApplication, dbReplication, m_config) With {.DocNumber = Acct}
                         If Not currentOperation.IsDocumentEditAllowed(Acct, String.Empty, False) Then
                             MIMessageBox.Show(currentOperation.InvalidData.Message, Dictionary.GetResource("strWarning"), MIMessageBoxButtons.OK, MIMessageBoxIcon.Warning)
@@ -140,7 +140,7 @@ Partial Public Class DocumentsManagerForm
                         End If
                         currentOperation.LoadOperationFromDatabase(Acct)
                         currentForm = New WriteOffForm(currentOperation)
-                    Case TOperType.otOrder
+                    Case TOperType.Order
                         currentOperation = New Order(dbApplication, dbReplication, m_config) With {.DocNumber = Acct}
                         If Not currentOperation.IsDocumentEditAllowed(Acct, String.Empty, False) Then
                             MIMessageBox.Show(currentOperation.InvalidData.Message, Dictionary.GetResource("strWarning"), MIMessageBoxButtons.OK, MIMessageBoxIcon.Warning)
@@ -148,7 +148,7 @@ Partial Public Class DocumentsManagerForm
                         End If
                         currentOperation.LoadOperationFromDatabase(Acct)
                         currentForm = New OrderForm(currentOperation)
-                    Case TOperType.otOffer
+                    Case TOperType.Offer
                         currentOperation = New Offer(dbApplication, dbReplication, m_config) With {.DocNumber = Acct}
                         If Not currentOperation.IsDocumentEditAllowed(Acct, String.Empty, False) Then
                             MIMessageBox.Show(currentOperation.InvalidData.Message, Dictionary.GetResource("strWarning"), MIMessageBoxButtons.OK, MIMessageBoxIcon.Warning)
@@ -156,10 +156,10 @@ Partial Public Class DocumentsManagerForm
                         End If
                         currentOperation.LoadOperationFromDatabase(Acct)
                         currentForm = New OfferForm(currentOperation)
-                    Case TOperType.otProformInvoice
+                    Case TOperType.ProformaInvoice
                         ' In Ukraine, Belarus and China no proforma form is created. currentForm
                         ' stays Nothing, so the click does nothing and shows no message.
-                        If (m_config.Country <> TCountry.ctUkraine) And (m_config.Country <> TCountry.ctBelarus) And (m_config.Country <> TCountry.ctChina) Then
+                        If (m_config.Country <> TCountry.Ukraine) And (m_config.Country <> TCountry.Belarus) And (m_config.Country <> TCountry.China) Then
                             currentOperation = New ProformInvoice(dbApplication, dbReplication, m_config) With {.DocNumber = Acct}
                             If Not currentOperation.IsDocumentEditAllowed(Acct, String.Empty, False) Then
                                 MIMessageBox.Show(currentOperation.InvalidData.Message,
@@ -169,7 +169,7 @@ Partial Public Class DocumentsManagerForm
                             currentOperation.LoadOperationFromDatabase(Acct)
                             currentForm = New ProformInvoiceForm(currentOperation)
                         End If
-                    Case TOperType.otRequest
+                    Case TOperType.Request
                         currentOperation = New Request(dbApplication, dbReplication, m_config) With {.DocNumber = Acct}
                         If Not currentOperation.IsDocumentEditAllowed(Acct, String.Empty, False) Then
                             MIMessageBox.Show(currentOperation.InvalidData.Message,
@@ -178,7 +178,7 @@ Partial Public Class DocumentsManagerForm
                         End If
                         currentOperation.LoadOperationFromDatabase(Acct)
                         currentForm = New RequestForm(currentOperation)
-                    Case TOperType.otRevision
+                    Case TOperType.Revision
                         currentOperation = New Revision(dbApplication, dbReplication, m_config) With {.DocNumber = Acct}
 
                         If Not currentOperation.IsDocumentEditAllowed(Acct, String.Empty, False) Then
@@ -226,7 +226,7 @@ Partial Public Class DocumentsManagerForm
         End If
         m_users.Find(m_config.ActiveUserID)
 
-        Return IIf(m_users.User.UserLevel = UserLevel.ulUser, False, m_ShiftPressed)
+        Return IIf(m_users.User.UserLevel = UserLevel.User, False, m_ShiftPressed)
 
     End Function
 
@@ -267,13 +267,13 @@ Partial Public Class DocumentsManagerForm
                                      m_SelectedOperations(0).PartnerID, m_SelectedOperations(0).ObjectID, m_config.ActiveUserID)
         Dim PaymentForm As New PaymentsEditForm(payments)
         Select Case OperType
-            Case TOperType.otSale, TOperType.otRetail
+            Case TOperType.Sale, TOperType.TradeShop
                 ' PrintReceipt is a nullable flag. False presets the receipt option to off, and
                 ' Nothing leaves it unset. For services it is preset only in Bulgaria.
                 PaymentForm.PrintReceipt = False
             Case TOperType.otService
                 'SERVICE
-                If m_config.Country = TCountry.ctBulgaria Then
+                If m_config.Country = TCountry.Bulgaria Then
                     PaymentForm.PrintReceipt = False
                 Else
                     PaymentForm.PrintReceipt = Nothing
@@ -363,7 +363,7 @@ Partial Public Class DocumentsManagerForm
         ' is only hidden.
         If m_config.GetObjectID(dbApplication, True) = 0 Then Return ObjectRestrict.None
         Dim restrictLevel = dbApplication.DatabaseType
-        If restrictLevel = Data.Database.DatabaseTypes.dbtServer Then
+        If restrictLevel = Data.Database.DatabaseTypes.SQLServer Then
             Return ObjectRestrict.Forbidden
         End If
         Return ObjectRestrict.Hide
@@ -373,13 +373,13 @@ Partial Public Class DocumentsManagerForm
         Dim ecr             As PrintToFiscalPrinterBase
 
         Select Case m_config.FPPrintSource
-            Case Configuration.TPrintReceiptSource.prsOnServer
+            Case Configuration.TPrintReceiptSource.PrintToFPServerOld
                 ecr = New PrintToFPServerOld(dbReplication, m_config)
-            Case Configuration.TPrintReceiptSource.prsOnLocalClient
+            Case Configuration.TPrintReceiptSource.PrintToFPManagerNew
                 ecr = New PrintToFPManagerNew(dbReplication, m_config)
-            Case Configuration.TPrintReceiptSource.prsOnDeviceManager
+            Case Configuration.TPrintReceiptSource.PrintToDeviceManager
                 ecr = New PrintToDeviceManager(dbReplication, m_config)
-            Case Configuration.TPrintReceiptSource.prsSmartPrinter
+            Case Configuration.TPrintReceiptSource.PrintToSmartPrinter
                 ecr = New PrintToSmartPrinter(dbReplication, m_config)
             Case Else
                 ecr = Nothing
@@ -422,15 +422,15 @@ Partial Public Class DocumentsManagerForm
         Busy(True)
         Dim aOperation As operations
         Select Case OperType
-            Case TOperType.otDelivery
+            Case TOperType.Delivery
                 aOperation = New Delivery(dbApplication, dbReplication, m_config)
-            Case TOperType.otSale
-                aOperation = New Sale(dbApplication, dbReplication, m_config, TOperType.otSale)
-            Case TOperType.otWaste
+            Case TOperType.Sale
+                aOperation = New Sale(dbApplication, dbReplication, m_config, TOperType.Sale)
+            Case TOperType.Waste
                 aOperation = New Waste(dbApplication, dbReplication, m_config)
-            Case TOperType.otWriteOff
+            Case TOperType.WriteOut
                 aOperation = New WriteOff(dbApplication, dbReplication, m_config)
-            Case TOperType.otDebitNote
+            Case TOperType.DebitNote
                 aOperation = New DebitNote(dbApplication, dbReplication, m_config, False)
                 DefaultOperationsGroup = Dictionary.GetResource("mnuOperations.Text") & "/" & Dictionary.GetResource("mnuOperInvoice.Text") & "/" &
                     Dictionary.GetResource("mnuOperIssueTaxDocuments.Text") & "/" & Dictionary.GetResource("mnuOperInvoiceDebitCancel.Text")
@@ -439,7 +439,7 @@ Partial Public Class DocumentsManagerForm
                 If aOperation.GetOperationSign(aOperation.OperType, Acct) = OperationSign.tosNone Then
                     CType(aOperation, DebitNote).BySum = True
                 End If
-            Case TOperType.otCreditNote
+            Case TOperType.CreditNote
                 aOperation = New CreditNote(dbApplication, dbReplication, m_config, False)
                 DefaultOperationsGroup = Dictionary.GetResource("mnuOperations.Text") & "/" & Dictionary.GetResource("mnuOperInvoice.Text") & "/" &
                         Dictionary.GetResource("mnuOperIssueTaxDocuments.Text") & "/" & Dictionary.GetResource("mnuOperInvoiceCreditCancel.Text")
@@ -447,15 +447,15 @@ Partial Public Class DocumentsManagerForm
                 If aOperation.GetOperationSign(aOperation.OperType, Acct) = OperationSign.tosNone Then
                     CType(aOperation, CreditNote).BySum = True
                 End If
-            Case TOperType.otOrder
+            Case TOperType.Order
                 aOperation = New Order(dbApplication, dbReplication, m_config)
-            Case TOperType.otOffer
+            Case TOperType.Offer
                 aOperation = New Offer(dbApplication, dbReplication, m_config)
-            Case TOperType.otRequest
+            Case TOperType.Request
                 aOperation = New Request(dbApplication, dbReplication, m_config)
-            Case TOperType.otProformInvoice
+            Case TOperType.ProformaInvoice
                 aOperation = New ProformInvoice(dbApplication, dbReplication, m_config)
-            Case TOperType.otRevision
+            Case TOperType.Revision
                 aOperation = New Revision(dbApplication, dbReplication, m_config)
             Case Else
                 aOperation = Nothing
@@ -464,10 +464,10 @@ Partial Public Class DocumentsManagerForm
         ' ignored, and cancelling goes on.
         If Not aOperation.IsDocumentEditAllowed(Acct, DefaultOperationsGroup, IgnoreInvoiceCheck()) AndAlso
         Not (
-            (m_config.Country = TCountry.ctUkraine Or
-             m_config.Country = TCountry.ctBelarus Or
-             m_config.Country = TCountry.ctChina) And
-             OperType = TOperType.otProformInvoice) Then
+            (m_config.Country = TCountry.Ukraine Or
+             m_config.Country = TCountry.Belarus Or
+             m_config.Country = TCountry.China) And
+             OperType = TOperType.ProformaInvoice) Then
 
             MIMessageBox.Show(aOperation.InvalidData.Message, Dictionary.GetResource("strWarning"), MIMessageBoxButtons.OK, MIMessageBoxIcon.Warning)
             Exit Sub
@@ -489,8 +489,8 @@ Partial Public Class DocumentsManagerForm
             ' sale as it stood before cancellation. Only sales are looked up, and a value of 0
             ' means there is no link.
             Dim srcDocId = Nothing
-            If OperType = TOperType.otSale Then
-                srcDocId = dbApplication.ExecuteScalar("SELECT srcdocid FROM operations WHERE srcdocid <> 0 AND acct = ? AND opertype = ?", Acct, CInt(TOperType.otSale))
+            If OperType = TOperType.Sale Then
+                srcDocId = dbApplication.ExecuteScalar("SELECT srcdocid FROM operations WHERE srcdocid <> 0 AND acct = ? AND opertype = ?", Acct, CInt(TOperType.Sale))
             End If
 
             If Not aOperation.DeleteOperation(Acct) Then
@@ -513,7 +513,7 @@ Partial Public Class DocumentsManagerForm
                         Dim prod_fin = New List(Of Integer)()
 
                         ' Production documents are matched by a note that equals the sale number.
-                        Using reader As IDataReader = dbApplication.ExecuteReader("SELECT DISTINCT(acct) FROM operations WHERE opertype = ? AND [note] LIKE ?", CInt(TOperType.otProduction), Acct)
+                        Using reader As IDataReader = dbApplication.ExecuteReader("SELECT DISTINCT(acct) FROM operations WHERE opertype = ? AND [note] LIKE ?", CInt(TOperType.Production), Acct)
                             While reader.Read()
                                 prod_raw.Add(CInt(reader!acct))
                             End While
@@ -533,7 +533,7 @@ Partial Public Class DocumentsManagerForm
                         ' If the user declines, the note on matching recipe and production
                         ' documents is set to a single space. This unlinks them from the cancelled
                         ' sale while the documents themselves are kept.
-                        dbApplication.ExecuteNonQuery("UPDATE operations SET [note] = ' ' WHERE opertype IN (?, ?) AND [note] LIKE ?", CInt(TOperType.otRecipy), CInt(TOperType.otProduction), Acct)
+                        dbApplication.ExecuteNonQuery("UPDATE operations SET [note] = ' ' WHERE opertype IN (?, ?) AND [note] LIKE ?", CInt(TOperType.otRecipy), CInt(TOperType.Production), Acct)
                     End If
                 End If
             End If

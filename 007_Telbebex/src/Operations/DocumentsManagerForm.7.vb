@@ -45,9 +45,9 @@ Partial Class DocumentsManagerForm
         Dim enableEditPrint As Boolean = m_SelectedOperations.Count = 1
         ' The permission result is cached in Tag on the first call. Later changes to rights are
         ' not seen while the form stays open.
-        If btnInvoice.Tag Is Nothing Then btnInvoice.Tag = UserSecurity.Security.GetControlSetting("mnuOperInvoicePublish") = PermisionType.Execute
-        If btnPayment.Tag Is Nothing Then btnPayment.Tag = UserSecurity.Security.GetControlSetting("mnuEditPaysbtnPay") = PermisionType.Execute
-        If btnTransform.Tag Is Nothing Then btnTransform.Tag = UserSecurity.Security.GetControlSetting("mnuOpenDocQuickTransformation") = PermisionType.Execute
+        If btnInvoice.Tag Is Nothing Then btnInvoice.Tag = UserSecurity.Security.GetControlSetting("mnuOperInvoicePublish") = PermisionType.Available
+        If btnPayment.Tag Is Nothing Then btnPayment.Tag = UserSecurity.Security.GetControlSetting("mnuEditPaysbtnPay") = PermisionType.Available
+        If btnTransform.Tag Is Nothing Then btnTransform.Tag = UserSecurity.Security.GetControlSetting("mnuOpenDocQuickTransformation") = PermisionType.Available
         ' Layout is suspended so the panel reflows once, not after every Enabled change.
         flpButtons.SuspendLayout()
         If m_SelectedOperations.Count = 0 Then
@@ -63,72 +63,72 @@ Partial Class DocumentsManagerForm
             ' Only the first selected operation's type decides the buttons, so a mixed selection
             ' is judged by that first row.
             Select Case m_SelectedOperations(0).OperType
-                Case TOperType.opDelivery
+                Case TOperType.Delivery
                     btnInvoice.Enabled = False
                     btnPayment.Enabled = CBool(btnPayment.Tag) AndAlso isPartnerSame
-                    btnEdit.Enabled = UserSecurity.Security.GetControlSetting("mnuEditDocsDelivery") = PermisionType.Execute AndAlso enableEditPrint
-                    btnDelete.Enabled = UserSecurity.Security.GetControlSetting("mnuEditDocsDelivery") = PermisionType.Execute AndAlso enableEditPrint
-                    btnPrint.Enabled = UserSecurity.Security.GetControlSetting("mnuEditPrintAgainDelivery") = PermisionType.Execute
-                Case TOperType.opSale
+                    btnEdit.Enabled = UserSecurity.Security.GetControlSetting("mnuEditDocsDelivery") = PermisionType.Available AndAlso enableEditPrint
+                    btnDelete.Enabled = UserSecurity.Security.GetControlSetting("mnuEditDocsDelivery") = PermisionType.Available AndAlso enableEditPrint
+                    btnPrint.Enabled = UserSecurity.Security.GetControlSetting("mnuEditPrintAgainDelivery") = PermisionType.Available
+                Case TOperType.Sale
                     btnInvoice.Enabled = CBool(btnInvoice.Tag) AndAlso isPartnerSame
                     btnPayment.Enabled = CBool(btnPayment.Tag) AndAlso isPartnerSame
-                    btnEdit.Enabled = UserSecurity.Security.GetControlSetting("mnuEditDocsSale") = PermisionType.Execute AndAlso enableEditPrint
-                    btnDelete.Enabled = UserSecurity.Security.GetControlSetting("mnuEditDocsSale") = PermisionType.Execute AndAlso enableEditPrint
-                    btnPrint.Enabled = UserSecurity.Security.GetControlSetting("mnuEditPrintAgainSale") = PermisionType.Execute
-                Case TOperType.opDebitNotes
+                    btnEdit.Enabled = UserSecurity.Security.GetControlSetting("mnuEditDocsSale") = PermisionType.Available AndAlso enableEditPrint
+                    btnDelete.Enabled = UserSecurity.Security.GetControlSetting("mnuEditDocsSale") = PermisionType.Available AndAlso enableEditPrint
+                    btnPrint.Enabled = UserSecurity.Security.GetControlSetting("mnuEditPrintAgainSale") = PermisionType.Available
+                Case TOperType.DebitNote
                     btnInvoice.Enabled = CBool(btnInvoice.Tag) AndAlso enableEditPrint
                     btnPayment.Enabled = CBool(btnPayment.Tag) AndAlso enableEditPrint
-                    btnEdit.Enabled = UserSecurity.Security.GetControlSetting("mnuEditDocsDebitNotes") = PermisionType.Execute AndAlso enableEditPrint
-                    btnDelete.Enabled = UserSecurity.Security.GetControlSetting("mnuEditDocsDebitNotes") = PermisionType.Execute AndAlso enableEditPrint
+                    btnEdit.Enabled = UserSecurity.Security.GetControlSetting("mnuEditDocsDebitNotes") = PermisionType.Available AndAlso enableEditPrint
+                    btnDelete.Enabled = UserSecurity.Security.GetControlSetting("mnuEditDocsDebitNotes") = PermisionType.Available AndAlso enableEditPrint
                     btnPrint.Enabled = False
-                Case TOperType.opCreditNotes
+                Case TOperType.CreditNote
                     btnInvoice.Enabled = CBool(btnInvoice.Tag) AndAlso enableEditPrint
                     btnPayment.Enabled = CBool(btnPayment.Tag) AndAlso enableEditPrint
-                    btnEdit.Enabled = UserSecurity.Security.GetControlSetting("mnuEditDocsCreditNotes") = PermisionType.Execute AndAlso enableEditPrint
-                    btnDelete.Enabled = UserSecurity.Security.GetControlSetting("mnuEditDocsCreditNotes") = PermisionType.Execute AndAlso enableEditPrint
+                    btnEdit.Enabled = UserSecurity.Security.GetControlSetting("mnuEditDocsCreditNotes") = PermisionType.Available AndAlso enableEditPrint
+                    btnDelete.Enabled = UserSecurity.Security.GetControlSetting("mnuEditDocsCreditNotes") = PermisionType.Available AndAlso enableEditPrint
                     btnPrint.Enabled = False
-                Case TOperType.opRevision
+                Case TOperType.Revision
                     btnInvoice.Enabled = False
                     btnPayment.Enabled = CBool(btnPayment.Tag) AndAlso enableEditPrint
-                    btnEdit.Enabled = UserSecurity.Security.GetControlSetting("mnuEditDocsRevision") = PermisionType.Execute AndAlso enableEditPrint
-                    btnDelete.Enabled = UserSecurity.Security.GetControlSetting("mnuEditDocsRevision") = PermisionType.Execute AndAlso enableEditPrint
-                    btnPrint.Enabled = UserSecurity.Security.GetControlSetting("mnuEditPrintAgainInspection") = PermisionType.Execute
-                Case TOperType.opWaste
+                    btnEdit.Enabled = UserSecurity.Security.GetControlSetting("mnuEditDocsRevision") = PermisionType.Available AndAlso enableEditPrint
+                    btnDelete.Enabled = UserSecurity.Security.GetControlSetting("mnuEditDocsRevision") = PermisionType.Available AndAlso enableEditPrint
+                    btnPrint.Enabled = UserSecurity.Security.GetControlSetting("mnuEditPrintAgainInspection") = PermisionType.Available
+                Case TOperType.Waste
                     btnInvoice.Enabled = False
                     btnPayment.Enabled = False
-                    btnEdit.Enabled = UserSecurity.Security.GetControlSetting("mnuEditDocsWaste") = PermisionType.Execute AndAlso enableEditPrint
-                    btnDelete.Enabled = UserSecurity.Security.GetControlSetting("mnuEditDocsWaste") = PermisionType.Execute AndAlso enableEditPrint
-                    btnPrint.Enabled = UserSecurity.Security.GetControlSetting("mnuEditPrintAgainWaste") = PermisionType.Execute
-                Case TOperType.opWriteOut
+                    btnEdit.Enabled = UserSecurity.Security.GetControlSetting("mnuEditDocsWaste") = PermisionType.Available AndAlso enableEditPrint
+                    btnDelete.Enabled = UserSecurity.Security.GetControlSetting("mnuEditDocsWaste") = PermisionType.Available AndAlso enableEditPrint
+                    btnPrint.Enabled = UserSecurity.Security.GetControlSetting("mnuEditPrintAgainWaste") = PermisionType.Available
+                Case TOperType.WriteOut
                     btnInvoice.Enabled = False
                     btnPayment.Enabled = False
-                    btnEdit.Enabled = UserSecurity.Security.GetControlSetting("mnuEditDocsWriteOut") = PermisionType.Execute AndAlso enableEditPrint
-                    btnDelete.Enabled = UserSecurity.Security.GetControlSetting("mnuEditDocsWriteOut") = PermisionType.Execute AndAlso enableEditPrint
-                    btnPrint.Enabled = UserSecurity.Security.GetControlSetting("mnuEditPrintAgainWriteOut") = PermisionType.Execute
-                Case TOperType.opOrder
+                    btnEdit.Enabled = UserSecurity.Security.GetControlSetting("mnuEditDocsWriteOut") = PermisionType.Available AndAlso enableEditPrint
+                    btnDelete.Enabled = UserSecurity.Security.GetControlSetting("mnuEditDocsWriteOut") = PermisionType.Available AndAlso enableEditPrint
+                    btnPrint.Enabled = UserSecurity.Security.GetControlSetting("mnuEditPrintAgainWriteOut") = PermisionType.Available
+                Case TOperType.Order
                     btnInvoice.Enabled = False
                     btnPayment.Enabled = False
-                    btnEdit.Enabled = UserSecurity.Security.GetControlSetting("mnuEditDocsOrders") = PermisionType.Execute AndAlso enableEditPrint
-                    btnDelete.Enabled = UserSecurity.Security.GetControlSetting("mnuEditDocsOrders") = PermisionType.Execute AndAlso enableEditPrint
-                    btnPrint.Enabled = UserSecurity.Security.GetControlSetting("mnuEditPrintAgainOrders") = PermisionType.Execute
-                Case TOperType.opOffers
+                    btnEdit.Enabled = UserSecurity.Security.GetControlSetting("mnuEditDocsOrders") = PermisionType.Available AndAlso enableEditPrint
+                    btnDelete.Enabled = UserSecurity.Security.GetControlSetting("mnuEditDocsOrders") = PermisionType.Available AndAlso enableEditPrint
+                    btnPrint.Enabled = UserSecurity.Security.GetControlSetting("mnuEditPrintAgainOrders") = PermisionType.Available
+                Case TOperType.Offer
                     btnInvoice.Enabled = False
                     btnPayment.Enabled = False
-                    btnEdit.Enabled = UserSecurity.Security.GetControlSetting("mnuEditDocsOffers") = PermisionType.Execute AndAlso enableEditPrint
-                    btnDelete.Enabled = UserSecurity.Security.GetControlSetting("mnuEditDocsOffers") = PermisionType.Execute AndAlso enableEditPrint
-                    btnPrint.Enabled = UserSecurity.Security.GetControlSetting("mnuEditPrintAgainOffers") = PermisionType.Execute
-                Case TOperType.opProforms
+                    btnEdit.Enabled = UserSecurity.Security.GetControlSetting("mnuEditDocsOffers") = PermisionType.Available AndAlso enableEditPrint
+                    btnDelete.Enabled = UserSecurity.Security.GetControlSetting("mnuEditDocsOffers") = PermisionType.Available AndAlso enableEditPrint
+                    btnPrint.Enabled = UserSecurity.Security.GetControlSetting("mnuEditPrintAgainOffers") = PermisionType.Available
+                Case TOperType.ProformaInvoice
                     btnInvoice.Enabled = False
                     btnPayment.Enabled = False
-                    btnEdit.Enabled = UserSecurity.Security.GetControlSetting("mnuEditDocsProforms") = PermisionType.Execute AndAlso enableEditPrint
-                    btnDelete.Enabled = UserSecurity.Security.GetControlSetting("mnuEditDocsProforms") = PermisionType.Execute AndAlso enableEditPrint
-                    btnPrint.Enabled = UserSecurity.Security.GetControlSetting("mnuEditPrintAgainProforms") = PermisionType.Execute
-                Case TOperType.opRequests
+                    btnEdit.Enabled = UserSecurity.Security.GetControlSetting("mnuEditDocsProforms") = PermisionType.Available AndAlso enableEditPrint
+                    btnDelete.Enabled = UserSecurity.Security.GetControlSetting("mnuEditDocsProforms") = PermisionType.Available AndAlso enableEditPrint
+                    btnPrint.Enabled = UserSecurity.Security.GetControlSetting("mnuEditPrintAgainProforms") = PermisionType.Available
+                Case TOperType.Request
                     btnInvoice.Enabled = False
                     btnPayment.Enabled = False
-                    btnEdit.Enabled = UserSecurity.Security.GetControlSetting("mnuEditDocsRequests") = PermisionType.Execute AndAlso enableEditPrint
-                    btnDelete.Enabled = UserSecurity.Security.GetControlSetting("mnuEditDocsRequests") = PermisionType.Execute AndAlso enableEditPrint
-                    btnPrint.Enabled = UserSecurity.Security.GetControlSetting("mnuEditPrintAgainRequests") = PermisionType.Execute
+                    btnEdit.Enabled = UserSecurity.Security.GetControlSetting("mnuEditDocsRequests") = PermisionType.Available AndAlso enableEditPrint
+                    btnDelete.Enabled = UserSecurity.Security.GetControlSetting("mnuEditDocsRequests") = PermisionType.Available AndAlso enableEditPrint
+                    btnPrint.Enabled = UserSecurity.Security.GetControlSetting("mnuEditPrintAgainRequests") = PermisionType.Available
                 Case Else
                     ' Disable operation specific actions
                     btnInvoice.Enabled = False
@@ -229,16 +229,16 @@ Partial Class DocumentsManagerForm
                 Else
                     ' Invoice reprint
                     Select Case operationInfo.OperType
-                        Case TOperType.opDebitNotes
-                            docs.FillPrintDetails(docDetails.Number, TDocumentType.dtDebitNote)
-                        Case TOperType.opCreditNotes
-                            docs.FillPrintDetails(docDetails.Number, TDocumentType.dtCreditNote)
-                        Case TOperType.opInvoice
-                            docs.FillPrintDetails(docDetails.Number, TDocumentType.dtInvoice)
+                        Case TOperType.DebitNote
+                            docs.FillPrintDetails(docDetails.Number, TDocumentType.DebitNote)
+                        Case TOperType.CreditNote
+                            docs.FillPrintDetails(docDetails.Number, TDocumentType.CreditNote)
+                        Case TOperType.Invoice
+                            docs.FillPrintDetails(docDetails.Number, TDocumentType.Invoice)
                         ' Any operation type other than debit or credit note reprints as an
                         ' ordinary invoice.
                         Case Else
-                            docs.FillPrintDetails(docDetails.Number, TDocumentType.dtInvoice)
+                            docs.FillPrintDetails(docDetails.Number, TDocumentType.Invoice)
                     End Select
                     invoiceForm.PrintAgain = True
                 End If

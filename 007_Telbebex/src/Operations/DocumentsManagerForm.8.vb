@@ -104,15 +104,15 @@ Partial Public Class DocumentsManagerForm
                 ' LoadOperationFromDatabase. It then opens the new form as an MDI child of this
                 ' window's parent. A selected type with no Case opens nothing.
                 Select Case selectedOperationType
-                    Case TOperType.otSale 'Продажба
+                    Case TOperType.Sale 'Продажба
 
-                        Dim opNewSale As New Sale(dbApplication, dbReplication, m_config, TOperType.otSale) _
+                        Dim opNewSale As New Sale(dbApplication, dbReplication, m_config, TOperType.Sale) _
                             With {.TransformationSourceNumber = SourceDocumentNumbers, .ModifySourceDoc = deleteSourceDocument}
                         opNewSale.LoadOperationFromDatabase(SourceDocumentType, SourceDocumentNumbers)
                         Dim frmNewSale As New SaleForm(opNewSale)
                         frmNewSale.MdiParent = Me.MdiParent
                         frmNewSale.Show()
-                    Case TOperType.otDelivery 'Доставка
+                    Case TOperType.Delivery 'Доставка
                         ' isAdvancedPurchese chooses both the operation class and the form class.
                         ' The casts when the form is created hold only while both If expressions
                         ' test the same flag.
@@ -129,42 +129,42 @@ Partial Public Class DocumentsManagerForm
                                                           CType(New DeliveryForm(CType(deliveryBase, Delivery)), MIForm))
                         frmNewDelivery.MdiParent = Me.MdiParent
                         frmNewDelivery.Show()
-                    Case TOperType.otTransfer 'Трансфер
+                    Case TOperType.Transfer 'Трансфер
                         Dim opNewTransfer As New Transfer(dbApplication, dbReplication, m_config) _
                             With {.TransformationSourceNumber = SourceDocumentNumbers, .ModifySourceDoc = deleteSourceDocument}
                         opNewTransfer.LoadOperationFromDatabase(SourceDocumentType, SourceDocumentNumbers)
                         Dim frmNewTransfer As New TransferForm(opNewTransfer)
                         frmNewTransfer.MdiParent = Me.MdiParent
                         frmNewTransfer.Show()
-                    Case TOperType.otWaste 'Брак
+                    Case TOperType.Waste 'Брак
                         Dim opNewWaste As New Waste(dbApplication, dbReplication, m_config) _
                             With {.TransformationSourceNumber = SourceDocumentNumbers, .ModifySourceDoc = deleteSourceDocument}
                         opNewWaste.LoadOperationFromDatabase(SourceDocumentType, SourceDocumentNumbers)
                         Dim frmNewWaste As New WasteForm(opNewWaste)
                         frmNewWaste.MdiParent = Me.MdiParent
                         frmNewWaste.Show()
-                    Case TOperType.otWriteOff 'Отписване
+                    Case TOperType.WriteOut 'Отписване
                         Dim opNewWriteOff As New WriteOff(dbApplication, dbReplication, m_config) _
                             With {.TransformationSourceNumber = SourceDocumentNumbers, .ModifySourceDoc = deleteSourceDocument}
                         opNewWriteOff.LoadOperationFromDatabase(SourceDocumentType, SourceDocumentNumbers)
                         Dim frmNewWriteOff As New WriteOffForm(opNewWriteOff)
                         frmNewWriteOff.MdiParent = Me.MdiParent
                         frmNewWriteOff.Show()
-                    Case TOperType.otDebitNote 'Дебитно известие
+                    Case TOperType.DebitNote 'Дебитно известие
                         Dim opNewDebitNote As New DebitNote(dbApplication, dbReplication, m_config, True) _
                             With {.TransformationSourceNumber = SourceDocumentNumbers, .ModifySourceDoc = deleteSourceDocument}
                         opNewDebitNote.LoadOperationFromDatabase(SourceDocumentType, SourceDocumentNumbers)
                         Dim frmNewDebitNote As New DebitCreditNoteForm(opNewDebitNote)
                         frmNewDebitNote.MdiParent = Me.MdiParent
                         frmNewDebitNote.Show()
-                    Case TOperType.otCreditNote 'Кредитно известие
+                    Case TOperType.CreditNote 'Кредитно известие
                         Dim opNewDebitNote As New CreditNote(dbApplication, dbReplication, m_config, False) _
                             With {.TransformationSourceNumber = SourceDocumentNumbers, .ModifySourceDoc = deleteSourceDocument}
                         opNewDebitNote.LoadOperationFromDatabase(SourceDocumentType, SourceDocumentNumbers)
                         Dim frmNewDebitNote As New DebitCreditNoteForm(opNewDebitNote)
                         frmNewDebitNote.MdiParent = Me.MdiParent
                         frmNewDebitNote.Show()
-                    Case TOperType.otOrder 'Поръчка
+                    Case TOperType.Order 'Поръчка
                         Dim opNewOrder As New Order(dbApplication, dbReplication, m_config) _
                             With {.TransformationSourceNumber = SourceDocumentNumbers, .ModifySourceDoc = deleteSourceDocument}
                         opNewOrder.LoadOperationFromDatabase(SourceDocumentType, SourceDocumentNumbers)
@@ -172,28 +172,28 @@ Partial Public Class DocumentsManagerForm
                         frmNewOrder.MdiParent = Me.MdiParent
                         frmNewOrder.Show()
 
-                    Case TOperType.otOffer 'Оферта
+                    Case TOperType.Offer 'Оферта
                         Dim opNewOffer As New Offer(dbApplication, dbReplication, m_config) _
                             With {.TransformationSourceNumber = SourceDocumentNumbers, .ModifySourceDoc = deleteSourceDocument}
                         opNewOffer.LoadOperationFromDatabase(SourceDocumentType, SourceDocumentNumbers)
                         Dim frmNewOffer As New OfferForm(opNewOffer)
                         frmNewOffer.MdiParent = Me.MdiParent
                         frmNewOffer.Show()
-                    Case TOperType.otProformInvoice 'Проформа фактура
+                    Case TOperType.ProformaInvoice 'Проформа фактура
                         Dim opNewProformInvoice As New ProformInvoice(dbApplication, dbReplication, m_config) _
                             With {.TransformationSourceNumber = SourceDocumentNumbers, .ModifySourceDoc = deleteSourceDocument}
                         opNewProformInvoice.LoadOperationFromDatabase(SourceDocumentType, SourceDocumentNumbers)
                         Dim frmNewProformInvoice As New ProformInvoiceForm(opNewProformInvoice)
                         frmNewProformInvoice.MdiParent = Me.MdiParent
                         frmNewProformInvoice.Show()
-                    Case TOperType.otRequest
+                    Case TOperType.Request
                         Dim opNewRequest As New Request(dbApplication, dbReplication, m_config) _
                             With {.TransformationSourceNumber = SourceDocumentNumbers, .ModifySourceDoc = deleteSourceDocument}
                         opNewRequest.LoadOperationFromDatabase(SourceDocumentType, SourceDocumentNumbers)
                         Dim frmNewRequest As New RequestForm(opNewRequest)
                         frmNewRequest.MdiParent = Me.MdiParent
                         frmNewRequest.Show()
-                    Case TOperType.otRevision 'Ревизия
+                    Case TOperType.Revision 'Ревизия
                         Dim opNewRevision As New Revision(dbApplication, dbReplication, m_config) _
                             With {.TransformationSourceNumber = SourceDocumentNumbers, .ModifySourceDoc = deleteSourceDocument}
                         opNewRevision.LoadOperationFromDatabase(SourceDocumentType, SourceDocumentNumbers)
@@ -217,7 +217,7 @@ Partial Public Class DocumentsManagerForm
                     ' Consignment and return from consignment both build Consign. The last
                     ' constructor argument is False for consignment, shown in OperationsForm, and
                     ' True for the return, shown in ConsignForm.
-                    Case TOperType.otConsign 'Консигнация
+                    Case TOperType.ConsignationGiving 'Консигнация
 
                         Dim opNewConsign As New Consign(dbApplication, dbReplication, m_config, False) _
                             With {.TransformationSourceNumber = SourceDocumentNumbers, .ModifySourceDoc = deleteSourceDocument}
@@ -225,14 +225,14 @@ Partial Public Class DocumentsManagerForm
                         Dim frmNewOperations As New OperationsForm(opNewConsign)
                         frmNewOperations.MdiParent = Me.MdiParent
                         frmNewOperations.Show()
-                    Case TOperType.otReturnConsig 'Връщане от консигнация
+                    Case TOperType.ConsignationReturn 'Връщане от консигнация
                         Dim opReturnConsig As New Consign(dbApplication, dbReplication, m_config, True) _
                             With {.TransformationSourceNumber = SourceDocumentNumbers, .ModifySourceDoc = deleteSourceDocument}
                         opReturnConsig.LoadOperationFromDatabase(SourceDocumentType, SourceDocumentNumbers)
                         Dim frmReturnConsig As New ConsignForm(opReturnConsig)
                         frmReturnConsig.MdiParent = Me.MdiParent
                         frmReturnConsig.Show()
-                    Case TOperType.otRefund 'Възстановяване
+                    Case TOperType.Refund 'Възстановяване
                         Dim opNewRefund As New Refund(dbApplication, dbReplication, m_config) _
                             With {.TransformationSourceNumber = SourceDocumentNumbers, .ModifySourceDoc = deleteSourceDocument}
                         opNewRefund.LoadOperationFromDatabase(SourceDocumentType, SourceDocumentNumbers)
@@ -280,7 +280,7 @@ Partial Public Class DocumentsManagerForm
     Private Sub ShowRefundForm(ByVal opRefund As Refund)
         ' Only BG asks for a refund source document and checks its payments. Other countries open
         ' the refund form straight from the transformed operation.
-        If m_config.Country = Common.TCountry.BG Then
+        If m_config.Country = Common.TCountry.Bulgaria Then
             Dim chooseDocForm As New ChooseDocumentForm(dbApplication, dbReplication, m_config) With
                     {.ChosenDocumentType = DocumentType.IssueRefund}
             If chooseDocForm.ShowDialog() = DialogResult.OK Then

@@ -42,7 +42,7 @@ Public Class ReceiveCreditNote
 
     Public Sub New(ByVal dbApp As Data.Database, ByVal dbRepl As Data.Database, _
            ByVal currentConfig As Setup.Configuration, ByVal bySum As Boolean)
-        MyBase.New(dbApp, dbRepl, currentConfig, DiscountedPrice.Income)
+        MyBase.New(dbApp, dbRepl, currentConfig, DiscountedPrice.PriceIn)
         Dim bySumTruePostCondition As Boolean = True
         'Операция открывается по умолчанию в нормальном режиме:
         m_operType = TOperType.ReceivedCreditNoteForBalance
@@ -74,9 +74,9 @@ Public Class ReceiveCreditNote
     ''' <returns>Строка заголовка окна формы</returns>
     Public Overrides Function GetCaptionText() As String
         Select Case OperState
-            Case TOperationState.NewOperation, TOperationState.RepeatingOperation
+            Case TOperationState.New, TOperationState.Copy
                 Return Dictionary.GetResource("strReceiveCreditNote")
-            Case TOperationState.EditOperation
+            Case TOperationState.Edit
                 ' The edit caption pads the number to ten digits, so 42 shows as 0000000042,
                 ' followed by the short date.
                 Return Dictionary.GetResource("strEditReceivedCreditNoteCaption") & " " & Dictionary.GetResource("strNo") & Format(m_docNumber, "0000000000") & " / " & m_docDate.ToString("d", SystemDTFI)
@@ -99,13 +99,13 @@ Public Class ReceiveCreditNote
     ''' <returns>Ключевое слово раздела справки</returns>
     Public Overrides Function GetHelpKeyword() As String
         Select Case OperState
-            Case TOperationState.NewOperation, TOperationState.RepeatingOperation
+            Case TOperationState.New, TOperationState.Copy
                 If m_isBySum Then
                     Return Dictionary.GetResource("strReceiveCreditNoteBySum")
                 Else
                     Return Dictionary.GetResource("strReceiveCreditNote")
                 End If
-            Case TOperationState.EditOperation
+            Case TOperationState.Edit
                 Return Dictionary.GetResource("strHelpEditReceivedCreditNotes")
             Case Else
                 If m_isBySum Then
@@ -142,11 +142,11 @@ Public Class ReceiveCreditNote
         End If
 
         Select Case discountMode
-            Case Setup.Configuration.TDiscountMethod.dmDiscount
+            Case Setup.Configuration.TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                 ' Discount is a percentage off the price: PriceIn 100 with Discount 10 gives 90
                 ' per unit.
                 Return String.Format("Quantity * ({0} - ({0} * (Discount / 100)))", priceField)
-            Case Setup.Configuration.TDiscountMethod.dmMarkup
+            Case Setup.Configuration.TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                 ' Markup mode removes a markup already contained in the price: 110 with Discount
                 ' 10 gives 110 - 110*10/110 = 100.
                 Return String.Format("Quantity * ({0} - ({0} * (Discount / (100 + Discount))))", priceField)
@@ -180,11 +180,11 @@ Public Class ReceiveCreditNote
     ''' </summary>
     Protected Overrides Function GetExpressionRowSum() As String
         Select Case discountMode
-            Case Setup.Configuration.TDiscountMethod.dmDiscount
+            Case Setup.Configuration.TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                 ' Unlike DisplaySum, the row sum always uses PriceIn and is converted by
                 ' CurrencyRate.
                 Return "Quantity * CurrencyRate * (PriceIn - (PriceIn * (Discount / 100)))"
-            Case Setup.Configuration.TDiscountMethod.dmMarkup
+            Case Setup.Configuration.TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                 Return "Quantity * CurrencyRate * (PriceIn - (PriceIn * (Discount / (100 + Discount))))"
             Case Else
                 Return "Quantity * CurrencyRate * PriceIn"
@@ -270,7 +270,7 @@ Public Class ReceiveCreditNote
                     oldName = CStr(OperationTable.Rows(rowIndex)("Name", DataRowVersion.Original))
                     oldQty = CDbl(OperationTable.Rows(rowIndex)("Quantity", DataRowVersion.Original))
 
-                    If m_operState = TOperationState.EditOperation Then
+                    If m_operState = TOperationState.Edit Then
 
                         ' If the row moved to another object or good, the original line is
                         ' reversed on the original object and the new quantity is posted in full.
@@ -300,7 +300,7 @@ Public Class ReceiveCreditNote
                     ' full quantity leaves the original object and is posted to the new one. If
                     ' the object did not change, oldQuantity stays 0 and a zero movement is
                     ' posted.
-                    If (m_operState = TOperationState.EditOperation AndAlso originalObjectID <> ObjectID) Then
+                    If (m_operState = TOperationState.Edit AndAlso originalObjectID <> ObjectID) Then
 
                         removeRecord.rowIndex = rowIndex
                         removeRecord.objectID = originalObjectID
@@ -367,7 +367,7 @@ Public Class ReceiveCreditNote
                     oldLotPrice = CDbl(OperationTable.Rows(rowIndex)("PriceIn", DataRowVersion.Original))
                     oldLotID = CInt(OperationTable.Rows(rowIndex)("LotID", DataRowVersion.Original))
 
-                    If m_operState = TOperationState.EditOperation Then
+                    If m_operState = TOperationState.Edit Then
 
                         ' A lot line is identified by its name, ID and price, so a change in any
                         ' of them, or in the object or good, is handled as removing the old lot
@@ -404,7 +404,7 @@ Public Class ReceiveCreditNote
 
                     ' As in the branch without lots, a changed object moves the unchanged row in
                     ' full, here together with its lot.
-                    If (m_operState = TOperationState.EditOperation AndAlso originalObjectID <> ObjectID) Then
+                    If (m_operState = TOperationState.Edit AndAlso originalObjectID <> ObjectID) Then
 
                         removeRecord.rowIndex = rowIndex
                         removeRecord.objectID = originalObjectID
@@ -538,7 +538,7 @@ Public Class ReceiveCreditNote
                     params = New Object() {idealPrice, goodID, oldPrice}
                     Me.dbOperations.ExecuteNonQuery(query, params)
 
-                Case Setup.Configuration.TWorkMethod.Average ' режим Average
+                Case Setup.Configuration.TWorkMethod.LIFO ' режим LIFO (last price)
 
                     'обновляем входную цену товара
                     query = "UPDATE goods SET PriceIn = ? WHERE ID = ?"

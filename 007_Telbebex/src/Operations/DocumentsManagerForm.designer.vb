@@ -541,7 +541,7 @@ Partial Class DocumentsManagerForm
         Me.ClientSize = New System.Drawing.Size(1004, 473)
         Me.Controls.Add(Me.MiSplitContainer1)
         Me.Controls.Add(Me.filterPanel)
-        Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.By
+        Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.Belarusian
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.MinimumSize = New System.Drawing.Size(1020, 512)
         Me.Name = "DocumentsManagerForm"

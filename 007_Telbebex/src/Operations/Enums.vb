@@ -88,6 +88,8 @@ Public Enum DocumentType As Byte
     UnionConsignationsBySupplier
     RenewConsignment
     IssueRefund
+    AdvanceInvoice
+    PrintAgainProduction
 End Enum
 
 ''' <summary>

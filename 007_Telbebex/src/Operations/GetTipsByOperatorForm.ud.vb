@@ -258,7 +258,7 @@ Namespace Operations
 
                 ' Only a real print continues. None and PrintPreview end here without printing.
                 Select Case selectedAction
-                    Case PrintAction.None, PrintAction.PrintPreview
+                    Case PrintAction.None, PrintAction.Preview
                         Return
                     Case Else
                 End Select
@@ -266,7 +266,7 @@ Namespace Operations
                 ds = GetPrintData()
 
                 Dim pc As New PrintCenter(ds, dbReplication, config)
-                pc.Print("CashBookExpenseOrder", PrintAndSendEmail.No)
+                pc.Print("CashBookExpenseOrder", PrintAndSendEmail.None)
                 pc.Dispose()
 
             Catch ex As Exception

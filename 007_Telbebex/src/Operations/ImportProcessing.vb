@@ -119,8 +119,8 @@ Namespace Operations
                 ' Prices are only written for new, duplicated or transformed documents. Editing
                 ' leaves them alone.
                 Select Case OperState
-                    Case TOperationState.State_New, TOperationState.State_Duplicate,
-                    TOperationState.State_Transformation
+                    Case TOperationState.New, TOperationState.Copy,
+                    TOperationState.Transformation
                         ratio = OperationTable.Rows(rowIndex)("Ratio")
                         currencyRate = OperationTable.Rows(rowIndex)("CurrencyRate")
                         goodID = OperationTable.Rows(rowIndex)("GoodID")

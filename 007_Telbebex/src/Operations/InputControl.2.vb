@@ -86,7 +86,7 @@ Namespace Operations
 
             For Each item As TGood In goodsRows
                 ' Takes last Serial No and Location from Input Control operations
-                If m_operation.DatabaseApplication.DatabaseType = Database.DatabaseTypes.OnCloud Then
+                If m_operation.DatabaseApplication.DatabaseType = Database.DatabaseTypes.MySQL Then
                     ' Both queries take the lot of the newest operation (highest ID) of type 40
                     ' for this good. The cloud database limits with LIMIT 1 and the other with TOP
                     ' 1, so both branches must change together.
@@ -164,7 +164,7 @@ Namespace Operations
             m_goods.Find(itemDetails.goodID)
 
             ' Takes last Serial No and Location from Input Control operations
-            If m_operation.DatabaseApplication.DatabaseType = Database.DatabaseTypes.OnCloud Then
+            If m_operation.DatabaseApplication.DatabaseType = Database.DatabaseTypes.MySQL Then
                 serial = m_operation.DatabaseApplication.ExecuteScalar("SELECT l.SerialNo AS SerialNo FROM lots l WHERE l.ID = (SELECT o.LotID FROM operations o WHERE o.OperType = ? AND o.GoodID = ? ORDER BY o.ID DESC LIMIT 1)", 40, itemDetails.goodID)
                 location = m_operation.DatabaseApplication.ExecuteScalar("SELECT l.Location AS Location FROM lots l WHERE l.ID = (SELECT o.LotID FROM operations o WHERE o.OperType = ? AND o.GoodID = ? ORDER BY o.ID DESC LIMIT 1)", 40, itemDetails.goodID)
             Else
@@ -263,8 +263,8 @@ Namespace Operations
 
         Protected Overrides Sub ExcludeContextMenuColumn(ByRef acDictionary As System.Collections.Generic.Dictionary(Of Configuration.TAdditionalColumns, String))
             ' The lot note is not offered in this operation's column context menu.
-            If acDictionary.ContainsKey(Configuration.TAdditionalColumns.acLotNote) Then
-                acDictionary.Remove(Configuration.TAdditionalColumns.acLotNote)
+            If acDictionary.ContainsKey(Configuration.TAdditionalColumns.acStdNote) Then
+                acDictionary.Remove(Configuration.TAdditionalColumns.acStdNote)
             End If
         End Sub
 

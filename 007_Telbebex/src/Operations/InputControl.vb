@@ -42,7 +42,7 @@ Namespace Operations
 		''' <param name="dbRepl">External database of application. It must be assigned. It may be the same as dbApp.</param>
 		''' <param name="currentConfig">System configuration.</param>
 		Public Sub New(ByVal dbApp As Database, ByVal dbRepl As Database, ByVal currentConfig As Configuration)
-			MyBase.New(dbApp, dbRepl, currentConfig, CommonModule.DiscountedPrice.PriceOut2)
+			MyBase.New(dbApp, dbRepl, currentConfig, CommonModule.DiscountedPrice.PriceIn)
 
 			Me.m_operType = CommonModule.TOperType.otOperationChangeTypeOnproduction
 			Me.m_operSign = 0
@@ -68,11 +68,11 @@ Namespace Operations
 		Public Overrides Function GetCaptionText() As String
 			Dim result As String
 			Select Case Me.OperState
-				Case CommonModule.TOperationState.osInit, CommonModule.TOperationState.osCopy
+				Case CommonModule.TOperationState.New, CommonModule.TOperationState.Copy
 					result = Dictionary.GetResource("mnuOperManagementInputControl.Text")
 					Exit Select
 
-				Case CommonModule.TOperationState.osEdit
+				Case CommonModule.TOperationState.Edit
 					' The document number is padded to ten digits, so 125 shows as 0000000125. The
 					' date uses the short pattern of SystemDTFI.
 					result = String.Format("{0} {1}{2} / {3}", Dictionary.GetResource("strEditInputControlCaption"), Dictionary.GetResource("strNo"), Format(Me.m_docNumber, "0000000000"), Me.m_docDate.ToString("d", CommonModule.SystemDTFI))
@@ -142,11 +142,11 @@ Namespace Operations
 		Public Overrides Function GetHelpKeyword() As String
 			Dim result As String
 			Select Case Me.OperState
-				Case CommonModule.TOperationState.osInit, CommonModule.TOperationState.osCopy
+				Case CommonModule.TOperationState.New, CommonModule.TOperationState.Copy
 					result = Dictionary.GetResource("mnuOperManagementInputControl.Text")
 					Exit Select
 
-				Case CommonModule.TOperationState.osEdit
+				Case CommonModule.TOperationState.Edit
 					result = Dictionary.GetResource("strEditOfInputControl")
 					Exit Select
 
@@ -439,7 +439,7 @@ Namespace Operations
 			Dim selectManufacturer As String
 			Dim parameters() As Object
 
-			If Me.OperState = CommonModule.TOperationState.osInit OrElse Me.OperState = CommonModule.TOperationState.osCopy Then
+			If Me.OperState = CommonModule.TOperationState.New OrElse Me.OperState = CommonModule.TOperationState.Copy Then
 				If dbOperations.DatabaseType = Database.DatabaseTypes.MySQL Then
 					' When creating or copying, serial, location and manufacturer do not come from
 					' the row's own lot. They come from the lot of the newest operation (highest
@@ -565,7 +565,7 @@ Namespace Operations
 			' The source numbers are written into the SQL IN list directly. For example, {12, 15}
 			' becomes "12, 15".
 			queryNumbers = String.Join(", ", Array.ConvertAll(sourceDocNumber, New Converter(Of Integer, String)(AddressOf ConvertIntToString)))
-			If Me.OperState = CommonModule.TOperationState.osInit OrElse Me.OperState = CommonModule.TOperationState.osCopy Then
+			If Me.OperState = CommonModule.TOperationState.New OrElse Me.OperState = CommonModule.TOperationState.Copy Then
 				If dbOperations.DatabaseType = Database.DatabaseTypes.MySQL Then
 					selectSerialNumber = " (SELECT l.SerialNo FROM lots l WHERE l.ID = (SELECT o.LotID FROM operations o WHERE o.OperType = ? AND o.GoodID = operations.GoodID ORDER BY o.ID DESC LIMIT 1)) AS SerialNo,"
 					selectLocation = " (SELECT LEFT(l.Location, 127) FROM lots l WHERE l.ID = (SELECT o.LotID FROM operations o WHERE o.OperType = ? AND o.GoodID = operations.GoodID ORDER BY o.ID DESC LIMIT 1)) AS Location,"
@@ -656,9 +656,9 @@ Namespace Operations
 				' Only PurchasePrice and PriceOut1 reverse the discount. Any other setting keeps
 				' the prices as read.
 				Select Case Me.priceToDiscount
-					Case CommonModule.DiscountedPrice.PurchasePrice
+					Case CommonModule.DiscountedPrice.PriceIn
 						temp.PriceIn = Me.GetOriginalPrice(temp.PriceIn, temp.Discount)
-					Case CommonModule.DiscountedPrice.PriceOut1
+					Case CommonModule.DiscountedPrice.PriceOut
 						temp.PriceOut = Me.GetOriginalPrice(temp.PriceOut, temp.Discount)
 					Case Else
 				End Select

@@ -236,7 +236,7 @@ Partial Class InvoiceDeliveryForm
         Me.Controls.Add(Me.btnCancel)
         Me.Controls.Add(Me.grpInformation)
         Me.Controls.Add(Me.grpBase)
-        Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.bulgarian
+        Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.Bulgarian
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
         Me.MaximizeBox = False
         Me.MinimizeBox = False

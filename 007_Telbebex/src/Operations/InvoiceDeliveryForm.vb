@@ -64,7 +64,7 @@ Public Class InvoiceDeliveryForm
         InitializeComponent()
         ReDim m_Accounts(0)
         m_Accounts(0).Acct = acct
-        m_Accounts(0).OperType = TOperType.DDS
+        m_Accounts(0).OperType = TOperType.Delivery
         m_Accounts(0).PartnerID = partnerID
         dbInvoiceApplication = dbApplication
         config = cfg
@@ -109,7 +109,7 @@ Public Class InvoiceDeliveryForm
         ' remapping is repeated in FillInformationPanel, ValidateData, InsertData and PrintData,
         ' so keep them in step.
         If m_Accounts(0).OperType = TOperType.ImportInvoice Then
-            operType = TOperType.DebitNote
+            operType = TOperType.ReceivedDebitNote
         End If
 
         ' Text is only for display. Tag holds the short date string that InsertData parses with
@@ -146,10 +146,10 @@ Public Class InvoiceDeliveryForm
         Me.cmbPaymentType.SelectedIndex = currentPaymentIndex
 
         Select Case m_Accounts(0).OperType
-            Case TOperType.DebitNote
+            Case TOperType.ReceivedDebitNote
                 SetHelpKeyword(Me, GetResource("strHelpReceiveDebitNote"))
                 Me.Text = GetResource("strReceiveDebitNote")
-            Case TOperType.CreditNote
+            Case TOperType.ReceivedCreditNote
                 SetHelpKeyword(Me, GetResource("strHelpIssueReceivedCreditNotes"))
                 Me.Text = GetResource("strReceiveCreditNote")
             Case TOperType.ImportInvoice
@@ -188,9 +188,9 @@ Public Class InvoiceDeliveryForm
             Dim _PrintAction As PrintAction
 
             Select Case m_Accounts(0).OperType
-                Case TOperType.DebitNote, TOperType.CreditNote
+                Case TOperType.ReceivedDebitNote, TOperType.ReceivedCreditNote
                     _PrintAction = config.GetPrintAction(False, GetResource("strInvoiceToolbar"), dbInvoiceApplication, False)
-                    Dim toPrint As PrintAndSendEmail = PrintAndSendEmail.NoAction
+                    Dim toPrint As PrintAndSendEmail = PrintAndSendEmail.None
 
                     Dim PartnersNom As Partners = Nothing
                     PartnersNom = New Nomenclatures.Partners(dbInvoiceApplication, dbInvoiceApplication, config)
@@ -222,11 +222,11 @@ Public Class InvoiceDeliveryForm
                     ' With PrintAction.Ask and no e-mail, toPrint stays NoAction, and PrintData
                     ' returns without printing.
                     If m_sendEmail AndAlso _PrintAction = PrintAction.Ask Then
-                        toPrint = PrintAndSendEmail.PrintAndEmail
+                        toPrint = PrintAndSendEmail.PrintAndSend
                     End If
 
-                    If _PrintAction = PrintAction.AlwaysPrint OrElse _PrintAction = PrintAction.NeverPrint Then
-                        toPrint = If(m_sendEmail, PrintAndSendEmail.Email, PrintAndSendEmail.Print)
+                    If _PrintAction = PrintAction.Print OrElse _PrintAction = PrintAction.DontPrint Then
+                        toPrint = If(m_sendEmail, PrintAndSendEmail.Send, PrintAndSendEmail.Print)
                     End If
                     PrintData(toPrint, PartnersNom.Partner.ID)
             End Select
@@ -402,7 +402,7 @@ Public Class InvoiceDeliveryForm
             ' double-click do nothing.
             Case Keys.F4
                 Select Case m_Accounts(0).OperType
-                    Case TOperType.DebitNote, TOperType.CreditNote
+                    Case TOperType.ReceivedDebitNote, TOperType.ReceivedCreditNote
                         Dim ChInvoice As New ChooseDocumentForm(dbInvoiceApplication, dbInvoiceApplication, config)
                         ChInvoice.ChosenDocumentType = DocumentType.SelectSupplierInvoice
                         If ChInvoice.ShowDialog = Windows.Forms.DialogResult.OK Then
@@ -452,7 +452,7 @@ Public Class InvoiceDeliveryForm
             currencies.Load()
             Dim OperationType As TOperType = m_Accounts(0).OperType
             If m_Accounts(0).OperType = TOperType.ImportInvoice Then
-                OperationType = TOperType.DebitNote
+                OperationType = TOperType.ReceivedDebitNote
             End If
 
             ' When VATPrice is set, PriceIn is used alone; otherwise VatIn is added. E.g. Qtty 2,
@@ -508,7 +508,7 @@ Public Class InvoiceDeliveryForm
         End If
         ' ImportInvoice is not part of this padding pass.
         Select Case m_Accounts(0).OperType
-            Case TOperType.DebitNote, TOperType.CreditNote
+            Case TOperType.ReceivedDebitNote, TOperType.ReceivedCreditNote
                 Try
                     If config.Country = TCountry.Ukraine Then
                         tbToInvoiceNo.Text = StrDup(10 - tbToInvoiceNo.Text.ToString.Length, "0") + tbToInvoiceNo.Text
@@ -534,22 +534,22 @@ Public Class InvoiceDeliveryForm
 
         Dim operType As TOperType = m_Accounts(0).OperType
         If m_Accounts(0).OperType = TOperType.ImportInvoice Then
-            operType = TOperType.DebitNote
+            operType = TOperType.ReceivedDebitNote
         End If
         Dim operationTypecondition As String
         ' DDS and Services share one numbering, so a number used by either one blocks the other.
-        If operType = TOperType.DDS OrElse operType = TOperType.Services Then
-            operationTypecondition = "OperType IN (" & GetOperTypesInRegulation18(New TOperType() {TOperType.DDS, TOperType.Services}) & ")"
+        If operType = TOperType.Delivery OrElse operType = TOperType.ReceiveConsignationAccounting Then
+            operationTypecondition = "OperType IN (" & GetOperTypesInRegulation18(New TOperType() {TOperType.Delivery, TOperType.ReceiveConsignationAccounting}) & ")"
         Else
             operationTypecondition = "OperType IN (" & GetOperTypesInRegulation18(New TOperType() {operType}) & ")"
         End If
 
         ' The match includes the leading space and the trailing comma, so it relies on the list
         ' format returned by GetOperTypesInRegulation18.
-        If operType = TOperType.DDS Then
+        If operType = TOperType.Delivery Then
             operationTypecondition = operationTypecondition.Replace(" 2001,", "")
         End If
-        If operType = TOperType.CreditNote Then
+        If operType = TOperType.ReceivedCreditNote Then
             operationTypecondition = operationTypecondition.Replace(" 2038,", "")
         End If
 
@@ -572,7 +572,7 @@ Public Class InvoiceDeliveryForm
         End If
 
         Select Case m_Accounts(0).OperType
-            Case TOperType.DebitNote, TOperType.CreditNote
+            Case TOperType.ReceivedDebitNote, TOperType.ReceivedCreditNote
                 ' Outside Ukraine, the referenced invoice must be a positive number. An empty
                 ' field has already become all zeros above, so it fails here.
                 If Not config.Country = TCountry.Ukraine AndAlso MI_IsNumber(tbToInvoiceNo.Text) Then
@@ -603,11 +603,11 @@ Public Class InvoiceDeliveryForm
         Select Case m_Accounts(0).OperType
             Case TOperType.RegulationEighteen
                 m_CurrentDocument.DocumentType = TDocumentType.Invoice
-            Case TOperType.DOO, TOperType.DebitNote
+            Case TOperType.ReceivedDebitNote, TOperType.ReceivedDebitNote
                 m_CurrentDocument.DocumentType = TDocumentType.DebitNote
                 m_CurrentDocument.ExternalInvoiceDate = CType(tbToInvoiceDate.Tag, String)
                 m_CurrentDocument.ExternalInvoiceNumber = tbToInvoiceNo.Text
-            Case TOperType.DOR, TOperType.CreditNote
+            Case TOperType.ReceivedCreditNote, TOperType.ReceivedCreditNote
                 m_CurrentDocument.DocumentType = TDocumentType.CreditNote
                 m_CurrentDocument.ExternalInvoiceDate = CType(tbToInvoiceDate.Tag, String)
                 m_CurrentDocument.ExternalInvoiceNumber = tbToInvoiceNo.Text
@@ -623,7 +623,7 @@ Public Class InvoiceDeliveryForm
 
             Dim operType As TOperType = acct.OperType
             If acct.OperType = TOperType.ImportInvoice Then
-                operType = TOperType.DebitNote
+                operType = TOperType.ReceivedDebitNote
             End If
 
             m_CurrentDocument.PaymentType = CType(cmbPaymentType.SelectedIndex + 1, TPaymentType)
@@ -632,7 +632,7 @@ Public Class InvoiceDeliveryForm
                     "Acct, InvoiceNumber, OperType, InvoiceDate, "
             sSQL &= " DocumentType, ExternalInvoiceNumber, PaymentType, "
 
-            If (m_Accounts(0).OperType = TOperType.DebitNote Or m_Accounts(0).OperType = TOperType.CreditNote _
+            If (m_Accounts(0).OperType = TOperType.ReceivedDebitNote Or m_Accounts(0).OperType = TOperType.ReceivedCreditNote _
             Or m_Accounts(0).OperType = TOperType.ImportInvoice) AndAlso Not String.IsNullOrEmpty(m_CurrentDocument.ExternalInvoiceDate) Then
                 sSQL &= " ExternalInvoiceDate, "
             End If
@@ -647,7 +647,7 @@ Public Class InvoiceDeliveryForm
                            " " & CByte(m_CurrentDocument.PaymentType) & ", " & _
                            " "
 
-            If (m_Accounts(0).OperType = TOperType.DebitNote Or m_Accounts(0).OperType = TOperType.CreditNote _
+            If (m_Accounts(0).OperType = TOperType.ReceivedDebitNote Or m_Accounts(0).OperType = TOperType.ReceivedCreditNote _
             Or m_Accounts(0).OperType = TOperType.ImportInvoice) AndAlso Not String.IsNullOrEmpty(m_CurrentDocument.ExternalInvoiceDate) Then
                 sSQL = sSQL & " '" & CDate(m_CurrentDocument.ExternalInvoiceDate).ToString("yyyy-MM-dd") & "', "
             End If
@@ -676,7 +676,7 @@ Public Class InvoiceDeliveryForm
     Private Sub ValidateCurrentDocument()
 
         ' The INSERT uses each account's own operation type, not this field.
-        m_CurrentDocument.OperType = TOperType.DDS
+        m_CurrentDocument.OperType = TOperType.Delivery
 
         If m_CurrentDocument.DocumentType < 0 Then m_CurrentDocument.DocumentType = TDocumentType.Invoice
         If m_CurrentDocument.ExternalInvoiceDate = String.Empty Then m_CurrentDocument.ExternalInvoiceDate = " "
@@ -696,22 +696,22 @@ Public Class InvoiceDeliveryForm
 #End Region
     Private Sub PrintData(ByVal printMode As CommonModule.PrintAndSendEmail, ByVal partnerID As Integer)
         ' Returns before any data is loaded when nothing is to be printed or sent.
-        If printMode = PrintAndSendEmail.NoAction Then Exit Sub
+        If printMode = PrintAndSendEmail.None Then Exit Sub
         Dim documentSource As New DocumentsSource(dbInvoiceApplication, config)
         Dim documentData As DataSet
         Dim printCenter As PrintCenter
 
         Dim operType As TOperType = m_Accounts(0).OperType
         If m_Accounts(0).OperType = TOperType.ImportInvoice Then
-            operType = TOperType.DebitNote
+            operType = TOperType.ReceivedDebitNote
         End If
         documentData = documentSource.GetInvoiceData(operType, m_CurrentDocument.InvoiceNumber, False, partnerID, False)
         printCenter = New PrintCenter(documentData, dbInvoiceApplication, config)
 
         Select Case operType
-            Case TOperType.DebitNote
+            Case TOperType.ReceivedDebitNote
                 printCenter.Print("ReceivedDebitNote", printMode)
-            Case TOperType.CreditNote
+            Case TOperType.ReceivedCreditNote
                 printCenter.Print("ReceivedCreditNote", printMode)
         End Select
 

@@ -51,7 +51,7 @@ Partial Class LotForm
         Me.dgView.Name = "dgView"
         Me.dgView.Size = New System.Drawing.Size(600, 227)
         Me.dgView.TabIndex = 0
-        Me.dgView.Type = Controls.MIDataGridView.DataGridViewType.Documents
+        Me.dgView.Type = Telbebex.Controls.MIDataGridView.DataGridViewType.Documents
         '
         'btnOK
         '

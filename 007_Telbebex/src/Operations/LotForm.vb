@@ -252,7 +252,7 @@ Public Class LotForm
     Private Sub InitializeInternal()
         Try
             CommonModule.SetHelpKeyword(Me, Me.Text)
-            dgView.Type = Controls.MIDataGridView.DataGridViewType.Reports
+            dgView.Type = Telbebex.Controls.MIDataGridView.DataGridViewType.Reports
             dgView.MultiSelect = False
             dgView.ReadOnly = False
             dgView.EditMode = DataGridViewEditMode.EditOnEnter
@@ -416,7 +416,7 @@ Public Class LotForm
         ' Char is updated only for message 258. dgView_KeyPress reads Char, not the event's
         ' KeyChar. On Windows XP and Server 2003 the code goes through Chr instead of ChrW.
         If m.Msg = 258 Then
-            If CommonModule.GetOSVersion = CommonModule.OSVersion.Win2003 Or CommonModule.GetOSVersion = CommonModule.OSVersion.WinXP Then
+            If CommonModule.GetOSVersion = CommonModule.OSVersion.Win2003 Or CommonModule.GetOSVersion = CommonModule.OSVersion.WindowsXP Then
                 Me.Char = Chr(m.WParam.ToInt32())
             Else
                 Me.Char = ChrW(m.WParam.ToInt32())

@@ -185,7 +185,7 @@ Partial Class MixedPaymentForm
         Me.Controls.Add(Me.btnOK)
         Me.Controls.Add(Me.btnCancel)
         Me.Controls.Add(Me.chbPrintReceipt)
-        Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.CURRENT
+        Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.Default
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
         Me.MaximizeBox = False
         Me.MinimizeBox = False

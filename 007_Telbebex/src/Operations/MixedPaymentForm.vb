@@ -365,9 +365,9 @@ Public Class MixedPaymentForm
         End If
 
         If m_IsTouchScreen AndAlso Not IsAdvancedPayment Then
-            If config.PaymentMethod = Telbebex.Setup.Configuration.TPaymentMethod.pmUseDefaultValue OrElse
+            If config.PaymentMethod = Telbebex.Setup.Configuration.TPaymentMethod.PaymentPerInvoice OrElse
                     config.PaymentMethod = Telbebex.Setup.Configuration.TPaymentMethod.pmAlwaysEmpty OrElse
-                    CByte(tablePayments.Rows(0)("PaymentTypeID")) = Telbebex.Common.CommonModule.TPaymentType.pttCash Then
+                    CByte(tablePayments.Rows(0)("PaymentTypeID")) = Telbebex.Common.CommonModule.TPaymentType.Cash Then
                 ' Pre-fills the first row with the debt minus the advance that AutoPrepaid already
                 ' puts in the advance row, so the total is not counted twice. Example: debt 100
                 ' and auto-prepaid advance 30 gives 70. If the advance covers everything, the row
@@ -473,11 +473,11 @@ Public Class MixedPaymentForm
     Private Sub SetCashReceiptCheckBoxState()
         ' With no print source the receipt is always off. For BG it is always on. Otherwise the
         ' user's restored choice stands. In both forced cases the checkbox is locked.
-        If config.FPPrintSource = Telbebex.Setup.Configuration.TPrintReceiptSource.prsNone Then
+        If config.FPPrintSource = Telbebex.Setup.Configuration.TPrintReceiptSource.None Then
             chbPrintReceipt.Checked = False
             chbPrintReceipt.Enabled = False
         Else
-            If config.Country = Telbebex.Common.CommonModule.TCountry.BG Then
+            If config.Country = Telbebex.Common.CommonModule.TCountry.Bulgaria Then
                 chbPrintReceipt.Checked = True
                 chbPrintReceipt.Enabled = False
             End If

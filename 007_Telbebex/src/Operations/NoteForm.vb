@@ -265,7 +265,7 @@ Public Class NoteForm
 
         'sql query to get the last X unique notes
         Dim sqlString As String = String.Format("SELECT TOP {0} [Note], MAX(Date) FROM operations " _
-                                                & CStr(IIf(dbApplication.DatabaseType = Database.DatabaseTypes.MSSQL, "WITH (NOLOCK)", "")) _
+                                                & CStr(IIf(dbApplication.DatabaseType = Database.DatabaseTypes.SQLServer, "WITH (NOLOCK)", "")) _
                                                 & " WHERE OperType = ? AND [Note] <> ' ' GROUP BY [Note] ORDER BY 2 DESC", lastNotesCount)
         Dim dr As IDataReader = Nothing
 
@@ -329,7 +329,7 @@ Public Class NoteForm
 
                     ' e.g. 209 + 13 + 40 = 262 with the designer label size.
                     Me.Height = lblPhone.Bottom + 40
-                Case CommonModule.TCountry.cMacedonia
+                Case CommonModule.TCountry.Macedonia
 
                     tbVATNumber.Visible = True
 
@@ -343,7 +343,7 @@ Public Class NoteForm
                     chbVATNumber.Text = lblVATNumber.Text
 
                     Me.Height = tbVATNumber.Bottom + 40
-                Case CommonModule.TCountry.cKazakhstan
+                Case CommonModule.TCountry.Kazakhstan
 
                     tbVATNumber.Visible = True
                     lblVATNumber.Visible = True

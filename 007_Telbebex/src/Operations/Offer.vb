@@ -14,9 +14,9 @@ Namespace Operations
         ''' ignored.
         ''' </summary>
         Public Sub New(ByVal dbApp As Database, ByVal dbRepl As Database, ByVal currentConfig As Configuration)
-            MyBase.New(dbApp, dbRepl, currentConfig, CommonModule.DiscountedPrice.cfgDiscount)
+            MyBase.New(dbApp, dbRepl, currentConfig, CommonModule.DiscountedPrice.PriceOut)
 
-            OperType = CommonModule.TOperType.opOffer
+            OperType = CommonModule.TOperType.Offer
 
             m_operSign = 0
 
@@ -41,9 +41,9 @@ Namespace Operations
         ''' <returns>String value with caption title according to operation's state</returns>
         Public Overrides Function GetCaptionText() As String
             Select Case OperState
-                Case TOperationState.opsAdd, TOperationState.opsReport
+                Case TOperationState.New, TOperationState.Copy
                     Return Dictionary.GetResource("strRPTOffer")
-                Case TOperationState.opsEdit
+                Case TOperationState.Edit
                     ' Edit caption shows the document number padded to ten digits and the short
                     ' date, so number 42 shows as 0000000042.
                     Return Dictionary.GetResource("strEditOfferCaption") & " " & Dictionary.GetResource("strNo") & Format(m_docNumber, "0000000000") & " / " & m_docDate.ToString("d", SystemDTFI())
@@ -66,9 +66,9 @@ Namespace Operations
             Select Case calcMode
                 Case CalculationMode.PriceAdjust
                     Select Case discountMode
-                        Case Configuration.TDiscountMethod.SubstractAmount
+                        Case Configuration.TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                             Return GetAmountExpression("PriceOut")
-                        Case Configuration.TDiscountMethod.PercentageAdd
+                        Case Configuration.TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                             Return GetAmountExpression("PriceOut", True)
                         Case Else
                             Return "Quantity * CurrencyRate * PriceOut"
@@ -79,9 +79,9 @@ Namespace Operations
                     Return "Quantity * CurrencyRate * PriceOut * (1 - (Discount / 100))"
                 Case Else
                     Select Case discountMode
-                        Case Configuration.TDiscountMethod.SubstractAmount
+                        Case Configuration.TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                             Return "Quantity * CurrencyRate * (PriceOut - (PriceOut * (Discount / 100)))"
-                        Case Configuration.TDiscountMethod.PercentageAdd
+                        Case Configuration.TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                             Return "Quantity * CurrencyRate * (PriceOut - (PriceOut * (Discount / (100 + Discount))))"
                     End Select
                     Return "Quantity * CurrencyRate * PriceOut"
@@ -94,9 +94,9 @@ Namespace Operations
         ''' </summary>
         Protected Overrides Function GetExpressionPaintPrice() As String
             Select Case discountMode
-                Case Configuration.TDiscountMethod.SubstractAmount
+                Case Configuration.TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                     Return "PriceIn > (PriceOut - (PriceOut * (Discount / 100)))"
-                Case Configuration.TDiscountMethod.PercentageAdd
+                Case Configuration.TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                     Return "PriceIn > (PriceOut - (PriceOut * (Discount / (100 + Discount))))"
                 Case Else
                     Return "PriceIn > PriceOut"
@@ -114,9 +114,9 @@ Namespace Operations
             Select Case calcMode
                 Case CalculationMode.PriceAdjust
                     Select Case discountMode
-                        Case Configuration.TDiscountMethod.SubstractAmount
+                        Case Configuration.TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                             Return GetAmountExpression(pricePart)
-                        Case Configuration.TDiscountMethod.PercentageAdd
+                        Case Configuration.TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                             Return GetAmountExpression(pricePart, True)
                         Case Else
                             Return GetAmountExpression(pricePart)
@@ -125,9 +125,9 @@ Namespace Operations
                     Return String.Format("Quantity * {0} * (1 - (Discount / 100))", pricePart)
                 Case Else
                     Select Case discountMode
-                        Case Configuration.TDiscountMethod.SubstractAmount
+                        Case Configuration.TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                             Return String.Format("Quantity * ({0} - ({0} * (Discount / 100)))", pricePart)
-                        Case Configuration.TDiscountMethod.PercentageAdd
+                        Case Configuration.TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                             Return String.Format("Quantity * ({0} - ({0} * (Discount / (100 + Discount))))", pricePart)
                     End Select
                     Return String.Format("Quantity * {0}", pricePart)
@@ -146,9 +146,9 @@ Namespace Operations
 
         Public Overrides Function GetHelpKeyword() As String
             Select Case OperState
-                Case TOperationState.opsAdd, TOperationState.opsReport
+                Case TOperationState.New, TOperationState.Copy
                     Return Dictionary.GetResource("strOfferTooltip")
-                Case TOperationState.opsEdit
+                Case TOperationState.Edit
                     Return Dictionary.GetResource("strHelpEditOffers")
                 Case Else
                     Return Dictionary.GetResource("strOfferTooltip")
@@ -170,11 +170,11 @@ Namespace Operations
         End Function
 
         Public Overrides Function GetSpecificContextMenuColumn() As System.Collections.Generic.Dictionary(Of Configuration.TAdditionalColumns, String)
-            Return New System.Collections.Generic.Dictionary(Of Configuration.TAdditionalColumns, String) From {{Configuration.TAdditionalColumns.acStoreQuantity, GetResourceString("strStoreQtty")}}
+            Return New System.Collections.Generic.Dictionary(Of Configuration.TAdditionalColumns, String) From {{Configuration.TAdditionalColumns.acStdQuantity, GetResourceString("strStoreQtty")}}
         End Function
 
         Public Overrides Function GetSpecificAdditionalColumn() As Configuration.TAdditionalColumns()
-            Return New Configuration.TAdditionalColumns() {Configuration.TAdditionalColumns.acStoreQuantity}
+            Return New Configuration.TAdditionalColumns() {Configuration.TAdditionalColumns.acStdQuantity}
         End Function
 
         ''' <summary>

@@ -15,11 +15,11 @@ Namespace Operations
         End Sub
 
         Private Sub OfferForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-            If m_operation.OperState <> TOperationState.opsEdit Then
+            If m_operation.OperState <> TOperationState.Edit Then
                 btnOptions.Visible = True
                 If Not mnuIncludeVAT.Enabled Then mnuIncludeVAT.Checked = False
                 ' Enabled only with VAT registration and the sales permission for this menu item.
-                mnuIncludeVAT.Enabled = (m_operation.Config.VATRegistration AndAlso Security.UserSecurity.Security.GetControlSetting("mnuOperSales" & mnuIncludeVAT.Name) = PermisionType.Allow)
+                mnuIncludeVAT.Enabled = (m_operation.Config.VATRegistration AndAlso Security.UserSecurity.Security.GetControlSetting("mnuOperSales" & mnuIncludeVAT.Name) = PermisionType.Available)
 
                 mnuPrintReceipt.Visible = False
 

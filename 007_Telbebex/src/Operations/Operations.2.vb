@@ -2,6 +2,7 @@ Imports Telbebex.Common.CommonModule
 
 Imports Telbebex.Common
 Imports Telbebex.Data
+Imports Telbebex.Nomenclatures
 Imports Telbebex.Data.Classes
 Imports Telbebex.Common.Classes
 Imports Telbebex.Operations.PriceRules
@@ -60,7 +61,7 @@ Namespace Operations
             col = New DataColumn("StoreQtty", GetType(System.Double)) With {.DefaultValue = 0}
             UpdateTable.Columns.Add(col)
 
-            col = New DataColumn("GoodType", GetType(GoodType)) With {.DefaultValue = GoodType.Nomenclature}
+            col = New DataColumn("GoodType", GetType(GoodType)) With {.DefaultValue = GoodType.Standard}
             UpdateTable.Columns.Add(col)
 
             col = New DataColumn("IsRecipe", GetType(System.Boolean)) With {.DefaultValue = False}
@@ -386,7 +387,7 @@ Namespace Operations
                 .RefundParameters = RefundParameters
             End With
 
-            GetECRReceiptDataFromOperation.ReceiptType = WarehousePro.ReceiptTypes.Reversal
+            GetECRReceiptDataFromOperation.ReceiptType = DeviceManagerSettings.CommonEnums.ReceiptTypes.Refund
             GetECRReceiptDataFromOperation.SourceDocs.Add(returnedReceipt)
         End Function
 
@@ -428,7 +429,7 @@ Namespace Operations
         ''' <param name="acct">Operation Acct</param>
         Public Sub LoadOperationFromDatabase(ByVal acct As Integer)
             VATFlag = 1
-            m_operState = TOperationState.Edited
+            m_operState = TOperationState.Edit
 
             Dim dataList As ArrayList = GetDataForOperation(m_operType, acct)
             ' During logical deletion the data is still fetched and the state is still set to
@@ -463,7 +464,7 @@ Namespace Operations
                                             ByVal sourceDocNumbers As Integer())
             ' A document built from sources is a new one. Its rows stay in the Added state because
             ' AcceptChanges is not called after loading.
-            m_operState = TOperationState.Inserted
+            m_operState = TOperationState.Transformation
             docSourceOperType = sourceOperType
 
             Dim dataList As ArrayList = GetDataForTransformation(sourceDocNumbers)
@@ -529,7 +530,7 @@ Namespace Operations
         Public Sub ImportOperation(ByVal importTable As DataTable)
             Dim dataList As ArrayList = GetDataForOperation(importTable)
 
-            m_operState = TOperationState.Importing
+            m_operState = TOperationState.Import
             OperationTable.Rows.Clear()
             ResetAutoIncrementColumn()
             OperationTable.AcceptChanges()
@@ -544,7 +545,7 @@ Namespace Operations
                 AddOperationRow(Data)
 
                 'Fill Lot khi nhập Hàng bán trong Catering 
-                If Options.SplitLots OrElse (Config.Lot AndAlso m_operType = TOperType.Sales) Then
+                If Options.SplitLots OrElse (Config.Lot AndAlso m_operType = TOperType.Sale) Then
                     'Fill Lots
                     FillGoodLots(Data.GoodID, Data.Measure, 1, Data.Quantity, Data.Measure, OperationTable.Rows(i), False)
                     'Split Lots
@@ -587,7 +588,7 @@ Namespace Operations
         Public Overridable Sub ImportOperation(ByVal tblImport As ImportOperationTable, Optional ByVal checkPurchasePrice As Boolean = False)
             Dim dataList As ArrayList = GetDataForOperation(tblImport, checkPurchasePrice)
 
-            m_operState = TOperationState.Importing
+            m_operState = TOperationState.Import
             OperationTable.Rows.Clear()
             ResetAutoIncrementColumn()
             OperationTable.AcceptChanges()

@@ -48,7 +48,7 @@ Partial Public MustInherit Class operations
         ' these are the only parameters.
         If m_isImportProcessing Then
             strSQLGetLotData = " AND operations.OperType IN (?,?)"
-            params = New Object() {CInt(TOperType.[Transfer]), CInt(TOperType.TransferRetail)}
+            params = New Object() {CInt(TOperType.[Transfer]), CInt(TOperType.TransferOut)}
         Else
             strSQLGetLotData = " AND operations.OperType = ?"
             params = New Object() {CInt(docSourceOperType)}

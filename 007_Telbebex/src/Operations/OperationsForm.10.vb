@@ -90,9 +90,9 @@ Partial Public Class OperationsForm
 
             'requesting data for Base56 request
 
-            If (m_operation.OperType = TOperType.otRetail Or (m_operation.OperType = TOperType.otCreditNoteOutbound And mnuPrintReceipt.Checked)) _
-                And m_operation.Config.Country = TCountry.BG _
-                And m_operation.Config.FiscalReceiptCalculationMode <> TFiscalReceiptCalculationMode.PaymentTax Then
+            If (m_operation.OperType = TOperType.TradeShop Or (m_operation.OperType = TOperType.CreditNote And mnuPrintReceipt.Checked)) _
+                And m_operation.Config.Country = TCountry.Bulgaria _
+                And m_operation.Config.FiscalReceiptCalculationMode <> TFiscalReceiptCalculationMode.ByTotalAmounts Then
 
                 ' dealer
                 m_users.Load(m_operation.Config.ActiveUserID)
@@ -104,8 +104,8 @@ Partial Public Class OperationsForm
                     ' Only these two print sources ask for refund parameters. Cancelling the
                     ' dialog aborts the save.
                     Dim printSource As TPrintReceiptSource = m_operation.Config.FPPrintSource
-                    If printSource = TPrintReceiptSource.DeviceManager _
-                        OrElse printSource = TPrintReceiptSource.SmartPrinter Then
+                    If printSource = TPrintReceiptSource.PrintToDeviceManager _
+                        OrElse printSource = TPrintReceiptSource.PrintToSmartPrinter Then
 
                         Dim frmRefundParams As RefundParametersForm
 
@@ -137,7 +137,7 @@ Partial Public Class OperationsForm
             ' Plan and draft states take their document date from CommonModule.statusBarTag. Other
             ' states keep their stored date.
             Select Case m_operation.OperState
-                Case TOperationState.Plan, TOperationState.Draft, TOperationState.PrintDraft, TOperationState.AutoSaveDraft
+                Case TOperationState.New, TOperationState.Draft, TOperationState.PrintDraft, TOperationState.AutoSaveDraft
                     m_operation.DocDate = CommonModule.statusBarTag
             End Select
 
@@ -161,7 +161,7 @@ Partial Public Class OperationsForm
 
             SetPrintAction()
 
-            If printAction = CommonModule.PrintAction.CancelSaving Then
+            If printAction = CommonModule.PrintAction.Cancel Then
                 Return
             End If
 
@@ -179,13 +179,13 @@ Partial Public Class OperationsForm
             ' A fiscal printer object is built for the configured source. Other sources leave
             ' FPPrint as Nothing.
             Select Case m_operation.Config.FPPrintSource
-                Case TPrintReceiptSource.FPServerOld
+                Case TPrintReceiptSource.PrintToFPServerOld
                     FPPrint = New PrintToFPServerOld(m_operation.DatabaseReplication, m_operation.Config)
-                Case TPrintReceiptSource.FPManagerNew
+                Case TPrintReceiptSource.PrintToFPManagerNew
                     FPPrint = New PrintToFPManagerNew(m_operation.DatabaseReplication, m_operation.Config)
-                Case TPrintReceiptSource.DeviceManager
+                Case TPrintReceiptSource.PrintToDeviceManager
                     FPPrint = New PrintToDeviceManager(m_operation.DatabaseReplication, m_operation.Config)
-                Case TPrintReceiptSource.SmartPrinter
+                Case TPrintReceiptSource.PrintToSmartPrinter
                     FPPrint = New PrintToSmartPrinter(m_operation.DatabaseReplication, m_operation.Config)
                 Case Else
                     FPPrint = Nothing
@@ -200,7 +200,7 @@ Partial Public Class OperationsForm
 
                     ' For these receipts, payment row 1 takes the amount and type of row 0. The
                     ' payment table must have at least two rows here.
-                    If (m_operation.OperType = TOperType.otRetail Or (m_operation.OperType = TOperType.otCreditNoteOutbound And mnuPrintReceipt.Checked)) AndAlso m_operation.Config.Country = TCountry.BG AndAlso Not m_operation.GetType() = GetType(AdvancedRefund) Then
+                    If (m_operation.OperType = TOperType.TradeShop Or (m_operation.OperType = TOperType.CreditNote And mnuPrintReceipt.Checked)) AndAlso m_operation.Config.Country = TCountry.Bulgaria AndAlso Not m_operation.GetType() = GetType(AdvancedRefund) Then
                         ' hide cash type of payment in Base56
                         m_operation.Payment.PaymentTable.Rows(1)("Qtty") =
                                 m_operation.Payment.PaymentTable.Rows(0)("Qtty")
@@ -244,7 +244,7 @@ Partial Public Class OperationsForm
                         m_operation.AddPaymentInfoToCashReceipt()
                     End If
 
-                    If m_operation.OperType = TOperType.otCreditNoteOutbound AndAlso m_operation.Config.Country = TCountry.BG Then
+                    If m_operation.OperType = TOperType.CreditNote AndAlso m_operation.Config.Country = TCountry.Bulgaria Then
                         For Each r As DataRow In m_operation.Payment.PaymentTable.Rows
                             ' A full-mode cash payment on a credit note needs confirmation. Yes
                             ' continues without asking about further rows. No aborts before
@@ -279,8 +279,8 @@ Partial Public Class OperationsForm
 
                 ' The number entered in the refund dialog is replaced by a generated one only in
                 ' this mode and country, and only when IsSUPTOOperation holds.
-                If m_operation.Config.FiscalReceiptCalculationMode <> TFiscalReceiptCalculationMode.PaymentTax AndAlso
-                 (m_operation.Config.Country = TCountry.BG And
+                If m_operation.Config.FiscalReceiptCalculationMode <> TFiscalReceiptCalculationMode.ByTotalAmounts AndAlso
+                 (m_operation.Config.Country = TCountry.Bulgaria And
                  IsSUPTOOperation(False)) Then
                     If m_ECRData Is Nothing Then
                         m_ECRData = m_operation.GetECRReceiptDataFromOperation(RefundParams)
@@ -363,9 +363,9 @@ Partial Public Class OperationsForm
                 If createNewOperationFlag OrElse createAdvancedPaymentFlag Then
                     Dim result As ReportsResultStructure
                     If createAdvancedPaymentFlag Then
-                        result = m_operation.GetNewOperationDataFromPriceRule(TOperType.otAdvancedPayment)
+                        result = m_operation.GetNewOperationDataFromPriceRule(TOperType.AdvancePayment)
                     Else
-                        result = m_operation.GetNewOperationDataFromPriceRule(TOperType.otNone)
+                        result = m_operation.GetNewOperationDataFromPriceRule(TOperType.None)
                     End If
                     Delegates.CreateOperationFromReportResult(result)
                 End If
@@ -375,8 +375,8 @@ Partial Public Class OperationsForm
 
             ' set fiscal receipt calculation mode to PaymentTax if exist return amounts in document
             If Len(m_operation.OperationTable.Compute("SUM(PriceOut)", "PriceOut < 0").ToString) > 0 AndAlso
-                m_operation.OperType = TOperType.otSale Then
-                m_operation.Config.FiscalReceiptCalculationMode = TFiscalReceiptCalculationMode.PaymentTax
+                m_operation.OperType = TOperType.Sale Then
+                m_operation.Config.FiscalReceiptCalculationMode = TFiscalReceiptCalculationMode.ByTotalAmounts
             End If
 
             ' Make BON
@@ -391,12 +391,12 @@ Partial Public Class OperationsForm
             ' interrupt operation on error 
             If Not m_operation.BONCreated AndAlso
                     mustPrintReceipt AndAlso
-                    (m_operation.OperType = TOperType.otSale OrElse
-                    m_operation.OperType = TOperType.otRetail OrElse
-                    m_operation.OperType = TOperType.otAdvancedPayment OrElse
-                    m_operation.OperType = TOperType.otAdvancedRefund OrElse
-                    m_operation.OperType = TOperType.otCreditNoteOutbound OrElse
-                    m_operation.OperType = TOperType.otCashWithdrawal) Then
+                    (m_operation.OperType = TOperType.Sale OrElse
+                    m_operation.OperType = TOperType.TradeShop OrElse
+                    m_operation.OperType = TOperType.AdvancePayment OrElse
+                    m_operation.OperType = TOperType.AdvancedRefund OrElse
+                    m_operation.OperType = TOperType.CreditNote OrElse
+                    m_operation.OperType = TOperType.Refund) Then
 
                 m_operation.DatabaseApplication.RollBackTransaction()
                 MIMessageBox.Show(Resources.Dictionary.GetResource("strPrintError"),
@@ -409,16 +409,16 @@ Partial Public Class OperationsForm
             ' base56 and transfer to invoice create  
             m_UniqueSaleNumber = String.Empty
 
-            If m_operation.OperType = TOperType.otCreditNoteOutbound OrElse
-               m_operation.OperType = TOperType.otCashWithdrawal Then
+            If m_operation.OperType = TOperType.CreditNote OrElse
+               m_operation.OperType = TOperType.Refund Then
                 IssueInvoice()
             End If
             ' This restores the calculation mode saved above. Credit notes and cash withdrawals
             ' issue their invoice before the restore; all other types issue it after.
             m_operation.Config.FiscalReceiptCalculationMode = currentCalculationMode
 
-            If m_operation.OperType <> TOperType.otCreditNoteOutbound AndAlso
-                m_operation.OperType <> TOperType.otCashWithdrawal Then
+            If m_operation.OperType <> TOperType.CreditNote AndAlso
+                m_operation.OperType <> TOperType.Refund Then
                 IssueInvoice()
             End If
 
@@ -559,27 +559,27 @@ Partial Public Class OperationsForm
         End If
 
         ' The note button is enabled only for RU. Touch screens clear the carried note.
-        btnNote.Enabled = m_operation.Config.Country = TCountry.RU
+        btnNote.Enabled = m_operation.Config.Country = TCountry.Russia
         If isTouchScreen Then
             m_operation.DocNote = String.Empty
         End If
 
         ' Auto-saved drafts keep their state; everything else starts again as Plan.
         If m_operation.OperState <> TOperationState.AutoSaveDraft Then
-            m_operation.OperState = TOperationState.Plan
+            m_operation.OperState = TOperationState.New
         End If
 
 
         ' This uses the same source-to-printer mapping as SaveOperation, building a new printer
         ' object for the next document.
         Select Case m_operation.Config.FPPrintSource
-            Case TPrintReceiptSource.FPServerOld
+            Case TPrintReceiptSource.PrintToFPServerOld
                 FPPrint = New PrintToFPServerOld(m_operation.DatabaseReplication, m_operation.Config)
-            Case TPrintReceiptSource.FPManagerNew
+            Case TPrintReceiptSource.PrintToFPManagerNew
                 FPPrint = New PrintToFPManagerNew(m_operation.DatabaseReplication, m_operation.Config)
-            Case TPrintReceiptSource.DeviceManager
+            Case TPrintReceiptSource.PrintToDeviceManager
                 FPPrint = New PrintToDeviceManager(m_operation.DatabaseReplication, m_operation.Config)
-            Case TPrintReceiptSource.SmartPrinter
+            Case TPrintReceiptSource.PrintToSmartPrinter
                 FPPrint = New PrintToSmartPrinter(m_operation.DatabaseReplication, m_operation.Config)
             Case Else
                 FPPrint = Nothing

@@ -65,7 +65,7 @@ Namespace Operations
         ''' and .Date drops any time part before the caption is rebuilt.
         ''' </summary>
         Protected Overridable Sub ChangeDateForSavedOperation()
-            If (m_operation.OperState = CommonModule.TOperationState.osSaved) Then
+            If (m_operation.OperState = CommonModule.TOperationState.Edit) Then
                 Dim docCalendarForm As New CalendarForm()
                 If (docCalendarForm.ShowDialog() = DialogResult.OK) Then
                     m_operation.DocDate = docCalendarForm.MyCalendar.Date.Date
@@ -186,7 +186,7 @@ Namespace Operations
 
         Protected Overridable Sub FillOperationFields()
             Select Case m_operation.OperState
-                Case CommonModule.TOperationState.osNew
+                Case CommonModule.TOperationState.New
                     'save last selected partner
                     If AutoFillPartner AndAlso _
                         m_operation.PartnerID > 0 AndAlso _
@@ -194,7 +194,7 @@ Namespace Operations
                         ' The partner is restored only when auto-fill is on and the stored ID
                         ' still fully matches a partner record.
                         tbPartner.Text = m_partners.Partner.Company.Trim
-                        If operatorLock = CommonModule.OperatorLockMode.lmLock Then
+                        If operatorLock = CommonModule.OperatorLockMode.OperatorLockReadOnly Then
                             SetDisplayPriceOut()
                             ' In lock mode goods for new documents are loaded here, after the
                             ' partner is known, because LoadNomenclatures skips goods for new
@@ -208,10 +208,10 @@ Namespace Operations
                         SendKeys.SendWait("{TAB}")
                     End If
                     Select Case operatorLock
-                        Case CommonModule.OperatorLockMode.lmNoLock
+                        Case CommonModule.OperatorLockMode.OperatorLockSet
                             m_operation.FillOperator(m_operation.Config.ActiveUserID)
                             tbOperator.Text = m_operation.OperatorName
-                        Case CommonModule.OperatorLockMode.lmLock
+                        Case CommonModule.OperatorLockMode.OperatorLockReadOnly
                             ' In lock mode both the location and the operator come from
                             ' configuration, and the location is taken from the application
                             ' database.
@@ -219,11 +219,11 @@ Namespace Operations
                             tbObject.Text = m_operation.ObjectName
                             tbOperator.Text = m_operation.OperatorName
                     End Select
-                Case TOperationState.osLoaded, TOperationState.osSaved, TOperationState.osClosed, TOperationState.osDeleted
+                Case TOperationState.Copy, TOperationState.Edit, TOperationState.Transformation, TOperationState.Import
                     Select Case operatorLock
-                        Case CommonModule.OperatorLockMode.lmNoLock
+                        Case CommonModule.OperatorLockMode.OperatorLockSet
                             m_operation.FillOperator(m_operation.Config.ActiveUserID)
-                        Case CommonModule.OperatorLockMode.lmLock
+                        Case CommonModule.OperatorLockMode.OperatorLockReadOnly
                             m_operation.FillOperatorAndLocation(m_operation.Config.GetObjectID(m_operation.DatabaseApplication, True), m_operation.Config.ActiveUserID)
                     End Select
 
@@ -232,16 +232,16 @@ Namespace Operations
                     tbOperator.Text = m_operation.OperatorName
                     CalculateTotals()
                     'If doc by objects then we can not make copy of it
-                    If m_operation.OperState = CommonModule.TOperationState.osSaved And m_operation.Config.DocsByObjects Then
+                    If m_operation.OperState = CommonModule.TOperationState.Edit And m_operation.Config.DocsByObjects Then
                         tbObject.Enabled = False
                     End If
             End Select
 
             ' The operator is never editable here, and in lock mode the location is fixed too.
             Select Case operatorLock
-                Case CommonModule.OperatorLockMode.lmNoLock
+                Case CommonModule.OperatorLockMode.OperatorLockSet
                     tbOperator.Enabled = False
-                Case CommonModule.OperatorLockMode.lmLock
+                Case CommonModule.OperatorLockMode.OperatorLockReadOnly
                     tbObject.Enabled = False
                     tbOperator.Enabled = False
             End Select
@@ -265,14 +265,14 @@ Namespace Operations
             m_currency.Load()
 
             'load Objects nomenclatures
-            If operatorLock <> CommonModule.OperatorLockMode.lmLock Then
+            If operatorLock <> CommonModule.OperatorLockMode.OperatorLockReadOnly Then
                 m_objects.Load()
                 'load Operators nomenclatures
                 m_users.Load(CLng(m_operation.Config.ActiveUserID))
             End If
 
             'load Goods nomenclatures
-            If m_operation.OperState <> CommonModule.TOperationState.osNew Then
+            If m_operation.OperState <> CommonModule.TOperationState.New Then
                 SetDisplayPriceOut()
                 LoadGoods(False)
             End If
@@ -317,22 +317,22 @@ Namespace Operations
                     opData.IsRecipe = m_goods.Good.IsRecipe
                     opData.FixedPrice = m_goods.Good.PriceOut2
                     opData.ItemRatio = m_goods.Good.Ratio
-                    opData.IsFixedPrice = (m_goods.Good.Type = CommonModule.GoodType.gtFix)
+                    opData.IsFixedPrice = (m_goods.Good.Type = CommonModule.GoodType.FixedPrice)
                     opData.GoodType = m_goods.Good.Type
                     SetSpecificOperationDataValues(opData)
                     m_operation.AddOperationRow(opData)
                     'ASK FOR LABELED ITEMS IMPORT
-                    If Len(m_goods.Good.Catalog3) >= 150 AndAlso (m_operation.OperType = CommonModule.TOperType.otSell Or m_operation.OperType = CommonModule.TOperType.otPResale) Then
+                    If Len(m_goods.Good.Catalog3) >= 150 AndAlso (m_operation.OperType = CommonModule.TOperType.Sale Or m_operation.OperType = CommonModule.TOperType.TradeShop) Then
                         If Trim(Mid(m_goods.Good.Catalog3, 136, 15)) = "2" Then
                             If CountryGroup(m_operation.Config.Country, TCountryGroups.eCountryGroupLabeledItemsExport) Then
                                 If IsNullOrWhiteSpace(opData.LabeledItemData.Excise) Then
                                     ' labeled items export
                                     Dim objLabeledItemsLabeled As CommonModule.TLabeledItemType = New ExciseLabeling(m_operation.DatabaseReplication, m_operation.Config.Country).ShowDatamatrixForm(CType(opData.GoodType, CommonModule.GoodType))
-                                    If objLabeledItemsLabeled.LabelType = eLabeledItemsType.eLabeledItemsTypeNone Then
+                                    If objLabeledItemsLabeled.LabelType = eLabeledItemsType.None Then
                                         opData.Quantity = 0
                                     Else
                                         opData.Quantity = objLabeledItemsLabeled.Quantity
-                                        If m_operation.Config.Country = TCountry.ebgBulgaria Then
+                                        If m_operation.Config.Country = TCountry.Bulgaria Then
                                             ' In Bulgaria the label's MRP replaces the sale price.
                                             ' An MRP of 0 keeps the price from the source row.
                                             opData.PriceOut = If(objLabeledItemsLabeled.MRP = 0, opData.PriceOut, objLabeledItemsLabeled.MRP)
@@ -341,7 +341,7 @@ Namespace Operations
                                     ' This must stay after the quantity branch above, which tests
                                     ' the same None value; setting -1 first would make that branch
                                     ' take the label quantity.
-                                    If objLabeledItemsLabeled.LabelType = eLabeledItemsType.eLabeledItemsTypeNone Then
+                                    If objLabeledItemsLabeled.LabelType = eLabeledItemsType.None Then
                                         objLabeledItemsLabeled.LabelType = -1
                                     End If
                                     opData.LabeledItemData = objLabeledItemsLabeled
@@ -434,25 +434,25 @@ Namespace Operations
                     opData.FixedPrice = newGood.PriceOut2
                     opData.ItemRatio = newGood.Ratio
                     opData.Note = m_operation.GetPermanentNote()
-                    opData.IsFixedPrice = (newGood.Type = CommonModule.GoodType.gtFix)
+                    opData.IsFixedPrice = (newGood.Type = CommonModule.GoodType.FixedPrice)
                     opData.GoodType = newGood.Type
                     'LabeledItems imports
-                    If Len(newGood.Catalog3) >= 150 And (m_operation.OperType = TOperType.otSell Or m_operation.OperType = TOperType.otPResale) Then
+                    If Len(newGood.Catalog3) >= 150 And (m_operation.OperType = TOperType.Sale Or m_operation.OperType = TOperType.TradeShop) Then
                         If Trim(Mid(newGood.Catalog3, 136, 15)) = "2" Then
                             If CountryGroup(m_operation.Config.Country, TCountryGroups.eCountryGroupLabeledItemsExport) Then
                                 If IsNullOrWhiteSpace(opData.LabeledItemData.Excise) Then
                                     ' labeled items export
                                     Dim objLabeledItemLabeled As CommonModule.TLabeledItemType = New ExciseLabeling(m_operation.DatabaseReplication, m_operation.Config.Country).ShowDatamatrixForm(CType(opData.GoodType, CommonModule.GoodType))
-                                    If objLabeledItemLabeled.LabelType = eLabeledItemsType.eLabeledItemsTypeNone Then
+                                    If objLabeledItemLabeled.LabelType = eLabeledItemsType.None Then
                                         opData.Quantity = 0
                                     Else
                                         opData.Quantity = objLabeledItemLabeled.Quantity
-                                        If m_operation.Config.Country = TCountry.ebgBulgaria Then
+                                        If m_operation.Config.Country = TCountry.Bulgaria Then
                                             opData.PriceOut = If(objLabeledItemLabeled.MRP = 0, opData.PriceOut, objLabeledItemLabeled.MRP)
                                         End If
                                     End If
 
-                                    If objLabeledItemLabeled.LabelType = eLabeledItemsType.eLabeledItemsTypeNone Then
+                                    If objLabeledItemLabeled.LabelType = eLabeledItemsType.None Then
                                         objLabeledItemLabeled.LabelType = -1
                                     End If
                                     opData.LabeledItemData = objLabeledItemLabeled

@@ -68,15 +68,15 @@ Partial Public Class OperationsForm
         operationRowData.FixedPrice = m_goods.Good.PriceOut2
         operationRowData.ItemRatio = itemDetails.ratio
         operationRowData.Note = m_operation.GetPermanentNote()
-        operationRowData.IsFixedPrice = m_goods.Good.Type = GoodType.OfertaOnly
+        operationRowData.IsFixedPrice = m_goods.Good.Type = GoodType.FixedPrice
         operationRowData.GoodType = m_goods.Good.Type
         operationRowData.LabeledItemData = itemDetails.LabeledItemData
 
         ' Only goods whose Catalog3 is at least 150 characters, on outgoing invoices or
         ' co-products, reach the excise check; the 15-character field starting at position 136
         ' must trim to "2", and the country must be in the Oz group.
-        If Len(m_goods.Good.Catalog3) >= 150 AndAlso (m_operation.OperType = TOperType.OutInvoice Or m_operation.OperType = TOperType.CoProducts) Then
-            If Trim(Mid$(m_goods.Good.Catalog3, 136, 15)) = "2" AndAlso CountryGroup(m_operation.Config.Country, TCountryGroups.Oz) Then
+        If Len(m_goods.Good.Catalog3) >= 150 AndAlso (m_operation.OperType = TOperType.Sale Or m_operation.OperType = TOperType.TradeShop) Then
+            If Trim(Mid$(m_goods.Good.Catalog3, 136, 15)) = "2" AndAlso CountryGroup(m_operation.Config.Country, TCountryGroups.eCountryGroupLabeledItemsExport) Then
 
                 ' The prompt is skipped when the barcode already carried an excise code or when
                 ' the row was already marked as error, so a cancelled scan is not asked for again.
@@ -170,7 +170,7 @@ Partial Public Class OperationsForm
             Return False
         End If
         ' With OperatorAndNamedBatch the location is locked and is not searched again.
-        If operatorLock <> OperatorLockMode.OperatorAndNamedBatch Then
+        If operatorLock <> OperatorLockMode.OperatorLockReadOnly Then
 
             If m_objects.Search(tbObject.Text.Trim) = INomenclature.SearchResultsType.MULTIPLE_RESULTS Then
                 dgView.ReadOnly = True
@@ -182,7 +182,7 @@ Partial Public Class OperationsForm
         End If
 
         'change support for #12143
-        If operatorLock = OperatorLockMode.NoLock Then
+        If operatorLock = OperatorLockMode.OperatorLockOff Then
             ' The operator is first looked up exactly. Only numeric input gets a second, broader
             ' search when the lookup is ambiguous; ambiguous text fails at once.
             If m_users.Find(tbOperator.Text.Trim, False) = INomenclature.SearchResultsType.MULTIPLE_RESULTS Then
@@ -231,10 +231,10 @@ Partial Public Class OperationsForm
         ' The fields kept under each lock mode survive a clear: OperatorOnly keeps the operator,
         ' and OperatorAndNamedBatch keeps both location and operator.
         Select Case operatorLock
-            Case OperatorLockMode.NoLock
+            Case OperatorLockMode.OperatorLockOff
                 tbObject.Clear()
                 tbOperator.Clear()
-            Case OperatorLockMode.OperatorOnly
+            Case OperatorLockMode.OperatorLockSet
                 tbObject.Clear()
         End Select
         CleanNoteForm()
@@ -286,7 +286,7 @@ Partial Public Class OperationsForm
                     End If
                     ' There is no Controling of Store only inventoriable items (that use and manage lots and QTTY)
                     ' If Quantity > 0 check New PaintQtty Column and paint it if is needed.
-                    If m_operation.OperState <> TOperationState.Done AndAlso m_operation.Options.PaintQtty AndAlso _
+                    If m_operation.OperState <> TOperationState.Edit AndAlso m_operation.Options.PaintQtty AndAlso _
                                 Not IsDBNull(drv.Item("PaintQtty")) AndAlso CBool(drv.Item("PaintQtty")) AndAlso _
                                 Val(drv.Item("Quantity")) <> 0 AndAlso Not IsNonInventoriableItem(drv.Item("GoodType")) Then
                         e.CellStyle.ForeColor = Color.Red

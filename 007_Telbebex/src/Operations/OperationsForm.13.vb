@@ -178,15 +178,15 @@ Partial Public Class OperationsForm
         ' stays None.
         If m_operation.Payment.PaymentTable.Rows.Count > 1 Then PaymentID = PayTypes.GetPaymentMethodByID(CInt(m_operation.Payment.PaymentTable.Rows(1)("Type")))
         Select Case m_operation.Config.FPPrintSource
-            Case Setup.Configuration.TPrintReceiptSource.OldFPServer : Me.FPPrint = New PrintToFPServerOld(m_operation.DatabaseReplication, m_operation.Config)
-            Case Setup.Configuration.TPrintReceiptSource.NewFPManager : Me.FPPrint = New PrintToFPManagerNew(m_operation.DatabaseReplication, m_operation.Config)
+            Case Setup.Configuration.TPrintReceiptSource.PrintToFPServerOld : Me.FPPrint = New PrintToFPServerOld(m_operation.DatabaseReplication, m_operation.Config)
+            Case Setup.Configuration.TPrintReceiptSource.PrintToFPManagerNew : Me.FPPrint = New PrintToFPManagerNew(m_operation.DatabaseReplication, m_operation.Config)
             ' The local unit reuses the FPPrint instance that already exists rather than creating
             ' a new one.
-            Case Setup.Configuration.TPrintReceiptSource.LocalFPUnit : Me.FPPrint = Me.FPPrint ' As FP was created already as the object to be closed
-            Case Setup.Configuration.TPrintReceiptSource.SmartPrinter : Me.FPPrint = New PrintToSmartPrinter(m_operation.DatabaseReplication, m_operation.Config)
+            Case Setup.Configuration.TPrintReceiptSource.PrintToDeviceManager : Me.FPPrint = Me.FPPrint ' As FP was created already as the object to be closed
+            Case Setup.Configuration.TPrintReceiptSource.PrintToSmartPrinter : Me.FPPrint = New PrintToSmartPrinter(m_operation.DatabaseReplication, m_operation.Config)
             Case Else : FPPrint = Nothing
         End Select
-        If PaymentID <> Common.TPaymentType.BankTransfer OrElse m_operation.Config.isRegulation18 Then
+        If PaymentID <> Common.TPaymentType.Bank OrElse m_operation.Config.isRegulation18 Then
             Dim ShouldPrintReceipt As Boolean = m_operation.CashReceipt.PaidCash > 0.0 Or _
                 m_operation.CashReceipt.PaidCard > 0.0 Or _
                 m_operation.CashReceipt.PaidAdvanced > 0.0 Or _
@@ -215,7 +215,7 @@ Partial Public Class OperationsForm
                     ' reaches the printer, but printing is suppressed when the total is not
                     ' positive, when the payment is a bank transfer, or when nothing was paid and
                     ' zero-payment printing is off.
-                    suppressPrint = m_operation.Config.isRegulation18 AndAlso (Not (m_operation.TotalSum > 0) OrElse PaymentID = Common.TPaymentType.BankTransfer OrElse
+                    suppressPrint = m_operation.Config.isRegulation18 AndAlso (Not (m_operation.TotalSum > 0) OrElse PaymentID = Common.TPaymentType.Bank OrElse
                                                                                Not m_operation.Config.PrintZeroPayment AndAlso Not ShouldPrintReceipt)
                     If ShouldPrintReceipt OrElse m_operation.Config.PrintZeroPayment OrElse m_operation.Config.isRegulation18 Then
                         Dim messageText As New System.Text.StringBuilder
@@ -294,7 +294,7 @@ Partial Public Class OperationsForm
                             ' In mode 2 the receipt total is replaced by the sum actually paid,
                             ' and the document number is passed as the external number.
                             m_operation.BONCreated = m_operation.Payment.PrintReceipt(-1, m_operation.CashReceipt, Nothing)
-                        ElseIf ShouldPrintReceipt AndAlso PaymentID <> Common.TPaymentType.BankTransfer AndAlso Math.Abs(CashReceiptTotal - OperationSum) > 0.00001 AndAlso m_operation.Config.isRegulation18 Then
+                        ElseIf ShouldPrintReceipt AndAlso PaymentID <> Common.TPaymentType.Bank AndAlso Math.Abs(CashReceiptTotal - OperationSum) > 0.00001 AndAlso m_operation.Config.isRegulation18 Then
                             ' dowe need to print on FP if Advanced payment done via non bank transfer and don't equal to operation total
                             ' we need to print fiscal receipt to issue invoice if the user wants to do this
                             m_operation.CashReceipt.Total = CashReceiptTotal
@@ -385,7 +385,7 @@ Partial Public Class OperationsForm
         ' Also enabled while some item row has a blank note, or while every item row shares the
         ' note of the first row. Apostrophes are doubled so the note stays a valid literal in the
         ' filter expression.
-        Return m_operation.OperState = TOperationState.Approved OrElse m_operation.OperState = TOperationState.Passed OrElse
+        Return m_operation.OperState = TOperationState.New OrElse m_operation.OperState = TOperationState.Copy OrElse
             (m_operation.OperationTable.Select("(Note IS NULL OR LEN(TRIM(Note)) = 0) AND GoodID <> 0").Length > 0) OrElse
             (m_operation.OperationTable.Rows.Count > 0 AndAlso
              m_operation.OperationTable.Select("TRIM(Note) <> '" & m_operation.OperationTable.Rows(0)("Note").ToString.Trim.Replace("'", "''") & "' AND GoodID <> 0").Length = 0)

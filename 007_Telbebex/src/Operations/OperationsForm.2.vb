@@ -32,7 +32,7 @@ Partial Public Class OperationsForm
     Private refreshPrice As Boolean = True
     Private restoreInvalidName As Boolean = True
     Private loadingFlag As Boolean = False
-    Private m_ECRData As New ECRReceipt()
+    Protected m_ECRData As New ECRReceipt()
 
     Private m_UniqueSaleNumber As String = String.Empty
     Private WithEvents BackgroundWorkerRestoreDataFromDraftFile As New BackgroundWorker()
@@ -60,13 +60,13 @@ Partial Public Class OperationsForm
 
         'Create the necessary FPPrint class:
         Select Case m_operation.Config.FPPrintSource
-            Case Configuration.TPrintReceiptSource.CommunicationServerOld
+            Case Configuration.TPrintReceiptSource.PrintToFPServerOld
                 FPPrint = New Telbebex.WarehousePro.PrintToFPServerOld(m_operation.DatabaseReplication, Me.m_operation.Config)
-            Case Configuration.TPrintReceiptSource.FPPrinterNew
+            Case Configuration.TPrintReceiptSource.PrintToFPManagerNew
                 FPPrint = New Telbebex.WarehousePro.PrintToFPManagerNew(m_operation.DatabaseReplication, Me.m_operation.Config)
-            Case Configuration.TPrintReceiptSource.DeviceManager
+            Case Configuration.TPrintReceiptSource.PrintToDeviceManager
                 FPPrint = New Telbebex.WarehousePro.PrintToDeviceManager(m_operation.DatabaseReplication, Me.m_operation.Config)
-            Case Configuration.TPrintReceiptSource.SmartPrinter
+            Case Configuration.TPrintReceiptSource.PrintToSmartPrinter
                 FPPrint = New Telbebex.WarehousePro.PrintToSmartPrinter(m_operation.DatabaseReplication, Me.m_operation.Config)
             Case Else
                 FPPrint = Nothing

@@ -68,7 +68,7 @@ Partial Public Class OperationsForm
             ' For Germany the note button is always enabled. Elsewhere a non-empty note enables it
             ' in a new or edited operation. It is also enabled when another goods row has no note,
             ' or when every other goods row already has this same note.
-            If m_operation.Config.Country = TCountry.countryGermany Then
+            If m_operation.Config.Country = TCountry.Germany Then
                 btnNote.Enabled = True
             Else
                 Dim editedTextbox As TextBox = CType(sender, TextBox)
@@ -77,8 +77,8 @@ Partial Public Class OperationsForm
                 Else
                     ' Single quotes are doubled so the typed note stays one string literal in the
                     ' Select filter.
-                    btnNote.Enabled = (m_operation.OperState = TOperationState.operStateNew _
-                                            OrElse m_operation.OperState = TOperationState.operStateEdit _
+                    btnNote.Enabled = (m_operation.OperState = TOperationState.New _
+                                            OrElse m_operation.OperState = TOperationState.Edit _
                                             OrElse m_operation.OperationTable.Select("(Note Is NULL Or LEN(TRIM(Note)) = 0) And GoodID <> 0 And RowNumber <> " & CType(dgView.CurrentRow.DataBoundItem, DataRowView)("RowNumber").ToString).Length > 0 _
                                             OrElse m_operation.OperationTable.Select("TRIM(Note) <> '" & editedTextbox.Text.Trim.Replace("'", "''") & "' AND GoodID <> 0 AND RowNumber <> " & CType(dgView.CurrentRow.DataBoundItem, DataRowView)("RowNumber").ToString).Length = 0)
                 End If
@@ -180,7 +180,7 @@ Partial Public Class OperationsForm
                 With CType(e.Control, TextBox)
                     If isTouchScreen AndAlso .Multiline = True Then .Multiline = False
                     .AutoCompleteMode = System.Windows.Forms.AutoCompleteMode.SuggestAppend
-                    .AutoCompleteSource = AutoCompleteSource.CustomSource
+                    .AutoCompleteSource = System.Windows.Forms.AutoCompleteSource.CustomSource
                     .AutoCompleteCustomSource = Me.m_goods.AutoCompleteSource
                 End With
             Else
@@ -281,7 +281,7 @@ Partial Public Class OperationsForm
                 ' whole grid is selected.
                 If dgView.Rows.GetRowCount(DataGridViewElementStates.None) = dgView.SelectedRows.Count Then
                     question = m_operation.GetResourceString("strCannotDelete")
-                    Telbebex.Controls.MIMessageBox.Show(question, questionTitle, Controls.MIMessageBox.MIMessageBoxButtons.miOk, Controls.MIMessageBox.MIMessageBoxIcon.Warning)
+                    Telbebex.Controls.MIMessageBox.Show(question, questionTitle, Telbebex.Controls.MIMessageBox.MIMessageBoxButtons.OK, Telbebex.Controls.MIMessageBox.MIMessageBoxIcon.Warning)
                     e.Cancel = True
                     cannotDeleteAllRowsFlag = True
                 Else
@@ -293,8 +293,8 @@ Partial Public Class OperationsForm
                     End If
                     ' Button2 makes No the default, so pressing Enter does not delete.
                     If Telbebex.Controls.MIMessageBox.Show(question, questionTitle, _
-                     Controls.MIMessageBox.MIMessageBoxButtons.miYesNo, Controls.MIMessageBox.MIMessageBoxIcon.Warning, _
-                     Controls.MIMessageBox.MessageBoxDefaultButtonEx.Button2) = Controls.MIMessageBox.DialogResult.No Then
+                     Telbebex.Controls.MIMessageBox.MIMessageBoxButtons.YesNo, Telbebex.Controls.MIMessageBox.MIMessageBoxIcon.Warning, _
+                     Telbebex.Controls.MIMessageBox.MessageBoxDefaultButtonEx.Button2) = Telbebex.Controls.MIMessageBox.DialogResult.No Then
                         e.Cancel = True
                         isDeletionConfirmed = False
                     Else
@@ -474,8 +474,8 @@ Partial Public Class OperationsForm
         ' Stock by lot is used except for advanced deliveries, production and remnant changes.
         ' Those, and forms without lots, take the good's total quantity instead.
         If isLotActive _
-                AndAlso Not (m_operation.OperType = TOperType.otDelivery AndAlso m_operation.Options.IsAdvancedDelivery) _
-                AndAlso m_operation.OperType <> TOperType.otProduction _
+                AndAlso Not (m_operation.OperType = TOperType.Delivery AndAlso m_operation.Options.IsAdvancedDelivery) _
+                AndAlso m_operation.OperType <> TOperType.Production _
                 AndAlso m_operation.OperType <> TOperType.otRemnantsChange Then
             Dim goodIDs As New List(Of Integer)
             m_operation.LotsInOperation.Clear()

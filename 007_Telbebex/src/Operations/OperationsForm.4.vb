@@ -195,12 +195,12 @@ Partial Public Class OperationsForm
                                 ' Mid(Catalog3, 136, 15) below reads characters 136 to 150, so
                                 ' Catalog3 must hold at least 150 characters. The label check
                                 ' applies only to sale and retail operations.
-                                If (Not barcodeItem Is Nothing) AndAlso Len(m_goods.Good.Catalog3) >= 150 AndAlso (m_operation.OperType = TOperType.otSale Or
-                                    m_operation.OperType = TOperType.otRetail) Then
+                                If (Not barcodeItem Is Nothing) AndAlso Len(m_goods.Good.Catalog3) >= 150 AndAlso (m_operation.OperType = TOperType.Sale Or
+                                    m_operation.OperType = TOperType.TradeShop) Then
                                     '20191011 task 121234
                                     barcodeItem.LabeledItemData.Excise = IIf(barcodeItem.LabeledItemData.Excise Is Nothing, "", barcodeItem.LabeledItemData.Excise)
                                     If ((Trim(Mid(m_goods.Good.Catalog3, 136, 15)) = "2") _
-                                        AndAlso (CountryGroup(m_operation.Config.Country, TCountryGroups.cgExcisable)) _
+                                        AndAlso (CountryGroup(m_operation.Config.Country, TCountryGroups.eCountryGroupLabeledItemsExport)) _
                                         AndAlso (IsNullOrWhiteSpace(barcodeItem.LabeledItemData.Excise)) _
                                         AndAlso (barcodeItem.LabeledItemData.LabelType <> -1)) Then
                                         Dim labeledItem As TLabeledItemType = New ExciseLabeling(m_operation.DatabaseReplication, m_operation.Config.Country).ShowDatamatrixForm(barcodeItem.goodType)
@@ -415,7 +415,7 @@ Partial Public Class OperationsForm
                                             Else
                                                 'task 119097
                                                 If Not isTouchScreen AndAlso barcodeItem.IsWeightBarcode AndAlso (m_operation.Config.WorkMethod = TWorkMethod.Demand) _
-                                                    AndAlso ((m_operation.OperType = TOperType.otDelivery) OrElse (m_operation.OperType = TOperType.otConsignment)) Then
+                                                    AndAlso ((m_operation.OperType = TOperType.Delivery) OrElse (m_operation.OperType = TOperType.otConsignment)) Then
                                                     FocusOnCell(dgView.CurrentRow.Index, "LotName")
                                                 Else
                                                     'task 119097

@@ -312,7 +312,7 @@ Partial Public Class OperationsForm
                                 ' either by the partner lock or because the object field is
                                 ' filled. Prices depend on both, so otherwise focus goes to the
                                 ' object field first.
-                                If operatorLock = CommonModule.OperatorLockMode.Partner Or Not String.IsNullOrEmpty(tbObject.Text) Then
+                                If operatorLock = CommonModule.OperatorLockMode.OperatorLockReadOnly Or Not String.IsNullOrEmpty(tbObject.Text) Then
                                     LoadLockedObjectData(m_operation.ObjectID)
                                     SetDisplayPriceOut()
                                     LoadGoods(False)
@@ -338,7 +338,7 @@ Partial Public Class OperationsForm
                             tbPartner.Text = m_partners.Partner.Company
                             m_operation.PartnerID = m_partners.Partner.ID
                             ValidatePartnerDues()
-                            If operatorLock = CommonModule.OperatorLockMode.Partner Or Not String.IsNullOrEmpty(tbObject.Text) Then
+                            If operatorLock = CommonModule.OperatorLockMode.OperatorLockReadOnly Or Not String.IsNullOrEmpty(tbObject.Text) Then
                                 LoadLockedObjectData(m_operation.ObjectID)
                                 SetDisplayPriceOut()
                                 LoadGoods(False)
@@ -364,7 +364,7 @@ Partial Public Class OperationsForm
                         If m_partners.ClubCardDetected(tbPartner.Text.Trim) Then 'Operation is from KKM
                             tbPartner.Text = m_partners.Partner.Company
                             m_operation.PartnerID = m_partners.Partner.ID
-                            If operatorLock = CommonModule.OperatorLockMode.Partner Or Not String.IsNullOrEmpty(tbObject.Text) Then
+                            If operatorLock = CommonModule.OperatorLockMode.OperatorLockReadOnly Or Not String.IsNullOrEmpty(tbObject.Text) Then
                                 LoadLockedObjectData(m_operation.ObjectID)
                                 SetDisplayPriceOut()
                                 LoadGoods(False)
@@ -383,7 +383,7 @@ Partial Public Class OperationsForm
                                         tbPartner.Text = m_partners.Partner.Company
                                         m_operation.PartnerID = m_partners.Partner.ID
                                         ValidatePartnerDues()
-                                        If operatorLock = CommonModule.OperatorLockMode.Partner Or Not String.IsNullOrEmpty(tbObject.Text) Then
+                                        If operatorLock = CommonModule.OperatorLockMode.OperatorLockReadOnly Or Not String.IsNullOrEmpty(tbObject.Text) Then
                                             LoadLockedObjectData(m_operation.ObjectID)
                                             SetDisplayPriceOut()
                                             LoadGoods(False)
@@ -436,7 +436,7 @@ Partial Public Class OperationsForm
                                 ' RefreshQuantity comes after LoadGoods, so the quantities are
                                 ' read for the newly chosen object.
                                 RefreshQuantity()
-                                If operatorLock = CommonModule.OperatorLockMode.Object Then
+                                If operatorLock = CommonModule.OperatorLockMode.OperatorLockReadOnly Then
                                     dgView.Focus()
                                 Else
                                     tbOperator.Focus()
@@ -468,7 +468,7 @@ Partial Public Class OperationsForm
                             SetDisplayPriceOut()
                             LoadGoods(False)
                             RefreshQuantity()
-                            If operatorLock = CommonModule.OperatorLockMode.Object Then
+                            If operatorLock = CommonModule.OperatorLockMode.OperatorLockReadOnly Then
                                 dgView.Focus()
                             Else
                                 tbOperator.Focus()
@@ -487,7 +487,7 @@ Partial Public Class OperationsForm
                                     SetDisplayPriceOut()
                                     LoadGoods(False)
                                     RefreshQuantity()
-                                    If operatorLock = CommonModule.OperatorLockMode.Object Then
+                                    If operatorLock = CommonModule.OperatorLockMode.OperatorLockReadOnly Then
                                         ' Only this path validates before moving into the grid.
                                         ' The direct-match path above goes straight to dgView.
                                         ValidateOperationFields(False)
@@ -599,7 +599,7 @@ Partial Public Class OperationsForm
         ' Both nomenclatures are first positioned on the IDs stored in the operation, because a
         ' search may have left other entries current.
         m_partners.Find(m_operation.PartnerID)
-        If operatorLock <> CommonModule.OperatorLockMode.Partner Then
+        If operatorLock <> CommonModule.OperatorLockMode.OperatorLockReadOnly Then
             m_objects.Find(m_operation.ObjectID)
         Else
             LoadLockedObjectData(m_operation.ObjectID)
@@ -613,7 +613,7 @@ Partial Public Class OperationsForm
         ' The partner's price group wins, except when it is Price1 and the object has a different
         ' group. For example, partner Price1 with an object group other than Price1 gives the
         ' object's group. A partner group other than Price1 is used whatever the object has.
-        If m_partners.Partner.PriceGroup = Common.CommonModule.GoodPriceGroup.Price1 AndAlso m_objects.Object.PriceGroup <> Common.CommonModule.GoodPriceGroup.Price1 Then
+        If m_partners.Partner.PriceGroup = Common.CommonModule.GoodPriceGroup.PriceOut1 AndAlso m_objects.Object.PriceGroup <> Common.CommonModule.GoodPriceGroup.PriceOut1 Then
             m_goods.DisplayPriceOut = CType(m_objects.Object.PriceGroup, Common.CommonModule.GoodPriceGroup)
             m_operation.PriceGroupToUpdate = CType(m_objects.Object.PriceGroup, Common.CommonModule.GoodPriceGroup)
         End If
@@ -663,8 +663,8 @@ Partial Public Class OperationsForm
                 CommonModule.TOperType.otUslugaOut,
                 CommonModule.TOperType.otInvRashod,
                 CommonModule.TOperType.otInvPrihod,
-                CommonModule.TOperType.otProizvodIN,
-                CommonModule.TOperType.otProizvodOut,
+                CommonModule.TOperType.Production,
+                CommonModule.TOperType.ProductionOut,
                 CommonModule.TOperType.otOtherRashod,
                 CommonModule.TOperType.otOtherPrihod,
                 CommonModule.TOperType.otManualPrice,

@@ -23,18 +23,18 @@ Partial Public Class OperationsForm
             Select Case m_operation.Config.RestoringDraft
                 ' Dont_Request neither restores the existing draft nor starts a new file.
                 Case Configuration.CheckMatching.Dont_Request
-                Case Configuration.CheckMatching.Not_Confirm
+                Case Configuration.CheckMatching.No
                     Me.CreateOrNotNewDraftFile()
-                Case Configuration.CheckMatching.Confirm
+                Case Configuration.CheckMatching.Yes
                     ' The new draft file is not created here. The completion handler creates it
                     ' after the draft has been read back.
                     Me.BackgroundWorkerRestoreDataFromDraftFile.RunWorkerAsync()
 
-                Case Configuration.CheckMatching.Request
+                Case Configuration.CheckMatching.Ask
                     Dim Message As String = m_operation.GetResourceString("strConfirmUnfinishedOperation")
                     Dim Caption As String = m_operation.GetResourceString("strWarning")
                     Dim buttons As MIMessageBox.MIMessageBoxButtons = MIMessageBox.MIMessageBoxButtons.YesNo
-                    Dim messageIcon As MIMessageBox.MIMessageBoxIcon = MIMessageBox.MIMessageBoxIcon.Intelligence
+                    Dim messageIcon As MIMessageBox.MIMessageBoxIcon = MIMessageBox.MIMessageBoxIcon.Information
                     Dim CheckBoxText As String = Dictionary.GetResource("strDontAskMeAgain")
 
                     Dim lres As MIMessageBox.DialogResult = MIMessageBox.Show(Message, Caption, buttons, messageIcon, CheckBoxText, False)
@@ -44,7 +44,7 @@ Partial Public Class OperationsForm
                         ' Request setting into Confirm permanently, saved to the database
                         ' configuration.
                         If MIMessageBox.CheckBoxChecked Then
-                            m_operation.Config.RestoringDraft = Configuration.CheckMatching.Confirm
+                            m_operation.Config.RestoringDraft = Configuration.CheckMatching.Yes
                             m_operation.Config.SaveChanges(m_operation.DatabaseApplication)
                         End If
                     Else
@@ -56,7 +56,7 @@ Partial Public Class OperationsForm
                         ' then skip restoring and go straight to the new-draft decision, without
                         ' deleting drafts.
                         If MIMessageBox.CheckBoxChecked Then
-                            m_operation.Config.RestoringDraft = Configuration.CheckMatching.Not_Confirm
+                            m_operation.Config.RestoringDraft = Configuration.CheckMatching.No
                             m_operation.Config.SaveChanges(m_operation.DatabaseApplication)
                         End If
 
@@ -92,7 +92,7 @@ Partial Public Class OperationsForm
             Exit Sub
         End If
 
-        If (m_operation.Config.SavingDraft = Configuration.CheckMatching.Not_Confirm) Then
+        If (m_operation.Config.SavingDraft = Configuration.CheckMatching.No) Then
             draft = Nothing
         Else
             draft.CreateNewFile()
@@ -149,7 +149,7 @@ Partial Public Class OperationsForm
 
             ' This check reads tbObject.Text before FillObject has run, so it sees the object text
             ' that was shown before the draft was restored.
-            If Me.operatorLock = CommonModule.OperatorLockMode.ObjectAndPartner Or Not String.IsNullOrEmpty(Me.tbObject.Text) Then
+            If Me.operatorLock = CommonModule.OperatorLockMode.OperatorLockReadOnly Or Not String.IsNullOrEmpty(Me.tbObject.Text) Then
                 LoadLockedObjectData(m_operation.ObjectID)
                 SetDisplayPriceOut()
                 LoadGoods(False)
@@ -253,12 +253,12 @@ Partial Public Class OperationsForm
             ' PrintAfterSaveWithDialog gives PrintAndSend with sending, or Print without. Every
             ' other combination leaves None.
             If SendByEMail AndAlso printAction = CommonModule.PrintAction.DontPrint Then
-                print = CommonModule.PrintAndSendEmail.SendEmail
+                print = CommonModule.PrintAndSendEmail.Send
             End If
 
 
-            If printAction = CommonModule.PrintAction.PrintAfterSave OrElse _
-               printAction = CommonModule.PrintAction.PrintAfterSaveWithDialog Then
+            If printAction = CommonModule.PrintAction.Print OrElse _
+               printAction = CommonModule.PrintAction.Ask Then
 
                 print = If(SendByEMail, _
                                CommonModule.PrintAndSendEmail.PrintAndSend, CommonModule.PrintAndSendEmail.Print)
@@ -286,13 +286,13 @@ Partial Public Class OperationsForm
                 Case CommonModule.TOperType.Sale
                     reportPrinter.Print("Sale", print)
 
-                Case CommonModule.TOperType.ConsignorAcct
+                Case CommonModule.TOperType.ConsignationAccounting
 
                     If print = CommonModule.PrintAndSendEmail.Print OrElse print = CommonModule.PrintAndSendEmail.PrintAndSend Then
                         reportPrinter.Print("ConsigAcct", CommonModule.PrintAndSendEmail.Print)
                     End If
 
-                Case CommonModule.TOperType.ConsignorAcctBySupplier
+                Case CommonModule.TOperType.ReceiveConsignationAccounting
 
                     If print = CommonModule.PrintAndSendEmail.Print OrElse print = CommonModule.PrintAndSendEmail.PrintAndSend Then
                         reportPrinter.Print("ConsigAcctBySupplier", CommonModule.PrintAndSendEmail.Print)
@@ -307,7 +307,7 @@ Partial Public Class OperationsForm
                         reportPrinter.Print("Production", CommonModule.PrintAndSendEmail.Print)
                     End If
 
-                Case CommonModule.TOperType.ProductionDocument
+                Case CommonModule.TOperType.ComplexProduction
 
                     If print = CommonModule.PrintAndSendEmail.Print OrElse print = CommonModule.PrintAndSendEmail.PrintAndSend Then
                         reportPrinter.Print("ComplexProduction", CommonModule.PrintAndSendEmail.Print)
@@ -320,37 +320,37 @@ Partial Public Class OperationsForm
                         reportPrinter.Print("Transfer", CommonModule.PrintAndSendEmail.Print)
                     End If
 
-                Case CommonModule.TOperType.WriteOff
+                Case CommonModule.TOperType.WriteOut
                     reportPrinter.Print("WriteOff", print)
 
-                Case CommonModule.TOperType.Demand
+                Case CommonModule.TOperType.Request
                     reportPrinter.Print("Request", print)
 
                 Case CommonModule.TOperType.Offer
                     reportPrinter.Print("Offer", print)
 
-                Case CommonModule.TOperType.Proform
+                Case CommonModule.TOperType.ProformaInvoice
                     reportPrinter.Print("Proform", print)
 
-                Case CommonModule.TOperType.ConsignmentGiving
+                Case CommonModule.TOperType.ConsignationGiving
                     reportPrinter.Print("ConsigGiving", print)
 
-                Case CommonModule.TOperType.ConsignmentGivingBySupplier
+                Case CommonModule.TOperType.ReceiveConsignationGiving
                     reportPrinter.Print("ConsigGivingBySupplier", print)
 
-                Case CommonModule.TOperType.ConsignmentReturning
+                Case CommonModule.TOperType.ConsignationReturn
 
                     If print = CommonModule.PrintAndSendEmail.Print OrElse print = CommonModule.PrintAndSendEmail.PrintAndSend Then
                         reportPrinter.Print("ConsigReturn", CommonModule.PrintAndSendEmail.Print)
                     End If
 
-                Case CommonModule.TOperType.ConsignmentReturningBySupplier
+                Case CommonModule.TOperType.ReceiveConsignationReturn
 
                     If print = CommonModule.PrintAndSendEmail.Print OrElse print = CommonModule.PrintAndSendEmail.PrintAndSend Then
                         reportPrinter.Print("ConsigReturnBySupplier", CommonModule.PrintAndSendEmail.Print)
                     End If
 
-                Case CommonModule.TOperType.Warranty
+                Case CommonModule.TOperType.WarrantyCard
                     If print = CommonModule.PrintAndSendEmail.Print OrElse _
                        print = CommonModule.PrintAndSendEmail.PrintAndSend Then
                         reportPrinter.Print("WarrantyCard", CommonModule.PrintAndSendEmail.Print)
@@ -410,9 +410,9 @@ Partial Public Class OperationsForm
         ' before saving.
         If m_operation.Config.isRegulation18 Then
             If m_operation.OperType = CommonModule.TOperType.Sale _
-                OrElse m_operation.OperType = CommonModule.TOperType.ConsignorAcct _
+                OrElse m_operation.OperType = CommonModule.TOperType.ConsignationAccounting _
                     OrElse m_operation.OperType = CommonModule.TOperType.Refund _
-                        OrElse m_operation.OperType = CommonModule.TOperType.Proform _
+                        OrElse m_operation.OperType = CommonModule.TOperType.ProformaInvoice _
                             OrElse m_operation.OperType = CommonModule.TOperType.Order Then
                 If Not FPPrint.IsConnected Then
                     MIMessageBox.Show(Dictionary.GetResource("strNoECRConnection"), Dictionary.GetResource("strWarning"), _

@@ -598,7 +598,7 @@ Partial Class OperationsForm
         Me.Controls.Add(Me.lblCaption)
         Me.Controls.Add(Me.dgView)
         Me.Controls.Add(Me.btnOptions)
-        Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.bg
+        Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.Bulgarian
         Me.KeyPreview = True
         Me.MinimumSize = New System.Drawing.Size(850, 500)
         Me.Name = "OperationsForm"

@@ -29,7 +29,7 @@ Namespace Operations
             ' Prices and VAT use the sale-side columns PriceOut and VatOut. Keep these two names
             ' in step with the column names used in the Expressions region.
             MyBase.New(dbApp, dbRepl, currentConfig, DiscountedPrice.PriceOut)
-            Me.OperType = TOperType.Order2Supplier
+            Me.OperType = TOperType.Order
             Me.m_operSign = 0
 
             operOptions.HasPayment = False
@@ -50,9 +50,9 @@ Namespace Operations
 		End Function
 		Public Overrides Function GetCaptionText() As String
 			Select Case (Me.OperState)
-				Case TOperationState.NewDocumentFromList, TOperationState.NewRegistration
+				Case TOperationState.New, TOperationState.Copy
                     Return GetResource("strOrderOp")
-				Case (TOperationState.Openforview)
+				Case (TOperationState.Edit)
 					' The number is padded to ten digits, so 42 shows as 0000000042. The date uses
 					' the short date pattern of SystemDTFI.
 					Return GetResource("strEditOrderCaption") & " " & GetResource("strNo") & _
@@ -78,7 +78,7 @@ Namespace Operations
         Public Overrides Function GetReadOnlyColumns() As String()
             Dim list As New List(Of String)
             Select Case (m_operState)
-                Case TOperationState.NewDocumentFromList, TOperationState.NewRegistration
+                Case TOperationState.New, TOperationState.Copy
                     ' These columns are lookups or computed values, so they are never typed in.
                     ' PriceOut joins them only when the configuration forbids changing the sale
                     ' price. Opened documents use the base class list.
@@ -102,7 +102,7 @@ Namespace Operations
 			' Offers the store quantity column in the grid context menu under a localized caption.
 			' Keep it in step with GetSpecificAdditionalColumn.
 			Return New Generic.Dictionary(Of TAdditionalColumns, String) From {
-				{TAdditionalColumns.StoreQuantity, GetResourceString("strStoreQtty")}
+				{TAdditionalColumns.acStdQuantity, GetResourceString("strStoreQtty")}
 				}
 		End Function
         ''' <summary>
@@ -111,7 +111,7 @@ Namespace Operations
         ''' <returns></returns>
         ''' <remarks></remarks>
 		Public Overrides Function GetSpecificAdditionalColumn() As Configuration.TAdditionalColumns()
-			Return {TAdditionalColumns.StoreQuantity}
+			Return {TAdditionalColumns.acStdQuantity}
 		End Function
 #End Region
 #Region "Expressions"
@@ -128,9 +128,9 @@ Namespace Operations
 			Select Case calcMode
 				Case CalculationMode.PriceAdjust
 					Select Case discountMode
-						Case TDiscountMethod.None
+						Case TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
 							Return GetAmountExpression("PriceOut", False)
-						Case TDiscountMethod.Separate
+						Case TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
 							Return GetAmountExpression("PriceOut", True)
 						Case Else
                             Return "Quantity * CurrencyRate * PriceOut"
@@ -139,9 +139,9 @@ Namespace Operations
                     Return "Quantity * CurrencyRate * PriceOut * (1 - (Discount / 100))"
 				Case Else
 					Select Case discountMode
-						Case TDiscountMethod.None
+						Case TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
 							Return "Quantity * CurrencyRate * (PriceOut - (PriceOut * (Discount / 100)))"
-						Case TDiscountMethod.Separate
+						Case TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
 							Return "Quantity * CurrencyRate * (PriceOut - (PriceOut * (Discount / (100 + Discount))))"
 					End Select
 					' Reached for discount modes other than None and Separate. The inner Select
@@ -159,9 +159,9 @@ Namespace Operations
             ' discount formula as the row sum, or rows are coloured against a different price than
             ' the one charged.
             Select Case discountMode
-                Case TDiscountMethod.None
+                Case TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                     Return "PriceIn > (PriceOut - (PriceOut * (Discount / 100)))"
-                Case TDiscountMethod.Separate
+                Case TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                     Return "PriceIn > (PriceOut - (PriceOut * (Discount / (100 + Discount))))"
                 Case Else
                     Return "PriceIn > PriceOut"
@@ -180,9 +180,9 @@ Namespace Operations
 			Select Case calcMode
 				Case CalculationMode.PriceAdjust
 					Select Case discountMode
-						Case TDiscountMethod.None
+						Case TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                             Return GetAmountExpression(price, False)
-						Case TDiscountMethod.Separate
+						Case TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                             Return GetAmountExpression(price, True)
 						Case Else
                             Return GetAmountExpression(price, False)
@@ -191,9 +191,9 @@ Namespace Operations
                     Return String.Format("Quantity * {0} * (1 - (Discount / 100))", price)
 				Case Else
 					Select Case discountMode
-						Case TDiscountMethod.None
+						Case TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                             Return String.Format("Quantity * ({0} - ({0} * (Discount / 100)))", price)
-						Case TDiscountMethod.Separate
+						Case TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                             Return String.Format("Quantity * ({0} - ({0} * (Discount / (100 + Discount))))", price)
 					End Select
 					Return String.Format("Quantity * {0}", price)
@@ -226,10 +226,10 @@ Namespace Operations
         ''' </summary>
 		Public Overrides Function GetHelpKeyword() As String
 			Select Case Me.OperState
-				Case TOperationState.NewDocumentFromList, TOperationState.NewRegistration
+				Case TOperationState.New, TOperationState.Copy
                     Return GetResource("strOrderTooltip")
 
-				Case (TOperationState.Openforview)
+				Case (TOperationState.Edit)
                     Return GetResource("strHelpEditOrders")
 
 				Case Else
@@ -252,7 +252,7 @@ Namespace Operations
         Public Overrides Function GetSpecificColumns() As String()
             ' Store quantity is offered only while the document is being entered, and only if the
             ' configuration does not hide quantities. Opened documents never show it.
-            If m_operState <> TOperationState.Openforview Then
+            If m_operState <> TOperationState.Edit Then
                 If m_config.HideQuantityInGoods Then
                     Return New String() {"PriceOut", "Discount"}
                 Else

@@ -23,12 +23,12 @@ Public Class OrderForm
                             Handles MyBase.Load
 		' Menu setup applies only while entering a document. Documents opened for view keep their
 		' saved options.
-		If m_operation.OperState <> Common.CommonModule.TOperationState.Openforview Then
+		If m_operation.OperState <> Common.CommonModule.TOperationState.Edit Then
 			Me.btnOptions.Visible = True
 			If Me.mnuIncludeVAT.Enabled = False Then Me.mnuIncludeVAT.Checked = False
 			' Enabled only for VAT-registered configurations where the user has write rights. The
 			' rights come from the sales menu setting key.
-			Me.mnuIncludeVAT.Enabled = (m_operation.Config.VATRegistration AndAlso Security.UserSecurity.Security.GetControlSetting("mnuOperSales" & Me.mnuIncludeVAT.Name) = Common.PermisionType.rtWrite)
+			Me.mnuIncludeVAT.Enabled = (m_operation.Config.VATRegistration AndAlso Security.UserSecurity.Security.GetControlSetting("mnuOperSales" & Me.mnuIncludeVAT.Name) = Common.PermisionType.Available)
             Me.mnuPrintReceipt.Visible = False
 
 			If m_operation.Config.Country = Common.CommonModule.TCountry.Bulgaria _

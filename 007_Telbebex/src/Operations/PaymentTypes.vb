@@ -40,39 +40,39 @@ Namespace Operations
             ' the SQL literal early.
             query = "SELECT ID, Name, PaymentMethod, " & _
                         "CASE PaymentMethod" & _
-                        String.Format(" WHEN {0} THEN CAST(", CInt(Common.CommonModule.TPaymentType.PaymentCash) + 1) & _
+                        String.Format(" WHEN {0} THEN CAST(", CInt(Common.CommonModule.TPaymentType.Cash) + 1) & _
                         castPrefix & _
                         "'" & Replace(Resources.Dictionary.GetResource("strPaidCash"), "'", "''") & "' AS " & _
                         castPrefix & "varchar)" & _
-                        String.Format(" WHEN {0} THEN CAST(", CInt(Common.CommonModule.TPaymentType.PaymentBank) + 1) & _
+                        String.Format(" WHEN {0} THEN CAST(", CInt(Common.CommonModule.TPaymentType.Bank) + 1) & _
                         castPrefix & _
                          "'" & Replace(Resources.Dictionary.GetResource("strPaidBank"), "'", "''") & "' AS " & _
                          castPrefix & "varchar)" & _
-                        String.Format(" WHEN {0} THEN CAST(", CInt(Common.CommonModule.TPaymentType.PaymentPOS) + 1) & _
+                        String.Format(" WHEN {0} THEN CAST(", CInt(Common.CommonModule.TPaymentType.Card) + 1) & _
                          castPrefix & _
                      "'" & Replace(Resources.Dictionary.GetResource("strPaidPOS"), "'", "''") & "' AS " & _
                      castPrefix & "varchar)" & _
-                    String.Format(" WHEN {0} THEN CAST(", CInt(Common.CommonModule.TPaymentType.PaymentVaucher) + 1) & _
+                    String.Format(" WHEN {0} THEN CAST(", CInt(Common.CommonModule.TPaymentType.Voucher) + 1) & _
                          castPrefix & _
                   "'" & Replace(Resources.Dictionary.GetResource("strPaidVoucher"), "'", "''") & "' AS " & _
                   castPrefix & "varchar)" & _
-                   String.Format(" WHEN {0} THEN CAST(", CInt(Common.CommonModule.TPaymentType.PaymentElectronicPoints) + 1) & _
+                   String.Format(" WHEN {0} THEN CAST(", CInt(Common.CommonModule.TPaymentType.ElectronicPoints) + 1) & _
                          castPrefix & _
                "'" & Replace(Resources.Dictionary.GetResource("strPaidElectronicPoints"), "'", "''") & "' AS " & _
                castPrefix & "varchar)" & _
-               String.Format(" WHEN {0} THEN CAST(", CInt(Common.CommonModule.TPaymentType.PaymentOther1) + 1) & _
+               String.Format(" WHEN {0} THEN CAST(", CInt(Common.CommonModule.TPaymentType.Other1) + 1) & _
                          castPrefix & _
                   "'" & Replace(Resources.Dictionary.GetResource("strPaidOther1"), "'", "''") & "' AS " & _
                   castPrefix & "varchar)" & _
-               String.Format(" WHEN {0} THEN CAST(", CInt(Common.CommonModule.TPaymentType.PaymentOther2) + 1) & _
+               String.Format(" WHEN {0} THEN CAST(", CInt(Common.CommonModule.TPaymentType.Other2) + 1) & _
                          castPrefix & _
                   "'" & Replace(Resources.Dictionary.GetResource("strPaidOther2"), "'", "''") & "' AS " & _
                   castPrefix & "varchar)" & _
-               String.Format(" WHEN {0} THEN CAST(", CInt(Common.CommonModule.TPaymentType.PaymentOther3) + 1) & _
+               String.Format(" WHEN {0} THEN CAST(", CInt(Common.CommonModule.TPaymentType.Other3) + 1) & _
                          castPrefix & _
                   "'" & Replace(Resources.Dictionary.GetResource("strPaidOther3"), "'", "''") & "' AS " & _
                   castPrefix & "varchar)" & _
-               String.Format(" WHEN {0} THEN CAST(", CInt(Common.CommonModule.TPaymentType.PaymentOther4) + 1) & _
+               String.Format(" WHEN {0} THEN CAST(", CInt(Common.CommonModule.TPaymentType.Other4) + 1) & _
                          castPrefix & _
                   "'" & Replace(Resources.Dictionary.GetResource("strPaidOther4"), "'", "''") & "' AS " & _
                   castPrefix & "varchar) END AS TypeName" & _
@@ -91,33 +91,33 @@ Namespace Operations
             Dim strWhere As String = String.Empty
             Dim castPrefix As String = String.Empty
 
-            If Security.UserSecurity.Security.GetControlSetting("mnuEditPaymentTypesCash") <> Common.PermisionType.Allow OrElse _
+            If Security.UserSecurity.Security.GetControlSetting("mnuEditPaymentTypesCash") <> Common.PermisionType.Available OrElse _
              Not isPaymentCashAllowed Then
-                paymentTypelist.Add(CInt(Common.CommonModule.TPaymentType.PaymentCash))
+                paymentTypelist.Add(CInt(Common.CommonModule.TPaymentType.Cash))
             End If
-            If Security.UserSecurity.Security.GetControlSetting("mnuEditPaymentTypesBank") <> Common.PermisionType.Allow Then
-                paymentTypelist.Add(CInt(Common.CommonModule.TPaymentType.PaymentBank))
+            If Security.UserSecurity.Security.GetControlSetting("mnuEditPaymentTypesBank") <> Common.PermisionType.Available Then
+                paymentTypelist.Add(CInt(Common.CommonModule.TPaymentType.Bank))
             End If
-            If Security.UserSecurity.Security.GetControlSetting("mnuEditPaymentTypesCard") <> Common.PermisionType.Allow Then
-                paymentTypelist.Add(CInt(Common.CommonModule.TPaymentType.PaymentPOS))
+            If Security.UserSecurity.Security.GetControlSetting("mnuEditPaymentTypesCard") <> Common.PermisionType.Available Then
+                paymentTypelist.Add(CInt(Common.CommonModule.TPaymentType.Card))
             End If
-            If Security.UserSecurity.Security.GetControlSetting("mnuEditPaymentTypesVoucher") <> Common.PermisionType.Allow Then
-                paymentTypelist.Add(CInt(Common.CommonModule.TPaymentType.PaymentVaucher))
+            If Security.UserSecurity.Security.GetControlSetting("mnuEditPaymentTypesVoucher") <> Common.PermisionType.Available Then
+                paymentTypelist.Add(CInt(Common.CommonModule.TPaymentType.Voucher))
             End If
             ' One permission covers five methods at once.
-            If Security.UserSecurity.Security.GetControlSetting("mnuEditPaymentTypesOther") <> Common.PermisionType.Allow Then
-                paymentTypelist.Add(CInt(Common.CommonModule.TPaymentType.PaymentElectronicPoints))
-                paymentTypelist.Add(CInt(Common.CommonModule.TPaymentType.PaymentOther1))
-                paymentTypelist.Add(CInt(Common.CommonModule.TPaymentType.PaymentOther2))
-                paymentTypelist.Add(CInt(Common.CommonModule.TPaymentType.PaymentOther3))
-                paymentTypelist.Add(CInt(Common.CommonModule.TPaymentType.PaymentOther4))
+            If Security.UserSecurity.Security.GetControlSetting("mnuEditPaymentTypesOther") <> Common.PermisionType.Available Then
+                paymentTypelist.Add(CInt(Common.CommonModule.TPaymentType.ElectronicPoints))
+                paymentTypelist.Add(CInt(Common.CommonModule.TPaymentType.Other1))
+                paymentTypelist.Add(CInt(Common.CommonModule.TPaymentType.Other2))
+                paymentTypelist.Add(CInt(Common.CommonModule.TPaymentType.Other3))
+                paymentTypelist.Add(CInt(Common.CommonModule.TPaymentType.Other4))
             End If
             ' Nine entries means every method was excluded, so cash is put back and permissions
             ' never filter the list down to nothing. Example: all five permissions denied gives 1
             ' + 1 + 1 + 1 + 5 = 9 entries, and only cash remains. This also overrides
             ' isPaymentCashAllowed = False.
             If paymentTypelist.Count = 9 Then
-                paymentTypelist.Remove(CInt(Common.CommonModule.TPaymentType.PaymentCash))
+                paymentTypelist.Remove(CInt(Common.CommonModule.TPaymentType.Cash))
             End If
             ' NOT IN () is invalid SQL, so the WHERE clause is added only when something is
             ' excluded.
@@ -132,39 +132,39 @@ Namespace Operations
 
             query = "SELECT ID, Name, PaymentMethod, " & _
                         "CASE PaymentMethod" & _
-                        String.Format(" WHEN {0} THEN CAST(", CInt(Common.CommonModule.TPaymentType.PaymentCash) + 1) & _
+                        String.Format(" WHEN {0} THEN CAST(", CInt(Common.CommonModule.TPaymentType.Cash) + 1) & _
                         castPrefix & _
                         "'" & Replace(Resources.Dictionary.GetResource("strPaidCash"), "'", "''") & "' AS " & _
                         castPrefix & "varchar)" & _
-                        String.Format(" WHEN {0} THEN CAST(", CInt(Common.CommonModule.TPaymentType.PaymentBank) + 1) & _
+                        String.Format(" WHEN {0} THEN CAST(", CInt(Common.CommonModule.TPaymentType.Bank) + 1) & _
                         castPrefix & _
                          "'" & Replace(Resources.Dictionary.GetResource("strPaidBank"), "'", "''") & "' AS " & _
                          castPrefix & "varchar)" & _
-                        String.Format(" WHEN {0} THEN CAST(", CInt(Common.CommonModule.TPaymentType.PaymentPOS) + 1) & _
+                        String.Format(" WHEN {0} THEN CAST(", CInt(Common.CommonModule.TPaymentType.Card) + 1) & _
                          castPrefix & _
                      "'" & Replace(Resources.Dictionary.GetResource("strPaidPOS"), "'", "''") & "' AS " & _
                      castPrefix & "varchar)" & _
-                    String.Format(" WHEN {0} THEN CAST(", CInt(Common.CommonModule.TPaymentType.PaymentVaucher) + 1) & _
+                    String.Format(" WHEN {0} THEN CAST(", CInt(Common.CommonModule.TPaymentType.Voucher) + 1) & _
                          castPrefix & _
                   "'" & Replace(Resources.Dictionary.GetResource("strPaidVoucher"), "'", "''") & "' AS " & _
                   castPrefix & "varchar)" & _
-                   String.Format(" WHEN {0} THEN CAST(", CInt(Common.CommonModule.TPaymentType.PaymentElectronicPoints) + 1) & _
+                   String.Format(" WHEN {0} THEN CAST(", CInt(Common.CommonModule.TPaymentType.ElectronicPoints) + 1) & _
                          castPrefix & _
                "'" & Replace(Resources.Dictionary.GetResource("strPaidElectronicPoints"), "'", "''") & "' AS " & _
                castPrefix & "varchar)" & _
-               String.Format(" WHEN {0} THEN CAST(", CInt(Common.CommonModule.TPaymentType.PaymentOther1) + 1) & _
+               String.Format(" WHEN {0} THEN CAST(", CInt(Common.CommonModule.TPaymentType.Other1) + 1) & _
                          castPrefix & _
                   "'" & Replace(Resources.Dictionary.GetResource("strPaidOther1"), "'", "''") & "' AS " & _
                   castPrefix & "varchar)" & _
-               String.Format(" WHEN {0} THEN CAST(", CInt(Common.CommonModule.TPaymentType.PaymentOther2) + 1) & _
+               String.Format(" WHEN {0} THEN CAST(", CInt(Common.CommonModule.TPaymentType.Other2) + 1) & _
                          castPrefix & _
                   "'" & Replace(Resources.Dictionary.GetResource("strPaidOther2"), "'", "''") & "' AS " & _
                   castPrefix & "varchar)" & _
-               String.Format(" WHEN {0} THEN CAST(", CInt(Common.CommonModule.TPaymentType.PaymentOther3) + 1) & _
+               String.Format(" WHEN {0} THEN CAST(", CInt(Common.CommonModule.TPaymentType.Other3) + 1) & _
                          castPrefix & _
                   "'" & Replace(Resources.Dictionary.GetResource("strPaidOther3"), "'", "''") & "' AS " & _
                   castPrefix & "varchar)" & _
-               String.Format(" WHEN {0} THEN CAST(", CInt(Common.CommonModule.TPaymentType.PaymentOther4) + 1) & _
+               String.Format(" WHEN {0} THEN CAST(", CInt(Common.CommonModule.TPaymentType.Other4) + 1) & _
                          castPrefix & _
                   "'" & Replace(Resources.Dictionary.GetResource("strPaidOther4"), "'", "''") & "' AS " & _
                   castPrefix & "varchar) END AS TypeName" & _

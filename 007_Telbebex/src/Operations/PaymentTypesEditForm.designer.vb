@@ -118,7 +118,7 @@ Partial Class PaymentTypesEditForm
         Me.Controls.Add(Me.tbName)
         Me.Controls.Add(Me.lblType)
         Me.Controls.Add(Me.lblName)
-        Me.Culture = Resources.MILocalizableForm.SupportedCultures.bg_BG
+        Me.Culture = Resources.MILocalizableForm.SupportedCultures.Bulgarian
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
         Me.MaximizeBox = False
         Me.MinimizeBox = False

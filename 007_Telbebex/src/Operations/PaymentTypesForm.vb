@@ -24,7 +24,7 @@ Public Class PaymentTypesForm
 		dbApplication = dbApp
 		dbReplication = dbRepl
 		' Overrides the Simple type set in the designer.
-		dgView.Type = Controls.MIDataGridView.DataGridViewType.Full
+		dgView.Type = Telbebex.Controls.MIDataGridView.DataGridViewType.Full
 
 		' Single selection keeps CurrentRow the only row that edit and delete act on.
 		dgView.MultiSelect = False
@@ -85,7 +85,7 @@ Public Class PaymentTypesForm
         ID = 5 Then
             MIMessageBox.Show(Dictionary.GetResource("strServicePaymentTypeError"), _
                               Dictionary.GetResource("strWarning"), _
-                              MIMessageBox.MIMessageBoxButtons.OKOnly, _
+                              MIMessageBox.MIMessageBoxButtons.OK, _
                               MIMessageBox.MIMessageBoxIcon.Error)
             Return
         End If
@@ -112,7 +112,7 @@ Public Class PaymentTypesForm
         ID = 5 Then
             MIMessageBox.Show(Dictionary.GetResource("strServicePaymentTypeError"), _
                               Dictionary.GetResource("strWarning"), _
-                              MIMessageBox.MIMessageBoxButtons.OKOnly, _
+                              MIMessageBox.MIMessageBoxButtons.OK, _
                               MIMessageBox.MIMessageBoxIcon.Error)
             Return
         End If
@@ -122,7 +122,7 @@ Public Class PaymentTypesForm
         If objPaymentTypes.PaymentTypeUsedInOperation(ID) Then
             MIMessageBox.Show(Dictionary.GetResource("strPaymentTypeUsedError"), _
                               Dictionary.GetResource("strWarning"), _
-                              MIMessageBox.MIMessageBoxButtons.OKOnly, _
+                              MIMessageBox.MIMessageBoxButtons.OK, _
                               MIMessageBox.MIMessageBoxIcon.Error)
             Return
         End If

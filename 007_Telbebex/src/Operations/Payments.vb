@@ -136,9 +136,9 @@ Public Class Payments
 
         currentPayment.PaymentMode = PaymentMode.Payment
         Select Case m_config.PaymentMethod
-            Case Setup.Configuration.TPaymentMethod.SAMEASPAYED, Setup.Configuration.TPaymentMethod.CORRECTLY
+            Case Setup.Configuration.TPaymentMethod.pmAlwaysEmpty
                 currentPayment.PaidSum = 0
-            Case Setup.Configuration.TPaymentMethod.SAMEASAPPORTIONED, Setup.Configuration.TPaymentMethod.INCORRECTLY
+            Case Setup.Configuration.TPaymentMethod.PaymentPerInvoice
                 currentPayment.PaidSum = currentPayment.DebtSum
         End Select
         AddNew(currentPayment)
@@ -400,16 +400,16 @@ Public Class Payments
             Select Case payMode
                 Case CalculationMode.MultipleDocuments
                     Select Case operType
-                        Case TOperType.otRevenue, TOperType.otConsigAcct
+                        Case TOperType.Sale, TOperType.ConsignationAccounting
                             sql = sql & " AND Opertype IN (2, 16)"
-                        Case TOperType.otDelivery, TOperType.otReceiveConsignation
-                            sql = sql & " AND Opertype IN (" & TOperType.otDelivery & ", " & TOperType.otReceiveConsignation & ")"
+                        Case TOperType.Delivery, TOperType.ReceiveConsignationAccounting
+                            sql = sql & " AND Opertype IN (" & TOperType.Delivery & ", " & TOperType.ReceiveConsignationAccounting & ")"
                         Case Else
                             sql = sql & " AND Opertype = " & CInt(operType).ToString()
                     End Select
 
                 Case CalculationMode.Deduction
-                    sql = sql & " AND Opertype <> " & TOperType.otAdvancePayment
+                    sql = sql & " AND Opertype <> " & TOperType.AdvancePayment
             End Select
             ' The list is restricted to the configured object when one is set.
             If Config.GetObjectID(DbApplication, True) <> 0 Then
@@ -546,18 +546,18 @@ Public Class Payments
         ' consignment accounting or refund.
         m_paymentTable.Columns("Type").DefaultValue = If( _
             m_config.IsPaymentCashAllowed OrElse
-            (operType <> TOperType.otRevenue AndAlso _
-             operType <> TOperType.otConsigAcct AndAlso _
-             operType <> TOperType.otRefund), _
+            (operType <> TOperType.Sale AndAlso _
+             operType <> TOperType.ConsignationAccounting AndAlso _
+             operType <> TOperType.Refund), _
              CInt(TPaymentType.CASH), _
              CInt(TPaymentType.bank))
 
         m_paymentTable.Columns.Add("PayType", GetType(String))
         m_paymentTable.Columns("PayType").DefaultValue = If( _
             m_config.IsPaymentCashAllowed OrElse
-            (operType <> TOperType.otRevenue AndAlso _
-             operType <> TOperType.otConsigAcct AndAlso _
-             operType <> TOperType.otRefund), _
+            (operType <> TOperType.Sale AndAlso _
+             operType <> TOperType.ConsignationAccounting AndAlso _
+             operType <> TOperType.Refund), _
              Dictionary.GetResource("strPaymentTypeCash"), _
              Dictionary.GetResource("strPaymentTypeBank"))
 
@@ -594,12 +594,12 @@ Public Class Payments
 
         ' Zero rows are skipped, except due rows (Mode -1) of ordinary documents, which are
         ' written even at zero. Zero rows on the advance-payment type are never written.
-        If CDbl(PaymentRow("Qtty")) = 0 And (CInt(PaymentRow("Mode")) <> -1 Or PaymentDocType = TOperType.otAdvancePayment) Then Exit Sub
+        If CDbl(PaymentRow("Qtty")) = 0 And (CInt(PaymentRow("Mode")) <> -1 Or PaymentDocType = TOperType.AdvancePayment) Then Exit Sub
         Dim sign As Integer = GetPaymentSign(PaymentDocType)
         PaidSum = MIRound(CDbl(PaymentRow("Qtty")), 2)
         ' Rows on the advance-payment type are stored with the current operation's sign applied.
         ' Example: 30.00 becomes -30.00 when OperationType maps to -1 in GetPaymentSign.
-        If PaymentDocType = TOperType.otAdvancePayment Then PaidSum *= GetPaymentSign(OperationType)
+        If PaymentDocType = TOperType.AdvancePayment Then PaidSum *= GetPaymentSign(OperationType)
 
         ' With several documents, each row's ObjectID is read from operations for its own
         ' document. In single-document mode the constructor's value is kept.
@@ -713,9 +713,9 @@ Public Class Payments
         Dim objectId As Integer = GetObjectID(CInt(PaymentRow("ID")))
 
         Select Case CType(CInt(PaymentRow("Opertype")), TOperType)
-            Case TOperType.otDelivery, TOperType.otRevenue, TOperType.otSale, TOperType.otConsigAcct, _
-                TOperType.otDebitNote, TOperType.otCreditNote, TOperType.otRefund, TOperType.otCashOutOffice, _
-                TOperType.otCashInOffice, TOperType.otReceiveConsignation
+            Case TOperType.Delivery, TOperType.Sale, TOperType.TradeShop, TOperType.ConsignationAccounting, _
+                TOperType.DebitNote, TOperType.CreditNote, TOperType.Refund, TOperType.otCashOutOffice, _
+                TOperType.otCashInOffice, TOperType.ReceiveConsignationAccounting
                 Select Case groupType
                     Case TPaymentType.CASH, TPaymentType.electronicPoints, TPaymentType.voucher
                         ' The reversal uses the amount as it was loaded (Original version),
@@ -757,9 +757,9 @@ Public Class Payments
                 ' Only these document types have cash book entries; any other type returns without
                 ' writing.
                 Select Case currentOperType
-                    Case TOperType.otDelivery, TOperType.otRevenue, TOperType.otSale, TOperType.otConsigAcct, _
-                         TOperType.otDebitNote, TOperType.otCreditNote, TOperType.otRefund, TOperType.otCashOutOffice, _
-                         TOperType.otCashInOffice, TOperType.otReceiveConsignation
+                    Case TOperType.Delivery, TOperType.Sale, TOperType.TradeShop, TOperType.ConsignationAccounting, _
+                         TOperType.DebitNote, TOperType.CreditNote, TOperType.Refund, TOperType.otCashOutOffice, _
+                         TOperType.otCashInOffice, TOperType.ReceiveConsignationAccounting
                     Case Else
                         Exit Sub
                 End Select
@@ -802,7 +802,7 @@ Public Class Payments
             ' A cash due row on the advance-payment type is booked directly into cashbook, with
             ' the amount negated and the current operation's sign. The description and object come
             ' from the table's first row.
-            If CInt(PaymentRow("OperType")) = TOperType.otAdvancePayment AndAlso CInt(PaymentRow("Mode")) = -1 Then
+            If CInt(PaymentRow("OperType")) = TOperType.AdvancePayment AndAlso CInt(PaymentRow("Mode")) = -1 Then
                 groupType = payTypes.GetPaymentMethodByID(CInt(PaymentRow("Type")))
                 If groupType = TPaymentType.CASH Then
                     Dim currentAcct As Long = CLng(PaymentRow("Acct"))
@@ -838,11 +838,11 @@ Public Class Payments
     ''' </summary>
     Private Function GetPaymentSign(ByVal operType As TOperType) As Integer
         Select Case operType
-            Case TOperType.otDelivery, TOperType.otCreditNote, TOperType.otRefund, TOperType.otCashOutOffice, _
-                 TOperType.otReceiveConsignation
+            Case TOperType.Delivery, TOperType.CreditNote, TOperType.Refund, TOperType.otCashOutOffice, _
+                 TOperType.ReceiveConsignationAccounting
                 Return -1
-            Case TOperType.otRevenue, TOperType.otRevisionSurplus, TOperType.otConsigAcct, TOperType.otDebitNote, _
-                 TOperType.otAdvancePayment, TOperType.otCashInOffice
+            Case TOperType.Sale, TOperType.Revision, TOperType.ConsignationAccounting, TOperType.DebitNote, _
+                 TOperType.AdvancePayment, TOperType.otCashInOffice
                 Return 1
             Case Else
                 Return 0
@@ -1326,9 +1326,9 @@ Public Class Payments
     Public Function GetPaymentMethods() As DataTable
         Dim pt As New PaymentTypes(DbApplication, dbReplication)
         Return pt.GetAvailablePaymentTypes(m_config.IsPaymentCashAllowed OrElse
-                (operType <> TOperType.otRevenue AndAlso _
-             operType <> TOperType.otConsigAcct AndAlso _
-             Not operType = TOperType.otRefund), _
+                (operType <> TOperType.Sale AndAlso _
+             operType <> TOperType.ConsignationAccounting AndAlso _
+             Not operType = TOperType.Refund), _
          operType, Config.isRegulation18)
     End Function
 
@@ -1401,7 +1401,7 @@ Public Class Payments
                 s = CInt(dr("Sign"))
                 m = CInt(dr("Mode"))
                 q = CDbl(dr("Qtty"))
-                If CInt(dr("OperType")) = TOperType.otAdvancePayment Then
+                If CInt(dr("OperType")) = TOperType.AdvancePayment Then
                     credit += q * m
                 Else
                     debit += q * s * m
@@ -1436,7 +1436,7 @@ Public Class Payments
 
         Try
             sql = "SELECT ABS(SUM(Qtty * Mode)) FROM payments WHERE PartnerID = ? AND [Sign] = ? AND OperType <> ?"
-            Dim result As Object = dbReplication.ExecuteScalar(sql, partnerID, sgn, CInt(TOperType.otAdvancePayment))
+            Dim result As Object = dbReplication.ExecuteScalar(sql, partnerID, sgn, CInt(TOperType.AdvancePayment))
             If Not IsDBNull(result) Then
                 due = CDbl(result)
             End If
@@ -1504,7 +1504,7 @@ Public Class Payments
         End If
 
         Dim prm() As Object = New Object(10) {newAcct, _
-                                              CInt(TOperType.otAdvancePayment), _
+                                              CInt(TOperType.AdvancePayment), _
                                               partnerID, _
                                               statusBarTag, _
                                               Date.Now.Date, _
@@ -1530,11 +1530,11 @@ Public Class Payments
         " VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, GETDATE())"
         ' The operations row has quantity 0, good 1, the amount in PriceOut (the local named
         ' sign), and currency 1 at rate 1. The VAT group ID goes into SrcDocID.
-        prm = New Object() {CInt(TOperType.otAdvancePayment), newAcct, partnerID, objectID, m_config.ActiveUserID, good, qtty, 0, priceIn, sign, vatIn, VATOut, 0, 1, 1, statusBarTag, " ", 1, " ", vatGroupID, m_config.ActiveUserID}
+        prm = New Object() {CInt(TOperType.AdvancePayment), newAcct, partnerID, objectID, m_config.ActiveUserID, good, qtty, 0, priceIn, sign, vatIn, VATOut, 0, 1, 1, statusBarTag, " ", 1, " ", vatGroupID, m_config.ActiveUserID}
         DbApplication.ExecuteNonQuery(sql, prm)
 
         If paymentTypeMethod = TPaymentType.CASH Then
-            Dim cashbook As New CashBook(DbApplication, dbReplication, m_config, TOperType.otAdvancePayment, CLng(newAcct), Date.Now.Date.ToShortDateString, amount, objectID, PaymentAction.Insert)
+            Dim cashbook As New CashBook(DbApplication, dbReplication, m_config, TOperType.AdvancePayment, CLng(newAcct), Date.Now.Date.ToShortDateString, amount, objectID, PaymentAction.Insert)
             cashbook.Save()
         End If
 
@@ -1554,7 +1554,7 @@ Public Class Payments
 
         sql = "SELECT SUM(Qtty*Mode) FROM payments WHERE [OperType]=? AND PartnerID=?"
         Try
-            Dim result As Object = DbApplication.ExecuteScalar(sql, CInt(TOperType.otAdvancePayment), partnerID)
+            Dim result As Object = DbApplication.ExecuteScalar(sql, CInt(TOperType.AdvancePayment), partnerID)
             If Not IsDBNull(result) Then
                 MINumericParse(result.ToString, balance)
             End If
@@ -1591,7 +1591,7 @@ Public Class Payments
         ' first row, because newPayment is reused.
         newPayment.ID = 0
         newPayment.Acct = CInt(PaymentTable.Rows(0)("Acct"))
-        newPayment.OperType = TOperType.otAdvancePayment
+        newPayment.OperType = TOperType.AdvancePayment
         newPayment.PaymentMode = PaymentMode.Due
         newPayment.PaymentTypeID = CInt(PaymentTable.Rows(0)("Type"))
         newPayment.PaymentTypeName = Dictionary.GetResource("strPayment")
@@ -1649,7 +1649,7 @@ Public Class Payments
 
         If newNextAcct = 0 Then Return 0
 
-        Dim sql As String = "SELECT COUNT(Acct) FROM payments WHERE Acct = " & newNextAcct & " AND OperType IN (" & GetOperTypesInRegulation18(TOperType.otAdvancePayment) & ")"
+        Dim sql As String = "SELECT COUNT(Acct) FROM payments WHERE Acct = " & newNextAcct & " AND OperType IN (" & GetOperTypesInRegulation18(TOperType.AdvancePayment) & ")"
 
         Dim dTimeOut As Date = Date.Now.AddSeconds(150) 'System could hang for 2-3 minutes
         Dim dTimeOutQuery As Date = Date.Now.AddSeconds(120)
@@ -1700,7 +1700,7 @@ Public Class Payments
         Dim minAcct As Integer
 
         Try
-            sql = "SELECT MAX(Acct) + 1 FROM operations WHERE OperType IN (" & GetOperTypesInRegulation18(TOperType.otAdvancePayment) & ")"
+            sql = "SELECT MAX(Acct) + 1 FROM operations WHERE OperType IN (" & GetOperTypesInRegulation18(TOperType.AdvancePayment) & ")"
             If (m_config.DocsByObjects) Then
                 sql &= " AND ObjectID = ?"
             End If
@@ -1718,10 +1718,10 @@ Public Class Payments
         If (m_config.DocsByObjects) Then
             Try
                 sql = "SELECT MIN(Acct) FROM operations WHERE GoodID = 0 AND OperType = ? AND ObjectID = ?"
-                minAcct = CInt(DbApplication.ExecuteScalar(sql, CInt(TOperType.otAdvancePayment), _objectID))
+                minAcct = CInt(DbApplication.ExecuteScalar(sql, CInt(TOperType.AdvancePayment), _objectID))
             Catch ex As InvalidCastException
                 sql = "SELECT MIN(Acct) FROM operations WHERE GoodID = 0 AND OperType = ? AND ObjectID = ?"
-                Dim result As Object = DbApplication.ExecuteScalar(sql, CInt(TOperType.otRevenue), _objectID)
+                Dim result As Object = DbApplication.ExecuteScalar(sql, CInt(TOperType.Sale), _objectID)
                 If TypeOf result Is Integer Then
                     minAcct = CInt(result)
                 End If
@@ -1746,49 +1746,49 @@ Public Class Payments
         Dim sDescription As String
         Dim sType As String
         Select Case operType
-            Case TOperType.otConsigAcct
+            Case TOperType.ConsignationAccounting
                 sDescription = Dictionary.GetResource("strHelpConsigAcct")
-            Case TOperType.otConsigGiving
+            Case TOperType.ConsignationGiving
                 Return Dictionary.GetResource("strConsigGivingTooltip")
-            Case TOperType.otConsigReturn
+            Case TOperType.ConsignationReturn
                 sDescription = Dictionary.GetResource("strHelpConsigReturn")
-            Case TOperType.otReceiveConsignation
+            Case TOperType.ReceiveConsignationAccounting
                 sDescription = Dictionary.GetResource("mnuOperReceiveConsignationAccounting.Text")
-            Case TOperType.otReceiveConsignationGiving
+            Case TOperType.ReceiveConsignationGiving
                 Return Dictionary.GetResource("mnuOperReceiveConsignationGive.Text")
-            Case TOperType.otReceiveConsignationReturn
+            Case TOperType.ReceiveConsignationReturn
                 sDescription = Dictionary.GetResource("mnuOperReceiveConsignationReturn.Text")
-            Case TOperType.otDelivery
+            Case TOperType.Delivery
                 sDescription = Dictionary.GetResource("strDeliveryOp")
-            Case TOperType.otNonValid
+            Case TOperType.None
                 sDescription = Dictionary.GetResource("strNonValid")
-            Case TOperType.otOffer
+            Case TOperType.Offer
                 sDescription = Dictionary.GetResource("strOffer")
-            Case TOperType.otOrder
+            Case TOperType.Order
                 sDescription = Dictionary.GetResource("strOrder")
-            Case TOperType.otProdIn, TOperType.otProdOut
+            Case TOperType.Production, TOperType.ProductionOut
                 sDescription = Dictionary.GetResource("strProductionToolbar")
-            Case TOperType.otProforma
+            Case TOperType.ProformaInvoice
                 sDescription = Dictionary.GetResource("strProform")
-            Case TOperType.otRequest
+            Case TOperType.Request
                 sDescription = Dictionary.GetResource("strRequest")
-            Case TOperType.otRevisionSurplus
+            Case TOperType.Revision
                 sDescription = Dictionary.GetResource("strRevisionOp")
-            Case TOperType.otRevenue, TOperType.otSale, TOperType.otRevenueEx
+            Case TOperType.Sale, TOperType.TradeShop, TOperType.AdvancedSale
                 sDescription = Dictionary.GetResource("strSaleOp")
-            Case TOperType.otTransfer, TOperType.otTransferEx
+            Case TOperType.Transfer, TOperType.TransferOut
                 sDescription = Dictionary.GetResource("strTransferOp")
-            Case TOperType.otWaste
+            Case TOperType.Waste
                 sDescription = Dictionary.GetResource("strWasteOp")
-            Case TOperType.otWriteOff
+            Case TOperType.WriteOut
                 sDescription = Dictionary.GetResource("strWriteOutToolbar")
-            Case TOperType.otDebitNote
+            Case TOperType.DebitNote
                 sDescription = Dictionary.GetResource("strDebitNote")
-            Case TOperType.otCreditNote
+            Case TOperType.CreditNote
                 sDescription = Dictionary.GetResource("strCreditNote")
-            Case TOperType.otRefund
+            Case TOperType.Refund
                 sDescription = Dictionary.GetResource("strRefund")
-            Case TOperType.otAdvancePayment
+            Case TOperType.AdvancePayment
                 sDescription = Dictionary.GetResource("strAdvancePayment")
             Case Else
                 sDescription = String.Empty
@@ -1898,7 +1898,7 @@ Public Class Payments
                 For Each d As DocumentData In m_DocData
                     docNumber = d.DocNo
                     operType = d.OperType
-                    If operType <> TOperType.otDelivery AndAlso operType <> TOperType.otReceiveConsignation Then
+                    If operType <> TOperType.Delivery AndAlso operType <> TOperType.ReceiveConsignationAccounting Then
                         dv.RowFilter = "Acct = " & docNumber & " AND OperType = '" & CInt(operType) & "' AND PartnerID = " & d.PartnerID
                         m_paymentTable = dv.ToTable()
                         PrintReceipt = PrintReceiptForDoc()
@@ -2022,13 +2022,13 @@ Public Class Payments
                             Next
                             ' For refunds the VAT lines carry the sale number found through the
                             ' invoice references, not the refund's own number.
-                            If operType = TOperType.otRefund Then
+                            If operType = TOperType.Refund Then
                                 saleDocAcct = GetSaleNumberFromCreditNote(invoiceNumber, operType)
                             End If
                             Dim r1 As DataTable = GetReceiptByVATGroups(paymentAmount)
                             Dim pos As Integer = 0
                             For Each r2 As DataRow In r1.Rows
-                                result = cfc.PrintSingleLineReceipt(Dictionary.GetResource("strItemsByVATGroups"), False, CDbl(r2("SaleSum")), paymentType, OperationType, CInt(IIf(operType = TOperType.otRefund, saleDocAcct, docNumber)), CStr(r2("VATCode")), CDbl(r2("VATValue")), receipt, Not pos = r1.Rows.Count - 1)
+                                result = cfc.PrintSingleLineReceipt(Dictionary.GetResource("strItemsByVATGroups"), False, CDbl(r2("SaleSum")), paymentType, OperationType, CInt(IIf(operType = TOperType.Refund, saleDocAcct, docNumber)), CStr(r2("VATCode")), CDbl(r2("VATValue")), receipt, Not pos = r1.Rows.Count - 1)
                                 pos += 1
                             Next
                             Return result
@@ -2109,11 +2109,11 @@ Public Class Payments
                     cfc.PrintSingleLineReceipt(String.Format("{0}/{1}", invoiceNumber, invoiceDate.ToString("dd.MM.yyyy")), True, paymentAmount, paymentType, OperationType, CInt(docNumber), Nothing, -1, receipt, True)
                     Dim dt As DataTable = GetReceiptByVATGroups(paymentAmount)
                     Dim pos As Integer = 0
-                    If operType = TOperType.otCreditNote Then
+                    If operType = TOperType.CreditNote Then
                         saleDocAcct = GetSaleNumberFromCreditNote(invoiceNumber, operType)
                     End If
                     For Each dr As DataRow In dt.Rows
-                        result = cfc.PrintSingleLineReceipt(Dictionary.GetResource("strItemsByVATGroups"), False, CDbl(dr("SaleSum")), paymentType, OperationType, CInt(IIf(operType = TOperType.otCreditNote, saleDocAcct, docNumber)), CStr(dr("VATCode")), CDbl(dr("VATValue")), receipt, Not pos = dt.Rows.Count - 1)
+                        result = cfc.PrintSingleLineReceipt(Dictionary.GetResource("strItemsByVATGroups"), False, CDbl(dr("SaleSum")), paymentType, OperationType, CInt(IIf(operType = TOperType.CreditNote, saleDocAcct, docNumber)), CStr(dr("VATCode")), CDbl(dr("VATValue")), receipt, Not pos = dt.Rows.Count - 1)
                         pos += 1
                     Next
                 End If
@@ -2200,7 +2200,7 @@ Public Class Payments
         Dim res As Double = 0
 
         For Each r As DataRow In m_paymentTable.Rows
-            If CInt(r("OperType")) <> TOperType.otAdvancePayment Then
+            If CInt(r("OperType")) <> TOperType.AdvancePayment Then
                 If CInt(r("Mode")) = 1 AndAlso CStr(r("TransactionNumber")) <> Dictionary.GetResource("strAdvancePayment") AndAlso CLng(r("ID")) = 0 Then
                     res += CDbl(r("Qtty"))
                 End If

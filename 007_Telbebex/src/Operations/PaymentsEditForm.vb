@@ -305,7 +305,7 @@ Partial Public Class PaymentsEditForm
 
             If MIMessageBox.Show(Dictionary.GetResource("strTooLargeAmountConfirmation"), Dictionary.GetResource("strWarning"),
                                  MIMessageBox.MIMessageBoxButtons.YesNo, MIMessageBox.MIMessageBoxIcon.Question,
-                                 MIMessageBox.MessageBoxDefaultButtonEx.SecondButtonDefault) = MIMessageBox.DialogResult.No Then Exit Sub
+                                 MIMessageBox.MessageBoxDefaultButtonEx.Button2) = MIMessageBox.DialogResult.No Then Exit Sub
 
         End If
 
@@ -375,7 +375,7 @@ Partial Public Class PaymentsEditForm
 
                 Select Case editPayment.GetPaymentMethod(CInt(cbPaymentType.SelectedValue))
                     ' Only card, check and voucher payments enable the transaction number.
-                    Case TPaymentType.Card, TPaymentType.Check, TPaymentType.Voucher
+                    Case TPaymentType.Card, TPaymentType.Bank, TPaymentType.Voucher
                         tbCardNumber.Enabled = True
                     Case Else
                         tbCardNumber.Enabled = False

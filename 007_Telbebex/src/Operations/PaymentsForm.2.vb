@@ -321,7 +321,7 @@ Partial Public Class PaymentsForm
         Me.Controls.Add(Me.chbFilter)
         Me.Controls.Add(Me.dgView)
         Me.Controls.Add(Me.ucDateFilter)
-        Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.CurrentCulture
+        Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.Default
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.KeyPreview = True
         Me.MinimizeBox = False

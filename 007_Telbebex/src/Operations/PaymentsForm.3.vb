@@ -265,7 +265,7 @@ Partial Public Class PaymentsForm
                         Case 2, 16
                             formEdit.PrintReceipt = False
                         Case 34
-                            If config.Country = TCountry.KZ Then
+                            If config.Country = TCountry.Kazakhstan Then
                                 formEdit.PrintReceipt = False
                             Else
                                 formEdit.PrintReceipt = Nothing
@@ -362,7 +362,7 @@ Partial Public Class PaymentsForm
     Private Sub btnNotice_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNotice.Click
         Busy(True)
         ' BG, HR and HU get a payment statement. Every other country gets a due notice.
-        If config.Country = TCountry.BG Or config.Country = TCountry.HR Or config.Country = TCountry.HU Then
+        If config.Country = TCountry.Bulgaria Or config.Country = TCountry.Croatia Or config.Country = TCountry.Hungary Then
             ShowPaymentStatement()
         Else
             ShowDueNotice()
@@ -451,16 +451,16 @@ Partial Public Class PaymentsForm
             ' The width is reduced by a per-language amount before the controls state is saved.
             ' M_RO and M_TR keep their width.
             Select Case config.Language
-                Case TLanguage.RU
+                Case TLanguage.Russian
                     Me.Width -= 18
-                Case TLanguage.KZ
+                Case TLanguage.Kazakh
                     Me.Width -= 28
-                Case TLanguage.BG
+                Case TLanguage.Bulgarian
                     Me.Width -= 13
-                Case TLanguage.M_EN, TLanguage.M_GR, TLanguage.M_SR
+                Case TLanguage.English, TLanguage.Greek, TLanguage.Serbian
                     Me.Width -= 5
-                Case TLanguage.M_RO
-                Case TLanguage.M_TR
+                Case TLanguage.Romanian
+                Case TLanguage.Turkish
             End Select
             SaveControlsState()
         End If

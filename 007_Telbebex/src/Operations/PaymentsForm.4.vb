@@ -264,17 +264,17 @@ Partial Public Class PaymentsForm
     ''' </summary>
     Private Sub LocalizeControlsByLanguage()
         Select Case config.Language
-            Case CommonModule.TLanguage.lAlbanian
+            Case CommonModule.TLanguage.Albanian
 
-            Case CommonModule.TLanguage.lBulgarian
+            Case CommonModule.TLanguage.Bulgarian
 
-            Case CommonModule.TLanguage.lCroatian
+            Case CommonModule.TLanguage.Croatian
 
-            Case CommonModule.TLanguage.lCzech
+            Case CommonModule.TLanguage.Czech
 
-            Case CommonModule.TLanguage.lMacedonian
+            Case CommonModule.TLanguage.Macedonian
 
-            Case CommonModule.TLanguage.lRomanian
+            Case CommonModule.TLanguage.Romanian
                 grpSortOrder.Width = 90
                 rdbByInvoiceNo.Width = 85
             Case CommonModule.TLanguage.lEnglish_US
@@ -315,7 +315,7 @@ Partial Public Class PaymentsForm
                 lbSearch.Location = New Drawing.Point(chbLeft, lbSearch.Location.Y)
                 cbPaymentStatus.Location = New Drawing.Point(chbLeft, cbPaymentStatus.Location.Y)
                 chbFilter.Location = New Drawing.Point(chbLeft, chbFilter.Location.Y)
-            Case CommonModule.TLanguage.lEnglish
+            Case CommonModule.TLanguage.English
                 Dim btnLeft As Integer = btnOK.Location.X - 3
                 Dim chbLeft As Integer = grpSortOrder.Location.X
                 MyBase.Width = MyBase.Width + 28
@@ -381,7 +381,7 @@ Partial Public Class PaymentsForm
                 lbSearch.Location = New Drawing.Point(chbLeft, lbSearch.Location.Y)
                 cbPaymentStatus.Location = New Drawing.Point(chbLeft, cbPaymentStatus.Location.Y)
                 chbFilter.Location = New Drawing.Point(chbLeft, chbFilter.Location.Y)
-            Case CommonModule.TLanguage.lGeorgian, CommonModule.TLanguage.lHungarian, CommonModule.TLanguage.lSerbianLatin
+            Case CommonModule.TLanguage.Georgian, CommonModule.TLanguage.Hungarian, CommonModule.TLanguage.lSerbianLatin
                 Dim btnLeft As Integer = btnOK.Location.X - 3
                 Dim chbLeft As Integer = grpSortOrder.Location.X
                 MyBase.Width = MyBase.Width + 5
@@ -414,17 +414,17 @@ Partial Public Class PaymentsForm
                 lbSearch.Location = New Drawing.Point(chbLeft, lbSearch.Location.Y)
                 cbPaymentStatus.Location = New Drawing.Point(chbLeft, cbPaymentStatus.Location.Y)
                 chbFilter.Location = New Drawing.Point(chbLeft, chbFilter.Location.Y)
-            Case CommonModule.TLanguage.lRussian
+            Case CommonModule.TLanguage.Russian
                 ' The search caption is made taller, and it and the group box move up, 10 and 8
                 ' pixels, to make room.
                 lbSearchText.Height = 26
                 grpSortOrder.Location = New Drawing.Point(grpSortOrder.Location.X, grpSortOrder.Location.Y - 8)
                 lbSearchText.Location = New Drawing.Point(lbSearchText.Location.X, lbSearchText.Location.Y - 10)
-            Case CommonModule.TLanguage.lSerbian
+            Case CommonModule.TLanguage.Serbian
 
-            Case CommonModule.TLanguage.lSlovak
+            Case CommonModule.TLanguage.Slovak
 
-            Case CommonModule.TLanguage.lVietnamese
+            Case CommonModule.TLanguage.Vietnamese
                 chbFilter.Width = 92
         End Select
     End Sub

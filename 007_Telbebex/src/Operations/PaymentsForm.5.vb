@@ -214,10 +214,10 @@ Partial Public Class PaymentsForm
             Case TLanguage.Greek
                 newColumn.MinimumWidth = 90
             Case TLanguage.French, TLanguage.Serbian, TLanguage.Macedonian, _
-                    TLanguage.Portuguese, TLanguage.Italian, TLanguage.Spain, _
+                    TLanguage.Portuguese, TLanguage.Italian, TLanguage.Spanish, _
                     TLanguage.Czech
                 newColumn.MinimumWidth = 85
-            Case TLanguage.Slovakian
+            Case TLanguage.Slovak
                 newColumn.MinimumWidth = 65
             Case TLanguage.Romanian, TLanguage.Turkish
                 newColumn.MinimumWidth = 60
@@ -251,9 +251,9 @@ Partial Public Class PaymentsForm
                 newColumn.MinimumWidth = 80
             Case TLanguage.English
                 newColumn.MinimumWidth = 75
-            Case TLanguage.Poish, TLanguage.Portuguese, TLanguage.Russian
+            Case TLanguage.Polish, TLanguage.Portuguese, TLanguage.Russian
                 newColumn.MinimumWidth = 65
-            Case TLanguage.Romanian, TLanguage.Spain
+            Case TLanguage.Romanian, TLanguage.Spanish
                 newColumn.MinimumWidth = 60
             Case Else
                 newColumn.MinimumWidth = 70
@@ -283,14 +283,14 @@ Partial Public Class PaymentsForm
                 newColumn.MinimumWidth = 80
             Case TLanguage.Hungarian
                 newColumn.MinimumWidth = 65
-            Case TLanguage.English, TLanguage.Swedish, TLanguage.Poish, _
+            Case TLanguage.English, TLanguage.Swedish, TLanguage.Polish, _
                 TLanguage.Greek, TLanguage.Portuguese
                 newColumn.MinimumWidth = 60
             Case TLanguage.Russian
                 newColumn.MinimumWidth = 50
-            Case TLanguage.Bulgarian, TLanguage.Turkish, TLanguage.Spain
+            Case TLanguage.Bulgarian, TLanguage.Turkish, TLanguage.Spanish
                 newColumn.MinimumWidth = 45
-            Case TLanguage.Slovakian
+            Case TLanguage.Slovak
                 newColumn.MinimumWidth = 35
             Case TLanguage.Romanian, TLanguage.Czech
                 newColumn.MinimumWidth = 30
@@ -316,9 +316,9 @@ Partial Public Class PaymentsForm
                 newColumn.MinimumWidth = 55
             Case TLanguage.Swedish, TLanguage.Ukrainian, TLanguage.Italian
                 newColumn.MinimumWidth = 50
-            Case TLanguage.Turkish, TLanguage.Poish, TLanguage.Spain
+            Case TLanguage.Turkish, TLanguage.Polish, TLanguage.Spanish
                 newColumn.MinimumWidth = 45
-            Case TLanguage.Romanian, TLanguage.Portuguese, TLanguage.Slovakian
+            Case TLanguage.Romanian, TLanguage.Portuguese, TLanguage.Slovak
                 newColumn.MinimumWidth = 35
             Case Else
                 newColumn.MinimumWidth = 40
@@ -338,9 +338,9 @@ Partial Public Class PaymentsForm
                 TLanguage.Serbian, TLanguage.Macedonian, TLanguage.Portuguese, _
                 TLanguage.Italian
                 newColumn.MinimumWidth = 50
-            Case TLanguage.Romanian, TLanguage.Spain
+            Case TLanguage.Romanian, TLanguage.Spanish
                 newColumn.MinimumWidth = 40
-            Case TLanguage.Slovakian
+            Case TLanguage.Slovak
                 newColumn.MinimumWidth = 35
             Case Else
                 newColumn.MinimumWidth = 45
@@ -364,7 +364,7 @@ Partial Public Class PaymentsForm
                 newColumn.MinimumWidth = 45
             Case TLanguage.Greek
                 newColumn.MinimumWidth = 40
-            Case TLanguage.Romanian, TLanguage.Poish
+            Case TLanguage.Romanian, TLanguage.Polish
                 newColumn.MinimumWidth = 30
             Case Else
                 newColumn.MinimumWidth = 35

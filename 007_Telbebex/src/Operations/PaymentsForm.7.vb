@@ -239,13 +239,13 @@ Partial Public Class PaymentsForm
 
         Dim PrintToFiscal As PrintToFiscalPrinterBase
         Select Case config.FPPrintSource
-            Case Configuration.TPrintReceiptSource.FPServer
+            Case Configuration.TPrintReceiptSource.PrintToFPServerOld
                 PrintToFiscal = New PrintToFPServerOld(Me.dbReplication, config)
-            Case Configuration.TPrintReceiptSource.FPManagerNew
+            Case Configuration.TPrintReceiptSource.PrintToFPManagerNew
                 PrintToFiscal = New PrintToFPManagerNew(Me.dbReplication, config)
-            Case Configuration.TPrintReceiptSource.DeviceManager
+            Case Configuration.TPrintReceiptSource.PrintToDeviceManager
                 PrintToFiscal = New PrintToDeviceManager(Me.dbReplication, config)
-            Case Configuration.TPrintReceiptSource.Smart
+            Case Configuration.TPrintReceiptSource.PrintToSmartPrinter
                 PrintToFiscal = New PrintToSmartPrinter(Me.dbReplication, config)
             Case Else
                 PrintToFiscal = Nothing

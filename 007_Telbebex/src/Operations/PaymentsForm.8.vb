@@ -214,7 +214,7 @@ Namespace Operations
             Dim fileName As String
             fileName = "Due_Notice.xls"
 
-            dlg = New MIFileDialog(MIFileDialog.WindowType.Save, btnNotice.Text, GetApplicationDataPath)
+            dlg = New MIFileDialog(MIFileDialog.WindowType.SaveFileDialog, btnNotice.Text, GetApplicationDataPath)
             dlg.FileTypes = New String() {"*.xls"}
             dlg.DefaultFileName = fileName
             dlg.ShowDialog()

@@ -200,7 +200,7 @@ Partial Class PaymentsListForm
         Me.Controls.Add(Me.btnCancel)
         Me.Controls.Add(Me.btnOK)
         Me.Controls.Add(Me.chbPrintDocument)
-        Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.en_SystemCulture
+        Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.Default
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
         Me.KeyPreview = True
         Me.MaximizeBox = False

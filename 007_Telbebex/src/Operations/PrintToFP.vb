@@ -167,7 +167,7 @@ Public Class PrintToFP
         ' throw, which returns False after earlier lines were already written.
         strSQL += " FROM operations LEFT JOIN goods ON operations.GoodID = goods.ID "
         strSQL += " WHERE operations.OperType IN ("
-        strSQL += CStr(TOperType.Sell) + "," + CStr(TOperType.ConsignSell) + ") "
+        strSQL += CStr(TOperType.Sale) + "," + CStr(TOperType.ConsignationAccounting) + ") "
         strSQL += " AND operations.Acct IN (" + sbTemp.ToString + ")"
 
         Dim CommandStructure As TCommandLine
@@ -306,7 +306,7 @@ Public Class PrintToFP
             Case TOperType.RetSup
                 strSQL += CStr(TOperType.RetSup) + ") "
             Case Else
-                strSQL += CStr(TOperType.Sell) + "," + CStr(TOperType.ConsignSell) + ") "
+                strSQL += CStr(TOperType.Sale) + "," + CStr(TOperType.ConsignationAccounting) + ") "
         End Select
         strSQL += " AND operations.Acct IN (" + sbTemp.ToString + ")"
 

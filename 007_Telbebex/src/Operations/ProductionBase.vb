@@ -42,7 +42,7 @@ Namespace Operations
         Public Sub New(ByVal dbApp As Data.Database, _
           ByVal dbRepl As Data.Database, _
           ByVal currentConfig As Setup.Configuration)
-            MyBase.New(dbApp, dbRepl, currentConfig, Common.CommonModule.DiscountedPrice.Sales)
+            MyBase.New(dbApp, dbRepl, currentConfig, Common.CommonModule.DiscountedPrice.PriceIn)
 
             partnerID = 1
 
@@ -189,7 +189,7 @@ Namespace Operations
             productionTable.Columns.Add(dcNote)
 
             Dim dcGoodType As New DataColumn("GoodType", GetType(Common.CommonModule.GoodType))
-            dcGoodType.DefaultValue = Common.CommonModule.GoodType.Goods
+            dcGoodType.DefaultValue = Common.CommonModule.GoodType.Standard
             productionTable.Columns.Add(dcGoodType)
 
             rawMaterialsTable = New DataTable("RawMaterials")
@@ -256,7 +256,7 @@ Namespace Operations
             rawMaterialsTable.Columns.Add(dcNoteForTable)
 
             Dim dcGoodTypeForTable As New DataColumn("GoodType", GetType(Common.CommonModule.GoodType))
-            dcGoodTypeForTable.DefaultValue = Common.CommonModule.GoodType.Goods
+            dcGoodTypeForTable.DefaultValue = Common.CommonModule.GoodType.Standard
             rawMaterialsTable.Columns.Add(dcGoodTypeForTable)
 
 
@@ -291,7 +291,7 @@ Namespace Operations
 
 
             Dim dcGoodTypeForNotes As New DataColumn("GoodType", GetType(Common.CommonModule.GoodType))
-            dcGoodTypeForNotes.DefaultValue = Common.CommonModule.GoodType.Goods
+            dcGoodTypeForNotes.DefaultValue = Common.CommonModule.GoodType.Standard
             rawMaterialsNotesTable.Columns.Add(dcGoodTypeForNotes)
 
             htAddedProducts = New Hashtable
@@ -499,7 +499,7 @@ Namespace Operations
                     End If
                 End If
 
-                If Config.OperationsLockMode <> Setup.Configuration.EnumLockModes.Disabled Then
+                If Config.OperationsLockMode <> Setup.Configuration.EnumLockModes.None Then
                     ' Documents dated before the lock date are rejected; a date equal to it
                     ' passes.
                     If m_docDate < Config.GetOperationsLockDate() Then
@@ -578,7 +578,7 @@ Namespace Operations
         Protected Overrides Sub UpdatePrices(ByVal rowIndex As Integer)
             '>> Prevent the price update for operations other than "New"
             Select Case OperState
-                Case Common.CommonModule.TOperationState.ADD, _
+                Case Common.CommonModule.TOperationState.New, _
                      Common.CommonModule.TOperationState.EDIT
                     'Allowed
                 Case Else
@@ -597,7 +597,7 @@ Namespace Operations
 
                 If Not IsLotsActive Then
                     Select Case lotWorkType
-                        Case Setup.Configuration.TWorkMethod.MovingAverage
+                        Case Setup.Configuration.TWorkMethod.FIFO
                             'Calculations for price average
                             Dim res As Object
                             sql = "SELECT SUM(Qtty) FROM store WHERE GoodID = ?"
@@ -646,7 +646,7 @@ Namespace Operations
                             parameterValues = New Object() {newPrice, goodID, currentPriceIn}
 
                             dbOperations.ExecuteNonQuery(sql, parameterValues)
-                        Case Setup.Configuration.TWorkMethod.FIFO
+                        Case Setup.Configuration.TWorkMethod.LIFO
 
                             'Set the new PriceIn value to the goods table
                             sql = "UPDATE goods SET PriceIn = ? WHERE ID = ?"
@@ -783,8 +783,8 @@ Namespace Operations
                     Dim goodName As String = String.Empty
 
                     For i As Integer = 0 To productionTable.Rows.Count - 1
-                        If CInt(productionTable(i).Item("GoodID")) = goodID Then
-                            goodName = productionTable(i).Item("Name").ToString()
+                        If CInt(productionTable.Rows(i).Item("GoodID")) = goodID Then
+                            goodName = productionTable.Rows(i).Item("Name").ToString()
                             Exit For
                         End If
                     Next

@@ -43,13 +43,13 @@ Public Partial Class ProductionBaseForm
     Protected Overrides Function ValidateOperationFields(Optional validateOnly As Boolean = False) As Boolean
         ' The object field is checked only when the form is not locked to an object. A NotUnique
         ' result keeps the grid read-only and returns focus to the field.
-        If Me.operatorLock <> CommonModule.OperatorLockMode.Object _
+        If Me.operatorLock <> CommonModule.OperatorLockMode.OperatorLockReadOnly _
             AndAlso m_objects.Search(tbObject.Text.Trim()) = INomenclature.SearchResultsType.NotUnique Then
             dgView.ReadOnly = True
             tbObject.Focus()
             ClosingFlag = False
             Return False
-        ElseIf Me.operatorLock = CommonModule.OperatorLockMode.None _
+        ElseIf Me.operatorLock = CommonModule.OperatorLockMode.OperatorLockOff _
             AndAlso Me.m_users.Find(tbOperator.Text.Trim(), False) = INomenclature.SearchResultsType.NotUnique _
             AndAlso (Not IsNumeric(tbOperator.Text.Trim()) OrElse Me.m_users.Search(tbOperator.Text.Trim()) = INomenclature.SearchResultsType.NotUnique) Then
             dgView.ReadOnly = True
@@ -77,7 +77,7 @@ Public Partial Class ProductionBaseForm
         MyBase.FillOperationFields()
         ' With an object lock the object is fixed, so the recipe loads and focus moves to the grid
         ' without waiting for validation.
-        If Me.operatorLock = CommonModule.OperatorLockMode.Object Then
+        If Me.operatorLock = CommonModule.OperatorLockMode.OperatorLockReadOnly Then
             SetDisplayPriceOut()
             Me.LoadGoods()
             If m_production.Config.Lot Then
@@ -104,12 +104,12 @@ Public Partial Class ProductionBaseForm
     Protected Overrides Sub ClearControls()
         ' Only the fields not fixed by the lock mode are cleared.
         Select Case Me.operatorLock
-            Case CommonModule.OperatorLockMode.None
+            Case CommonModule.OperatorLockMode.OperatorLockOff
                 tbObject.Clear()
                 tbOperator.Clear()
-            Case CommonModule.OperatorLockMode.Operator
+            Case CommonModule.OperatorLockMode.OperatorLockSet
                 tbObject.Clear()
-            Case CommonModule.OperatorLockMode.Object
+            Case CommonModule.OperatorLockMode.OperatorLockReadOnly
                 ' No Actions needed.
         End Select
         CleanNoteForm()
@@ -127,7 +127,7 @@ Public Partial Class ProductionBaseForm
 
     Protected Overrides Function BtnNoteEnabled() As Boolean
         ' For Czech configuration the notes button is always enabled, whatever the notes hold.
-        If m_operation.Config.Country = CommonModule.TCountry.czCzech Then
+        If m_operation.Config.Country = CommonModule.TCountry.Czech Then
             Return True
         ElseIf dgViewRaw.DataSource Is Nothing Then
             Return False
@@ -220,7 +220,7 @@ Public Partial Class ProductionBaseForm
 
     Private Sub dgViewRaw_EditingControlTextChanged(sender As Object, e As System.EventArgs)
         Try
-            If m_operation.Config.Country = CommonModule.TCountry.czCzech Then
+            If m_operation.Config.Country = CommonModule.TCountry.Czech Then
                 btnNote.Enabled = True
             Else
                 Dim tb = CType(sender, TextBox)
@@ -248,7 +248,7 @@ Public Partial Class ProductionBaseForm
 
     Protected Overrides Sub dgView_EditingControlTextChanged(sender As Object, e As System.EventArgs)
         Try
-            If m_operation.Config.Country = CommonModule.TCountry.czCzech Then
+            If m_operation.Config.Country = CommonModule.TCountry.Czech Then
                 btnNote.Enabled = True
             Else
                 Dim tb = CType(sender, TextBox)

@@ -35,7 +35,7 @@ Public Class ProductionComplex : Inherits ProductionBase
 #Region " Constructor "
     Public Sub New(ByVal dbApp As Data.Database, ByVal dbRepl As Data.Database, ByVal currentConfig As Configuration)
         MyBase.New(dbApp, dbRepl, currentConfig)
-        Me.m_operType = TOperType.ProductionComplex
+        Me.m_operType = TOperType.ComplexProduction
     End Sub
 
 #End Region
@@ -44,13 +44,13 @@ Public Class ProductionComplex : Inherits ProductionBase
 
     Protected Overrides ReadOnly Property OperTypeIn() As TOperType
         Get
-            Return TOperType.ProductionComplex
+            Return TOperType.ComplexProduction
         End Get
     End Property
 
     Protected Overrides ReadOnly Property OperTypeOut() As TOperType
         Get
-            Return TOperType.ProductionOut
+            Return TOperType.ComplexProductionOut
         End Get
     End Property
 
@@ -150,14 +150,14 @@ ByVal productQtty As Double, ByVal goodType As GoodType, ByVal priceIn As Double
         Dim materialsHash As New Hashtable
         Dim row As DataRow
 
-        ' FIFO takes lots by descending LotOrder. Expiry sorts by end date, giving undated lots a
+        ' LIFO takes lots by descending LotOrder. FEFO sorts by end date, giving undated lots a
         ' fixed late date so they come last. Any other method takes ascending LotOrder.
         ' OperationID is the first key so the lots of each recipe line stay together.
         Select Case Me.lotWorkType
-            Case Configuration.TWorkMethod.FIFO
+            Case Configuration.TWorkMethod.LIFO
                 lotOrder = " ORDER BY " & _
                 "RawMaterialsByObjects.OperationID, store.LotOrder DESC"
-            Case Configuration.TWorkMethod.Expiry
+            Case Configuration.TWorkMethod.FEFO
                 lotOrder = " ORDER BY " & _
                 "RawMaterialsByObjects.OperationID, ISNULL(lots.EndDate, '2050-01-01'), lots.EndDate ASC"
             Case Else
@@ -730,9 +730,9 @@ ByVal productQtty As Double, ByVal goodType As GoodType, ByVal priceIn As Double
             Me.rawMaterialsTable.Clear()
 
             Select Case Me.lotWorkType
-                Case Configuration.TWorkMethod.FIFO
+                Case Configuration.TWorkMethod.LIFO
                     lotOrder = " ORDER BY matbyobj.OperationID, s.LotOrder DESC"
-                Case Configuration.TWorkMethod.Expiry
+                Case Configuration.TWorkMethod.FEFO
                     lotOrder = " ORDER BY matbyobj.OperationID, " & _
                     "ISNULL(l.EndDate,'2050-01-01'), l.EndDate ASC"
                 Case Else

@@ -720,13 +720,13 @@ Public Class ProductionCustom
     ''' ClearOperation uses this mode to decide what to keep.
     ''' </summary>
     Private Sub LoadOperatoLockMode()
-        operatorLock = OperatorLockMode.Free
+        operatorLock = OperatorLockMode.OperatorLockOff
 
         If m_config.GetObjectID(m_dbApplication, True) > 0 Then
-            operatorLock = OperatorLockMode.Locked
+            operatorLock = OperatorLockMode.OperatorLockReadOnly
         Else
-            If m_config.GetActiveUserLevelAsUserLevel(m_dbReplication, m_config.ActiveUserID) = UserLevel.Operator Then
-                operatorLock = OperatorLockMode.Special
+            If m_config.GetActiveUserLevelAsUserLevel(m_dbReplication, m_config.ActiveUserID) = UserLevel.User Then
+                operatorLock = OperatorLockMode.OperatorLockSet
             End If
         End If
     End Sub
@@ -1172,7 +1172,7 @@ Public Class ProductionCustom
 
         ' A document dated before the operations lock date is rejected unless lock mode is
         ' NotApplicable.
-        If Not Config.OperationsLockMode = Setup.Configuration.EnumLockModes.NotApplicable AndAlso DateTime.Compare(m_docDate, Config.GetOperationsLockDate()) < 0 Then
+        If Not Config.OperationsLockMode = Setup.Configuration.EnumLockModes.None AndAlso DateTime.Compare(m_docDate, Config.GetOperationsLockDate()) < 0 Then
             m_invalidData.RowIndex = 0
             m_invalidData.ColumnName = "ItemName"
             m_invalidData.Message = GetResource("strNewOperationPeriodWarning")
@@ -1459,10 +1459,10 @@ Public Class ProductionCustom
         ' Free clears both location and operator, Special clears only the location, and Locked
         ' keeps both.
         Select Case operatorLock
-            Case OperatorLockMode.Free
+            Case OperatorLockMode.OperatorLockOff
                 m_locationID = 0
                 OperatorID = 0
-            Case OperatorLockMode.Special
+            Case OperatorLockMode.OperatorLockSet
                 m_locationID = 0
         End Select
 

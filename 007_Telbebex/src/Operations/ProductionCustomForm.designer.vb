@@ -355,7 +355,7 @@ Partial Class ProductionCustomForm
 		Me.Controls.Add(Me.lblObject)
 		Me.Controls.Add(Me.ButtonsLayoutPanel)
 		Me.Controls.Add(Me.lblCustomProductionCaption)
-		Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.bgBG
+		Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.Bulgarian
 		Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
 		Me.KeyPreview = True
 		Me.MinimumSize = New System.Drawing.Size(760, 500)

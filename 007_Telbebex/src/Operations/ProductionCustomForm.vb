@@ -85,7 +85,7 @@ Public Class ProductionCustomForm
 					m_items.Load(m_productionCustom.LocationID, 0, False)
 					' With the operator locked, its field is disabled, so focus goes straight to
 					' the materials grid.
-					If (operatorLock = OperatorLockMode.OperatorOnly) Then
+					If (operatorLock = OperatorLockMode.OperatorLockSet) Then
 						dgMaterials.Focus()
 					Else
 						tbOperator.Focus()
@@ -101,7 +101,7 @@ Public Class ProductionCustomForm
 					m_productionCustom.LocationID = m_location.Object.ID
 					SetDisplayPriceOut()
 					m_items.Load(m_productionCustom.LocationID, 0, False)
-					If (operatorLock = OperatorLockMode.OperatorOnly) Then
+					If (operatorLock = OperatorLockMode.OperatorLockSet) Then
 						dgMaterials.Focus()
 					Else
 						tbOperator.Focus()
@@ -114,7 +114,7 @@ Public Class ProductionCustomForm
 						m_productionCustom.LocationID = m_location.Object.ID
 						SetDisplayPriceOut()
 						m_items.Load(m_productionCustom.LocationID, 0, False)
-						If (operatorLock = OperatorLockMode.OperatorOnly) Then
+						If (operatorLock = OperatorLockMode.OperatorLockSet) Then
 							dgMaterials.Focus()
 						Else
 							tbOperator.Focus()
@@ -739,7 +739,7 @@ Public Class ProductionCustomForm
 	Private Sub LocalizeControlsByLanguage()
 		Dim currentLanguage As Common.CommonModule.TLanguage = m_productionCustom.Config.Language
 		Select Case currentLanguage
-			Case Common.CommonModule.TLanguage.MacedonianRepublic
+			Case Common.CommonModule.TLanguage.Macedonian
 				Me.lblMaterialsCount.Width = Me.lblMaterialsCount.Width + 10
 				' For Macedonian, the labels are placed relative to the form height to fit the
 				' longer texts.
@@ -835,7 +835,7 @@ Public Class ProductionCustomForm
 		m_items = New Nomenclatures.Goods(m_productionCustom.DatabaseApplication, m_productionCustom.DatabaseReplication, m_productionCustom.Config)
 		m_currency = New Nomenclatures.Currency(m_productionCustom.DatabaseApplication, m_productionCustom.DatabaseReplication, m_productionCustom.Config)
 
-		If (operatorLock <> OperatorLockMode.NoOperatorAndLocation) Then
+		If (operatorLock <> OperatorLockMode.OperatorLockReadOnly) Then
 			m_location.Load()
 			m_users.Load(m_productionCustom.Config.ActiveUserID)
 		End If
@@ -859,17 +859,17 @@ Public Class ProductionCustomForm
 	End Sub
 
 	Private Sub LoadOperatoLockMode()
-		operatorLock = OperatorLockMode.Off
+		operatorLock = OperatorLockMode.OperatorLockOff
 		Dim locationID As Integer = m_productionCustom.Config.GetObjectID(m_productionCustom.DatabaseReplication, True)
 
 		' A location set in the configuration locks both location and operator. Otherwise a basic
 		' user has only the operator locked.
 		If locationID > 0 Then
-			operatorLock = OperatorLockMode.NoOperatorAndLocation
+			operatorLock = OperatorLockMode.OperatorLockReadOnly
 		Else
 			Dim operatorUserLevel As UserLevel = GetOperatorRole(m_productionCustom.Config.ActiveUserID)
-			If operatorUserLevel = UserLevel.BasicUser Then
-				operatorLock = OperatorLockMode.OperatorOnly
+			If operatorUserLevel = UserLevel.User Then
+				operatorLock = OperatorLockMode.OperatorLockSet
 			End If
 		End If
 	End Sub
@@ -880,7 +880,7 @@ Public Class ProductionCustomForm
 	End Function
 
 	Private Sub SetDisplayPriceOut()
-		If Me.operatorLock <> OperatorLockMode.NoOperatorAndLocation Then
+		If Me.operatorLock <> OperatorLockMode.OperatorLockReadOnly Then
 			m_location.Find(m_productionCustom.LocationID)
 		Else
 			m_location.Find(m_productionCustom.LocationID)
@@ -891,7 +891,7 @@ Public Class ProductionCustomForm
     End Sub
 
 	Protected Overridable Function ValidateOperationFields() As Boolean
-		If operatorLock <> OperatorLockMode.NoOperatorAndLocation Then
+		If operatorLock <> OperatorLockMode.OperatorLockReadOnly Then
 			' While the location or operator is invalid, both grids stay read-only. closingFlag is
 			' cleared so closing does not ask for confirmation.
 			If m_location.Search(tbLocation.Text.Trim()) = Nomenclatures.INomenclature.SearchResultsType.NoResults Then
@@ -903,7 +903,7 @@ Public Class ProductionCustomForm
 			End If
 		End If
 
-		If (operatorLock = OperatorLockMode.Off) Then
+		If (operatorLock = OperatorLockMode.OperatorLockOff) Then
 			' The operator is accepted if the name matches, or if a numeric text finds a user
 			' through Search.
 			If m_users.Find(tbOperator.Text.Trim, False) = Nomenclatures.INomenclature.SearchResultsType.NoResults AndAlso _
@@ -1436,7 +1436,7 @@ Public Class ProductionCustomForm
         tableRow.PriceOut = m_items.Good.Qtty
         tableRow.VATValue = itemDetails.vatValue
         ' Rows filled from a barcode are always given the Good item type.
-        tableRow.ItemType = Common.CommonModule.GoodType.Good
+        tableRow.ItemType = Common.CommonModule.GoodType.Standard
         tableRow.Note = GetPermanentNote()
         tableRow.EndEdit()
 
@@ -1475,7 +1475,7 @@ Public Class ProductionCustomForm
                     New Nomenclatures.BarcodeSearchProvider(Me.m_productionCustom.DatabaseApplication)
 
                 Dim productDetails As Nomenclatures.BarcodeItemDetails = _
-                    barcodeProvider.Find(m_items.NomenclatureDataSet.Tables("Goods").DefaultView, barcodeToSearchFor, TCountry.Unknown)
+                    barcodeProvider.Find(m_items.NomenclatureDataSet.Tables("Goods").DefaultView, barcodeToSearchFor, TCountry.None)
 
                 If (productDetails IsNot Nothing) Then
                     AddItemsFromBarcode(targetDataGridView, productDetails, prefixQtty)
@@ -1514,7 +1514,7 @@ Public Class ProductionCustomForm
                                 ' Under the seven-day rule, a weight barcode whose lot was not
                                 ' found opens the lot dialog to choose lots for the weighed
                                 ' quantity.
-                                If productDetails.IsWeightBarcode AndAlso m_productionCustom.Config.WorkMethod = TWorkMethod.SevenDayRule Then
+                                If productDetails.IsWeightBarcode AndAlso m_productionCustom.Config.WorkMethod = TWorkMethod.Demand Then
                                     m_productionCustom.FillItemLots(productDetails.goodID, productDetails.qtty)
                                     Dim lotsTable As DataTable = m_productionCustom.LotsInOperation
                                     Dim lotsForm As New LotForm(lotsTable, productDetails.goodID, productDetails.goodName, m_productionCustom.Config, productDetails.qtty, productDetails.measure)
@@ -1595,7 +1595,7 @@ Public Class ProductionCustomForm
 			' Under the seven-day rule, non-inventoriable items are split without asking. Other
 			' items need the lot dialog to be confirmed. With any other work method the row is
 			' split directly.
-			If m_productionCustom.Config.WorkMethod = TWorkMethod.SevenDayRule Then
+			If m_productionCustom.Config.WorkMethod = TWorkMethod.Demand Then
 				If IsNonInventoriableItem(itemType) Then
 					result = DialogResult.OK
 				Else
@@ -1616,11 +1616,11 @@ Public Class ProductionCustomForm
 
     Protected Overridable Sub FillOperationFields()
         Select Case operatorLock
-            Case OperatorLockMode.OperatorOnly
+            Case OperatorLockMode.OperatorLockSet
                 m_productionCustom.FillOperator(m_productionCustom.Config.ActiveUserID)
                 tbOperator.Text = m_productionCustom.OperatorName
                 tbOperator.Enabled = False
-            Case OperatorLockMode.NoOperatorAndLocation
+            Case OperatorLockMode.OperatorLockReadOnly
                 m_productionCustom.FillOperatorAndLocation(m_productionCustom.Config.GetObjectID(m_productionCustom.DatabaseReplication, True), m_productionCustom.Config.ActiveUserID)
 
                 tbLocation.Text = m_productionCustom.LocationName
@@ -1755,7 +1755,7 @@ Public Class ProductionCustomForm
     End Sub
 
 	Private Sub PrintDocument(ByVal documentPrintAction As PrintAction)
-		If documentPrintAction = PrintAction.DoNotPrint Then
+		If documentPrintAction = PrintAction.DontPrint Then
 			Exit Sub
 		End If
 
@@ -1773,12 +1773,12 @@ Public Class ProductionCustomForm
 		' Only fields the user may edit are cleared. With both fields locked, focus goes back to
 		' the materials grid.
 		Select Case operatorLock
-			Case OperatorLockMode.Off
+			Case OperatorLockMode.OperatorLockOff
 				tbLocation.Clear()
 				tbOperator.Clear()
-			Case OperatorLockMode.OperatorOnly
+			Case OperatorLockMode.OperatorLockSet
 				tbLocation.Clear()
-			Case OperatorLockMode.NoOperatorAndLocation
+			Case OperatorLockMode.OperatorLockReadOnly
 				FocusOnDataGridView(dgMaterials)
 		End Select
 

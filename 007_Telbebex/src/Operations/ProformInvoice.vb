@@ -22,7 +22,7 @@ Namespace Operations
             ' Same sale-side price and VAT columns as Order. This document also ignores lots and
             ' does not set ApplyPriceRules.
             MyBase.New(dbApp, dbRepl, currentConfig, DiscountedPrice.PriceOut)
-            Me.OperType = TOperType.ProformInvoice
+            Me.OperType = TOperType.ProformaInvoice
             Me.m_operSign = 0
 
             Me.operOptions.HasPayment = False
@@ -40,9 +40,9 @@ Namespace Operations
         End Function
         Public Overrides Function GetCaptionText() As String
             Select Case (OperState)
-                Case TOperationState.NewDocumentFromList, TOperationState.NewRegistration
+                Case TOperationState.New, TOperationState.Copy
                     Return GetResource("strRPTProform")
-                Case (TOperationState.Openforview)
+                Case (TOperationState.Edit)
                     ' The number is padded to ten digits, so 42 shows as 0000000042. The date uses
                     ' the short date pattern of SystemDTFI.
                     Return GetResource("strEditProformCaption") & " " & GetResource("strNo") & _
@@ -69,9 +69,9 @@ Namespace Operations
             Select Case calcMode
                 Case CalculationMode.PriceAdjust
                     Select Case discountMode
-                        Case TDiscountMethod.None
+                        Case TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                             Return GetAmountExpression("PriceOut", False)
-                        Case TDiscountMethod.Separate
+                        Case TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                             Return GetAmountExpression("PriceOut", True)
                         Case Else
                             Return "Quantity * CurrencyRate * PriceOut"
@@ -80,9 +80,9 @@ Namespace Operations
                     Return "Quantity * CurrencyRate * PriceOut * (1 - (Discount / 100))"
                 Case Else
                     Select Case discountMode
-                        Case TDiscountMethod.None
+                        Case TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                             Return "Quantity * CurrencyRate * (PriceOut - (PriceOut * (Discount / 100)))"
-                        Case TDiscountMethod.Separate
+                        Case TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                             Return "Quantity * CurrencyRate * (PriceOut - (PriceOut * (Discount / (100 + Discount))))"
                     End Select
                     ' Reached for discount modes other than None and Separate. The inner Select
@@ -100,9 +100,9 @@ Namespace Operations
             ' discount formula as the row sum, or rows are coloured against a different price than
             ' the one charged.
             Select Case discountMode
-                Case TDiscountMethod.None
+                Case TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                     Return "PriceIn > (PriceOut - (PriceOut * (Discount / 100)))"
-                Case TDiscountMethod.Separate
+                Case TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                     Return "PriceIn > (PriceOut - (PriceOut * (Discount / (100 + Discount))))"
                 Case Else
                     Return "PriceIn > PriceOut"
@@ -120,9 +120,9 @@ Namespace Operations
             Select Case calcMode
                 Case CalculationMode.PriceAdjust
                     Select Case discountMode
-                        Case TDiscountMethod.None
+                        Case TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                             Return GetAmountExpression(price, False)
-                        Case TDiscountMethod.Separate
+                        Case TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                             Return GetAmountExpression(price, True)
                         Case Else
                             Return GetAmountExpression(price, False)
@@ -131,10 +131,10 @@ Namespace Operations
                     Return String.Format("Quantity * {0} * (1 - (Discount / 100))", price)
                 Case Else
                     Select Case discountMode
-                        Case TDiscountMethod.None
+                        Case TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                             Return String.Format("Quantity * ({0} - ({0} * (Discount / 100)))", price)
 
-                        Case TDiscountMethod.Separate
+                        Case TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                             Return String.Format("Quantity * ({0} - ({0} * (Discount / (100 + Discount))))", price)
                     End Select
                     Return String.Format("Quantity * {0}", price)
@@ -171,9 +171,9 @@ Namespace Operations
 #Region "Context help"
         Public Overrides Function GetHelpKeyword() As String
             Select Case (OperState)
-                Case TOperationState.NewDocumentFromList, TOperationState.NewRegistration
+                Case TOperationState.New, TOperationState.Copy
                     Return GetResource("strProformToolbar")
-                Case (TOperationState.Openforview)
+                Case (TOperationState.Edit)
                     Return GetResource("strHelpEditProforms")
                 Case Else
                     Return GetResource("strProformToolbar")
@@ -203,7 +203,7 @@ Namespace Operations
         ''' <remarks></remarks>
         Public Overrides Function GetSpecificContextMenuColumn() As System.Collections.Generic.Dictionary(Of TAdditionalColumns, String)
             Return New Generic.Dictionary(Of TAdditionalColumns, String) From {
-                {TAdditionalColumns.StoreQuantity, GetResourceString("strStoreQtty")}
+                {TAdditionalColumns.acStdQuantity, GetResourceString("strStoreQtty")}
                 }
         End Function
         ''' <summary>
@@ -212,7 +212,7 @@ Namespace Operations
         ''' <returns></returns>
         ''' <remarks></remarks>
         Public Overrides Function GetSpecificAdditionalColumn() As Configuration.TAdditionalColumns()
-            Return {TAdditionalColumns.StoreQuantity}
+            Return {TAdditionalColumns.acStdQuantity}
         End Function
 
         ''' <summary>

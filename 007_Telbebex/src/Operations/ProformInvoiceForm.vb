@@ -22,7 +22,7 @@ Public Class ProformInvoiceForm
     End Sub
 
     Private Sub ProformInvoiceForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        If m_operation.OperState <> TOperationState.Openforview Then
+        If m_operation.OperState <> TOperationState.Edit Then
             Me.btnOptions.Visible = True
             ' Receipt printing is switched off completely, disabled as well as unchecked and
             ' hidden.
@@ -31,7 +31,7 @@ Public Class ProformInvoiceForm
             Me.mnuPrintReceipt.Visible = False
             ' Enabled only for VAT-registered configurations where the user has write rights. The
             ' rights come from the sales menu setting key.
-            Me.mnuIncludeVAT.Enabled = (m_operation.Config.VATRegistration AndAlso Security.UserSecurity.Security.GetControlSetting("mnuOperSales" & Me.mnuIncludeVAT.Name) = Common.PermisionType.rtWrite)
+            Me.mnuIncludeVAT.Enabled = (m_operation.Config.VATRegistration AndAlso Security.UserSecurity.Security.GetControlSetting("mnuOperSales" & Me.mnuIncludeVAT.Name) = Common.PermisionType.Available)
 
             If m_operation.Config.Country = Common.CommonModule.TCountry.Bulgaria _
                 Or m_operation.Config.Country = Common.CommonModule.TCountry.Greece _
@@ -64,7 +64,7 @@ Public Class ProformInvoiceForm
     Protected Overrides Sub IssueInvoice()
         ' Runs only for a saved proforma opened for view in these three countries. In every other
         ' case it does nothing.
-        If m_operation.OperState = TOperationState.Openforview AndAlso _
+        If m_operation.OperState = TOperationState.Edit AndAlso _
             (m_operation.Config.Country = Common.CommonModule.TCountry.Bulgaria _
             Or m_operation.Config.Country = Common.CommonModule.TCountry.Greece _
                  Or m_operation.Config.Country = Common.CommonModule.TCountry.Serbia) Then

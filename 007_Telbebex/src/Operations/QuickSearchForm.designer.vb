@@ -161,7 +161,7 @@ Partial Class QuickSearchForm
         Me.Controls.Add(Me.tbNumber)
         Me.Controls.Add(Me.lblDocNumber)
         Me.Controls.Add(Me.lblOperationType)
-        Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.DEFAULT
+        Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.Default
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.KeyPreview = True

@@ -119,64 +119,64 @@ Public Partial Class QuickSearchForm : Inherits MIForm
 
         Select Case operType
 
-            Case Common.CommonModule.TOperType.OPER_DELIVERY
+            Case Common.CommonModule.TOperType.Delivery
                 operTypeName = Resources.Dictionary.GetResource("strDeliveryOp")
 
-            Case Common.CommonModule.TOperType.OPER_SALE_BILL_OF_GOODS
+            Case Common.CommonModule.TOperType.Sale
                 operTypeName = Resources.Dictionary.GetResource("strSaleOp")
 
-            Case Common.CommonModule.TOperType.OPER_CLOSE_CONSIG_ACCOUNTS
+            Case Common.CommonModule.TOperType.ConsignationAccounting
                 operTypeName = Resources.Dictionary.GetResource("strHelpConsigAcct")
 
-            Case Common.CommonModule.TOperType.OPER_RECEIVE_CONSIGNATION_ACCOUNTING
+            Case Common.CommonModule.TOperType.ReceiveConsignationAccounting
                 operTypeName = Resources.Dictionary.GetResource("mnuOperReceiveConsignationAccounting.Text")
 
-            Case Common.CommonModule.TOperType.OPER_REQUEST
+            Case Common.CommonModule.TOperType.Request
                 operTypeName = Resources.Dictionary.GetResource("strRequest")
 
-            Case Common.CommonModule.TOperType.OPER_COMM_OFFER
+            Case Common.CommonModule.TOperType.Offer
                 operTypeName = Resources.Dictionary.GetResource("strOffer")
 
-            Case Common.CommonModule.TOperType.OPER_PROFORM_INVOICE
+            Case Common.CommonModule.TOperType.ProformaInvoice
                 operTypeName = Resources.Dictionary.GetResource("strProformInvoice")
 
-            Case Common.CommonModule.TOperType.OPER_ORDER
+            Case Common.CommonModule.TOperType.Order
                 operTypeName = Resources.Dictionary.GetResource("strOrderOp")
 
-            Case Common.CommonModule.TOperType.OPER_WARRANT_CARD
+            Case Common.CommonModule.TOperType.WarrantyCard
                 operTypeName = Resources.Dictionary.GetResource("strWarrantyCard")
 
-            Case Common.CommonModule.TOperType.OPER_CONSIG_GIVING
+            Case Common.CommonModule.TOperType.ConsignationGiving
                 operTypeName = Resources.Dictionary.GetResource("strConsigGivingTooltip")
 
-            Case Common.CommonModule.TOperType.OPER_RECEIVE_CONSIGNATION_GIVE
+            Case Common.CommonModule.TOperType.ReceiveConsignationGiving
                 operTypeName = Resources.Dictionary.GetResource("mnuOperReceiveConsignationGive.Text")
 
-            Case Common.CommonModule.TOperType.OPER_INTERNAL_TRANSPERCEPTION
+            Case Common.CommonModule.TOperType.Transfer
                 operTypeName = Resources.Dictionary.GetResource("strTransferOp")
 
-            Case Common.CommonModule.TOperType.OPER_WASTE
+            Case Common.CommonModule.TOperType.Waste
                 operTypeName = Resources.Dictionary.GetResource("strWasteOp")
 
-            Case Common.CommonModule.TOperType.OPER_WRITE_OUT
+            Case Common.CommonModule.TOperType.WriteOut
                 operTypeName = Resources.Dictionary.GetResource("strWriteOutToolbar")
 
-            Case Common.CommonModule.TOperType.OPER_DEBIT_NOTE
+            Case Common.CommonModule.TOperType.DebitNote
                 operTypeName = Resources.Dictionary.GetResource("strDebitNote")
 
-            Case Common.CommonModule.TOperType.OPER_CREDIT_NOTE
+            Case Common.CommonModule.TOperType.CreditNote
                 operTypeName = Resources.Dictionary.GetResource("strCreditNote")
 
-            Case Common.CommonModule.TOperType.OPER_REFUND
+            Case Common.CommonModule.TOperType.Refund
                 operTypeName = Resources.Dictionary.GetResource("strRefund")
 
-            Case Common.CommonModule.TOperType.OPER_PRODUCTION
+            Case Common.CommonModule.TOperType.Production
                 operTypeName = Resources.Dictionary.GetResource("strProductionToolbar")
 
-            Case Common.CommonModule.TOperType.OPER_COMPLEX_PRODUCTION
+            Case Common.CommonModule.TOperType.ComplexProduction
                 operTypeName = Resources.Dictionary.GetResource("strComplexProductionTooltip")
 
-            Case Common.CommonModule.TOperType.OPER_REST_REV
+            Case Common.CommonModule.TOperType.Revision
                 operTypeName = Resources.Dictionary.GetResource("strRevisionOp")
 
         End Select
@@ -266,14 +266,14 @@ Public Partial Class QuickSearchForm : Inherits MIForm
             ' Incoming and internal operations are valued at PriceIn, all others at PriceOut. When
             ' m_OperType is 0, PriceOut is used.
             Select Case m_OperType
-                Case Common.CommonModule.TOperType.OPER_DELIVERY, _
-                     Common.CommonModule.TOperType.OPER_WASTE, _
-                     Common.CommonModule.TOperType.OPER_REST_REV, _
-                     Common.CommonModule.TOperType.OPER_PRODUCTION, _
-                     Common.CommonModule.TOperType.OPER_INTERNAL_TRANSPERCEPTION, _
-                     Common.CommonModule.TOperType.OPER_WRITE_OUT, _
-                     Common.CommonModule.TOperType.OPER_REQUEST, _
-                     Common.CommonModule.TOperType.OPER_COMPLEX_PRODUCTION
+                Case Common.CommonModule.TOperType.Delivery, _
+                     Common.CommonModule.TOperType.Waste, _
+                     Common.CommonModule.TOperType.Revision, _
+                     Common.CommonModule.TOperType.Production, _
+                     Common.CommonModule.TOperType.Transfer, _
+                     Common.CommonModule.TOperType.WriteOut, _
+                     Common.CommonModule.TOperType.Request, _
+                     Common.CommonModule.TOperType.ComplexProduction
 
                     priceName = "PriceIn"
 
@@ -299,9 +299,9 @@ Public Partial Class QuickSearchForm : Inherits MIForm
 
                 ' Revision, production and complex production documents can be printed or
                 ' converted but not edited.
-                btnEdit.Enabled = m_OperType <> Common.CommonModule.TOperType.OPER_REST_REV AndAlso _
-                                m_OperType <> Common.CommonModule.TOperType.OPER_COMPLEX_PRODUCTION AndAlso _
-                                m_OperType <> Common.CommonModule.TOperType.OPER_PRODUCTION
+                btnEdit.Enabled = m_OperType <> Common.CommonModule.TOperType.Revision AndAlso _
+                                m_OperType <> Common.CommonModule.TOperType.ComplexProduction AndAlso _
+                                m_OperType <> Common.CommonModule.TOperType.Production
 
                 btnPrint.Enabled = True
                 btnTransform.Enabled = True
@@ -366,7 +366,7 @@ Public Partial Class QuickSearchForm : Inherits MIForm
             Me.m_OperType = CType(CInt(value), TOperType)
             whereStr = String.Format("OperType = {0} ", CInt(Me.m_OperType))
         ElseIf isUNP Then
-            Me.m_OperType = Common.CommonModule.TOperType.OPER_SALE_BILL_OF_GOODS
+            Me.m_OperType = Common.CommonModule.TOperType.Sale
             whereStr = String.Format("OperType = {0} ", CInt(Me.m_OperType))
         Else
             ' 0 means "no type resolved". The filter stays "1 = 1", so the query matches every
@@ -526,34 +526,34 @@ Public Partial Class QuickSearchForm : Inherits MIForm
             'init combo's items.
             If CountryGroup(m_config.Country, TCountryGroups.CIS) Then
                 operTypes = New TOperType() { _
-                    TOperType.OPER_DELIVERY, _
-                    TOperType.OPER_PRODUCTION, _
-                    TOperType.OPER_COMPLEX_PRODUCTION, _
-                    TOperType.OPER_INTERNAL_TRANSPERCEPTION, _
-                    TOperType.OPER_WASTE, _
-                    TOperType.OPER_WRITE_OUT, TOperType.OPER_REFUND, _
-                    TOperType.OPER_RECEIVE_CONSIGNATION_GIVE, _
-                    TOperType.OPER_RECEIVE_CONSIGNATION_ACCOUNTING, _
-                    TOperType.OPER_ORDER, _
-                    TOperType.OPER_COMM_OFFER, TOperType.OPER_REQUEST, _
-                    TOperType.OPER_REST_REV}
+                    TOperType.Delivery, _
+                    TOperType.Production, _
+                    TOperType.ComplexProduction, _
+                    TOperType.Transfer, _
+                    TOperType.Waste, _
+                    TOperType.WriteOut, TOperType.Refund, _
+                    TOperType.ReceiveConsignationGiving, _
+                    TOperType.ReceiveConsignationAccounting, _
+                    TOperType.Order, _
+                    TOperType.Offer, TOperType.Request, _
+                    TOperType.Revision}
             Else
                 operTypes = New TOperType() { _
-                    TOperType.OPER_SALE_BILL_OF_GOODS, _
-                    TOperType.OPER_DELIVERY, _
-                    TOperType.OPER_PRODUCTION, _
-                    TOperType.OPER_COMPLEX_PRODUCTION, _
-                    TOperType.OPER_INTERNAL_TRANSPERCEPTION, _
-                    TOperType.OPER_WASTE, _
-                    TOperType.OPER_WRITE_OUT, _
-                    TOperType.OPER_REFUND, _
-                    TOperType.OPER_DEBIT_NOTE, TOperType.OPER_CREDIT_NOTE, _
-                    TOperType.OPER_CONSIG_GIVING, TOperType.OPER_CLOSE_CONSIG_ACCOUNTS, _
-                    TOperType.OPER_RECEIVE_CONSIGNATION_GIVE, _
-                    TOperType.OPER_RECEIVE_CONSIGNATION_ACCOUNTING, _
-                    TOperType.OPER_ORDER, _
-                    TOperType.OPER_COMM_OFFER, TOperType.OPER_PROFORM_INVOICE, TOperType.OPER_REQUEST, _
-                    TOperType.OPER_REST_REV}
+                    TOperType.Sale, _
+                    TOperType.Delivery, _
+                    TOperType.Production, _
+                    TOperType.ComplexProduction, _
+                    TOperType.Transfer, _
+                    TOperType.Waste, _
+                    TOperType.WriteOut, _
+                    TOperType.Refund, _
+                    TOperType.DebitNote, TOperType.CreditNote, _
+                    TOperType.ConsignationGiving, TOperType.ConsignationAccounting, _
+                    TOperType.ReceiveConsignationGiving, _
+                    TOperType.ReceiveConsignationAccounting, _
+                    TOperType.Order, _
+                    TOperType.Offer, TOperType.ProformaInvoice, TOperType.Request, _
+                    TOperType.Revision}
             End If
 
             For Each operationType As TOperType In operTypes

@@ -92,41 +92,41 @@ Partial Public Class QuickTransformation
         Dim I As Integer
         For I = 0 To ind.GetLength(0) - 1
             Select Case ind(I)
-                Case TOperType.optSales
+                Case TOperType.Sale
                     cmb.Items.Add(Dictionary.GetResource("strSaleOp"))
-                Case TOperType.optDelivery
+                Case TOperType.Delivery
                     cmb.Items.Add(Dictionary.GetResource("strDeliveryOp"))
-                Case TOperType.optHelpingConsignmentAccounting
+                Case TOperType.ConsignationAccounting
                     cmb.Items.Add(Dictionary.GetResource("strHelpConsigAcct"))
-                Case TOperType.optRequest
+                Case TOperType.Request
                     cmb.Items.Add(Dictionary.GetResource("strRequest"))
-                Case TOperType.optOffer
+                Case TOperType.Offer
                     cmb.Items.Add(Dictionary.GetResource("strOffer"))
-                Case TOperType.optProformInvoice
+                Case TOperType.ProformaInvoice
                     cmb.Items.Add(Dictionary.GetResource("strProformInvoice"))
-                Case TOperType.optOrder
+                Case TOperType.Order
                     cmb.Items.Add(Dictionary.GetResource("strOrderOp"))
-                Case TOperType.optWarrantyCard
+                Case TOperType.WarrantyCard
                     cmb.Items.Add(Dictionary.GetResource("strWarrantyCard"))
-                Case TOperType.optConsignmentGroup
+                Case TOperType.ConsignationGiving
                     cmb.Items.Add(Dictionary.GetResource("strConsigGivingTooltip"))
-                Case TOperType.optTranfers
+                Case TOperType.Transfer
                     cmb.Items.Add(Dictionary.GetResource("strTransferOp"))
-                Case TOperType.optWaste
+                Case TOperType.Waste
                     cmb.Items.Add(Dictionary.GetResource("strWasteOp"))
-                Case TOperType.optWriteOff
+                Case TOperType.WriteOut
                     cmb.Items.Add(Dictionary.GetResource("strWriteOutToolbar"))
-                Case TOperType.optDebitNote
+                Case TOperType.DebitNote
                     cmb.Items.Add(Dictionary.GetResource("strDebitNote"))
-                Case TOperType.optCreditNote
+                Case TOperType.CreditNote
                     cmb.Items.Add(Dictionary.GetResource("strCreditNote"))
-                Case TOperType.optRefund
+                Case TOperType.Refund
                     cmb.Items.Add(Dictionary.GetResource("strRefund"))
-                Case TOperType.optProduction
+                Case TOperType.Production
                     cmb.Items.Add(Dictionary.GetResource("strProductionToolbar"))
-                Case TOperType.optProductionRecipe
+                Case TOperType.ComplexProduction
                     cmb.Items.Add(Dictionary.GetResource("strComplexProductionTooltip"))
-                Case TOperType.optRevision
+                Case TOperType.Revision
                     cmb.Items.Add(Dictionary.GetResource("strRevisionOp"))
                 Case Else
                     Debug.Assert(False, "The resource for the target operation is not set!")
@@ -164,12 +164,12 @@ Partial Public Class QuickTransformation
             ' Only cmbTransformTo is cleared before filling. cmbTransformFrom is filled without
             ' clearing, so it relies on Load running once per form instance.
             cmbTransformTo.Items.Clear()
-            QuickFillCombo(cmbTransformFrom, TOperType.optSales, TOperType.optDelivery, TOperType.optProduction, TOperType.optProductionRecipe, _
-                                    TOperType.optTranfers, TOperType.optWaste, TOperType.optWriteOff, TOperType.optRefund, TOperType.optDebitNote, _
-                                    TOperType.optCreditNote, TOperType.optConsignmentGroup, TOperType.optHelpingConsignmentAccounting, TOperType.optOrder, TOperType.optOffer, TOperType.optProformInvoice, TOperType.optRequest, TOperType.optRevision)
-            QuickFillCombo(cmbTransformTo, TOperType.optSales, TOperType.optDelivery, TOperType.optTranfers, TOperType.optWaste, TOperType.optWriteOff, _
-                                    TOperType.optRefund, TOperType.optDebitNote, TOperType.optCreditNote, TOperType.optConsignmentGroup, TOperType.optOrder, TOperType.optOffer, TOperType.optProformInvoice, _
-                                    TOperType.optRequest, TOperType.optWarrantyCard, TOperType.optRevision)
+            QuickFillCombo(cmbTransformFrom, TOperType.Sale, TOperType.Delivery, TOperType.Production, TOperType.ComplexProduction, _
+                                    TOperType.Transfer, TOperType.Waste, TOperType.WriteOut, TOperType.Refund, TOperType.DebitNote, _
+                                    TOperType.CreditNote, TOperType.ConsignationGiving, TOperType.ConsignationAccounting, TOperType.Order, TOperType.Offer, TOperType.ProformaInvoice, TOperType.Request, TOperType.Revision)
+            QuickFillCombo(cmbTransformTo, TOperType.Sale, TOperType.Delivery, TOperType.Transfer, TOperType.Waste, TOperType.WriteOut, _
+                                    TOperType.Refund, TOperType.DebitNote, TOperType.CreditNote, TOperType.ConsignationGiving, TOperType.Order, TOperType.Offer, TOperType.ProformaInvoice, _
+                                    TOperType.Request, TOperType.WarrantyCard, TOperType.Revision)
             ' Both combos must be non-empty here, or setting SelectedIndex throws and the catch
             ' below reports it. The defaults are set before SerializationRestore so that a
             ' restored selection takes precedence.
@@ -236,15 +236,15 @@ Partial Public Class QuickTransformation
                 Case Dictionary.GetResource("strTransferOp")
                     m_srcOperType = 7
                 Case Dictionary.GetResource("strRefund")
-                    m_srcOperType = TOperType.optRefund
+                    m_srcOperType = TOperType.Refund
                 Case Dictionary.GetResource("strDebitNote")
-                    m_srcOperType = TOperType.optDebitNote
+                    m_srcOperType = TOperType.DebitNote
                 Case Dictionary.GetResource("strCreditNote")
-                    m_srcOperType = TOperType.optCreditNote
+                    m_srcOperType = TOperType.CreditNote
                 Case Dictionary.GetResource("strProductionToolbar")
-                    m_srcOperType = TOperType.optProduction
+                    m_srcOperType = TOperType.Production
                 Case Dictionary.GetResource("strComplexProductionTooltip")
-                    m_srcOperType = TOperType.optProductionRecipe
+                    m_srcOperType = TOperType.ComplexProduction
                 Case Dictionary.GetResource("strRevisionOp")
                     m_srcOperType = 4
                 Case Else
@@ -255,49 +255,49 @@ Partial Public Class QuickTransformation
             ' loop below requires every entry in the path to be OpenFull.
             Select Case cmbTransformTo.Text
                 Case Dictionary.GetResource("strDeliveryOp")
-                    m_ToOperType = TOperType.optDelivery
+                    m_ToOperType = TOperType.Delivery
                     listOperations = New String() {"mnuOperations", "mnuOperDeliveries"}
                 Case Dictionary.GetResource("strSaleOp")
-                    m_ToOperType = TOperType.optSales
+                    m_ToOperType = TOperType.Sale
                     listOperations = New String() {"mnuOperations", "mnuOperSales"}
                 Case Dictionary.GetResource("strRequest")
-                    m_ToOperType = TOperType.optRequest
+                    m_ToOperType = TOperType.Request
                     listOperations = New String() {"mnuOperations", "mnuOperManagement", "mnuOperManagementRequests"}
                 Case Dictionary.GetResource("strOffer")
-                    m_ToOperType = TOperType.optOffer
+                    m_ToOperType = TOperType.Offer
                     listOperations = New String() {"mnuOperations", "mnuOperManagement", "mnuOperManagementOffers"}
                 Case Dictionary.GetResource("strProformInvoice")
-                    m_ToOperType = TOperType.optProformInvoice
+                    m_ToOperType = TOperType.ProformaInvoice
                     listOperations = New String() {"mnuOperations", "mnuOperManagement", "mnuOperManagementProforms"}
                 Case Dictionary.GetResource("strOrderOp")
-                    m_ToOperType = TOperType.optOrder
+                    m_ToOperType = TOperType.Order
                     listOperations = New String() {"mnuOperations", "mnuOperManagement", "mnuOperManagementOrders"}
                 Case Dictionary.GetResource("strWarrantyCard")
-                    m_ToOperType = TOperType.optWarrantyCard
+                    m_ToOperType = TOperType.WarrantyCard
                     listOperations = New String() {"mnuOperations", "mnuOperManagement", "mnuOperManagementGuarantees"}
                 Case Dictionary.GetResource("strConsigGivingTooltip")
-                    m_ToOperType = TOperType.optConsignmentGroup
+                    m_ToOperType = TOperType.ConsignationGiving
                     listOperations = New String() {"mnuOperations", "mnuOperConsignation", "mnuOperConsignationGive"}
                 Case Dictionary.GetResource("strTransferOp")
-                    m_ToOperType = TOperType.optTranfers
+                    m_ToOperType = TOperType.Transfer
                     listOperations = New String() {"mnuOperations", "mnuOperTransfer"}
                 Case Dictionary.GetResource("strWasteOp")
-                    m_ToOperType = TOperType.optWaste
+                    m_ToOperType = TOperType.Waste
                     listOperations = New String() {"mnuOperations", "mnuOperWaste"}
                 Case Dictionary.GetResource("strWriteOutToolbar")
-                    m_ToOperType = TOperType.optWriteOff
+                    m_ToOperType = TOperType.WriteOut
                     listOperations = New String() {"mnuOperations", "mnuOperWriteOut"}
                 Case Dictionary.GetResource("strRefund")
-                    m_ToOperType = TOperType.optRefund
+                    m_ToOperType = TOperType.Refund
                     listOperations = New String() {"mnuOperations", "mnuOperRefund"}
                 Case Dictionary.GetResource("strDebitNote")
-                    m_ToOperType = TOperType.optDebitNote
+                    m_ToOperType = TOperType.DebitNote
                     listOperations = New String() {"mnuOperations", "mnuOperNotes", "mnuOperDebitNote"}
                 Case Dictionary.GetResource("strCreditNote")
-                    m_ToOperType = TOperType.optCreditNote
+                    m_ToOperType = TOperType.CreditNote
                     listOperations = New String() {"mnuOperations", "mnuOperNotes", "mnuOperCreditNote"}
                 Case Dictionary.GetResource("strRevision")
-                    m_ToOperType = TOperType.optRevision
+                    m_ToOperType = TOperType.Revision
                     listOperations = New String() {"mnuEdit", "mnuEditAdministrate", "mnuEditAdminRevision"}
                 Case Else
                     listOperations = New String() {}
@@ -310,7 +310,7 @@ Partial Public Class QuickTransformation
 
             Dim p As String
             For Each p In listOperations
-                blnAllowed = Security.UserSecurity.Security.GetControlSetting(p) = PermisionType.OpenFull
+                blnAllowed = Security.UserSecurity.Security.GetControlSetting(p) = PermisionType.Available
                 If Not blnAllowed Then Exit For
             Next p
 

@@ -87,17 +87,17 @@ Public Class QuickTransformationForm
                         cmbItem.Name = Dictionary.GetResource("mnuEditDocsAdvancedPurchase.Text")
                         cmb.Items.Add(cmbItem)
                     End If
-                Case CommonModule.TOperType.Sales
+                Case CommonModule.TOperType.Sale
                     cmbItem = New ComboItem
                     cmbItem.Value = ind(I)
                     cmbItem.Name = Dictionary.GetResource("strSaleOp")
                     cmb.Items.Add(cmbItem)
-                Case CommonModule.TOperType.Consignation
+                Case CommonModule.TOperType.ConsignationAccounting
                     cmbItem = New ComboItem
                     cmbItem.Value = ind(I)
                     cmbItem.Name = Dictionary.GetResource("strHelpConsigAcct")
                     cmb.Items.Add(cmbItem)
-                Case CommonModule.TOperType.ConsignationAccounting
+                Case CommonModule.TOperType.ReceiveConsignationAccounting
                     cmbItem = New ComboItem
                     cmbItem.Value = ind(I)
                     cmbItem.Name = Dictionary.GetResource("mnuOperReceiveConsignationAccounting.Text")
@@ -113,17 +113,17 @@ Public Class QuickTransformationForm
                     cmbItem.Value = ind(I)
                     cmbItem.Name = Dictionary.GetResource("strOffer")
                     cmb.Items.Add(cmbItem)
-                Case CommonModule.TOperType.Proforma
+                Case CommonModule.TOperType.ProformaInvoice
                     cmbItem = New ComboItem
                     cmbItem.Value = ind(I)
                     cmbItem.Name = Dictionary.GetResource("strProformInvoice")
                     cmb.Items.Add(cmbItem)
-                Case CommonModule.TOperType.OrderType
+                Case CommonModule.TOperType.Order
                     cmbItem = New ComboItem
                     cmbItem.Value = ind(I)
                     cmbItem.Name = Dictionary.GetResource("strOrderOp")
                     cmb.Items.Add(cmbItem)
-                Case CommonModule.TOperType.Warranty
+                Case CommonModule.TOperType.WarrantyCard
                     cmbItem = New ComboItem
                     cmbItem.Value = ind(I)
                     cmbItem.Name = Dictionary.GetResource("strWarrantyCard")
@@ -133,12 +133,12 @@ Public Class QuickTransformationForm
                     cmbItem.Value = ind(I)
                     cmbItem.Name = Dictionary.GetResource("strConsigGivingTooltip")
                     cmb.Items.Add(cmbItem)
-                Case CommonModule.TOperType.ConsignationGroupReceiving
+                Case CommonModule.TOperType.ReceiveConsignationGiving
                     cmbItem = New ComboItem
                     cmbItem.Value = ind(I)
                     cmbItem.Name = Dictionary.GetResource("mnuOperReceiveConsignationGive.Text")
                     cmb.Items.Add(cmbItem)
-                Case CommonModule.TOperType.Transfer
+                Case CommonModule.TOperType.TransferOut
                     cmbItem = New ComboItem
                     cmbItem.Value = ind(I)
                     cmbItem.Name = Dictionary.GetResource("strTransferOp")
@@ -153,13 +153,13 @@ Public Class QuickTransformationForm
                     cmbItem.Value = ind(I)
                     cmbItem.Name = Dictionary.GetResource("strWriteOutToolbar")
                     cmb.Items.Add(cmbItem)
-                Case CommonModule.TOperType.Spent
+                Case CommonModule.TOperType.DebitNote
                     cmbItem = New ComboItem
                     cmbItem.Value = ind(I)
                     cmbItem.Name = Dictionary.GetResource("strDebitNote")
                     cmb.Items.Add(cmbItem)
 
-                Case CommonModule.TOperType.Income
+                Case CommonModule.TOperType.CreditNote
                     cmbItem = New ComboItem
                     cmbItem.Value = ind(I)
                     cmbItem.Name = Dictionary.GetResource("strCreditNote")
@@ -342,7 +342,7 @@ Public Class QuickTransformationForm
                     m_isAdvancedPurchase = True
                     path = New String() {"mnuOperations", "mnuOperManagement", "mnuOperManagementAdvancedPurchase"}
                 Case Dictionary.GetResource("strSaleOp")
-                    m_ToOperType = TOperType.Sales
+                    m_ToOperType = TOperType.Sale
                     path = New String() {"mnuOperations", "mnuOperSales"}
                     ' Поръчки
                 Case Dictionary.GetResource("strRequest")
@@ -352,19 +352,19 @@ Public Class QuickTransformationForm
                     m_ToOperType = TOperType.Offer
                     path = New String() {"mnuOperations", "mnuOperManagement", "mnuOperManagementOffers"}
                 Case Dictionary.GetResource("strProformInvoice")
-                    m_ToOperType = TOperType.Proforma
+                    m_ToOperType = TOperType.ProformaInvoice
                     path = New String() {"mnuOperations", "mnuOperManagement", "mnuOperManagementProforms"}
                 Case Dictionary.GetResource("strOrderOp")
-                    m_ToOperType = TOperType.OrderType
+                    m_ToOperType = TOperType.Order
                     path = New String() {"mnuOperations", "mnuOperManagement", "mnuOperManagementOrders"}
                 Case Dictionary.GetResource("strWarrantyCard")
-                    m_ToOperType = TOperType.Warranty
+                    m_ToOperType = TOperType.WarrantyCard
                     path = New String() {"mnuOperations", "mnuOperManagement", "mnuOperManagementGuarantees"}
                 Case Dictionary.GetResource("strConsigGivingTooltip")
                     m_ToOperType = TOperType.ConsignationGiving
                     path = New String() {"mnuOperations", "mnuOperConsignation", "mnuOperIssueConsign", "mnuOperConsignationGive"}
                 Case Dictionary.GetResource("mnuOperReceiveConsignationGive.Text")
-                    m_ToOperType = TOperType.ConsignationGroupReceiving
+                    m_ToOperType = TOperType.ReceiveConsignationGiving
                     path = New String() {"mnuOperations", "mnuOperConsignation", "mnuOperReceiveConsign", "mnuOperReceiveConsignationGive"}
                 Case Dictionary.GetResource("strTransferOp")
                     m_ToOperType = TOperType.Transfer
@@ -379,10 +379,10 @@ Public Class QuickTransformationForm
                     m_ToOperType = TOperType.Refund
                     path = New String() {"mnuOperations", "mnuOperRefund"}
                 Case Dictionary.GetResource("strDebitNote")
-                    m_ToOperType = TOperType.Spent
+                    m_ToOperType = TOperType.DebitNote
                     path = New String() {"mnuOperations", "mnuOperNotes", "mnuOperDebitNote"}
                 Case Dictionary.GetResource("strCreditNote")
-                    m_ToOperType = TOperType.Income
+                    m_ToOperType = TOperType.CreditNote
                     path = New String() {"mnuOperations", "mnuOperNotes", "mnuOperCreditNote"}
                 Case Dictionary.GetResource("strRevision")
                     m_ToOperType = TOperType.Revision
@@ -396,7 +396,7 @@ Public Class QuickTransformationForm
             ' Every menu item along the path must report ptNone. The loop stops at the first one
             ' that does not, leaving AllowToTransform False.
             For Each item As String In path
-                AllowToTransform = UserSecurity.Security.GetControlSetting(item) = PermisionType.ptNone
+                AllowToTransform = UserSecurity.Security.GetControlSetting(item) = PermisionType.Available
                 If Not AllowToTransform Then
                     Exit For
                 End If

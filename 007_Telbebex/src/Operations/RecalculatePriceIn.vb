@@ -149,9 +149,9 @@ Public Class RecalculatePriceIn
         For Each itemID As Integer In itemsList
             Dim avgPriceIn As Double
             Select Case config.WorkMethod
-                Case Setup.Configuration.TWorkMethod.Weighted
+                Case Setup.Configuration.TWorkMethod.FIFO
                     avgPriceIn = GetRecalculatedWeightedAveragePriceToDate(itemID, excludeOperType33)
-                Case Setup.Configuration.TWorkMethod.Last
+                Case Setup.Configuration.TWorkMethod.LIFO
                     avgPriceIn = GetLastPrice(itemID)
             End Select
             'update operations and VAT
@@ -230,19 +230,19 @@ Public Class RecalculatePriceIn
                 Select Case operType
                     Case TOperType.Invoice2
                         item("SortColumn") = -40
-                    Case TOperType.Invoice, TOperType.Complex2
+                    Case TOperType.Delivery, TOperType.ReceiveConsignationAccounting
                         item("SortColumn") = -30
-                    Case TOperType.POS
+                    Case TOperType.ComplexProduction
                         item("SortColumn") = -27
-                    Case TOperType.Complex3
+                    Case TOperType.ComplexProductionOut
                         item("SortColumn") = -26
-                    Case TOperType.Invoice3
+                    Case TOperType.Production
                         item("SortColumn") = -25
-                    Case TOperType.Offset
+                    Case TOperType.ProductionOut
                         item("SortColumn") = -24
-                    Case TOperType.OperationEnter
+                    Case TOperType.ReceivedDebitNote
                         item("SortColumn") = -20
-                    Case TOperType.CN
+                    Case TOperType.ReceivedCreditNote
                         item("SortColumn") = -10
                     Case Else
                         item("SortColumn") = 5
@@ -266,7 +266,7 @@ Public Class RecalculatePriceIn
                 Dim opDate As Date = CDate(rec("Date"))
                 Dim sign As Integer = CInt(rec("Sign"))
                 Select Case o
-                    Case TOperType.Invoice, TOperType.Offset, TOperType.Complex3, TOperType.Complex2
+                    Case TOperType.Delivery, TOperType.ProductionOut, TOperType.ComplexProductionOut, TOperType.ReceiveConsignationAccounting
                         If qty > 0 Then
                             If MIRound(totalQty, 3) > 0.01 AndAlso MIRound(Math.Abs(totalQty + qty), 3) > 0.1 Then
                                 ' Weighted average of the stock on hand and the receipt. For
@@ -283,7 +283,7 @@ Public Class RecalculatePriceIn
                         ' Stock grows even when qty is zero or negative, but the average only
                         ' changes for positive receipts.
                         totalQty += qty
-                    Case TOperType.OperationEnter
+                    Case TOperType.ReceivedDebitNote
                         ' With Sign 0 the value is folded into the average but the quantity is not
                         ' added to stock. For example, 10 units at 5.00 and 2 units at 3.00 give
                         ' (50 + 6) / 10 = 5.60.
@@ -312,7 +312,7 @@ Public Class RecalculatePriceIn
                     ' less 2 units at 4.00 gives (60 - 8) / 8 = 6.50. When the remaining stock
                     ' would be within 0.1 of zero, the credit price is subtracted directly: 6.00 -
                     ' 4.00 = 2.00.
-                    Case TOperType.CN
+                    Case TOperType.ReceivedCreditNote
                         Dim zeroSign As Boolean = CInt(rec("Sign")) = 0
                         If qty > 0 Then
                             If MIRound(totalQty, 3) > 0.01 Then
@@ -511,7 +511,7 @@ Public Class RecalculatePriceIn
 
             'Recalculate ingredients price in
             cmd = "SELECT SUM(Qtty * PriceIn) FROM operations WHERE OperType = ? AND Acct = ? AND SrcDocID = ?"
-            output = dbApplication.ExecuteScalar(cmd, {TOperType.Invoice3, rec.DocNo, rec.SrcDocID})
+            output = dbApplication.ExecuteScalar(cmd, {TOperType.Production, rec.DocNo, rec.SrcDocID})
             If output Is DBNull.Value Then
                 totalRecipeInputPriceIn = 0.0
             Else
@@ -529,7 +529,7 @@ Public Class RecalculatePriceIn
 
             'Update price in of production receipt output
             cmd = "SELECT ID FROM operations WHERE OperType = ? AND GoodID = ? AND Acct = ? AND SrcDocID = ?"
-            output = dbApplication.ExecuteScalar(cmd, {TOperType.Offset, rec.GoodID, rec.DocNo, rec.SrcDocID})
+            output = dbApplication.ExecuteScalar(cmd, {TOperType.ProductionOut, rec.GoodID, rec.DocNo, rec.SrcDocID})
 
             If output IsNot Nothing AndAlso output IsNot Convert.DBNull Then
                 cmd = "UPDATE operations SET PriceIn = " & productPriceIn & " WHERE ID = ?"
@@ -538,7 +538,7 @@ Public Class RecalculatePriceIn
                 cmd = "UPDATE operations SET PriceIn = " & productPriceIn & " WHERE ID = ? AND OperType = ? AND GoodID = ?"
                 ' Updates the row whose ID directly follows the Offset row, and only when that row
                 ' is an Invoice3 row of the same item.
-                dbApplication.ExecuteNonQuery(cmd, {CInt(output) + 1, TOperType.Invoice3, rec.GoodID})
+                dbApplication.ExecuteNonQuery(cmd, {CInt(output) + 1, TOperType.Production, rec.GoodID})
             End If
 
             'Get VAT amount per kg/piece
@@ -575,15 +575,15 @@ Public Class RecalculatePriceIn
         Dim operationList As New List(Of UpdateOperationsHelper)
         For Each rec As RecipeData In recipesList
             cmd = "SELECT SUM(Qtty * PriceIn) FROM operations WHERE OperType = ? AND Acct = ? AND SrcDocID = ?"
-            totalRecipeInputPriceIn = dbApplication.ExecuteScalar(cmd, {TOperType.POS, rec.DocNo, rec.SrcDocID})
+            totalRecipeInputPriceIn = dbApplication.ExecuteScalar(cmd, {TOperType.ComplexProduction, rec.DocNo, rec.SrcDocID})
 
             cmd = "SELECT SUM(Qtty * CASE PriceOut WHEN 0 THEN PriceIn ELSE PriceOut END) FROM operations WHERE OperType = ? AND Acct = ? AND SrcDocID = ?"
-            totalOutputPriceOut = dbApplication.ExecuteScalar(cmd, {TOperType.Complex3, rec.DocNo, rec.SrcDocID})
-            recipeOutputCount = dbApplication.ExecuteScalar("SELECT COUNT(1) FROM operations WHERE OperType = ? AND Acct = ? AND SrcDocID = ?", {TOperType.Complex3, rec.DocNo, rec.SrcDocID})
+            totalOutputPriceOut = dbApplication.ExecuteScalar(cmd, {TOperType.ComplexProductionOut, rec.DocNo, rec.SrcDocID})
+            recipeOutputCount = dbApplication.ExecuteScalar("SELECT COUNT(1) FROM operations WHERE OperType = ? AND Acct = ? AND SrcDocID = ?", {TOperType.ComplexProductionOut, rec.DocNo, rec.SrcDocID})
             ' The per-row output price comes from goods.PriceOut2, or from PriceIn when that is 0.
             ' The total above uses the operation's PriceOut instead.
             cmd = "SELECT o.ID, o.Qtty, CASE g.PriceOut2 WHEN 0 THEN g.PriceIn ELSE g.PriceOut2 END AS PriceOut FROM operations o, goods g WHERE o.GoodID = g.ID AND o.OperType = ? AND o.Acct = ? AND o.SrcDocID = ?"
-            Dim r As IDataReader = dbApplication.ExecuteReader(cmd, {TOperType.Complex3, rec.DocNo, rec.SrcDocID})
+            Dim r As IDataReader = dbApplication.ExecuteReader(cmd, {TOperType.ComplexProductionOut, rec.DocNo, rec.SrcDocID})
             Dim priceOut As Double
             Dim qty As Double
             Dim newPrice As Double
@@ -660,9 +660,9 @@ Public Class RecalculatePriceIn
         Try
             ' Each credit-note item adds its own result, which is a quantity.
             cmd = "SELECT GoodID FROM operations " & _
-                  "WHERE OperType = " & TOperType.CN & " AND Acct = (SELECT TOP 1 Acct " & _
+                  "WHERE OperType = " & TOperType.ReceivedCreditNote & " AND Acct = (SELECT TOP 1 Acct " & _
                                                                "FROM documents " & _
-                                                               "WHERE OperType = " & TOperType.CN & " AND InvoiceNumber = ?) "
+                                                               "WHERE OperType = " & TOperType.ReceivedCreditNote & " AND InvoiceNumber = ?) "
             dbReader = dbApplication.ExecuteReader(cmd, {creditNoteDocNo})
             While dbReader.Read
                 amountDiff += GetAmountDifferenceByItem(dbReader.GetInt32(0), _
@@ -691,7 +691,7 @@ Public Class RecalculatePriceIn
         ' invoice date. Other rows use the operation date. Rows are selected by operation date
         ' between the invoice date and the credit note date, inclusive.
         cmd = "SELECT 0 AS SortColumn, op.ID AS ID, op.OperType AS OperType, op.Sign AS Sign, op.Qtty AS Qtty, op.PriceIn AS PriceIn, CASE op.OperType " & _
-              "WHEN " & TOperType.CN & " THEN ISNULL(d.ExternalInvoiceDate, d.InvoiceDate) " & _
+              "WHEN " & TOperType.ReceivedCreditNote & " THEN ISNULL(d.ExternalInvoiceDate, d.InvoiceDate) " & _
               "ELSE op.Date END AS [Date] " & _
               "FROM operations op LEFT JOIN documents d ON (op.OperType = d.OperType AND op.Acct = d.Acct) " & _
               "WHERE op.GoodID = ? AND op.[Date] BETWEEN ? AND ? AND op.OperType NOT IN (" & _
@@ -711,13 +711,13 @@ Public Class RecalculatePriceIn
                 Select Case operType
                     Case TOperType.Invoice2
                         item("SortColumn") = -30
-                    Case TOperType.Invoice, TOperType.Complex2
+                    Case TOperType.Delivery, TOperType.ReceiveConsignationAccounting
                         item("SortColumn") = -20
-                    Case TOperType.CN
+                    Case TOperType.ReceivedCreditNote
                         item("SortColumn") = -15
-                    Case TOperType.Offset
+                    Case TOperType.ProductionOut
                         item("SortColumn") = -10
-                    Case TOperType.Complex3
+                    Case TOperType.ComplexProductionOut
                         item("SortColumn") = -5
                     Case Else
                         item("SortColumn") = 5
@@ -733,9 +733,9 @@ Public Class RecalculatePriceIn
         Dim cnPriceIn As Double
         Dim cnAcct As Integer
         dbReader = dbApplication.ExecuteReader("SELECT [Date], Acct, PriceIn FROM operations " & _
-                                               "WHERE OperType = " & TOperType.CN & " AND Acct = (SELECT TOP 1 Acct " & _
+                                               "WHERE OperType = " & TOperType.ReceivedCreditNote & " AND Acct = (SELECT TOP 1 Acct " & _
                                                                                                "FROM documents " & _
-                                                                                               "WHERE OperType = " & TOperType.CN & " AND InvoiceNumber = ?)", {creditNoteDocNo})
+                                                                                               "WHERE OperType = " & TOperType.ReceivedCreditNote & " AND InvoiceNumber = ?)", {creditNoteDocNo})
         Try
             ' Only the first credit-note row is read. If none exists, cnDate and cnAcct keep their
             ' default values.
@@ -764,9 +764,9 @@ Public Class RecalculatePriceIn
                 Dim pIn As Double = CDbl(rec("PriceIn"))
                 Dim opSign As Integer = CInt(rec("Sign"))
                 Select Case o
-                    Case TOperType.CN
+                    Case TOperType.ReceivedCreditNote
                         'do nothing
-                    Case TOperType.Invoice, TOperType.Offset, TOperType.Complex3, TOperType.Production, TOperType.Complex2
+                    Case TOperType.Delivery, TOperType.ProductionOut, TOperType.ComplexProductionOut, TOperType.Production, TOperType.ReceiveConsignationAccounting
                         Dim newPriceIn As Double
                         ' Same weighted average as above, starting from the credit note price. The
                         ' running price stays inside this loop, and only the quantity is returned.
@@ -799,8 +799,8 @@ Public Class RecalculatePriceIn
         Dim cmd As String
         'Get operations after last entry
         cmd = "SELECT ID, Acct, [Date], PriceIn FROM operations WHERE OperType IN (?,?,?) AND GoodID = ? ORDER BY [Date] DESC, Acct DESC"
-        Dim dbReader As IDataReader = dbApplication.ExecuteReader(cmd, {TOperType.Invoice, _
-                                                                        TOperType.Complex2, _
+        Dim dbReader As IDataReader = dbApplication.ExecuteReader(cmd, {TOperType.Delivery, _
+                                                                        TOperType.ReceiveConsignationAccounting, _
                                                                         TOperType.Invoice2, _
                                                                         itemID})
         Dim dt As DataTable
@@ -820,11 +820,11 @@ Public Class RecalculatePriceIn
             cmd = "SELECT ID, OperType, PriceIn, [Date] FROM operations " & _
                   "WHERE GoodID = ? AND [Date] >= ? AND OperType <> ? AND OperType <> ? " & _
                   "ORDER BY [Date]"
-            dt = dbApplication.ExecuteDataset(cmd, {itemID, lastEntryDate, TOperType.Invoice, TOperType.Complex2}).Tables(0)
+            dt = dbApplication.ExecuteDataset(cmd, {itemID, lastEntryDate, TOperType.Delivery, TOperType.ReceiveConsignationAccounting}).Tables(0)
             For Each row As DataRow In dt.Rows
                 If [Enum].IsDefined(GetType(TOperType), row("OperType")) Then
                     Select Case CInt(row("OperType"))
-                        Case TOperType.Invoice2, TOperType.Offset, TOperType.Complex3, TOperType.Production
+                        Case TOperType.Invoice2, TOperType.ProductionOut, TOperType.ComplexProductionOut, TOperType.Production
                             PriceIn = CDbl(row("PriceIn"))
                         Case Else
                             AddOperationRowForUpdate(CInt(row("ID")), CDate(row("Date")), PriceIn)
@@ -845,7 +845,7 @@ Public Class RecalculatePriceIn
         Dim recipeList As New List(Of RecipeData)
         'get items list
         cmd = "SELECT GoodID, Acct, SrcDocID, Qtty FROM operations WHERE OperType = ? AND PartnerID > 0"
-        dbReader = dbApplication.ExecuteReader(cmd, {TOperType.Offset})
+        dbReader = dbApplication.ExecuteReader(cmd, {TOperType.ProductionOut})
         Dim rec As New RecipeData
         Try
             While dbReader.Read
@@ -881,7 +881,7 @@ Public Class RecalculatePriceIn
         Dim recipeList As New List(Of RecipeData)
         'get items list
         cmd = "SELECT GoodID, Acct, SrcDocID, Qtty FROM operations WHERE OperType = ? AND PartnerID > 0"
-        dbReader = dbApplication.ExecuteReader(cmd, {TOperType.Complex3})
+        dbReader = dbApplication.ExecuteReader(cmd, {TOperType.ComplexProductionOut})
         Dim rec As New RecipeData
         Try
             While dbReader.Read

@@ -101,17 +101,17 @@ Partial Public Class ReceiveDebitCreditNotesForm
         MyBase.OnOperationsFormLoad()
 
         ' Options are adjusted only for operations that are not yet applied.
-        If Not m_operation Is Nothing AndAlso m_operation.OperState <> TOperationState.Applied Then
+        If Not m_operation Is Nothing AndAlso m_operation.OperState <> TOperationState.Edit Then
 
             Me.btnOptions.Visible = True
             ' print receipt is not supported for ImportNote or ReturnDebitNote.
             Me.mnuPrintReceipt.Visible = False
 
             ' Set permissions according to user's rights
-            Me.mnuIncludeVAT.Enabled = m_operation.Config.VATRegistration AndAlso Security.UserSecurity.Security.GetControlSetting("mnuOperSales" & Me.mnuIncludeVAT.Name) = PermisionType.PermisionApproved
+            Me.mnuIncludeVAT.Enabled = m_operation.Config.VATRegistration AndAlso Security.UserSecurity.Security.GetControlSetting("mnuOperSales" & Me.mnuIncludeVAT.Name) = PermisionType.Available
             ' Permissions reuse the sales keys, e.g. "mnuOperSales" & "mnuIncludeVAT" gives
             ' "mnuOperSalesmnuIncludeVAT".
-            Me.mnuPrintReceipt.Enabled = m_operation.Config.PrintToFP AndAlso Security.UserSecurity.Security.GetControlSetting("mnuOperSales" & Me.mnuPrintReceipt.Name) = PermisionType.PermisionApproved
+            Me.mnuPrintReceipt.Enabled = m_operation.Config.PrintToFP AndAlso Security.UserSecurity.Security.GetControlSetting("mnuOperSales" & Me.mnuPrintReceipt.Name) = PermisionType.Available
 
             ' A disabled VAT option is unchecked, so VAT is not included when the user cannot
             ' change it.

@@ -9,14 +9,14 @@ Public Class ReceiveDebitNote : Inherits Operations
     Protected m_isBySum As Boolean
 
     Sub New(ByVal dbApp As Data.Database, ByVal dbRepl As Data.Database, _
-            ByVal currentConfig As Configuration)
+            ByVal currentConfig As Setup.Configuration)
         Me.New(dbApp, dbRepl, currentConfig, False)
     End Sub
 
     Sub New(ByVal dbApp As Data.Database, ByVal dbRepl As Data.Database, _
-           ByVal currentConfig As Configuration, ByVal bySum As Boolean)
-        MyBase.New(dbApp, dbRepl, currentConfig, DiscountedPrice.ReceivedPrice)
-        m_operType = TOperType.ReceiveNote
+           ByVal currentConfig As Setup.Configuration, ByVal bySum As Boolean)
+        MyBase.New(dbApp, dbRepl, currentConfig, DiscountedPrice.PriceIn)
+        m_operType = TOperType.ReceivedDebitNote
         ' BySumOperation uses Minus sign only
         ' BySumOperation does not have programmaticaly entered Quantity
         Select Case bySum
@@ -37,7 +37,7 @@ Public Class ReceiveDebitNote : Inherits Operations
         Dim caption As String
 
         Select Case OperState
-            Case TOperationState.Added, TOperationState.Copy
+            Case TOperationState.New, TOperationState.Copy
                 caption = GetResource("strReceiveDebitNote")
             Case TOperationState.Edit
                 ' The document number is padded to ten digits, for example 42 becomes 0000000042.
@@ -63,7 +63,7 @@ Public Class ReceiveDebitNote : Inherits Operations
         Dim helpKword As String
 
         Select Case OperState
-            Case TOperationState.Added, TOperationState.Copy
+            Case TOperationState.New, TOperationState.Copy
                 If m_isBySum Then
                     helpKword = GetResource("strReceiveDebitNoteBySum")
                 Else
@@ -318,7 +318,7 @@ Public Class ReceiveDebitNote : Inherits Operations
             ' Prices change only when a document is created, copied or transformed. Editing a
             ' saved note leaves them as they are.
             Select Case OperState
-                Case TOperationState.Added, TOperationState.Copy, TOperationState.Transformation
+                Case TOperationState.New, TOperationState.Copy, TOperationState.Transformation
                     Dim updatePriceIn As String
                     Dim paramValues() As Object
                     ' Ratio divides the price, so a zero ratio gives an infinite or NaN price.
@@ -342,7 +342,7 @@ Public Class ReceiveDebitNote : Inherits Operations
                     If Not Me.IsLotsActive Then ' Lots are not active
                         Select Case lotWorkType
                             ' Average cost
-                            Case TWorkMethod.Middle
+                            Case TWorkMethod.FIFO
                                 Dim sQuery As String
                                 sQuery = "SELECT SUM(Qtty) FROM store WHERE GoodID = ?"
                                 paramValues = New Object() {GoodID}
@@ -386,7 +386,7 @@ Public Class ReceiveDebitNote : Inherits Operations
                                 dbOperations.ExecuteNonQuery(updatePriceIn, paramValues)
 
                                 ' Last cost
-                            Case TWorkMethod.Last
+                            Case TWorkMethod.LIFO
                                 ' Last cost overwrites the price in goods and in every store row
                                 ' of the good, whatever their current price.
                                 updatePriceIn = "UPDATE goods SET PriceIn = ?" & _
@@ -430,14 +430,14 @@ Public Class ReceiveDebitNote : Inherits Operations
         Select Case discountMode
 
             ' Automatic discount
-            Case Setup.Configuration.TDiscountMethod.PriceCorrection
+            Case Setup.Configuration.TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                 ' Price correction takes the discount off the price directly. For example, 100
                 ' with a 10 discount gives 90.
                 strExpr = String.Format("Quantity * ({0} - ({0} * (Discount / 100)))", _
                                         priceColumn)
 
                 ' Calculated discount
-            Case Setup.Configuration.TDiscountMethod.PriceCalculation
+            Case Setup.Configuration.TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                 ' Price calculation treats the discount as already included in the price. For
                 ' example, 100 - 100 * 10 / 110 = 90.91.
                 strExpr = String.Format( _
@@ -478,11 +478,11 @@ Public Class ReceiveDebitNote : Inherits Operations
 
         Select Case discountMode
             ' Automatic discount
-            Case Setup.Configuration.TDiscountMethod.PriceCorrection
+            Case Setup.Configuration.TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                 strExpr = "Quantity * CurrencyRate * (PriceIn - (PriceIn * (Discount / 100)))"
 
                 ' Calculated discount
-            Case Setup.Configuration.TDiscountMethod.PriceCalculation
+            Case Setup.Configuration.TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                 strExpr = "Quantity * CurrencyRate * (PriceIn - (PriceIn * (Discount / (100 + Discount))))"
 
                 ' No dicount

@@ -356,7 +356,7 @@ Namespace Operations
                         Catch ex As Exception
                             dbApplication.RollBackTransaction()
                             ErrorReport.ShowError(ex, "Recipe.Save.Delete", "")
-                            MIMessageBox.Show(Dictionary.GetResource("strOperSaveError"), Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Error, MIMessageBox.MessageBoxDefaultButtonEx.Second)
+                            MIMessageBox.Show(Dictionary.GetResource("strOperSaveError"), Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Error, MIMessageBox.MessageBoxDefaultButtonEx.Button2)
                             Return False
                         End Try
 
@@ -467,7 +467,7 @@ Namespace Operations
                 Catch ex As Exception
                     dbApplication.RollBackTransaction()
                     WriteError(ex, "Recipe.Save")
-                    MIMessageBox.Show(Dictionary.GetResource("strOperSaveError"), Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Error, MIMessageBox.MessageBoxDefaultButtonEx.Second)
+                    MIMessageBox.Show(Dictionary.GetResource("strOperSaveError"), Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Error, MIMessageBox.MessageBoxDefaultButtonEx.Button2)
                     Return False
                 End Try
 

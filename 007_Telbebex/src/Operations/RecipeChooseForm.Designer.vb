@@ -176,7 +176,7 @@ Partial Class RecipeChooseForm
         Me.Controls.Add(Me.lblRecipeChooseShortcuts)
         Me.Controls.Add(Me.btnCancel)
         Me.Controls.Add(Me.btnOK)
-        Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.bg
+        Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.Bulgarian
         Me.KeyPreview = True
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.MinimizeBox = False

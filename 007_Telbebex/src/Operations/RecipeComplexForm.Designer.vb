@@ -194,7 +194,7 @@ Partial Class RecipeComplexForm
         Me.Controls.Add(Me.btnCancel)
         Me.Controls.Add(Me.btnSave)
         Me.Controls.Add(Me.dgRawView)
-        Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.bg
+        Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.Bulgarian
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.KeyPreview = True
         Me.MinimizeBox = False

@@ -573,7 +573,7 @@ Public Class RecipeComplexForm
                               "SELECT COUNT(1) FROM operations WHERE OperType = ? AND Note = ?", _
                               New Object() {CInt(TOperType.RecipeComplespects), recipeName})) <> 0
         Catch ex As Exception
-            Controls.ErrorReport.ShowError(ex, "RecipeComplexForm.IsValidRecipeName", "")
+            Telbebex.Controls.ErrorReport.ShowError(ex, "RecipeComplexForm.IsValidRecipeName", "")
         End Try
 
         Return False
@@ -632,7 +632,7 @@ Public Class RecipeComplexForm
                 End If
             End While
         Catch ex As Exception
-            Controls.ErrorReport.ShowError(ex, "RecipeComplexForm.LoadRecipe", "")
+            Telbebex.Controls.ErrorReport.ShowError(ex, "RecipeComplexForm.LoadRecipe", "")
         Finally
             If Not IsNothing(reader) Then
                 reader.Close()
@@ -1202,7 +1202,7 @@ Public Class RecipeComplexForm
         Catch ex1 As InvalidCastException
             Return 1
         Catch ex2 As Exception
-            Controls.ErrorReport.ShowError(ex2, "RecipeComplexForm.GetNextAcctA", "")
+            Telbebex.Controls.ErrorReport.ShowError(ex2, "RecipeComplexForm.GetNextAcctA", "")
             Return 0
         End Try
     End Function

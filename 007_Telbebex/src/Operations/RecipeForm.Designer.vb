@@ -214,7 +214,7 @@ Partial Class RecipeForm
         Me.Controls.Add(Me.btnCancel)
         Me.Controls.Add(Me.btnSave)
         Me.Controls.Add(Me.dgView)
-        Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.bg_BG
+        Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.Bulgarian
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.KeyPreview = True
         Me.MinimizeBox = False

@@ -376,7 +376,7 @@ Public Class RecipeForm
             If dgView.Rows.GetRowCount(DataGridViewElementStates.None) = dgView.SelectedRows.Count Then
                 'The grid should contain at least one row (the blank one). 
                 'Also, do not allow the end user deleting all rows at once.
-                MIMessageBox.Show(GetResource("strCannotDelete"), GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.mOK, MIMessageBox.MIMessageBoxIcon.mError)
+                MIMessageBox.Show(GetResource("strCannotDelete"), GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Error)
                 cannotDeleteAllRowsFlag = True
                 e.Cancel = True
             End If
@@ -409,7 +409,7 @@ Public Class RecipeForm
     ''' <remarks></remarks>
     Private Sub LocalizeControlsByLanguage()
         Select Case m_Config.Language
-            Case CommonModule.TLanguage.bg_BG
+            Case CommonModule.TLanguage.Bulgarian
 
                 ' Under bg_BG the buttons are widened to 85 and placed 105 pixels from the form's
                 ' right edge.
@@ -833,21 +833,21 @@ Public Class RecipeForm
         operation.RecipeGoods = recipeGoods
 
         If Not operation.Validate() Then
-            MIMessageBox.Show(operation.InvalidMessage, GetResource("strSaveRecipe"), MIMessageBox.MIMessageBoxButtons.mOK, MIMessageBox.MIMessageBoxIcon.mError)
+            MIMessageBox.Show(operation.InvalidMessage, GetResource("strSaveRecipe"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Error)
             tbGood.Focus()
 
             Return False
         End If
 
         If tbGood.Text.Trim() = String.Empty Then
-            MIMessageBox.Show(GetResource("strRecipeNoGoodName"), GetResource("strSaveRecipe"), MIMessageBox.MIMessageBoxButtons.mOK, MIMessageBox.MIMessageBoxIcon.mError)
+            MIMessageBox.Show(GetResource("strRecipeNoGoodName"), GetResource("strSaveRecipe"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Error)
             tbGood.Focus()
 
             Return False
         End If
 
         If recipeGoods.Search(tbGood.Text) = INomenclature.SearchResultsType.ssNothing Then
-            MIMessageBox.Show(GetResource("strRecipeNoGoodName"), GetResource("strSaveRecipe"), MIMessageBox.MIMessageBoxButtons.mOK, MIMessageBox.MIMessageBoxIcon.mError)
+            MIMessageBox.Show(GetResource("strRecipeNoGoodName"), GetResource("strSaveRecipe"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Error)
             tbGood.Focus()
 
             Return False
@@ -855,7 +855,7 @@ Public Class RecipeForm
 
         'check for empty raw meterial row
         If CInt(operation.RawMaterialsTable.Rows(0)("ID")) = 0 Then
-            MIMessageBox.Show(GetResource("strRecipeEmptyRaw"), GetResource("strSaveRecipe"), MIMessageBox.MIMessageBoxButtons.mOK, MIMessageBox.MIMessageBoxIcon.mError)
+            MIMessageBox.Show(GetResource("strRecipeEmptyRaw"), GetResource("strSaveRecipe"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Error)
 
             dgView.CurrentCell = dgView.Rows(0).Cells(0)
             dgView.Focus()
@@ -867,7 +867,7 @@ Public Class RecipeForm
         For j As Integer = 0 To operation.RawMaterialsTable.Rows.Count - 1
             'check for duplicate
             If CInt(operation.RawMaterialsTable.Rows(j)("ID")) = recipeGood.ID And recipeGood.ID > 0 Then
-                MIMessageBox.Show(GetResStringWithParams(GetResource("strDuplicateGood"), recipeGood.Name), GetResource("strSaveRecipe"), MIMessageBox.MIMessageBoxButtons.mOK, MIMessageBox.MIMessageBoxIcon.mError)
+                MIMessageBox.Show(GetResStringWithParams(GetResource("strDuplicateGood"), recipeGood.Name), GetResource("strSaveRecipe"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Error)
                 FocusDataGridView()
 
                 Return False
@@ -875,7 +875,7 @@ Public Class RecipeForm
 
             'check for recursion
             If operation.CheckForRecursion(CInt(operation.RawMaterialsTable.Rows(j)("ID"))) Then
-                MIMessageBox.Show(GetResStringWithParams(GetResource("strRecurseGood"), recipeGood.Name), GetResource("strSaveRecipe"), MIMessageBox.MIMessageBoxButtons.mOK, MIMessageBox.MIMessageBoxIcon.mError)
+                MIMessageBox.Show(GetResStringWithParams(GetResource("strRecurseGood"), recipeGood.Name), GetResource("strSaveRecipe"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Error)
                 FocusDataGridView()
 
                 Return False
@@ -883,7 +883,7 @@ Public Class RecipeForm
         Next
 
         ' Save raw material table as new recipe
-        If m_Config.WarningSaveChages AndAlso MIMessageBox.Show(GetResource("strSaveOper"), Me.Text, MIMessageBox.MIMessageBoxButtons.mYesNoCancel, MIMessageBox.MIMessageBoxIcon.mQuestion, MIMessageBox.MessageBoxDefaultButtonEx.mSecondButton) = MIMessageBox.DialogResult.mCancel Then
+        If m_Config.WarningSaveChages AndAlso MIMessageBox.Show(GetResource("strSaveOper"), Me.Text, MIMessageBox.MIMessageBoxButtons.YesNoCancel, MIMessageBox.MIMessageBoxIcon.Question, MIMessageBox.MessageBoxDefaultButtonEx.Button2) = MIMessageBox.DialogResult.Cancel Then
             Return False
         End If
 

@@ -19,7 +19,7 @@ Public Class Refund
 
         ' Passes PriceOut to the base, so prices on this document are the selling side.
         MyBase.New(dbApp, dbRepl, currentConfig, CommonModule.DiscountedPrice.PriceOut)
-        OperType = CommonModule.TOperType.OPER_REFUND
+        OperType = CommonModule.TOperType.Refund
         m_operSign = 1
         operOptions.PaintQtty = False
         operOptions.HasPayment = True
@@ -69,7 +69,7 @@ Public Class Refund
                     prevQtty = OperationTable.Rows(rowIndex)("Quantity", DataRowVersion.Original)
                     ' Outside edit mode a Modified row leaves qttyToUpdate at 0, so only a zero
                     ' change is posted for it.
-                    If m_operState = Common.CommonModule.TOperationState.OperationEdit Then
+                    If m_operState = Common.CommonModule.TOperationState.Edit Then
                         ' With the same location and good only the difference is posted. With
                         ' Ratio 1, changing 5 to 8 posts +3.
                         If originalObjectID = ObjectID AndAlso currentGoodID = prevGoodID Then
@@ -90,7 +90,7 @@ Public Class Refund
                         End If
                     End If
                 Case DataRowState.Unchanged
-                    If m_operState = Common.CommonModule.TOperationState.OperationEdit Then
+                    If m_operState = Common.CommonModule.TOperationState.Edit Then
                         ' An unchanged row whose location changed moves its whole quantity from
                         ' the original location to the current one.
                         If originalObjectID <> ObjectID Then
@@ -155,7 +155,7 @@ Public Class Refund
 
                 ' Previous values are reversed only in edit mode. Otherwise a Modified row posts
                 ' 0.
-                If m_operState = Common.CommonModule.TOperationState.OperationEdit Then
+                If m_operState = Common.CommonModule.TOperationState.Edit Then
                     'if the lots does not match
                     If originalObjectID <> ObjectID _
                         OrElse currentGoodID <> prevGoodID _
@@ -229,9 +229,9 @@ Public Class Refund
     ''' <returns>Caption text.</returns>
     Public Overrides Function GetCaptionText() As String
         Select Case OperState
-            Case CommonModule.TOperationState.OperationNew, CommonModule.TOperationState.OperationImport
+            Case CommonModule.TOperationState.New, CommonModule.TOperationState.Import
                 GetCaptionText = Dictionary.GetResource("strRefund")
-            Case CommonModule.TOperationState.OperationEdit
+            Case CommonModule.TOperationState.Edit
                 ' The number is padded to ten digits, 42 giving "0000000042", and the date uses
                 ' the short pattern of SystemDTFI.
                 GetCaptionText = Dictionary.GetResource("strEditRefundCaption") _
@@ -256,10 +256,10 @@ Public Class Refund
             ' The display sum leaves out CurrencyRate, while the row sum below multiplies by it.
             Case Else
                 Select Case discountMode
-                    Case Setup.Configuration.TDiscountMethod.DISCOUNT_METHOD1
+                    Case Setup.Configuration.TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                         ' PriceOut 10 with Discount 20 gives 10 - 2 = 8 per unit.
                         Return String.Format("Quantity * ({0} - ({0} * (Discount / 100)))", caclDiscount)
-                    Case Setup.Configuration.TDiscountMethod.DISCOUNT_METHOD2
+                    Case Setup.Configuration.TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                         ' PriceOut 10 with Discount 25 gives 10 - 10 * 25 / 125 = 8 per unit.
                         Return String.Format("Quantity * ({0} - ({0} * (Discount / (100 + Discount))))", caclDiscount)
                     Case Else
@@ -280,9 +280,9 @@ Public Class Refund
                 Return "Quantity * CurrencyRate * PriceOut * (1 - (Discount / 100))"
             Case Else
                 Select Case discountMode
-                    Case Setup.Configuration.TDiscountMethod.DISCOUNT_METHOD1
+                    Case Setup.Configuration.TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                         Return "Quantity * CurrencyRate * (PriceOut - (PriceOut * (Discount / 100)))"
-                    Case Setup.Configuration.TDiscountMethod.DISCOUNT_METHOD2
+                    Case Setup.Configuration.TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                         Return "Quantity * CurrencyRate * (PriceOut - (PriceOut * (Discount / (100 + Discount))))"
                     Case Else
                         Return "Quantity * CurrencyRate * PriceOut"
@@ -295,9 +295,9 @@ Public Class Refund
     ''' </summary>
     Protected Overrides Function GetExpressionPaintPrice() As String
         Select Case discountMode
-            Case Setup.Configuration.TDiscountMethod.DISCOUNT_METHOD1
+            Case Setup.Configuration.TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                 Return "PriceIn > (PriceOut - (PriceOut * (Discount / 100)))"
-            Case Setup.Configuration.TDiscountMethod.DISCOUNT_METHOD2
+            Case Setup.Configuration.TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                 Return "PriceIn > (PriceOut - (PriceOut * (Discount / (100 + Discount))))"
             Case Else
                 Return "PriceIn > PriceOut"
@@ -322,9 +322,9 @@ Public Class Refund
     ''' <returns>Help keyword.</returns>
     Public Overrides Function GetHelpKeyword() As String
         Select Case OperState
-            Case CommonModule.TOperationState.OperationNew, CommonModule.TOperationState.OperationImport
+            Case CommonModule.TOperationState.New, CommonModule.TOperationState.Import
                 GetHelpKeyword = Dictionary.GetResource("strNewRefundCaption")
-            Case CommonModule.TOperationState.OperationEdit
+            Case CommonModule.TOperationState.Edit
                 GetHelpKeyword = Dictionary.GetResource("strHelpEditRefund")
             Case Else
                 GetHelpKeyword = Dictionary.GetResource("strNewRefundCaption")

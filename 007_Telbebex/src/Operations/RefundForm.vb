@@ -42,7 +42,7 @@ Public Class RefundForm
     Private Sub RefundForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' Options and VAT inclusion are changed only for new or imported refunds. Edit mode keeps
         ' the saved state.
-        If m_operation.OperState <> CommonModule.TOperationState.OperationEdit Then
+        If m_operation.OperState <> CommonModule.TOperationState.Edit Then
             btnOptions.Visible = True
 
             If Not mnuIncludeVAT.Enabled Then
@@ -50,11 +50,11 @@ Public Class RefundForm
             End If
             ' The permission is read under the sales key "mnuOperSales" plus the menu name, and
             ' must be Weak.
-            mnuIncludeVAT.Enabled = m_operation.Config.VATRegistration AndAlso (Security.UserSecurity.Security.GetControlSetting("mnuOperSales" & mnuIncludeVAT.Name) = Common.PermisionType.Weak)
+            mnuIncludeVAT.Enabled = m_operation.Config.VATRegistration AndAlso (Security.UserSecurity.Security.GetControlSetting("mnuOperSales" & mnuIncludeVAT.Name) = Common.PermisionType.Available)
             mnuPrintReceipt.Visible = False
             ' In these countries VAT inclusion is switched through the menu's click handling
             ' rather than by setting Checked.
-            If (m_operation.Config.Country = CommonModule.TCountry.COUNTRY_BELARUS Or m_operation.Config.Country = CommonModule.TCountry.COUNTRY_RUSSIA Or m_operation.Config.Country = CommonModule.TCountry.COUNTRY_BULGARIA) AndAlso mnuIncludeVAT.Checked Then
+            If (m_operation.Config.Country = CommonModule.TCountry.Belarus Or m_operation.Config.Country = CommonModule.TCountry.Russia Or m_operation.Config.Country = CommonModule.TCountry.Bulgaria) AndAlso mnuIncludeVAT.Checked Then
                 mnuIncludeVAT.PerformClick()
             End If
 
@@ -71,11 +71,11 @@ Public Class RefundForm
 #If FISCAL = 1 Then
     Protected Overrides Sub SetPrintReceiptFlag()
         Select Case m_refund.Config.Country
-            Case CommonModule.TCountry.COUNTRY_GEORGIA, CommonModule.TCountry.COUNTRY_UKRAINE, CommonModule.TCountry.COUNTRY_ESTONIA, CommonModule.TCountry.COUNTRY_AZERBAIJAN
+            Case CommonModule.TCountry.Georgia, CommonModule.TCountry.Ukraine, CommonModule.TCountry.Estonia, CommonModule.TCountry.Azerbaijan
                 mustPrintReceipt = False
-            Case CommonModule.TCountry.COUNTRY_MOLDOVA
+            Case CommonModule.TCountry.Moldova
                 mustPrintReceipt = True
-            Case CommonModule.TCountry.COUNTRY_MONTENEGRO
+            Case CommonModule.TCountry.Montenegro
                 mustPrintReceipt = True
             Case Else
                 MyBase.SetPrintReceiptFlag()
@@ -97,10 +97,10 @@ Public Class RefundForm
     Public Overrides Function ShowPaymentDialog(ByRef paymentPrintDoc As Boolean, ByRef printReceipt As Boolean?) As DialogResult
 #If FISCAL = 1 Then
         ' The exact type check excludes AdvancedRefund but not types derived from it.
-        If Not (m_operation.GetType() = GetType(AdvancedRefund)) AndAlso ((m_operation.Config.Country = CommonModule.TCountry.COUNTRY_UKRAINE) Or (m_operation.Config.Country = CommonModule.TCountry.COUNTRY_MONTENEGRO)) Then
+        If Not (m_operation.GetType() = GetType(AdvancedRefund)) AndAlso ((m_operation.Config.Country = CommonModule.TCountry.Ukraine) Or (m_operation.Config.Country = CommonModule.TCountry.Montenegro)) Then
             Dim printSource As Configuration.TPrintReceiptSource = m_operation.Config.FPPrintSource
-            If (printSource = Configuration.TPrintReceiptSource.psCheck) _
-                       OrElse (printSource = Configuration.TPrintReceiptSource.psChooseAtSave) Then
+            If (printSource = Configuration.TPrintReceiptSource.PrintToDeviceManager) _
+                       OrElse (printSource = Configuration.TPrintReceiptSource.PrintToSmartPrinter) Then
                 Dim refundParamsForm As New RefundParametersForm(m_operation.DatabaseApplication, m_operation.Config) With {.WrongValueReceiptNumber = m_operation.GetResourceString("strWrongValueReceiptNumber"), .Title = m_operation.GetResourceString("strRefundParametersTitle")}
 
                 refundParamsForm.ShowDialog()

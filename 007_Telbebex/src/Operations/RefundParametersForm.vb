@@ -56,7 +56,7 @@ Friend Class RefundParametersForm
 
     Private Sub RefundParametersForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Select Case m_Config.Country
-            Case TCountry.BU
+            Case TCountry.Bulgaria
                 Me.tbFMID.Text = ""
                 Me.tbOperatorCode.Text = ""
                 Me.tbReceiptNumber.Text = ""
@@ -90,7 +90,7 @@ Friend Class RefundParametersForm
 
             ' Only the receipt number is shown. It is moved onto the form itself so it stays
             ' visible once both group boxes are hidden.
-            Case TCountry.HU, TCountry.PL
+            Case TCountry.Hungary, TCountry.Poland
                 grpInformation.Visible = False
                 grpInformation.Controls.Remove(lblReceiptNumber)
                 grpInformation.Controls.Remove(tbReceiptNumber)
@@ -179,7 +179,7 @@ Friend Class RefundParametersForm
         If ECRID Is Nothing Then
             Telbebex.Controls.MIMessageBox.Show(Resources.Dictionary.GetResource("strNoECRConnection"), Resources.Dictionary.GetResource("strWarning"), Telbebex.Controls.MIMessageBox.MIMessageBoxButtons.OK, Telbebex.Controls.MIMessageBox.MIMessageBoxIcon.Stop)
         Else
-            Me.printController.PrintReport(DeviceManagerSettings.CommonEnums.TReports.XReports, String.Empty, String.Empty)
+            Me.printController.PrintReport(DeviceManagerSettings.CommonEnums.TReports.X_Report, String.Empty, String.Empty)
 
             Dim sql As String
 
@@ -298,13 +298,13 @@ Friend Class RefundParametersForm
                     Case Keys.F4
                         ' An unrecognised print source leaves both fields unchanged.
                         Select Case m_Config.FPPrintSource
-                            Case Setup.Configuration.TPrintReceiptSource.FPServer
+                            Case Setup.Configuration.TPrintReceiptSource.PrintToFPServerOld
                                 Printer = New WarehousePro.PrintToFPServerOld(m_Database, m_Config)
-                            Case Setup.Configuration.TPrintReceiptSource.FPManager
+                            Case Setup.Configuration.TPrintReceiptSource.PrintToFPManagerNew
                                 Printer = New WarehousePro.PrintToFPManagerNew(m_Database, m_Config)
-                            Case Setup.Configuration.TPrintReceiptSource.DeviceManager
+                            Case Setup.Configuration.TPrintReceiptSource.PrintToDeviceManager
                                 Printer = New WarehousePro.PrintToDeviceManager(m_Database, m_Config)
-                            Case Setup.Configuration.TPrintReceiptSource.SmartPrinter
+                            Case Setup.Configuration.TPrintReceiptSource.PrintToSmartPrinter
                                 Printer = New WarehousePro.PrintToSmartPrinter(m_Database, m_Config)
                             Case Else
                                 Printer = Nothing
@@ -351,7 +351,7 @@ Friend Class RefundParametersForm
     ''' </summary>
     Private Sub tbReceiptNumber_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tbReceiptNumber.TextChanged
         Select Case m_Config.Country
-            Case TCountry.BU
+            Case TCountry.Bulgaria
                 CombineUSN()
             Case Else
                 CheckOnlyReceiptNumber()
@@ -599,7 +599,7 @@ Friend Class RefundParametersForm
     Private Sub CheckOnlyReceiptNumber()
         Dim blnIsTrue As Boolean
         Select Case m_Config.Country
-            Case TCountry.HU
+            Case TCountry.Hungary
                 ' Hungary accepts any non-blank text. Elsewhere the text must be 1 to 10 digits
                 ' and not all zeros, so "0000" is rejected.
                 blnIsTrue = tbReceiptNumber.Text.Trim.Length > 0
@@ -623,9 +623,9 @@ Friend Class RefundParametersForm
     Private Function CheckForAlphaCharacters(ByVal StringToCheck As String) As Boolean
         Dim _result As Boolean
         Select Case m_Config.Country
-            Case TCountry.BU
+            Case TCountry.Bulgaria
                 _result = Regex.IsMatch(StringToCheck, "[A-Z|a-z]{2}[0-9]{6}")
-            Case TCountry.HU
+            Case TCountry.Hungary
                 _result = Regex.IsMatch(StringToCheck, "^(\d{1,10}\.\d{1,10}\.\d{1,10})$|^(\d{1,10})$")
             Case Else
                 _result = Regex.IsMatch(StringToCheck, "^(\d{1,10})$")

@@ -41,7 +41,7 @@ Namespace Operations
             Get
                 ' For a final sale the number is rebuilt on every read; otherwise it is rebuilt
                 ' only while it is not a complete 21-character number.
-                If m_Config.Country = TCountry.BG AndAlso
+                If m_Config.Country = TCountry.Bulgaria AndAlso
                     (m_UniqueSaleNumber.Length <> 21 Or m_ECRData.SourceDocs(0).OperType = TOperType.ecrFinalSale) Then
                     PrepareUniqueSerialNumber()
                 End If
@@ -94,7 +94,7 @@ Namespace Operations
             Try
                 ' The serial is read from the device once; on failure, or with no printer, the
                 ' default register is used, and outside BG it stays empty.
-                If m_FPSerialNumber = String.Empty And m_Config.Country = TCountry.BG Then
+                If m_FPSerialNumber = String.Empty And m_Config.Country = TCountry.Bulgaria Then
                     If Not m_FPPrint Is Nothing Then
                         m_FPSerialNumber = m_FPPrint.GetFPSerial()
                     Else

@@ -11,9 +11,9 @@ Public Class Request
 
 
     Public Sub New(ByVal dbApp As Data.Database, ByVal dbRepl As Data.Database, ByVal currentConfig As Setup.Configuration)
-        MyBase.New(dbApp, dbRepl, currentConfig, CommonModule.DiscountedPrice.Purchase)
+        MyBase.New(dbApp, dbRepl, currentConfig, CommonModule.DiscountedPrice.PriceIn)
 
-        m_operType = CommonModule.TOperType.optRequest
+        m_operType = CommonModule.TOperType.Request
         m_operSign = 0
         operOptions.HasPayment = False
         operOptions.IgnoreLots = True
@@ -33,10 +33,10 @@ Public Class Request
         Dim product As String
 
         Select Case OperState
-            Case TOperationState.CurrentOperation, TOperationState.HistoryOperation
+            Case TOperationState.New, TOperationState.Copy
                 product = Resources.Dictionary.GetResource("strRequest")
 
-            Case TOperationState.EditOperation
+            Case TOperationState.Edit
                 product = Resources.Dictionary.GetResource("strEditRequestCaption") & " " & Resources.Dictionary.GetResource("strNo") & Format(m_docNumber, "0000000000") & " / " & m_docDate.ToString("d", CommonModule.SystemDTFI())
 
             Case Else
@@ -54,11 +54,11 @@ Public Class Request
         ' Same discount formulas as sales, applied to the purchase price. Inflated example:
         ' PriceIn 110 with Discount 10 gives 110 - 110 * 10 / 110 = 100.
         Select Case Me.discountMode
-            Case Setup.Configuration.TDiscountMethod.Straight
+            Case Setup.Configuration.TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                 ' With discount method: prices exclude discount.
                 Return "Quantity * CurrencyRate * (PriceIn - (PriceIn * (Discount / 100)))"
 
-            Case Setup.Configuration.TDiscountMethod.Inflated
+            Case Setup.Configuration.TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                 Return "Quantity * CurrencyRate * (PriceIn - (PriceIn * (Discount / (100 + Discount))))"
 
             Case Else
@@ -74,11 +74,11 @@ Public Class Request
     Protected Overrides Function GetExpressionPaintPrice() As String
         ' Flags rows whose net purchase price is above the sale price.
         Select Case Me.discountMode
-            Case Setup.Configuration.TDiscountMethod.Straight
+            Case Setup.Configuration.TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                 ' With discount method: prices exclude discount.
                 Return "(PriceIn - (PriceIn * (Discount / 100))) > PriceOut"
 
-            Case Setup.Configuration.TDiscountMethod.Inflated
+            Case Setup.Configuration.TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                 Return "(PriceIn - (PriceIn * (Discount / (100 + Discount)))) > PriceOut"
 
             Case Else
@@ -99,11 +99,11 @@ Public Class Request
         End If
 
         Select Case Me.discountMode
-            Case Setup.Configuration.TDiscountMethod.Straight
+            Case Setup.Configuration.TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                 ' With discount method: prices exclude discount.
                 Return String.Format("Quantity * ({0} - ({0} * (Discount / 100)))", priceToDisplay)
 
-            Case Setup.Configuration.TDiscountMethod.Inflated
+            Case Setup.Configuration.TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                 Return String.Format("Quantity * ({0} - ({0} * (Discount / (100 + Discount))))", priceToDisplay)
 
             Case Else
@@ -127,9 +127,9 @@ Public Class Request
 
     Public Overrides Function GetHelpKeyword() As String
         Select Case OperState
-            Case TOperationState.CurrentOperation, TOperationState.HistoryOperation
+            Case TOperationState.New, TOperationState.Copy
                 Return Resources.Dictionary.GetResource("strRequests")
-            Case TOperationState.EditOperation
+            Case TOperationState.Edit
                 Return Resources.Dictionary.GetResource("strHelpEditRequests")
             Case Else
                 ' If operation state is not determined.
@@ -143,15 +143,15 @@ Public Class Request
 
     Public Overrides Function GetSpecificContextMenuColumn() As System.Collections.Generic.Dictionary(Of Setup.Configuration.TAdditionalColumns, String)
         ' Offers StoreQuantity as an extra column in the context menu.
-        Return New Dictionary(Of Setup.Configuration.TAdditionalColumns, String) From {{Setup.Configuration.TAdditionalColumns.StoreQuantity, GetResourceString("strStoreQtty")}}
+        Return New Dictionary(Of Setup.Configuration.TAdditionalColumns, String) From {{Setup.Configuration.TAdditionalColumns.acStdQuantity, GetResourceString("strStoreQtty")}}
     End Function
     Public Overrides Function GetSpecificAdditionalColumn() As Setup.Configuration.TAdditionalColumns()
-        Return New Setup.Configuration.TAdditionalColumns() {Setup.Configuration.TAdditionalColumns.StoreQuantity}
+        Return New Setup.Configuration.TAdditionalColumns() {Setup.Configuration.TAdditionalColumns.acStdQuantity}
     End Function
     Public Overrides Function GetSpecificColumns() As String()
         ' StoreQuantity is left out when editing and when the configuration hides quantities in
         ' goods.
-        If m_operState <> TOperationState.EditOperation Then
+        If m_operState <> TOperationState.Edit Then
             If (m_config.HideQuantityInGoods) Then
                 Return {"PriceIn", "PriceOut", "Discount"}
             Else
@@ -175,9 +175,9 @@ Public Class Request
 
     Public Overrides Function GetReadOnlyColumns() As String()
         Select Case m_operState
-            Case TOperationState.EditOperation
+            Case TOperationState.Edit
                 Return MyBase.GetReadOnlyColumns()
-            Case TOperationState.CurrentOperation, TOperationState.HistoryOperation
+            Case TOperationState.New, TOperationState.Copy
                 Dim lst As New List(Of String)
                 lst.AddRange({"Code", "Barcode1", "Catalog1", "RowNumber", "DisplaySum", "StoreQuantity"})
                 ' PriceOut stays editable only when AllowChangeSalePrice is set.

@@ -19,7 +19,7 @@ Public Class RequestForm
     ''' </summary>
     Private Sub RequestForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Outside editing, the options menu offers only e-mail sending.
-        If Not m_operation.OperState = TOperationState.EditOperation Then
+        If Not m_operation.OperState = TOperationState.Edit Then
             btnOptions.Visible = True
             For Each item As MIMenuItem In mnuOptionsContext.MenuItems
                 If Not (item.Name = mnuSendDocByEMail.Name) Then
@@ -32,7 +32,7 @@ Public Class RequestForm
             End If
             ' VAT inclusion needs VAT registration and the permission stored under the
             ' mnuOperSales prefix, and is unchecked whenever it is disabled.
-            mnuIncludeVAT.Enabled = m_operation.Config.VATRegistration AndAlso UserSecurity.Security.GetControlSetting("mnuOperSales" & mnuIncludeVAT.Name) = PermisionType.Enabled
+            mnuIncludeVAT.Enabled = m_operation.Config.VATRegistration AndAlso UserSecurity.Security.GetControlSetting("mnuOperSales" & mnuIncludeVAT.Name) = PermisionType.Available
 
             mnuPrintReceipt.Visible = False
             If Not mnuIncludeVAT.Enabled Then

@@ -509,7 +509,7 @@ Public Class Revaluation
             ' result of 0 becomes one step, matching the .NET functions. Access uses IIF, MySQL
             ' uses IF, and other engines use CASE.
             Case TRevaluation.Rounding
-                If config.DatabaseType = TDBAccessType.dbAccess Then
+                If config.DatabaseType = TDBAccessType.Access Then
                     Return String.Format("{0} = IIF(ROUND(({0} / {1}), 0) * {1} = 0, {1}, ROUND(({0} / {1}), 0) * {1})", targetPrice, revaluationValue)
                 ElseIf config.DatabaseType = TDBAccessType.MySql Then
                     Return String.Format("{0} = IF(ROUND(({0} / {1}), 0) * {1} = 0, {1}, ROUND(({0} / {1}), 0) * {1})", targetPrice, revaluationValue)
@@ -517,7 +517,7 @@ Public Class Revaluation
                     Return String.Format("{0} = CASE WHEN ROUND(({0} / {1}), 0) * {1} = 0 THEN {1} ELSE ROUND(({0} / {1}), 0) * {1} END", targetPrice, revaluationValue)
                 End If
             Case TRevaluation.RoundingDown
-                If config.DatabaseType = TDBAccessType.dbAccess Then
+                If config.DatabaseType = TDBAccessType.Access Then
                     Return String.Format("{0} = IIF(INT({0} / {1}) * {1} = 0, {1}, INT({0} / {1}) * {1})", targetPrice, revaluationValue)
                 ElseIf config.DatabaseType = TDBAccessType.MySql Then
                     Return String.Format("{0} = IF(FLOOR({0} / {1}) * {1} = 0, {1}, FLOOR({0} / {1}) * {1})", targetPrice, revaluationValue)
@@ -525,7 +525,7 @@ Public Class Revaluation
                     Return String.Format("{0} = CASE WHEN FLOOR({0} / {1}) * {1} = 0 THEN {1} ELSE FLOOR({0} / {1}) * {1} END", targetPrice, revaluationValue)
                 End If
             Case TRevaluation.RoundingUp
-                If config.DatabaseType = TDBAccessType.dbAccess Then
+                If config.DatabaseType = TDBAccessType.Access Then
                     ' Access has no CEILING, so -INT(-x) stands in: -INT(-2.3) = 3.
                     Return String.Format("{0} = IIF(-INT(-({0} / {1})) * {1} = 0, {1}, -INT(-({0} / {1})) * {1})", targetPrice, revaluationValue)
                 ElseIf config.DatabaseType = TDBAccessType.MySql Then

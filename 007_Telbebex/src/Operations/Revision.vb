@@ -48,7 +48,7 @@ Namespace Operations
                               ByVal currentConfig As Setup.Configuration)
             ' Discounts apply to the purchase price for this operation.
             MyBase.New(dbApp, dbRepl, currentConfig, DiscountedPrice.PriceIn)
-            m_operType = TOperType.OPER_REVISION
+            m_operType = TOperType.Revision
             m_operSign = 1
             ' GetDataForOperation replaces this with the partner of a saved document.
             PartnerID = 1
@@ -95,9 +95,9 @@ Namespace Operations
         ''' <remarks></remarks>
         Public Overrides Function GetCaptionText() As String
             Select Case OperState
-                Case TOperationState.STATE_NEW, TOperationState.STATE_LOAD_NEW
+                Case TOperationState.New, TOperationState.Transformation
                     Return Dictionary.GetResource("strRevisionOp")
-                Case TOperationState.STATE_EDIT
+                Case TOperationState.Edit
                     ' The number is padded to 10 digits, e.g. 42 shows as 0000000042.
                     Return Dictionary.GetResource("strEditRevisionCaption") & " " & _
                         Dictionary.GetResource("strNo") & Format(m_docNumber, "0000000000") & " / " & _
@@ -176,9 +176,9 @@ Namespace Operations
         ''' <remarks></remarks>
         Public Overrides Function GetHelpKeyword() As String
             Select Case OperState
-                Case TOperationState.STATE_NEW, TOperationState.STATE_LOAD_NEW
+                Case TOperationState.New, TOperationState.Transformation
                     Return Dictionary.GetResource("strRevisionOp")
-                Case TOperationState.STATE_EDIT
+                Case TOperationState.Edit
                     Return Dictionary.GetResource("strHelpEditRevision")
                 Case Else
                     Return Dictionary.GetResource("strRevisionOp")
@@ -194,7 +194,7 @@ Namespace Operations
             ' StoreQuantity is shown only for a new revision while quantities are not hidden.
             If m_config.HideQuantityInGoods = True Then
                 Return New String() {"PriceIn", "PriceOut"}
-            ElseIf OperState = TOperationState.STATE_EDIT Then
+            ElseIf OperState = TOperationState.Edit Then
                 Return New String() {"PriceIn", "PriceOut"}
             Else
                 Return New String() {"StoreQuantity", "PriceIn", "PriceOut"}
@@ -222,9 +222,9 @@ Namespace Operations
             ' prices, currency and lot are locked as well. In Ukraine, PriceOut is always
             ' read-only for a new revision.
             Select Case m_operState
-                Case TOperationState.STATE_NEW, TOperationState.STATE_LOAD_NEW, TOperationState.STATE_LOAD_DOCUMENT
+                Case TOperationState.New, TOperationState.Transformation, TOperationState.Copy
                     allowedColumns.Add("StoreQuantity")
-                    If m_config.Country = TCountry.COUNTRY_UKRAINE Then allowedColumns.Add("PriceOut")
+                    If m_config.Country = TCountry.Ukraine Then allowedColumns.Add("PriceOut")
                 Case Else
                     allowedColumns.AddRange(New String() {"Name", "Measure", "PriceIn", "PriceOut", "Currency", "LotName"})
             End Select
@@ -236,7 +236,7 @@ Namespace Operations
             ' Prices are written to goods only while creating a revision, and only for rows whose
             ' count differs from the recorded stock.
             Select Case OperState
-                Case TOperationState.STATE_NEW, TOperationState.STATE_LOAD_NEW, TOperationState.STATE_LOAD_DOCUMENT
+                Case TOperationState.New, TOperationState.Transformation, TOperationState.Copy
                     Dim mySQLQuery As String
 
                     Dim goodID As Integer
@@ -262,25 +262,25 @@ Namespace Operations
                         ' group falls back to PriceOut2. Only these fixed names reach the SQL
                         ' text.
                         Select Case m_priceGroupToUpdate
-                            Case GoodPriceGroup.Group1
+                            Case GoodPriceGroup.PriceOut1
                                 priceGroupColumn = "PriceOut1"
-                            Case GoodPriceGroup.Group2
+                            Case GoodPriceGroup.PriceOut2
                                 priceGroupColumn = "PriceOut2"
-                            Case GoodPriceGroup.Group3
+                            Case GoodPriceGroup.PriceOut3
                                 priceGroupColumn = "PriceOut3"
-                            Case GoodPriceGroup.Group4
+                            Case GoodPriceGroup.PriceOut4
                                 priceGroupColumn = "PriceOut4"
-                            Case GoodPriceGroup.Group5
+                            Case GoodPriceGroup.PriceOut5
                                 priceGroupColumn = "PriceOut5"
-                            Case GoodPriceGroup.Group6
+                            Case GoodPriceGroup.PriceOut6
                                 priceGroupColumn = "PriceOut6"
-                            Case GoodPriceGroup.Group7
+                            Case GoodPriceGroup.PriceOut7
                                 priceGroupColumn = "PriceOut7"
-                            Case GoodPriceGroup.Group8
+                            Case GoodPriceGroup.PriceOut8
                                 priceGroupColumn = "PriceOut8"
-                            Case GoodPriceGroup.Group9
+                            Case GoodPriceGroup.PriceOut9
                                 priceGroupColumn = "PriceOut9"
-                            Case GoodPriceGroup.Group10
+                            Case GoodPriceGroup.PriceOut10
                                 priceGroupColumn = "PriceOut10"
                             Case Else
                                 priceGroupColumn = "PriceOut2"
@@ -332,7 +332,7 @@ Namespace Operations
             ' In edit state, only rows whose Quantity differs from StoreQuantity are written, and
             ' the result tells whether the row was written. Reopened documents carry StoreQuantity
             ' 0, so rows with zero Quantity are dropped.
-            If OperState = TOperationState.STATE_EDIT Then
+            If OperState = TOperationState.Edit Then
                 If rowData.Quantity <> rowData.StoreQuantity Then
                     InsertOperationData(rowData)
                 End If
@@ -358,7 +358,7 @@ Namespace Operations
             ' Negative counts are refused while creating a revision. In edit state Quantity is the
             ' saved difference and may be negative.
             Select Case m_operState
-                Case TOperationState.STATE_NEW, TOperationState.STATE_LOAD_NEW, TOperationState.STATE_LOAD_DOCUMENT
+                Case TOperationState.New, TOperationState.Transformation, TOperationState.Copy
                     If (CDbl(row("Quantity")) < 0) Then
                         m_invalidData.RowIndex = rowIndex
                         m_invalidData.ColumnName = "Quantity"
@@ -430,7 +430,7 @@ Namespace Operations
                         ' back from the original object and the full quantity is booked to the
                         ' current one. Otherwise only the change against the original Quantity is
                         ' applied, e.g. 10 changed to 14 gives 4.
-                        If m_operState = TOperationState.STATE_EDIT Then
+                        If m_operState = TOperationState.Edit Then
                             If originalObjectID <> ObjectID Then 'first delete previous row from/to old/new object
                                 updateData.rowIndex = rowIndex
                                 updateData.objectID = originalObjectID
@@ -453,7 +453,7 @@ Namespace Operations
                         ' A row loaded unchanged from a saved revision is moved whole when the
                         ' object changed: minus its quantity at the original object, plus its
                         ' quantity at the current one.
-                        If m_operState = TOperationState.STATE_EDIT AndAlso originalObjectID <> ObjectID Then
+                        If m_operState = TOperationState.Edit AndAlso originalObjectID <> ObjectID Then
                             'row from loaded operation - for No Lots
                             updateData.rowIndex = rowIndex
                             updateData.objectID = originalObjectID
@@ -596,7 +596,7 @@ Namespace Operations
             goodData.Measure = Truncate(CStr(IIf(IsDBNull(rowToGet("Measure")), String.Empty, _
                                 rowToGet("Measure"))), 255)
             goodData.Ratio = CDbl(IIf(IsDBNull(rowToGet("Ratio")), 1, rowToGet("Ratio")))
-            If OperState = TOperationState.STATE_EDIT Then
+            If OperState = TOperationState.Edit Then
                 goodData.Quantity = CDbl(IIf(IsDBNull(rowToGet("Quantity")), 0, rowToGet("Quantity"))) * goodData.Ratio
             Else
                 ' In the new states, Quantity becomes the difference in base units, e.g. 5 packs
@@ -678,7 +678,7 @@ Namespace Operations
                                                 ByVal sourceDocNumbers() As Integer)
             ' The state is set first so that the methods below which branch on the state treat the
             ' table as a new revision.
-            m_operState = TOperationState.STATE_LOAD_NEW
+            m_operState = TOperationState.Transformation
             docSourceOperType = sourceOperType
 
             Dim goodDataCollection As ArrayList = GetDataForTransformation(sourceDocNumbers)
@@ -802,9 +802,9 @@ Namespace Operations
             Dim orderStr As String
             ' Sort the lots according to the work method
             Select Case lotWorkType
-                Case Setup.Configuration.TWorkMethod.WORK_METOD_LIFO
+                Case Setup.Configuration.TWorkMethod.LIFO
                     orderStr = " ORDER BY MIN(o.UserRealTime) DESC"
-                Case Setup.Configuration.TWorkMethod.WORK_METOD_FEFO
+                Case Setup.Configuration.TWorkMethod.FEFO
                     orderStr = " ORDER BY ISNULL(l.EndDate, '2050-01-01'), l.EndDate ASC"
                 Case Else
                     orderStr = " ORDER BY MIN(o.UserRealTime) ASC"
@@ -1404,7 +1404,7 @@ Namespace Operations
 
             ' Editing a saved revision with lots also goes through the base update. Only a new
             ' revision with lots rebuilds the store below.
-            If m_operState = TOperationState.STATE_EDIT Then
+            If m_operState = TOperationState.Edit Then
                 MyBase.UpdateStore()
                 Exit Sub
             End If
@@ -1494,30 +1494,30 @@ Namespace Operations
         Private Sub MakeCompleteRevision()
             ' Only a new revision with CompleteRevision on zeroes goods that were not counted.
             ' UpdateStore calls this only with lots off.
-            If m_operState <> TOperationState.STATE_EDIT AndAlso Config.CompleteRevision Then
+            If m_operState <> TOperationState.Edit AndAlso Config.CompleteRevision Then
                 Dim viewByGoodID As New DataView(OperationTable)
                 Dim newGoodData As New OperationData
                 Dim groupPriceOut As String
                 Select Case m_priceGroupToUpdate
-                    Case GoodPriceGroup.Group1
+                    Case GoodPriceGroup.PriceOut1
                         groupPriceOut = "PriceOut1"
-                    Case GoodPriceGroup.Group2
+                    Case GoodPriceGroup.PriceOut2
                         groupPriceOut = "PriceOut2"
-                    Case GoodPriceGroup.Group3
+                    Case GoodPriceGroup.PriceOut3
                         groupPriceOut = "PriceOut3"
-                    Case GoodPriceGroup.Group4
+                    Case GoodPriceGroup.PriceOut4
                         groupPriceOut = "PriceOut4"
-                    Case GoodPriceGroup.Group5
+                    Case GoodPriceGroup.PriceOut5
                         groupPriceOut = "PriceOut5"
-                    Case GoodPriceGroup.Group6
+                    Case GoodPriceGroup.PriceOut6
                         groupPriceOut = "PriceOut6"
-                    Case GoodPriceGroup.Group7
+                    Case GoodPriceGroup.PriceOut7
                         groupPriceOut = "PriceOut7"
-                    Case GoodPriceGroup.Group8
+                    Case GoodPriceGroup.PriceOut8
                         groupPriceOut = "PriceOut8"
-                    Case GoodPriceGroup.Group9
+                    Case GoodPriceGroup.PriceOut9
                         groupPriceOut = "PriceOut9"
-                    Case GoodPriceGroup.Group10
+                    Case GoodPriceGroup.PriceOut10
                         groupPriceOut = "PriceOut10"
                     Case Else
                         groupPriceOut = "PriceOut2"

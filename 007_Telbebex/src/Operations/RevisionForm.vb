@@ -67,9 +67,9 @@ Namespace Operations
                                              String.Empty, dgView.CurrentRow.Cells("Name").Value)
                 If Not goodName Is Nothing AndAlso goodName.Trim() = String.Empty Then
                     dgLots.ReadOnly = True
-                ElseIf m_revision.OperState <> TOperationState.Completed Then
+                ElseIf m_revision.OperState <> TOperationState.Edit Then
                     dgLots.ReadOnly = m_revision.GetSplittedState(dgView.CurrentCell.RowIndex)
-                ElseIf m_revision.OperState = TOperationState.Completed Then
+                ElseIf m_revision.OperState = TOperationState.Edit Then
                     dgLots.ReadOnly = True
                 End If
             End If
@@ -111,7 +111,7 @@ Namespace Operations
             m_SelectedDate = value.Date
             m_revision.SelectedDate = m_SelectedDate
 
-            If m_operation.OperState <> TOperationState.Completed Then
+            If m_operation.OperState <> TOperationState.Edit Then
                 If m_SelectedDate.CompareTo(Date.Now.Date) <> 0 Then
                     lblCaption.Text = m_operation.GetCaptionText() & " - " & m_SelectedDate.ToShortDateString()
                 Else
@@ -128,7 +128,7 @@ Namespace Operations
         End Sub
 
         Private Sub InitRevisionControls()
-            If m_operation.OperState = TOperationState.Completed Then
+            If m_operation.OperState = TOperationState.Edit Then
                 dgView.AllowNewRow = False
                 tbObject.Enabled = False
                 If isLotActive Then dgLots.ReadOnly = True
@@ -141,7 +141,7 @@ Namespace Operations
                 Next
                 mnuAutoFillQuantities.Visible = True
                 mnuAutoFillQuantities.Enabled = UserSecurity.Security.GetControlSetting("mnuEditAdminRevision" &
-                                                                                        mnuAutoFillQuantities.Name) = PermisionType.Enabled
+                                                                                        mnuAutoFillQuantities.Name) = PermisionType.Available
                 btnOptions.Visible = True
                 ' With lots, lines are one per lot, so users cannot delete rows directly.
                 If isLotActive Then dgView.AllowUserToDeleteRows = False
@@ -158,7 +158,7 @@ Namespace Operations
         ''' are never refreshed.
         ''' </summary>
         Protected Overrides Sub RefreshQuantity()
-            If m_operation.OperState <> TOperationState.Completed Then
+            If m_operation.OperState <> TOperationState.Edit Then
                 Dim op As OperationData
                 If isLotActive Then
                     Dim goodIDs As New List(Of Integer)
@@ -286,7 +286,7 @@ Namespace Operations
         Protected Overrides Function ValidateOperationFields(Optional ByVal validateOnly As Boolean = False) As Boolean
             ' An object name that matches several objects blocks the grid and keeps the form open,
             ' unless everything is locked.
-            If operatorLock <> OperatorLockMode.LockAll AndAlso
+            If operatorLock <> OperatorLockMode.OperatorLockReadOnly AndAlso
                m_objects.Search(tbObject.Text.Trim()) = INomenclature.SearchResultsType.MultipleResults Then
                 dgView.ReadOnly = True
                 tbObject.Focus()
@@ -296,7 +296,7 @@ Namespace Operations
 
             ' The operator is checked only when nothing is locked. It fails on several name
             ' matches unless the text is numeric and the search finds a single result.
-            If operatorLock = OperatorLockMode.None AndAlso
+            If operatorLock = OperatorLockMode.OperatorLockOff AndAlso
                m_users.Find(tbOperator.Text.Trim(), False) = INomenclature.SearchResultsType.MultipleResults AndAlso
                (Not IsNumeric(tbOperator.Text.Trim()) OrElse
                 m_users.Search(tbOperator.Text.Trim()) = INomenclature.SearchResultsType.MultipleResults) Then
@@ -412,7 +412,7 @@ Namespace Operations
                 dgLots.ReadOnly = True
             End If
             ' In a completed revision with lots, only Quantity cells remain editable.
-            If isLotActive AndAlso m_revision.OperState = TOperationState.Completed Then
+            If isLotActive AndAlso m_revision.OperState = TOperationState.Edit Then
                 dgLots.ReadOnly = True
                 For Each row As DataGridViewRow In dgView.Rows
                     For Each col As DataGridViewColumn In dgView.Columns
@@ -673,7 +673,7 @@ Namespace Operations
 
         Protected Overrides Sub FillOperationFields()
             MyBase.FillOperationFields()
-            If operatorLock = OperatorLockMode.LockAll Then
+            If operatorLock = OperatorLockMode.OperatorLockReadOnly Then
                 LoadLockedObjectData(m_revision.ObjectID)
                 SetDisplayPriceOut()
                 m_goods.Load(m_operation.ObjectID, 0L, False)
@@ -685,7 +685,7 @@ Namespace Operations
         Protected Overrides Sub SetDisplayPriceOut()
             ' Drafts keep their price group; other states take it from the object.
             If Not m_operation.OperState = TOperationState.Draft Then
-                If operatorLock <> OperatorLockMode.LockAll Then
+                If operatorLock <> OperatorLockMode.OperatorLockReadOnly Then
                     m_objects.Find(m_operation.ObjectID)
                 Else
                     LoadLockedObjectData(m_operation.ObjectID)
@@ -697,7 +697,7 @@ Namespace Operations
 
         Protected Overrides Sub ChangeOperationFieldsState()
             'in completed revision allow only quantity change
-            If m_operation.OperState = TOperationState.Completed Then
+            If m_operation.OperState = TOperationState.Edit Then
                 If dgView.Columns.Contains("Measure") Then dgView.Columns("Measure").ReadOnly = True
                 If dgView.Columns.Contains("Currency") Then dgView.Columns("Currency").ReadOnly = True
                 If dgView.Columns.Contains("Name") Then dgView.Columns("Name").ReadOnly = True
@@ -710,7 +710,7 @@ Namespace Operations
                 m_goods.ObjectName = tbObject.Text
                 m_goods.Load(m_operation.ObjectID, m_SelectedDate, showAll)
 
-                If m_operation.OperState <> TOperationState.Completed Then
+                If m_operation.OperState <> TOperationState.Edit Then
                     'update records from current rev
                     If Not isLotActive AndAlso m_operation.OperationTable.Rows.Count > 0 Then
                         Dim findRows As DataRow()
@@ -736,7 +736,7 @@ Namespace Operations
         End Sub
 
         Protected Overrides Function GetQuantityHeaderText() As String
-            If m_operation.OperState <> TOperationState.Completed Then
+            If m_operation.OperState <> TOperationState.Edit Then
                 Return MyBase.GetQuantityHeaderText()
             End If
             ' A completed revision labels Quantity as the difference.
@@ -746,12 +746,12 @@ Namespace Operations
         Protected Overrides Sub ClearControls()
             ' Locked fields are kept: LockAll keeps both, LockOperator keeps the operator.
             Select Case operatorLock
-                Case OperatorLockMode.None
+                Case OperatorLockMode.OperatorLockOff
                     tbObject.Clear()
                     tbOperator.Clear()
-                Case OperatorLockMode.LockOperator
+                Case OperatorLockMode.OperatorLockSet
                     tbObject.Clear()
-                Case OperatorLockMode.LockAll
+                Case OperatorLockMode.OperatorLockReadOnly
             End Select
 
             CleanNoteForm()
@@ -768,7 +768,7 @@ Namespace Operations
             MyBase.ProcessOperationAfterSaveOperation()
             ' With lots, an open revision closes the form after saving.
             If m_operation IsNot Nothing AndAlso _
-               m_operation.OperState <> TOperationState.Completed And isLotActive Then
+               m_operation.OperState <> TOperationState.Edit And isLotActive Then
                 ClosingFlag = False
                 Close()
             End If

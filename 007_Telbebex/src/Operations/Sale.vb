@@ -19,7 +19,7 @@ Public Class Sale : Inherits operations
                    ByVal currentConfig As Telbebex.Setup.Configuration, _
                    Optional ByVal oType As Common.CommonModule.TOperType = TOperType.Sale)
 
-        MyBase.New(dbApp, dbRepl, currentConfig, Common.CommonModule.DiscountedPrice.Out)
+        MyBase.New(dbApp, dbRepl, currentConfig, Common.CommonModule.DiscountedPrice.PriceOut)
 
         MyBase.OperType = TOperType.Sale
         Me.visualOperType = oType
@@ -51,9 +51,9 @@ Public Class Sale : Inherits operations
     ''' </summary>
     Protected Overrides Function GetExpressionPaintPrice() As String
         Select Case discountMode
-            Case Telbebex.Setup.Configuration.TDiscountMethod.Minus
+            Case Telbebex.Setup.Configuration.TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                 Return "PriceIn > (PriceOut - (PriceOut * (Discount / 100)))"
-            Case Telbebex.Setup.Configuration.TDiscountMethod.Plus
+            Case Telbebex.Setup.Configuration.TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                 ' Plus mode treats Discount as a markup already inside PriceOut. 120 * 20 / 120 =
                 ' 20 comes off, which returns the price to 100 before the markup.
                 Return "PriceIn > (PriceOut - (PriceOut * (Discount / (100 + Discount))))"
@@ -69,9 +69,9 @@ Public Class Sale : Inherits operations
         Select Case Me.calcMode
             Case CalculationMode.PriceAdjust
                 Select Case discountMode
-                    Case Telbebex.Setup.Configuration.TDiscountMethod.Minus
+                    Case Telbebex.Setup.Configuration.TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                         Return GetAmountExpression("PriceOut", False)
-                    Case Telbebex.Setup.Configuration.TDiscountMethod.Plus
+                    Case Telbebex.Setup.Configuration.TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                         Return GetAmountExpression("PriceOut", True)
                     Case Else
                         Return "Quantity * CurrencyRate * PriceOut"
@@ -85,9 +85,9 @@ Public Class Sale : Inherits operations
             Case Else
                 'Warehouse
                 Select Case discountMode
-                    Case Telbebex.Setup.Configuration.TDiscountMethod.Minus
+                    Case Telbebex.Setup.Configuration.TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                         Return "Quantity * CurrencyRate * (PriceOut - (PriceOut * (Discount / 100)))"
-                    Case Telbebex.Setup.Configuration.TDiscountMethod.Plus
+                    Case Telbebex.Setup.Configuration.TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                         Return "Quantity * CurrencyRate * (PriceOut - (PriceOut * (Discount / (100 + Discount))))"
                 End Select
                 ' Reached when the discount method is neither Minus nor Plus. The discount is then
@@ -105,9 +105,9 @@ Public Class Sale : Inherits operations
         Select Case Me.calcMode
             Case CalculationMode.PriceAdjust
                 Select Case discountMode
-                    Case Telbebex.Setup.Configuration.TDiscountMethod.Minus
+                    Case Telbebex.Setup.Configuration.TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                         Return GetAmountExpression(field, False)
-                    Case Telbebex.Setup.Configuration.TDiscountMethod.Plus
+                    Case Telbebex.Setup.Configuration.TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                         Return GetAmountExpression(field, True)
                     ' Here the default method still uses the non-Plus amount expression, unlike
                     ' the row sum, which drops the discount.
@@ -120,9 +120,9 @@ Public Class Sale : Inherits operations
 
             Case Else
                 Select Case discountMode
-                    Case Telbebex.Setup.Configuration.TDiscountMethod.Minus
+                    Case Telbebex.Setup.Configuration.TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                         Return String.Format("Quantity * ({0} - ({0} * (Discount / 100)))", field)
-                    Case Telbebex.Setup.Configuration.TDiscountMethod.Plus
+                    Case Telbebex.Setup.Configuration.TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                         Return String.Format("Quantity * ({0} - ({0} * (Discount / (100 + Discount))))", field)
                 End Select
                 Return String.Format("Quantity * {0}", field)
@@ -187,11 +187,11 @@ Public Class Sale : Inherits operations
     End Function
 
     Public Overrides Function GetSpecificContextMenuColumn() As System.Collections.Generic.Dictionary(Of Setup.Configuration.TAdditionalColumns, String)
-        Return New Dictionary(Of Setup.Configuration.TAdditionalColumns, String) From {{Setup.Configuration.TAdditionalColumns.AvailStore, GetResourceString("strStoreQtty")}}
+        Return New Dictionary(Of Setup.Configuration.TAdditionalColumns, String) From {{Setup.Configuration.TAdditionalColumns.acStdQuantity, GetResourceString("strStoreQtty")}}
     End Function
 
     Public Overrides Function GetSpecificAdditionalColumn() As Setup.Configuration.TAdditionalColumns()
-        Return New Setup.Configuration.TAdditionalColumns() {Setup.Configuration.TAdditionalColumns.AvailStore}
+        Return New Setup.Configuration.TAdditionalColumns() {Setup.Configuration.TAdditionalColumns.acStdQuantity}
     End Function
 
     Friend Overrides Function GetSerializationFileName() As String
@@ -208,7 +208,7 @@ Public Class Sale : Inherits operations
                 Return Dictionary.GetResource("strTouchScreenToolbar")
             Case Else
                 Select Case Me.OperState
-                    Case Common.CommonModule.TOperationState.Insert, Common.CommonModule.TOperationState.Revision
+                    Case Common.CommonModule.TOperationState.New, Common.CommonModule.TOperationState.Transformation
                         Return Dictionary.GetResource("strSales")
                     Case Common.CommonModule.TOperationState.Edit
                         Return Dictionary.GetResource("strHelpEditSales")
@@ -224,7 +224,7 @@ Public Class Sale : Inherits operations
 
     Public Overrides Function GetCaptionText() As String
         Select Case Me.OperState
-            Case Common.CommonModule.TOperationState.Insert, Common.CommonModule.TOperationState.Revision
+            Case Common.CommonModule.TOperationState.New, Common.CommonModule.TOperationState.Transformation
                 Return Dictionary.GetResource("strSaleOp")
             Case Common.CommonModule.TOperationState.Edit
                 ' The document number is padded to ten digits, e.g. 42 becomes "0000000042".
@@ -264,7 +264,7 @@ Public Class Sale : Inherits operations
             Dim discount As Double = CDbl(tableRow("Discount"))
             'Validate the discount.
             Select Case Me.m_operState
-                Case Telbebex.Common.CommonModule.TOperationState.Insert, Telbebex.Common.CommonModule.TOperationState.Revision, Telbebex.Common.CommonModule.TOperationState.Copy
+                Case Telbebex.Common.CommonModule.TOperationState.New, Telbebex.Common.CommonModule.TOperationState.Transformation, Telbebex.Common.CommonModule.TOperationState.Copy
                     ' Zero quantity is rejected only on Insert, Revision and Copy. An edited sale
                     ' may keep a zero row.
                     If CDbl(tableRow("Quantity")) = 0.0R Then

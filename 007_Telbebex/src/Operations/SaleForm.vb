@@ -41,8 +41,8 @@ Public Class SaleForm : Inherits OperationsForm
 
             ' The permission is looked up by "mnuOperSales" plus the menu item name. Renaming the
             ' item changes the key.
-            Me.mnuIncludeVAT.Enabled = Me.m_sale.Config.VATRegistration AndAlso UserSecurity.Security.GetControlSetting("mnuOperSales" & mnuIncludeVAT.Name) = Telbebex.Common.PermisionType.Enabled
-            If Me.m_operation.Config.PrintToFP AndAlso UserSecurity.Security.GetControlSetting("mnuOperSales" & mnuPrintReceipt.Name) = Telbebex.Common.PermisionType.Enabled Then
+            Me.mnuIncludeVAT.Enabled = Me.m_sale.Config.VATRegistration AndAlso UserSecurity.Security.GetControlSetting("mnuOperSales" & mnuIncludeVAT.Name) = Telbebex.Common.PermisionType.Available
+            If Me.m_operation.Config.PrintToFP AndAlso UserSecurity.Security.GetControlSetting("mnuOperSales" & mnuPrintReceipt.Name) = Telbebex.Common.PermisionType.Available Then
                 Me.mnuPrintReceipt.Enabled = True
             Else
                 'Visual - Don't have permision to print receipt
@@ -105,10 +105,10 @@ Public Class SaleForm : Inherits OperationsForm
                 details.Reason = String.Empty
                 details.Recipient = String.Empty
                 details.PaymentTypeName = String.Empty
-                details.Type = TDocumentType.TaxDocument
+                details.Type = TDocumentType.Invoice
 
                 operData.Details = details
-                operData.VATNumber = m_vatNumber
+                operData.VATNumber = m_VATNum
 
                 Dim ff As New TaxDocumentForm(operData)
                 ff.ShowDialog()

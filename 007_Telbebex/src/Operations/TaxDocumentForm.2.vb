@@ -606,7 +606,7 @@ Namespace Operations
             Me.Controls.Add(Me.grpCopies)
             Me.Controls.Add(Me.btnOK)
             Me.Controls.Add(Me.btnCancel)
-            Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.bg
+            Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.Bulgarian
             Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
             Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
             Me.KeyPreview = True

@@ -38,15 +38,15 @@ Namespace Operations
                 Dim C As Object
 
                 Select Case m_Document.Details.OperType
-                    Case Common.CommonModule.TOperType.otCreditNote, Common.CommonModule.TOperType.otDebitNote
+                    Case Common.CommonModule.TOperType.CreditNote, Common.CommonModule.TOperType.DebitNote
                         ' OrElse order keeps CLng from running on text that MI_IsNumber rejected.
                         ' Under Regulation 18 a missing or zero supplier invoice blocks saving.
                         ' Otherwise the user may confirm and continue, and reprints skip the
                         ' question.
                         If tbExternalInvoiceNumber.Text = String.Empty OrElse tbExternalInvoiceNumber.Text = "0000000000" OrElse Not MI_IsNumber(tbExternalInvoiceNumber.Text) OrElse
                             CLng(tbExternalInvoiceNumber.Text) = 0 OrElse tbExternalInvoiceDate.Text = String.Empty Then
-                            If m_Document.Config.isRegulation18 AndAlso (m_Document.Details.OperType = Common.CommonModule.TOperType.otDebitNote OrElse
-                              m_Document.Details.OperType = Common.CommonModule.TOperType.otCreditNote) Then
+                            If m_Document.Config.isRegulation18 AndAlso (m_Document.Details.OperType = Common.CommonModule.TOperType.DebitNote OrElse
+                              m_Document.Details.OperType = Common.CommonModule.TOperType.CreditNote) Then
                                 MIMessageBox.Show(Dictionary.GetResource("strInvalidExternalInvoice"), Dictionary.GetResource("strWarning"), MIMessageBoxButtons.OK, MIMessageBoxIcon.Warning)
                                 CommonModule.Busy(False)
                                 SetMDIStatus.Invoke(String.Empty)
@@ -60,7 +60,7 @@ Namespace Operations
                             End If
                         End If
 
-                    Case CommonModule.TOperType.otPurchInvoice
+                    Case CommonModule.TOperType.Delivery
                         If m_Document.Config.Country = CommonModule.TCountry.BULGARIA AndAlso Not m_PrintAgain Then
                             If String.IsNullOrEmpty(tbDate.Text.Trim()) Then
                                 MIMessageBox.Show(String.Concat(Dictionary.GetResource("strPleaseFill"), lblDate.Text), Dictionary.GetResource("strWarning"), MIMessageBoxButtons.OK, MIMessageBoxIcon.Warning)
@@ -92,7 +92,7 @@ Namespace Operations
                                 WHERE 1=1 
                                     AND Opertype = {0} 
                                     AND Acct IN (SELECT DISTINCT Acct FROM operations WHERE Opertype = {1} AND PartnerID = ?)
-                                    AND ExternalInvoiceNumber = ?", CInt(CommonModule.TOperType.otPurchInvoice), CInt(CommonModule.TOperType.otPurchInvoice))
+                                    AND ExternalInvoiceNumber = ?", CInt(CommonModule.TOperType.Delivery), CInt(CommonModule.TOperType.Delivery))
 
                             Dim duplicatedDoc As Object = m_Document.DatabaseApplication.ExecuteScalar(sql, m_Document.Details.PartnerID, tbExternalInvoiceNumber.Text)
                             If duplicatedDoc IsNot Nothing AndAlso MIMessageBox.Show(Dictionary.GetResource("strDuplicatedInvoiceNumber") & " " & Dictionary.GetResource("strContinue"), Dictionary.GetResource("strWarning"),
@@ -109,7 +109,7 @@ Namespace Operations
                 ' New documents dated before the operations lock date are refused; reprints are
                 ' exempt. A tbDate value that is not a date makes CDate throw into the outer
                 ' generic catch.
-                If Not m_PrintAgain AndAlso m_Document.Config.OperationsLockMode <> Setup.Configuration.EnumLockModes.NoLock AndAlso CDate(tbDate.Text) < m_Document.Config.GetOperationsLockDate() Then
+                If Not m_PrintAgain AndAlso m_Document.Config.OperationsLockMode <> Setup.Configuration.EnumLockModes.None AndAlso CDate(tbDate.Text) < m_Document.Config.GetOperationsLockDate() Then
                     MIMessageBox.Show(Dictionary.GetResource("strNewOperationPeriodWarning"), MyBase.Text, MIMessageBoxButtons.OK, MIMessageBoxIcon.Warning)
                     Exit Sub
                 End If
@@ -142,8 +142,8 @@ Namespace Operations
                     ' is saved as a CreditNote document and a credit-note operation as a
                     ' DebitNote. The report keys chosen further down follow the same crossing, so
                     ' both places must change together.
-                    Case Common.CommonModule.TOperType.otSalesInvoice,
-                         Common.CommonModule.TOperType.otClientReciept
+                    Case Common.CommonModule.TOperType.Sale,
+                         Common.CommonModule.TOperType.ConsignationAccounting
                         document.Type = CommonModule.TDocumentType.Invoice
                         sql = "SELECT Note2 FROM Partners WHERE ID = ?"
                         C = m_Document.DatabaseApplication.ExecuteScalar(sql, m_Document.Details.PartnerID)
@@ -154,7 +154,7 @@ Namespace Operations
                             isOSS = True
                             document.Type = CommonModule.TDocumentType.OSS
                         End If
-                    Case Common.CommonModule.TOperType.otDebitNote
+                    Case Common.CommonModule.TOperType.DebitNote
                         document.Type = CommonModule.TDocumentType.CreditNote
                         sql = "SELECT Note2 FROM Partners WHERE ID = ?"
                         C = m_Document.DatabaseApplication.ExecuteScalar(sql, m_Document.Details.PartnerID)
@@ -162,7 +162,7 @@ Namespace Operations
                             isOSS = True
                             document.Type = CommonModule.TDocumentType.OSSCreditNote
                         End If
-                    Case Common.CommonModule.TOperType.otCreditNote
+                    Case Common.CommonModule.TOperType.CreditNote
                         document.Type = CommonModule.TDocumentType.DebitNote
                     Case Else
                         sql = "SELECT Note2 FROM Partners WHERE ID = ?"
@@ -241,9 +241,9 @@ Namespace Operations
                     ' type) OrElse (country is not Bulgaria). Every non-Bulgarian document
                     ' reserves its number; in Bulgaria, purchase invoices, orders to supplier,
                     ' suppliers invoices and orders to supply do not.
-                    If m_Document.Details.OperType <> CommonModule.TOperType.otPurchInvoice AndAlso
-                            (m_Document.Details.OperType <> CommonModule.TOperType.otOrderToSupplier AndAlso
-                            m_Document.Details.OperType <> CommonModule.TOperType.otSuppliersInvoice AndAlso m_Document.Details.OperType <> CommonModule.TOperType.otOrderToSupply) OrElse
+                    If m_Document.Details.OperType <> CommonModule.TOperType.Delivery AndAlso
+                            (m_Document.Details.OperType <> CommonModule.TOperType.ReceivedDebitNote AndAlso
+                            m_Document.Details.OperType <> CommonModule.TOperType.ReceivedCreditNote AndAlso m_Document.Details.OperType <> CommonModule.TOperType.ReceiveConsignationAccounting) OrElse
                             m_Document.Config.Country <> CommonModule.TCountry.BULGARIA Then
 
                         Try
@@ -311,8 +311,8 @@ Namespace Operations
                     ' insert, so the rollback also discards the reservation when this form owns
                     ' the transaction. A number above Integer.MaxValue makes CInt throw, which
                     ' lands in the outer generic catch.
-                    If m_Document.Config.DocsByObjects AndAlso m_Document.Details.OperType <> CommonModule.TOperType.otPurchInvoice AndAlso
-                            m_Document.Details.OperType <> TOperType.otOrderToSupply AndAlso m_Document.GetObjectIDByDocumentRange(CInt(document.Number)) = 0 Then
+                    If m_Document.Config.DocsByObjects AndAlso m_Document.Details.OperType <> CommonModule.TOperType.Delivery AndAlso
+                            m_Document.Details.OperType <> TOperType.ReceiveConsignationAccounting AndAlso m_Document.GetObjectIDByDocumentRange(CInt(document.Number)) = 0 Then
                         If m_isCommitTransaction Then
                             m_Document.DatabaseApplication.RollBackTransaction()
                         End If
@@ -335,7 +335,7 @@ Namespace Operations
                 ' only for debit-note operations with Country NONE, when the supplier invoice
                 ' number parses as an Integer and the partner is not OSS. Because And does not
                 ' short-circuit, TryParse always runs.
-                Dim _isCommitTransaction As Boolean = (m_Document.Details.OperType = CommonModule.TOperType.otDebitNote And m_Document.Config.Country = CommonModule.TCountry.NONE)
+                Dim _isCommitTransaction As Boolean = (m_Document.Details.OperType = CommonModule.TOperType.DebitNote And m_Document.Config.Country = CommonModule.TCountry.NONE)
 
                 Dim ExternalInvoiceNumber As String = m_Document.Details.ExternalInvoiceNo
                 Dim outputValue As Integer = 0
@@ -354,16 +354,16 @@ Namespace Operations
                         ' Any other FPPrintSource leaves fiscalPrinter as Nothing, and it is
                         ' passed to Regulation18 as such.
                         Select Case m_Document.Config.FPPrintSource
-                            Case Setup.Configuration.TPrintReceiptSource.psLocal
+                            Case Setup.Configuration.TPrintReceiptSource.PrintToFPServerOld
                                 fiscalPrinter = New PrintToFPServerOld(m_Document.DatabaseReplication, m_Document.Config)
 
-                            Case Setup.Configuration.TPrintReceiptSource.psNew
+                            Case Setup.Configuration.TPrintReceiptSource.PrintToFPManagerNew
                                 fiscalPrinter = New PrintToFPManagerNew(m_Document.DatabaseReplication, m_Document.Config)
 
-                            Case Setup.Configuration.TPrintReceiptSource.psDeviceManager
+                            Case Setup.Configuration.TPrintReceiptSource.PrintToDeviceManager
                                 fiscalPrinter = New PrintToDeviceManager(m_Document.DatabaseReplication, m_Document.Config)
 
-                            Case Setup.Configuration.TPrintReceiptSource.psSmartPrinter
+                            Case Setup.Configuration.TPrintReceiptSource.PrintToSmartPrinter
                                 fiscalPrinter = New PrintToSmartPrinter(m_Document.DatabaseReplication, m_Document.Config)
 
                         End Select
@@ -446,12 +446,12 @@ Namespace Operations
                 End If
 
                 If m_Document.PrintResult = CommonModule.PrintAction.Print OrElse m_Document.PrintResult = CommonModule.PrintAction.Preview Then
-                    pae = If(sendEmail, CommonModule.PrintAndSendEmail.Print_Send, CommonModule.PrintAndSendEmail.Print)
+                    pae = If(sendEmail, CommonModule.PrintAndSendEmail.PrintAndSend, CommonModule.PrintAndSendEmail.Print)
                 End If
 
-                If pae = CommonModule.PrintAndSendEmail.Print OrElse pae = CommonModule.PrintAndSendEmail.Print_Send OrElse pae = CommonModule.PrintAndSendEmail.Send Then
+                If pae = CommonModule.PrintAndSendEmail.Print OrElse pae = CommonModule.PrintAndSendEmail.PrintAndSend OrElse pae = CommonModule.PrintAndSendEmail.Send Then
                     Dim key As String = "Invoice"
-                    If m_Document.Details.OperType = TOperType.otPurchInvoice OrElse m_Document.Details.OperType = TOperType.otOrderToSupply Then
+                    If m_Document.Details.OperType = TOperType.Delivery OrElse m_Document.Details.OperType = TOperType.ReceiveConsignationAccounting Then
                         If m_Document.Config.Country = Common.CommonModule.TCountry.BULGARIA Then
                             If chbDocGrouping.Checked Then
                                 key = "ReceiveInvoicePerson"
@@ -464,14 +464,14 @@ Namespace Operations
                             GoTo InvoiceData
                         End If
                     End If
-                    If m_Document.Config.Country = Common.CommonModule.TCountry.BULGARIA AndAlso (m_Document.Details.OperType = TOperType.otOrderToSupplier OrElse
-                                                                                                  m_Document.Details.OperType = TOperType.otSuppliersInvoice) Then
+                    If m_Document.Config.Country = Common.CommonModule.TCountry.BULGARIA AndAlso (m_Document.Details.OperType = TOperType.ReceivedDebitNote OrElse
+                                                                                                  m_Document.Details.OperType = TOperType.ReceivedCreditNote) Then
 
                         Select Case m_Document.Details.OperType
-                            Case TOperType.otOrderToSupplier
+                            Case TOperType.ReceivedDebitNote
                                 key = "ReceivedDebitNote"
                                 GoTo InvoiceData
-                            Case TOperType.otSuppliersInvoice
+                            Case TOperType.ReceivedCreditNote
                                 key = "ReceivedCreditNote"
                                 GoTo InvoiceData
                         End Select
@@ -479,11 +479,11 @@ Namespace Operations
                     End If
 
                     Select Case m_Document.Details.OperType
-                        Case CommonModule.TOperType.otSalesInvoice
+                        Case CommonModule.TOperType.Sale
                             key = "Invoice"
-                        Case CommonModule.TOperType.otCreditNote
+                        Case CommonModule.TOperType.CreditNote
                             key = "DebitNote"
-                        Case CommonModule.TOperType.otDebitNote
+                        Case CommonModule.TOperType.DebitNote
                             key = "CreditNote"
                     End Select
 InvoiceData:
@@ -499,10 +499,10 @@ InvoiceData:
                         ' In Bulgaria only sales invoices are printed grouped. Received debit and
                         ' credit notes jump past GetInvoiceData.
                         If m_Document.Config.Country = CommonModule.TCountry.BULGARIA AndAlso
-                            m_Document.Details.OperType <> CommonModule.TOperType.otSalesInvoice Then group = False
+                            m_Document.Details.OperType <> CommonModule.TOperType.Sale Then group = False
                         If m_Document.Config.Country = CommonModule.TCountry.BULGARIA Then
-                            If m_Document.Details.OperType = TOperType.otOrderToSupplier OrElse
-                                m_Document.Details.OperType = TOperType.otSuppliersInvoice Then
+                            If m_Document.Details.OperType = TOperType.ReceivedDebitNote OrElse
+                                m_Document.Details.OperType = TOperType.ReceivedCreditNote Then
                                 data = docSource.GetReceivedInvoiceData(m_Document.Details.OperType, m_Document.Details.Number, m_Document.Details.PartnerID, group)
                                 GoTo PrintData
                             End If

@@ -40,13 +40,13 @@ Partial Public Class TaxDocumentForm
 
         Dim ECR As PrintToFiscalPrinterBase
         Select Case m_Document.Config.FPPrintSource
-            Case Setup.Configuration.TPrintReceiptSource.FPNew
+            Case Setup.Configuration.TPrintReceiptSource.PrintToFPManagerNew
                 ECR = New PrintToFPManagerNew(m_Document.DatabaseReplication, m_Document.Config)
-            Case Setup.Configuration.TPrintReceiptSource.FPOld
+            Case Setup.Configuration.TPrintReceiptSource.PrintToFPServerOld
                 ECR = New PrintToFPServerOld(m_Document.DatabaseReplication, m_Document.Config)
-            Case Setup.Configuration.TPrintReceiptSource.PDManager
+            Case Setup.Configuration.TPrintReceiptSource.PrintToDeviceManager
                 ECR = New PrintToDeviceManager(m_Document.DatabaseReplication, m_Document.Config)
-            Case TPrintReceiptSource.SmartPrinter
+            Case TPrintReceiptSource.PrintToSmartPrinter
                 ECR = New PrintToSmartPrinter(m_Document.DatabaseReplication, m_Document.Config)
             Case Else
                 ECR = Nothing

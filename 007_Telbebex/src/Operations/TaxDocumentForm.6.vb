@@ -72,8 +72,8 @@ Namespace Operations
                 Next
                 DataDispose(dataSet)
 
-                If (m_Document.Details.OperType = TOperType.OPER_INPUT _
-                OrElse m_Document.Details.OperType = TOperType.OPER_RETURN_IN) _
+                If (m_Document.Details.OperType = TOperType.Delivery _
+                OrElse m_Document.Details.OperType = TOperType.ReceiveConsignationAccounting) _
                 AndAlso m_Document.Config.Country = TCountry.Belarus Then
                     ' For Belarus purchases the description suggestions come from this partner's
                     ' documents of the same type, one per description, and are not limited by
@@ -122,10 +122,10 @@ Namespace Operations
                     ' On the purchase side in Belarus the total uses purchase prices instead of
                     ' sale prices, with the same VAT rule.
                     If m_Document.Config.Country = TCountry.Belarus _
-                        AndAlso (m_Document.Details.OperType = TOperType.OPER_INPUT _
-                        OrElse m_Document.Details.OperType = TOperType.OPER_PROFORMA_INVOICE _
-                        OrElse m_Document.Details.OperType = TOperType.OPER_OFFER _
-                        OrElse m_Document.Details.OperType = TOperType.OPER_RETURN_IN) Then
+                        AndAlso (m_Document.Details.OperType = TOperType.Delivery _
+                        OrElse m_Document.Details.OperType = TOperType.ProformaInvoice _
+                        OrElse m_Document.Details.OperType = TOperType.Offer _
+                        OrElse m_Document.Details.OperType = TOperType.ReceiveConsignationAccounting) Then
 
                         If m_Document.Config.VATPrice Then
                             price_field = "operations.PriceIn"
@@ -148,10 +148,10 @@ Namespace Operations
                     ' Sales and export sales are totalled together, and so are input and
                     ' return-in. Any other type passes its own value twice, so the OR condition
                     ' matches that one type.
-                    If m_Document.Details.OperType = TOperType.OPER_SALES Or m_Document.Details.OperType = TOperType.OPER_EXPORTSALES Then
-                        dataSet = m_Document.DatabaseApplication.ExecuteDataset(sql, TOperType.OPER_SALES, TOperType.OPER_EXPORTSALES)
-                    ElseIf m_Document.Details.OperType = TOperType.OPER_INPUT Or m_Document.Details.OperType = TOperType.OPER_RETURN_IN Then
-                        dataSet = m_Document.DatabaseApplication.ExecuteDataset(sql, TOperType.OPER_INPUT, TOperType.OPER_RETURN_IN)
+                    If m_Document.Details.OperType = TOperType.Sale Or m_Document.Details.OperType = TOperType.ConsignationAccounting Then
+                        dataSet = m_Document.DatabaseApplication.ExecuteDataset(sql, TOperType.Sale, TOperType.ConsignationAccounting)
+                    ElseIf m_Document.Details.OperType = TOperType.Delivery Or m_Document.Details.OperType = TOperType.ReceiveConsignationAccounting Then
+                        dataSet = m_Document.DatabaseApplication.ExecuteDataset(sql, TOperType.Delivery, TOperType.ReceiveConsignationAccounting)
                     Else
                         dataSet = m_Document.DatabaseApplication.ExecuteDataset(sql, m_Document.Details.OperType, m_Document.Details.OperType)
                     End If
@@ -186,12 +186,12 @@ Namespace Operations
 
 
                         Select Case .OperType
-                            Case TOperType.OPER_CREDITNOTE
+                            Case TOperType.CreditNote
                                 ' Each document type keeps its own options file. Only the invoice
                                 ' file includes the cash device option. Reprints use separate
                                 ' files, so their choices do not change the first-issue defaults.
                                 Serialization.Restore("CreditNoteParamForm3.dat", Me, rbCopy, rbOriginal, rbOriginal2, cbPaymentType, chbDocGrouping, rbOriginalOnly, chbElectronicInvoice, chbSendDocByEMail)
-                            Case TOperType.OPER_DEBITNOTE
+                            Case TOperType.DebitNote
                                 Serialization.Restore("DebitNoteParamForm3.dat", Me, rbCopy, rbOriginal, rbOriginal2, cbPaymentType, chbDocGrouping, rbOriginalOnly, chbElectronicInvoice, chbSendDocByEMail)
                             Case Else
                                 Serialization.Restore("InvoiceParamForm3.dat", Me, chbToCashDevice, rbCopy, rbOriginal, rbOriginal2, cbPaymentType, chbDocGrouping, rbOriginalOnly, chbElectronicInvoice, chbSendDocByEMail)
@@ -321,9 +321,9 @@ Namespace Operations
                     tbExternalInvoiceNumber.Text = m_Document.Details.ExternalInvoiceNo.Trim()
 
                     Select Case m_Document.Details.OperType
-                        Case TOperType.OPER_CREDITNOTE
+                        Case TOperType.CreditNote
                             Serialization.Restore("CreditNoteParamFormPrint3.dat", Me, rbCopy, rbOriginal, rbOriginal2, rbOriginalOnly, chbDocGrouping)
-                        Case TOperType.OPER_DEBITNOTE
+                        Case TOperType.DebitNote
                             Serialization.Restore("DebitNoteParamFormPrint3.dat", Me, rbCopy, rbOriginal, rbOriginal2, rbOriginalOnly, chbDocGrouping)
                         Case Else
                             Serialization.Restore("InvoiceParamFormPrint3.dat", Me, chbToCashDevice, rbCopy, rbOriginal, rbOriginal2, rbOriginalOnly, chbDocGrouping)
@@ -347,7 +347,7 @@ Namespace Operations
                 End If
 
                 Select Case m_Document.Details.OperType
-                    Case TOperType.OPER_DEBITNOTE, TOperType.OPER_CREDITNOTE
+                    Case TOperType.DebitNote, TOperType.CreditNote
                         tbExternalInvoiceNumber.BrowseButton = True
                 End Select
 
@@ -408,10 +408,10 @@ Namespace Operations
                     End If
                 End If
 
-                If (m_Document.Details.OperType = TOperType.OPER_INPUT _
-                OrElse m_Document.Details.OperType = TOperType.OPER_PROFORMA_INVOICE _
-                OrElse m_Document.Details.OperType = TOperType.OPER_OFFER _
-                OrElse m_Document.Details.OperType = TOperType.OPER_RETURN_IN) _
+                If (m_Document.Details.OperType = TOperType.Delivery _
+                OrElse m_Document.Details.OperType = TOperType.ProformaInvoice _
+                OrElse m_Document.Details.OperType = TOperType.Offer _
+                OrElse m_Document.Details.OperType = TOperType.ReceiveConsignationAccounting) _
                 AndAlso m_Document.Config.Country = TCountry.Belarus Then
 
                     chbDocGrouping.Checked = False
@@ -454,7 +454,7 @@ Namespace Operations
                             Case TOperType.OPER_PAYMENT
                                 lblPayment.Enabled = False
                                 cbPaymentType.Enabled = False
-                            Case TOperType.OPER_DEBITNOTE, TOperType.OPER_CREDITNOTE
+                            Case TOperType.DebitNote, TOperType.CreditNote
                                 lbRecipient.Enabled = False
                                 cbRecipient.Enabled = False
                                 lbEGN.Enabled = False
@@ -479,7 +479,7 @@ Namespace Operations
 
                 ' This runs after the saved options are restored, so Belarus sales always start
                 ' with electronic invoicing checked.
-                If m_Document.Details.OperType = TOperType.OPER_SALES OrElse m_Document.Details.OperType = TOperType.OPER_EXPORTSALES Then
+                If m_Document.Details.OperType = TOperType.Sale OrElse m_Document.Details.OperType = TOperType.ConsignationAccounting Then
                     If m_Document.Config.Country = TCountry.Belarus Then
                         chbElectronicInvoice.Checked = True
                     End If
@@ -487,7 +487,7 @@ Namespace Operations
 
                 ' This check runs after every country rule, so without the print-receipt right the
                 ' cash device stays disabled whatever was enabled above.
-                If UserSecurity.Security.GetControlSetting("mnuOperSalesmnuPrintReceipt") <> PermisionType.ptRead Then
+                If UserSecurity.Security.GetControlSetting("mnuOperSalesmnuPrintReceipt") <> PermisionType.Available Then
                     chbToCashDevice.Enabled = False
                 End If
 

@@ -124,7 +124,7 @@ Partial Public Class TaxDocumentForm
               " AND o.PartnerID = ? AND d.InvoiceDate >= ? GROUP BY Recipient) doc ORDER BY InvoiceDate DESC, ID DESC"
             readerDocs = m_Document.DatabaseApplication.ExecuteReader(sql,
                                                                       CInt(TOperType.Sale),
-                                                                      CInt(TOperType.Consignation),
+                                                                      CInt(TOperType.ConsignationAccounting),
                                                                       m_Document.Details.PartnerID,
                                                                       Date.Now.Date.AddDays(-30))
             While readerDocs.Read()
@@ -215,7 +215,7 @@ Partial Public Class TaxDocumentForm
     Private Sub FillPaymentTypes()
         ' Cash is offered when the configuration allows it, or for any operation other than Sale,
         ' Consignation and ConsignationSale.
-        Dim paymentTypesTable As DataTable = m_PayTypes.GetAvailablePaymentTypes(m_Document.Config.IsPaymentCashAllowed OrElse Not (m_Document.Details.OperType = TOperType.Sale OrElse m_Document.Details.OperType = TOperType.Consignation OrElse m_Document.Details.OperType = TOperType.ConsignationSale),
+        Dim paymentTypesTable As DataTable = m_PayTypes.GetAvailablePaymentTypes(m_Document.Config.IsPaymentCashAllowed OrElse Not (m_Document.Details.OperType = TOperType.Sale OrElse m_Document.Details.OperType = TOperType.ConsignationAccounting OrElse m_Document.Details.OperType = TOperType.ConsignationAccounting),
                                                                                  m_Document.Details.OperType, m_Document.Config.isRegulation18)
 
         cbPaymentType.Items.Clear()
@@ -249,7 +249,7 @@ Partial Public Class TaxDocumentForm
     ''' </summary>
     Private Sub LocalizeControlsByLanguage()
         Select Case CType(m_Document.Config.Language, TLanguage)
-            Case TLanguage.lngTurkish
+            Case TLanguage.Turkish
                 grpInformation.Width = 532
                 lblTotalSum.Width = 150
                 grpPrint.Width = 172
@@ -268,7 +268,7 @@ Partial Public Class TaxDocumentForm
                 cbDealPlace.Width = 433
                 btnOK.Location = New System.Drawing.Point(btnOK.Location.X + 5, btnOK.Location.Y)
                 btnCancel.Location = New System.Drawing.Point(btnCancel.Location.X + 5, btnCancel.Location.Y)
-            Case TLanguage.lngRomanian
+            Case TLanguage.Romanian
                 grpInformation.Width = 537
                 lblTotalSum.Width = 155
                 grpPrint.Width = 177
@@ -287,7 +287,7 @@ Partial Public Class TaxDocumentForm
                 cbDealPlace.Width = 438
                 btnOK.Location = New System.Drawing.Point(btnOK.Location.X + 8, btnOK.Location.Y)
                 btnCancel.Location = New System.Drawing.Point(btnCancel.Location.X + 8, btnCancel.Location.Y)
-            Case TLanguage.lngEnglish
+            Case TLanguage.English
                 grpInformation.Width = 537
                 lblTotalSum.Width = 155
                 grpPrint.Width = 177
@@ -403,7 +403,7 @@ Partial Public Class TaxDocumentForm
     ''' </summary>
     Private Sub GetSrcDocID()
         If m_Document.Config.isRegulation18 AndAlso (m_Document.Details.OperType = TOperType.CreditNote OrElse m_Document.Details.OperType = TOperType.DebitNote) Then
-            Dim dt As DataTable = m_Document.DatabaseApplication.ExecuteDataset("SELECT Acct FROM documents WHERE OperType IN (?, ?) AND InvoiceNumber = ?", CInt(TOperType.Sale), CInt(TOperType.Consignation), tbExternalInvoiceNumber.Text).Tables(0)
+            Dim dt As DataTable = m_Document.DatabaseApplication.ExecuteDataset("SELECT Acct FROM documents WHERE OperType IN (?, ?) AND InvoiceNumber = ?", CInt(TOperType.Sale), CInt(TOperType.ConsignationAccounting), tbExternalInvoiceNumber.Text).Tables(0)
             ' Several matching accounts open a chooser limited to those accounts. Cancelling
             ' leaves the source unset.
             If dt.Rows.Count > 1 Then

@@ -78,9 +78,9 @@ Partial Public Class TouchScreenNewForm
                 ' AndAlso binds tighter than OrElse, so a row is skipped when method 2 has the
                 ' bank setting blocked or the other method has the other setting blocked.
                 If CByte(r("PaymentMethod")) = 2 AndAlso
-                    UserSecurity.Security.GetControlSetting("mnuEditPaymentTypesBank") = PermisionType.ptBlocked _
+                    UserSecurity.Security.GetControlSetting("mnuEditPaymentTypesBank") = PermisionType.Disabled _
                     OrElse CByte(r("PaymentMethod")) = PaymentMethod.other AndAlso
-                    UserSecurity.Security.GetControlSetting("mnuEditPaymentTypesOther") = PermisionType.ptBlocked _
+                    UserSecurity.Security.GetControlSetting("mnuEditPaymentTypesOther") = PermisionType.Disabled _
                     Then
 
                     Continue For
@@ -102,11 +102,11 @@ Partial Public Class TouchScreenNewForm
         Dim e As Boolean = pnlPayments.Enabled
         pnlPayments.Enabled = True
 
-        btnPaymentCash.Enabled = UserSecurity.Security.GetControlSetting("mnuEditPaymentTypesCash") = PermisionType.ptEnabled
-        btnPaymentCard.Enabled = UserSecurity.Security.GetControlSetting("mnuEditPaymentTypesCard") = PermisionType.ptEnabled
+        btnPaymentCash.Enabled = UserSecurity.Security.GetControlSetting("mnuEditPaymentTypesCash") = PermisionType.Available
+        btnPaymentCard.Enabled = UserSecurity.Security.GetControlSetting("mnuEditPaymentTypesCard") = PermisionType.Available
         ' Other payments also needs at least one menu item that survived the permission filter.
-        btnPaymentOthers.Enabled = (UserSecurity.Security.GetControlSetting("mnuEditPaymentTypesOther") = PermisionType.ptEnabled _
-            OrElse UserSecurity.Security.GetControlSetting("mnuEditPaymentTypesBank") = PermisionType.ptEnabled) _
+        btnPaymentOthers.Enabled = (UserSecurity.Security.GetControlSetting("mnuEditPaymentTypesOther") = PermisionType.Available _
+            OrElse UserSecurity.Security.GetControlSetting("mnuEditPaymentTypesBank") = PermisionType.Available) _
             AndAlso mnuPaymentsContext.Items.Count > 0
 
         ' If every payment button is blocked, cash stays usable so a sale can still be paid.
@@ -138,13 +138,13 @@ Partial Public Class TouchScreenNewForm
     Private Sub SetControlsPermissions()
         SetPayments()
         Dim level As UserLevel = CType(m_operation.DatabaseApplication.ExecuteScalar("SELECT userlevel FROM users WHERE ID = ?", m_sale.OperatorID), UserLevel)
-        isOperator = level = UserLevel.Operator
+        isOperator = level = UserLevel.User
         isManager = level = UserLevel.Manager
         pnlTop.SuspendLayout()
         ' btnUser is visible only when all three settings are enabled. The loop stops at the first
         ' one that is not.
         For Each mnuItem As String In {"mnuEdit", "mnuEditAdministrate", "mnuEditAdminUserChange"}
-            btnUser.Visible = UserSecurity.Security.GetControlSetting(mnuItem) = PermisionType.ptEnabled
+            btnUser.Visible = UserSecurity.Security.GetControlSetting(mnuItem) = PermisionType.Available
             If Not btnUser.Visible Then Exit For
         Next
         pnlTop.ResumeLayout()
@@ -378,7 +378,7 @@ Partial Public Class TouchScreenNewForm
                 btnPriceSort.Text = m_operation.GetResourceString("strNew")
                 ' The sort button turns into New and needs both partner permissions.
                 btnPriceSort.Enabled = (UserSecurity.Security.GetControlSetting("mnuEditPartnersbtnNew") _
-                                        = PermisionType.ptEnabled AndAlso UserSecurity.Security.GetControlSetting("mnuEditPartners") = PermisionType.ptEnabled)
+                                        = PermisionType.Available AndAlso UserSecurity.Security.GetControlSetting("mnuEditPartners") = PermisionType.Available)
                 btnPartner.Text = m_operation.GetResourceString("strGoods")
 
             Case (TMode.Select Or TMode.Partner) And state
@@ -414,17 +414,17 @@ Partial Public Class TouchScreenNewForm
 
         ' Set operation date to doc date
         Select Case m_operation.OperState
-            Case TOperationState.osCreate,
-                TOperationState.osCopy,
-                TOperationState.osCreateDocument,
-                TOperationState.osConvertOperation
+            Case TOperationState.New,
+                TOperationState.Copy,
+                TOperationState.Import,
+                TOperationState.Transformation
                 ' Only new, copied, document-created and converted operations take the date from
                 ' the status bar. Other states keep their stored date.
                 m_operation.DocDate = statusBarTag
         End Select
 
         If m_operation.Config.PriceRulesActive AndAlso
-            m_operation.OperState <> TOperationState.osView AndAlso
+            m_operation.OperState <> TOperationState.View AndAlso
             m_operation.Options.ApplyPriceRules Then
             If Not ProcessPriceRules() Then
                 Return False

@@ -40,7 +40,7 @@ Partial Public Class TouchScreenNewForm
             End Select
 
             If m_operation.IsOperationDeleted Then
-                printAction = PrintAction.NoAction
+                printAction = PrintAction.None
             Else
                 ' Config.StandartPrint is swapped for the touch screen's own print setting so that
                 ' GetPrintAction reads it. The Finally restores the configured value on every
@@ -66,7 +66,7 @@ Partial Public Class TouchScreenNewForm
 
                         ' AlwaysAsk leaves without saving anything. An exception inside this block
                         ' is dropped, and saving continues with printAction as it stood.
-                        If printAction = PrintAction.AlwaysAsk Then Exit Sub
+                        If printAction = PrintAction.Ask Then Exit Sub
 
                     Catch ex As Exception
                     End Try

@@ -61,10 +61,10 @@ Partial Public Class TouchScreenNewForm
         ' locked to it. Otherwise only the active user is loaded and the lock is by operator.
         If m_operation.Config.GetObjectID(m_sale.DatabaseApplication, True) > 0 Then
             m_operation.FillOperatorAndLocation(m_operation.Config.GetObjectID(m_sale.DatabaseApplication, True), m_operation.Config.ActiveUserID)
-            operatorLock = OperatorLockMode.Location
+            operatorLock = OperatorLockMode.OperatorLockReadOnly
         Else
             m_operation.FillOperator(m_operation.Config.ActiveUserID)
-            operatorLock = OperatorLockMode.Operator
+            operatorLock = OperatorLockMode.OperatorLockSet
         End If
 
         SetSelectedPartner(m_operation.PartnerID)

@@ -331,7 +331,7 @@ Partial Public Class TouchScreenNewForm
                 mnuNomenclatureContext.Items("mnuEdit").Tag = temp.Tag
                 mnuNomenclatureContext.Items("mnuEdit").Text = Dictionary.GetResource(If(context Is contextGoods, "strHelpEditGood", "PartnersEditForm.Text"))
                 ' Goods, partners and groups all check the same permission key.
-                mnuNomenclatureContext.Items("mnuEdit").Enabled = (Telbebex.Security.UserSecurity.Security.GetControlSetting(Telbebex.Security.UserSecurity.Security.ActiveUserID, "mnuEditGoodsbtnEdit") = PermisionType.Allowed)
+                mnuNomenclatureContext.Items("mnuEdit").Enabled = (Telbebex.Security.UserSecurity.Security.GetControlSetting(Telbebex.Security.UserSecurity.Security.ActiveUserID, "mnuEditGoodsbtnEdit") = PermisionType.Available)
 
                 mnuNomenclatureContext.Items("mnuPicture").Tag = temp.Tag
                 ' With edit rights the picture can always be changed. Without them, only an item
@@ -359,7 +359,7 @@ Partial Public Class TouchScreenNewForm
                 If temp.Tag Is Nothing Then Exit Try
                 mnuNomenclatureGroupContext.Items("mnuEdit").Tag = temp.Tag
                 mnuNomenclatureGroupContext.Items("mnuEdit").Text = Dictionary.GetResource("GroupEditForm.Text")
-                mnuNomenclatureGroupContext.Items("mnuEdit").Enabled = (Telbebex.Security.UserSecurity.Security.GetControlSetting(Telbebex.Security.UserSecurity.Security.ActiveUserID, "mnuEditGoodsbtnEdit") = PermisionType.Allowed)
+                mnuNomenclatureGroupContext.Items("mnuEdit").Enabled = (Telbebex.Security.UserSecurity.Security.GetControlSetting(Telbebex.Security.UserSecurity.Security.ActiveUserID, "mnuEditGoodsbtnEdit") = PermisionType.Available)
 
                 mnuNomenclatureGroupContext.Items("mnuPicture").Tag = temp.Tag
                 mnuNomenclatureGroupContext.Items("mnuPicture").Enabled = _

@@ -345,7 +345,7 @@ Partial Public Class TouchScreenNewForm
 
 	Private Sub btnNomenclatureContextMenuPicture_Click(ByVal sender As Object, ByVal e As EventArgs)
 		Try
-			Using frm As New MIFileDialog(WindowType.Open, Resources.GetResource("strPictures"), GetApplicationDataPath())
+			Using frm As New MIFileDialog(WindowType.OpenFile, Resources.GetResource("strPictures"), GetApplicationDataPath())
 				SetHelpKeyword(frm, Resources.GetResource("strPictures"))
 				frm.FileTypes = New String() {"*.jpg"}
 				frm.ShowDialog()
@@ -394,7 +394,7 @@ Partial Public Class TouchScreenNewForm
 
 	Private Sub btnNomenclatureGroupContextMenuPicture_Click(ByVal sender As Object, ByVal e As EventArgs)
 		Try
-			Using frm As New MIFileDialog(WindowType.Open, Resources.GetResource("strPictures"), GetApplicationDataPath())
+			Using frm As New MIFileDialog(WindowType.OpenFile, Resources.GetResource("strPictures"), GetApplicationDataPath())
 				SetHelpKeyword(frm, Resources.GetResource("strPictures"))
 				frm.FileTypes = New String() {"*.jpg"}
 				frm.ShowDialog()

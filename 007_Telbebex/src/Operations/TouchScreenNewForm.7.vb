@@ -276,10 +276,10 @@ Partial Public Class TouchScreenNewForm
             End If
             m_sale.OperatorID = m_sale.Config.ActiveUserID
             If m_operation.Config.GetObjectID(m_sale.DatabaseApplication, True) > 0 Then
-                operatorLock = CommonModule.OperatorLockMode.SendDate
+                operatorLock = CommonModule.OperatorLockMode.OperatorLockReadOnly
                 m_operation.FillOperatorAndLocation(m_operation.Config.GetObjectID(m_sale.DatabaseApplication, True), m_operation.Config.ActiveUserID)
             Else
-                operatorLock = CommonModule.OperatorLockMode.Operator
+                operatorLock = CommonModule.OperatorLockMode.OperatorLockSet
             End If
             SetSelectedPartner(m_sale.PartnerID)
             SetSelectedObject(m_sale.ObjectID)

@@ -291,25 +291,25 @@ Partial Public Class TouchScreenNewForm
     ''' </summary>
     Private Function GetPriceOutColumnName() As String
         Select Case m_operation.PriceGroupToUpdate
-            Case GoodPriceGroup.PriceGroup1
+            Case GoodPriceGroup.PriceOut1
                 Return "priceout1"
-            Case GoodPriceGroup.PriceGroup2
+            Case GoodPriceGroup.PriceOut2
                 Return "priceout2"
-            Case GoodPriceGroup.PriceGroup3
+            Case GoodPriceGroup.PriceOut3
                 Return "priceout3"
-            Case GoodPriceGroup.PriceGroup4
+            Case GoodPriceGroup.PriceOut4
                 Return "priceout4"
-            Case GoodPriceGroup.PriceGroup5
+            Case GoodPriceGroup.PriceOut5
                 Return "priceout5"
-            Case GoodPriceGroup.PriceGroup6
+            Case GoodPriceGroup.PriceOut6
                 Return "priceout6"
-            Case GoodPriceGroup.PriceGroup7
+            Case GoodPriceGroup.PriceOut7
                 Return "priceout7"
-            Case GoodPriceGroup.PriceGroup8
+            Case GoodPriceGroup.PriceOut8
                 Return "priceout8"
-            Case GoodPriceGroup.PriceGroup9
+            Case GoodPriceGroup.PriceOut9
                 Return "priceout9"
-            Case GoodPriceGroup.PriceGroup10
+            Case GoodPriceGroup.PriceOut10
                 Return "priceout10"
             Case Else
                 Return "priceout"

@@ -73,7 +73,7 @@ Partial Public Class TouchScreenNewForm
   Private Function GetObjectID() As Integer
     Dim SQL As String = Nothing
     Select Case m_sale.DatabaseApplication.DatabaseType
-      Case DatabaseTypes.Access
+      Case DatabaseTypes.MSAccess
         ' Access has no COUNT(DISTINCT), so the distinct Acct rows are taken in a nested select
         ' and then counted.
         SQL = "SELECT TOP 1 Objects.ID FROM
@@ -128,7 +128,7 @@ ORDER BY [AcctCount] DESC, Objects.IsVeryUsed, Objects.ID"
   Private Function GetPartnerID() As Integer
     Dim SQL As String = Nothing
     Select Case m_sale.DatabaseApplication.DatabaseType
-      Case DatabaseTypes.Access
+      Case DatabaseTypes.MSAccess
         SQL = "SELECT TOP 1 Partners.ID FROM
 (
 SELECT Partners.ID, IIF(Partners.ID = 1, -1, IIF(Partners.Type = 1, 0, Partners.Type)) AS PartnersType, IIF(Partners.ID = 1, 1, Partners.IsVeryUsed) AS PartnersIsVeryUsed,
@@ -339,7 +339,7 @@ ORDER BY [AcctCount] DESC, PartnersType DESC, PartnersIsVeryUsed, Partners.ID"
 
   Private Sub RestoreSettings()
     ' When the store is locked, the store from the saved settings replaces the one on the sale.
-    If operatorLock = OperatorLockMode.LockObject Then
+    If operatorLock = OperatorLockMode.OperatorLockReadOnly Then
       m_sale.ObjectID = tempSettings.ObjectID
     End If
 

@@ -99,13 +99,13 @@ Partial Public Class TouchScreenNewForm
         ' The fiscal printer output follows the configured print source; an unknown source leaves
         ' FPPrint as Nothing.
         Select Case m_operation.Config.FPPrintSource
-            Case Setup.Configuration.TPrintReceiptSource.FromServer
+            Case Setup.Configuration.TPrintReceiptSource.PrintToFPServerOld
                 FPPrint = New PrintToFPServerOld(m_operation.DatabaseReplication, m_operation.Config)
-            Case Setup.Configuration.TPrintReceiptSource.FromManagerNew
+            Case Setup.Configuration.TPrintReceiptSource.PrintToFPManagerNew
                 FPPrint = New PrintToFPManagerNew(m_operation.DatabaseReplication, m_operation.Config)
-            Case Setup.Configuration.TPrintReceiptSource.FromDevice
+            Case Setup.Configuration.TPrintReceiptSource.PrintToDeviceManager
                 FPPrint = New PrintToDeviceManager(m_operation.DatabaseReplication, m_operation.Config)
-            Case Setup.Configuration.TPrintReceiptSource.FromSmartPrinter
+            Case Setup.Configuration.TPrintReceiptSource.PrintToSmartPrinter
                 FPPrint = New PrintToSmartPrinter(m_operation.DatabaseReplication, m_operation.Config)
             Case Else
                 FPPrint = Nothing
@@ -342,7 +342,7 @@ Partial Public Class TouchScreenNewForm
     Protected Overrides Sub SetPrintReceiptFlag()
         ' Receipts are printed only with ReadWrite permission on the print-receipt menu setting;
         ' any other level turns printing off.
-        If UserSecurity.Security.GetControlSetting("mnuOperSalesmnuPrintReceipt") = PermisionType.ReadWrite Then
+        If UserSecurity.Security.GetControlSetting("mnuOperSalesmnuPrintReceipt") = PermisionType.Available Then
             mustPrintReceipt = True
         Else
             mustPrintReceipt = False

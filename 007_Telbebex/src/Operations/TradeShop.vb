@@ -13,11 +13,11 @@ Public Class TradeShop
     Inherits Sale
 
     Sub New(ByVal dbApp As Database, ByVal dbRepl As Database, ByVal currentConfig As Setup.Configuration)
-        MyBase.New(dbApp, dbRepl, currentConfig, CommonModule.TOperType.otTradeShop)
+        MyBase.New(dbApp, dbRepl, currentConfig, CommonModule.TOperType.TradeShop)
 
         ' Set after the base constructor, so these values replace whatever it assigned to the same
         ' fields.
-        m_operType = CommonModule.TOperType.otTradeShop
+        m_operType = CommonModule.TOperType.TradeShop
         m_operSign = -1
 
         ' опции магазины по умолчанию
@@ -35,9 +35,9 @@ Public Class TradeShop
 
     Public Overrides Function GetHelpKeyword() As String
         Select Case OperState
-            Case CommonModule.TOperationState.osViewMode
+            Case CommonModule.TOperationState.View
                 Return Dictionary.GetResource("strTradeObjectTooltip")
-            Case CommonModule.TOperationState.osNewMode
+            Case CommonModule.TOperationState.New
                 Return Dictionary.GetResource("strTradeObjectTooltip")
             Case Else
                 Return Dictionary.GetResource("strTradeObjectTooltip")
@@ -45,9 +45,9 @@ Public Class TradeShop
     End Function
     Public Overrides Function GetCaptionText() As String
         Select Case OperState
-            Case CommonModule.TOperationState.osViewMode
+            Case CommonModule.TOperationState.View
                 Return Dictionary.GetResource("strTradeObjectTooltip")
-            Case CommonModule.TOperationState.osNewMode
+            Case CommonModule.TOperationState.New
                 Return Dictionary.GetResource("strTradeObjectTooltip")
             Case Else
                 Return Dictionary.GetResource("strTradeObjectTooltip")
@@ -97,7 +97,7 @@ Public Class TradeShop
         CalculateTotal()
 
         ' Очищаем шапку операции
-        docSourceOperType = CommonModule.TOperType.otRetail
+        docSourceOperType = CommonModule.TOperType.TradeShop
     End Sub
 
 End Class

@@ -33,7 +33,7 @@ Namespace Operations
 			End If
 
 			' Установка свойств, общих для создания и редактирования документа Перемещение
-			Me.m_operType = TOperType.otTransfer
+			Me.m_operType = TOperType.Transfer
 			' The source side uses sign -1. The destination row written in InsertOperationData
 			' uses sign 1.
 			Me.m_operSign = -1
@@ -122,7 +122,7 @@ Namespace Operations
 			' destination from this account's otTransferOut rows.
 			Select Case m_operState
 				'При добавянето на нов документ зад
-				Case TOperationState.osAdd
+				Case TOperationState.New
 					expr = "SELECT o.PartnerID AS PartnerID, objects.Name AS ObjectName, " & _
 					   "(SELECT Name FROM objects WHERE ID = 1) AS ObjectToName, " & _
 					   "o.ObjectID AS ObjectID, " & _
@@ -145,14 +145,14 @@ Namespace Operations
 					' MIN yields a single destination even if the otTransferOut rows of the
 					' account point to more than one object.
 					expr = "SELECT o.PartnerID AS PartnerID, objects.Name AS ObjectName, " & _
-					   "(SELECT MIN(Name) FROM objects, operations WHERE objects.ID = operations.ObjectID AND operations.OperType = " & CInt(TOperType.otTransferOut) & " AND operations.Acct = " & acct & ") AS ObjectToName, " & _
+					   "(SELECT MIN(Name) FROM objects, operations WHERE objects.ID = operations.ObjectID AND operations.OperType = " & CInt(TOperType.TransferOut) & " AND operations.Acct = " & acct & ") AS ObjectToName, " & _
 					   "o.ObjectID AS ObjectID, " & _
-					   "(SELECT MIN(objects.ID) FROM objects, operations WHERE objects.ID = operations.ObjectID AND operations.OperType = " & CInt(TOperType.otTransferOut) & " AND operations.Acct = " & acct & ") AS ObjectToID, " & _
+					   "(SELECT MIN(objects.ID) FROM objects, operations WHERE objects.ID = operations.ObjectID AND operations.OperType = " & CInt(TOperType.TransferOut) & " AND operations.Acct = " & acct & ") AS ObjectToID, " & _
 					   "o.GoodID AS GoodID, o.OperatorID AS OperatorID, (vatgroups.VATValue / 100) AS VATVAlue, goods.Code AS GoodCode, goods.Barcode1 AS [Barcode], goods.Catalog1 AS [Catalog], goods.Measure1 AS GoodMeasure, goods.Ratio AS ItemRatio, goods.Name AS GoodName, " & _
 					   "goods.Measure1 AS Measure,users.Name AS OperatorName," & _
 					   " o.Qtty AS Quantity," & _
-					   "(SELECT SUM(Store.Qtty) FROM Store, operations WHERE Store.GoodID = operations.GoodID AND Store.ObjectID = operations.ObjectID AND operations.OperType = " & CInt(TOperType.otTransfer) & " AND operations.Acct = " & acct & ") AS [StoreQuantityFrom]," & _
-					   "(SELECT SUM(Store.Qtty) FROM Store, operations WHERE Store.GoodID = operations.GoodID AND Store.ObjectID = operations.ObjectID AND operations.OperType = " & CInt(TOperType.otTransferOut) & " AND operations.Acct = " & acct & ") AS [StoreQuantityTo]," & _
+					   "(SELECT SUM(Store.Qtty) FROM Store, operations WHERE Store.GoodID = operations.GoodID AND Store.ObjectID = operations.ObjectID AND operations.OperType = " & CInt(TOperType.Transfer) & " AND operations.Acct = " & acct & ") AS [StoreQuantityFrom]," & _
+					   "(SELECT SUM(Store.Qtty) FROM Store, operations WHERE Store.GoodID = operations.GoodID AND Store.ObjectID = operations.ObjectID AND operations.OperType = " & CInt(TOperType.TransferOut) & " AND operations.Acct = " & acct & ") AS [StoreQuantityTo]," & _
 					   " o.PriceIn AS PriceIn, o.PriceOut AS PriceOut," & _
 					   " o.Discount AS Discount, o.VATIn AS VATIn, o.VATOut AS VATOut," & _
 					   " o.Date AS [Date]," & _
@@ -165,7 +165,7 @@ Namespace Operations
 					   " ORDER BY o.ID"
 					' This branch always reads otTransfer rows, whatever operType was passed, so
 					' the source rows form the line list.
-					objects = New Object() {CInt(TOperType.otTransfer), acct}
+					objects = New Object() {CInt(TOperType.Transfer), acct}
 			End Select
 
 			'Изчитане на стойности от таблицата
@@ -425,9 +425,9 @@ Namespace Operations
 		Public Overrides Function GetHelpKeyword() As String
 			Select Case Me.OperState
 				' Copy shares the Add keyword.
-				Case TOperationState.osAdd, TOperationState.osCopy
+				Case TOperationState.New, TOperationState.Copy
 					Return Resources.Dictionary.GetResource("strTransferOp")
-				Case TOperationState.osEdit
+				Case TOperationState.Edit
 					Return Resources.Dictionary.GetResource("strHelpEditTransfer")
 				Case Else
 					Return Resources.Dictionary.GetResource("strTransferOp")
@@ -450,9 +450,9 @@ Namespace Operations
 		''' ----------------------------------------------------------------------------------------------------------------
 		Public Overrides Function GetCaptionText() As String
 			Select Case Me.OperState
-				Case TOperationState.osAdd, TOperationState.osCopy
+				Case TOperationState.New, TOperationState.Copy
 					Return Resources.Dictionary.GetResource("strTransferOp")
-				Case TOperationState.osEdit
+				Case TOperationState.Edit
 					Return Resources.Dictionary.GetResource("strEditTransferCaption") & " " & _
 					 Resources.Dictionary.GetResource("strNo") & Format(Me.m_docNumber, "0000000000") & " / " & _
 					 Me.m_docDate.ToString("d", SystemDTFI)
@@ -507,7 +507,7 @@ Namespace Operations
 						GoodOldID = CInt(Me.OperationTable.Rows(rowIndex)("GoodID", DataRowVersion.Original))			' Взимане на старото id гоод
 						GoodOldName = CStr(Me.OperationTable.Rows(rowIndex)("Name", DataRowVersion.Original))			' Взимане на старото име на гоод
 						OperationOrigQtty = CDbl(Me.OperationTable.Rows(rowIndex)("Quantity", DataRowVersion.Original))		' Взимане на старото количество в реда
-						If m_operState = TOperationState.osEdit Then
+						If m_operState = TOperationState.Edit Then
 							' If the source warehouse or the good changed, the old quantity goes
 							' back to the original source first, and the full new quantity is then
 							' taken, instead of only the difference.
@@ -532,7 +532,7 @@ Namespace Operations
 						' An untouched line still moves stock when the document's source warehouse
 						' changed. The full quantity returns to the old source and is taken from
 						' the new one.
-						If m_operState = TOperationState.osEdit AndAlso _
+						If m_operState = TOperationState.Edit AndAlso _
 							originalObjectID <> ObjectID Then
 							storeEntry.rowIndex = rowIndex
 							storeEntry.objectID = originalObjectID
@@ -564,7 +564,7 @@ Namespace Operations
 						GoodOldID = CInt(Me.OperationTable.Rows(rowIndex)("GoodID", DataRowVersion.Original))			' Взимане на старото id гоод
 						GoodOldName = CStr(Me.OperationTable.Rows(rowIndex)("Name", DataRowVersion.Original))			' Взимане на старото име на гоод
 						OperationOrigQtty = CDbl(Me.OperationTable.Rows(rowIndex)("Quantity", DataRowVersion.Original))		' Взимане на старото количество в реда
-						If m_operState = TOperationState.osEdit Then
+						If m_operState = TOperationState.Edit Then
 							If (originalObjectToID <> ObjectToID OrElse goodId <> GoodOldID) Then
 								storeEntry.rowIndex = rowIndex
 								storeEntry.objectID = originalObjectID
@@ -580,7 +580,7 @@ Namespace Operations
 							End If
 						End If
 					Case DataRowState.Unchanged
-						If m_operState = TOperationState.osEdit AndAlso _
+						If m_operState = TOperationState.Edit AndAlso _
 							originalObjectToID <> ObjectToID Then
 							storeEntry.rowIndex = rowIndex
 							storeEntry.objectID = originalObjectID
@@ -632,7 +632,7 @@ Namespace Operations
 					Lot = CStr(Me.OperationTable.Rows(rowIndex)("LotName", DataRowVersion.Original))				' Взимане на старата Партида
 					LotPrice = CDbl(Me.OperationTable.Rows(rowIndex)("PriceIn", DataRowVersion.Original))
 					LotID = CInt(Me.OperationTable.Rows(rowIndex)("LotID", DataRowVersion.Original))		' Взимане на старото id за Партидата
-					If m_operState = TOperationState.osEdit Then
+					If m_operState = TOperationState.Edit Then
 						' With lots, a change of lot name, lot ID or price also counts as a
 						' different stock position. It triggers the same full reversal and
 						' re-entry as a change of warehouse or good.
@@ -698,7 +698,7 @@ Namespace Operations
 					Lot = CStr(Me.OperationTable.Rows(rowIndex)("LotName", DataRowVersion.Original))				' Взимане на старата Партида
 					LotPrice = CDbl(Me.OperationTable.Rows(rowIndex)("PriceIn", DataRowVersion.Original))
 					LotID = CInt(Me.OperationTable.Rows(rowIndex)("LotID", DataRowVersion.Original))		' Взимане на старото id за Партидата
-					If m_operState = TOperationState.osEdit Then
+					If m_operState = TOperationState.Edit Then
 						If Me.originalObjectToID <> Me.ObjectToID OrElse goodId <> GoodOldID OrElse _
 						  Lot <> LotOriginal OrElse LotPrice <> LotPriceOrig OrElse LotID <> LotOriginalID Then
 							storeEntry.rowIndex = rowIndex
@@ -771,7 +771,7 @@ Namespace Operations
 			 "VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, GETDATE())"
 
 			' The order must match the 21 placeholders above one for one.
-			Dim parameters() As Object = New Object() {CInt(TOperType.otTransferOut), DocNumber, PartnerID, m_objectToID, _
+			Dim parameters() As Object = New Object() {CInt(TOperType.TransferOut), DocNumber, PartnerID, m_objectToID, _
 			  OperatorID, rowData.GoodID, rowData.Quantity, 1, _
 			  rowData.PriceIn, rowData.PriceOut, rowData.VATIn, rowData.VATOut, _
 			  rowData.Discount, rowData.CurrencyID, rowData.CurrencyRate, DocDate, _
@@ -861,7 +861,7 @@ Namespace Operations
 
 			' Both halves of the document, otTransfer and otTransferOut, are handled in one
 			' statement. Acct comes first here, matching the placeholder order.
-			objects = New Object() {acct, CInt(TOperType.otTransfer), CInt(TOperType.otTransferOut)}
+			objects = New Object() {acct, CInt(TOperType.Transfer), CInt(TOperType.TransferOut)}
 			dbOperations.ExecuteNonQuery(expr, objects)
 		End Sub
 		''' --------------------------------------------------------------------------------------------
@@ -895,8 +895,8 @@ Namespace Operations
 			' Nothing is written when both warehouses share a price group, or when the destination
 			' uses OutPrice11 or OutPrice12. A transfer never overwrites those two groups.
 			If m_objectFromPriceGroup = m_objectToPriceGroup OrElse _
-			 m_objectToPriceGroup = GoodPriceGroup.OutPrice11 OrElse _
-			 m_objectToPriceGroup = GoodPriceGroup.OutPrice12 Then Exit Sub
+			 m_objectToPriceGroup = GoodPriceGroup.LastReceived OrElse _
+			 m_objectToPriceGroup = GoodPriceGroup.LastSold Then Exit Sub
 
 			' VB applies + before &, so the price group value is incremented before it is joined
 			' to the name: a group value of 2 gives the column PriceOut3. Only the goods row

@@ -50,7 +50,7 @@ Namespace Operations
             End If
 
             'Обарботка на потребителските права
-            btnOptions.Visible = m_transfer.OperState <> TOperationState.Opened
+            btnOptions.Visible = m_transfer.OperState <> TOperationState.Edit
             ' This hides every context menu item, including the RSGE items the constructor added.
             ' Only the price-out item is shown again below.
             For Each item As MIMenuItem In mnuOptionsContext.MenuItems
@@ -163,8 +163,8 @@ Namespace Operations
                         ' Ако операцията е изтрита, не прави проверката, защото при отказване
                         ' на повторение старият артикула остава нов и не позволява да бъде изтрита
                         ' или възстановена в списъка =============================================
-                        If m_operation.OperState = TOperationState.Deleted _
-                            OrElse m_operation.OperState = TOperationState.Restored _
+                        If m_operation.OperState = TOperationState.Copy _
+                            OrElse m_operation.OperState = TOperationState.Transformation _
                             OrElse ValidateObjectChoice(oldObjectId, m_objects.Object.ID) Then
 
                             'изписва името на избраният ОБЕКТ в поле "Обект от"
@@ -201,8 +201,8 @@ Namespace Operations
                         ' Ако операцията е изтрита, не прави проверката, защото при отказване
                         ' на повторение старият артикула остава нов и не позволява да бъде изтрита
                         ' или възстановена в списъка =============================================
-                        If m_operation.OperState = TOperationState.Deleted _
-                            OrElse m_operation.OperState = TOperationState.Restored _
+                        If m_operation.OperState = TOperationState.Copy _
+                            OrElse m_operation.OperState = TOperationState.Transformation _
                             OrElse ValidateObjectChoice(oldObjectId, m_objects.Object.ID) Then
 
                             'изписва името на избраният ОБЕКТ в поле "Обект от"
@@ -231,8 +231,8 @@ Namespace Operations
                             ' Ако операцията е изтрита, не прави проверката, защото при отказване
                             ' на повторение старият артикула остава нов и не позволява да бъде изтрита
                             ' или възстановена в списъка =============================================
-                            If m_operation.OperState = TOperationState.Deleted _
-                                 OrElse m_operation.OperState = TOperationState.Restored _
+                            If m_operation.OperState = TOperationState.Copy _
+                                 OrElse m_operation.OperState = TOperationState.Transformation _
                                  OrElse ValidateObjectChoice(oldObjectId, m_objects.Object.ID) Then
                                 'изписва името на избраният ОБЕКТ в поле "Обект от"
                                 tbObjectFrom.Text = m_objects.Object.Name
@@ -302,7 +302,7 @@ Namespace Operations
                         ' Under an operator lock the operator field is disabled, so focus goes
                         ' straight to the grid. In that case the source price group is refreshed
                         ' first.
-                        If operatorLock <> OperatorLockMode.None Then
+                        If operatorLock <> OperatorLockMode.OperatorLockOff Then
                             SetDisplayPriceOut()
                             FocusOnDataGridView()
                         Else
@@ -329,7 +329,7 @@ Namespace Operations
                         m_transfer.ObjectToID = m_objects.Object.ID
                         m_transfer.ObjectToPriceGroup = m_objects.Object.PriceGroup
                         LoadGoods()
-                        If operatorLock <> OperatorLockMode.None Then
+                        If operatorLock <> OperatorLockMode.OperatorLockOff Then
                             SetDisplayPriceOut()
                             FocusOnDataGridView()
                         Else
@@ -354,7 +354,7 @@ Namespace Operations
                             m_transfer.ObjectToID = m_objects.Object.ID
                             m_transfer.ObjectToPriceGroup = m_objects.Object.PriceGroup
                             LoadGoods()
-                            If operatorLock <> OperatorLockMode.None Then
+                            If operatorLock <> OperatorLockMode.OperatorLockOff Then
                                 SetDisplayPriceOut()
                                 FocusOnDataGridView()
                             Else
@@ -463,7 +463,7 @@ Namespace Operations
             ManagerRSGE.PostProcess(mnuOptionsContext, m_operation.DatabaseApplication)
             ' Stock levels are rebuilt only after saving a transfer in the Opened state. Busy
             ' brackets the rebuild.
-            If m_transfer.OperState = TOperationState.Opened Then
+            If m_transfer.OperState = TOperationState.Edit Then
                 Busy(True)
                 DBLayer.Operations_DBL.OptimizedRebuildStore(m_transfer.DatabaseApplication, m_transfer.Config)
                 Busy(False)
@@ -525,28 +525,28 @@ Namespace Operations
             ' State None is a new transfer. Depending on the lock mode, the operator, and with
             ' ComboBoxAllForms also the source object, are filled from configuration.
             Select Case m_operation.OperState
-                Case TOperationState.None
+                Case TOperationState.New
                     Select Case operatorLock
-                        Case OperatorLockMode.ComboBoxAllForms
+                        Case OperatorLockMode.OperatorLockReadOnly
                             m_operation.FillOperatorAndLocation(m_operation.Config.GetObjectID( _
                                                                 m_operation.DatabaseApplication, True), _
                                                                 m_operation.Config.ActiveUserID)
                             tbObjectFrom.Text = m_operation.ObjectName
                             tbOperator.Text = m_operation.OperatorName
-                        Case OperatorLockMode.ComboBoxForms
+                        Case OperatorLockMode.OperatorLockSet
                             m_operation.FillOperator(m_operation.Config.ActiveUserID)
                             tbOperator.Text = m_operation.OperatorName
                     End Select
 
                 ' Existing transfers show their stored source, destination and operator, and the
                 ' totals are recalculated.
-                Case TOperationState.Opened, TOperationState.Deleted, TOperationState.Restored
+                Case TOperationState.Edit, TOperationState.Copy, TOperationState.Transformation
                     Select Case operatorLock
-                        Case OperatorLockMode.ComboBoxAllForms
+                        Case OperatorLockMode.OperatorLockReadOnly
                             m_operation.FillOperatorAndLocation(m_operation.Config.GetObjectID( _
                                                                  m_operation.DatabaseApplication, True), _
                                                                  m_operation.Config.ActiveUserID)
-                        Case OperatorLockMode.ComboBoxForms
+                        Case OperatorLockMode.OperatorLockSet
                             m_operation.FillOperator(m_operation.Config.ActiveUserID)
                     End Select
                     tbObjectFrom.Text = m_transfer.ObjectName
@@ -571,7 +571,7 @@ Namespace Operations
                     CalculateTotals()
                     ' When documents are kept per object, the source of an opened transfer cannot
                     ' be changed.
-                    If m_operation.OperState = TOperationState.Opened AndAlso m_operation.Config.DocsByObjects Then
+                    If m_operation.OperState = TOperationState.Edit AndAlso m_operation.Config.DocsByObjects Then
                         tbObjectFrom.Enabled = False
                     End If
             End Select
@@ -579,10 +579,10 @@ Namespace Operations
             ' Lock mode disables fields in every state: the operator for both lock modes, and the
             ' source object as well for ComboBoxAllForms.
             Select Case operatorLock
-                Case OperatorLockMode.None
-                Case OperatorLockMode.ComboBoxForms
+                Case OperatorLockMode.OperatorLockOff
+                Case OperatorLockMode.OperatorLockSet
                     Me.tbOperator.Enabled = False
-                Case OperatorLockMode.ComboBoxAllForms
+                Case OperatorLockMode.OperatorLockReadOnly
                     Me.tbObjectFrom.Enabled = False
                     Me.tbOperator.Enabled = False
             End Select
@@ -597,13 +597,13 @@ Namespace Operations
             m_objects.Load()
             ' Goods are loaded up front only for an existing transfer. A new one waits until a
             ' source object is chosen.
-            If m_operation.OperState <> TOperationState.None Then
+            If m_operation.OperState <> TOperationState.New Then
                 SetDisplayPriceOut()
                 LoadGoods()
             End If
             m_currency.Load()
             ' The user list is needed only when the operator is typed freely.
-            If operatorLock = OperatorLockMode.None Then
+            If operatorLock = OperatorLockMode.OperatorLockOff Then
                 m_users.Load(m_transfer.Config.ActiveUserID)
             End If
         End Sub
@@ -637,7 +637,7 @@ Namespace Operations
             ' goods. Each failure makes the grid read-only, disables Options, focuses the
             ' offending field and clears ClosingFlag. The source check is skipped under
             ' ComboBoxAllForms, where the source is filled from configuration and locked.
-            If operatorLock <> OperatorLockMode.ComboBoxAllForms AndAlso _
+            If operatorLock <> OperatorLockMode.OperatorLockReadOnly AndAlso _
                m_objects.Search(Me.tbObjectFrom.Text.Trim) = Nomenclatures.INomenclature.SearchResultsType.srtNone Then
                 dgView.ReadOnly = True
                 btnOptions.Enabled = False
@@ -650,7 +650,7 @@ Namespace Operations
                 tbObjectTo.Focus()
                 ClosingFlag = False
                 Return False
-            ElseIf operatorLock = OperatorLockMode.None AndAlso
+            ElseIf operatorLock = OperatorLockMode.OperatorLockOff AndAlso
                     m_users.Find(tbOperator.Text.Trim, False) = Nomenclatures.INomenclature.SearchResultsType.srtNone AndAlso
                         (Not IsNumeric(tbOperator.Text.Trim) OrElse
                         m_users.Search(tbOperator.Text.Trim) = Nomenclatures.INomenclature.SearchResultsType.srtNone) Then
@@ -686,7 +686,7 @@ Namespace Operations
         Protected Overrides Sub ClearControls()
             MyBase.ClearControls()
             ' A source object locked by ComboBoxAllForms is kept when the form is cleared.
-            If operatorLock <> OperatorLockMode.ComboBoxAllForms Then
+            If operatorLock <> OperatorLockMode.OperatorLockReadOnly Then
                 tbObjectFrom.Clear()
             End If
             tbObjectTo.Clear()

@@ -15,7 +15,7 @@ Partial Public Class Warranty
 	Public Sub New(ByVal dbApp As Database, ByVal dbRepl As Database, ByVal currentConfig As Configuration)
 		MyBase.New(dbApp, dbRepl, currentConfig, CommonModule.DiscountedPrice.None)
 
-		m_operType = CommonModule.TOperType.OT_GUARANTEE
+		m_operType = CommonModule.TOperType.WarrantyCard
 		' Every row this card inserts is written with Sign 0.
 		m_operSign = 0
 		operOptions.HasPayment = False
@@ -39,9 +39,9 @@ Partial Public Class Warranty
 		Dim strCaption As String
 
 		Select Case OperState
-			Case CommonModule.TOperationState.OS_ADDNEW, CommonModule.TOperationState.OS_TRANSFORM
+			Case CommonModule.TOperationState.New, CommonModule.TOperationState.Transformation
 				strCaption = Dictionary.GetResource("strWarrantyCard")
-			Case CommonModule.TOperationState.OS_EDIT
+			Case CommonModule.TOperationState.Edit
 				strCaption = Dictionary.GetResource("strEditGuaranteeCaption") & " " & Dictionary.GetResource("strNo") & Format(m_docNumber, "0000000000") & " / " & m_docDate.ToString("d", SystemDTFI)
 			Case Else
 				strCaption = Dictionary.GetResource("strWarrantyCard")
@@ -96,9 +96,9 @@ Partial Public Class Warranty
 		Dim helpKeyword As String
 
 		Select Case OperState
-			Case CommonModule.TOperationState.OS_ADDNEW, CommonModule.TOperationState.OS_TRANSFORM
+			Case CommonModule.TOperationState.New, CommonModule.TOperationState.Transformation
 				helpKeyword = Dictionary.GetResource("strGuarantees")
-			Case CommonModule.TOperationState.OS_EDIT
+			Case CommonModule.TOperationState.Edit
 				helpKeyword = Dictionary.GetResource("strHelpEditGuarantees")
 			Case Else
 				helpKeyword = Dictionary.GetResource("strGuarantees")
@@ -457,9 +457,9 @@ Partial Public Class Warranty
 				rowData.LotID = IIf(IsDBNull(rowSource("LotID")), 1, rowSource("LotID"))
 
 				Select Case priceToDiscount
-					Case CommonModule.DiscountedPrice.InputPrice
+					Case CommonModule.DiscountedPrice.PriceIn
 						rowData.PriceIn = GetOriginalPrice(rowData.PriceIn, rowData.Discount)
-					Case CommonModule.DiscountedPrice.OutputPrice
+					Case CommonModule.DiscountedPrice.PriceOut
 						rowData.PriceOut = GetOriginalPrice(rowData.PriceOut, rowData.Discount)
 				End Select
 
@@ -468,7 +468,7 @@ Partial Public Class Warranty
 
 			' Stock is summed per good at the card's location, which is taken from the first
 			' source row. NOLOCK is added only for MSSQL.
-			SqlCommand = "SELECT SUM(Qtty) AS StoreQtty FROM store " & IIf(dbOperations.DatabaseType = Database.DatabaseTypes.MSSQL, "WITH (NOLOCK)", "") & " WHERE GoodID=? AND ObjectID=?"
+			SqlCommand = "SELECT SUM(Qtty) AS StoreQtty FROM store " & IIf(dbOperations.DatabaseType = Database.DatabaseTypes.SQLServer, "WITH (NOLOCK)", "") & " WHERE GoodID=? AND ObjectID=?"
 			For Each rowData In arrData
 				Args = New Object() {rowData.GoodID, ObjectID}
 				Dim objResult = dbOperations.ExecuteScalar(SqlCommand, Args)

@@ -146,7 +146,7 @@ Public Class WarrantyForm
         opData.IsRecipe = m_goods.Good.IsRecipe
         opData.FixedPrice = m_goods.Good.PriceOut2
         opData.ItemRatio = itemDetails.ratio
-        opData.IsFixedPrice = m_goods.Good.Type = Common.CommonModule.GoodType.FixedValue
+        opData.IsFixedPrice = m_goods.Good.Type = Common.CommonModule.GoodType.FixedPrice
         opData.GoodType = m_goods.Good.Type
         opData.SerialNo = itemDetails.serialNumber
 
@@ -263,11 +263,11 @@ Public Class WarrantyForm
     ''' Heading2 and AllowZero are not offered in this form's column context menu.
     ''' </summary>
     Protected Overrides Sub ExcludeContextMenuColumn(ByRef acDictionary As System.Collections.Generic.Dictionary(Of Telbebex.Setup.Configuration.TAdditionalColumns, String))
-        If acDictionary.ContainsKey(Setup.Configuration.TAdditionalColumns.Heading2) Then
-            acDictionary.Remove(Setup.Configuration.TAdditionalColumns.Heading2)
+        If acDictionary.ContainsKey(Setup.Configuration.TAdditionalColumns.acStdNote) Then
+            acDictionary.Remove(Setup.Configuration.TAdditionalColumns.acStdNote)
         End If
-        If acDictionary.ContainsKey(Setup.Configuration.TAdditionalColumns.AllowZero) Then
-            acDictionary.Remove(Setup.Configuration.TAdditionalColumns.AllowZero)
+        If acDictionary.ContainsKey(Setup.Configuration.TAdditionalColumns.acStdCurrency) Then
+            acDictionary.Remove(Setup.Configuration.TAdditionalColumns.acStdCurrency)
         End If
     End Sub
 

@@ -19,9 +19,9 @@ Public Class Waste : Inherits Telbebex.Operations.operations
     ''' <param name="dbRepl">The Database for replication of the new operation</param>
     ''' <param name="currentConfig">The current configuration</param>
     Public Sub New(ByVal dbApp As Database, ByVal dbRepl As Database, ByVal currentConfig As Configuration)
-        MyBase.New(dbApp, dbRepl, currentConfig, DiscountedPrice.WithDiscount)
+        MyBase.New(dbApp, dbRepl, currentConfig, DiscountedPrice.PriceIn)
 
-        m_operType = TOperType.WasteEntry
+        m_operType = TOperType.Waste
         calculationPrice = "PriceIn"
         calculationVAT = "VatIn"
         m_operSign = -1
@@ -81,7 +81,7 @@ Public Class Waste : Inherits Telbebex.Operations.operations
 
                     ' Outside edit mode quanRest stays 0, so the final entry below carries no
                     ' change.
-                    If m_operState = Common.CommonModule.TOperationState.OperationEdit Then
+                    If m_operState = Common.CommonModule.TOperationState.Edit Then
                         If originalObjectID <> ObjectID OrElse goodID <> oldGoodID Then
                             ' Add the quantity for the updated row to the update table
                             ' This quantity will be to the storage quantity( and returned to the storage)
@@ -107,7 +107,7 @@ Public Class Waste : Inherits Telbebex.Operations.operations
                     ' An unchanged row only matters when the document's store changed. Its whole
                     ' quantity then goes back to the original store and is taken from the new one;
                     ' otherwise nothing moves.
-                    If m_operState = Common.CommonModule.TOperationState.OperationEdit AndAlso originalObjectID <> ObjectID Then
+                    If m_operState = Common.CommonModule.TOperationState.Edit AndAlso originalObjectID <> ObjectID Then
                         newLot.rowIndex = rowIndex
                         newLot.objectID = originalObjectID
                         newLot.goodID = goodID
@@ -162,7 +162,7 @@ Public Class Waste : Inherits Telbebex.Operations.operations
                 Dim tmpLot As String = CStr(OperationTable.Rows(rowIndex)("LotName", DataRowVersion.Original))
                 oldLotPrice = CDbl(OperationTable.Rows(rowIndex)("PriceIn", DataRowVersion.Original))
                 oldLotID = CInt(OperationTable.Rows(rowIndex)("LotID", DataRowVersion.Original))
-                If m_operState = Common.CommonModule.TOperationState.OperationEdit Then
+                If m_operState = Common.CommonModule.TOperationState.Edit Then
                     ' A change of store, good, lot name, lot price or lot ID returns the whole
                     ' original quantity to the original lot and takes the new quantity in full.
                     If originalObjectID <> ObjectID OrElse goodID <> oldGoodID OrElse tmpLot <> currentLot OrElse oldLotPrice <> lotPrice OrElse oldLotID <> currentLotID Then
@@ -188,7 +188,7 @@ Public Class Waste : Inherits Telbebex.Operations.operations
 
             Case DataRowState.Unchanged
                 ' Same rule as without lots: an unchanged row moves only when the store changed.
-                If m_operState = Common.CommonModule.TOperationState.OperationEdit AndAlso originalObjectID <> ObjectID Then
+                If m_operState = Common.CommonModule.TOperationState.Edit AndAlso originalObjectID <> ObjectID Then
                     newLot.rowIndex = rowIndex
                     newLot.objectID = originalObjectID
                     newLot.goodID = goodID
@@ -228,9 +228,9 @@ Public Class Waste : Inherits Telbebex.Operations.operations
         ' Discount is ignored in every mode: Quantity * CurrencyRate * PriceIn, so 4 * 1.95 * 10 =
         ' 78.
         Select Case discountMode
-            Case Configuration.TDiscountMethod.None
+            Case Configuration.TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                 Return "Quantity" & " * " & "CurrencyRate" & " * " & "PriceIn"
-            Case Configuration.TDiscountMethod.Subtract
+            Case Configuration.TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                 Return "Quantity" & " * " & "CurrencyRate" & " * " & "PriceIn"
             Case Else
                 Return "Quantity" & " * " & "CurrencyRate" & " * " & "PriceIn"
@@ -259,9 +259,9 @@ Public Class Waste : Inherits Telbebex.Operations.operations
         ' discount: 110 with 10 gives 110 - 110*10/110 = 100. Any other mode shows the
         ' undiscounted price.
         Select Case discountMode
-            Case Configuration.TDiscountMethod.None
+            Case Configuration.TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                 Return ("Quantity * " & "(" & priceData & " - (" & priceData & " * (" & "Discount" & " / " & "100" & ")" & ")" & ")")
-            Case Configuration.TDiscountMethod.Subtract
+            Case Configuration.TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                 Return ("Quantity * " & "(" & priceData & " - (" & priceData & " * (" & "Discount" & " / " & "(100 + Discount" & ")" & ")" & ")" & ")")
             Case Else
                 Return "Quantity" & " * " & priceData
@@ -314,9 +314,9 @@ Public Class Waste : Inherits Telbebex.Operations.operations
     Public Overrides Function GetHelpKeyword() As String
         ' A new document and any unlisted state share the same help keyword.
         Select Case OperState
-            Case TOperationState.NewOperation, TOperationState.CompleteNewOperation
+            Case TOperationState.New, TOperationState.Copy
                 Return Telbebex.Resources.Dictionary.GetResource("strNewWasteCaption")
-            Case TOperationState.OperationEdit
+            Case TOperationState.Edit
                 Return Dictionary.GetResource("strHelpEditWaste")
             Case Else
                 Return Dictionary.GetResource("strNewWasteCaption")
@@ -328,9 +328,9 @@ Public Class Waste : Inherits Telbebex.Operations.operations
     ''' <returns>String, which represents the operation caption</returns>
     Public Overrides Function GetCaptionText() As String
         Select Case OperState
-            Case TOperationState.NewOperation, TOperationState.CompleteNewOperation
+            Case TOperationState.New, TOperationState.Copy
                 Return Dictionary.GetResource("strWasteOp")
-            Case TOperationState.OperationEdit
+            Case TOperationState.Edit
                 ' The document number is padded to ten digits, so 42 becomes "0000000042". The
                 ' date uses the short date pattern of SystemDTFI.
                 Return Dictionary.GetResource("strEditWasteCaption") & " " & Dictionary.GetResource("strNo") & _
@@ -383,9 +383,9 @@ Public Class Waste : Inherits Telbebex.Operations.operations
     Protected Overrides Function GetExpressionPaintPrice() As String
         ' PriceIn shows price-in without vat
         Select Case discountMode
-            Case Configuration.TDiscountMethod.None
+            Case Configuration.TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                 Return ("PriceIn" & " > " & "(" & "PriceOut" & " - (" & "PriceOut" & " * (" & "Discount" & " / " & "100" & ")" & ")" & ")")
-            Case Configuration.TDiscountMethod.Subtract
+            Case Configuration.TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                 Return ("PriceIn" & " > " & "(" & "PriceOut" & " - (" & "PriceOut" & " * (" & "Discount" & " / " & "(100 + Discount" & ")" & ")" & ")" & ")")
             Case Else
                 Return "PriceIn" & " > " & "PriceOut"

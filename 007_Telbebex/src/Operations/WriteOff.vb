@@ -27,9 +27,9 @@ Namespace Operations
 #Region " - constructor - "
 
     Public Sub New(ByVal dbApp As Telbebex.Data.Database, ByVal dbRepl As Telbebex.Data.Database, ByVal currentConfig As Telbebex.Setup.Configuration)
-      MyBase.New(dbApp, dbRepl, currentConfig, DiscountedPrice.Discount)
+      MyBase.New(dbApp, dbRepl, currentConfig, DiscountedPrice.PriceIn)
 
-      m_operType = TOperType.WriteOff
+      m_operType = TOperType.WriteOut
       calculationPrice = "PriceIn"      ' Цената 
       calculationVAT = "VatIn"          ' ДДС
       m_operSign = -1     'тази константа само указва ,че тази операция намалява количество и сума в склада ..това полето се използва от STORES.Currentqtty
@@ -106,7 +106,7 @@ Namespace Operations
             '---------------------
             'Пълен устаарел ред
             '---------------------
-            If m_operState = TOperationState.Update_State Then
+            If m_operState = TOperationState.Edit Then
 
               ' When the store or the good changed, the original row goes in for the original
               ' store and good with its original quantity positive, which returns it. The whole
@@ -133,7 +133,7 @@ Namespace Operations
             ''''''''''''''
             ' ЪМП изтрит ред 1 ред от операцията 
             ' пренесен е в нова операция
-            If m_operState = TOperationState.Update_State AndAlso originalObjectID <> Me.ObjectID Then
+            If m_operState = TOperationState.Edit AndAlso originalObjectID <> Me.ObjectID Then
               updateRow.rowIndex = rowIndex
               updateRow.objectID = originalObjectID
               updateRow.goodID = goodID
@@ -196,7 +196,7 @@ Namespace Operations
             '---------------------
             'Пълен устаарел ред
             '---------------------
-            If m_operState = TOperationState.Update_State Then
+            If m_operState = TOperationState.Edit Then
 
               ' With lots, a change of lot name, price or ID also returns the old quantity to the
               ' old lot and writes off the whole new quantity.
@@ -228,7 +228,7 @@ Namespace Operations
           Case DataRowState.Unchanged
             ''''''''''''''
             ' ЪМП изтрит ред 1 ред от операцията 
-            If m_operState = TOperationState.Update_State AndAlso originalObjectID <> Me.ObjectID Then
+            If m_operState = TOperationState.Edit AndAlso originalObjectID <> Me.ObjectID Then
               updateRow.rowIndex = rowIndex
               updateRow.objectID = originalObjectID
               updateRow.goodID = goodID
@@ -278,10 +278,10 @@ Namespace Operations
       ' All three discount modes give the same expression, e.g. 3 × 1.95 × 10 = 58.5.
       Select Case discountMode
 
-        Case Configuration.TDiscountMethod.ExcludeVAT
+        Case Configuration.TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
           s = "Quantity * CurrencyRate * PriceIn"
 
-        Case Configuration.TDiscountMethod.IncludeVAT
+        Case Configuration.TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
           s = "Quantity * CurrencyRate * PriceIn"
 
         Case Else ' Configuration.TDiscountMethod.WithoutDiscount
@@ -305,11 +305,11 @@ Namespace Operations
       End If
 
       Select Case discountMode
-        Case Configuration.TDiscountMethod.ExcludeVAT
+        Case Configuration.TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
           ' Quantity 2, price 10 and Discount 20 give 2 × (10 - 2) = 16.
           s = String.Format("Quantity * ({0} - ({0} * (Discount / 100)))", price)
 
-        Case Configuration.TDiscountMethod.IncludeVAT
+        Case Configuration.TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
           ' Here the discount is taken out of a price that contains it. Price 10 with Discount 20
           ' gives 10 - 10 × 20 / 120 ≈ 8.33, so Quantity 2 gives ≈ 16.67.
           s = String.Format("Quantity * ({0} - ({0} * (Discount / (100 + Discount))))", price)
@@ -360,11 +360,11 @@ Namespace Operations
       ' Only Update_State gets the edit help keyword. Every other state uses the toolbar one.
       Select Case OperState
 
-        Case TOperationState.View_State, TOperationState.Select_State
+        Case TOperationState.New, TOperationState.Copy
 
           Return GetResource("strWriteOutToolbar")
 
-        Case TOperationState.Update_State
+        Case TOperationState.Edit
 
           Return GetResource("strHelpEditWriteOut")
 
@@ -379,11 +379,11 @@ Namespace Operations
 
       Select Case OperState
 
-        Case TOperationState.View_State, TOperationState.Select_State
+        Case TOperationState.New, TOperationState.Copy
 
           Return GetResource("strWriteOutToolbar")
 
-        Case TOperationState.Update_State
+        Case TOperationState.Edit
 
           ' The number is padded to ten digits, so 42 becomes 0000000042. The date uses the short
           ' date pattern of SystemDTFI.
@@ -418,9 +418,9 @@ Namespace Operations
       ' The expression is true when the purchase price exceeds the discounted sale price. PriceIn
       ' 9 against PriceOut 10 with Discount 20 under ExcludeVAT gives 9 > 8.
       Select Case discountMode
-        Case Configuration.TDiscountMethod.ExcludeVAT
+        Case Configuration.TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
           s = "PriceIn > (PriceOut - (PriceOut * (Discount / 100)))"
-        Case Configuration.TDiscountMethod.IncludeVAT
+        Case Configuration.TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
           s = "PriceIn > (PriceOut - (PriceOut * (Discount / (100 + Discount))))"
         Case Else ' Configuration.TDiscountMethod.WithoutDiscount
           s = "PriceIn > PriceOut"

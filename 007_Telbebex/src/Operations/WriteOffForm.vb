@@ -1,5 +1,5 @@
 Imports Telbebex.Operations
-Imports Telbebex.CommonModule
+Imports Telbebex.Common.CommonModule
 Imports Telbebex.ModuleCollection
 Imports System.ComponentModel
 Imports Telbebex.Security.UserSecurity
@@ -41,12 +41,12 @@ Namespace Operations
     Private Sub WriteOffForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
       ' The VAT options are set up only when not editing an existing document.
-      If Me.m_operation.OperState <> TOperationState.Update_State Then
+      If Me.m_operation.OperState <> TOperationState.Edit Then
         Me.btnOptions.Visible = True
         ' A check left on a disabled item is cleared before the enabled state is worked out again.
         If mnuIncludeVAT.Enabled = False Then mnuIncludeVAT.Checked = False
         ' The permission is looked up under the sales key, "mnuOperSales" plus the item name.
-        mnuIncludeVAT.Enabled = (Me.m_operation.Config.VATRegistration AndAlso Telbebex.Security.UserSecurity.Security.GetControlSetting("mnuOperSales" & mnuIncludeVAT.Name) = PermisionType.Allowed)
+        mnuIncludeVAT.Enabled = (Me.m_operation.Config.VATRegistration AndAlso Telbebex.Security.UserSecurity.Security.GetControlSetting("mnuOperSales" & mnuIncludeVAT.Name) = PermisionType.Available)
 
         mnuPrintReceipt.Visible = False
 

@@ -73,13 +73,13 @@ Namespace Operations
                 queryOrder = " ORDER BY MIN(s.LotOrder) ASC"
             Else
                 Select Case lotWorkType
-                    Case TWorkMethod.FIFO
+                    Case TWorkMethod.LIFO
                         queryOrder = " ORDER BY MIN(s.LotOrder) DESC"
                     Case TWorkMethod.FEFO
                         ' Lots with no expiry date are sorted as if they expire on 2050-01-01, so
                         ' they come after lots with a real date.
                         queryOrder = " ORDER BY ISNULL(l.EndDate, '2050-01-01'), l.EndDate ASC"
-                    Case Else     ' LIFO / AVP
+                    Case Else     ' FIFO / AVP
                         queryOrder = " ORDER BY MIN(s.LotOrder) ASC"
                 End Select
             End If
@@ -261,11 +261,11 @@ Namespace Operations
 
             Dim queryOrder As String
             Select Case lotWorkType
-                Case TWorkMethod.FIFO
+                Case TWorkMethod.LIFO
                     queryOrder = " ORDER BY MIN(s.LotOrder) DESC"
                 Case TWorkMethod.FEFO
                     queryOrder = " ORDER BY ISNULL(l.EndDate, '2050-01-01'), l.EndDate ASC"
-                Case Else     ' LIFO / AVP
+                Case Else     ' FIFO / AVP
                     queryOrder = " ORDER BY MIN(s.LotOrder) ASC"
             End Select
 

@@ -218,8 +218,8 @@ Namespace Operations
             Dim query As String
 
             query = String.Format("Select -SUM(Qtty*Mode*Sign) FROM payments WHERE OperType In (?, ?, ?, ?, ?, ?, ?) And PartnerID = ?")
-            Dim param As Object() = New Object() {CInt(TOperType.Delivery), CInt(TOperType.ConsigOriginInvoice), CInt(TOperType.ClientInvoice), _
-                CInt(TOperType.CashBasicSale), CInt(TOperType.ClientDebitInvoice), CInt(TOperType.ClientCreditInvoice), CInt(TOperType.RetImmediately), partnerID}
+            Dim param As Object() = New Object() {CInt(TOperType.Delivery), CInt(TOperType.ReceiveConsignationAccounting), CInt(TOperType.Sale), _
+                CInt(TOperType.ConsignationAccounting), CInt(TOperType.DebitNote), CInt(TOperType.CreditNote), CInt(TOperType.Refund), partnerID}
 
             Dim objDebt As Object = Nothing
 
@@ -243,7 +243,7 @@ Namespace Operations
             ' Only rows with Mode > 0 count. The range includes startDate and excludes endDate, so
             ' pass the day after the last day wanted.
             query = String.Format("Select SUM(Qtty) FROM payments WHERE Mode > 0 And OperType In (?, ?) And PartnerID = ? And Date >= ? And Date < ?")
-            Dim param As Object() = New Object() {CInt(TOperType.ClientInvoice), CInt(TOperType.CashBasicSale), partnerID, startDate, endDate}
+            Dim param As Object() = New Object() {CInt(TOperType.Sale), CInt(TOperType.ConsignationAccounting), partnerID, startDate, endDate}
 
             Dim objSum As Object = Nothing
 
@@ -315,10 +315,10 @@ Namespace Operations
                 ' The NOLOCK hint is added only for MSSQL because the table hint is SQL Server
                 ' syntax.
                 query = "SELECT EndDate, SUM(Qtty * Mode) As Debt FROM payments " & _
-                        CStr(IIf(dbReplication.DatabaseType = Database.DatabaseTypes.MSSQL, "With (NOLOCK)", "")) & _
+                        CStr(IIf(dbReplication.DatabaseType = Database.DatabaseTypes.SQLServer, "With (NOLOCK)", "")) & _
                         " WHERE OperType In (?, ?) And PartnerID = ? GROUP BY EndDate"
 
-                Dim param As Object() = New Object() {CInt(TOperType.ClientInvoice), CInt(TOperType.CashBasicSale), partnerID}
+                Dim param As Object() = New Object() {CInt(TOperType.Sale), CInt(TOperType.ConsignationAccounting), partnerID}
 
                 balanceInfo = dbReplication.ExecuteDataset(query, param)
                 If balanceInfo.Tables.Count = 0 Then
@@ -370,7 +370,7 @@ Namespace Operations
             Dim objDocDeliveryAcct As Object
 
             ' Check for lock period
-            If Config.OperationsLockMode <> Configuration.EnumLockModes.olmNone Then
+            If Config.OperationsLockMode <> Configuration.EnumLockModes.None Then
                 query = String.Format("SELECT [Date] FROM operations WHERE OperType = ? And Acct = ?")
 
                 Dim objDocDate As Object = dbReplication.ExecuteScalar(query, _
@@ -390,10 +390,10 @@ Namespace Operations
             objDocDeliveryAcct = Nothing
 
             Select Case m_operType
-                Case Common.CommonModule.TOperType.Delivery, Common.CommonModule.TOperType.ClientInvoice, _
-                    Common.CommonModule.TOperType.CashBasicSale, Common.CommonModule.TOperType.ClientDebitInvoice, _
-                    Common.CommonModule.TOperType.ClientCreditInvoice, Common.CommonModule.TOperType.AdditionalSupply, _
-                    Common.CommonModule.TOperType.AdditionalSellDelivery, Common.CommonModule.TOperType.ConsigOriginInvoice
+                Case Common.CommonModule.TOperType.Delivery, Common.CommonModule.TOperType.Sale, _
+                    Common.CommonModule.TOperType.ConsignationAccounting, Common.CommonModule.TOperType.DebitNote, _
+                    Common.CommonModule.TOperType.CreditNote, Common.CommonModule.TOperType.ReceivedCreditNote, _
+                    Common.CommonModule.TOperType.ReceivedDebitNote, Common.CommonModule.TOperType.ReceiveConsignationAccounting
 
                     ' ignoreInvoiceCheck skips only the invoice lookup. The input-control check
                     ' below still runs for deliveries.
@@ -405,14 +405,14 @@ Namespace Operations
 
                         If objInvoiceNumber IsNot Nothing Then
                             Select Case m_operType
-                                Case Common.CommonModule.TOperType.Delivery, Common.CommonModule.TOperType.ConsigOriginInvoice
+                                Case Common.CommonModule.TOperType.Delivery, Common.CommonModule.TOperType.ReceiveConsignationAccounting
                                     m_invalidData.Message = String.Format(Resources.Dictionary.GetResource("strDeliveryInvoiceExists"), acct, CStr(objInvoiceNumber))
-                                Case Common.CommonModule.TOperType.ClientInvoice, _
-                                  Common.CommonModule.TOperType.CashBasicSale
+                                Case Common.CommonModule.TOperType.Sale, _
+                                  Common.CommonModule.TOperType.ConsignationAccounting
                                     m_invalidData.Message = String.Format(Resources.Dictionary.GetResource("strSaleInvoiceExists"), acct, CStr(objInvoiceNumber))
-                                Case Common.CommonModule.TOperType.ClientDebitInvoice, Common.CommonModule.TOperType.AdditionalSellDelivery
+                                Case Common.CommonModule.TOperType.DebitNote, Common.CommonModule.TOperType.ReceivedDebitNote
                                     m_invalidData.Message = String.Format(Resources.Dictionary.GetResource("strDebitCreditInvoiceExists"), CStr(objInvoiceNumber), menuPath)
-                                Case Common.CommonModule.TOperType.ClientCreditInvoice, Common.CommonModule.TOperType.AdditionalSupply
+                                Case Common.CommonModule.TOperType.CreditNote, Common.CommonModule.TOperType.ReceivedCreditNote
                                     m_invalidData.Message = String.Format(Resources.Dictionary.GetResource("strDebitCreditInvoiceExists"), CStr(objInvoiceNumber), menuPath)
                                 Case Else
                                     m_invalidData.Message = String.Empty
@@ -420,11 +420,11 @@ Namespace Operations
                             Return False ' - ne mojem
                         End If
                     End If
-                    If m_operType = Common.CommonModule.TOperType.Delivery OrElse m_operType = Common.CommonModule.TOperType.ConsigOriginInvoice Then
+                    If m_operType = Common.CommonModule.TOperType.Delivery OrElse m_operType = Common.CommonModule.TOperType.ReceiveConsignationAccounting Then
                         query = "SELECT Acct FROM operations WHERE OperType = ? And SrcDocID = ?"
 
                         objDocDeliveryAcct = dbReplication.ExecuteScalar(query, _
-                            New Object() {CInt(Common.CommonModule.TOperType.IController), acct})
+                            New Object() {CInt(Common.CommonModule.TOperType.InputControl), acct})
 
                         If objDocDeliveryAcct IsNot Nothing Then
                             If m_operType = Common.CommonModule.TOperType.Delivery Then
@@ -439,11 +439,11 @@ Namespace Operations
 
             If Config.isRegulation18 Then
                 Select Case m_operType
-                    Case Common.CommonModule.TOperType.ClientInvoice, _
-                         Common.CommonModule.TOperType.CashBasicSale, _
-                         Common.CommonModule.TOperType.ClientCreditInvoice, _
-                         Common.CommonModule.TOperType.ClientDebitInvoice, _
-                         Common.CommonModule.TOperType.RetImmediately
+                    Case Common.CommonModule.TOperType.Sale, _
+                         Common.CommonModule.TOperType.ConsignationAccounting, _
+                         Common.CommonModule.TOperType.CreditNote, _
+                         Common.CommonModule.TOperType.DebitNote, _
+                         Common.CommonModule.TOperType.Refund
                         ' Any ecrreceipts row of ReceiptType 1 or 3 for this document blocks the
                         ' edit, whatever the count.
                         objDocDeliveryAcct = CInt(dbReplication.ExecuteScalar("SELECT COUNT(ID) FROM ecrreceipts WHERE OperType = ? And Acct = ? And ReceiptType In (?, ?)", _
@@ -466,11 +466,11 @@ Namespace Operations
             End If
 
             ' In Turkey these operation types can never be edited here, whatever their state.
-            If Config.Country = Common.CommonModule.TCountry.ceTurkey Then
+            If Config.Country = Common.CommonModule.TCountry.Turkey Then
                 Select Case m_operType
-                    Case TOperType.ClientInvoice, TOperType.ReturnBuy, _
-                         TOperType.ClientCreditInvoice, TOperType.ClientDebitInvoice, _
-                         TOperType.RetImmediately, TOperType.BeforeRetImmediately
+                    Case TOperType.Sale, TOperType.ReturnBuy, _
+                         TOperType.CreditNote, TOperType.DebitNote, _
+                         TOperType.Refund, TOperType.BeforeRetImmediately
                         m_invalidData.Message = Resources.Dictionary.GetResource("strEditOperationDenied")
                         Return False
                 End Select
@@ -500,7 +500,7 @@ Namespace Operations
                 InitPayment(False, 0L)
             End If
 
-            If (m_config.Country = Common.CommonModule.TCountry.ceBulgaria Or m_config.Country = Common.CommonModule.TCountry.ceGreece Or m_config.Country = Common.CommonModule.TCountry.ceHungary) _
+            If (m_config.Country = Common.CommonModule.TCountry.Bulgaria Or m_config.Country = Common.CommonModule.TCountry.Greece Or m_config.Country = Common.CommonModule.TCountry.Hungary) _
                 And OperType = TOperType.ReturnBuy Then
                 ' For ReturnBuy in these countries the incoming acct is looked up as the
                 ' InvoiceNumber of a ReturnBuy document. When a match is found, acct is replaced

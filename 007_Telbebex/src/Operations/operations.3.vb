@@ -99,7 +99,7 @@ Partial Public MustInherit Class operations
                 ' A new document takes the purchase price from the stored line only when
                 ' PurchasePriceMatters is set. Otherwise it takes the item's current purchase
                 ' price. Other states always keep the stored price.
-                If Me.m_operState = TOperationState.NewOne Then
+                If Me.m_operState = TOperationState.New Then
                     If Me.operOptions.PurchasePriceMatters Then
                         documentData.PriceIn = IIf(IsDBNull(dataReader("PriceIn")), 0, dataReader("PriceIn"))
                     Else
@@ -149,9 +149,9 @@ Partial Public MustInherit Class operations
                 ' Rebuilds the undiscounted price from the stored one. This must come after
                 ' Discount is read, and only the price selected by priceToDiscount is changed.
                 Select Case Me.priceToDiscount
-                    Case DiscountedPrice.priceInDiscount
+                    Case DiscountedPrice.PriceIn
                         documentData.PriceIn = Me.GetOriginalPrice(documentData.PriceIn, documentData.Discount)
-                    Case DiscountedPrice.priceOutDiscount
+                    Case DiscountedPrice.PriceOut
                         documentData.PriceOut = Me.GetOriginalPrice(documentData.PriceOut, documentData.Discount)
                 End Select
 
@@ -220,7 +220,7 @@ Partial Public MustInherit Class operations
 
         ' The object's locked price group is used only when the partner has no price group of its
         ' own.
-        If defaultPriceGroupOut = GoodPriceGroup.none AndAlso lockedPriceGroupOut <> GoodPriceGroup.none Then
+        If defaultPriceGroupOut = GoodPriceGroup.PriceOut1 AndAlso lockedPriceGroupOut <> GoodPriceGroup.PriceOut1 Then
             priceGroupOut = lockedPriceGroupOut
         End If
 
@@ -243,10 +243,10 @@ Partial Public MustInherit Class operations
             Case CommonModule.GoodPriceGroup.lastReceived
                 ' Last received price: the rows are left unchanged.
                 Exit Sub
-            Case CommonModule.GoodPriceGroup.none, CommonModule.GoodPriceGroup.wholesale, CommonModule.GoodPriceGroup.company, _
-                CommonModule.GoodPriceGroup.group, CommonModule.GoodPriceGroup.others, CommonModule.GoodPriceGroup.fixed, _
-                CommonModule.GoodPriceGroup.debtor, CommonModule.GoodPriceGroup.preferred, CommonModule.GoodPriceGroup.withoutDebt, _
-                CommonModule.GoodPriceGroup.last
+            Case CommonModule.GoodPriceGroup.PriceOut1, CommonModule.GoodPriceGroup.PriceOut2, CommonModule.GoodPriceGroup.PriceOut3, _
+                CommonModule.GoodPriceGroup.PriceOut4, CommonModule.GoodPriceGroup.PriceOut5, CommonModule.GoodPriceGroup.PriceOut6, _
+                CommonModule.GoodPriceGroup.PriceOut7, CommonModule.GoodPriceGroup.PriceOut8, CommonModule.GoodPriceGroup.PriceOut9, _
+                CommonModule.GoodPriceGroup.PriceOut10
                 ' The price column is the group value plus one, so a group value of 2 reads
                 ' PriceOut3.
                 priceGoodsOut = dbReplication.ExecuteDataset("SELECT ID AS GoodID, PriceOut" & (CInt(priceGroupOut) + 1).ToString() & " AS PriceOut FROM goods WHERE ID " & condition)

@@ -205,7 +205,7 @@ Namespace Operations
             End If
 
             '-** 09.09.2011
-            If Config.OperationsLockMode <> EnumLockModes.lmFullAccess Then
+            If Config.OperationsLockMode <> EnumLockModes.None Then
                 ' Rows with PartnerID 0 and numbers already present in documents for the same
                 ' operation type are never offered. TOP 1 with descending order yields the nearest
                 ' lower number.
@@ -284,7 +284,7 @@ Namespace Operations
 
 
             '-** 09.09.2011
-            If Config.OperationsLockMode <> EnumLockModes.lmFullAccess Then
+            If Config.OperationsLockMode <> EnumLockModes.None Then
                 Dim lockDate As Date = Config.GetOperationsLockDate()
                 ' MIN gives the lowest eligible number, limited to documents dated on or after the
                 ' lock date.
@@ -398,10 +398,10 @@ Namespace Operations
                     Select Case discountMode
                         ' In price-adjust mode the discounted net price comes from the rounded
                         ' gross amount, so VAT matches what a fiscal device would print.
-                        Case TDiscountMethod.dmDefault : priceExpression = GetAdjustedPriceExpression(targetPrice)
+                        Case TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount : priceExpression = GetAdjustedPriceExpression(targetPrice)
                         ' The discount is treated as already contained in the price. For example,
                         ' price 120 with discount 20 gives 120 - 120 * 20 / 120 = 100.
-                        Case TDiscountMethod.dmPercentFromPrice : priceExpression = targetPrice & " - (" & targetPrice & " * (Discount / (100 + Discount)))"
+                        Case TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount : priceExpression = targetPrice & " - (" & targetPrice & " * (Discount / (100 + Discount)))"
                         ' Plain percentage. For example, price 100 with discount 10 gives 90.
                         Case Else : priceExpression = targetPrice & " - (" & targetPrice & " * (Discount / 100))"
                     End Select
@@ -409,7 +409,7 @@ Namespace Operations
                     priceExpression = targetPrice & " - (" & targetPrice & " * (Discount / 100))"
                 Case Else
                     Select Case discountMode
-                        Case TDiscountMethod.dmPercentFromPrice : priceExpression = targetPrice & " - (" & targetPrice & " * (Discount / (100 + Discount)))"
+                        Case TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount : priceExpression = targetPrice & " - (" & targetPrice & " * (Discount / (100 + Discount)))"
                         Case Else : priceExpression = targetPrice & " - (" & targetPrice & " * (Discount / 100))"
                     End Select
             End Select
@@ -418,8 +418,8 @@ Namespace Operations
             ' PriceOut for dpAlternativePrice. Any other column name is never discounted. The
             ' match ignores case.
             Select Case targetPrice.ToLowerInvariant()
-                Case "pricein" : priceExpression = If(priceToDiscount = DiscountedPrice.dpInitialPrice, priceExpression, targetPrice)
-                Case "priceout" : priceExpression = If(priceToDiscount = DiscountedPrice.dpAlternativePrice, priceExpression, targetPrice)
+                Case "pricein" : priceExpression = If(priceToDiscount = DiscountedPrice.PriceIn, priceExpression, targetPrice)
+                Case "priceout" : priceExpression = If(priceToDiscount = DiscountedPrice.PriceOut, priceExpression, targetPrice)
                 Case Else : priceExpression = targetPrice
             End Select
 
@@ -796,22 +796,22 @@ Namespace Operations
             ' With the ask setting, the "don't ask again" checkbox turns a Yes or No into a stored
             ' setting, saved immediately through dbOperations. An unchecked Yes applies only this
             ' time.
-            If Me.m_config.ChangeAllCurrencies = CheckMatching.chmAsk Then
+            If Me.m_config.ChangeAllCurrencies = CheckMatching.Ask Then
                 msgResult = MIMessageBox.Show(GetResource("strChangeAllCurrencies"), GetResource("strWarning"),
                                              MIMessageBoxButtons.YesNo, MIMessageBoxIcon.Question, _
                                              GetResource("strDontAskMeAgain"), False)
                 If msgResult = MIMessageBox.DialogResult.Yes AndAlso MIMessageBox.CheckBoxChecked Then
-                    m_config.ChangeAllCurrencies = CheckMatching.chmAsk_Yes
+                    m_config.ChangeAllCurrencies = CheckMatching.Yes
                     m_config.SaveChanges(dbOperations)
                     result = True
                 ElseIf msgResult = MIMessageBox.DialogResult.No AndAlso MIMessageBox.CheckBoxChecked Then
-                    m_config.ChangeAllCurrencies = CheckMatching.chmAsk_No
+                    m_config.ChangeAllCurrencies = CheckMatching.No
                     m_config.SaveChanges(dbOperations)
                 ElseIf msgResult <> MIMessageBox.DialogResult.No AndAlso msgResult = MIMessageBox.DialogResult.Yes Then
                     result = True
                 End If
-            ElseIf Me.m_config.ChangeAllCurrencies <> CheckMatching.chmAsk_No _
-                AndAlso Me.m_config.ChangeAllCurrencies = CheckMatching.chmAsk_Yes Then
+            ElseIf Me.m_config.ChangeAllCurrencies <> CheckMatching.No _
+                AndAlso Me.m_config.ChangeAllCurrencies = CheckMatching.Yes Then
                 result = True
             End If
             Return result

@@ -310,13 +310,13 @@ No_Match:
     ''' removes it, so 110 at 10 gives 100. Other modes return the converted price. The result is
     ''' not rounded.
     ''' </summary>
-    Public Function RecalculatePrice(ByVal targetPrice As Double, ByVal currencyRate As Double, ByVal discountToApply As Double) As Double
+    Public Function RecalculatePrice(ByVal targetPrice As Double, ByVal currencyRate As Double, Optional ByVal discountToApply As Double = 0) As Double
         Dim newPrice As Double = targetPrice * currencyRate
         
         Select Case discountMode
-            Case TDiscountMethod.Reduction
+            Case TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                 newPrice = newPrice - (newPrice * (discountToApply / 100))
-            Case TDiscountMethod.Increase
+            Case TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                 newPrice = newPrice - (newPrice * (discountToApply / (100 + discountToApply)))
         End Select
 
@@ -334,13 +334,13 @@ No_Match:
 
             Case Else
                 Select Case discountMode
-                    Case TDiscountMethod.Reduction
+                    Case TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                         If discount <> 100 Then
                             Return discountedPrice / (1 - (discount) / 100)
                         Else
                             Return 0
                         End If
-                    Case TDiscountMethod.Increase
+                    Case TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                         Return discountedPrice / (1 - (discount) / (100 + discount))
                 End Select
         End Select
@@ -356,9 +356,9 @@ No_Match:
     Public Function GetAdjustedPrice(ByVal qtty As Double, ByVal originalPrice As Double, ByVal VATValue As Double, ByVal currencyRate As Double, ByVal discount As Double) As Double
         Dim result As Double = MIRound(originalPrice * currencyRate * (1 + VATValue), 2)
         Select Case discountMode
-            Case TDiscountMethod.Reduction
+            Case TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                 result = MIRound(qtty * result * (1 - discount / 100), 2)
-            Case TDiscountMethod.Increase
+            Case TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                 result = MIRound(qtty * result * (1 - discount / (100 + discount)), 2)
         End Select
         ' Under Reduction or Increase the row total is already 0 here, and this only guards the
@@ -493,10 +493,10 @@ No_Match:
         Dim strOperTypes As String = String.Empty
 
         Select Case m_operType
-            Case TOperType.Sale, TOperType.PSale
-                strOperTypes = GetOperTypesInRegulation18(TOperType.PSale, TOperType.Sale)
-            Case TOperType.Purchase, TOperType.RevaluationS
-                strOperTypes = GetOperTypesInRegulation18(TOperType.Purchase, TOperType.RevaluationS)
+            Case TOperType.Sale, TOperType.ConsignationAccounting
+                strOperTypes = GetOperTypesInRegulation18(TOperType.ConsignationAccounting, TOperType.Sale)
+            Case TOperType.Delivery, TOperType.ReceiveConsignationAccounting
+                strOperTypes = GetOperTypesInRegulation18(TOperType.Delivery, TOperType.ReceiveConsignationAccounting)
             Case Else
                 strOperTypes = GetOperTypesInRegulation18(OperType)
         End Select
@@ -521,17 +521,17 @@ No_Match:
             result = 1
         End Try
         ' Check if there are documents of OperType =1 with higher numbers than the highest existing number of OperType = 40, if yes, next number should be after them
-        If m_config.DocsByObjects AndAlso OperType = TOperType.ObjectChange Then
+        If m_config.DocsByObjects AndAlso OperType = TOperType.InputControl Then
             Dim numberSaleDocs As Integer
             Try
                 ' Takes the lowest number among header rows (no good and no partner) of this
                 ' object. When there is none the cast fails and Purchase headers are used instead.
                 ' The result is raised to one past that minimum when it is below it.
                 query = "SELECT MIN(Acct) FROM operations WHERE GoodID = 0 AND PartnerID = 0 AND OperType = ? AND ObjectID = ?"
-                numberSaleDocs = CInt(dbOperations.ExecuteScalar(query, CInt(TOperType.ObjectChange), m_objectID))
+                numberSaleDocs = CInt(dbOperations.ExecuteScalar(query, CInt(TOperType.InputControl), m_objectID))
             Catch ex As InvalidCastException
                 query = "SELECT MIN(Acct) FROM operations WHERE GoodID = 0 AND PartnerID = 0 AND OperType = ? AND ObjectID = ?"
-                numberSaleDocs = CInt(dbOperations.ExecuteScalar(query, CInt(TOperType.Purchase), m_objectID))
+                numberSaleDocs = CInt(dbOperations.ExecuteScalar(query, CInt(TOperType.Delivery), m_objectID))
             End Try
 
             If result < numberSaleDocs Then
@@ -625,10 +625,10 @@ No_Match:
         Dim strOperTypes As String = String.Empty
 
         Select Case m_operType
-            Case TOperType.Sale, TOperType.PSale
-                strOperTypes = GetOperTypesInRegulation18(TOperType.PSale, TOperType.Sale)
-            Case TOperType.Purchase, TOperType.RevaluationS
-                strOperTypes = GetOperTypesInRegulation18(TOperType.Purchase, TOperType.RevaluationS)
+            Case TOperType.Sale, TOperType.ConsignationAccounting
+                strOperTypes = GetOperTypesInRegulation18(TOperType.ConsignationAccounting, TOperType.Sale)
+            Case TOperType.Delivery, TOperType.ReceiveConsignationAccounting
+                strOperTypes = GetOperTypesInRegulation18(TOperType.Delivery, TOperType.ReceiveConsignationAccounting)
             Case Else
                 strOperTypes = GetOperTypesInRegulation18(OperType)
         End Select
@@ -649,14 +649,14 @@ No_Match:
         End Try
 
         ' Check if there are documents of OperType =1 with higher numbers than the highest existing number of OperType = 40, if yes, next number should be after them
-        If m_config.DocsByObjects AndAlso OperType = TOperType.ObjectChange Then
+        If m_config.DocsByObjects AndAlso OperType = TOperType.InputControl Then
             Dim numberSaleDocs As Integer
             Try
                 query = "SELECT MIN(Acct) FROM operations WHERE GoodID = 0 AND PartnerID = 0 AND OperType = ? AND ObjectID = ?"
-                numberSaleDocs = CInt(dbOperations.ExecuteScalar(query, CInt(TOperType.ObjectChange), m_objectID))
+                numberSaleDocs = CInt(dbOperations.ExecuteScalar(query, CInt(TOperType.InputControl), m_objectID))
             Catch ex As InvalidCastException
                 query = "SELECT MIN(Acct) FROM operations WHERE GoodID = 0 AND PartnerID = 0 AND OperType = ? AND ObjectID = ?"
-                numberSaleDocs = CInt(dbOperations.ExecuteScalar(query, CInt(TOperType.Purchase), m_objectID))
+                numberSaleDocs = CInt(dbOperations.ExecuteScalar(query, CInt(TOperType.Delivery), m_objectID))
             End Try
 
             If result < numberSaleDocs Then
@@ -674,61 +674,61 @@ No_Match:
         Dim prefix As String = String.Empty
 
         Select Case operType
-            Case TOperType.Purchase, TOperType.RevaluationS
+            Case TOperType.Delivery, TOperType.ReceiveConsignationAccounting
                 prefix = "D"
-            Case TOperType.Sale, TOperType.PSale
+            Case TOperType.Sale, TOperType.ConsignationAccounting
                 prefix = "S"
-            Case TOperType.WriteOffAvans
+            Case TOperType.Waste
                 prefix = "WA"
-            Case TOperType.WriteOff
+            Case TOperType.WriteOut
                 prefix = "WO"
-            Case TOperType.RevaluationP
+            Case TOperType.Revision
                 prefix = "Rev"
-            Case TOperType.Incoming
+            Case TOperType.Production
                 prefix = "PI"
-            Case TOperType.Outgoing
+            Case TOperType.ProductionOut
                 prefix = "PO"
-            Case TOperType.PCI
+            Case TOperType.ComplexProduction
                 prefix = "PCI"
-            Case TOperType.SShift, TOperType.RShift
+            Case TOperType.Transfer, TOperType.TransferOut
                 prefix = "T"
-            Case TOperType.CGiveA
+            Case TOperType.ConsignationGiving
                 prefix = "CG"
-            Case TOperType.CReceiveA
+            Case TOperType.ConsignationReturn
                 prefix = "CR"
-            Case TOperType.CShift
+            Case TOperType.ConsignationTransform
                 prefix = "CT"
-            Case TOperType.Reception
+            Case TOperType.Request
                 prefix = "R"
             Case TOperType.Offer
                 prefix = "OF"
-            Case TOperType.ProductionPlanning
+            Case TOperType.ProformaInvoice
                 prefix = "P"
             Case TOperType.None
                 prefix = "N"
             Case TOperType.Order
                 prefix = "OR"
-            Case TOperType.VatGoods
+            Case TOperType.WarrantyCard
                 prefix = "G"
-            Case TOperType.CreditSaleDocument
+            Case TOperType.DebitNote
                 prefix = "DN"
-            Case TOperType.CreditPurchaseDocument
+            Case TOperType.CreditNote
                 prefix = "CN"
-            Case TOperType.RefreshmentWriteOff
+            Case TOperType.Refund
                 prefix = "Rf"
-            Case TOperType.SaleCreditNote
+            Case TOperType.ReceivedCreditNote
                 prefix = "SCN"
-            Case TOperType.SaleDebitNote
+            Case TOperType.ReceivedDebitNote
                 prefix = "SDN"
             Case TOperType.Invoice
                 prefix = "INV"
-            Case TOperType.ObjectChange
+            Case TOperType.InputControl
                 prefix = "IC"
-            Case TOperType.CreditGoodsSale
+            Case TOperType.ReceiveConsignationGiving
                 prefix = "CGS"
-            Case TOperType.CreditReturnSale
+            Case TOperType.ReceiveConsignationReturn
                 prefix = "CRS"
-            Case TOperType.Advancements
+            Case TOperType.AdvancePayment
                 prefix = "AP"
         End Select
 
@@ -746,7 +746,7 @@ No_Match:
         dbOperations.ExecuteNonQuery(query, params)
         ' For production planning in Serbia and Macedonia, the linked documents row of type 14 is
         ' also marked or removed.
-        If (m_config.Country = TCountry.Serbia Or m_config.Country = TCountry.Macedonia Or m_config.Country = TCountry.NorthMacedonia) And OperType = TOperType.ProductionPlanning Then
+        If (m_config.Country = TCountry.Serbia Or m_config.Country = TCountry.Macedonia Or m_config.Country = TCountry.NorthMacedonia) And OperType = TOperType.ProformaInvoice Then
             Dim invNumber As String = GetInvoiceNumber(m_docNumber)
 
             ' Nothing more is done when the document has no invoice number.

@@ -19,101 +19,6 @@ Namespace Operations
     Partial Public MustInherit Class operations
         Implements IDisposable
 
-#Region " Fields "
-        ''' <summary>
-        '''             Option flags of operation.
-        ''' </summary>
-        Protected operOptions As TOperationOptions
-
-#If Not MOBILE_APP Then
-        ''' <summary>
-        '''             The document number.
-        ''' </summary>
-        Protected m_docNumber As Integer
-
-        ''' <summary>
-        '''             The document date.
-        ''' </summary>
-        Protected m_docDate As Date
-
-        ''' <summary>
-        '''             The state of the operation.
-        ''' </summary>
-        Protected m_operState As TOperationState
-#End If
-        ''' <summary>
-        '''             The type of current operation.
-        ''' </summary>
-        Protected m_operType As TOperType
-
-#If Not MOBILE_APP Then
-        ''' <summary>
-        '''             The general database connection.
-        ''' </summary>
-        Protected dbOperations As Database
-
-        ''' <summary>
-        '''             The database connection for replication service.
-        ''' </summary>
-        Protected dbReplication As Database
-
-        ''' <summary>
-        '''             The max discount.
-        ''' </summary>
-        Protected maxDiscount As Double
-
-        ''' <summary>
-        '''             The is negative qtty flag.
-        ''' </summary>
-        Protected IsNegativeQtty As Boolean
-
-        ''' <summary>
-        '''             The is autoproduction flag.
-        ''' </summary>
-        Protected isAutoProducingEnabled As Boolean
-
-        ''' <summary>
-        '''             The is lots active flag.
-        ''' </summary>
-        Protected IsLotsActive As Boolean
-
-        ''' <summary>
-        '''             The document payment.
-        ''' </summary>
-        Protected m_payment As Payments
-
-        ''' <summary>
-        '''             The configuration.
-        ''' </summary>
-        Protected m_config As Configuration
-
-        ''' <summary>
-        '''             The document source operation type.
-        ''' </summary>
-        Protected docSourceOperType As TOperType
-
-        ''' <summary>
-        '''             The company is my own flag.
-        ''' </summary>
-        Protected myCompanyFlag As Boolean
-
-        ''' <summary>
-        '''             The invalid data structure.
-        ''' </summary>
-        Protected m_invalidData As TInvalidData
-
-        ''' <summary>
-        '''             The quantity decimal places number.
-        ''' </summary>
-        Private qttyDecimalPlaces As Integer
-
-        '''  <summary>
-        '''  Occurs when operation is validated and being saved.
-        '''  </summary>
-        Public Event OperationSavingProgressChanged As OperationSavingProgressChangedEventHandler
-#End If
-#End Region
-
 #Region " Validation "
         ''' <summary>
         '''             Validate the table to create new document.
@@ -166,7 +71,7 @@ Namespace Operations
                 ' The lock date is checked after the rows, so a row error is reported first.
                 ' Documents dated before the lock date are rejected unless the lock mode is
                 ' lmNone.
-                If Config.OperationsLockMode <> Configuration.EnumLockModes.lmNone AndAlso m_docDate < Config.GetOperationsLockDate() Then
+                If Config.OperationsLockMode <> Configuration.EnumLockModes.None AndAlso m_docDate < Config.GetOperationsLockDate() Then
                     m_invalidData.RowIndex = 0
                     m_invalidData.ColumnName = "Name"
                     m_invalidData.Message = GetResource("strNewOperationPeriodWarning")
@@ -338,7 +243,7 @@ Namespace Operations
                 Dim discount As Double = CDbl(.Item("Discount"))
 
                 Select Case m_operState
-                    Case TOperationState.stNewOperation, TOperationState.stNewFromProposal, TOperationState.stModifiedOperation
+                    Case TOperationState.New, TOperationState.Transformation, TOperationState.Copy
                         ' A zero quantity is rejected only for new, new-from-proposal and modified
                         ' documents. Other states let it through.
                         If CDbl(.Item("Quantity")) = 0 Then
@@ -441,8 +346,8 @@ Namespace Operations
                 Dim id As Object = Nothing
 
                 Select Case m_operState
-                    Case TOperationState.stNewFromProposal, TOperationState.stModifiedOperation, TOperationState.stNewOperation,
-                        TOperationState.stNewFromPurchaseReturn
+                    Case TOperationState.Transformation, TOperationState.Copy, TOperationState.New,
+                        TOperationState.Import
 
                         ' get the highest number
                         ' only real docs are numbered 
@@ -474,7 +379,7 @@ Namespace Operations
                             Throw New ConcurrencyException("Error getting next document number!")
                         End If
 
-                    Case TOperationState.stChangedOperation
+                    Case TOperationState.Edit
                         ' get and save Revaluation Identity value
                         id = dbOperations.ExecuteScalar("SELECT ID FROM Operations WHERE OperType = ? AND Acct = ?", CInt(OperType), m_docNumber)
                         ' The old ID is read above before this deletes the rows. The revaluation
@@ -538,16 +443,16 @@ Namespace Operations
                     dbOperations.ApplicationLog(GetResourceString("strAnnulment") + " - " + GetCaptionText(), CLng(Config.ActiveUserID))
                 End If
 
-                If m_operState = TOperationState.stChangedOperation AndAlso Not isAnnulment Then
+                If m_operState = TOperationState.Edit AndAlso Not isAnnulment Then
                     dbOperations.ApplicationLog(GetCaptionText(), CLng(Config.ActiveUserID))
                 End If
 
-                If docSourceOperType <> TOperType.otUndefined AndAlso TransformationSourceNumber.GetLength(0) > 0 Then
+                If docSourceOperType <> TOperType.None AndAlso TransformationSourceNumber.GetLength(0) > 0 Then
                     LogTransformationInfo()
                 End If
 
                 ' Log Price Rules info
-                If m_operState <> TOperationState.stChangedOperation Then
+                If m_operState <> TOperationState.Edit Then
                     LogPriceRulesInfo()
                 End If
 
@@ -560,7 +465,7 @@ Namespace Operations
 
                 ' This runs after the commit, so the revaluation is not part of the document
                 ' transaction when this method commits it.
-                If m_operState = TOperationState.stChangedOperation Then
+                If m_operState = TOperationState.Edit Then
                     ' Revaluation
                     ' id is used inside the SaveOperationIdValue instead of the operID
                     SaveOperationIdValue(Config.Country, dbOperations, m_operType, m_docNumber, CInt(IIf(id Is Nothing OrElse IsDBNull(id), -1, id)))
@@ -632,7 +537,7 @@ Namespace Operations
         ''' <param name="isCommitTransaction">True if transaction shoule commit,</param>
         Protected Overridable Sub PerformAutomaticProduction(ByVal isCommitTransaction As Boolean)
             ' perform automatic production
-            If isAutoProducingEnabled AndAlso IsNegativeQtty AndAlso Not IsLotsActive AndAlso m_operState <> TOperationState.stChangedOperation Then
+            If isAutoProducingEnabled AndAlso IsNegativeQtty AndAlso Not IsLotsActive AndAlso m_operState <> TOperationState.Edit Then
                 ' This runs only when auto-production is enabled, negative quantities are allowed,
                 ' lots are off and the document is not being edited.
                 Dim production As New ProductionStandard(dbOperations, dbReplication, Config)

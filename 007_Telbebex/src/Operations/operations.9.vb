@@ -138,21 +138,21 @@ Partial Public MustInherit Class operations : Implements IDisposable
     Public Sub TrackSourceDocumentChanges()
         ' Runs only when the source document may be changed, its type is known and at least one
         ' source number exists.
-        If m_ModifySourceDoc <> TModifySourceDoc.donotModify AndAlso CInt(docSourceOperType) <> 0 AndAlso TransformationSourceNumber.GetLength(0) <> 0 Then
+        If m_ModifySourceDoc <> TModifySourceDoc.NoChange AndAlso CInt(docSourceOperType) <> 0 AndAlso TransformationSourceNumber.GetLength(0) <> 0 Then
             Dim oldOperations As operations
             Dim changedOperations = OperationTable.Copy
             Dim OriginalOperations As DataTable = Nothing
             For Each source In TransformationSourceNumber
                 Select Case docSourceOperType
-                    Case TOperType.otRequest
+                    Case TOperType.Request
                         oldOperations = New Request(dbOperations, dbReplication, Config)
-                    Case TOperType.otOffer
+                    Case TOperType.Offer
                         oldOperations = New Offer(dbOperations, dbReplication, Config)
-                    Case TOperType.otProformInvoice
+                    Case TOperType.ProformaInvoice
                         oldOperations = New ProformInvoice(dbOperations, dbReplication, Config)
-                    Case TOperType.otOrder
+                    Case TOperType.Order
                         oldOperations = New Order(dbOperations, dbReplication, Config)
-                    Case TOperType.otWriteOff
+                    Case TOperType.WriteOut
                         oldOperations = New WriteOff(dbOperations, dbReplication, Config)
                     ' Only these source types can be written back; any other type leaves the
                     ' source documents untouched.
@@ -172,7 +172,7 @@ Partial Public MustInherit Class operations : Implements IDisposable
                 Next
             Next
             Select Case m_ModifySourceDoc
-                Case TModifySourceDoc.onlePositionsByGoodID
+                Case TModifySourceDoc.DeleteChangeSourceDoc
                     ' Quantities of the new document are used up against source rows of the same
                     ' good in document and row order. Example: source rows of 5 and 3, new
                     ' quantity 6: the first drops to 0, the remaining 1 takes the second down to
@@ -206,26 +206,26 @@ Partial Public MustInherit Class operations : Implements IDisposable
                     Next
                     OriginalOperations = changedOperationsView.Table
                 ' A full transformation and a full row quantity both leave every source row at 0.
-                Case TModifySourceDoc.fullTransformation
+                Case TModifySourceDoc.DeleteSourceDoc
                     For Each row As DataRow In OriginalOperations.Rows
                         row("Quantity") = 0
                     Next
-                Case TModifySourceDoc.fullRowQuantity
+                Case TModifySourceDoc.DeleteChangeTransformed
                     For Each row As DataRow In OriginalOperations.Rows
                         row("Quantity") = 0
                     Next
             End Select
             For Each sourceNumber As Integer In TransformationSourceNumber
                 Select Case docSourceOperType
-                    Case TOperType.otRequest
+                    Case TOperType.Request
                         oldOperations = New Request(dbOperations, dbReplication, Config)
-                    Case TOperType.otOffer
+                    Case TOperType.Offer
                         oldOperations = New Offer(dbOperations, dbReplication, Config)
-                    Case TOperType.otProformInvoice
+                    Case TOperType.ProformaInvoice
                         oldOperations = New ProformInvoice(dbOperations, dbReplication, Config)
-                    Case TOperType.otOrder
+                    Case TOperType.Order
                         oldOperations = New Order(dbOperations, dbReplication, Config)
-                    Case TOperType.otWriteOff
+                    Case TOperType.WriteOut
                         oldOperations = New WriteOff(dbOperations, dbReplication, Config)
                     Case Else
                         Exit Sub

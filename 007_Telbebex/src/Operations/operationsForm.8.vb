@@ -168,7 +168,7 @@ Namespace Operations
             mnuSendDocByEMail.Enabled = Not CBool(UserSecurity.Security.GetControlSetting("mnuOperSales" & mnuSendDocByEMail.Name))
             mnuAutomaticRequest.Enabled = Not CBool(UserSecurity.Security.GetControlSetting("mnuOperSales" & mnuAutomaticRequest.Name))
             Select Case m_operation.OperState
-                Case TOperationState.OperNew
+                Case TOperationState.New
                     'Adds an empty row to the bottom or the top of grid.
                     'For sales this row placed at top.
                     m_operation.AddEmptyRow()
@@ -176,7 +176,7 @@ Namespace Operations
                     btnOptions.Enabled = False
                     frmNote = New NoteForm(m_operation.OperType, m_operation.DatabaseApplication, m_operation.Config.Country, Nothing, Nothing, Nothing)
 
-                Case TOperationState.OperLiked, TOperationState.OperView
+                Case TOperationState.OperLiked, TOperationState.View
                     btnDocFirst.Visible = True
                     btnDocPrevious.Visible = True
                     btnDocNext.Visible = True
@@ -188,7 +188,7 @@ Namespace Operations
                     mnuPrintReceipt.Checked = False
                     frmNote = New NoteForm(m_operation.OperType, m_operation.DatabaseApplication, m_operation.Config.Country, Nothing, Nothing, Nothing)
                     dgView.AllowUserToDeleteRows = False
-                Case TOperationState.OperEdit, TOperationState.OperCopy
+                Case TOperationState.Edit, TOperationState.Copy
                     frmNote = New NoteForm(m_operation.OperType, m_operation.DatabaseApplication, m_operation.Config.Country, Nothing, Nothing, Nothing)
             End Select
 
@@ -433,19 +433,19 @@ Namespace Operations
             Dim arr As New List(Of String)
             ' Each check tests one flag bit of ac, and a non-zero result counts as True. The order
             ' added here does not set display order, since SetColumnsOrder sorts later.
-            If (ac And Configuration.TAdditionalColumns.ByCode) Then
+            If (ac And Configuration.TAdditionalColumns.acStdCode) Then
                 arr.Add("Code")
             End If
-            If (ac And Configuration.TAdditionalColumns.ByBarcode) Then
+            If (ac And Configuration.TAdditionalColumns.acStdBarcode) Then
                 arr.Add("Barcode1")
             End If
-            If (ac And Configuration.TAdditionalColumns.ByCatalog) Then
+            If (ac And Configuration.TAdditionalColumns.acStdCatalog) Then
                 arr.Add("Catalog1")
             End If
-            If (ac And Configuration.TAdditionalColumns.ByNote) Then
+            If (ac And Configuration.TAdditionalColumns.acStdNote) Then
                 arr.Add("Note")
             End If
-            If (ac And Configuration.TAdditionalColumns.ByCurrency) Then
+            If (ac And Configuration.TAdditionalColumns.acStdCurrency) Then
                 arr.Add("Currency")
             End If
 
@@ -467,17 +467,17 @@ Namespace Operations
                 ' Dictionary.Add throws on a duplicate key, so each flag may appear only once,
                 ' including any added by SetSpecificContextMenuColumn.
                 Dim dictCol As New Dictionary(Of Configuration.TAdditionalColumns, String)
-                dictCol.Add(Configuration.TAdditionalColumns.ByCode, _
+                dictCol.Add(Configuration.TAdditionalColumns.acStdCode, _
                                             m_operation.GetResourceString("strCode"))
 
-                dictCol.Add(Configuration.TAdditionalColumns.ByBarcode, _
+                dictCol.Add(Configuration.TAdditionalColumns.acStdBarcode, _
                             m_operation.GetResourceString("strBarcode"))
-                dictCol.Add(Configuration.TAdditionalColumns.ByCatalog, _
+                dictCol.Add(Configuration.TAdditionalColumns.acStdCatalog, _
                             m_operation.GetResourceString("strCatalog"))
-                dictCol.Add(Configuration.TAdditionalColumns.ByNote, _
+                dictCol.Add(Configuration.TAdditionalColumns.acStdNote, _
                             m_operation.GetResourceString("strNoteReport"))
 
-                dictCol.Add(Configuration.TAdditionalColumns.ByCurrency, _
+                dictCol.Add(Configuration.TAdditionalColumns.acStdCurrency, _
                             m_operation.GetResourceString("strCurrency"))
 
 

@@ -144,10 +144,10 @@ Public Class AjurLSkladExport
                 additionalSQL = String.Empty
         End Select
 
-        additionalSQL &= " AND d.OperType = " & TOperType.FacturaCreditNote
+        additionalSQL &= " AND d.OperType = " & TOperType.CreditNote
 
 
-        FillAjurLFacturaData(TOperType.FacturaCreditNote, additionalSQL)
+        FillAjurLFacturaData(TOperType.CreditNote, additionalSQL)
     End Sub
 
     Public Sub FillCreditNoteData(docNoFrom As Integer, docNoTo As Integer, Optional objID As Integer = 0) Implements IAccountingExport.FillCreditNoteData
@@ -164,9 +164,9 @@ Public Class AjurLSkladExport
                 additionalSQL = String.Empty
         End Select
 
-        additionalSQL &= " AND d.OperType = " & TOperType.FacturaCreditNote
+        additionalSQL &= " AND d.OperType = " & TOperType.CreditNote
 
-        FillAjurLFacturaData(TOperType.FacturaCreditNote, additionalSQL)
+        FillAjurLFacturaData(TOperType.CreditNote, additionalSQL)
     End Sub
 
     Public Sub FillDebitNoteData(dateFrom As Date, dateTo As Date, Optional objID As Integer = 0) Implements IAccountingExport.FillDebitNoteData
@@ -183,9 +183,9 @@ Public Class AjurLSkladExport
                 additionalSQL = String.Empty
         End Select
 
-        additionalSQL &= " AND d.OperType = " & TOperType.FacturaDebitNote
+        additionalSQL &= " AND d.OperType = " & TOperType.DebitNote
 
-        FillAjurLFacturaData(TOperType.FacturaDebitNote, additionalSQL)
+        FillAjurLFacturaData(TOperType.DebitNote, additionalSQL)
     End Sub
 
     Public Sub FillDebitNoteData(docNoFrom As Integer, docNoTo As Integer, Optional objID As Integer = 0) Implements IAccountingExport.FillDebitNoteData
@@ -202,9 +202,9 @@ Public Class AjurLSkladExport
                 additionalSQL = String.Empty
         End Select
 
-        additionalSQL &= " AND d.OperType = " & TOperType.FacturaDebitNote
+        additionalSQL &= " AND d.OperType = " & TOperType.DebitNote
 
-        FillAjurLFacturaData(TOperType.FacturaDebitNote, additionalSQL)
+        FillAjurLFacturaData(TOperType.DebitNote, additionalSQL)
     End Sub
 
     ''' <summary>
@@ -530,7 +530,7 @@ Public Class AjurLSkladExport
         ' Only Purchase and Sale map to a transaction type. The callers in this class always pass
         ' Sale, which gives "1".
         Select Case operType
-            Case TOperType.Purchase
+            Case TOperType.Delivery
                 trType = "2"
             Case TOperType.Sale
                 trType = "1"
@@ -725,9 +725,9 @@ Public Class AjurLSkladExport
 
         ' Any operType not matched here keeps the default invoice type "1".
         Select Case operType
-            Case TOperType.FacturaDebitNote
+            Case TOperType.DebitNote
                 invoiceType = "3"
-            Case TOperType.FacturaCreditNote
+            Case TOperType.CreditNote
                 invoiceType = "4"
             Case CType(101, TOperType)
                 invoiceType = "1"
@@ -766,7 +766,7 @@ Public Class AjurLSkladExport
             ' come from the document's external invoice fields. Other types get an empty
             ' reference.
             Select Case operType
-                Case TOperType.FacturaCreditNote, TOperType.FacturaDebitNote
+                Case TOperType.CreditNote, TOperType.DebitNote
                     newTotalRow("ToInvoiceNo") = rData("ToInvoiceNo")
                     newTotalRow("ToInvoiceDate") = rData("ToInvoiceDate")
                     newTotalRow("TaxNoteReason") = rData("TaxNoteReason")
@@ -1068,7 +1068,7 @@ Public Class AjurLSkladExport
                              "d.TaxDate AS TaxDate, " &
                              "'BGN' AS [Currency], 1 AS CurrencyRate, {0} AS InvoiceType, 0 AS IsExportInvoice, " &
                              "p.Code AS PartnerCode, p.Company AS PartnerName, p.Address AS PartnerAddress, " &
-                             CStr(IIf(dbApplication.DatabaseType = Database.DatabaseTypes.Access, "CASE TRIM(p.TaxNo) WHEN '' THEN p.Bulstat ELSE p.TaxNo END AS VatID, ", "CASE LTRIM(RTRIM(p.TaxNo)) WHEN '' THEN p.Bulstat ELSE p.TaxNo END AS VatID, ")) &
+                             CStr(IIf(dbApplication.DatabaseType = Database.DatabaseTypes.MSAccess, "CASE TRIM(p.TaxNo) WHEN '' THEN p.Bulstat ELSE p.TaxNo END AS VatID, ", "CASE LTRIM(RTRIM(p.TaxNo)) WHEN '' THEN p.Bulstat ELSE p.TaxNo END AS VatID, ")) &
                              "p.Bulstat AS Bulstat, 0 AS PurchaseType, '' AS Reason, '' AS VatIDInternational, " &
                              "0 AS VATValueInternational, p.MOL AS PartnerMOL, '' AS DistributorCode, " &
                              "'' AS DistributorName, '' AS DistributorAddress, '' AS DistributorVatID, " &
@@ -1189,13 +1189,13 @@ Public Class AjurLSkladExport
         ' Maps a payment method to the export code. Check and PaymentOrder share code 2, and any
         ' method not listed also becomes 2.
         Select Case paymentType
-            Case TPaymentType.Unknown
+            Case TPaymentType.None
                 Return 0
             Case TPaymentType.Cash
                 Return 1
-            Case TPaymentType.Check, TPaymentType.PaymentOrder
+            Case TPaymentType.Bank, TPaymentType.PaymentOrder
                 Return 2
-            Case TPaymentType.DebitCard
+            Case TPaymentType.Card
                 Return 3
             Case Else
                 Return 2

@@ -253,7 +253,7 @@ Partial Class AutoRequestForm
         Me.Controls.Add(Me.lblPartner)
         Me.Controls.Add(Me.chbSupplierItemsOnly)
         Me.Controls.Add(Me.chbRoundQttyByMeasure2)
-        Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.bg_BG
+        Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.Bulgarian
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
         Me.MaximizeBox = False
         Me.MinimizeBox = False

@@ -361,7 +361,7 @@ Public Class AutoRequestForm
             dr("OperType") = currentID
             ' For these three languages the name comes from GetOperationName. Otherwise it comes
             ' from the culture column selected in the query.
-            If config.Language = TLanguage.lBulgarian Or config.Language = TLanguage.lEnglish Or config.Language = TLanguage.lRussian Then
+            If config.Language = TLanguage.Bulgarian Or config.Language = TLanguage.English Or config.Language = TLanguage.Russian Then
                 dr("Name") = GetOperationName(currentID)
             Else
                 dr("Name") = dbr.Item(1)
@@ -416,7 +416,7 @@ Public Class AutoRequestForm
             cmbObject.Enabled = False
             cmbUser.Enabled = False
         Else
-            If GetOperatorRole(config.ActiveUserID) = UserLevel.Seller Then
+            If GetOperatorRole(config.ActiveUserID) = UserLevel.User Then
                 cmbUser.SelectedValue = config.ActiveUserID
                 cmbUser.Enabled = False
             End If
@@ -425,7 +425,7 @@ Public Class AutoRequestForm
     End Sub
 
     ''' <summary>
-    ''' Връща статута на потребителя от базата. В случай на грешка се връща UserLevel.Seller .
+    ''' Връща статута на потребителя от базата. В случай на грешка се връща UserLevel.User .
     ''' </summary>
     ''' <param name="userID">Идентификационен номер на потребителя, чието ниво се търси.</param>
     ''' <returns>Ниво на потребителя през вход.</returns>
@@ -439,7 +439,7 @@ Public Class AutoRequestForm
             ' Any failure, including a missing user row, yields Seller.
             result = CType(CInt(Me.dbApplication.ExecuteScalar(sql, userID)), UserLevel)
         Catch ex As Exception
-            result = UserLevel.Seller
+            result = UserLevel.User
         End Try
         Return result
 

@@ -269,7 +269,7 @@ Public Class DeltaExportForm
         ' Index 1, Business Navigator, gets no save dialog. The message names BNIncoming.txt and
         ' BNOutgoing.txt in the application data folder.
         If cmbProduct.SelectedIndex <> 1 Then
-            Dim FileDialog As New MIFileDialog(MIFileDialog.WindowType.Save, GetResource("strHelpDeltaExp"), _
+            Dim FileDialog As New MIFileDialog(MIFileDialog.WindowType.SaveFileDialog, GetResource("strHelpDeltaExp"), _
                                                GetApplicationDataPath())
             ' Both extensions are offered because the exporters write plain text or XML.
             FileDialog.FileTypes = New String() {"*.txt", "*.xml"}
@@ -286,7 +286,7 @@ Public Class DeltaExportForm
                 MIMessageBox.Show(GetResource("strDeltaExpOK") & ExportInstance.ExportFileName & ".", _
                                   GetResource("strWarning"), _
                                   MIMessageBox.MIMessageBoxButtons.OK, _
-                                  MIMessageBox.MIMessageBoxIcon.Success)
+                                  MIMessageBox.MIMessageBoxIcon.Information)
                 Me.DialogResult = DialogResult.OK
                 Me.Close()
             End If

@@ -88,19 +88,19 @@ Public Class EDKSoftwareExport
         Select Case GetDateFilterState(dateFrom, dateTo)
             Case EnumDocFilter.Both
                 sqlFlter = "AND d.InvoiceDate BETWEEN ? AND ?"
-                queryParams = New Object() {CInt(CommonModule.TOperType.pdtSales), CInt(CommonModule.TOperType.pdtRetailSales), dateFrom, dateTo}
+                queryParams = New Object() {CInt(CommonModule.TOperType.Sale), CInt(CommonModule.TOperType.TradeShop), dateFrom, dateTo}
 
             Case EnumDocFilter.From
                 sqlFlter = "AND d.InvoiceDate >= ?"
-                queryParams = New Object() {CInt(CommonModule.TOperType.pdtSales), CInt(CommonModule.TOperType.pdtRetailSales), dateFrom}
+                queryParams = New Object() {CInt(CommonModule.TOperType.Sale), CInt(CommonModule.TOperType.TradeShop), dateFrom}
 
             Case EnumDocFilter.To
                 sqlFlter = "AND d.InvoiceDate <= ?"
-                queryParams = New Object() {CInt(CommonModule.TOperType.pdtSales), CInt(CommonModule.TOperType.pdtRetailSales), dateTo}
+                queryParams = New Object() {CInt(CommonModule.TOperType.Sale), CInt(CommonModule.TOperType.TradeShop), dateTo}
 
             Case Else
                 sqlFlter = String.Empty
-                queryParams = New Object() {CInt(CommonModule.TOperType.pdtSales), CInt(CommonModule.TOperType.pdtRetailSales)}
+                queryParams = New Object() {CInt(CommonModule.TOperType.Sale), CInt(CommonModule.TOperType.TradeShop)}
 
         End Select
 
@@ -182,19 +182,19 @@ Public Class EDKSoftwareExport
                 ' The range compares the invoice number cast to float, so "0000000010" counts as
                 ' 10 and sorts after "9". A plain text comparison would put it first.
                 sqlFlter = "AND CAST(d.InvoiceNumber AS float) BETWEEN ? AND ?"
-                queryParams = New Object() {CInt(CommonModule.TOperType.pdtSales), CInt(CommonModule.TOperType.pdtRetailSales), docNoFrom, docNoTo}
+                queryParams = New Object() {CInt(CommonModule.TOperType.Sale), CInt(CommonModule.TOperType.TradeShop), docNoFrom, docNoTo}
 
             Case EnumDocFilter.From
                 sqlFlter = "AND CAST(d.InvoiceNumber AS float) >= ?"
-                queryParams = New Object() {CInt(CommonModule.TOperType.pdtSales), CInt(CommonModule.TOperType.pdtRetailSales), docNoFrom}
+                queryParams = New Object() {CInt(CommonModule.TOperType.Sale), CInt(CommonModule.TOperType.TradeShop), docNoFrom}
 
             Case EnumDocFilter.To
                 sqlFlter = "AND CAST(d.InvoiceNumber AS float) <= ?"
-                queryParams = New Object() {CInt(CommonModule.TOperType.pdtSales), CInt(CommonModule.TOperType.pdtRetailSales), docNoTo}
+                queryParams = New Object() {CInt(CommonModule.TOperType.Sale), CInt(CommonModule.TOperType.TradeShop), docNoTo}
 
             Case Else
                 sqlFlter = String.Empty
-                queryParams = New Object() {CInt(CommonModule.TOperType.pdtSales), CInt(CommonModule.TOperType.pdtRetailSales)}
+                queryParams = New Object() {CInt(CommonModule.TOperType.Sale), CInt(CommonModule.TOperType.TradeShop)}
 
         End Select
 
@@ -264,7 +264,7 @@ Public Class EDKSoftwareExport
 
         ' Debit notes go through the shared note query with operation type pdtDebitNote, which
         ' yields document type 3 in the file.
-        FillDebitCreditNoteData(CommonModule.TOperType.pdtDebitNote, dateFrom, dateTo)
+        FillDebitCreditNoteData(CommonModule.TOperType.DebitNote, dateFrom, dateTo)
 
     End Sub
 
@@ -275,7 +275,7 @@ Public Class EDKSoftwareExport
     ''' <param name="docNoTo">Ending number of the notes</param>
     Public Sub FillDebitNoteData(ByVal docNoFrom As Integer, ByVal docNoTo As Integer, Optional ByVal objID As Integer = 0) Implements IAccountingExport.FillDebitNoteData
 
-        FillDebitCreditNoteData(CommonModule.TOperType.pdtDebitNote, docNoFrom, docNoTo)
+        FillDebitCreditNoteData(CommonModule.TOperType.DebitNote, docNoFrom, docNoTo)
 
     End Sub
 
@@ -287,7 +287,7 @@ Public Class EDKSoftwareExport
     Public Sub FillCreditNoteData(ByVal dateFrom As DateTime, ByVal dateTo As DateTime, Optional ByVal objID As Integer = 0) Implements IAccountingExport.FillCreditNoteData
 
         ' Credit notes fall into the Else branch of the type selection and get document type 2.
-        FillDebitCreditNoteData(CommonModule.TOperType.pdtCreditNote, dateFrom, dateTo)
+        FillDebitCreditNoteData(CommonModule.TOperType.CreditNote, dateFrom, dateTo)
 
     End Sub
 
@@ -298,7 +298,7 @@ Public Class EDKSoftwareExport
     ''' <param name="docNoTo">Ending number of the notes</param>
     Public Sub FillCreditNoteData(ByVal docNoFrom As Integer, ByVal docNoTo As Integer, Optional ByVal objID As Integer = 0) Implements IAccountingExport.FillCreditNoteData
 
-        FillDebitCreditNoteData(CommonModule.TOperType.pdtCreditNote, docNoFrom, docNoTo)
+        FillDebitCreditNoteData(CommonModule.TOperType.CreditNote, docNoFrom, docNoTo)
 
     End Sub
 
@@ -469,7 +469,7 @@ Public Class EDKSoftwareExport
         ' parameter is needed for them.
         Dim sDocumentType As String
         Select Case operType
-            Case CommonModule.TOperType.pdtDebitNote
+            Case CommonModule.TOperType.DebitNote
                 sDocumentType = "3"
 
             Case Else
@@ -556,7 +556,7 @@ Public Class EDKSoftwareExport
 
         Dim sDocumentType As String
         Select Case operType
-            Case CommonModule.TOperType.pdtDebitNote
+            Case CommonModule.TOperType.DebitNote
                 sDocumentType = "3"
 
             Case Else

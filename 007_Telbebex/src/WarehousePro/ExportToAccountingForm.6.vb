@@ -55,7 +55,7 @@ Partial Public Class ExportToAccountingForm
             ' Equal From and To dates pass, giving a one-day range. Only a From date later than
             ' the To date fails, and focus then returns to the From box.
             If CDate(tbInvINDateFrom.Tag) > CDate(tbInvINDateTo.Tag) Then
-                MIMessageBox.Show(Dictionary.GetResource("strEndDateLessStar"), Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.MIMessageBoxButtons_OK, MIMessageBox.MIMessageBoxIcon.MIMessageBoxIcon_Warning)
+                MIMessageBox.Show(Dictionary.GetResource("strEndDateLessStar"), Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Warning)
                 tbInvINDateFrom.Focus()
                 Return False
             End If
@@ -70,7 +70,7 @@ Partial Public Class ExportToAccountingForm
                 Return False
             End If
             If CDate(tbDeliveryDateFrom.Tag) > CDate(tbDeliveryDateTo.Tag) Then
-                MIMessageBox.Show(Dictionary.GetResource("strEndDateLessStar"), Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.MIMessageBoxButtons_OK, MIMessageBox.MIMessageBoxIcon.MIMessageBoxIcon_Warning)
+                MIMessageBox.Show(Dictionary.GetResource("strEndDateLessStar"), Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Warning)
                 tbDeliveryDateFrom.Focus()
                 Return False
             End If
@@ -85,7 +85,7 @@ Partial Public Class ExportToAccountingForm
                 Return False
             End If
             If CDate(tbInvOUTDateFrom.Tag) > CDate(tbInvOUTDateTo.Tag) Then
-                MIMessageBox.Show(Dictionary.GetResource("strEndDateLessStar"), Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.MIMessageBoxButtons_OK, MIMessageBox.MIMessageBoxIcon.MIMessageBoxIcon_Warning)
+                MIMessageBox.Show(Dictionary.GetResource("strEndDateLessStar"), Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Warning)
                 tbInvOUTDateFrom.Focus()
                 Return False
             End If
@@ -100,7 +100,7 @@ Partial Public Class ExportToAccountingForm
                 Return False
             End If
             If CDate(tbSaleDateFrom.Tag) > CDate(tbSaleDateTo.Tag) Then
-                MIMessageBox.Show(Dictionary.GetResource("strEndDateLessStar"), Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.MIMessageBoxButtons_OK, MIMessageBox.MIMessageBoxIcon.MIMessageBoxIcon_Warning)
+                MIMessageBox.Show(Dictionary.GetResource("strEndDateLessStar"), Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Warning)
                 tbSaleDateFrom.Focus()
                 Return False
             End If
@@ -117,7 +117,7 @@ Partial Public Class ExportToAccountingForm
                 Return False
             End If
             If CDate(tbCashStatementFrom.Tag) > CDate(tbCashStatementTo.Tag) Then
-                MIMessageBox.Show(Dictionary.GetResource("strEndDateLessStar"), Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.MIMessageBoxButtons_OK, MIMessageBox.MIMessageBoxIcon.MIMessageBoxIcon_Warning)
+                MIMessageBox.Show(Dictionary.GetResource("strEndDateLessStar"), Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Warning)
                 tbCashStatementFrom.Focus()
                 Return False
             End If
@@ -132,7 +132,7 @@ Partial Public Class ExportToAccountingForm
                 Return False
             End If
             If CDate(tbDebitNotesDateFrom.Tag) > CDate(tbDebitNotesDateTo.Tag) Then
-                MIMessageBox.Show(Dictionary.GetResource("strEndDateLessStar"), Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.MIMessageBoxButtons_OK, MIMessageBox.MIMessageBoxIcon.MIMessageBoxIcon_Warning)
+                MIMessageBox.Show(Dictionary.GetResource("strEndDateLessStar"), Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Warning)
                 tbDebitNotesDateFrom.Focus()
                 Return False
             End If
@@ -147,7 +147,7 @@ Partial Public Class ExportToAccountingForm
                 Return False
             End If
             If CDate(tbCreditNotesDateFrom.Tag) > CDate(tbCreditNotesDateTo.Tag) Then
-                MIMessageBox.Show(Dictionary.GetResource("strEndDateLessStar"), Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.MIMessageBoxButtons_OK, MIMessageBox.MIMessageBoxIcon.MIMessageBoxIcon_Warning)
+                MIMessageBox.Show(Dictionary.GetResource("strEndDateLessStar"), Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Warning)
                 tbCreditNotesDateFrom.Focus()
                 Return False
             End If
@@ -162,7 +162,7 @@ Partial Public Class ExportToAccountingForm
                 Return False
             End If
             If CDate(tbReceiveDebitNotesDateFrom.Tag) > CDate(tbReceiveDebitNotesDateTo.Tag) Then
-                MIMessageBox.Show(Dictionary.GetResource("strEndDateLessStar"), Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.MIMessageBoxButtons_OK, MIMessageBox.MIMessageBoxIcon.MIMessageBoxIcon_Warning)
+                MIMessageBox.Show(Dictionary.GetResource("strEndDateLessStar"), Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Warning)
                 tbReceiveDebitNotesDateFrom.Focus()
                 Return False
             End If
@@ -177,7 +177,7 @@ Partial Public Class ExportToAccountingForm
                 Return False
             End If
             If CDate(tbReceiveCreditNotesDateFrom.Tag) > CDate(tbReceiveCreditNotesDateTo.Tag) Then
-                MIMessageBox.Show(Dictionary.GetResource("strEndDateLessStar"), Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.MIMessageBoxButtons_OK, MIMessageBox.MIMessageBoxIcon.MIMessageBoxIcon_Warning)
+                MIMessageBox.Show(Dictionary.GetResource("strEndDateLessStar"), Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Warning)
                 tbReceiveCreditNotesDateFrom.Focus()
                 Return False
             End If
@@ -188,7 +188,7 @@ Partial Public Class ExportToAccountingForm
         If Not chbDelivery.Checked And Not chbIvoiceIN.Checked And Not chbIvoiceOUT.Checked And _
         Not chbSalesReceipts.Checked And Not chbSalesCashStatement.Checked And Not chbDebitNotes.Checked _
         And Not chbCreditNotes.Checked And Not chbReceiveDebitNotes.Checked And Not chbReceiveCreditNotes.Checked Then
-            MIMessageBox.Show(Dictionary.GetResource("strNotSelectedDocType"), Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.MIMessageBoxButtons_OK, MIMessageBox.MIMessageBoxIcon.MIMessageBoxIcon_Warning)
+            MIMessageBox.Show(Dictionary.GetResource("strNotSelectedDocType"), Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Warning)
             Return False
         End If
         Return True
@@ -201,11 +201,11 @@ Partial Public Class ExportToAccountingForm
         ' an empty Tag fails here instead of reaching the range comparison.
         If TheDate > Date.MinValue Then
             If Not IsDate(TheDate) Then
-                MIMessageBox.Show(Dictionary.GetResource("strNotValidDate"), Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.MIMessageBoxButtons_OK, MIMessageBox.MIMessageBoxIcon.MIMessageBoxIcon_Warning)
+                MIMessageBox.Show(Dictionary.GetResource("strNotValidDate"), Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Warning)
                 Return False
             End If
         Else
-            MIMessageBox.Show(Dictionary.GetResource("strNotValidDate"), Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.MIMessageBoxButtons_OK, MIMessageBox.MIMessageBoxIcon.MIMessageBoxIcon_Warning)
+            MIMessageBox.Show(Dictionary.GetResource("strNotValidDate"), Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Warning)
             Return False
         End If
 

@@ -664,7 +664,7 @@ Partial Class ExportToAccountingForm
         Me.Controls.Add(Me.btnCancel)
         Me.Controls.Add(Me.lblObject)
         Me.Controls.Add(Me.cmbObjects)
-        Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.bg
+        Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.Bulgarian
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
         Me.MaximizeBox = False
         Me.MinimizeBox = False

@@ -37,13 +37,13 @@ Public Class FiscalPrinterController
         ' Receipts can go to four back ends. Reports, pay in/out, serial number and connection
         ' state are handled only by the device manager and smart printer back ends.
         Select Case m_config.FPPrintSource
-            Case Setup.Configuration.TPrintReceiptSource.PRINT_SERVER
+            Case Setup.Configuration.TPrintReceiptSource.PrintToFPServerOld
                 PrintReceiptObject = New PrintToFPServerOld(m_dbApplication, m_config)
-            Case Setup.Configuration.TPrintReceiptSource.PRINT_FP_MANAGER
+            Case Setup.Configuration.TPrintReceiptSource.PrintToFPManagerNew
                 PrintReceiptObject = New PrintToFPManagerNew(m_dbApplication, m_config)
-            Case Setup.Configuration.TPrintReceiptSource.PRINT_DEVICE_MANAGER
+            Case Setup.Configuration.TPrintReceiptSource.PrintToDeviceManager
                 PrintReceiptObject = New PrintToDeviceManager(m_dbApplication, m_config)
-            Case Setup.Configuration.TPrintReceiptSource.PRINT_SMART_PRINTER
+            Case Setup.Configuration.TPrintReceiptSource.PrintToSmartPrinter
                 PrintReceiptObject = New PrintToSmartPrinter(m_dbApplication, m_config)
             Case Else
                 PrintReceiptObject = Nothing
@@ -59,7 +59,7 @@ Public Class FiscalPrinterController
         receiptSource.Total = paidamount
         ' Every request built in this class carries this receipt type, whatever the operation
         ' type.
-        printReceiptRequestInfo.ReceiptType = ReceiptTypes.SellingUnderPriceChange
+        printReceiptRequestInfo.ReceiptType = DeviceManagerSettings.CommonEnums.ReceiptTypes.SellingUnderPriceChange
 
         ' The external invoice number and date are copied only when extra receipt information is
         ' passed. Otherwise the request keeps its defaults.
@@ -73,7 +73,7 @@ Public Class FiscalPrinterController
         ' In Bulgaria a void needs refund parameters from the operator before printing. Unlike
         ' PrintSingleLineReceipt, client returns are not asked for them here. Cancelling the form
         ' returns False before anything is sent to the device.
-        If operType = Common.CommonModule.TOperType.OPERATION_VOID_OPERATION And m_config.Country = Common.CommonModule.TCountry.BG Then
+        If operType = Common.CommonModule.TOperType.OPERATION_VOID_OPERATION And m_config.Country = Common.CommonModule.TCountry.Bulgaria Then
             Dim Users As New Nomenclatures.Users(m_dbApplication, m_dbApplication, m_config)
             Users.Load(m_config.ActiveUserID)
             ' An active user with a blank code is passed to the form as operator "0001".
@@ -88,7 +88,7 @@ Public Class FiscalPrinterController
             End If
         End If
 
-        If m_config.Country = Common.CommonModule.TCountry.BG Then
+        If m_config.Country = Common.CommonModule.TCountry.Bulgaria Then
             ' The unique sale number is requested only after the refund step, so a cancelled
             ' refund form never reaches it. Regulation18 gets the back end and the filled request,
             ' so both must exist before this point.
@@ -112,13 +112,13 @@ Public Class FiscalPrinterController
         Dim line As ReceiptLine
 
         Select Case m_config.FPPrintSource
-            Case Setup.Configuration.TPrintReceiptSource.PRINT_SERVER
+            Case Setup.Configuration.TPrintReceiptSource.PrintToFPServerOld
                 PrintReceiptObject = New PrintToFPServerOld(m_dbApplication, m_config)
-            Case Setup.Configuration.TPrintReceiptSource.PRINT_FP_MANAGER
+            Case Setup.Configuration.TPrintReceiptSource.PrintToFPManagerNew
                 PrintReceiptObject = New PrintToFPManagerNew(m_dbApplication, m_config)
-            Case Setup.Configuration.TPrintReceiptSource.PRINT_DEVICE_MANAGER
+            Case Setup.Configuration.TPrintReceiptSource.PrintToDeviceManager
                 PrintReceiptObject = New PrintToDeviceManager(m_dbApplication, m_config)
-            Case Setup.Configuration.TPrintReceiptSource.PRINT_SMART_PRINTER
+            Case Setup.Configuration.TPrintReceiptSource.PrintToSmartPrinter
                 PrintReceiptObject = New PrintToSmartPrinter(m_dbApplication, m_config)
             Case Else
                 PrintReceiptObject = Nothing
@@ -143,21 +143,21 @@ Public Class FiscalPrinterController
             ' PT_CASH and any type not listed fall to PaidCash. In this method PaidBank and
             ' PaidAdvanced are set only when rcpt is given.
             Select Case payType
-                Case Common.CommonModule.TPaymentType.PT_CASH
+                Case Common.CommonModule.TPaymentType.Cash
                     receipt.PaidCash = paidamount
-                Case Common.CommonModule.TPaymentType.PT_CARD_BY_BANK
+                Case Common.CommonModule.TPaymentType.Card
                     receipt.PaidCard = paidamount
-                Case Common.CommonModule.TPaymentType.PT_DMS
+                Case Common.CommonModule.TPaymentType.Voucher
                     receipt.PaidVoucher = paidamount
-                Case Common.CommonModule.TPaymentType.PT_ELECTRONIC_POINTS
+                Case Common.CommonModule.TPaymentType.ElectronicPoints
                     receipt.PaidElectronicPoints = paidamount
-                Case Common.CommonModule.TPaymentType.PT_OTHER_1
+                Case Common.CommonModule.TPaymentType.Other1
                     receipt.PaidOther1 = paidamount
-                Case Common.CommonModule.TPaymentType.PT_OTHER_2
+                Case Common.CommonModule.TPaymentType.Other2
                     receipt.PaidOther2 = paidamount
-                Case Common.CommonModule.TPaymentType.PT_OTHER_3
+                Case Common.CommonModule.TPaymentType.Other3
                     receipt.PaidOther3 = paidamount
-                Case Common.CommonModule.TPaymentType.PT_OTHER_4
+                Case Common.CommonModule.TPaymentType.Other4
                     receipt.PaidOther4 = paidamount
                 Case Else
                     receipt.PaidCash = paidamount
@@ -172,8 +172,8 @@ Public Class FiscalPrinterController
         line.Price = paidamount
         ' For Romanian sales and voids, the VAT code and rate come from the tax group of goods row
         ' ID 1. The stored rate is turned into a fraction, e.g. 19 becomes 0.19.
-        If operType = Common.CommonModule.TOperType.OPERATION_VOID_OPERATION OrElse operType = Common.CommonModule.TOperType.OPERATION_SALE Then
-            If m_config.Country = Common.CommonModule.TCountry.RO Then
+        If operType = Common.CommonModule.TOperType.OPERATION_VOID_OPERATION OrElse operType = Common.CommonModule.TOperType.Sale Then
+            If m_config.Country = Common.CommonModule.TCountry.Romania Then
                 line.VATCode = m_dbApplication.ExecuteScalar("SELECT vg.Code FROM vatgroups vg, goods g WHERE vg.ID = g.TaxGroup AND g.ID = 1").ToString
                 line.VATValue = CDbl(m_dbApplication.ExecuteScalar("SELECT vg.VATValue FROM vatgroups vg, goods g WHERE vg.ID = g.TaxGroup AND g.ID = 1")) / 100.0
                 line.GoodType = 9
@@ -220,7 +220,7 @@ Public Class FiscalPrinterController
         receiptSource.Acct = docNumber
         receiptSource.OperType = operType
         receiptSource.Total = paidamount
-        printReceiptRequestInfo.ReceiptType = ReceiptTypes.SellingUnderPriceChange
+        printReceiptRequestInfo.ReceiptType = DeviceManagerSettings.CommonEnums.ReceiptTypes.SellingUnderPriceChange
 
         If Not ECRLine Is Nothing Then
             printReceiptRequestInfo.ExternalInvoiceNumber = ECRLine.ExternalInvoiceNumber
@@ -231,7 +231,7 @@ Public Class FiscalPrinterController
 
         ' Here voids and client returns in Bulgaria both need refund parameters. Cancelling the
         ' form returns False and prints nothing.
-        If (operType = Common.CommonModule.TOperType.OPERATION_VOID_OPERATION Or (operType = Common.CommonModule.TOperType.OPERATION_CLIENT_RETURN)) And m_config.Country = Common.CommonModule.TCountry.BG Then
+        If (operType = Common.CommonModule.TOperType.OPERATION_VOID_OPERATION Or (operType = Common.CommonModule.TOperType.OPERATION_CLIENT_RETURN)) And m_config.Country = Common.CommonModule.TCountry.Bulgaria Then
             Dim Users As New Nomenclatures.Users(m_dbApplication, m_dbApplication, m_config)
             Users.Load(m_config.ActiveUserID)
             Dim refundForm As New Operations.RefundParametersForm(m_dbApplication, m_config, printReceiptRequestInfo.SourceDocs(0).Acct, IIf(Common.CommonModule.IsNullOrWhiteSpace(Users.User.Code), "0001", Users.User.Code))
@@ -247,7 +247,7 @@ Public Class FiscalPrinterController
 
         ' Requested after the refund step, as in PrintPartialPaymentReceipt, so a cancelled form
         ' never reaches it.
-        If m_config.Country = Common.CommonModule.TCountry.BG Then
+        If m_config.Country = Common.CommonModule.TCountry.Bulgaria Then
             Dim regulation18 As New Operations.Regulation18(m_dbApplication, m_config, PrintReceiptObject, printReceiptRequestInfo, 0, 0, True)
             printReceiptRequestInfo.SourceDocs(0).UniqueSerialNumber = regulation18.GetNextUniqueSaleNumber
             regulation18 = Nothing
@@ -315,21 +315,21 @@ Public Class FiscalPrinterController
             ' stay. PaidAdvanced is not part of this sum.
             If (receipt.PaidCash + receipt.PaidCard + receipt.PaidBank + receipt.PaidVoucher + receipt.PaidElectronicPoints + receipt.PaidOther1 + receipt.PaidOther2 + receipt.PaidOther3 + receipt.PaidOther4) <> receipt.Total Then
                 Select Case payType
-                    Case Common.CommonModule.TPaymentType.PT_CASH
+                    Case Common.CommonModule.TPaymentType.Cash
                         receipt.PaidCash = paidamount
-                    Case Common.CommonModule.TPaymentType.PT_CARD_BY_BANK
+                    Case Common.CommonModule.TPaymentType.Card
                         receipt.PaidCard = paidamount
-                    Case Common.CommonModule.TPaymentType.PT_DMS
+                    Case Common.CommonModule.TPaymentType.Voucher
                         receipt.PaidVoucher = paidamount
-                    Case Common.CommonModule.TPaymentType.PT_ELECTRONIC_POINTS
+                    Case Common.CommonModule.TPaymentType.ElectronicPoints
                         receipt.PaidElectronicPoints = paidamount
-                    Case Common.CommonModule.TPaymentType.PT_OTHER_1
+                    Case Common.CommonModule.TPaymentType.Other1
                         receipt.PaidOther1 = paidamount
-                    Case Common.CommonModule.TPaymentType.PT_OTHER_2
+                    Case Common.CommonModule.TPaymentType.Other2
                         receipt.PaidOther2 = paidamount
-                    Case Common.CommonModule.TPaymentType.PT_OTHER_3
+                    Case Common.CommonModule.TPaymentType.Other3
                         receipt.PaidOther3 = paidamount
-                    Case Common.CommonModule.TPaymentType.PT_OTHER_4
+                    Case Common.CommonModule.TPaymentType.Other4
                         receipt.PaidOther4 = paidamount
                     Case Else
                         receipt.PaidCash = paidamount
@@ -339,13 +339,13 @@ Public Class FiscalPrinterController
             ' The back end is created only for the printing call, so accumulating calls need no
             ' device.
             Select Case m_config.FPPrintSource
-                Case Setup.Configuration.TPrintReceiptSource.PRINT_SERVER
+                Case Setup.Configuration.TPrintReceiptSource.PrintToFPServerOld
                     PrintReceiptObject = New PrintToFPServerOld(m_dbApplication, m_config)
-                Case Setup.Configuration.TPrintReceiptSource.PRINT_FP_MANAGER
+                Case Setup.Configuration.TPrintReceiptSource.PrintToFPManagerNew
                     PrintReceiptObject = New PrintToFPManagerNew(m_dbApplication, m_config)
-                Case Setup.Configuration.TPrintReceiptSource.PRINT_DEVICE_MANAGER
+                Case Setup.Configuration.TPrintReceiptSource.PrintToDeviceManager
                     PrintReceiptObject = New PrintToDeviceManager(m_dbApplication, m_config)
-                Case Setup.Configuration.TPrintReceiptSource.PRINT_SMART_PRINTER
+                Case Setup.Configuration.TPrintReceiptSource.PrintToSmartPrinter
                     PrintReceiptObject = New PrintToSmartPrinter(m_dbApplication, m_config)
                 Case Else
                     PrintReceiptObject = Nothing
@@ -361,11 +361,11 @@ Public Class FiscalPrinterController
             receiptSource.Acct = docNumber
             receiptSource.OperType = operType
             receiptSource.Total = paidamount
-            printReceiptRequestInfo.ReceiptType = ReceiptTypes.SellingUnderPriceChange
+            printReceiptRequestInfo.ReceiptType = DeviceManagerSettings.CommonEnums.ReceiptTypes.SellingUnderPriceChange
 
             printReceiptRequestInfo.SourceDocs.Add(receiptSource)
 
-            If (operType = Common.CommonModule.TOperType.OPERATION_VOID_OPERATION Or operType = Common.CommonModule.TOperType.OPERATION_CLIENT_RETURN) And m_config.Country = Common.CommonModule.TCountry.BG Then
+            If (operType = Common.CommonModule.TOperType.OPERATION_VOID_OPERATION Or operType = Common.CommonModule.TOperType.OPERATION_CLIENT_RETURN) And m_config.Country = Common.CommonModule.TCountry.Bulgaria Then
                 Dim Users As New Nomenclatures.Users(m_dbApplication, m_dbApplication, m_config)
                 Users.Load(m_config.ActiveUserID)
                 ' The refund form gets docNumber, the same value as the request's Acct.
@@ -380,7 +380,7 @@ Public Class FiscalPrinterController
                 End If
             End If
 
-            If m_config.Country = Common.CommonModule.TCountry.BG Then
+            If m_config.Country = Common.CommonModule.TCountry.Bulgaria Then
                 Dim regulation18 As New Operations.Regulation18(m_dbApplication, m_config, PrintReceiptObject, printReceiptRequestInfo, 0, 0, True)
                 printReceiptRequestInfo.SourceDocs(0).UniqueSerialNumber = regulation18.GetNextUniqueSaleNumber
                 regulation18 = Nothing
@@ -441,7 +441,7 @@ Public Class FiscalPrinterController
         If operType = Common.CommonModule.TOperType.OPERATION_VALUABLE_RETURN Or operType = Common.CommonModule.TOperType.OPERATION_CLIENT_RETURN Then
             rdOps = dbApplication.ExecuteReader(cmd, CInt(operType), CInt(operType))
         Else
-            rdOps = dbApplication.ExecuteReader(cmd, CInt(Common.CommonModule.TOperType.OPERATION_SALE), CInt(Common.CommonModule.TOperType.OPERATION_VALUABLE_SALE))
+            rdOps = dbApplication.ExecuteReader(cmd, CInt(Common.CommonModule.TOperType.Sale), CInt(Common.CommonModule.TOperType.ConsignationAccounting))
         End If
 
         Do While rdOps.Read
@@ -457,7 +457,7 @@ Public Class FiscalPrinterController
 
             ' In program-calculation mode every line is marked IsText. In the other modes lines go
             ' as sold items.
-            If cfg.FiscalReceiptCalculationMode = Setup.Configuration.TFiscalReceiptCalculationMode.PROGRAM_CALCULATION Then
+            If cfg.FiscalReceiptCalculationMode = Setup.Configuration.TFiscalReceiptCalculationMode.ByGoodFromDocument Then
                 line.IsText = True
             End If
 
@@ -482,7 +482,7 @@ Public Class FiscalPrinterController
             If operType = Common.CommonModule.TOperType.OPERATION_VALUABLE_RETURN Or operType = Common.CommonModule.TOperType.OPERATION_CLIENT_RETURN Then
                 result = dbApplication.ExecuteScalar(cmd, CInt(operType), CInt(operType))
             Else
-                result = dbApplication.ExecuteScalar(cmd, CInt(Common.CommonModule.TOperType.OPERATION_SALE), CInt(Common.CommonModule.TOperType.OPERATION_VALUABLE_SALE))
+                result = dbApplication.ExecuteScalar(cmd, CInt(Common.CommonModule.TOperType.Sale), CInt(Common.CommonModule.TOperType.ConsignationAccounting))
             End If
 
             ' SUM over no matching rows yields NULL, which is not a Double, so Total stays unset.
@@ -510,9 +510,9 @@ Public Class FiscalPrinterController
         ' Only the device manager and smart printer back ends run reports. For any other source
         ' the call returns without doing anything.
         Select Case m_config.FPPrintSource
-            Case Setup.Configuration.TPrintReceiptSource.PRINT_DEVICE_MANAGER
+            Case Setup.Configuration.TPrintReceiptSource.PrintToDeviceManager
                 PrintReceiptObject = New PrintToDeviceManager(m_dbApplication, m_config)
-            Case Setup.Configuration.TPrintReceiptSource.PRINT_SMART_PRINTER
+            Case Setup.Configuration.TPrintReceiptSource.PrintToSmartPrinter
                 PrintReceiptObject = New PrintToSmartPrinter(m_dbApplication, m_config)
             Case Else
                 PrintReceiptObject = Nothing
@@ -535,9 +535,9 @@ Public Class FiscalPrinterController
         Dim PrintReceiptObject As PrintToFiscalPrinterBase
 
         Select Case m_config.FPPrintSource
-            Case Setup.Configuration.TPrintReceiptSource.PRINT_DEVICE_MANAGER
+            Case Setup.Configuration.TPrintReceiptSource.PrintToDeviceManager
                 PrintReceiptObject = New PrintToDeviceManager(m_dbApplication, m_config)
-            Case Setup.Configuration.TPrintReceiptSource.PRINT_SMART_PRINTER
+            Case Setup.Configuration.TPrintReceiptSource.PrintToSmartPrinter
                 PrintReceiptObject = New PrintToSmartPrinter(m_dbApplication, m_config)
             Case Else
                 PrintReceiptObject = Nothing
@@ -570,9 +570,9 @@ Public Class FiscalPrinterController
         ' Uses the same two back ends as PrintReport. A fresh one is created and disposed for each
         ' read.
         Select Case m_config.FPPrintSource
-            Case Setup.Configuration.TPrintReceiptSource.PRINT_DEVICE_MANAGER
+            Case Setup.Configuration.TPrintReceiptSource.PrintToDeviceManager
                 PrintReceiptObject = New PrintToDeviceManager(m_dbApplication, m_config)
-            Case Setup.Configuration.TPrintReceiptSource.PRINT_SMART_PRINTER
+            Case Setup.Configuration.TPrintReceiptSource.PrintToSmartPrinter
                 PrintReceiptObject = New PrintToSmartPrinter(m_dbApplication, m_config)
             Case Else
                 PrintReceiptObject = Nothing
@@ -596,9 +596,9 @@ Public Class FiscalPrinterController
 
         ' The state is read from a new back end on every call and is not cached.
         Select Case m_config.FPPrintSource
-            Case Setup.Configuration.TPrintReceiptSource.PRINT_DEVICE_MANAGER
+            Case Setup.Configuration.TPrintReceiptSource.PrintToDeviceManager
                 PrintReceiptObject = New PrintToDeviceManager(m_dbApplication, m_config)
-            Case Setup.Configuration.TPrintReceiptSource.PRINT_SMART_PRINTER
+            Case Setup.Configuration.TPrintReceiptSource.PrintToSmartPrinter
                 PrintReceiptObject = New PrintToSmartPrinter(m_dbApplication, m_config)
             Case Else
                 PrintReceiptObject = Nothing

@@ -176,11 +176,11 @@ Namespace WarehousePro
             If Not VATIncluded Then
                 ' Access and SQL Server Compact get a nested conditional function instead of CASE.
                 ' The arithmetic is the same as in the CASE branch below.
-                If dbConnection.DatabaseType = Data.Database.DatabaseTypes.Access2007 _
+                If dbConnection.DatabaseType = Data.Database.DatabaseTypes.MSAccess _
                         OrElse dbConnection.DatabaseType = Data.Database.DatabaseTypes.SqlServerCompact Then
 
                     Dim iifStr As String
-                    If dbConnection.DatabaseType = Data.Database.DatabaseTypes.Access2007 Then
+                    If dbConnection.DatabaseType = Data.Database.DatabaseTypes.MSAccess Then
                         iifStr = "IIF"
                     Else
                         iifStr = "IF"
@@ -223,11 +223,11 @@ Namespace WarehousePro
 
                 NetAssetTotal = "(SELECT SUM(operations.Qtty * operations.PriceIn) FROM operations WHERE operations.OperType = o.OperType AND operations.Acct = o.Acct) AS NetAssetTotal"
             Else
-                If dbConnection.DatabaseType = Data.Database.DatabaseTypes.Access2007 _
+                If dbConnection.DatabaseType = Data.Database.DatabaseTypes.MSAccess _
                         OrElse dbConnection.DatabaseType = Data.Database.DatabaseTypes.SqlServerCompact Then
 
                     Dim iifStr As String
-                    If dbConnection.DatabaseType = Data.Database.DatabaseTypes.Access2007 Then
+                    If dbConnection.DatabaseType = Data.Database.DatabaseTypes.MSAccess Then
                         iifStr = "IIF"
                     Else
                         iifStr = "IF"

@@ -28,7 +28,7 @@ Partial Public Class ImportExportOperations
             tbAuditorExportDateFrom.Tag = DateTime.Parse(tbAuditorExportDateFrom.Text, CommonModule.SystemDTFI)
             tbAuditorExportDateTo.Tag = DateTime.Parse(tbAuditorExportDateTo.Text, CommonModule.SystemDTFI)
         Catch ex As Exception
-            MIMessageBox.Show(Dictionary.GetResource("strNotValidDate"), Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.MsgBoxOK, MIMessageBox.MIMessageBoxIcon.MsgBoxExclamation)
+            MIMessageBox.Show(Dictionary.GetResource("strNotValidDate"), Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Exclamation)
             tbAuditorExportDateFrom.Focus()
             tbAuditorExportDateFrom.Text = ""
             tbAuditorExportDateTo.Text = ""
@@ -45,7 +45,7 @@ Partial Public Class ImportExportOperations
         exportModel.DomainName = regDT.Rows(0)("company").ToString
 
         If Trim(exportModel.ShopCode) = String.Empty Then
-            MIMessageBox.Show("Не е заден Уникален номер на електронния магазин. Задайте го в Редакция - Администриране - Обекти за регистрация в полето Код на фирмата", Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.MsgBoxOK, MIMessageBox.MIMessageBoxIcon.MsgBoxExclamation)
+            MIMessageBox.Show("Не е заден Уникален номер на електронния магазин. Задайте го в Редакция - Администриране - Обекти за регистрация в полето Код на фирмата", Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Exclamation)
             Return
         End If
 
@@ -62,7 +62,7 @@ Partial Public Class ImportExportOperations
         End If
 
         If CDate(tbAuditorExportDateFrom.Tag) > CDate(tbAuditorExportDateTo.Tag) Then
-            MIMessageBox.Show(Dictionary.GetResource("strEndDateLessStar"), Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.MsgBoxOK, MIMessageBox.MIMessageBoxIcon.MsgBoxExclamation)
+            MIMessageBox.Show(Dictionary.GetResource("strEndDateLessStar"), Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Exclamation)
             tbAuditorExportDateTo.Focus()
             Exit Sub
         End If
@@ -120,7 +120,7 @@ Partial Public Class ImportExportOperations
         ' After an empty result, focus moves to the first empty field in the order object, From,
         ' To.
         If orderDT.Rows.Count = 0 Then 'no rows
-            MIMessageBox.Show(Dictionary.GetResource("strNoRows"), Dictionary.GetResource("strExportError"), MIMessageBox.MIMessageBoxButtons.MsgBoxOK, MIMessageBox.MIMessageBoxIcon.MsgBoxError)
+            MIMessageBox.Show(Dictionary.GetResource("strNoRows"), Dictionary.GetResource("strExportError"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Error)
             CommonModule.Busy(False)
             If tbAuditorExportObject.Text = "" Then
                 tbAuditorExportObject.Focus()
@@ -294,7 +294,7 @@ Partial Public Class ImportExportOperations
                 exportModel.RefundOrderCounter += 1
                 firstRecord = False
             Next
-            Dim fdExport As New MIFileDialog(MIFileDialog.WindowType.Save, "Експорт на одиторски файл", CommonModule.GetApplicationDataPath)
+            Dim fdExport As New MIFileDialog(MIFileDialog.WindowType.SaveFileDialog, "Експорт на одиторски файл", CommonModule.GetApplicationDataPath)
             fdExport.FileTypes = {"*.xml"}
             ' The month is not zero-padded here, so month 5 gives "Auditor_5_<year>.xml".
             fdExport.DefaultFileName = $"Auditor_{minDate.Month}_{minDate.Year}.xml"
@@ -307,10 +307,10 @@ Partial Public Class ImportExportOperations
                     Using fs = File.Open(fdExport.FileName, FileMode.Create, FileAccess.Write)
                         serializer.Serialize(fs, exportModel)
                     End Using
-                    MIMessageBox.Show(Dictionary.GetResource("strDeltaExpOK") & " " & fdExport.FileName & ".", Dictionary.GetResource("strInformation"), MIMessageBox.MIMessageBoxButtons.MsgBoxOK, MIMessageBox.MIMessageBoxIcon.MsgBoxInformation)
+                    MIMessageBox.Show(Dictionary.GetResource("strDeltaExpOK") & " " & fdExport.FileName & ".", Dictionary.GetResource("strInformation"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Information)
                 Catch ex As Exception
                     ErrorReport.ShowError(ex, "ImportExportOperations.BtnExportAuditor", Dictionary.GetResource("strIOErrorReadingFile"))
-                    MIMessageBox.Show(Dictionary.GetResource("strIOErrorReadingFile") & " " & fdExport.FileName & ".", Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.MsgBoxOK, MIMessageBox.MIMessageBoxIcon.MsgBoxWarning)
+                    MIMessageBox.Show(Dictionary.GetResource("strIOErrorReadingFile") & " " & fdExport.FileName & ".", Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Warning)
                 End Try
                 ' This is reached after success and after the caught error alike, so the form
                 ' closes once a file name was chosen.
@@ -329,7 +329,7 @@ Partial Public Class ImportExportOperations
         ' Nothing is read unless ValidationFields passes.
         If ValidationFields() Then
             Dim importModel As New ExportAuditorModel
-            Dim fdImport As New MIFileDialog(MIFileDialog.WindowType.Open, Dictionary.GetResource("FilePathDescription"), CommonModule.GetApplicationDataPath)
+            Dim fdImport As New MIFileDialog(MIFileDialog.WindowType.OpenFile, Dictionary.GetResource("FilePathDescription"), CommonModule.GetApplicationDataPath)
             fdImport.FileTypes = {"*.xml"}
             If fdImport.ShowDialog = DialogResult.OK Then
                 Dim operationWord As String
@@ -341,7 +341,7 @@ Partial Public Class ImportExportOperations
                         importModel = CType(serializer.Deserialize(fs), ExportAuditorModel)
                     End Using
                 Catch ex As Exception
-                    MIMessageBox.Show("Файлът не съдържа информация за импорт на операции от одиторски файл. " & fdImport.FileName & ".", Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.MsgBoxOK, MIMessageBox.MIMessageBoxIcon.MsgBoxWarning)
+                    MIMessageBox.Show("Файлът не съдържа информация за импорт на операции от одиторски файл. " & fdImport.FileName & ".", Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Warning)
                     Return
                 End Try
                 ' Only the count of orders is shown. Refund orders in the file are not counted.
@@ -350,14 +350,14 @@ Partial Public Class ImportExportOperations
                 Else
                     operationWord = "операции. "
                 End If
-                If MIMessageBox.Show(String.Format("Одиторският файл съдържа {0} ", importModel.Order.Count) & operationWord & "Желаете ли импорт на данни?", Dictionary.GetResource("strInformation"), MIMessageBox.MIMessageBoxButtons.MsgBoxYesNo, MIMessageBox.MIMessageBoxIcon.MsgBoxInformation) = MIMessageBox.DialogResult.Yes Then
+                If MIMessageBox.Show(String.Format("Одиторският файл съдържа {0} ", importModel.Order.Count) & operationWord & "Желаете ли импорт на данни?", Dictionary.GetResource("strInformation"), MIMessageBox.MIMessageBoxButtons.YesNo, MIMessageBox.MIMessageBoxIcon.Information) = MIMessageBox.DialogResult.Yes Then
                     CommonModule.Busy(True)
                     If OperationImport(importModel) Then
                         CommonModule.Busy(False)
-                        MIMessageBox.Show(Dictionary.GetResource("strImportFromMWPLightSuccessful") & " " & fdImport.FileName & ".", Dictionary.GetResource("strInformation"), MIMessageBox.MIMessageBoxButtons.MsgBoxOK, MIMessageBox.MIMessageBoxIcon.MsgBoxInformation)
+                        MIMessageBox.Show(Dictionary.GetResource("strImportFromMWPLightSuccessful") & " " & fdImport.FileName & ".", Dictionary.GetResource("strInformation"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Information)
                     Else
                         CommonModule.Busy(False)
-                        MIMessageBox.Show(Dictionary.GetResource("lblTitleParams.Text"), Dictionary.GetResource("strImportError"), MIMessageBox.MIMessageBoxButtons.MsgBoxOK, MIMessageBox.MIMessageBoxIcon.MsgBoxError)
+                        MIMessageBox.Show(Dictionary.GetResource("lblTitleParams.Text"), Dictionary.GetResource("strImportError"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Error)
                         ' RollBackTransaction is called only when OperationImport returns False.
                         dbApplication.RollBackTransaction()
                     End If

@@ -1758,7 +1758,7 @@ Partial Class ImportExportOperations
         Me.Controls.Add(Me.TabItemsTree)
         Me.Controls.Add(Me.btnCancel)
         Me.Controls.Add(Me.tabImportExport)
-        Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.bg_BG
+        Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.Bulgarian
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
         Me.MaximizeBox = False
         Me.MinimizeBox = False

@@ -396,7 +396,7 @@ Partial Public Class ImportExportOperations
     Private Sub LocalizeControlsByLanguage()
 
         Select Case config.Language
-            Case TLanguage.EN
+            Case TLanguage.English
                 ' In EN the buttons become 170 wide and move 60 to the left. In DE and ES they
                 ' become 120 wide and move 10 to the left.
                 btnDailyExport.Width = 170
@@ -406,7 +406,7 @@ Partial Public Class ImportExportOperations
                 ' Any language other than EN, DE or ES keeps the designer size and position.
                 btnDailyExport.Location = New Point(btnDailyExport.Location.X - 60, btnDailyExport.Location.Y)
                 btnDailyExportInvoices.Location = New Point(btnDailyExportInvoices.Location.X - 60, btnDailyExportInvoices.Location.Y)
-            Case TLanguage.DE, TLanguage.ES
+            Case TLanguage.German, TLanguage.Spanish
                 btnDailyExport.Width = 120
                 btnDailyExportInvoices.Width = 120
                 btnDailyExport.Location = New Point(btnDailyExport.Location.X - 10, btnDailyExport.Location.Y)

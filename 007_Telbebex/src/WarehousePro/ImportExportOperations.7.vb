@@ -164,7 +164,7 @@ Partial Public Class ImportExportOperations
                     Dim dOperType As Double = Val(drRelatedOps("operations_OperType"))
                     If dOperType = 7 OrElse dOperType = 8 Then
                         ' Сторно и Рекламация
-                        operType = CInt(Common.CommonModule.TOperType.StornoStoreToStore) & "," & CInt(Common.CommonModule.TOperType.RemoveFromStore)
+                        operType = CInt(Common.CommonModule.TOperType.Transfer) & "," & CInt(Common.CommonModule.TOperType.TransferOut)
                     ElseIf dOperType = Common.CommonModule.TOperType.WPCashPlus Then
                         ' КИ
                         operType = CInt(Common.CommonModule.TOperType.CashOut) & ""
@@ -211,10 +211,10 @@ Partial Public Class ImportExportOperations
                         ' Това е Сторно
                         ' Записваме следващия номер на ордер и за двата вида операции
                         ' Същото за Рекламации
-                        strAcctKey = Val(CommonModule.TOperType.StornoStoreToStore) & "_" & drRelatedOps("operations_Acct").ToString
+                        strAcctKey = Val(CommonModule.TOperType.Transfer) & "_" & drRelatedOps("operations_Acct").ToString
                         htOperations.Add(strAcctKey, intOperationsCount)
 
-                        strAcctKey = Val(CommonModule.TOperType.RemoveFromStore) & "_" & drRelatedOps("operations_Acct").ToString
+                        strAcctKey = Val(CommonModule.TOperType.TransferOut) & "_" & drRelatedOps("operations_Acct").ToString
                         htOperations.Add(strAcctKey, intOperationsCount)
                     Else
                         htOperations.Add(strAcctKey, intOperationsCount)
@@ -322,7 +322,7 @@ Partial Public Class ImportExportOperations
                                 "PriceIn, PriceOut, VATIn, VATOut, Discount, CurrencyID, CurrencyRate, [Date], Lot, LotID, [Note], " & _
                                 "SrcDocID, UserID, UserRealTime) " & _
                                 " VALUES (" & _
-                                CInt(Common.CommonModule.TOperType.StornoStoreToStore) & ", " & _
+                                CInt(Common.CommonModule.TOperType.Transfer) & ", " & _
                                 intOperationsCount.ToString & ", " & _
                                 drRelation.Item("operations_GoodID").ToString() & ", " & _
                                 drRelation.Item("operations_PartnerID").ToString() & ", " & _

@@ -190,8 +190,8 @@ new_end:
                     'If there were changes to the operations table,
                     'be sure to update the Invoices Table
                     Dim sign As Integer = CInt(currentOperation("Operations_Sign"))
-                    UpdateInvoicesTable("OperationsRelated", "operations_OperType", 16, TOperType.InvoiceIn_2)
-                    UpdateInvoicesTable("OperationsRelated", "operations_OperType", 42, TOperType.InvoiceOut_1)
+                    UpdateInvoicesTable("OperationsRelated", "operations_OperType", 16, TOperType.Sale)
+                    UpdateInvoicesTable("OperationsRelated", "operations_OperType", 42, TOperType.Delivery)
 
                     'load currentAcct
                     docTypes = currentOperation("operations_OperType").ToString() & "_" & currentOperation("operations_Acct").ToString()
@@ -225,12 +225,12 @@ new_end:
                         dbApplication.ExecuteNonQuery(sql)
                         'in case of multiple operTypes they add one for both of them,
                         'so when asked we pass either one and we return the one
-                        If ((Val(currentOperation("operations_OperType")) = TOperType.BillOfExchangeOut_7) _
-                           Or (Val(currentOperation("operations_OperType")) = TOperType.InvoiceOutWithVAT_8)) Then
+                        If ((Val(currentOperation("operations_OperType")) = TOperType.Transfer) _
+                           Or (Val(currentOperation("operations_OperType")) = TOperType.TransferOut)) Then
 
-                            docTypes = Val(TOperType.BillOfExchangeOut_7) & "_" & currentOperation("operations_Acct").ToString()
+                            docTypes = Val(TOperType.Transfer) & "_" & currentOperation("operations_Acct").ToString()
                             htOperations.Add(docTypes, currentAcct)
-                            docTypes = Val(TOperType.InvoiceOutWithVAT_8) & "_" & currentOperation("operations_Acct").ToString()
+                            docTypes = Val(TOperType.TransferOut) & "_" & currentOperation("operations_Acct").ToString()
                             htOperations.Add(docTypes, currentAcct)
                         Else
                             htOperations.Add(docTypes, currentAcct)

@@ -298,9 +298,9 @@ Partial Public Class ImportExportOperations
     ''' </summary>
     Private Function GetPaymentSign(ByVal operType As TOperType) As Integer
         Select Case operType
-            Case TOperType.Purchase, TOperType.Credit, TOperType.CashGiven, TOperType.Introduction
+            Case TOperType.Delivery, TOperType.CreditNote, TOperType.Refund, TOperType.ReceiveConsignationAccounting
                 Return -1
-            Case TOperType.Sale, TOperType.Revaluation, TOperType.POSSale, TOperType.Debet, TOperType.CashReceived
+            Case TOperType.Sale, TOperType.Revision, TOperType.ConsignationAccounting, TOperType.DebitNote, TOperType.AdvancePayment
                 Return 1
             Case Else
                 Return 0
@@ -343,61 +343,61 @@ Partial Public Class ImportExportOperations
         Dim prefix As String = String.Empty
 
         Select Case OperType
-            Case TOperType.Purchase, TOperType.Introduction
+            Case TOperType.Delivery, TOperType.ReceiveConsignationAccounting
                 prefix = "D"
-            Case TOperType.Sale, TOperType.POSSale
+            Case TOperType.Sale, TOperType.ConsignationAccounting
                 prefix = "S"
             Case TOperType.Waste
                 prefix = "WA"
-            Case TOperType.WriteOff
+            Case TOperType.WriteOut
                 prefix = "WO"
-            Case TOperType.Revaluation
+            Case TOperType.Revision
                 prefix = "Rev"
-            Case TOperType.ProduceIn
+            Case TOperType.Production
                 prefix = "PI"
-            Case TOperType.ProduceOut
+            Case TOperType.ProductionOut
                 prefix = "PO"
-            Case TOperType.ProduceComplexIn
+            Case TOperType.ComplexProduction
                 prefix = "PCI"
-            Case TOperType.MoveGoods, TOperType.MovingOut
+            Case TOperType.Transfer, TOperType.TransferOut
                 prefix = "T"
-            Case TOperType.ConsignGiven
+            Case TOperType.ConsignationGiving
                 prefix = "CG"
-            Case TOperType.ConsignReturned
+            Case TOperType.ConsignationReturn
                 prefix = "CR"
-            Case TOperType.ConsignTaken
+            Case TOperType.ConsignationTransform
                 prefix = "CT"
             Case TOperType.Request
                 prefix = "R"
             Case TOperType.Offer
                 prefix = "OF"
-            Case TOperType.Proforma
+            Case TOperType.ProformaInvoice
                 prefix = "P"
             Case TOperType.None
                 prefix = "N"
             Case TOperType.Order
                 prefix = "OR"
-            Case TOperType.Warranty
+            Case TOperType.WarrantyCard
                 prefix = "G"
-            Case TOperType.Debet
+            Case TOperType.DebitNote
                 prefix = "DN"
-            Case TOperType.Credit
+            Case TOperType.CreditNote
                 prefix = "CN"
-            Case TOperType.CashGiven
+            Case TOperType.Refund
                 prefix = "Rf"
-            Case TOperType.SupplierCredit
+            Case TOperType.ReceivedCreditNote
                 prefix = "SCN"
-            Case TOperType.SupplierDebet
+            Case TOperType.ReceivedDebitNote
                 prefix = "SDN"
             Case TOperType.Invoice
                 prefix = "INV"
-            Case TOperType.InvoiceCorrection
+            Case TOperType.InputControl
                 prefix = "IC"
-            Case TOperType.ConsignGivenSale
+            Case TOperType.ReceiveConsignationGiving
                 prefix = "CGS"
-            Case TOperType.ConsignReturnedSale
+            Case TOperType.ReceiveConsignationReturn
                 prefix = "CRS"
-            Case TOperType.CashReceived
+            Case TOperType.AdvancePayment
                 prefix = "AP"
             Case TOperType.RecipeIn
             Case TOperType.RecipeOut
@@ -405,7 +405,7 @@ Partial Public Class ImportExportOperations
             Case TOperType.ComplexRecipeOut
             Case TOperType.ProduceOrderIn
             Case TOperType.ProduceOrderOut
-            Case TOperType.ProduceComplexOut
+            Case TOperType.ComplexProductionOut
             Case TOperType.WarrantyIn
             Case TOperType.WarrantyOut
             Case TOperType.ServiceIn
@@ -526,11 +526,11 @@ Partial Public Class ImportExportOperations
         ' covers MovingOut. These cases open an extra parenthesis that the OR group closes.
         Select Case GetOperType(tbTo)
             Case TOperType.Sale
-                strWhere = "((operations.OperType=" & CInt(TOperType.Sale).ToString & " OR operations.OperType=" & CInt(TOperType.POSSale).ToString & ")"
-            Case TOperType.Purchase
-                strWhere = "((operations.OperType=" & CInt(TOperType.Purchase).ToString & " OR operations.OperType=" & CInt(TOperType.Introduction).ToString & ")"
-            Case TOperType.MoveGoods
-                strWhere = "((operations.OperType=" & GetOperType(tbTo) & " OR operations.OperType=" & TOperType.MovingOut & ")"
+                strWhere = "((operations.OperType=" & CInt(TOperType.Sale).ToString & " OR operations.OperType=" & CInt(TOperType.ConsignationAccounting).ToString & ")"
+            Case TOperType.Delivery
+                strWhere = "((operations.OperType=" & CInt(TOperType.Delivery).ToString & " OR operations.OperType=" & CInt(TOperType.ReceiveConsignationAccounting).ToString & ")"
+            Case TOperType.Transfer
+                strWhere = "((operations.OperType=" & GetOperType(tbTo) & " OR operations.OperType=" & TOperType.TransferOut & ")"
             Case Else
                 strWhere = "(operations.OperType=" & GetOperType(tbTo)
         End Select

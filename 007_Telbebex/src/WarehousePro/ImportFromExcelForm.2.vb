@@ -79,7 +79,7 @@ Partial Class ImportFromExcelForm
                         ' Price and production operations have no partner, so the partner line is
                         ' hidden in the preview.
                         Select Case Me.m_OperType
-                            Case TOperType.otPrice, TOperType.otProduction
+                            Case TOperType.otPrice, TOperType.Production
                                 Me.lblPartnerCaption.Visible = False
                                 Me.lblPartnerPreview.Visible = False
                                 Me.lblObjectPreview.Text = Me.cmbObject.SelectedItem("Name").ToString
@@ -91,7 +91,7 @@ Partial Class ImportFromExcelForm
                                 Me.lblPartnerPreview.Visible = True
                                 ' A transfer shows its source location in the partner slot instead
                                 ' of a partner.
-                                If (Me.m_OperType = TOperType.otTransfer) Then
+                                If (Me.m_OperType = TOperType.Transfer) Then
                                     Me.lblPartnerCaption.Text = Dictionary.GetResource("strFromObject")
                                     Me.lblPartnerPreview.Text = Me.cmbObjectFrom.SelectedItem("Name").ToString
                                 Else

@@ -183,7 +183,7 @@ Namespace WarehousePro
             End If
 
             Select Case CType(cmbOperation.SelectedValue, TOperType)
-                Case TOperType.NotOplata
+                Case TOperType.Revision
                     lblObjectFrom.Visible = False
                     cmbObjectFrom.Visible = False
                     tbPartners.Visible = False
@@ -194,7 +194,7 @@ Namespace WarehousePro
                     partnersInstance.Find(1)
                     tbPartners.Text = partnersInstance.Partner.Company
                     ValidateImportFile()
-                Case TOperType.GoodTransformationPrihod
+                Case TOperType.Transfer
                     tbPartners.Visible = False
                     lblPartner.Visible = False
                     ' The source-object controls take the place of the hidden partner controls.
@@ -308,10 +308,10 @@ Namespace WarehousePro
         ''' </summary>
         Private Sub LocalizeControlsByLanguage()
             Select Case m_Config.Language
-                Case TLanguage.Bg
+                Case TLanguage.Bulgarian
                     btnBrowse.Width = 85
 
-                Case TLanguage.EN, TLanguage.Ru
+                Case TLanguage.English, TLanguage.Russian
                     lblTitleImport.Height = 32
             End Select
         End Sub
@@ -407,43 +407,43 @@ Namespace WarehousePro
                 Dim operType As TOperType = cmbOperation.SelectedValue
                 Dim permisionControlList() As String
                 Select Case operType
-                    Case TOperType.GoodBuy
+                    Case TOperType.Delivery
                         permisionControlList = New String() {"mnuOperations", "mnuOperDeliveries"}
 
-                    Case TOperType.GoodSell
+                    Case TOperType.Sale
                         permisionControlList = New String() {"mnuOperations", "mnuOperSales"}
 
-                    Case TOperType.ScrapOut
+                    Case TOperType.Waste
                         permisionControlList = New String() {"mnuOperations", "mnuOperWaste"}
 
-                    Case TOperType.NotOplata
+                    Case TOperType.Revision
                         permisionControlList = New String() {"mnuEdit", "mnuEditAdministrate", "mnuEditAdminRevision"}
 
-                    Case TOperType.GoodTransformationPrihod
+                    Case TOperType.Transfer
                         permisionControlList = New String() {"mnuOperations", "mnuOperTransfer"}
 
-                    Case TOperType.NotConsignation
+                    Case TOperType.WriteOut
                         permisionControlList = New String() {"mnuOperations", "mnuOperWriteOut"}
 
                     Case TOperType.Request
                         permisionControlList = New String() {"mnuOperations", "mnuOperManagement", "mnuOperManagementRequests"}
 
-                    Case TOperType.SalesProposals
+                    Case TOperType.Offer
                         permisionControlList = New String() {"mnuOperations", "mnuOperManagement", "mnuOperManagementOffers"}
 
-                    Case TOperType.SalesProforma
+                    Case TOperType.ProformaInvoice
                         permisionControlList = New String() {"mnuOperations", "mnuOperManagement", "mnuOperManagementProforms"}
 
-                    Case TOperType.ConsignmentCommissioningStart
+                    Case TOperType.ConsignationGiving
                         permisionControlList = New String() {"mnuOperations", "mnuOperConsignation", "mnuOperIssueConsign", "mnuOperConsignationGive"}
 
-                    Case TOperType.CommitentCommissioningStart
+                    Case TOperType.ReceiveConsignationGiving
                         permisionControlList = New String() {"mnuOperations", "mnuOperConsignation", "mnuOperReceiveConsign", "mnuOperReceiveConsignationGive"}
 
-                    Case TOperType.Orders
+                    Case TOperType.Order
                         permisionControlList = New String() {"mnuOperations", "mnuOperManagement", "mnuOperManagementOrders"}
 
-                    Case TOperType.NotKreditenIznos
+                    Case TOperType.ReceivedCreditNote
                         permisionControlList = New String() {"mnuOperations", "mnuOperNotes", "mnuOperReceiveNotes", "mnuOperReceiveCreditNote"}
 
                     Case Else
@@ -453,7 +453,7 @@ Namespace WarehousePro
                 ' entry stops the step. For a sale, both mnuOperations and mnuOperSales are
                 ' checked. Types in Case Else get an empty list and are never blocked.
                 For Each commandName As String In permisionControlList
-                    If UserSecurity.Security.GetControlSetting(commandName) = PermisionType.NoAccess Then
+                    If UserSecurity.Security.GetControlSetting(commandName) = PermisionType.Disabled Then
                         MIMessageBox.Show(Dictionary.GetResource("strCreateOperationDenied"), _
                                             Dictionary.GetResource("strWarning"), _
                                             MIMessageBox.MIMessageBoxButtons.OK, _
@@ -524,11 +524,11 @@ Namespace WarehousePro
                         If chbPreview.Checked Then
 
                             Select Case m_OperType
-                                Case TOperType.NotOplata
+                                Case TOperType.Revision
                                     lblPartnerCaption.Visible = False
                                     lblPartnerPreview.Visible = False
 
-                                Case TOperType.GoodTransformationPrihod
+                                Case TOperType.Transfer
                                     lblPartnerCaption.Visible = True
                                     lblPartnerPreview.Visible = True
                                     lblPartnerCaption.Text = Dictionary.GetResource("strFromObject")
@@ -539,9 +539,9 @@ Namespace WarehousePro
                             End Select
 
                             ' set Partner
-                            If m_OperType <> TOperType.NotOplata AndAlso m_OperType <> TOperType.GoodTransformationPrihod Then
+                            If m_OperType <> TOperType.Revision AndAlso m_OperType <> TOperType.Transfer Then
                                 lblPartnerPreview.Text = tbPartners.Text
-                            ElseIf m_OperType = TOperType.GoodTransformationPrihod Then
+                            ElseIf m_OperType = TOperType.Transfer Then
                                 ' cmbObjectFrom must have a selected row here; a null SelectedItem
                                 ' throws.
                                 lblPartnerPreview.Text = CType(cmbObjectFrom.SelectedItem, DataRowView).Item("Name").ToString()

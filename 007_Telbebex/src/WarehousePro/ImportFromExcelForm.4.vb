@@ -54,7 +54,7 @@ Partial Public Class ImportFromExcelForm
         Else
             ' Without a fixed object, simple users may import only as themselves. Higher roles can
             ' pick any operator.
-            If GetOperatorRole(m_Config.ActiveUserID) = UserLevel.SimpleUser Then
+            If GetOperatorRole(m_Config.ActiveUserID) = UserLevel.User Then
                 cmbUser.SelectedValue = m_Config.ActiveUserID
                 cmbUser.Enabled = False
             End If
@@ -233,7 +233,7 @@ Partial Public Class ImportFromExcelForm
                     Case TOperType.otInventoryControl
                     Case TOperType.otBeginInput
 
-                    Case TOperType.otInput
+                    Case TOperType.Revision
 
                         ' With lots enabled, input documents are never offered for import.
                         ' Continue While skips the rest of this row.
@@ -249,7 +249,7 @@ Partial Public Class ImportFromExcelForm
                     ' Supplier orders can add two rows with the same OperType. The second is the
                     ' advanced purchase variant, flagged by IsAdvanced = True. Callers must read
                     ' IsAdvanced, because the combo's value alone cannot tell the two apart.
-                    Case TOperType.otOrderSupplier
+                    Case TOperType.Delivery
                         as_item = UserSecurity.Security.GetControlSetting("mnuOperations") = PermisionType.Available
                         as_edit = UserSecurity.Security.GetControlSetting("mnuOperDeliveries") = PermisionType.Available
                         If as_item AndAlso as_edit Then
@@ -263,7 +263,7 @@ Partial Public Class ImportFromExcelForm
                             dtOperations.Rows.Add(New Object() {TOper, Dictionary.GetResource("mnuEditDocsAdvancedPurchase.Text"), True})
                         End If
 
-                    Case TOperType.otOutput
+                    Case TOperType.Sale
                         as_item = UserSecurity.Security.GetControlSetting("mnuOperations") = PermisionType.Available
                         as_edit = UserSecurity.Security.GetControlSetting("mnuOperSales") = PermisionType.Available
                         If as_item AndAlso as_edit Then
@@ -284,14 +284,14 @@ Partial Public Class ImportFromExcelForm
                             dtOperations.Rows.Add(drOperation)
                         End If
 
-                    Case TOperType.otSubtraction
+                    Case TOperType.Waste
                         as_item = UserSecurity.Security.GetControlSetting("mnuOperations") = PermisionType.Available
                         as_edit = UserSecurity.Security.GetControlSetting("mnuOperWaste") = PermisionType.Available
                         If as_item AndAlso as_edit Then
                             dtOperations.Rows.Add(drOperation)
                         End If
 
-                    Case TOperType.otCustomerOrder
+                    Case TOperType.Order
                         as_item = UserSecurity.Security.GetControlSetting("mnuOperations") = PermisionType.Available
                         as_edit = UserSecurity.Security.GetControlSetting("mnuOperManagement") = PermisionType.Available
                         as_edit_gm = UserSecurity.Security.GetControlSetting("mnuOperManagementOrders") = PermisionType.Available
@@ -299,7 +299,7 @@ Partial Public Class ImportFromExcelForm
                             dtOperations.Rows.Add(drOperation)
                         End If
 
-                    Case TOperType.otBuyerRequest
+                    Case TOperType.Request
                         as_item = UserSecurity.Security.GetControlSetting("mnuOperations") = PermisionType.Available
                         as_edit = UserSecurity.Security.GetControlSetting("mnuOperManagement") = PermisionType.Available
                         as_edit_gm = UserSecurity.Security.GetControlSetting("mnuOperManagementRequests") = PermisionType.Available
@@ -307,7 +307,7 @@ Partial Public Class ImportFromExcelForm
                             dtOperations.Rows.Add(drOperation)
                         End If
 
-                    Case TOperType.otCustomerOffer
+                    Case TOperType.Offer
                         as_item = UserSecurity.Security.GetControlSetting("mnuOperations") = PermisionType.Available
                         as_edit = UserSecurity.Security.GetControlSetting("mnuOperManagement") = PermisionType.Available
                         as_edit_gm = UserSecurity.Security.GetControlSetting("mnuOperManagementOffers") = PermisionType.Available
@@ -315,7 +315,7 @@ Partial Public Class ImportFromExcelForm
                             dtOperations.Rows.Add(drOperation)
                         End If
 
-                    Case TOperType.otSaleWorksheet
+                    Case TOperType.ProformaInvoice
                         as_item = UserSecurity.Security.GetControlSetting("mnuOperations") = PermisionType.Available
                         as_edit = UserSecurity.Security.GetControlSetting("mnuOperManagement") = PermisionType.Available
                         as_edit_gm = UserSecurity.Security.GetControlSetting("mnuOperManagementProforms") = PermisionType.Available
@@ -323,7 +323,7 @@ Partial Public Class ImportFromExcelForm
                             dtOperations.Rows.Add(drOperation)
                         End If
 
-                    Case TOperType.otOrderCustomer
+                    Case TOperType.ConsignationGiving
                         as_item = UserSecurity.Security.GetControlSetting("mnuOperations") = PermisionType.Available
                         as_edit = UserSecurity.Security.GetControlSetting("mnuOperConsignation") = PermisionType.Available
                         as_edit_gm = UserSecurity.Security.GetControlSetting("mnuOperIssueConsign") = PermisionType.Available
@@ -332,7 +332,7 @@ Partial Public Class ImportFromExcelForm
                             dtOperations.Rows.Add(drOperation)
                         End If
 
-                    Case TOperType.otConsignation
+                    Case TOperType.ReceiveConsignationGiving
                         as_item = UserSecurity.Security.GetControlSetting("mnuOperations") = PermisionType.Available
                         as_edit = UserSecurity.Security.GetControlSetting("mnuOperConsignation") = PermisionType.Available
                         as_edit_gm = UserSecurity.Security.GetControlSetting("mnuOperReceiveConsign") = PermisionType.Available
@@ -342,7 +342,7 @@ Partial Public Class ImportFromExcelForm
                             ' the two appear together. This works only if that row was already
                             ' added earlier in the loop. The query has no ORDER BY, so if the
                             ' order row comes later, this row is appended.
-                            Dim row As DataRow() = dtOperations.Select("OperType = " + CStr(TOperType.otOrderCustomer))
+                            Dim row As DataRow() = dtOperations.Select("OperType = " + CStr(TOperType.ConsignationGiving))
                             If row.Length > 0 Then
                                 Dim number As Int32 = dtOperations.Rows.IndexOf(row(0))
                                 dtOperations.Rows.InsertAt(drOperation, number + 1)
@@ -351,7 +351,7 @@ Partial Public Class ImportFromExcelForm
                             End If
                         End If
 
-                    Case TOperType.otCreditNoteReceiveFull
+                    Case TOperType.ReceivedCreditNote
                         as_item = UserSecurity.Security.GetControlSetting("mnuOperations") = PermisionType.Disabled
                         as_edit = UserSecurity.Security.GetControlSetting("mnuOperNotes") = PermisionType.Disabled
                         as_edit_gm = UserSecurity.Security.GetControlSetting("mnuOperReceiveNotes") = PermisionType.Disabled
@@ -440,7 +440,7 @@ Partial Public Class ImportFromExcelForm
         Catch ex As System.Exception
             ' Any failure to read the level falls back to the least privileged role. The operator
             ' combo is then locked to the active user rather than left open.
-            intLevel = UserLevel.SimpleUser
+            intLevel = UserLevel.User
         End Try
         Return intLevel
     End Function

@@ -81,7 +81,7 @@ Partial Class ImportFromExcelForm
         ' The parameter row is always added, but its preview column appears only when the
         ' AdditionalColumns flag includes Barcode. The row index is recorded either way because
         ' the row exists.
-        If CBool(Me.m_Config.AdditionalColumns And TAdditionalColumns.Barcode) Then
+        If CBool(Me.m_Config.AdditionalColumns And TAdditionalColumns.acStdBarcode) Then
             column = New Controls.MIDataGridViewTextBoxColumn With {
                 .DataPropertyName = "Barcode",
                 .HeaderText = Dictionary.GetResource("strBarcode1"),
@@ -100,7 +100,7 @@ Partial Class ImportFromExcelForm
         Me.dtOperationDetails.Rows.Add(row)
         ' Like Barcode: the row is always present, and the preview column depends on the Catalog
         ' flag.
-        If CBool(Me.m_Config.AdditionalColumns And TAdditionalColumns.Catalog) Then
+        If CBool(Me.m_Config.AdditionalColumns And TAdditionalColumns.acStdCatalog) Then
             column = New Controls.MIDataGridViewTextBoxColumn With {
                 .DataPropertyName = "Catalog",
                 .HeaderText = Dictionary.GetResource("strCatalog1"),
@@ -119,7 +119,7 @@ Partial Class ImportFromExcelForm
         Me.dtOperationDetails.Rows.Add(row)
         ' Like Barcode: the row is always present, and the preview column depends on the ItemCode
         ' flag.
-        If CBool(Me.m_Config.AdditionalColumns And TAdditionalColumns.ItemCode) Then
+        If CBool(Me.m_Config.AdditionalColumns And TAdditionalColumns.acStdCode) Then
             column = New Controls.MIDataGridViewTextBoxColumn With {
                 .DataPropertyName = "Code",
                 .HeaderText = Dictionary.GetResource("strColumnNameItemCode"),
@@ -257,7 +257,7 @@ Partial Class ImportFromExcelForm
                 rowIndex += 1
             ' Sale-side documents carry only an outgoing price and a discount, with no delivery
             ' price.
-            Case TOperType.otSale, TOperType.otReturn, TOperType.otOrder, TOperType.otOffer, TOperType.otProforma
+            Case TOperType.Sale, TOperType.otReturn, TOperType.Order, TOperType.Offer, TOperType.ProformaInvoice
                 row = Me.dtOperationDetails.NewRow()
                 row("Param") = Dictionary.GetResource("strColumnPriceOut")
                 row("Value") = Me.GetSetupValue(Dictionary.GetResource("strColumnPriceOut"))
@@ -440,7 +440,7 @@ Partial Class ImportFromExcelForm
                 rowIndex += 1
             ' These types add no price or discount rows. Any type not listed in the Select also
             ' adds none, because there is no Case Else.
-            Case TOperType.otBegin, TOperType.otSaleOut, TOperType.otSaleService, TOperType.otReturnOut, TOperType.otPartner, TOperType.otInvoiceWaste, TOperType.otWriteOff, TOperType.otProduce
+            Case TOperType.otBegin, TOperType.otSaleOut, TOperType.otSaleService, TOperType.otReturnOut, TOperType.otPartner, TOperType.otInvoiceWaste, TOperType.WriteOut, TOperType.otProduce
         End Select
 
         'Currency

@@ -335,7 +335,7 @@ Partial Public Class ImportFromExcelForm
             ' from the source object. Other types use the partner's group and the selected object.
             ' A missing selection throws and ends in the load error below.
             If m_OperType = TOperType.otConversionOut Then
-                searchGroup = GoodPriceGroup.pgPriceOut1
+                searchGroup = GoodPriceGroup.PriceOut1
                 clientGroup = _
                     CType(CInt(CType(cmbObjectFrom.SelectedItem, DataRowView)("PriceGroup")), GoodPriceGroup)
             Else
@@ -347,11 +347,11 @@ Partial Public Class ImportFromExcelForm
             ' The price column is the group's enum value plus one, so a value of 2 gives
             ' "PriceOut3". Groups N11 and N12 both use PriceOut2.
             Select Case searchGroup
-                Case GoodPriceGroup.pgPriceOut1
+                Case GoodPriceGroup.PriceOut1
                     priceColumnName = "PriceOut" & (CInt(clientGroup) + 1).ToString
-                Case GoodPriceGroup.pgPriceN11
+                Case GoodPriceGroup.LastReceived
                     priceColumnName = "PriceOut" & (2).ToString
-                Case GoodPriceGroup.pgPriceN12
+                Case GoodPriceGroup.LastSold
                     priceColumnName = "PriceOut" & (2).ToString
                 Case Else
                     priceColumnName = "PriceOut" & (CInt(searchGroup) + 1).ToString
@@ -384,7 +384,7 @@ Partial Public Class ImportFromExcelForm
             ' Operation types not listed read no price or discount columns. Lot, serial number,
             ' dates and location are read only for purchase, purchase from make and conversion in.
             Select Case m_OperType
-                Case TOperType.otSale, TOperType.otPreturnFromClient, TOperType.otClientAccount, TOperType.otSupplierAccount, TOperType.otTransformation
+                Case TOperType.Sale, TOperType.otPreturnFromClient, TOperType.otClientAccount, TOperType.otSupplierAccount, TOperType.otTransformation
                     purchaseCol = String.Empty
                     sellCol = CStr(dtOperationDetails.Rows(m_rowIndices.PriceOut)("Value"))
                     discountCol = CStr(dtOperationDetails.Rows(m_rowIndices.Discount)("Value"))
@@ -392,7 +392,7 @@ Partial Public Class ImportFromExcelForm
                     purchaseCol = CStr(dtOperationDetails.Rows(m_rowIndices.PriceIn)("Value"))
                     sellCol = String.Empty
                     discountCol = String.Empty
-                Case TOperType.otWarranty
+                Case TOperType.WarrantyCard
                     purchaseCol = CStr(dtOperationDetails.Rows(m_rowIndices.PriceIn)("Value"))
                     sellCol = CStr(dtOperationDetails.Rows(m_rowIndices.PriceOut)("Value"))
                     discountCol = String.Empty

@@ -416,7 +416,7 @@ Partial Public Class ImportFromExcelForm
         ' values.
         If CBool(operationRow("IsAdvanced")) Then
             m_isAdvancedPurchase = (m_OperType = TOperType.otPurchase)
-            m_isCreditNoteBySum = (m_OperType = TOperType.otCreditNote)
+            m_isCreditNoteBySum = (m_OperType = TOperType.CreditNote)
         End If
 
         m_objectID = CInt(cmbObject.SelectedValue)

@@ -177,7 +177,7 @@ Partial Public Class ImportListsForm
 
                 'get nomenclature's current item data
                 If logAdvancedData Then
-                    action = TNomenclatureActionSource.USER_MOD_ITEMS
+                    action = TNomenclatureActionSource.Edit
                     actionName = "E"
                     oldNomenclatureID = CInt(row("NomenclatureID"))
                     ' The current key fields and flags are read so the log entry keeps them when
@@ -272,7 +272,7 @@ Partial Public Class ImportListsForm
 
                 'log nomenclature's new data
                 If (logAdvancedData) Then
-                    action = TNomenclatureActionSource.USER_ADD_ITEMS
+                    action = TNomenclatureActionSource.Add
                     actionName = "A"
                     ' The goods identity is read only after the INSERT above.
                     oldNomenclatureID = dbApplication.Identity("goods")

@@ -190,9 +190,9 @@ Partial Public Class ImportListsForm
 		' Languages not listed here keep the designer sizes.
 		Select Case config.Language
 
-			Case CommonModule.TLanguage.lEN
+			Case CommonModule.TLanguage.English
 				btnBrowse.Width = 85
-			Case CommonModule.TLanguage.lTR, CommonModule.TLanguage.lRU
+			Case CommonModule.TLanguage.Turkish, CommonModule.TLanguage.Russian
 				lblChooseExcelFile.Height = 44
 		End Select
 	End Sub
@@ -247,7 +247,7 @@ Partial Public Class ImportListsForm
 	End Sub
 
 	Private Sub ChooseExcelFile()
-		Dim fileDlg As New Controls.MIFileDialog(Telbebex.Controls.MIFileDialog.WindowType.odImportFile, DictionaryResources.GetResource("strImportOpen"), _
+		Dim fileDlg As New Controls.MIFileDialog(Telbebex.Controls.MIFileDialog.WindowType.OpenFile, DictionaryResources.GetResource("strImportOpen"), _
 												 CommonModule.GetApplicationDataPath())
 		fileDlg.FileTypes = New String() {"*.xls;*.xlsx"}
 		If fileDlg.ShowDialog() = Windows.Forms.DialogResult.OK Then

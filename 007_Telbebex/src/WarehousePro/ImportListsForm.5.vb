@@ -36,7 +36,7 @@ Partial Public Class ImportListsForm
         ' Kazakhstan adds three identity rows where other countries add two. The extra BIN row
         ' moves every later row down by one, which AddPartnersColumns handles through VatRowIndex.
         Select Case config.Country
-            Case Common.CommonModule.TCountry.ckKazakhstan
+            Case Common.CommonModule.TCountry.Kazakhstan
                 AddParameterRow(Resources.Dictionary.GetResource("strKazakhstanRNN"), Nothing)
                 AddParameterRow(Resources.Dictionary.GetResource("strKazakhstanBIN"), Nothing)
                 AddParameterRow(Resources.Dictionary.GetResource("strKazakhstanVATCertificate"), Nothing)
@@ -65,27 +65,27 @@ Partial Public Class ImportListsForm
         ' AddPartnersColumns. A country with rows here but no case there gets no preview for them.
         ' A case there with no rows here reads past the end of dtParameters.
         Select Case config.Country
-            Case Common.CommonModule.TCountry.ckBulgaria
+            Case Common.CommonModule.TCountry.Bulgaria
                 'Да имаме проверка ако не са посочени не се смятат за импорт
                 AddParameterRow(Resources.Dictionary.GetResource("lblNote1.Text"), Nothing)
                 AddParameterRow(Resources.Dictionary.GetResource("lblNote2.Text"), Nothing)
                 AddParameterRow(Resources.Dictionary.GetResource("lblBirthday.Text"), Nothing)
 
-            Case Common.CommonModule.TCountry.ckBelarus, _
-                Common.CommonModule.TCountry.ckMoldova, _
-                Common.CommonModule.TCountry.ckUkraine
+            Case Common.CommonModule.TCountry.Belarus, _
+                Common.CommonModule.TCountry.Moldova, _
+                Common.CommonModule.TCountry.Ukraine
                 AddParameterRow(Resources.Dictionary.GetResource("lblBirthday.Text"), Nothing)
-            Case Common.CommonModule.TCountry.ckLatvia
+            Case Common.CommonModule.TCountry.Latvia
                 AddParameterRow(Resources.Dictionary.GetResource("strOccupation"), Nothing)
                 AddParameterRow(Resources.Dictionary.GetResource("lblNote2.Text"), Nothing)
                 'Latvia - почти същите като за Книжния файл + Occupation 
-            Case Common.CommonModule.TCountry.ckKazakhstan
+            Case Common.CommonModule.TCountry.Kazakhstan
                 'Да имаме проверка ако не са посочени не се смятат за импорт
                 AddParameterRow(Resources.Dictionary.GetResource("lblBirthday.Text"), Nothing)
 
-            Case Common.CommonModule.TCountry.ckGermany, _
-                Common.CommonModule.TCountry.ckAustria, _
-                Common.CommonModule.TCountry.ckGreece
+            Case Common.CommonModule.TCountry.Germany, _
+                Common.CommonModule.TCountry.Austria, _
+                Common.CommonModule.TCountry.Greece
                 'Да имаме проверка ако не са посочени не се смятат за импорт
                 AddParameterRow(Resources.Dictionary.GetResource("lblNote1.Text"), Nothing)
                 AddParameterRow(Resources.Dictionary.GetResource("lblNote2.Text"), Nothing)
@@ -162,7 +162,7 @@ Partial Public Class ImportListsForm
         ' Only Kazakhstan has the BIN row that fills BankVATName. Other countries keep the data
         ' column empty and give it no preview.
         Select Case config.Country
-            Case Common.CommonModule.TCountry.ckKazakhstan
+            Case Common.CommonModule.TCountry.Kazakhstan
                 If Not (dtParameters.Rows(m_rowIndices.Name + 8)("Value").ToString.Trim = String.Empty) Then
                     AddPreviewColumn("BankVATName", dtParameters.Rows(m_rowIndices.Name + 8)("Param").ToString, 50)
                 End If
@@ -249,7 +249,7 @@ Partial Public Class ImportListsForm
         Select Case config.Country
             ' Bulgaria adds Note1, Note2 and Birthday, which map to UserField1, UserField2 and
             ' UserField3.
-            Case Common.CommonModule.TCountry.ckBulgaria
+            Case Common.CommonModule.TCountry.Bulgaria
                 If Not (dtParameters.Rows(VatRowIndex + 16)("Value").ToString.Trim = String.Empty) Then
                     AddPreviewColumn("UserField1", dtParameters.Rows(VatRowIndex + 16)("Param").ToString, 60)
                 End If
@@ -263,19 +263,19 @@ Partial Public Class ImportListsForm
 
             ' These countries add only Birthday, so their single extra row goes to UserField3 and
             ' UserField1 and UserField2 stay without a preview.
-            Case Common.CommonModule.TCountry.ckKazakhstan, _
-                Common.CommonModule.TCountry.ckBelarus, _
-                Common.CommonModule.TCountry.ckMoldova, _
-                Common.CommonModule.TCountry.ckUkraine
+            Case Common.CommonModule.TCountry.Kazakhstan, _
+                Common.CommonModule.TCountry.Belarus, _
+                Common.CommonModule.TCountry.Moldova, _
+                Common.CommonModule.TCountry.Ukraine
                 If Not (dtParameters.Rows(VatRowIndex + 16)("Value").ToString.Trim = String.Empty) Then
                     AddPreviewColumn("UserField3", dtParameters.Rows(VatRowIndex + 16)("Param").ToString, 60)
                 End If
 
 
             ' Note1 and Note2 map to UserField1 and UserField2.
-            Case Common.CommonModule.TCountry.ckGermany, _
-                Common.CommonModule.TCountry.ckAustria, _
-                Common.CommonModule.TCountry.ckGreece
+            Case Common.CommonModule.TCountry.Germany, _
+                Common.CommonModule.TCountry.Austria, _
+                Common.CommonModule.TCountry.Greece
 
                 If Not (dtParameters.Rows(VatRowIndex + 16)("Value").ToString.Trim = String.Empty) Then
                     AddPreviewColumn("UserField1", dtParameters.Rows(VatRowIndex + 16)("Param").ToString, 60)
@@ -285,7 +285,7 @@ Partial Public Class ImportListsForm
                 End If
 
             ' Occupation maps to UserField1 and Note2 maps to UserField2.
-            Case Common.CommonModule.TCountry.ckLatvia
+            Case Common.CommonModule.TCountry.Latvia
 
                 If Not (dtParameters.Rows(VatRowIndex + 16)("Value").ToString.Trim = String.Empty) Then
                     AddPreviewColumn("UserField1", dtParameters.Rows(VatRowIndex + 16)("Param").ToString, 60)

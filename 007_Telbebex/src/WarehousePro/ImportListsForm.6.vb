@@ -423,7 +423,7 @@ Partial Public Class ImportListsForm
             ' read for them.
             Case Telbebex.Common.CommonModule.TCountry.China
             Case Telbebex.Common.CommonModule.TCountry.Croatia
-            Case Telbebex.Common.CommonModule.TCountry.Сyprus
+            Case Telbebex.Common.CommonModule.TCountry.Cyprus
             Case Telbebex.Common.CommonModule.TCountry.Hungary
         End Select
 

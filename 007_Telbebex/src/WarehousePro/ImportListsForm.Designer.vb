@@ -398,7 +398,7 @@ Partial Class ImportListsForm
         Me.Controls.Add(Me.btnBack)
         Me.Controls.Add(Me.btnNext)
         Me.Controls.Add(Me.btnFinish)
-        Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.bg
+        Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.Bulgarian
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.MaximizeBox = False

@@ -127,7 +127,7 @@ Public Class PrintCustomDocuments
         End If
 
         totalInText = NumberToText.Convert(total, config.Language, config.Country)
-        totalInTextEnglish = NumberToText.Convert(total, TLanguage.English, TCountry.Unknown)
+        totalInTextEnglish = NumberToText.Convert(total, TLanguage.English, TCountry.None)
 
         For i As Integer = 0 To docNumbers.GetLength(0) - 1
             If i = docNumbers.GetLength(0) - 1 Then
@@ -301,7 +301,7 @@ Public Class PrintCustomDocuments
                 End If
             Case TOperType.Revision
                 Select Case config.RevisionPaymentType
-                    Case Configuration.TRevisionPaymentType.Standard
+                    Case Configuration.TRevisionPaymentType.REVISION_PAYMENT_PURCHASE
                         If config.VATPrice Then
                             priceCalcStatementNoVat = "PriceIn"
                         Else
@@ -314,9 +314,8 @@ Public Class PrintCustomDocuments
                             priceCalcStatementNoVat = "(PriceOut + VATOut)"
                         End If
                 End Select
-            Case TOperType.Transfer, TOperType.ISTransfer
-                If config.TransferPriceOut = Configuration.TTransferPrice.PartnerPrice Or _
-                    config.TransferPriceOut = Configuration.TTransferPrice.PartnerWholesalePrice Then
+            Case TOperType.Transfer, TOperType.TransferOut
+                If config.TransferPriceOut Then
                     If config.VATPrice Then
                         priceCalcStatementNoVat = "PriceOut"
                     Else
@@ -396,7 +395,7 @@ Public Class PrintCustomDocuments
         Select Case operType
             Case TOperType.Invoice, TOperType.Report
                 result = String.Format("{0}.OperType IN ({1}, {2})", tableName, CInt(TOperType.Invoice), CInt(TOperType.Report))
-            Case TOperType.Transfer, TOperType.ISTransfer
+            Case TOperType.Transfer, TOperType.TransferOut
                 result = String.Format("{0}.OperType = {1}", tableName, CInt(TOperType.Transfer))
             Case TOperType.ISReceipt, TOperType.Receipt
                 result = String.Format("{0}.OperType IN ({1}, {2})", tableName, CInt(TOperType.ISReceipt), CInt(TOperType.Receipt))
@@ -449,10 +448,10 @@ Public Class PrintCustomDocuments
             result = " 0 AS Price, 0 AS DiscountedPrice, 0 AS CurrencyPrice, 0 AS CurrencyDiscountedPrice"
         Else
             Select Case config.DiscountCalculation
-                Case Configuration.TDiscountMethod.MI5
+                Case Configuration.TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                     applyDiscountStatement = String.Format("o.{0} / (1 - (o.Discount / 100)) / o.CurrencyRate", priceField)
                     notApplyDiscountStatement = String.Format("o.{0} / (1 - (o.Discount / 100))", priceField)
-                Case Configuration.TDiscountMethod.Revision
+                Case Configuration.TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                     applyDiscountStatement = String.Format("o.{0} / (1 - (o.Discount / (100 + o.Discount))) / o.CurrencyRate", priceField)
                     notApplyDiscountStatement = String.Format("o.{0} / (1 - (o.Discount / (100 + o.Discount)))", priceField)
                 Case Else

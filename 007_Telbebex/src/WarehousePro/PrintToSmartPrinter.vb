@@ -51,10 +51,10 @@ Namespace WarehousePro
 
             ' TReports values not listed send a Receipt with ReceiptType left at its default.
             Select Case reportType
-                Case CommonEnums.TReports.ZReport
+                Case CommonEnums.TReports.Z_Report
                     smartReceipt.ReceiptType = TReceiptType.ZReport
 
-                Case CommonEnums.TReports.XReport
+                Case CommonEnums.TReports.X_Report
                     smartReceipt.ReceiptType = TReceiptType.XReport
 
                 ' All four extended reports, ByNumber and ByBlocks included, parse from and to as
@@ -88,7 +88,7 @@ Namespace WarehousePro
                     smartReceipt.ExtendedReport.From = ConvertDateToDouble(from)
                     smartReceipt.ExtendedReport.To = ConvertDateToDouble([to])
 
-                Case CommonEnums.TReports.RestoreDeviceLastReceipt
+                Case CommonEnums.TReports.LastReceiptDuplicate
                     smartReceipt.ReceiptType = TReceiptType.PrintLastReceipt
             End Select
 
@@ -128,7 +128,7 @@ Namespace WarehousePro
             Try
                 ' Marks the record as a service receipt before it is saved below.
                 If dontPrintReceipt Then
-                    ecrData.ReceiptType = ReceiptTypes.rtServiceReceipt
+                    ecrData.ReceiptType = CommonEnums.ReceiptTypes.rtServiceReceipt
                 End If
 
                 If dontPrintReceipt Then
@@ -550,8 +550,8 @@ Namespace WarehousePro
 
             Try
                 'OPER_27 -- OPER_34
-                If data.Opertype = TOperType.ReturnCash Then
-                    data.Opertype = TOperType.ReturnServices
+                If data.Opertype = TOperType.CreditNote Then
+                    data.Opertype = TOperType.Refund
                 End If
 
                 'required to send portmonitor command
@@ -726,8 +726,8 @@ Namespace WarehousePro
             ' Return documents report the discount with the opposite sign; ReturnCash counts as a
             ' return here only under config.isRegulation18. Example: qspr 24 and opr 22 give 2.00
             ' on a sale and -2.00 on ReturnServices.
-            If ecrData.SourceDocs(0).OperType = TOperType.ReturnServices OrElse
-               (config.isRegulation18 AndAlso ecrData.SourceDocs(0).OperType = TOperType.ReturnCash) Then
+            If ecrData.SourceDocs(0).OperType = TOperType.Refund OrElse
+               (config.isRegulation18 AndAlso ecrData.SourceDocs(0).OperType = TOperType.CreditNote) Then
                 disc = CDbl(Format((qspr - opr) * (-1D), "0.00"))
             Else
                 disc = CDbl(Format((qspr - opr), "0.00"))

@@ -48,7 +48,7 @@ Namespace DataContext
         Private Sub AddColumnToTable(ByVal tableName As String, ByVal columnDefinition As String)
             Try
                 m_usrData.userDatabase.ExecuteNonQuery("ALTER TABLE " & tableName & " ADD " & columnDefinition)
-            Catch ex As SqlException
+            Catch ex As System.Data.Common.DbException
                 LogErrorEx(ex, "AddColumnToTable")
             End Try
         End Sub
@@ -59,7 +59,7 @@ Namespace DataContext
 
             Try
                 Dim retValue As DataSet = m_usrData.userDatabase.ExecuteDataset("SELECT * FROM StoreConfigurations")
-            Catch ex As SqlException
+            Catch ex As System.Data.Common.DbException
                 LogErrorEx(ex, "CheckTableStoreConfigurations")
                 storeConfigExists = False
             End Try
@@ -77,7 +77,7 @@ Namespace DataContext
             Dim command As String = ""
 
             Select Case m_usrData.userConfiguration.DatabaseType
-                Case TDBAccessType.MSSQL_2000, TDBAccessType.MSSQL_2005
+                Case TDBAccessType.ODBC, TDBAccessType.OLE
                     command = command & " IF NOT EXISTS (SELECT * FROM sysobjects WHERE id = object_id(N'[dbo].[StoreConfigurations]'))"
                     command = command & " CREATE TABLE [StoreConfigurations] ("
                     command = command & " [ID] [int] IDENTITY(1,1) NOT NULL, "
@@ -138,7 +138,7 @@ Namespace DataContext
                     command = command & " columns varchar(8) NOT NULL);"
                     Try
                         m_usrData.userDatabase.ExecuteNonQuery(command)
-                    Catch ex As MySql.Data.MySqlClient.MySqlException
+                    Catch ex As MySqlConnector.MySqlException
                         LogErrorEx(ex, "DataContextManager.InstallTableStoreConfigurations")
                     End Try
             End Select
@@ -162,7 +162,7 @@ Namespace DataContext
 
             Try
                 Dim retValue As DataSet = m_usrData.userDatabase.ExecuteDataset("SELECT * FROM StoreCustomers")
-            Catch ex As SqlException
+            Catch ex As System.Data.Common.DbException
                 LogErrorEx(ex, "CheckTableStoreCustomers")
                 storeCustomerExists = False
             End Try
@@ -178,7 +178,7 @@ Namespace DataContext
         Private Sub InstallTableStoreCustomers()
             Dim command As String = ""
             Select Case m_usrData.userConfiguration.DatabaseType
-                Case TDBAccessType.MSSQL_2000, TDBAccessType.MSSQL_2005
+                Case TDBAccessType.ODBC, TDBAccessType.OLE
                     command = command & " IF NOT EXISTS (SELECT * FROM sysobjects WHERE id = object_id(N'[dbo].[StoreCustomers]'))"
                     command = command & " CREATE TABLE [StoreCustomers]("
                     command = command & " [ID] [int] IDENTITY(1,1) NOT NULL, "
@@ -218,7 +218,7 @@ Namespace DataContext
                     command = command & " Password varchar(30) NOT NULL); " & Environment.NewLine
                     Try
                         m_usrData.userDatabase.ExecuteNonQuery(command)
-                    Catch ex As MySql.Data.MySqlClient.MySqlException
+                    Catch ex As MySqlConnector.MySqlException
                         LogErrorEx(ex, "DataContextManager.InstallTableStoreCustomers")
                     End Try
             End Select
@@ -230,7 +230,7 @@ Namespace DataContext
 
             Try
                 Dim retValue As DataSet = m_usrData.userDatabase.ExecuteDataset("SELECT * FROM StoreOrders")
-            Catch ex As SqlException
+            Catch ex As System.Data.Common.DbException
                 LogErrorEx(ex, "CheckTableStoreOrders")
                 storeOrderExists = False
             End Try
@@ -246,7 +246,7 @@ Namespace DataContext
         Private Sub InstallTableStoreOrders()
             Dim command As String = ""
             Select Case m_usrData.userConfiguration.DatabaseType
-                Case TDBAccessType.MSSQL_2000, TDBAccessType.MSSQL_2005
+                Case TDBAccessType.ODBC, TDBAccessType.OLE
                     command = command & " IF NOT EXISTS (SELECT * FROM sysobjects WHERE id = object_id(N'[dbo].[StoreOrders]'))"
                     command = command & " CREATE TABLE [StoreOrders] ("
                     command = command & " [ID] [int] IDENTITY(1,1) NOT NULL, "
@@ -280,7 +280,7 @@ Namespace DataContext
                     command = command & " Price decimal(18,2) NOT NULL); " & Environment.NewLine
                     Try
                         m_usrData.userDatabase.ExecuteNonQuery(command)
-                    Catch ex As MySql.Data.MySqlClient.MySqlException
+                    Catch ex As MySqlConnector.MySqlException
                         LogErrorEx(ex, "DataContextManager.InstallTableStoreOrders")
                     End Try
             End Select
@@ -291,7 +291,7 @@ Namespace DataContext
             Dim storePagesExists As Boolean = True
             Try
                 Dim retValue As DataSet = m_usrData.userDatabase.ExecuteDataset("SELECT * FROM StorePages")
-            Catch ex As SqlException
+            Catch ex As System.Data.Common.DbException
                 LogErrorEx(ex, "CheckTableStorePages")
                 storePagesExists = False
             End Try
@@ -307,7 +307,7 @@ Namespace DataContext
         Private Sub InstallTableStorePages()
             Dim command As String = ""
             Select Case m_usrData.userConfiguration.DatabaseType
-                Case TDBAccessType.MSSQL_2000, TDBAccessType.MSSQL_2005
+                Case TDBAccessType.ODBC, TDBAccessType.OLE
                     command = command & " IF NOT EXISTS (SELECT * FROM sysobjects WHERE id = object_id(N'[dbo].[StorePages]'))"
                     command = command & " CREATE TABLE [StorePages]("
                     command = command & " [ID] [int] IDENTITY(1,1) NOT NULL, "
@@ -331,7 +331,7 @@ Namespace DataContext
                     command = command & " IsUpdateable BIT DEFAULT 1);" & Environment.NewLine
                     Try
                         m_usrData.userDatabase.ExecuteNonQuery(command)
-                    Catch ex As MySql.Data.MySqlClient.MySqlException
+                    Catch ex As MySqlConnector.MySqlException
                         LogErrorEx(ex, "DataContextManager.InstallTableStorePages")
                     End Try
             End Select
@@ -348,7 +348,7 @@ Namespace DataContext
             Dim tableExists As Boolean = True
             Try
                 Dim retValue As DataSet = m_usrData.userDatabase.ExecuteDataset("SELECT * FROM StoreBanners")
-            Catch ex As SqlException
+            Catch ex As System.Data.Common.DbException
                 LogErrorEx(ex, "CheckTableStoreBanners")
                 tableExists = False
             End Try
@@ -359,7 +359,7 @@ Namespace DataContext
         Private Sub InstallTableStoreBanners()
             Dim command As String = ""
             Select Case m_usrData.userConfiguration.DatabaseType
-                Case TDBAccessType.MSSQL_2000, TDBAccessType.MSSQL_2005
+                Case TDBAccessType.ODBC, TDBAccessType.OLE
                     command = command & " CREATE TABLE [dbo].[StoreBanners]( "
                     command = command & " [ID] [int] IDENTITY(1,1) NOT NULL, "
                     command = command & " [NavigateUrl] [nvarchar](1024) NOT NULL, "
@@ -404,7 +404,7 @@ Namespace DataContext
                     command = command & " Position int NOT NULL DEFAULT 1);"
                     Try
                         m_usrData.userDatabase.ExecuteNonQuery(command)
-                    Catch ex As MySql.Data.MySqlClient.MySqlException
+                    Catch ex As MySqlConnector.MySqlException
                         LogErrorEx(ex, "DataContextManager.InstallTableStoreBanners")
                     End Try
             End Select
@@ -415,7 +415,7 @@ Namespace DataContext
             Dim tableExists As Boolean = True
             Try
                 Dim retValue As DataSet = m_usrData.userDatabase.ExecuteDataset("SELECT * FROM StoreHiddenGoodGroups")
-            Catch ex As SqlException
+            Catch ex As System.Data.Common.DbException
                 LogErrorEx(ex, "CheckTableStoreHiddenGoodGroups")
                 tableExists = False
             End Try
@@ -426,7 +426,7 @@ Namespace DataContext
         Private Sub InstallTableStoreHiddenGoodGroups()
             Dim command As String = ""
             Select Case m_usrData.userConfiguration.DatabaseType
-                Case TDBAccessType.MSSQL_2000, TDBAccessType.MSSQL_2005
+                Case TDBAccessType.ODBC, TDBAccessType.OLE
                     command = command & " IF NOT EXISTS (SELECT * FROM sysobjects WHERE id = object_id(N'[dbo].[StoreHiddenGoodGroups]'))"
                     command = command & " CREATE TABLE [dbo].[StoreHiddenGoodGroups]( "
                     command = command & " [GroupCode] [nvarchar](255) NOT NULL) "
@@ -439,7 +439,7 @@ Namespace DataContext
                     command = command & " CREATE TABLE IF NOT EXISTS StoreHiddenGoodGroups(GroupCode varchar(255) NOT NULL) "
                     Try
                         m_usrData.userDatabase.ExecuteNonQuery(command)
-                    Catch ex As MySql.Data.MySqlClient.MySqlException
+                    Catch ex As MySqlConnector.MySqlException
                         LogErrorEx(ex, "DataContextManager.InstallTableStoreHiddenGoodGroups")
                     End Try
             End Select

@@ -10,7 +10,7 @@ Namespace DomainModel
         Private _customerID As Integer
         Private _customerName As String
         Private _partnerID As Integer = 0
-        Private _priceGroup As Telbebex.Common.CommonModule.GoodPriceGroup = Telbebex.Common.CommonModule.GoodPriceGroup.Wholesale
+        Private _priceGroup As Telbebex.Common.CommonModule.GoodPriceGroup = Telbebex.Common.CommonModule.GoodPriceGroup.PriceOut2
         Private _address, _postCode As String
         Private _email, _phone As String
         Private _vatNumber, _bulstat, _MOL As String

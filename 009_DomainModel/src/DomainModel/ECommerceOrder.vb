@@ -113,7 +113,7 @@ Public Class ECommerceOrder
             ordData.IsRecipe = prd.Good.IsRecipe
             ordData.FixedPrice = prd.Good.PriceOut2
             ' Only merchandise goods take a free price; every other good type is fixed price.
-            If prd.Good.Type = Telbebex.Common.CommonModule.GoodType.GoodMerch Then
+            If prd.Good.Type = Telbebex.Common.CommonModule.GoodType.Standard Then
                 ordData.IsFixedPrice = False
             Else
                 ordData.IsFixedPrice = True

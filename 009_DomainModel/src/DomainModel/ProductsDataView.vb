@@ -20,7 +20,7 @@ Public Class ProductsDataView
     ''' <summary>
     ''' Find reads prices from this column group until PriceGroup is set.
     ''' </summary>
-    Private m_priceGroup As Telbebex.Common.CommonModule.GoodPriceGroup = Telbebex.Common.CommonModule.GoodPriceGroup.pgPriceOut4
+    Private m_priceGroup As Telbebex.Common.CommonModule.GoodPriceGroup = Telbebex.Common.CommonModule.GoodPriceGroup.PriceOut4
     Private m_hiddenGoodGroups As ArrayList = Nothing
     ''' <summary>
     ''' Shared, so it switches session reuse for every instance in the application, not just one
@@ -292,25 +292,25 @@ Public Class ProductsDataView
     ''' </summary>
     Public Shared Function GetPriceColumnByPriceGroup(ByVal priceGroup As Telbebex.Common.CommonModule.GoodPriceGroup) As String
         Select Case priceGroup
-            Case Telbebex.Common.CommonModule.GoodPriceGroup.pgPriceOut1
+            Case Telbebex.Common.CommonModule.GoodPriceGroup.PriceOut1
                 Return "PriceOut1"
-            Case Telbebex.Common.CommonModule.GoodPriceGroup.pgPriceOut2
+            Case Telbebex.Common.CommonModule.GoodPriceGroup.PriceOut2
                 Return "PriceOut2"
-            Case Telbebex.Common.CommonModule.GoodPriceGroup.pgPriceOut3
+            Case Telbebex.Common.CommonModule.GoodPriceGroup.PriceOut3
                 Return "PriceOut3"
-            Case Telbebex.Common.CommonModule.GoodPriceGroup.pgPriceOut4
+            Case Telbebex.Common.CommonModule.GoodPriceGroup.PriceOut4
                 Return "PriceOut4"
-            Case Telbebex.Common.CommonModule.GoodPriceGroup.pgPriceOut5
+            Case Telbebex.Common.CommonModule.GoodPriceGroup.PriceOut5
                 Return "PriceOut5"
-            Case Telbebex.Common.CommonModule.GoodPriceGroup.pgPriceOut6
+            Case Telbebex.Common.CommonModule.GoodPriceGroup.PriceOut6
                 Return "PriceOut6"
-            Case Telbebex.Common.CommonModule.GoodPriceGroup.pgPriceOut7
+            Case Telbebex.Common.CommonModule.GoodPriceGroup.PriceOut7
                 Return "PriceOut7"
-            Case Telbebex.Common.CommonModule.GoodPriceGroup.pgPriceOut8
+            Case Telbebex.Common.CommonModule.GoodPriceGroup.PriceOut8
                 Return "PriceOut8"
-            Case Telbebex.Common.CommonModule.GoodPriceGroup.pgPriceOut9
+            Case Telbebex.Common.CommonModule.GoodPriceGroup.PriceOut9
                 Return "PriceOut9"
-            Case Telbebex.Common.CommonModule.GoodPriceGroup.pgPriceOut10
+            Case Telbebex.Common.CommonModule.GoodPriceGroup.PriceOut10
                 Return "PriceOut10"
             Case Else
                 Return "PriceOut2"

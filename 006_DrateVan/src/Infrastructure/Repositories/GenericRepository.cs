@@ -67,7 +67,7 @@ namespace DrateVan.Infrastructure.Repositories
 
         public virtual void Edit(T entity)
         {
-            _entities.Entry(entity).State = System.Data.EntityState.Modified;
+            _entities.Entry(entity).State = System.Data.Entity.EntityState.Modified;
         }
 
         public virtual bool Save()

@@ -237,7 +237,7 @@ namespace DrateVan.Infrastructure.Services
             }
             else
             {
-                return Telbebex.Common.CommonModule.GoodPriceGroup.Price1;
+                return Telbebex.Common.CommonModule.GoodPriceGroup.PriceOut1;
             }
         }
 

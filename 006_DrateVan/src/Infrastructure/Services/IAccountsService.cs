@@ -10,9 +10,6 @@ namespace DrateVan.Infrastructure.Services
 {
     using System.Net.Mail;
 
-    using Telbebex.CommonMail;
-    using Telbebex.CommonMail.Models;
-    using DrateVan.Infrastructure.Services.Resources;
 
     using Models.WarehousePro;
 

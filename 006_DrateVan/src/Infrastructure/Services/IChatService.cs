@@ -4,7 +4,7 @@ using System.Linq;
 using System.Web;
 using Telbebex.Common;
 using DrateVan.Models.Chat;
-using DrateVan.Resources;
+using Resources;
 
 namespace DrateVan.Infrastructure.Services
 {

@@ -5,7 +5,6 @@ using System.Web;
 using System.Web.Configuration;
 using System.Web.Mvc;
 using DrateVan.Models.Configuration;
-using DrateVan.Models.Tenant;
 using MessagingToolkit.QRCode.Codec;
 using DrateVan.Infrastructure.Discounts;
 using DrateVan.Models.Common;

@@ -6,7 +6,6 @@ namespace DrateVan.Infrastructure.Services
     using DrateVan.Models.Menu;
     using System.Web.Hosting;
     using DrateVan.Infrastructure.Discounts;
-    using DrateVan.Infrastructure.Language;
     using DrateVan.Models.WarehousePro;
     using System.Data.Entity;
 

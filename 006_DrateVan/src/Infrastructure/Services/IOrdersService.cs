@@ -9,7 +9,6 @@ namespace DrateVan.Infrastructure.Services
     using DrateVan.Models.ViewModels;
     using DrateVan.Models.Payments;
     using System.Web;
-    using DrateVan.Models.Sync;
     using DrateVan.Models.Shopping_Cart;
 
     /// <summary>

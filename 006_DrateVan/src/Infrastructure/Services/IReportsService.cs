@@ -5,10 +5,9 @@ namespace DrateVan.Infrastructure.Services
 	using Telbebex.Common;
 
 	using DrateVan.Infrastructure.Repositories;
-	using DrateVan.Models.Reports;
 	using DrateVan.Models.ViewModels;
 	using DrateVan.Models.WarehousePro;
-	using DrateVan.Resources;
+	using Resources;
 
 	using WebMatrix.WebData;
 

@@ -4,7 +4,6 @@ namespace DrateVan.Infrastructure.Services
 	using DrateVan.Models;
 	using DrateVan.Models.Common;
 	using DrateVan.Models.WarehousePro;
-	using DrateVan.Models.Reports;
 	using DrateVan.Models.Menu;
 	using DrateVan.Models.ViewModels;
 	using WebMatrix.WebData;

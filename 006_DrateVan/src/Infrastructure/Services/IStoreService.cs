@@ -10,10 +10,7 @@ namespace DrateVan.Infrastructure.Services
     using DrateVan.Controllers;
     using DrateVan.Infrastructure;
     using DrateVan.Infrastructure.Repositories;
-    using DrateVan.Infrastructure.Search;
-    using DrateVan.Infrastructure.Services.Resources;
     using DrateVan.Models;
-    using DrateVan.Models.Attributes;
     using DrateVan.Models.Shopping_Cart;
     using DrateVan.Models.WarehousePro;
     using Telbebex.Common;
@@ -21,10 +18,7 @@ namespace DrateVan.Infrastructure.Services
     using Resources;
     using System.Web;
     using Discounts;
-    using Models.Reports;
     using System.Web.UI.WebControls.Expressions;
-    using Models.Sync;
-    using DrateVan.Models.Tenant;
     using System.Web.Http;
     using WebMatrix.WebData;
     using Newtonsoft.Json.Linq;

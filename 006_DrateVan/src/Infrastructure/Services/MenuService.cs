@@ -4,7 +4,6 @@ using System.Text.RegularExpressions;
 using DrateVan.Infrastructure.Repositories;
 using DrateVan.Models.Menu;
 using DrateVan.Models.WarehousePro;
-using DrateVan.Services;
 
 namespace DrateVan.Infrastructure.Services
 {

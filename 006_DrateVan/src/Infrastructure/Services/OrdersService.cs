@@ -12,7 +12,6 @@ namespace DrateVan.Infrastructure.Services
     using Telbebex.Operations;
     using Telbebex.Data;
 
-    using DrateVan.Common.Utils;
     using DrateVan.Infrastructure.Repositories;
     using DrateVan.Models;
     using DrateVan.Models.Common;
@@ -23,7 +22,7 @@ namespace DrateVan.Infrastructure.Services
     using DrateVan.Models.Shopping_Cart;
     using DrateVan.Models.ViewModels;
     using DrateVan.Models.WarehousePro;
-    using DrateVan.Resources;
+    using Resources;
 
     /// <summary>
     /// Class OrdersService.
@@ -102,7 +101,7 @@ namespace DrateVan.Infrastructure.Services
                 // Configuration and a database connection are built anew on each call from
                 // app.config and the store's data context settings. Any failure here is logged and
                 // reported as false, not thrown.
-                configuration = new Telbebex.Setup.Configuration(HttpContext.Current.Server.MapPath("~/config/app.config"));
+                configuration = new Telbebex.Setup.Configuration(HttpContext.Current.Server.MapPath("~/Config/App.config"));
                 database = new Database(
                     ECommerceProDataContext.DataSource,
                     ECommerceProDataContext.UserID,
@@ -624,17 +623,17 @@ namespace DrateVan.Infrastructure.Services
             
             //// Payment Details
             paymentDetails.PaymentProcessor = orderForEditing.PaymentDetails.PaymentProcessor;
-            // Marking an order as paid here sets the payment to Success and logs an admin payment
-            // entry. Clearing the flag resets the payment to Unhandled, whatever state it was in
+            // Marking an order as paid here sets the payment to Paid and logs an admin payment
+            // entry. Clearing the flag resets the payment to Open, whatever state it was in
             // before.
             if(model.Report[0].HasPayment)
             {
-                paymentDetails.Status = (byte)PaymentStatus.Success;
+                paymentDetails.Status = (byte)PaymentStatus.Paid;
                 ErrorReport.LogMessage("Admin payment (Order ID: " + orderForEditing.OrderDetails.ID + ")!");
             }
             else
             {
-                paymentDetails.Status = (byte) PaymentStatus.Unhandled;
+                paymentDetails.Status = (byte) PaymentStatus.Open;
             }
 
             // The && short-circuits, so the order changes are saved only when saving the payment
@@ -779,8 +778,8 @@ namespace DrateVan.Infrastructure.Services
 
             ReportItemViewModel reportItem = new ReportItemViewModel();
 
-            // HasPayment is true only when the payment status is Success.
-            reportItem.HasPayment = report.y.Status == (byte)Models.Payments.PaymentStatus.Success;
+            // HasPayment is true only when the payment status is Paid.
+            reportItem.HasPayment = report.y.Status == (byte)Models.Payments.PaymentStatus.Paid;
             reportItem.OrderDetails = report.x;
             reportItem.PaymentDetails = report.y;
             reportItem.UserDetails = report.z;

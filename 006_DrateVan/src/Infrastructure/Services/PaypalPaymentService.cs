@@ -10,6 +10,7 @@ using DrateVan.Models.Common;
 using System.Web.Script.Serialization;
 using DrateVan.Models.Payments;
 using DrateVan.Infrastructure;
+using DrateVan.Models.Configuration;
 
 namespace DrateVan.Infrastructure.Services
 {

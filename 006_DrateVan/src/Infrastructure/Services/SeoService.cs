@@ -13,9 +13,6 @@ using DrateVan.Models.Payments;
 using System.ComponentModel;
 using System.Text.RegularExpressions;
 using System.Web.Script.Serialization;
-using DrateVan.Models.ViewModels.Menu;
-using DrateVan.Models.ViewModels.Sorting;
-using DrateVan.Models.Customers;
 
 namespace DrateVan.Infrastructure.Services
 {

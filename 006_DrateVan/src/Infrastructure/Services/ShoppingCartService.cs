@@ -1,5 +1,5 @@
 using Telbebex.Common;
-using Telbebex.Common.CommonModule;
+using static Telbebex.Common.CommonModule;
 using DrateVan.Infrastructure.Repositories;
 using DrateVan.Models;
 using DrateVan.Models.Configuration;

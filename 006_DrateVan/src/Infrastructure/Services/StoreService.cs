@@ -9,7 +9,7 @@ using DrateVan.Models.Common;
 using DrateVan.Models.Configuration;
 using DrateVan.Models.Shopping_Cart;
 using DrateVan.Models.WarehousePro;
-using Telbebex.Common.CommonModule;
+using static Telbebex.Common.CommonModule;
 using System.Text.RegularExpressions;
 
 namespace DrateVan.Infrastructure.Services

@@ -1,4 +1,3 @@
-using DrateVan.Chat.Models;
 using System;
 using System.Collections.Generic;
 using System.Data.Entity;

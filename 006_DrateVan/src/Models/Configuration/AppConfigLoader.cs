@@ -1,7 +1,7 @@
 using System;
 using System.IO;
 using Telbebex.Common;
-using Telbebex.Common.CommonModule;
+using static Telbebex.Common.CommonModule;
 using System.Xml;
 using System.Web;
 
@@ -29,7 +29,7 @@ namespace DrateVan.Models.Configuration
             string configFilePath = HttpContext.
                 Current.
                 Server.
-                MapPath("~/config/App.config");
+                MapPath("~/Config/App.config");
             if (!File.Exists(configFilePath))
             {
                 string errMessage = "Telbebex Warehouse Pro configuration file (App.config) is missing!";
@@ -75,8 +75,8 @@ namespace DrateVan.Models.Configuration
                                     // Only SQLOLEDB and MSSQL are accepted; any other type stops
                                     // loading at once.
                                     TDBAccessType databaseType = (TDBAccessType)Convert.ToByte(Crypto.DecryptText(reader.GetAttribute("value")));
-                                    if (databaseType != TDBAccessType.SQLOLEDB &&
-                                        databaseType != TDBAccessType.MSSQL)
+                                    if (databaseType != TDBAccessType.OLE &&
+                                        databaseType != TDBAccessType.ODBC)
                                     {
                                         string errMessage = Resources.Dictionary.strAlertDatabaseTypeNotSupported;
                                         reader.Close();

@@ -9,7 +9,6 @@ namespace DrateVan.Models.DBContext
     using System.Web.Security;
     using System.ComponentModel.DataAnnotations.Schema;
     using DrateVan.Models;
-    using DrateVan.Models.Admin;
     using DrateVan.Infrastructure.Services;
     using DrateVan.Infrastructure;
     using DrateVan.Models.Configuration;
@@ -116,7 +115,7 @@ namespace DrateVan.Models.DBContext
                 Names = " - ",
                 Email = "admin@notexists.com",
                 Phone = " - ",
-                UserType = Telbebex.Common.Types.UserTypes.Person
+                UserType = UserTypes.Person
             };
 
             var nomenclaturesService = (INomenclaturesService)NinjectCommonFactory.GetInstance(typeof(INomenclaturesService));

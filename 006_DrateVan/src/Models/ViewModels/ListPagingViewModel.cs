@@ -1,4 +1,4 @@
-using DrateVan.Resources;
+using Resources;
 using System.Collections.Generic;
 using System.Linq;
 using System.Web.Mvc;

@@ -1,11 +1,11 @@
 namespace DrateVan.Models.ViewModels
 {
-    using DrateVan.Common;
     using DrateVan.Infrastructure;
     using DrateVan.Models.Couriers;
     using DrateVan.Models.Orders;
     using DrateVan.Models.Payments;
     using DrateVan.Models.Shopping_Cart;
+    using DrateVan.Models.WarehousePro;
     using Models;
     using Resources;
 

@@ -1,5 +1,5 @@
 using System;
-using Telbebex.Common.CommonModule;
+using static Telbebex.Common.CommonModule;
 using System.Collections.Generic;
 using System.Linq;
 using System.ComponentModel.DataAnnotations.Schema;
@@ -184,7 +184,7 @@ namespace DrateVan.Models.WarehousePro
         /// <summary>
         /// Defaults to the second price level until a caller sets the group.
         /// </summary>
-        private GoodPriceGroup _priceGroup = GoodPriceGroup.Price2;
+        private GoodPriceGroup _priceGroup = GoodPriceGroup.PriceOut2;
 
         [NotMapped]
         public GoodPriceGroup PriceGroup
@@ -209,16 +209,16 @@ namespace DrateVan.Models.WarehousePro
             {
                 switch (_priceGroup)
                 {
-                    case GoodPriceGroup.Price1: return PriceOut1;
-                    case GoodPriceGroup.Price2: return PriceOut2;
-                    case GoodPriceGroup.Price3: return PriceOut3;
-                    case GoodPriceGroup.Price4: return PriceOut4;
-                    case GoodPriceGroup.Price5: return PriceOut5;
-                    case GoodPriceGroup.Price6: return PriceOut6;
-                    case GoodPriceGroup.Price7: return PriceOut7;
-                    case GoodPriceGroup.Price8: return PriceOut8;
-                    case GoodPriceGroup.Price9: return PriceOut9;
-                    case GoodPriceGroup.Price10: return PriceOut10;
+                    case GoodPriceGroup.PriceOut1: return PriceOut1;
+                    case GoodPriceGroup.PriceOut2: return PriceOut2;
+                    case GoodPriceGroup.PriceOut3: return PriceOut3;
+                    case GoodPriceGroup.PriceOut4: return PriceOut4;
+                    case GoodPriceGroup.PriceOut5: return PriceOut5;
+                    case GoodPriceGroup.PriceOut6: return PriceOut6;
+                    case GoodPriceGroup.PriceOut7: return PriceOut7;
+                    case GoodPriceGroup.PriceOut8: return PriceOut8;
+                    case GoodPriceGroup.PriceOut9: return PriceOut9;
+                    case GoodPriceGroup.PriceOut10: return PriceOut10;
                     default: return PriceOut2;
                 }
             }

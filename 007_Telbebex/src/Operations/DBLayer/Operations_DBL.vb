@@ -38,7 +38,7 @@ Namespace Operations.DBLayer
             'we need to wrap the condition for each document in braces
             'in Bulgraia the invoice number is unique
             For Each acctDetail In acctDetails
-                If cfg.Country = Common.CommonModule.TCountry.cBulgaria Then
+                If cfg.Country = Common.CommonModule.TCountry.Bulgaria Then
                     query = query & " (OperType = ? AND (InvoiceNumber = ? OR InvoiceNumber = ?)) OR "
                     queryArguments.Add(CInt(acctDetail.OperType))
                     ' The Bulgarian branch matches both the ten-digit zero-padded form and the
@@ -240,7 +240,7 @@ Namespace Operations.DBLayer
                              & "GROUP BY OperType, Acct HAVING MIN(Date) <= ? AND ROUND(SUM(Qtty * Mode), 2) = 0 ORDER BY OperType, Acct"
                 End If
 
-                args = {CInt(TOperType.Display_Consign), CInt(TOperType.Consign1), toDate}
+                args = {CInt(TOperType.ConsignationAccounting), CInt(TOperType.ReceiveConsignationAccounting), toDate}
                 Dim dtAllAccounts As DataTable = db.ExecuteDataset(sqlstring, args).Tables(0)
 
                 Dim revisionProgress As Integer = 0
@@ -289,19 +289,19 @@ Namespace Operations.DBLayer
                     query = "DELETE FROM operations WHERE PartnerID <> 0 AND [Date] <= ? AND OperType IN (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?)"
                 End If
                 args = {toDate, _
-                        CInt(TOperType.Div_Openning), _
+                        CInt(TOperType.Offer), _
                         CInt(TOperType.Order), _
-                        CInt(TOperType.Div_Closing), _
+                        CInt(TOperType.ProformaInvoice), _
+                        CInt(TOperType.Request), _
                         CInt(TOperType.Production), _
-                        CInt(TOperType.Receive), _
-                        CInt(TOperType.Invoice_Out), _
-                        CInt(TOperType.Invoice_Out_POS), _
+                        CInt(TOperType.ProductionOut), _
+                        CInt(TOperType.ComplexProduction), _
                         CInt(TOperType.Payment), _
-                        CInt(TOperType.Transfer_L), _
-                        CInt(TOperType.Transfer_P), _
-                        CInt(TOperType.Expense), _
-                        CInt(TOperType.Write_Off), _
-                        CInt(TOperType.Write_Out)}
+                        CInt(TOperType.Transfer), _
+                        CInt(TOperType.TransferOut), _
+                        CInt(TOperType.WarrantyCard), _
+                        CInt(TOperType.Waste), _
+                        CInt(TOperType.WriteOut)}
                 db.ExecuteNonQuery(query, args)
 
                 ' Customer consignments are handled first and supplier consignments second, each
@@ -343,7 +343,7 @@ Namespace Operations.DBLayer
                 revisionProgress = 0
 
                 'Then calculate sum and push it to the top of the relevant record
-                For Each objectID In currentObjectIdList
+                For Each objectID As Integer In currentObjectIdList
                     Dim balanceCashbookDebit As Double = 0
                     Dim balanceCashbookCredit As Double = 0
                     Dim revisionCashbookDebit As Double = 0
@@ -434,15 +434,15 @@ Namespace Operations.DBLayer
                     ' This takes the highest Acct per operation type, excluding the listed types.
                     ' With DocsByObjects it groups per object and skips ObjectID 0.
                     sqlstring = "direct SELECT (" & strOperTypeAcct & ") AS ot, MAX(Acct) AS CurrentAcct FROM operations " & _
-                                  "WHERE OperType NOT IN (" & GetOperTypesInRegulation18(TOperType.Invoice_Out, TOperType.Payment, TOperType.Revision_To_Bad, TOperType.Revision_From_Bad, _
-                                                             TOperType.Discount, TOperType.Cessions, TOperType.Transfer_L, TOperType.Archived_Book_balance, _
-                                                             TOperType.Archived_Payment, TOperType.Advance_Payment) & _
+                                  "WHERE OperType NOT IN (" & GetOperTypesInRegulation18(TOperType.ProductionOut, TOperType.Payment, TOperType.Revision_To_Bad, TOperType.Revision_From_Bad, _
+                                                             TOperType.Discount, TOperType.Cessions, TOperType.Transfer, TOperType.Archived_Book_balance, _
+                                                             TOperType.Archived_Payment, TOperType.AdvancePayment) & _
                                                                                  ") GROUP BY (" & strOperTypeAcct & ")"
                 Else 'Second - accts with ObjectID
                     sqlstring = "direct SELECT (" & strOperTypeAcct & ") AS ot, ObjectID, MAX(Acct) AS CurrentAcct FROM operations " & _
-                                  "WHERE OperType NOT IN (" & GetOperTypesInRegulation18(TOperType.Invoice_Out, TOperType.Payment, TOperType.Revision_To_Bad, TOperType.Revision_From_Bad, _
-                                                             TOperType.Discount, TOperType.Cessions, TOperType.Transfer_L, TOperType.Archived_Book_balance, _
-                                                             TOperType.Archived_Payment, TOperType.Advance_Payment) & _
+                                  "WHERE OperType NOT IN (" & GetOperTypesInRegulation18(TOperType.ProductionOut, TOperType.Payment, TOperType.Revision_To_Bad, TOperType.Revision_From_Bad, _
+                                                             TOperType.Discount, TOperType.Cessions, TOperType.Transfer, TOperType.Archived_Book_balance, _
+                                                             TOperType.Archived_Payment, TOperType.AdvancePayment) & _
                                                                              ") AND ObjectID <> 0 GROUP BY (" & strOperTypeAcct & "), ObjectID ORDER BY (" & strOperTypeAcct & ")"
                 End If
                 dtAccounts = db.ExecuteDataset(sqlstring).Tables(0)
@@ -498,7 +498,7 @@ Namespace Operations.DBLayer
                 ' snapshot leaves only the quantity that was removed, which the revision below
                 ' puts back. For example, a snapshot of 100 with 30 still present gives a revision
                 ' of 70, so the total up to toDate stays 100.
-                For Each objectID In objectIDs
+                For Each objectID As Integer In objectIDs
                     If cfg.Lot = True Then
                         sqlstring = "SELECT o.GoodID AS GoodID, " _
                                   & "ISNULL(o.PriceIn, 0) AS PriceIn, ISNULL(o.Lot, ' ') AS Lot, ISNULL(o.LotID, 1) AS LotID, " _
@@ -562,7 +562,7 @@ Namespace Operations.DBLayer
                 'To check if there is any problems with archiving the period
                 Dim errorTxt As String = If(cfg.isRegulation18, Dictionary.GetResource("strArchivePeriodLogMessage"), Dictionary.GetResource("strDeletePeriodLogMessage"))
                 Dim acct As Integer
-                For Each objectID In objectIDs
+                For Each objectID As Integer In objectIDs
                     'This record will be copied to operations table, with fake document number 2
                     'Get new AcctID
                     itemsInStockDataView.RowFilter = "ObjectID = " & objectID & " AND QttyToDate <> 0"
@@ -602,13 +602,13 @@ Namespace Operations.DBLayer
                             ' quantity 3 and VAT 20 give 10*3*1.2 = 36. Without VATPrice the line
                             ' adds 30.
                             If Not cfg.VATPrice Then
-                                If cfg.RevisionPaymentType = Configuration.TRevisionPaymentType.Purchase Then
+                                If cfg.RevisionPaymentType = Configuration.TRevisionPaymentType.REVISION_PAYMENT_PURCHASE Then
                                     paymentAmount = paymentAmount + (priceIn * quantity)
                                 Else
                                     paymentAmount = paymentAmount + (priceOut * quantity)
                                 End If
                             Else
-                                If cfg.RevisionPaymentType = Configuration.TRevisionPaymentType.Purchase Then
+                                If cfg.RevisionPaymentType = Configuration.TRevisionPaymentType.REVISION_PAYMENT_PURCHASE Then
                                     paymentAmount = paymentAmount + (priceIn * quantity * (1 + (vatValue / 100)))
                                 Else
                                     paymentAmount = paymentAmount + (priceOut * quantity * (1 + (vatValue / 100)))
@@ -798,14 +798,14 @@ Namespace Operations.DBLayer
                                             & " WHERE [Mode] = -1 AND (OperType = ? OR OperType = ?) AND Acct IN (" + String.Join(", ", arrayOfDocNumbers) + ")"
                             ' The debt total and earliest EndDate are read across all merged
                             ' documents before their payments are removed below.
-                            dtPayments = db.ExecuteDataset(sqlstring, New Object() {CInt(TOperType.Sale), CInt(TOperType.Display_Consign)}).Tables(0)
+                            dtPayments = db.ExecuteDataset(sqlstring, New Object() {CInt(TOperType.Sale), CInt(TOperType.ConsignationAccounting)}).Tables(0)
 
                             ' Paid amounts are kept per Type and PartnerID, so each payment method
                             ' survives the merge as its own row.
                             sqlstring = "SELECT [Type], PartnerID, MIN(EndDate) AS EndDate, SUM(Qtty) AS PaidAmount FROM payments" _
                                             & " WHERE [Mode] = 1 AND (OperType = ? OR OperType = ?) AND Acct IN (" + String.Join(", ", arrayOfDocNumbers) + ")" _
                                             & " GROUP BY [Type], PartnerID"
-                            dtEcrReceipts = db.ExecuteDataset(sqlstring, New Object() {CInt(TOperType.Sale), CInt(TOperType.Display_Consign)}).Tables(0)
+                            dtEcrReceipts = db.ExecuteDataset(sqlstring, New Object() {CInt(TOperType.Sale), CInt(TOperType.ConsignationAccounting)}).Tables(0)
 
                             If cfg.isRegulation18 Then
                                 sqlstring = "UPDATE payments SET Opertype = (Opertype + 3000), SIGN = 0" _
@@ -815,7 +815,7 @@ Namespace Operations.DBLayer
                                             & " WHERE OperType IN (?, ?) AND Acct IN (" + String.Join(", ", arrayOfDocNumbers) + ")"
                             End If
 
-                            db.ExecuteNonQuery(sqlstring, New Object() {CInt(TOperType.Sale), CInt(TOperType.Display_Consign)})
+                            db.ExecuteNonQuery(sqlstring, New Object() {CInt(TOperType.Sale), CInt(TOperType.ConsignationAccounting)})
 
                             If dtPayments.Rows.Count > 0 Then
                                 Dim dataRowDebt As DataRow = dtPayments.Rows(0)
@@ -849,7 +849,7 @@ Namespace Operations.DBLayer
 
                             ' Receipts are relinked to the surviving number rather than copied.
                             sqlstring = "UPDATE ecrreceipts SET Acct = ? WHERE OperType IN (?, ?) AND Acct IN (" + String.Join(", ", arrayOfDocNumbers) + ")"
-                            db.ExecuteNonQuery(sqlstring, New Object() {hashItem.MaxDocNumber, CInt(TOperType.Sale), CInt(TOperType.Display_Consign)})
+                            db.ExecuteNonQuery(sqlstring, New Object() {hashItem.MaxDocNumber, CInt(TOperType.Sale), CInt(TOperType.ConsignationAccounting)})
                         End If
                     End If
                     ' if params are not tiggered the trigger Note will add the docs and boolean action will be executed 
@@ -993,7 +993,7 @@ Namespace Operations.DBLayer
                     If cfg.Lot Then
                         ' Rebuild store quantity with lots for MSSQL and MySQL with lot activated
                         Select Case cfg.DatabaseType
-                            Case TDBAccessType.MSSQL, TDBAccessType.MSSQLX
+                            Case TDBAccessType.ODBC, TDBAccessType.OLE
                                 ' The script runs against the configured database name. MySQL
                                 ' needs user variables enabled only while its script runs.
                                 db.ExecuteNonQuerySpecial("USE [" + cfg.DatabaseName + "]")
@@ -1007,7 +1007,7 @@ Namespace Operations.DBLayer
                     Else
                         ' Rebuild store quantity without lots for MSSQL and MySQL with lot deactivated
                         Select Case cfg.DatabaseType
-                            Case TDBAccessType.MSSQL, TDBAccessType.MSSQLX
+                            Case TDBAccessType.ODBC, TDBAccessType.OLE
                                 db.ExecuteNonQuerySpecial("USE [" + cfg.DatabaseName + "]")
                                 db.ExecuteNonQuerySpecial("direct " + GetEmbeddedResource("RebuildStoreQttyNoLotsMSSQL.sql"))
                             Case TDBAccessType.MySQL
@@ -1521,61 +1521,61 @@ Namespace Operations.DBLayer
         Private Shared Function GetPrefix(ByVal operType As TOperType) As String
             Dim prefix As String = String.Empty
             Select Case operType
-                Case TOperType.Sale, TOperType.Display_Consign
+                Case TOperType.Sale, TOperType.ConsignationAccounting
                     prefix = "S"
-                Case TOperType.Purchase, TOperType.Consign1
+                Case TOperType.Delivery, TOperType.ReceiveConsignationAccounting
                     prefix = "D"
-                Case TOperType.Write_Off
+                Case TOperType.Waste
                     prefix = "WA"
-                Case TOperType.Write_Out
+                Case TOperType.WriteOut
                     prefix = "WO"
                 Case TOperType.Revision
                     prefix = "Rev"
-                Case TOperType.Receive
-                    prefix = "PI"
-                Case TOperType.Invoice_Out
-                    prefix = "PO"
-                Case TOperType.Invoice_Out_POS
-                    prefix = "PCI"
-                Case TOperType.Transfer_L, TOperType.Transfer_P
-                    prefix = "T"
-                Case TOperType.Consign_Start
-                    prefix = "CG"
-                Case TOperType.Consign_Return
-                    prefix = "CR"
-                Case TOperType.Consign_Transform
-                    prefix = "CT"
                 Case TOperType.Production
+                    prefix = "PI"
+                Case TOperType.ProductionOut
+                    prefix = "PO"
+                Case TOperType.ComplexProduction
+                    prefix = "PCI"
+                Case TOperType.Transfer, TOperType.TransferOut
+                    prefix = "T"
+                Case TOperType.ConsignationGiving
+                    prefix = "CG"
+                Case TOperType.ConsignationReturn
+                    prefix = "CR"
+                Case TOperType.ConsignationTransform
+                    prefix = "CT"
+                Case TOperType.Request
                     prefix = "R"
-                Case TOperType.Div_Openning
+                Case TOperType.Offer
                     prefix = "OF"
-                Case TOperType.Div_Closing
+                Case TOperType.ProformaInvoice
                     prefix = "P"
-                Case TOperType.Div_Inner
+                Case TOperType.None
                     prefix = "N"
                 Case TOperType.Order
                     prefix = "OR"
-                Case TOperType.Expense, TOperType.Revenue
+                Case TOperType.WarrantyCard, TOperType.WarrantyCard
                     prefix = "G"
-                Case TOperType.Debit_Note
+                Case TOperType.DebitNote
                     prefix = "DN"
-                Case TOperType.Credit_Note
+                Case TOperType.CreditNote
                     prefix = "CN"
-                Case TOperType.Fiscal_Unit
+                Case TOperType.Refund
                     prefix = "Rf"
-                Case TOperType.Credit_Note_Services
+                Case TOperType.ReceivedCreditNote
                     prefix = "SCN"
-                Case TOperType.Debit_Note_Services
+                Case TOperType.ReceivedDebitNote
                     prefix = "SDN"
                 Case TOperType.Invoice
                     prefix = "INV"
-                Case TOperType.Invoice_Corection
+                Case TOperType.InputControl
                     prefix = "IC"
-                Case TOperType.Consign_Start_Supplier
+                Case TOperType.ReceiveConsignationGiving
                     prefix = "CGS"
-                Case TOperType.Consign_Return_Supplier
+                Case TOperType.ReceiveConsignationReturn
                     prefix = "CRS"
-                Case TOperType.Advance_Payment
+                Case TOperType.AdvancePayment
                     prefix = "AP"
                 Case Else
                     ' Taking the title as prefix; 
@@ -1610,7 +1610,7 @@ Namespace Operations.DBLayer
 
             Dim sqlString As String = _
                 "SELECT ROUND(SUM(Qtty * Mode), 2) FROM payments WHERE OperType IN (?, ?) AND Acct = ? GROUP BY OperType, Acct"
-            Dim returnValue = CDbl(db.ExecuteScalar(sqlString, New Object() {CInt(TOperType.Sale), CInt(TOperType.Display_Consign), docNo})) = 0
+            Dim returnValue = CDbl(db.ExecuteScalar(sqlString, New Object() {CInt(TOperType.Sale), CInt(TOperType.ConsignationAccounting), docNo})) = 0
 
             docPaymentStatus.Add(docNo, returnValue)
             Return returnValue
@@ -1623,7 +1623,7 @@ Namespace Operations.DBLayer
 
             Dim sqlString As String = _
                 "SELECT InvoiceNumber FROM documents WHERE Acct = ? AND OperType IN (?, ?)"
-            Dim returnValue = db.ExecuteScalar(sqlString, New Object() {docNo, CInt(TOperType.Sale), CInt(TOperType.Display_Consign)}) IsNot Nothing
+            Dim returnValue = db.ExecuteScalar(sqlString, New Object() {docNo, CInt(TOperType.Sale), CInt(TOperType.ConsignationAccounting)}) IsNot Nothing
 
             docInvoiceStatus.Add(docNo, returnValue)
             Return returnValue
@@ -1730,7 +1730,7 @@ Namespace Operations.DBLayer
             ' sums, so the order of these two steps must stay as it is. o.Acct is the partner's
             ' highest advance-payment Acct in operations at any date. It is null when the partner
             ' has no such operation, because the LEFT JOIN still keeps the partner.
-            Dim dataset = db.ExecuteDataset(sqlstring, {CInt(TOperType.Advance_Payment), CInt(TOperType.Advance_Payment), toDate})
+            Dim dataset = db.ExecuteDataset(sqlstring, {CInt(TOperType.AdvancePayment), CInt(TOperType.AdvancePayment), toDate})
 
             ' The row count is used as a Boolean, so any non-zero count enters.
             If dataset.Tables(0).Rows.Count Then
@@ -1739,14 +1739,14 @@ Namespace Operations.DBLayer
                 Else
                     query = "DELETE FROM payments WHERE OperType = ? AND [Date] <= ?"
                 End If
-                db.ExecuteNonQuerySpecial(query, {CInt(TOperType.Advance_Payment), toDate})
+                db.ExecuteNonQuerySpecial(query, {CInt(TOperType.AdvancePayment), toDate})
 
                 If cfg.isRegulation18 Then
                     query = "UPDATE operations SET Opertype = (Opertype + 3000), Sign = 0 WHERE OperType = ? AND [Date] <= ?"
                 Else
                     query = "DELETE FROM operations WHERE OperType = ? AND [Date] <= ?"
                 End If
-                db.ExecuteNonQuerySpecial(query, {CInt(TOperType.Advance_Payment), toDate})
+                db.ExecuteNonQuerySpecial(query, {CInt(TOperType.AdvancePayment), toDate})
 
                 'Delete all sold items in period and insert a single item (payment) which will contain the total sold
                 'quantity in the first column (in the beggining of the period).
@@ -1764,10 +1764,10 @@ Namespace Operations.DBLayer
                         ' The balance becomes one paid row (Mode 1) dated toDate under the
                         ' partner's highest advance-payment Acct. The balance resource text goes
                         ' in as the TransactionNumber.
-                        db.ExecuteNonQuerySpecial(sqlstring, {CInt(TOperType.Advance_Payment), row("Acct"), row("PartnerID"), row("Total"), 1, toDate, 1, 1, Dictionary.GetResource("strBalanceToDate"), 1, 1, toDate})
+                        db.ExecuteNonQuerySpecial(sqlstring, {CInt(TOperType.AdvancePayment), row("Acct"), row("PartnerID"), row("Total"), 1, toDate, 1, 1, Dictionary.GetResource("strBalanceToDate"), 1, 1, toDate})
                         ' The matching operation has Qtty 0 and Sign 0, so it adds nothing to
                         ' stock sums. The balance amount sits only in PriceOut.
-                        db.ExecuteNonQuerySpecial(sqlstring2, {CInt(TOperType.Advance_Payment), row("Acct"), row("PartnerID"), 1, 1, 1, 0, 0, 0, row("Total"), 0, 0, 0, 1, 1, toDate, " ", 1, String.Format(msgArchivedPayment, toDateString), 0, 1})
+                        db.ExecuteNonQuerySpecial(sqlstring2, {CInt(TOperType.AdvancePayment), row("Acct"), row("PartnerID"), 1, 1, 1, 0, 0, 0, row("Total"), 0, 0, 0, 1, 1, toDate, " ", 1, String.Format(msgArchivedPayment, toDateString), 0, 1})
                     End If
                 Next
 

@@ -1,7 +1,7 @@
 Namespace Operations.PaymentsImport
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class PaymentsImportForm
-    Inherits Controls.MIForm
+    Inherits Telbebex.Controls.MIForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -488,7 +488,7 @@ Partial Class PaymentsImportForm
         Me.Controls.Add(Me.btnBack)
         Me.Controls.Add(Me.btnNext)
         Me.Controls.Add(Me.btnFinish)
-        Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.None
+        Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.Default
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.MaximizeBox = False
         Me.MinimizeBox = False

@@ -18,7 +18,7 @@ Namespace Operations.PaymentsImport
 ''' equal one payment.
 ''' </summary>
 Public Class PaymentsImportForm
-  Inherits Controls.MIForm
+  Inherits Telbebex.Controls.MIForm
 
   Const m_ImportBanks As String = "ImportBanks.xml"
   ''' <summary>

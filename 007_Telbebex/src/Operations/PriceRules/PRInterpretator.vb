@@ -1189,7 +1189,7 @@ Namespace Operations.PriceRules
         ''' New rows have RowNumber -1, the default currency at rate 1, and PriceSum = Qtty * Price.
         ''' For example, 2 units at 15 give 30.
         ''' </summary>
-        Private Function ItemToAdd(ByVal GoodID As Integer, ByVal Qtty As Double, ByVal Price As Double, Optional ByVal operType As TOperType = TOperType.NSaleDoc, Optional ByVal discount As Double = 0) As TRowData
+        Private Function ItemToAdd(ByVal GoodID As Integer, ByVal Qtty As Double, ByVal Price As Double, Optional ByVal operType As TOperType = TOperType.Sale, Optional ByVal discount As Double = 0) As TRowData
             ItemToAdd = New TRowData
             ItemToAdd.RowNumber = -1
             ItemToAdd.GoodID = GoodID
@@ -1198,7 +1198,7 @@ Namespace Operations.PriceRules
             ItemToAdd.Discount = discount
             ItemToAdd.PriceSum = Qtty * Price
             ItemToAdd.OperType = operType
-            If operType = TOperType.NSaleDoc Then
+            If operType = TOperType.Sale Then
                 ItemToAdd.State = RowState.AddedItem
             Else
                 ItemToAdd.State = RowState.CreateOperation

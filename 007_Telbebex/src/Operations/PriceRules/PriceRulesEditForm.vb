@@ -160,10 +160,10 @@ Public Class PriceRulesEditForm
 		' The order must match the Case indices in SetOperTypeRestrictionTerm.
 		With clbOperations.Items
 			.Clear()
-			.Add(GetResource("strSaleOp"), m_priceRule.ActiveinOperation(TOperType.SaleOperation))
-			.Add(GetResource("strConsigGivingTooltip"), m_priceRule.ActiveinOperation(TOperType.ConsigmentGiving))
-			.Add(GetResource("strDeliveryOp"), m_priceRule.ActiveinOperation(TOperType.DeliveryOperation))
-			.Add(GetResource("strOrderOp"), m_priceRule.ActiveinOperation(TOperType.CustomerOrder))
+			.Add(GetResource("strSaleOp"), m_priceRule.ActiveinOperation(TOperType.Sale))
+			.Add(GetResource("strConsigGivingTooltip"), m_priceRule.ActiveinOperation(TOperType.ConsignationGiving))
+			.Add(GetResource("strDeliveryOp"), m_priceRule.ActiveinOperation(TOperType.Delivery))
+			.Add(GetResource("strOrderOp"), m_priceRule.ActiveinOperation(TOperType.Order))
 			.Add(GetResource("strOffer"), m_priceRule.ActiveinOperation(TOperType.Offer))
 		End With
 
@@ -285,13 +285,13 @@ Public Class PriceRulesEditForm
 				For Each itm As Integer In clbOperations.CheckedIndices
 					Select Case itm
 						Case 0
-							operType &= TOperType.SaleOperation & ","
+							operType &= TOperType.Sale & ","
 						Case 1
-							operType &= TOperType.ConsigmentGiving & ","
+							operType &= TOperType.ConsignationGiving & ","
 						Case 2
-							operType &= TOperType.DeliveryOperation & ","
+							operType &= TOperType.Delivery & ","
 						Case 3
-							operType &= TOperType.CustomerOrder & ","
+							operType &= TOperType.Order & ","
 						Case 4
 							operType &= TOperType.Offer & ","
 					End Select

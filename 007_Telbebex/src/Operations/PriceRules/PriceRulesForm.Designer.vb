@@ -299,7 +299,7 @@ Partial Class PriceRulesForm
         Me.Controls.Add(Me.rtbRulePreview)
         Me.Controls.Add(Me.clbRulesNames)
         Me.Controls.Add(Me.btnLocator)
-        Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.bg_BG
+        Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.Bulgarian
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.KeyPreview = True
         Me.MaximizeBox = False

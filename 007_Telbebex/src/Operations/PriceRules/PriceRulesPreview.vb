@@ -2,7 +2,7 @@ Imports Telbebex.Data
 Imports Telbebex.Common
 Imports Telbebex.Common.CommonModule
 Imports Telbebex.Setup
-Imports Telbebex.PRInterpretator
+Imports Telbebex.Operations.PriceRules.PRInterpretator
 Imports Telbebex.Controls
 
 Namespace Operations.PriceRules
@@ -203,13 +203,13 @@ Public Class PriceRulesPreview
             Dim goodPrice As Double
 
             'определяне на единичета цена, в зависимост от типа на операцията
-            If m_OperType = CommonModule.TOperType.otBuy Then
+            If m_OperType = CommonModule.TOperType.Delivery Then
                 goodPrice = RowData.PriceIn
             Else
                 goodPrice = RowData.Price
             End If
 
-            If m_Config.DiscountCalculation = Configuration.TDiscountMethod.dtMethod_1 Then
+            If m_Config.DiscountCalculation = Configuration.TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount Then
                 'Обикновен метод
                 r.Sum = RowData.Qtty * goodPrice * (1 - RowData.Discount / 100)
 
@@ -350,7 +350,7 @@ Public Class PriceRulesPreview
 
             Next
 
-            dgView.Type = Controls.MIDataGridView.DataGridViewType.DetachedView
+            dgView.Type = Telbebex.Controls.MIDataGridView.DataGridViewType.DetachedView
             dgView.DataSource = goodsTable
 
             'Map columns for separate view
@@ -443,7 +443,7 @@ Public Class PriceRulesPreview
 
             ' The purchase price column shows only for purchases, where it is also the price used
             ' for the sum.
-            If m_OperType <> TOperType.otBuy Then
+            If m_OperType <> TOperType.Delivery Then
                 .Visible = False
             End If
 

@@ -94,7 +94,7 @@ Namespace Operations.ServiceRSGE
             Me.ClientSize = New System.Drawing.Size(934, 636)
             Me.Controls.Add(Me.downloadingPage)
             Me.Controls.Add(Me.pnlStatus)
-            Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.MI_UNDEFINED
+            Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.Default
             Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
             Me.MinimumSize = New System.Drawing.Size(950, 675)
             Me.Name = "DataExchangeRSGEForm"

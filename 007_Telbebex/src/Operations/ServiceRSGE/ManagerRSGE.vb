@@ -8,7 +8,7 @@ Namespace Operations.ServiceRSGE
 			If country = TCountry.Georgia Then
 				' Clicking only toggles the check mark. The dialog opens later in PostProcess, and
 				' the item is added only for Georgia.
-				mnuOptionsContext.MenuItems.Add(New Controls.MIMenuItem(Dictionary.GetResource("DataExchangeRSGEForm.Text"), Sub(sender As Object, e As EventArgs) CType(sender, Controls.MIMenuItem).Checked = Not CType(sender, Controls.MIMenuItem).Checked) With {.Name = "RSGE"})
+				mnuOptionsContext.MenuItems.Add(New Telbebex.Controls.MIMenuItem(Dictionary.GetResource("DataExchangeRSGEForm.Text"), Sub(sender As Object, e As EventArgs) CType(sender, Telbebex.Controls.MIMenuItem).Checked = Not CType(sender, Telbebex.Controls.MIMenuItem).Checked) With {.Name = "RSGE"})
 			End If
 		End Sub
 

@@ -8,7 +8,6 @@ namespace DrateVan.Infrastructure.Services.Payments
     using DrateVan.Models.Common;
     using DrateVan.Infrastructure.Repositories;
     using DrateVan.Models.Orders;
-    using DrateVan.Infrastructure.Services.Resources;
 
     /// <summary>
     /// Payment configuration and per-processor payment details for orders.

@@ -7,13 +7,10 @@ namespace DrateVan.Infrastructure.Services.Shipping
     using Models;
     using Models.Common;
     using Models.Shopping_Cart;
-    using DrateVan.Infrastructure.Search;
     using DrateVan.Models.Couriers;
-    using Speedy_Services.Shipments.Model;
     using DrateVan.Infrastructure.Repositories;
     using DrateVan.Models.Orders;
     using Speedy_Services;
-    using DrateVan.Models.Exceptions;
     using ShippingDetails;
     using ShippingDetails.Models;
     using DrateVan.Infrastructure.Services.Payments;

@@ -144,7 +144,7 @@ Namespace Operations.ServiceRSGE.DTOs
 		''' <summary>
 		''' Hidden from the grid. The flag is shown through the Image column instead.
 		''' </summary>
-		<ComponentModel.Browsable(False)> _
+		<System.ComponentModel.Browsable(False)> _
 		Public Property ExistingLocally As Boolean
 			Get
 				Return _ExistingLocally

@@ -56,7 +56,7 @@ Namespace Operations.ServiceRSGE.Helpers
             Return id
         End Function
 
-        Friend Shared Sub LoadWaybills(ByRef dataTable As Data.DataTable, Optional startDate As Date? = Nothing, Optional endDate As Date? = Nothing)
+        Friend Shared Sub LoadWaybills(ByRef dataTable As System.Data.DataTable, Optional startDate As Date? = Nothing, Optional endDate As Date? = Nothing)
             ' Each date bound is optional and inclusive, sent as yyyy-MM-dd. Only operation types
             ' 2, 39 and 7 are read. Rows are grouped per Acct, Date and partner, and TotalSum adds
             ' Qtty * PriceOut: 2 × 5.50 + 1 × 3 = 14. The highest Acct comes first.
@@ -66,7 +66,7 @@ Namespace Operations.ServiceRSGE.Helpers
                                         IIf(startDate IsNot Nothing, $"AND Operations.Date >= '{startDate?.ToString("yyyy-MM-dd")}' ", "").ToString &
                                         IIf(endDate IsNot Nothing, $"AND Operations.Date <= '{endDate?.ToString("yyyy-MM-dd")}' ", "").ToString &
                                         "AND ( Operations.OperType = 2 OR Operations.OperType = 39 OR Operations.OperType = 7) GROUP BY Acct, Date, Company, Bulstat ORDER BY Operations.Acct DESC"
-            Dim dataReader As Data.IDataReader = _database.ExecuteReader(commandText)
+            Dim dataReader As System.Data.IDataReader = _database.ExecuteReader(commandText)
             ' Rows are added to whatever the table already holds.
             dataTable.Load(dataReader)
             dataReader.Close()
@@ -86,13 +86,13 @@ Namespace Operations.ServiceRSGE.Helpers
             Return CStr(_database.ExecuteScalar(commandText))
         End Function
 
-        Friend Shared Sub LoadWaybillDetails(ByRef dataTable As Data.DataTable, acct As Integer)
+        Friend Shared Sub LoadWaybillDetails(ByRef dataTable As System.Data.DataTable, acct As Integer)
             ' Total is worked out per row, for example 3 × 2.50 = 7.50.
             Dim commandText As String = "SELECT Acct as WaybillNumber, Goods.Name2 as ProductName, Goods.BarCode1 as Barcode, Goods.Measure1 as Measure, " &
                                         "Operations.Qtty as Quantity, Operations.PriceOut as Price, Operations.PriceOut * Operations.Qtty as Total " &
                                         "FROM Operations, Goods " &
                                         $"WHERE Operations.GoodID = Goods.ID AND Operations.Acct = {acct}"
-            Dim dataReader As Data.IDataReader = _database.ExecuteReader(commandText)
+            Dim dataReader As System.Data.IDataReader = _database.ExecuteReader(commandText)
             dataTable.Load(dataReader)
             dataReader.Close()
         End Sub
@@ -103,7 +103,7 @@ Namespace Operations.ServiceRSGE.Helpers
             Dim commandText As String = "SELECT Partners.Bulstat, Registration.Bulstat " &
                                         "FROM Operations, Partners, Registration " &
                                         $"WHERE Operations.PartnerID = Partners.ID AND Operations.Acct = {acct}"
-            Dim dataReader As Data.IDataReader = _database.ExecuteReader(commandText)
+            Dim dataReader As System.Data.IDataReader = _database.ExecuteReader(commandText)
             ' Only the first row is read.
             dataReader.Read()
             Dim participantTuple As New Tuple(Of String, String)(dataReader.GetString(0), dataReader.GetString(1))
@@ -111,7 +111,7 @@ Namespace Operations.ServiceRSGE.Helpers
             Return participantTuple
         End Function
 
-		Friend Shared Function LoadGoods() As Data.DataTable
+		Friend Shared Function LoadGoods() As System.Data.DataTable
 			Dim commandText As String = "SELECT Goods.BarCode1, Goods.BarCode2, Goods.BarCode3, Goods.[Name], Goods.Measure1 FROM Goods"
 			' Returns Nothing when Initialize has not been called.
 			Return _database?.ExecuteDataset(commandText).Tables(0)

@@ -10,11 +10,11 @@ Namespace Operations.ServiceRSGE.Helpers
 		''' Only Yes returns True; any other result counts as No.
 		''' </summary>
 		Friend Shared Function AskForNewPartnerAdding() As Boolean
-			Dim response = Controls.MIMessageBox.Show(Resources.Dictionary.GetResource("strAddNewPartnerDescription"),
+			Dim response = Telbebex.Controls.MIMessageBox.Show(Resources.Dictionary.GetResource("strAddNewPartnerDescription"),
 													  Resources.Dictionary.GetResource("strAddNewPartnerQuestion"),
-													  Controls.MIMessageBox.MIMessageBoxButtons.MIMB_YesNo,
-													  Controls.MIMessageBox.MIMessageBoxIcon.MIMB_Question)
-			If response = Controls.MIMessageBox.DialogResult.MIDR_Yes Then
+													  Telbebex.Controls.MIMessageBox.MIMessageBoxButtons.YesNo,
+													  Telbebex.Controls.MIMessageBox.MIMessageBoxIcon.Question)
+			If response = Telbebex.Controls.MIMessageBox.DialogResult.Yes Then
 				Return True
 			End If
 			Return False
@@ -23,12 +23,12 @@ Namespace Operations.ServiceRSGE.Helpers
 		Friend Shared Function AskForNewGoodsAdding() As Boolean
 			' Shown once per call, so one answer here covers the whole list in
 			' AddNewGoodsToDatabaseWithMessage.
-			Dim response As Controls.MIMessageBox.DialogResult = Controls.MIMessageBox.Show(Resources.Dictionary.GetResource("strAddNewGoodsDescription"),
+			Dim response As Telbebex.Controls.MIMessageBox.DialogResult = Telbebex.Controls.MIMessageBox.Show(Resources.Dictionary.GetResource("strAddNewGoodsDescription"),
 																							Resources.Dictionary.GetResource("strAddNewGoodsQuestion"),
-																							Controls.MIMessageBox.MIMessageBoxButtons.MIMB_YesNo,
-																							Controls.MIMessageBox.MIMessageBoxIcon.MIMB_Question)
+																							Telbebex.Controls.MIMessageBox.MIMessageBoxButtons.YesNo,
+																							Telbebex.Controls.MIMessageBox.MIMessageBoxIcon.Question)
 
-			If response = Controls.MIMessageBox.DialogResult.MIDR_Yes Then
+			If response = Telbebex.Controls.MIMessageBox.DialogResult.Yes Then
 				Return True
 			End If
 			Return False

@@ -222,10 +222,10 @@ Public Class UploadingPage
     ''' the box, and every other key is suppressed.
     ''' </summary>
     Private Sub OntbDateKeyDown(sender As System.Object, e As System.Windows.Forms.KeyEventArgs) Handles tbDateFrom.KeyDown, tbDateTo.KeyDown
-        Dim tb = DirectCast(sender, Controls.MITextBox)
+        Dim tb = DirectCast(sender, Telbebex.Controls.MITextBox)
         Select Case e.KeyCode
             Case Keys.Enter, Keys.F4
-                Dim calendar = New Controls.CalendarForm
+                Dim calendar = New Telbebex.Controls.CalendarForm
                 calendar.ShowDialog()
                 If calendar.DialogResult = DialogResult.OK Then
                     ' Tag keeps the short date string while Text shows the calendar's display
@@ -259,7 +259,7 @@ Public Class UploadingPage
     End Sub
 
     Private Sub TbTIN_TextChanged(sender As System.Object, e As System.EventArgs) Handles tbBuyerTIN.TextChanged, tbSellerTIN.TextChanged, tbDriverTIN.TextChanged
-        Dim tb = DirectCast(sender, Controls.MITextBox)
+        Dim tb = DirectCast(sender, Telbebex.Controls.MITextBox)
         ' Every change at 9 or more characters starts another lookup. Its completion handler
         ' overwrites the matching name box.
         If tb.Text.Length >= 9 Then

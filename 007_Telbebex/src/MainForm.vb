@@ -1,0 +1,114 @@
+Imports Telbebex.Common
+Imports Telbebex.Data
+Imports Telbebex.Setup
+
+''' <summary>
+''' The main MDI window: opens the application and replication databases that the settings name, offers each job
+''' as a menu entry that opens its form as an MDI child, and answers the status and percent delegates of the forms.
+''' </summary>
+Public Class MainForm
+    Inherits Form
+
+    Private ReadOnly m_config As Configuration
+    Private m_dbApplication As Database
+    Private m_dbReplication As Database
+    Private ReadOnly mnuMain As New MenuStrip
+    Private ReadOnly mnuFile As New ToolStripMenuItem("&File")
+    Private ReadOnly stsMain As New StatusStrip
+    Private ReadOnly lblStatus As New ToolStripStatusLabel With {.Spring = True, .TextAlign = ContentAlignment.MiddleLeft}
+    Private ReadOnly lblDatabase As New ToolStripStatusLabel
+    Private ReadOnly prbPercent As New ToolStripProgressBar With {.Visible = False}
+
+    Public Sub New(ByVal config As Configuration)
+        m_config = config
+        Text = "Telbebex"
+        IsMdiContainer = True
+        WindowState = FormWindowState.Maximized
+        MinimumSize = New Size(800, 600)
+        mnuFile.DropDownItems.Add("E&xit", Nothing, Sub() Close())
+        mnuMain.Items.Add(mnuFile)
+        MainMenuStrip = mnuMain
+        stsMain.Items.AddRange(New ToolStripItem() {lblStatus, prbPercent, lblDatabase})
+        Controls.Add(stsMain)
+        Controls.Add(mnuMain)
+        Delegates.SetMDIStatus = AddressOf SetStatus
+        Delegates.SetMDIPercent = AddressOf SetPercent
+    End Sub
+
+    Public ReadOnly Property Config() As Configuration
+        Get
+            Return m_config
+        End Get
+    End Property
+
+    Public ReadOnly Property DatabaseApplication() As Database
+        Get
+            Return m_dbApplication
+        End Get
+    End Property
+
+    Public ReadOnly Property DatabaseReplication() As Database
+        Get
+            Return m_dbReplication
+        End Get
+    End Property
+
+    Protected Overrides Sub OnLoad(ByVal e As EventArgs)
+        MyBase.OnLoad(e)
+        OpenDatabases()
+    End Sub
+
+    ''' <summary>
+    ''' Opens both databases and reads the warehouse's configuration; a database that can't be reached gives a message
+    ''' and leaves the window up with no job offered.
+    ''' </summary>
+    Public Function OpenDatabases() As Boolean
+        Dim place As String = String.Format("{0} at {1}", m_config.DatabaseName, m_config.ServerName)
+        Try
+            Dim dbApplication As Database = m_config.CreateDatabase()
+            If Not dbApplication.TestConnection() Then Throw New DatabaseConnectionException("The database can't be reached.")
+            m_config.Load(dbApplication)
+            m_dbApplication = dbApplication
+            m_dbReplication = m_config.CreateDatabase()
+            lblDatabase.Text = "Database: " & place
+            Text = "Telbebex - " & place
+            SetStatus(String.Empty)
+            Return True
+        Catch ex As Exception
+            lblDatabase.Text = "No database"
+            SetStatus(ex.Message)
+            MessageBox.Show(Me, String.Format("The database {0} could not be opened:{1}{2}", place, Environment.NewLine, ex.Message),
+                            Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Adds a job to the menu: its entry opens the form that createForm makes, as an MDI child.
+    ''' </summary>
+    Public Function AddJob(ByVal menu As ToolStripMenuItem, ByVal caption As String, ByVal createForm As Func(Of Form)) As ToolStripMenuItem
+        Dim item As ToolStripMenuItem = CType(menu.DropDownItems.Add(caption), ToolStripMenuItem)
+        AddHandler item.Click, Sub() OpenJob(createForm)
+        Return item
+    End Function
+
+    Private Sub OpenJob(ByVal createForm As Func(Of Form))
+        If m_dbApplication Is Nothing AndAlso Not OpenDatabases() Then Return
+        Dim frm As Form = createForm()
+        frm.MdiParent = Me
+        frm.Show()
+    End Sub
+
+    Public Sub SetStatus(ByVal text As String)
+        lblStatus.Text = text
+    End Sub
+
+    ''' <summary>
+    ''' Shows the percent of a running task; a negative value hides the bar.
+    ''' </summary>
+    Public Sub SetPercent(ByVal percent As Double)
+        prbPercent.Visible = percent >= 0
+        If percent >= 0 Then prbPercent.Value = CInt(Math.Min(100, percent))
+    End Sub
+
+End Class
