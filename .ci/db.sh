@@ -4,6 +4,13 @@
 set -e
 HERE="$(cd "$(dirname "$0")/.." && pwd)"
 DB="${1:-${TELBEBEX_DB_NAME:-telbebex}}"
+# The code names tables in mixed case (Goods, [System]); the schema's names are lower case.
+CNF=/etc/mysql/mariadb.conf.d/99-telbebex.cnf
+if [ ! -f "$CNF" ]; then
+  printf '[mysqld]\nlower_case_table_names=1\n' > "$CNF"
+  mysqladmin shutdown 2>/dev/null || service mariadb stop >/dev/null 2>&1 || true
+  sleep 1
+fi
 if ! mysqladmin ping --silent 2>/dev/null; then
   (service mariadb start || service mysql start) >/dev/null 2>&1 || { mkdir -p /run/mysqld; chown mysql:mysql /run/mysqld 2>/dev/null || true; (mysqld_safe >/dev/null 2>&1 &); }
   for i in $(seq 1 60); do mysqladmin ping --silent 2>/dev/null && break; sleep 1; done

@@ -43,7 +43,7 @@ Public Class ChooseDocumentForm
 
             ' Only rows still waiting for a decision are listed. Rows with other actions are left
             ' alone here and in SaveTable.
-            If CType(drDocument("Action"), Integer) = CInt(TDocumentAction.GeneratePrintForm) Then
+            If CType(drDocument("Action"), Integer) = CInt(PrintCenter.TDocumentAction.Choose) Then
                 Dim sDocumentName As String = String.Empty
                 Dim vsDocumentStyle As TDocStyles = CType(0, TDocStyles)
 
@@ -110,12 +110,12 @@ Public Class ChooseDocumentForm
     End Function
 
     ''' <summary>
-    ''' Only rows still marked GeneratePrintForm are rewritten. Ticked ones get value and the rest
+    ''' Only rows still marked Choose are rewritten. Ticked ones get value and the rest
     ''' get -1, so rows that got no node in the tree also end up as -1.
     ''' </summary>
     Private Sub SaveTable(ByVal value As Integer)
         For Each drDocument As DataRow In m_dtDocuments.Rows
-            If CType(drDocument("Action"), Integer) = CInt(TDocumentAction.GeneratePrintForm) Then
+            If CType(drDocument("Action"), Integer) = CInt(PrintCenter.TDocumentAction.Choose) Then
                 If IsDocumentChecked(CType(drDocument("Document_Id"), Integer)) Then
                     drDocument("Action") = CType(value, String)
                 Else
@@ -127,7 +127,7 @@ Public Class ChooseDocumentForm
 
     Private Sub SaveTableWithEmptyDocs()
         For Each drDocument As DataRow In m_dtDocuments.Rows
-            If CType(drDocument("Action"), Integer) = CInt(TDocumentAction.GeneratePrintForm) Then
+            If CType(drDocument("Action"), Integer) = CInt(PrintCenter.TDocumentAction.Choose) Then
                 drDocument("Action") = "-1"
             End If
         Next
@@ -269,8 +269,8 @@ Public Class ChooseDocumentForm
         If Me.NoDocumentSelection Then
             MIMessageBox.Show(GetResource("strNoSelectedDocumentsWarning"), GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Warning)
         Else
-            ' TPreview.False means print directly, while Preview passes True.
-            SaveTable(CInt(TPreview.[False]))
+            ' Print means print directly, while Preview passes Preview.
+            SaveTable(CInt(PrintCenter.TDocumentAction.Print))
             Me.DialogResult = DialogResult.OK
             Me.Close()
         End If
@@ -280,7 +280,7 @@ Public Class ChooseDocumentForm
         If Me.NoDocumentSelection Then
             MIMessageBox.Show(GetResource("strNoSelectedDocumentsWarning"), GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Warning)
         Else
-            SaveTable(CInt(TPreview.True))
+            SaveTable(CInt(PrintCenter.TDocumentAction.Preview))
             Me.DialogResult = DialogResult.OK
             Me.Close()
         End If
@@ -288,7 +288,7 @@ Public Class ChooseDocumentForm
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
         ' This runs for the Cancel button and for Esc, through CancelButton. Closing from the
-        ' title bar skips it and leaves the rows marked GeneratePrintForm.
+        ' title bar skips it and leaves the rows marked Choose.
         SaveTableWithEmptyDocs()
         Me.DialogResult = DialogResult.Cancel
         Me.Close()

@@ -535,11 +535,11 @@ Public Class Conversion
         appPath = m_config.ApplicationPath
 
         Select Case type
-            Case PrintCenter.TExternalElementType.ExcelDocument
-                typeString = Path.Combine(appPath, "Documents")
             Case PrintCenter.TExternalElementType.CrystalDocument
+                typeString = Path.Combine(appPath, "Documents")
+            Case PrintCenter.TExternalElementType.ExcelDocument
                 typeString = Path.Combine(appPath, "Templates")
-            Case PrintCenter.TExternalElementType.CrystalReport
+            Case PrintCenter.TExternalElementType.UserReportsDocument
                 typeString = Path.Combine(appPath, "UsersReports")
         End Select
         typeString = Path.Combine(typeString, fileName)

@@ -1,5 +1,6 @@
 Imports Telbebex.Common
 Imports Telbebex.Data
+Imports Telbebex.Nomenclatures
 Imports Telbebex.Setup
 
 ''' <summary>
@@ -14,6 +15,7 @@ Public Class MainForm
     Private m_dbReplication As Database
     Private ReadOnly mnuMain As New MenuStrip
     Private ReadOnly mnuFile As New ToolStripMenuItem("&File")
+    Private ReadOnly mnuNomenclatures As New ToolStripMenuItem("&Nomenclatures")
     Private ReadOnly stsMain As New StatusStrip
     Private ReadOnly lblStatus As New ToolStripStatusLabel With {.Spring = True, .TextAlign = ContentAlignment.MiddleLeft}
     Private ReadOnly lblDatabase As New ToolStripStatusLabel
@@ -26,7 +28,11 @@ Public Class MainForm
         WindowState = FormWindowState.Maximized
         MinimumSize = New Size(800, 600)
         mnuFile.DropDownItems.Add("E&xit", Nothing, Sub() Close())
-        mnuMain.Items.Add(mnuFile)
+        AddJob(mnuNomenclatures, "&Goods", Function() New GoodsForm(New Goods(m_dbApplication, m_dbReplication, m_config), False, False))
+        AddJob(mnuNomenclatures, "&Partners", Function() New PartnersForm(New Partners(m_dbApplication, m_dbReplication, m_config), False, False))
+        AddJob(mnuNomenclatures, "&Objects", Function() New ObjectsForm(New Objects(m_dbApplication, m_dbReplication, m_config), False, False))
+        AddJob(mnuNomenclatures, "&Users", Function() New UsersForm(New Users(m_dbApplication, m_dbReplication, m_config), False, False))
+        mnuMain.Items.AddRange(New ToolStripItem() {mnuFile, mnuNomenclatures})
         MainMenuStrip = mnuMain
         stsMain.Items.AddRange(New ToolStripItem() {lblStatus, prbPercent, lblDatabase})
         Controls.Add(stsMain)

@@ -342,7 +342,7 @@ Partial Public Class PaymentsEditForm
         ' For Russia, the transaction number carries the selected currency's ID instead of
         ' tbCardNumber.
         If (editPayment.Config.Country = TCountry.Russia) Then
-            editPayment.SetTransactionNumber(CType(cmbCurrency.SelectedItem, Currency).CurrencyID.ToString())
+            editPayment.SetTransactionNumber(CType(cmbCurrency.SelectedItem, WarehousePro.Entities.Currency).CurrencyID.ToString())
         Else
             editPayment.SetTransactionNumber(tbCardNumber.Text)
         End If
@@ -486,7 +486,7 @@ Partial Public Class PaymentsEditForm
 
                 If editPayment.Config.Country = TCountry.Russia Then
                     If Not cmbCurrency.SelectedItem Is Nothing Then
-                        Dim currencyRate As Double = CType(cmbCurrency.SelectedItem, Currency).ExchangeRate
+                        Dim currencyRate As Double = CType(cmbCurrency.SelectedItem, WarehousePro.Entities.Currency).ExchangeRate
                         ' The stored amount is converted by the selected currency's exchange rate:
                         ' 10 at rate 2 stores 20.
                         editPayment.PaymentTable.Rows(editPayment.PaymentTable.Rows.Count - 1)("Qtty") = payAmount * currencyRate
@@ -563,7 +563,7 @@ Partial Public Class PaymentsEditForm
     End Sub
 
     Private Sub OncmbCurrencySelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
-        Dim selectedCurrency As Currency = DirectCast(DirectCast(sender, MIComboBox).SelectedItem, Currency)
+        Dim selectedCurrency As WarehousePro.Entities.Currency = DirectCast(DirectCast(sender, MIComboBox).SelectedItem, WarehousePro.Entities.Currency)
         Dim currencyRate As Double = selectedCurrency.ExchangeRate
         Dim debt As Double = CalcDebt()
         ' The debt box shows the debt in the selected currency: 100 at rate 2 shows 50.

@@ -234,7 +234,7 @@ Partial Public Class TaxDocumentForm
         Dim paymentEndDate As Date
         Try
             sql = "SELECT EndDate FROM payments WHERE OperType = ? AND Acct = ? AND [Mode] = -1"
-            paymentEndDate = CType(m_Document.DatabaseReplication.ExecuteScalar(sql, CInt(m_Document.Details.OperType), m_Document.Accounts.Item(0).Acct), Date)
+            paymentEndDate = CType(m_Document.DatabaseReplication.ExecuteScalar(sql, CInt(m_Document.Details.OperType), m_Document.Accounts(0).Acct), Date)
         Catch ex As Exception
             ' Any failure falls back to the current date and time. This covers an empty account
             ' list and a value that cannot be cast to Date.

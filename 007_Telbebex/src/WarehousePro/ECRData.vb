@@ -55,12 +55,12 @@ Public Class ECRData
     ''' <summary>
     ''' If never set, this holds the ReceiptTypes value zero.
     ''' </summary>
-    Private _receiptType As ReceiptTypes
-    Property ReceiptType() As ReceiptTypes
+    Private _receiptType As DeviceManagerSettings.CommonEnums.ReceiptTypes
+    Property ReceiptType() As DeviceManagerSettings.CommonEnums.ReceiptTypes
         Get
             Return _receiptType
         End Get
-        Set(ByVal value As ReceiptTypes)
+        Set(ByVal value As DeviceManagerSettings.CommonEnums.ReceiptTypes)
             _receiptType = value
         End Set
     End Property

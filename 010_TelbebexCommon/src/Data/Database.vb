@@ -741,6 +741,8 @@ Namespace Data
         ''' for MySQL.
         ''' </summary>
         Private Shared Function ToMySql(ByVal sql As String) As String
+            ' T-SQL takes columns before a *; MySQL only after it.
+            sql = Regex.Replace(sql, "(?i)\bSELECT(\s+)((?:(?!\bSELECT\b|\bFROM\b)[^*;])+?),\s*\*(\s+FROM\b)", "SELECT$1*, $2$3")
             Dim result As New StringBuilder(sql.Length + 16)
             ' The LIMIT of a TOP waits here until its query ends: at the parenthesis that closes
             ' the subquery (depth), at a semicolon, or at the end of the text.

@@ -51,7 +51,7 @@ CREATE TABLE IF NOT EXISTS `users` (
   `Name2` VARCHAR(255) NULL DEFAULT '',
   `Password` VARCHAR(255) NULL DEFAULT '',
   `UserLevel` INT NULL DEFAULT 0,
-  `GroupID` INT NULL DEFAULT 1,
+  `GroupID` INT NULL DEFAULT -1,
   `IsVeryUsed` INT NULL DEFAULT 0,
   `Deleted` INT NULL DEFAULT 0
 );
@@ -68,7 +68,7 @@ CREATE TABLE IF NOT EXISTS `objects` (
   `Name` VARCHAR(255) NULL DEFAULT '',
   `Name2` VARCHAR(255) NULL DEFAULT '',
   `PriceGroup` INT NULL DEFAULT 0,
-  `GroupID` INT NULL DEFAULT 1,
+  `GroupID` INT NULL DEFAULT -1,
   `IsVeryUsed` INT NULL DEFAULT 0,
   `Deleted` INT NULL DEFAULT 0
 );
@@ -108,7 +108,7 @@ CREATE TABLE IF NOT EXISTS `partners` (
   `IsVeryUsed` INT NULL DEFAULT 0,
   `UserID` INT NULL DEFAULT 0,
   `UserRealTime` DATETIME NULL,
-  `GroupID` INT NULL DEFAULT 1,
+  `GroupID` INT NULL DEFAULT -1,
   `Deleted` INT NULL DEFAULT 0,
   `CardNumber` VARCHAR(255) NULL DEFAULT '',
   `Note1` VARCHAR(255) NULL DEFAULT '',
@@ -169,7 +169,7 @@ CREATE TABLE IF NOT EXISTS `goods` (
   `IsRecipe` INT NULL DEFAULT 0,
   `TaxGroup` INT NULL DEFAULT 1,
   `IsVeryUsed` INT NULL DEFAULT 0,
-  `GroupID` INT NULL DEFAULT 1,
+  `GroupID` INT NULL DEFAULT -1,
   `Deleted` INT NULL DEFAULT 0,
   KEY `Code` (`Code`),
   KEY `Barcode1` (`Barcode1`)
@@ -352,12 +352,12 @@ CREATE TABLE IF NOT EXISTS `operationtype` (
 INSERT IGNORE INTO `system` (`ID`, `Version`) VALUES (1, NULL);
 INSERT IGNORE INTO `registration` (`ID`, `Code`, `Company`, `IsDefault`) VALUES (1, '1', 'Company', -1);
 INSERT IGNORE INTO `users` (`ID`, `Code`, `Name`, `Name2`, `Password`, `UserLevel`) VALUES (1, '1', 'Administrator', 'Administrator', '', 2);
-INSERT IGNORE INTO `usersgroups` (`ID`, `Code`, `Name`) VALUES (1, '1', 'Users');
+INSERT IGNORE INTO `usersgroups` (`ID`, `Code`, `Name`) VALUES (1, '-1', 'Users');
 INSERT IGNORE INTO `objects` (`ID`, `Code`, `Name`, `Name2`) VALUES (1, '1', 'Object', 'Object');
-INSERT IGNORE INTO `objectsgroups` (`ID`, `Code`, `Name`) VALUES (1, '1', 'Objects');
+INSERT IGNORE INTO `objectsgroups` (`ID`, `Code`, `Name`) VALUES (1, '-1', 'Objects');
 INSERT IGNORE INTO `partners` (`ID`, `Code`, `Company`, `Company2`) VALUES (1, '1', 'Partner', 'Partner');
-INSERT IGNORE INTO `partnersgroups` (`ID`, `Code`, `Name`) VALUES (1, '1', 'Partners');
-INSERT IGNORE INTO `goodsgroups` (`ID`, `Code`, `Name`) VALUES (1, '1', 'Goods');
+INSERT IGNORE INTO `partnersgroups` (`ID`, `Code`, `Name`) VALUES (1, '-1', 'Partners');
+INSERT IGNORE INTO `goodsgroups` (`ID`, `Code`, `Name`) VALUES (1, '-1', 'Goods');
 INSERT IGNORE INTO `currencies` (`ID`, `Currency`, `Description`, `ExchangeRate`) VALUES (1, 'BGN', 'BGN', 1);
 INSERT IGNORE INTO `vatgroups` (`ID`, `Code`, `Name`, `VATValue`) VALUES (1, '1', 'VAT 20%', 20);
 INSERT IGNORE INTO `lots` (`ID`, `SerialNo`, `Location`) VALUES (1, '', '');

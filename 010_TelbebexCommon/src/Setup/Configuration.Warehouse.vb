@@ -35,44 +35,69 @@ Namespace Setup
         ''' ("bg-BG").
         ''' </summary>
         Public Function CultureAbbreviation(ByVal fullName As Boolean) As String
-            Dim culture As String
-            Select Case Language.ToString()
-                Case "Bulgarian" : culture = "bg-BG"
-                Case "Russian" : culture = "ru-RU"
-                Case "Romanian" : culture = "ro-RO"
-                Case "Greek" : culture = "el-GR"
-                Case "German" : culture = "de-DE"
-                Case "Czech" : culture = "cs-CZ"
-                Case "Serbian" : culture = "sr-Latn-RS"
-                Case "Ukrainian" : culture = "uk-UA"
-                Case "Macedonian" : culture = "mk-MK"
-                Case Else : culture = "en-US"
-            End Select
-            If fullName Then Return culture
-            Return culture.Substring(0, 2).ToUpperInvariant()
+            If fullName Then Return GetCultureName(Language, False)
+            Return GetCultureName(Language, True).ToUpperInvariant()
         End Function
 
         ''' <summary>
-        ''' The two letters of the country (ISO 3166), which name its documents' files.
+        ''' The two letters of the country (ISO 3166), which name its documents' files; empty for a
+        ''' country that has none.
         ''' </summary>
         Public Function ActiveCountryAbbreviation() As String
             Select Case Country.ToString()
                 Case "Bulgaria" : Return "BG"
+                Case "Albania" : Return "AL"
+                Case "Algeria" : Return "DZ"
+                Case "Armenia" : Return "AM"
+                Case "Austria", "CountryAustriaLinz", "CountryAustriaVienna" : Return "AT"
+                Case "Azerbaijan" : Return "AZ"
+                Case "Belarus" : Return "BY"
+                Case "BOLIVIA" : Return "BO"
+                Case "Bosnia" : Return "BA"
+                Case "Canada" : Return "CA"
+                Case "Chile" : Return "CL"
+                Case "China" : Return "CN"
+                Case "CountryGermany_noVAT", "Germany" : Return "DE"
+                Case "Croatia" : Return "HR"
+                Case "Cyprus" : Return "CY"
+                Case "Czech" : Return "CZ"
+                Case "England", "uk" : Return "GB"
+                Case "Estonia" : Return "EE"
+                Case "France" : Return "FR"
+                Case "Georgia" : Return "GE"
+                Case "Greece" : Return "GR"
+                Case "Hungary" : Return "HU"
+                Case "Indonesia" : Return "ID"
+                Case "Ireland" : Return "IE"
+                Case "Italy" : Return "IT"
+                Case "Kazakhstan" : Return "KZ"
+                Case "Kosovo" : Return "XK"
+                Case "Kyrgyzstan" : Return "KG"
+                Case "Latvia", "Latvia_LVL" : Return "LV"
+                Case "Lithuania" : Return "LT"
+                Case "Macedonia", "NorthMacedonia" : Return "MK"
+                Case "Moldova" : Return "MD"
+                Case "Mongolia" : Return "MN"
+                Case "Montenegro" : Return "ME"
+                Case "Peru" : Return "PE"
+                Case "Philippines" : Return "PH"
+                Case "Poland" : Return "PL"
                 Case "Romania" : Return "RO"
                 Case "Russia" : Return "RU"
+                Case "SaudiArabia" : Return "SA"
                 Case "Serbia" : Return "RS"
+                Case "Slovakia" : Return "SK"
+                Case "SouthKorea" : Return "KR"
+                Case "Spain" : Return "ES"
+                Case "SRIAANKA" : Return "LK"
+                Case "Tajikistan" : Return "TJ"
+                Case "Turkey" : Return "TR"
+                Case "UAE" : Return "AE"
                 Case "Ukraine" : Return "UA"
-                Case "Kazakhstan" : Return "KZ"
-                Case "Belarus" : Return "BY"
-                Case "Macedonia" : Return "MK"
-                Case "Greece" : Return "GR"
-                Case "Croatia" : Return "HR"
-                Case "USA" : Return "US"
-                Case "Kosovo" : Return "XK"
-                Case "Hungary" : Return "HU"
-                Case "Czech" : Return "CZ"
-                Case "Cyprus" : Return "CY"
-                Case Else : Return Country.ToString().Substring(0, Math.Min(2, Country.ToString().Length)).ToUpperInvariant()
+                Case "USA", "USAEuro" : Return "US"
+                Case "Uzbekistan" : Return "UZ"
+                Case "Vietnam" : Return "VN"
+                Case Else : Return String.Empty
             End Select
         End Function
 
@@ -464,7 +489,7 @@ Namespace Setup
 
         Public Property PaymentMethod() As TPaymentMethod
             Get
-                Return CType(DbInteger(Key.PaymentMethod, 0), TPaymentMethod)
+                Return CType(DbInteger(Key.PaymentMethod, CInt(TPaymentMethod.PaymentPerInvoice)), TPaymentMethod)
             End Get
             Set(ByVal value As TPaymentMethod)
                 SetDbInteger(Key.PaymentMethod, CInt(value))

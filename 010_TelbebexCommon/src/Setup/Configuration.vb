@@ -82,12 +82,14 @@ Namespace Setup
             Demand = 3
         End Enum
 
-        ''' <summary>What a new payment row holds as paid.</summary>
+        ''' <summary>How a document's payment is taken when it is saved.</summary>
         Public Enum TPaymentMethod
-            ''' <summary>The paid sum is the debt of the document.</summary>
-            PaymentPerInvoice = 0
-            ''' <summary>The paid sum starts empty.</summary>
-            pmAlwaysEmpty = 1
+            ''' <summary>No payment dialog; the payment goes on the receipt as it stands.</summary>
+            None = 0
+            ''' <summary>The payment dialog, its paid sum the debt of the document.</summary>
+            PaymentPerInvoice = 1
+            ''' <summary>The payment dialog, its paid sum empty.</summary>
+            pmAlwaysEmpty = 2
         End Enum
 
         ''' <summary>How a fiscal receipt is made up.</summary>

@@ -1,0 +1,1 @@
+<%@ Application Codebehind="Global.asax.cs" Inherits="DrateVan.MvcApplication" Language="C#" %>

@@ -1,0 +1,64 @@
+using System;
+using System.Linq;
+using System.Security.Cryptography;
+using System.Text;
+using DrateVan.Models.Configuration;
+using DrateVan.Models.Payments;
+using Xunit;
+
+namespace DrateVan.Tests
+{
+    public class PaymentChecksumTests
+    {
+        private static StorePaymentsConfiguration Configuration()
+        {
+            return new StorePaymentsConfiguration
+            {
+                EPaySubmitUrl = "http://127.0.0.1/epay",
+                EPayOkURL = "http://127.0.0.1/ok",
+                EPayCancelURL = "http://127.0.0.1/cancel",
+                EPaySubmitDataFormat = "MIN={0}|INVOICE={1}|AMOUNT={2}|EXP_TIME={3}|DESCR={4}|ENCODING=utf-8",
+                EPayMIN = "D123456789",
+                EPaySecretKey = "EPAYSECRET",
+                InkterkassaID = "KASSA1",
+                InterkassaSuccessUrl = "http://127.0.0.1/ok",
+                InterkassaErrorUrl = "http://127.0.0.1/fail",
+                InterkassaSecretKey = "IKSECRET"
+            };
+        }
+
+        [Fact]
+        public void EpayFormDataIsSignedWithHmacSha1OfTheSecretKey()
+        {
+            var payment = new EpayPayment(Configuration(), 42, 12.5m, 12.5m, "BGN", "Order No 7", 0m, false);
+
+            var data = Encoding.UTF8.GetString(Convert.FromBase64String(payment.Encoded));
+            Assert.StartsWith("MIN=D123456789\nINVOICE=42\nAMOUNT=12.50\n", data);
+
+            string expected;
+            using (var mac = new HMACSHA1(Encoding.UTF8.GetBytes("EPAYSECRET")))
+            {
+                expected = string.Concat(mac.ComputeHash(Encoding.UTF8.GetBytes(payment.Encoded)).Select(b => b.ToString("X2")));
+            }
+            Assert.Equal(expected, payment.CheckSum);
+            // The ePay callback compares the posted checksum, upper-cased, with this one.
+            Assert.Equal(expected, EpayPayment.GetCheckSum(payment.Encoded));
+            Assert.NotEqual(expected, EpayPayment.GetCheckSum(payment.Encoded + "x"));
+            Assert.Equal(PaymentStatus.Paid, EpayPayment.ConvertInvoiceStatus("PAID"));
+            Assert.Equal(PaymentStatus.Other, EpayPayment.ConvertInvoiceStatus("paid"));
+        }
+
+        [Fact]
+        public void InterkassaSignatureIsMd5OfTheSortedFieldsAndTheSecretKey()
+        {
+            var payment = new InterkassaPayment(Configuration(), 42, 100m, 100m, "RUB", "Order No 7", 0m, false, "http://127.0.0.1:8061");
+
+            Assert.Equal("http://127.0.0.1:8061/Infrastructure/Services/InterkassaPaymentService.ashx", payment.InterractionUrl);
+            // ik_am, ik_co_id, ik_cur, ik_desc, ik_fal_m, ik_fal_u, ik_ia_u, ik_pm_no, ik_suc_m, ik_suc_u.
+            var source = string.Join(":", 100m.ToString(), "KASSA1", "RUB", "Order No 7", "get", "http://127.0.0.1/fail",
+                payment.InterractionUrl, "42", "get", "http://127.0.0.1/ok") + ":IKSECRET";
+            var expected = Convert.ToBase64String(MD5.Create().ComputeHash(Encoding.UTF8.GetBytes(source)));
+            Assert.Equal(expected, payment.Signature);
+        }
+    }
+}
