@@ -49,8 +49,11 @@ Public Class DocumentsSource
   ''' <param name="operType">Operation type</param>
   ''' <param name="docNumber">Document number</param>
   ''' <param name="groupData">set to true if a group operation is being printed, otherwise set to false</param>
+  ''' <param name="invoicePartnerID">Partner of the invoice: only its documents are matched</param>
+  ''' <param name="isOSS">The invoice is an OSS invoice or credit note</param>
   '''--------------------------------------------------------------------------------
-  Public Function GetInvoiceData(ByVal operType As CommonModule.TOperType, ByVal docNumber As String, ByVal groupData As Boolean) As DataSet
+  Public Function GetInvoiceData(ByVal operType As CommonModule.TOperType, ByVal docNumber As String, ByVal groupData As Boolean,
+                                 ByVal invoicePartnerID As Integer, ByVal isOSS As Boolean) As DataSet
     ' Create temp lists
     Dim docNumbers As New List(Of Integer)
     ' One printed invoice can cover several operations that share an invoice number. Date,
@@ -76,9 +79,12 @@ Public Class DocumentsSource
                              CInt(CommonModule.TOperType.DebitNote),
                              docNumber, 0, 1, 2}
     End If
-    ' Only documents rows with DocumentType 0, 1 or 2 are matched.
+    ' Only documents rows with DocumentType 0, 1 or 2 (OSS: 5 or 6) of the partner are matched.
+    If isOSS Then params = New Object() {params(0), params(1), docNumber, CInt(TDocumentType.OSS), CInt(TDocumentType.OSSCreditNote), CInt(TDocumentType.OSSCreditNote)}
+    params = New Object() {params(0), params(1), params(2), params(3), params(4), params(5), invoicePartnerID}
     sqlStatement = "SELECT Acct FROM documents " &
-                   "WHERE OperType IN (?, ?) AND InvoiceNumber = ? AND DocumentType IN (?, ?, ?)"
+                   "WHERE OperType IN (?, ?) AND InvoiceNumber = ? AND DocumentType IN (?, ?, ?) AND " &
+                   "Acct IN (SELECT Acct FROM operations WHERE OperType = documents.OperType AND PartnerID = ?)"
     ' If a step fails, the lists stay as filled so far and no invoice operator is set. At least
     ' one document must match, because GetDocumentData reads the first number directly.
     Try

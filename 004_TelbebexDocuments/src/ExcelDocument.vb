@@ -59,8 +59,9 @@ Public Class ExcelDocument
                 Try
                     ' Check if excel.application object is created
                     m_xlsApp = CType(System.Runtime.InteropServices.Marshal.GetActiveObject("Excel.Application"), MsXcls.Application)
-                Catch eX As COMException
-                    ' Create excel.application object if not created already
+                Catch eX As Exception When TypeOf eX Is COMException OrElse TypeOf eX Is NotImplementedException
+                    ' Create excel.application object if not created already (Mono has no running
+                    ' object table: GetActiveObject is not implemented there)
                     m_xlsApp = New MsXcls.Application()
                 End Try
                 ' Set application visible

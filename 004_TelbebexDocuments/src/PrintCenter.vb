@@ -10,6 +10,7 @@ Imports System.Drawing.Printing
 Imports System.IO
 Imports Telbebex.Common
 Imports System.Xml
+Imports System.Net.Mail
 
 Public Class PrintCenter
     Implements IDisposable
@@ -294,6 +295,35 @@ Public Class PrintCenter
     Public Sub Print(ByVal entryKey As String)
         ' An unknown key gives entry ID -1.
         Me.Print(Me.GetEntryID(entryKey))
+    End Sub
+    ''' <summary>
+    ''' None and Print print the entry's documents as their actions say, Send e-mails them to
+    ''' EmailProperties.To instead, PrintAndSend does both.
+    ''' </summary>
+    Public Sub Print(ByVal entryKey As String, ByVal mode As PrintAndSendEmail)
+        If mode <> PrintAndSendEmail.Send Then Me.Print(entryKey)
+        If mode = PrintAndSendEmail.Send OrElse mode = PrintAndSendEmail.PrintAndSend Then Me.SendByEmail(entryKey)
+    End Sub
+    ''' <summary>
+    ''' The entry's Crystal documents go as PDF attachments, through the SMTP server and sender of
+    ''' the program's mail settings (system.net/mailSettings of its config file).
+    ''' </summary>
+    Private Sub SendByEmail(ByVal entryKey As String)
+        Try
+            Using message As New MailMessage()
+                message.To.Add(EmailProperties.To)
+                message.Subject = entryKey
+                Dim index As Integer = 0
+                For Each document As Stream In GetDocumentStreamCollection(entryKey)
+                    index += 1
+                    message.Attachments.Add(New Attachment(document, entryKey & index & ".pdf", "application/pdf"))
+                Next
+                Dim client As New SmtpClient()
+                client.Send(message)
+            End Using
+        Catch ex As Exception
+            Telbebex.Controls.ErrorReport.ShowError(ex, "Telbebex Warehouse.Documents.PrintCenter.SendByEmail(" & entryKey & ")", GetResource("strSendEmail"))
+        End Try
     End Sub
     Public Sub Print(ByVal entryID As Integer)
         Dim printCancel As Boolean = False

@@ -73,7 +73,12 @@ Public Class MainForm
         Try
             Dim dbApplication As Database = m_config.CreateDatabase()
             If Not dbApplication.TestConnection() Then Throw New DatabaseConnectionException("The database can't be reached.")
+            ' No one has signed in at the start: the first user of the warehouse (the administrator) works.
+            If m_config.ActiveUserID = 0 Then m_config.ActiveUserID = CInt(dbApplication.ExecuteScalar("SELECT MIN(ID) FROM users"))
             m_config.Load(dbApplication)
+            Security.UserSecurity.Security.Database = dbApplication
+            Security.UserSecurity.Security.ActiveUserID = m_config.ActiveUserID
+            Serialization.DatabaseName = m_config.DatabaseName
             m_dbApplication = dbApplication
             m_dbReplication = m_config.CreateDatabase()
             lblDatabase.Text = "Database: " & place

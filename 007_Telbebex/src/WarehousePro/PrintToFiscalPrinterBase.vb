@@ -141,6 +141,17 @@ Namespace WarehousePro
             Return If(balance Is Nothing OrElse IsDBNull(balance), 0, CDbl(balance))
         End Function
 
+        ''' <summary>
+        ''' The default currency (currencies, ID 1) as the receipt names it: its sign (lv, EUR...), or its
+        ''' description when sign is False; abbreviated ends the sign with a period, as an abbreviation.
+        ''' </summary>
+        Protected Function GetDefaultVATAbbrevs(ByVal sign As Boolean, ByVal abbreviated As Boolean) As String
+            Dim value As Object = dbApplication.ExecuteScalar(If(sign, "SELECT Currency FROM currencies WHERE ID = 1", "SELECT Description FROM currencies WHERE ID = 1"))
+            Dim text As String = If(value Is Nothing OrElse IsDBNull(value), String.Empty, CStr(value).Trim())
+            If abbreviated AndAlso text <> String.Empty AndAlso Not text.EndsWith(".") Then text &= "."
+            Return text
+        End Function
+
         ''' <summary>The name of an operation type, as the receipt caption shows it.</summary>
         Protected Function GetOperationDescription(ByVal operType As TOperType) As String
             Return GetOperationName(operType)

@@ -82,6 +82,20 @@ Public Class ReceiptLocation
   Public Property Group As String
 End Class
 
+''' <summary>
+''' The client and the owner of a receipt as elements of their own; the back ends send them in the
+''' ScriptInfo text instead, so they stay empty.
+''' </summary>
+<Serializable()>
+<XmlType(AnonymousType:=True)> _
+Public Class ReceiptPartner
+End Class
+
+<Serializable()>
+<XmlType(AnonymousType:=True)> _
+Public Class ReceiptOwner
+End Class
+
 <Serializable()>
 <XmlType(AnonymousType:=True)> _
 Public Class ReceiptPayment

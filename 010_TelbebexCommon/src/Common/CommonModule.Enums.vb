@@ -609,6 +609,14 @@ Namespace Common
             Printed = 1
         End Enum
 
+        ''' <summary>
+        ''' Kinds of ecrreceipts row the fiscal receipt code writes besides DeviceManagerSettings.CommonEnums.ReceiptTypes:
+        ''' rtFinal holds the unique sale number of a document in Description (Regulation18, RefundParametersForm read 8).
+        ''' </summary>
+        Public Enum TFiscalReceiptType
+            rtFinal = 8
+        End Enum
+
         ''' <summary>Result of checking a GS1 DataMatrix code.</summary>
         Public Enum eGS1ValidationResult
             Valid = 0   ' the code reads as a GS1 DataMatrix (ExciseLabeling.CheckGS1Datamatrix)

@@ -45,6 +45,11 @@ Namespace Common
             Cursor.Current = If(isBusy, Cursors.WaitCursor, Cursors.Default)
         End Sub
 
+        ''' <summary>Lets the windows handle their waiting messages (a long job keeps the screen alive).</summary>
+        Public Sub DoEvents()
+            Application.DoEvents()
+        End Sub
+
         ''' <summary>Appends an error with its source to Errors.log in the application data folder.</summary>
         Public Sub WriteError(ByVal ex As Exception, ByVal source As String)
             Try

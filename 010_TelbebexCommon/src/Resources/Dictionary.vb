@@ -19,6 +19,11 @@ Namespace Resources
             Return key
         End Function
 
+        ''' <summary>The text stored under key, its {0}, {1}... filled with the values.</summary>
+        Public Function GetResource(ByVal key As String, ByVal ParamArray values() As Object) As String
+            Return Common.CommonModule.GetResStringWithParams(GetResource(key), values)
+        End Function
+
         ''' <summary>
         ''' Sets the texts of a form and of everything on it that has a text in the file: controls,
         ''' menus, tool strip items and grid column headers. What has no text in the file keeps the text
