@@ -19,7 +19,7 @@ Public Class AuthenticationService
         ServicePointManager.ServerCertificateValidationCallback =
             New System.Net.Security.RemoteCertificateValidationCallback(AddressOf ValidateServerCertificate)
 
-        Dim requestUrl As String = $"https://login.microsoftonline.com/YOUR_TENANT_ID/oauth2/v2.0/token"
+        Dim requestUrl As String = My.MySettings.Default.AuthenticationService_TokenUrl
 
         Dim request As HttpWebRequest = CType(WebRequest.Create(requestUrl), HttpWebRequest)
         request.Method = "POST"

@@ -7,8 +7,8 @@ Public Class OCRException
 End Class
 Public Class GlobalConstants
     ''' <summary>
-    ''' AuthenticationService builds the same URL inline, so changing this constant does not change
-    ''' that request.
+    ''' The real token endpoint; AuthenticationService asks the one the settings name
+    ''' (My.Settings.AuthenticationService_TokenUrl).
     ''' </summary>
     Public Const TOKEN_OCR_URL As String = "https://login.microsoftonline.com/YOUR_TENANT_ID/oauth2/v2.0/token"
 

@@ -12,13 +12,13 @@ Public Class MelsatixService
     Private Const TESTBASE As String = "http://192.168.60.58"
     Private Const PRODUCTIONBASE As String = "https://melsatix.bg"
     ''' <summary>
-    ''' This is only the default: the constructor always replaces it, so every instance uses the
-    ''' production base.
+    ''' This is only the default: the constructor always replaces it with the base the settings name
+    ''' (My.Settings.MelsatixService_BaseUrl; PRODUCTIONBASE on a live site).
     ''' </summary>
     Dim baseUrl As String = TESTBASE
 
     Public Sub New(email As String, password As String, eik As String)
-        baseUrl = PRODUCTIONBASE
+        baseUrl = My.MySettings.Default.MelsatixService_BaseUrl
 
         _Email = email
         _Password = password

@@ -11,7 +11,6 @@ Partial Public Class TouchScreenNewForm
 
 #Region "Form's constants and variables"
 
-    Const DGVIEW_LOTS_ROWTEMPLATE_HEIGHT As Double = 10
     Dim NumPadButtonSize As New SizeF(16, 16)
     Dim GoodsButtonSize As New SizeF(32, 24)
     Dim GroupsButtonSize As New SizeF(40, 24)

@@ -199,7 +199,7 @@ Public Class DeletePeriodForm
     ''' <summary>
     ''' ProgressChanged event handler of the backgroundWorker object
     ''' </summary>
-    Private Sub DeletePeriodWorker_ProgressChanged(ByVal sender As Object, ByVal e As ProgressChangedEventArgs)
+    Private Sub DeletePeriodWorker_ProgressChanged(ByVal sender As Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs)
         Delegates.SetMDIPercent(e.ProgressPercentage)
     End Sub
 
