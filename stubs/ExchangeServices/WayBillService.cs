@@ -187,7 +187,7 @@ namespace ExchangeServices
             var result = Status(0);
             result.AppendChild(_store.CreateElement("ID")).InnerText = id.ToString(CultureInfo.InvariantCulture);
             var goodsResult = result.AppendChild(_store.CreateElement("GOODS_LIST"));
-            foreach (var good in waybill.GetElementsByTagName("GOODS").OfType<XmlElement>())
+            foreach (var good in waybill.GetElementsByTagName("GOODS").OfType<XmlElement>().ToList())
             {
                 int.TryParse(Child(good, "ID"), out var goodId);
                 if (goodId <= 0) goodId = ++_lastGoodId;
