@@ -16,6 +16,8 @@ Public Class MainForm
     Private ReadOnly mnuMain As New MenuStrip
     Private ReadOnly mnuFile As New ToolStripMenuItem("&File")
     Private ReadOnly mnuNomenclatures As New ToolStripMenuItem("&Nomenclatures")
+    Private ReadOnly mnuDevices As New ToolStripMenuItem("&Devices")
+    Private m_deviceManager As DeviceManagerForm
     Private ReadOnly stsMain As New StatusStrip
     Private ReadOnly lblStatus As New ToolStripStatusLabel With {.Spring = True, .TextAlign = ContentAlignment.MiddleLeft}
     Private ReadOnly lblDatabase As New ToolStripStatusLabel
@@ -33,6 +35,8 @@ Public Class MainForm
         AddJob(mnuNomenclatures, "&Objects", Function() New ObjectsForm(New Objects(m_dbApplication, m_dbReplication, m_config), False, False))
         AddJob(mnuNomenclatures, "&Users", Function() New UsersForm(New Users(m_dbApplication, m_dbReplication, m_config), False, False))
         mnuMain.Items.AddRange(New ToolStripItem() {mnuFile, mnuNomenclatures})
+        mnuDevices.DropDownItems.Add("Device &manager", Nothing, Sub() ShowDeviceManager())
+        mnuMain.Items.Add(mnuDevices)
         MainMenuStrip = mnuMain
         stsMain.Items.AddRange(New ToolStripItem() {lblStatus, prbPercent, lblDatabase})
         Controls.Add(stsMain)
@@ -108,6 +112,16 @@ Public Class MainForm
         Dim frm As Form = createForm()
         frm.MdiParent = Me
         frm.Show()
+    End Sub
+
+    ''' <summary>
+    ''' Shows the device manager (reports, pay in and out of the fiscal printer). Closing it only hides it, so the one
+    ''' window keeps its log from one use to the next.
+    ''' </summary>
+    Private Sub ShowDeviceManager()
+        If m_dbApplication Is Nothing AndAlso Not OpenDatabases() Then Return
+        If m_deviceManager Is Nothing Then m_deviceManager = New DeviceManagerForm(m_dbApplication, m_config)
+        m_deviceManager.ShowDialog(Me)
     End Sub
 
     Public Sub SetStatus(ByVal text As String)

@@ -103,8 +103,8 @@ Public Class DeliveryForm
                     ' here.
                     frmNewInvoiceDelivery.Dispose()
                 Else
-                    Dim Doc As New Documents.TaxDocument(m_operation.DatabaseApplication, m_operation.DatabaseReplication, m_operation.Config, m_operation.OperType)
-                    Dim details As New Documents.TaxDocument.DocumentDetails
+                    Dim Doc As New TaxDocument(m_operation.DatabaseApplication, m_operation.DatabaseReplication, m_operation.Config, m_operation.OperType)
+                    Dim details As New TaxDocument.DocumentDetails
                     details.Acct = m_operation.DocNumber
                     details.OperType = m_operation.OperType
                     details.PartnerID = m_operation.PartnerID

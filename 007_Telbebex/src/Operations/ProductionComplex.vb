@@ -86,7 +86,7 @@ ByVal productQtty As Double, ByVal goodType As GoodType, ByVal priceIn As Double
             strSql = " SELECT o.GoodID AS GoodID, (o.Qtty * " & CStr(operationQtty / productQtty) & ") AS Quantity," & vbCrLf & _
             " g.PriceIn AS PriceIn, g.Name AS GoodName, g.IsRecipe AS IsRecipe, s.Qtty AS StoreQtty, g.Type AS GoodType" & _
             vbCrLf & " FROM operations o, goods g, store s" & vbCrLf & " WHERE o.GoodID = g.ID AND " & _
-                    "o.OperType= " & CStr(TOperType.Consumption) & " AND" & vbCrLf & " o.Acct = ? AND " & _
+                    "o.OperType= " & CStr(TOperType.ComplexRecipeIn) & " AND" & vbCrLf & " o.Acct = ? AND " & _
             "o.GoodID = s.GoodID AND s.ObjectID = ?"
 
             Dim ProductionDataTable As DataTable = dbOperations.ExecuteDataset(strSql, New Object() {recipeNumber, Me.ObjectID}).Tables(0)
@@ -185,7 +185,7 @@ ByVal productQtty As Double, ByVal goodType As GoodType, ByVal priceIn As Double
         " LEFT JOIN store ON (RawMaterialsByObjects.ObjectID = store.ObjectID AND " & _
         "RawMaterialsByObjects.GoodID = store.GoodID))" & vbCrLf & _
         " LEFT JOIN lots ON store.LotID = lots.ID " & _
-        "WHERE RawMaterialsByObjects.OperType = " & CStr(TOperType.Consumption) & " AND" & vbCrLf & _
+        "WHERE RawMaterialsByObjects.OperType = " & CStr(TOperType.ComplexRecipeIn) & " AND" & vbCrLf & _
         " RawMaterialsByObjects.Acct = ? AND " & _
         "RawMaterialsByObjects.ObjectID = ?"
 
@@ -675,7 +675,7 @@ ByVal productQtty As Double, ByVal goodType As GoodType, ByVal priceIn As Double
                 "SELECT o.GoodID AS GoodID, g.Name AS GoodName, o.Qtty AS Qtty, g.PriceIn AS Price, s.Qtty AS StoreQtty " & _
                 "FROM operations o, goods g, store s WHERE o.GoodID = g.ID AND o.OperType = ? AND o.Acct = ? AND " & _
                 "o.GoodID = s.GoodID AND s.ObjectID = ?"
-            params = New Object() {CInt(TOperType.Consumption), productID, Me.ObjectID}
+            params = New Object() {CInt(TOperType.ComplexRecipeIn), productID, Me.ObjectID}
             dr = Me.dbOperations.ExecuteReader(strSql, params)
 
             While dr.Read
@@ -746,7 +746,7 @@ ByVal productQtty As Double, ByVal goodType As GoodType, ByVal priceIn As Double
                 "FROM (((SELECT o.ID AS OperationID, o.OperType AS OperType, o.Acct AS Acct, o.GoodID AS GoodID, " & _
                 "goods.Name AS GoodName, objects.ID AS ObjectID, o.Qtty AS Qtty " & _
                 "FROM objects, goods, operations o " & _
-                "WHERE goods.ID = o.GoodID AND o.OperType = " & CStr(TOperType.Consumption) & ") matbyobj " & _
+                "WHERE goods.ID = o.GoodID AND o.OperType = " & CStr(TOperType.ComplexRecipeIn) & ") matbyobj " & _
                 "LEFT JOIN store s ON (matbyobj.ObjectID = s.ObjectID AND matbyobj.GoodID = s.GoodID)) " & _
                 "LEFT JOIN lots l ON s.LotID = l.ID) " & _
                 "WHERE matbyobj.Acct = ? AND matbyobj.ObjectID = ? "

@@ -15,7 +15,7 @@ Public Class ProductionCustom
     ''' Document numbers are counted over operations of this type only, yet both the material and
     ''' the product operations are written with the same Acct.
     ''' </summary>
-    Private m_operType As TOperType = TOperType.DocProductionCustomInp
+    Private m_operType As TOperType = TOperType.ComplexProduction
     Private m_dbApplication As Database
     Private m_dbReplication As Database
     Private m_config As Setup.Configuration
@@ -749,7 +749,7 @@ Public Class ProductionCustom
             ' Both halves of the document share one SrcDocID, so the maximum is taken over the
             ' input and output types together. The null and failure cases behave as in
             ' GetNextAcctA.
-            SrcDocID = CInt(m_dbApplication.ExecuteScalar(sqlSrcDocID, New Object() {CInt(TOperType.DocProductionCustomInp), CInt(TOperType.DocProductionCustomOut)}))
+            SrcDocID = CInt(m_dbApplication.ExecuteScalar(sqlSrcDocID, New Object() {CInt(TOperType.ComplexProduction), CInt(TOperType.ComplexProductionOut)}))
         Catch ex As InvalidCastException
             SrcDocID = 1
         Catch ex As Exception
@@ -1284,7 +1284,7 @@ Public Class ProductionCustom
                 If Not rowCustomProduction.ItemName.Trim = String.Empty Then
                     If rowCustomProduction.ItemID > 0 Then
                         InsertOperationData(CType(m_materialsDataSet.CustomProduction.Rows(productIndex), CustomProductionRow), _
-                                            TOperType.DocProductionCustomInp, -1)
+                                            TOperType.ComplexProduction, -1)
                     End If
                 End If
             Next
@@ -1302,7 +1302,7 @@ Public Class ProductionCustom
                         ' products are added to store.
                         UpdatePrices(CType(m_productsDataSet.CustomProduction.Rows(productIndex), CustomProductionRow))
                         InsertOperationData(CType(m_productsDataSet.CustomProduction.Rows(productIndex), CustomProductionRow), _
-                                            TOperType.DocProductionCustomOut, 1)
+                                            TOperType.ComplexProductionOut, 1)
                     End If
                 End If
             Next

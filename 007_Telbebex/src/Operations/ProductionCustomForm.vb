@@ -283,7 +283,7 @@ Public Class ProductionCustomForm
 		Next
 		dgProducts.Tag = colHeadersWidthProducts
 
-		Save("CustomProductionForm.dat", Me, dgMaterials, dgProducts)
+		Common.Serialization.Save("CustomProductionForm.dat", Me, dgMaterials, dgProducts)
 		closingFlag = False
 	End Sub
 
@@ -1821,9 +1821,9 @@ Public Class ProductionCustomForm
 			& " AND OperType IN (?, ?) AND Note = ?" _
 			& " ORDER BY operations.ID"
 		Try
-			dtsQuery = m_productionCustom.DatabaseApplication.ExecuteDataset(sqlCommand, CInt(Common.CommonModule.TOperType.Materials), CInt(Common.CommonModule.TOperType.Products), recipeName).Tables(0)
+			dtsQuery = m_productionCustom.DatabaseApplication.ExecuteDataset(sqlCommand, CInt(Common.CommonModule.TOperType.ComplexRecipeIn), CInt(Common.CommonModule.TOperType.ComplexRecipeOut), recipeName).Tables(0)
 			For Each row As DataRow In dtsQuery.Rows
-				If CInt(row("OperType")) = CInt(Common.CommonModule.TOperType.Materials) Then
+				If CInt(row("OperType")) = CInt(Common.CommonModule.TOperType.ComplexRecipeIn) Then
 					dtsCurrentOperType = Me.m_productionCustom.MaterialsDataSet.CustomProduction
 					currentLotsDataSource = Me.m_productionCustom.MaterialsDataSet.ProductionLots
 					bSplitByLots = splitByLots

@@ -94,15 +94,15 @@ Namespace Operations
                 labelAcct = rootCounter
             End If
 
-            ' The recipe is the set of ProductionOut rows under the newest ProductionIn Acct for
-            ' the good. Quantity is already scaled, e.g. 0.25 per unit × 8 = 2. StoreQtty is NULL
+            ' The recipe is the set of RecipeIn (material) rows under the newest RecipeOut (product)
+            ' Acct for the good, as Recipe.Save writes them. Quantity is already scaled, e.g. 0.25 per unit × 8 = 2. StoreQtty is NULL
             ' when the object has no store row and is read as 0.
             sqlCommand = " SELECT o.GoodID AS GoodID, (o.Qtty * " & operationQtty & ") AS Quantity, g.Name AS GoodName," & vbNewLine & _
                 " g.PriceIn AS PriceIn, g.PriceOut2 AS PriceOut, g.IsRecipe AS IsRecipe, " & _
                 "(SELECT Qtty FROM store WHERE GoodID = o.GoodID AND ObjectID = " & ObjectID & ") AS StoreQtty, g.Type AS GoodType" & vbNewLine & _
                 " FROM operations o, goods g" & vbNewLine & _
-                " WHERE o.GoodID = g.ID AND o.OperType= " & DB.TOperationType.ProductionOut & " AND o.Acct = " & _
-                "(SELECT MAX(Acct) FROM operations WHERE OperType = " & DB.TOperationType.ProductionIn & " AND GoodID = " & goodID & ")"
+                " WHERE o.GoodID = g.ID AND o.OperType= " & CInt(TOperType.RecipeIn) & " AND o.Acct = " & _
+                "(SELECT MAX(Acct) FROM operations WHERE OperType = " & CInt(TOperType.RecipeOut) & " AND GoodID = " & goodID & ")"
             dtMaterials = dbOperations.ExecuteDataset(sqlCommand).Tables(0)
             For Each dr As DataRow In dtMaterials.Rows ' filling in data from the recipe's materials
 
@@ -285,8 +285,8 @@ Namespace Operations
                 " FROM objects, operations, goods WHERE goods.ID = operations.GoodID) RawMaterialsByObjects" & vbNewLine & _
                 " LEFT JOIN store ON (RawMaterialsByObjects.ObjectID = store.ObjectID AND RawMaterialsByObjects.GoodID = store.GoodID))" & vbNewLine & _
                 " LEFT JOIN lots ON store.LotID = lots.ID)" & vbNewLine & _
-                " WHERE RawMaterialsByObjects.OperType = " & DB.TOperationType.ProductionOut & " AND RawMaterialsByObjects.Acct = " & vbNewLine & _
-                " (SELECT Acct FROM operations WHERE OperType = " & DB.TOperationType.ProductionIn & " AND GoodID = " & goodID & ") AND" & vbNewLine & _
+                " WHERE RawMaterialsByObjects.OperType = " & CInt(TOperType.RecipeIn) & " AND RawMaterialsByObjects.Acct = " & vbNewLine & _
+                " (SELECT Acct FROM operations WHERE OperType = " & CInt(TOperType.RecipeOut) & " AND GoodID = " & goodID & ") AND" & vbNewLine & _
                 " RawMaterialsByObjects.ObjectID = " & ObjectID & sortString
             dtMaterialsInLots = dbOperations.ExecuteDataset(sqlCommand).Tables(0)
 
@@ -563,8 +563,8 @@ Namespace Operations
                 sqlCommand = "SELECT o.GoodID AS GoodID, g.Name AS GoodName, o.Qtty AS Qtty, g.PriceIn AS Price, s.Qtty AS StoreQtty, g.Type AS GoodType" & _
                              " FROM operations o, goods g, store s" & _
                              " WHERE o.GoodID = g.ID AND o.OperType = ? AND s.GoodID = o.GoodID AND s.ObjectID = ?" & _
-                             " AND o.Acct = (SELECT Acct FROM operations WHERE OperType = " & DB.TOperationType.ProductionIn & " AND GoodID = " & goodId & ") "
-                values = New Object() {DB.TOperationType.ProductionOut, ObjectID}
+                             " AND o.Acct = (SELECT Acct FROM operations WHERE OperType = " & CInt(TOperType.RecipeOut) & " AND GoodID = " & goodId & ") "
+                values = New Object() {CInt(TOperType.RecipeIn), ObjectID}
                 dtRecipeMaterials = dbOperations.ExecuteReader(sqlCommand, values)
                 While dtRecipeMaterials.Read
                     materialQuantity = IIf(IsDBNull(dtRecipeMaterials!Qtty) = True, 0, dtRecipeMaterials!Qtty)
@@ -643,8 +643,8 @@ Namespace Operations
                     " FROM objects, operations, goods WHERE goods.ID = operations.GoodID) RawMaterialsByObjects" & vbNewLine & _
                     " LEFT JOIN store ON (RawMaterialsByObjects.ObjectID = store.ObjectID AND RawMaterialsByObjects.GoodID = store.GoodID))" & vbNewLine & _
                     " LEFT JOIN lots ON store.LotID = lots.ID)" & vbNewLine & _
-                    " WHERE RawMaterialsByObjects.OperType = " & DB.TOperationType.ProductionOut & " AND RawMaterialsByObjects.Acct = " & vbNewLine & _
-                    " (SELECT Acct FROM operations WHERE OperType = " & DB.TOperationType.ProductionIn & " AND GoodID = " & goodId & ") AND" & vbNewLine & _
+                    " WHERE RawMaterialsByObjects.OperType = " & CInt(TOperType.RecipeIn) & " AND RawMaterialsByObjects.Acct = " & vbNewLine & _
+                    " (SELECT Acct FROM operations WHERE OperType = " & CInt(TOperType.RecipeOut) & " AND GoodID = " & goodId & ") AND" & vbNewLine & _
                     " RawMaterialsByObjects.ObjectID = " & ObjectID & sortString
 
                 dsRecipeMaterialsInLots = dbOperations.ExecuteDataset(sqlCommand)

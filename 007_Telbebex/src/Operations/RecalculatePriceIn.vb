@@ -197,8 +197,8 @@ Public Class RecalculatePriceIn
         cmd = "SELECT ID, OperType, Sign, Qtty, PriceIn, [Date], SrcDocID FROM operations " & _
               "WHERE PartnerID <> 0 AND GoodID = ? AND OperType NOT IN (?, ?, ?, ?)"
         params.Add(itemID)
-        params.Add(TOperType.InvoiceComplex)
-        params.Add(TOperType.Recipe)
+        params.Add(TOperType.RecipeIn)
+        params.Add(TOperType.RecipeOut)
         params.Add(TOperType.Calculation)
         params.Add(TOperType.Assembling)
         If excludeOperType33 Then
@@ -470,7 +470,7 @@ Public Class RecalculatePriceIn
 
         'Recalculate ingredients price in
         cmd = "SELECT ID, GoodID, Qtty, PriceIn FROM operations WHERE OperType = ? AND Acct = ?"
-        Dim dt As DataTable = dbApplication.ExecuteDataset(cmd, {TOperType.InvoiceComplex, recipe.DocNo}).Tables(0)
+        Dim dt As DataTable = dbApplication.ExecuteDataset(cmd, {TOperType.RecipeIn, recipe.DocNo}).Tables(0)
         For Each item As DataRow In dt.Rows
             Dim itemPriceIn As Double
             Dim itemQty As Double
@@ -491,7 +491,7 @@ Public Class RecalculatePriceIn
 
         'Update production price in of production receipt
         cmd = "SELECT ID FROM operations WHERE OperType = ? AND GoodID = ? AND Acct = ?"
-        Dim result2 = dbApplication.ExecuteScalar(cmd, {TOperType.Recipe, recipe.GoodID, recipe.DocNo})
+        Dim result2 = dbApplication.ExecuteScalar(cmd, {TOperType.RecipeOut, recipe.GoodID, recipe.DocNo})
         ' The output row is updated only when it exists, while the product price in goods is
         ' always updated.
         If result2 IsNot Nothing AndAlso result2 IsNot Convert.DBNull Then
@@ -695,8 +695,8 @@ Public Class RecalculatePriceIn
               "ELSE op.Date END AS [Date] " & _
               "FROM operations op LEFT JOIN documents d ON (op.OperType = d.OperType AND op.Acct = d.Acct) " & _
               "WHERE op.GoodID = ? AND op.[Date] BETWEEN ? AND ? AND op.OperType NOT IN (" & _
-              TOperType.InvoiceComplex & "," & _
-              TOperType.Recipe & "," & _
+              TOperType.RecipeIn & "," & _
+              TOperType.RecipeOut & "," & _
               TOperType.Calculation & "," & _
               TOperType.Assembling & "," & _
               TOperType.Complex & "," & _
@@ -922,7 +922,7 @@ Public Class RecalculatePriceIn
         cmd = "SELECT GoodID, Acct FROM operations WHERE OperType = ? AND PartnerID > 0"
 
         Try
-            dbReader = dbApplication.ExecuteReader(cmd, {TOperType.Recipe})
+            dbReader = dbApplication.ExecuteReader(cmd, {TOperType.RecipeOut})
             While dbReader.Read
                 recData.GoodID = dbReader.GetInt32(0)
                 recData.DocNo = CLng(dbReader.GetValue(1))

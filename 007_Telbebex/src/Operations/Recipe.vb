@@ -140,7 +140,7 @@ Namespace Operations
                 Return False
             End If
 
-            ' Selects the raw materials (Recipe rows) that share an Acct with the Producing row of
+            ' Selects the raw materials (RecipeIn rows) that share an Acct with the RecipeOut row of
             ' goodID.
             Dim sql As String = String.Format("SELECT 
                     GoodID 
@@ -153,7 +153,7 @@ Namespace Operations
                                 WHERE 1=1
                                     AND o.GoodID = ? 
                                     AND o.OperType = {1}
-                                )", OperTypes.Recipe, OperTypes.Producing)
+                                )", CInt(TOperType.RecipeIn), CInt(TOperType.RecipeOut))
 
 
             rsAccts = dbApplication.ExecuteDataset(sql, goodID)
@@ -205,7 +205,7 @@ Namespace Operations
                 For Each rowProduct As DataRow In rsRecipe.Rows
                     ' Reusing the existing recipe's Acct makes Save overwrite that recipe instead
                     ' of reserving a new number.
-                    If CInt(rowProduct.Item("OperType")) = OperTypes.Producing Then
+                    If CInt(rowProduct.Item("OperType")) = CInt(TOperType.RecipeOut) Then
 
                         Dim good As TGood = ProductGood
                         good.RecipeAcct = CInt(rowProduct.Item("Acct"))
@@ -260,11 +260,11 @@ Namespace Operations
                 WHERE 1=1
                     AND operations.GoodID = goods.ID 
                     AND OperType IN (?, ?) 
-                    AND Acct IN (SELECT DISTINCT Acct FROM operations WHERE OperType = {0} AND GoodID = {1})", OperTypes.Producing, productGoodID)
+                    AND Acct IN (SELECT DISTINCT Acct FROM operations WHERE OperType = {0} AND GoodID = {1})", CInt(TOperType.RecipeOut), productGoodID)
 
             Try
 
-                Return dbApplication.ExecuteDataset(sql, OperTypes.Recipe, OperTypes.Producing).Tables(0).Copy()
+                Return dbApplication.ExecuteDataset(sql, CInt(TOperType.RecipeIn), CInt(TOperType.RecipeOut)).Tables(0).Copy()
 
             Catch ex As Exception
                 ErrorReport.ShowError(ex, "RecipeForm.LoadRecipe", "")
@@ -309,7 +309,7 @@ Namespace Operations
 
                             dbApplication.BeginTransaction()
 
-                            dbApplication.ExecuteNonQuery("DELETE FROM operations WHERE OperType IN (?,?) AND Acct = ? ", OperTypes.Recipe, OperTypes.Producing, Me.ProductGood.RecipeAcct)
+                            dbApplication.ExecuteNonQuery("DELETE FROM operations WHERE OperType IN (?,?) AND Acct = ? ", CInt(TOperType.RecipeIn), CInt(TOperType.RecipeOut), Me.ProductGood.RecipeAcct)
 
                             dbApplication.ExecuteNonQuery("UPDATE goods SET IsRecipe = 0 WHERE ID = ?", ProductGood.ID)
 
@@ -376,7 +376,7 @@ Namespace Operations
                     If ProductGood.RecipeAcct > 0 Then
 
                         ' Удаляем старый рецепт 
-                        dbApplication.ExecuteNonQuery("DELETE FROM operations WHERE OperType IN (?, ?) AND Acct = ? ", OperTypes.Recipe, OperTypes.Producing, ProductGood.RecipeAcct)
+                        dbApplication.ExecuteNonQuery("DELETE FROM operations WHERE OperType IN (?, ?) AND Acct = ? ", CInt(TOperType.RecipeIn), CInt(TOperType.RecipeOut), ProductGood.RecipeAcct)
 
                         ' Формируем новый массив данных
                         Acct = ProductGood.RecipeAcct
@@ -389,7 +389,7 @@ Namespace Operations
 
                     Else
 
-                        Acct = GetNextAcct(OperTypes.Recipe)
+                        Acct = GetNextAcct(TOperType.RecipeIn)
 
                     End If
                     sqlRecipeInsert = "INSERT INTO operations (OperType, Acct, GoodID, PartnerID, ObjectID, OperatorID, Qtty, Sign, PriceIn, PriceOut, VATIn, VATOut, Discount, CurrencyID, CurrencyRate, [Date], Lot, LotID, [Note], SrcDocID, UserID, UserRealTime) VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, GETDATE())"
@@ -405,7 +405,7 @@ Namespace Operations
                             ' Qtty stored is Quantity times Ratio, for example Quantity 2 and
                             ' Ratio 0.5 store 1.
                             dbApplication.ExecuteNonQuery(sqlRecipeInsert,
-                                OperTypes.Recipe, Acct, CInt(RawMaterialsTable.Rows(i)("ID")), 1, 1, m_Config.ActiveUserID,
+                                CInt(TOperType.RecipeIn), Acct, CInt(RawMaterialsTable.Rows(i)("ID")), 1, 1, m_Config.ActiveUserID,
                                 CDbl(RawMaterialsTable.Rows(i)("Quantity")) * CDbl(RawMaterialsTable.Rows(i)("Ratio")),
                                 0, priceIn, priceOut, 0, 0, 0, 1, 1, Now.ToString("yyyy-MM-dd"), " ", 1,
                                 " ", 0, m_Config.ActiveUserID)
@@ -419,7 +419,7 @@ Namespace Operations
 
                     ' The product itself is stored as the Producing row with quantity 1 and its
                     ' current prices.
-                    dbApplication.ExecuteNonQuery(sqlRecipeInsert, OperTypes.Producing, Acct, ProductGood.ID, 1, 1, m_Config.ActiveUserID, 1, 0, tmpPriceIn, tmpPriceOut, 0, 0, 0, 1, 1, Now.ToString("yyyy-MM-dd"), " ", 1, " ", 0, m_Config.ActiveUserID)
+                    dbApplication.ExecuteNonQuery(sqlRecipeInsert, CInt(TOperType.RecipeOut), Acct, ProductGood.ID, 1, 1, m_Config.ActiveUserID, 1, 0, tmpPriceIn, tmpPriceOut, 0, 0, 0, 1, 1, Now.ToString("yyyy-MM-dd"), " ", 1, " ", 0, m_Config.ActiveUserID)
                     ' -1 marks the good as a recipe; the delete path writes 0.
                     dbApplication.ExecuteNonQuery("UPDATE goods SET IsRecipe=-1 WHERE ID=?", ProductGood.ID)
                     currentGood.IsRecipe = True

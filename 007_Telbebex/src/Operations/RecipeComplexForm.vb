@@ -571,7 +571,7 @@ Public Class RecipeComplexForm
         Try
             Return CInt(dbApplication.ExecuteScalar( _
                               "SELECT COUNT(1) FROM operations WHERE OperType = ? AND Note = ?", _
-                              New Object() {CInt(TOperType.RecipeComplespects), recipeName})) <> 0
+                              New Object() {CInt(TOperType.ComplexRecipeIn), recipeName})) <> 0
         Catch ex As Exception
             Telbebex.Controls.ErrorReport.ShowError(ex, "RecipeComplexForm.IsValidRecipeName", "")
         End Try
@@ -586,7 +586,7 @@ Public Class RecipeComplexForm
         Dim reader As IDataReader = Nothing
         Try
             reader = dbApplication.ExecuteReader(sqlString, _
-                            New Object() {CInt(TOperType.RecipeComplespects), CInt(TOperType.Produce), recipeName})
+                            New Object() {CInt(TOperType.ComplexRecipeIn), CInt(TOperType.ComplexRecipeOut), recipeName})
 
             ' Both tables are cleared only after the query succeeded. A failing query leaves the
             ' previous contents in place.
@@ -601,7 +601,7 @@ Public Class RecipeComplexForm
                 ' All rows of a recipe share one Acct. The last one read is kept for reuse when
                 ' saving an edit.
                 recipeAcct = CInt(reader.Item("Acct"))
-                If CInt(reader.Item("OperType")) = TOperType.RecipeComplespects Then
+                If CInt(reader.Item("OperType")) = TOperType.ComplexRecipeIn Then
                     newRow = rawMaterialsTable.NewRow
                     newRow.Item("ID") = reader.Item("GoodID")
                     newRow.Item("Name") = reader.Item("GoodName")
@@ -921,9 +921,9 @@ Public Class RecipeComplexForm
                     ' All rows of one recipe share a single Acct, so any matching row yields the
                     ' number whose reservation has to be removed.
                     Dim Acct As Integer = CInt(dbApplication.ExecuteScalar(GetAcct, _
-                                            New Object() {CInt(TOperType.RecipeComplespects), CInt(TOperType.Produce), recipeName}))
+                                            New Object() {CInt(TOperType.ComplexRecipeIn), CInt(TOperType.ComplexRecipeOut), recipeName}))
                     dbApplication.ExecuteNonQuery("DELETE FROM operations WHERE OperType IN (?,?) AND Note = ? ", _
-                                                  New Object() {CInt(TOperType.RecipeComplespects), CInt(TOperType.Produce), recipeName})
+                                                  New Object() {CInt(TOperType.ComplexRecipeIn), CInt(TOperType.ComplexRecipeOut), recipeName})
 
                     Dim InsertNextAcctStr As String = "DELETE FROM nextacct "
                     InsertNextAcctStr = InsertNextAcctStr & "WHERE NextAcct = ?"
@@ -946,10 +946,10 @@ Public Class RecipeComplexForm
                     dbApplication.BeginTransaction()
                     Dim GetAcct As String = "SELECT Acct FROM operations WHERE OperType IN (?, ?) AND Note = ? "
                     Dim Acct As Integer = CInt(dbApplication.ExecuteScalar(GetAcct, _
-                                            New Object() {CInt(TOperType.RecipeComplespects), CInt(TOperType.Produce), recipeName}))
+                                            New Object() {CInt(TOperType.ComplexRecipeIn), CInt(TOperType.ComplexRecipeOut), recipeName}))
 
                     dbApplication.ExecuteNonQuery("DELETE FROM operations WHERE OperType IN (?,?) AND Note = ? ", _
-                                                  New Object() {CInt(TOperType.RecipeComplespects), CInt(TOperType.Produce), recipeName})
+                                                  New Object() {CInt(TOperType.ComplexRecipeIn), CInt(TOperType.ComplexRecipeOut), recipeName})
 
                     Dim InsertNextAcctStr As String = "DELETE FROM nextacct "
                     InsertNextAcctStr = InsertNextAcctStr & "WHERE NextAcct = ?"
@@ -977,7 +977,7 @@ Public Class RecipeComplexForm
 
 
                 dbApplication.ExecuteNonQuery("DELETE FROM operations WHERE OperType IN (?,?) AND Note = ? ", _
-                                              New Object() {CInt(TOperType.RecipeComplespects), CInt(TOperType.Produce), recipeName})
+                                              New Object() {CInt(TOperType.ComplexRecipeIn), CInt(TOperType.ComplexRecipeOut), recipeName})
 
                 ' за да не трие нищо става така тази част на if/else структурата
                 nAcct = recipeAcct
@@ -986,7 +986,7 @@ Public Class RecipeComplexForm
             Else
                 ' Only a new recipe takes a fresh number. recipeName is empty here because
                 ' ValidateName cleared it or btnApply_Click reset the form.
-                nAcct = GetNextAcct(TOperType.RecipeComplespects)
+                nAcct = GetNextAcct(TOperType.ComplexRecipeIn)
             End If
 
             Dim PartStr As String = "INSERT INTO operations (OperType, Acct, GoodID, PartnerID, ObjectID, OperatorID, Qtty, Sign, PriceIn, PriceOut, VATIn, VATOut, Discount, CurrencyID, CurrencyRate, [Date], Lot, LotID, [Note], SrcDocID, UserID, UserRealTime) "
@@ -1005,7 +1005,7 @@ Public Class RecipeComplexForm
                     ' The stored quantity is converted to the good's first measure. For example, 2
                     ' in a second measure with Ratio 12 is saved as 24. This is why LoadRecipe
                     ' reads every row back with Ratio 1 and Measure1.
-                    ValuesStr = "VALUES (" & TOperType.RecipeComplespects & ", " _
+                    ValuesStr = "VALUES (" & TOperType.ComplexRecipeIn & ", " _
                                             & nAcct & ", " _
                                             & rawMaterialsTable.Rows(i).Item("ID") & ", 1, 1, " _
                                             & config.ActiveUserID & ", " _
@@ -1026,7 +1026,7 @@ Public Class RecipeComplexForm
                         productionTable.Rows(i).Item("Quantity") > 0 Then
                     PriceIn = productionTable.Rows(i).Item("PriceIn")
                     PriceOut = productionTable.Rows(i).Item("PriceOut")
-                    ValuesStr = "VALUES (" & TOperType.Produce & ", " _
+                    ValuesStr = "VALUES (" & TOperType.ComplexRecipeOut & ", " _
                                             & nAcct & ", " _
                                             & CInt(productionTable.Rows(i).Item("ID")) & ", 1, 1, " _
                                             & config.ActiveUserID & ", " _

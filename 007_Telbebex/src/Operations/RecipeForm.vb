@@ -570,7 +570,7 @@ Public Class RecipeForm
         For Each member In recipe.Rows
             ' Recipe-type rows are the raw materials. Any other row supplies the Acct of the
             ' stored recipe.
-            If CInt(member("OperType")) = OperationTypes.Recipe Then
+            If CInt(member("OperType")) = CInt(TOperType.RecipeIn) Then
                 row = operation.RawMaterialsTable.NewRow
                 row("ID") = member("GoodID")
                 row("Name") = member("GoodName")
@@ -802,7 +802,7 @@ Public Class RecipeForm
             ' The three operation types fill the first three placeholders in order and the good ID
             ' fills the last.
             Dim scalarValue As Object = dbApplication.ExecuteScalar(sql, _
-                 OperationTypes.IncomeInvoice, OperationTypes.ReturnFromClient, OperationTypes.ProductionIncome, itemID)
+                 CInt(TOperType.Delivery), CInt(TOperType.Refund), CInt(TOperType.ProductionOut), itemID)
 
             ' A good with no matching operation, or any failure below, gives a current price of 0.
             If scalarValue Is Nothing Then

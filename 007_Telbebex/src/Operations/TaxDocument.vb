@@ -2,7 +2,7 @@ Imports System.IO
 Imports Telbebex.Common.CommonModule
 Imports Telbebex.Data
 
-Namespace Documents
+Namespace Operations
 
     ''' <summary>
     ''' A tax document (invoice, debit or credit note, or a received invoice) issued for one or more

@@ -62,8 +62,8 @@ Namespace Common
             Collection = 119
             CollectionFromEmployee = 120
             Complex = 121
-            ComplexRecipeIn = 122
-            ComplexRecipeOut = 123
+            ComplexRecipeIn = 22   ' RecipeChooseForm lists complex recipes as OperType = 22 (materials, recipe name in Note)
+            ComplexRecipeOut = 23   ' Complex.vb reads a complex recipe's products as OperType 23 of its Acct
             ConsignationTransform = 124
             Consumption = 125
             ControlExpenses = 126

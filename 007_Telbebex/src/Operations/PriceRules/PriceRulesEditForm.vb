@@ -777,7 +777,7 @@ Public Class PriceRulesEditForm
 						If valueForm.ShowDialog = DialogResult.OK Then
 							' A single value is stored with "="; a blank value adds no term but
 							' leaves the item checked.
-							If Not valueForm.ValueFrom.IsNullOrWhiteSpace Then
+							If Not String.IsNullOrWhiteSpace(valueForm.ValueFrom) Then
 								ruleTerm.Logic = logic
 								ruleTerm.Term = "AdditionalGoodValue = " & valueForm.ValueFrom
 								m_priceRule.Terms.TermsCollection.Add(ruleTerm)
