@@ -115,13 +115,14 @@ Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' Shows the device manager (reports, pay in and out of the fiscal printer). Closing it only hides it, so the one
-    ''' window keeps its log from one use to the next.
+    ''' Shows the device manager (reports, pay in and out of the fiscal printer), a window of its own beside the main
+    ''' window. Closing it only hides it, so the one window keeps its log from one use to the next.
     ''' </summary>
     Private Sub ShowDeviceManager()
         If m_dbApplication Is Nothing AndAlso Not OpenDatabases() Then Return
         If m_deviceManager Is Nothing Then m_deviceManager = New DeviceManagerForm(m_dbApplication, m_config)
-        m_deviceManager.ShowDialog(Me)
+        m_deviceManager.Show()
+        m_deviceManager.Activate()
     End Sub
 
     Public Sub SetStatus(ByVal text As String)

@@ -708,7 +708,7 @@ Public Class CashBookForm
         Dim sqlString As String
 
         ' For the week number regional settings of the operating system is not important, as we always work with Monday
-        If m_CashBook.DatabaseApplication.DatabaseType = Database.DatabaseTypes.SQLServer Then
+        If m_CashBook.DatabaseApplication.DatabaseType = Data.Database.DatabaseTypes.SQLServer Then
 
             ' This makes DATEPART week numbers start on Monday for this connection. It has to run
             ' before the weekly SELECT, and it is only sent to SQL Server.
@@ -1494,7 +1494,7 @@ Public Class CashBookForm
             Exit Sub
         End If
 
-        If Not m_CashBook.Config.OperationsLockMode = Configuration.EnumLockModes.None Then
+        If Not m_CashBook.Config.OperationsLockMode = Setup.Configuration.EnumLockModes.None Then
             ' Under any lock mode, an entry dated before the lock date is refused with a message,
             ' and no edit form opens.
             If CDate(Me.dgView.Rows(Me.dgView.CurrentCell.RowIndex).Cells("Date").Value) < m_CashBook.Config.GetOperationsLockDate Then

@@ -280,10 +280,11 @@ Partial Class DocumentsManagerForm
                               sqlClause, mysqlClause)
             ' This takes the type of the latest outgoing payment on the account. A Nothing result
             ' converts through CInt to 0, not to cash. Only an exception falls back to cash.
-            Return CInt(dbApplication.ExecuteScalar(sql, docDetails.Acct, CInt(docDetails.OperType), CInt(PaymentMode.pmOut)))
+            Return CInt(dbApplication.ExecuteScalar(sql, docDetails.Acct, CInt(docDetails.OperType), CInt(Nomenclatures.PaymentMode.pmOut)))
         Catch ex As Exception
             WriteError(ex, "mdiShell.GetPaymentTypeID")
-            Return CInt(PaymentType.ptCash)
+            ' The cash payment type (paymenttypes ID 1, as the imports of ImportExportOperations take it).
+            Return 1
         End Try
     End Function
 #End Region

@@ -338,7 +338,7 @@ Partial Public Class DocumentsManagerForm
     ''' nulls. The parameters go in opertype, acct order to match the placeholders.
     ''' </summary>
     Private Function OperationWasPaidByBank(acct As Integer, opertype As Integer) As Boolean
-        Return CInt(dbReplication.ExecuteScalar("SELECT COUNT(p.ID) FROM payments p LEFT JOIN paymenttypes pt ON pt.ID = p.Type WHERE OperType = ? AND Acct = ? AND pt.PaymentMethod = " & CInt(Common.TPaymentMethod.pmBank), opertype, acct)) > 0
+        Return CInt(dbReplication.ExecuteScalar("SELECT COUNT(p.ID) FROM payments p LEFT JOIN paymenttypes pt ON pt.ID = p.Type WHERE OperType = ? AND Acct = ? AND pt.PaymentMethod = " & (CInt(Common.CommonModule.TPaymentType.Bank) + 1), opertype, acct)) > 0
     End Function
 
     ''' <summary>

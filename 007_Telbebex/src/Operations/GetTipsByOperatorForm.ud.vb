@@ -2,6 +2,7 @@ Imports Telbebex.Common
 Imports Telbebex.Common.Delegates
 Imports Telbebex.Resources
 Imports Telbebex.Controls
+Imports Telbebex.Nomenclatures
 Imports Telbebex.WarehousePro.Entities
 Imports System.Globalization
 

@@ -284,7 +284,7 @@ Partial Public Class OperationsForm
 
 #Region "Toolbar"
 
-    Private frmNote As NoteForm
+    Protected frmNote As NoteForm
     Private Sub btnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSave.Click
         ' Disabling the button prevents a second click from starting another save while this one
         ' runs. It is enabled again even when the connection check fails.

@@ -20,7 +20,7 @@ Namespace Operations
 
             Dim totalQty As Double
             Try
-                Dim totalCount As Object = dbApplication.ExecuteScalar(strSQLQuery, DocType.TradeOrderIn, _
+                Dim totalCount As Object = dbApplication.ExecuteScalar(strSQLQuery, CInt(CommonModule.TOperType.AdvancePayment), _
                             partnerID)
                 ' SUM over no matching rows yields DBNull, which leaves totalQty at its default of
                 ' 0.

@@ -50,11 +50,11 @@ Namespace Operations
                 Thread.CurrentThread.CurrentCulture.DateTimeFormat = oCulture.DateTimeFormat
 
                 Try
-                    ' Reuses a running Excel instance. A COMException here means none is running,
-                    ' so a new one is created.
+                    ' Reuses a running Excel instance. An exception here means none can be attached
+                    ' (COMException; NotImplementedException where there is no COM), so a new one is created.
                     xlApp = DirectCast(System.Runtime.InteropServices.Marshal.GetActiveObject("Excel.Application"), Microsoft.Office.Interop.Excel.Application)
-                Catch excp As System.Runtime.InteropServices.COMException
-                    xlApp = CType(Activator.CreateInstance(Type.GetTypeFromCLSID(New Guid("00024500-0000-0000-C000-000000000046"))), Microsoft.Office.Interop.Excel.Application)
+                Catch excp As Exception
+                    xlApp = CType(CreateObject("Excel.Application"), Microsoft.Office.Interop.Excel.Application)
                 End Try
 
                 xlApp.Visible = False
@@ -160,7 +160,7 @@ Namespace Operations
 
                 If Not IsNothing(xlApp) Then
                     xlApp.Quit()
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(xlApp)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(xlApp) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(xlApp)
                     xlSheet = Nothing
                     xlBook = Nothing
                     xlApp = Nothing

@@ -56,7 +56,7 @@ Partial Public Class ReceiveDebitCreditNotesForm
             frmInvoice.ShowDialog()
             frmInvoice.Dispose()
         Else
-            Dim document As New Operations.TaxDocument(Me.m_operation.DatabaseApplication,
+            Dim document As New TaxDocument(Me.m_operation.DatabaseApplication,
                                                Me.m_operation.DatabaseReplication, Me.m_operation.Config, Me.m_operation.OperType)
             With document
                 Dim details As TaxDocument.DocumentDetails

@@ -195,7 +195,15 @@ Partial Public Class TaxDocumentForm
                 End If
                 ' Throws when no Excel instance is running. The outer handler then shows the
                 ' generic Excel error.
-                Dim xlapp As Excel.Application = CType(Runtime.InteropServices.Marshal.GetActiveObject("Excel.Application"), Excel.Application)
+                Dim xlapp As Excel.Application
+                Try
+                    xlapp = CType(Runtime.InteropServices.Marshal.GetActiveObject("Excel.Application"), Excel.Application)
+                Catch ex As NotImplementedException
+                    ' Mono keeps no table of running COM objects to attach to: Excel is started
+                    ' here and the template opened in it.
+                    xlapp = CType(CreateObject("Excel.Application"), Excel.Application)
+                    If IO.File.Exists(path) Then xlapp.Workbooks.Open(path)
+                End Try
                 Dim sDocNumber As String
                 sDocNumber = m_Document.Details.Number
 

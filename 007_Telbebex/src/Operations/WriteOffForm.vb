@@ -46,7 +46,7 @@ Namespace Operations
         ' A check left on a disabled item is cleared before the enabled state is worked out again.
         If mnuIncludeVAT.Enabled = False Then mnuIncludeVAT.Checked = False
         ' The permission is looked up under the sales key, "mnuOperSales" plus the item name.
-        mnuIncludeVAT.Enabled = (Me.m_operation.Config.VATRegistration AndAlso Telbebex.Security.UserSecurity.Security.GetControlSetting("mnuOperSales" & mnuIncludeVAT.Name) = PermisionType.Available)
+        mnuIncludeVAT.Enabled = (Me.m_operation.Config.VATRegistration AndAlso Telbebex.Security.UserSecurity.Security.GetControlSetting("mnuOperSales" & mnuIncludeVAT.Name) = Common.PermisionType.Available)
 
         mnuPrintReceipt.Visible = False
 

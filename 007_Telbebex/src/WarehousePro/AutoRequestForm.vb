@@ -181,7 +181,7 @@ Public Class AutoRequestForm
                     disableKeys = True
                     Busy(True)
 
-                    Dim currentPartner As Partners.Partner = m_partners.Partner
+                    Dim currentPartner As TPartner = m_partners.Partner
 
                     ' A single match is taken directly. Anything else opens the partner browser.
                     If m_partners.Find(tbPartners.Text.Trim, False) = INomenclature.SearchResultsType.SingleSelection Then

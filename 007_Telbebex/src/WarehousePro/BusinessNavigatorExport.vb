@@ -1284,5 +1284,19 @@ ChangeDoc:
         End Sub
 #End Region
 
+        ''' <summary>
+        ''' The operation types this export reads, as stored in operations.OperType: purchases are
+        ''' deliveries (1) and goods taken on consignment (42), sales are sales (2) and consignment
+        ''' accounting (16), as in the other Business Navigator exports.
+        ''' </summary>
+        Private Enum EnumOperType
+            BuyInvoice = 1
+            BuyReceipt = 42
+            SaleInvoice = 2
+            Retail = 16
+            DebitNote = 26
+            CreditNote = 27
+        End Enum
+
     End Class
 End Namespace

@@ -119,7 +119,7 @@ Public Class Export : Implements IDisposable
         Try
 
             s_xls = New xlsgen.CoXlsEngine
-            s_book = s_xls.New(fullPath)
+            s_book = s_xls.[New](fullPath)
 
             ws = s_book.AddWorksheet("Telbebex")
 

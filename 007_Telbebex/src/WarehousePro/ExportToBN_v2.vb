@@ -841,5 +841,18 @@ Public Class ExportToBN_v2
     End Sub
 
 #End Region
+    ''' <summary>
+    ''' The operation types this export reads, as stored in operations.OperType (the same numbers
+    ''' that ExportToBN_v3 and ExportToBN_v4 give).
+    ''' </summary>
+    Private Enum OperationType
+        PurchaseInvoice = 1
+        PurchaseReceipt = 42
+        GoodsOutput = 2
+        SaleInvoice = 16
+        DebitNote = 26
+        CreditNote = 27
+    End Enum
+
 End Class
 End Namespace

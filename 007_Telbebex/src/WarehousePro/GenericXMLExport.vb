@@ -395,6 +395,26 @@ Namespace WarehousePro
 
         Public Sub FillReceivedDebitNoteData(ByVal docNoFrom As Integer, ByVal docNoTo As Integer) Implements IAccountingExport.FillReceivedDebitNoteData
         End Sub
+        ''' <summary>
+        ''' The operation types this export reads, as stored in operations.OperType: purchases are
+        ''' deliveries (1) and goods taken on consignment (42), sales are sales (2) and consignment
+        ''' accounting (16).
+        ''' </summary>
+        Private Enum OperationTypes
+            ReceiveProduct = 1
+            PurchaseServices = 42
+            IssueInvoice = 2
+            SellService = 16
+            DebitNote = 26
+            CreditNote = 27
+        End Enum
+
+        ''' <summary>The DocumentType column of the export: an invoice, or a receipt (no invoice number).</summary>
+        Private Enum DocumentTypes
+            Invoice = 1
+            Receipt = 2
+        End Enum
+
     End Class
 
 End Namespace

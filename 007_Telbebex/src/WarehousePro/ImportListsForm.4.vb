@@ -459,38 +459,38 @@ Partial Public Class ImportListsForm
                         Return (Math.Min(CInt(term), 8) + 1)
                 End Select
             Else
-                Return TPriceGroup.Price1
+                Return GoodPriceGroup.PriceOut2
             End If
         Else
             ' Text is matched against the localized group names. The first matching case wins, and
             ' unmatched text falls back to Price1.
             Select Case term
                 Case Dictionary.GetResource("strPriceGroup0")
-                    Return TPriceGroup.Price0
+                    Return GoodPriceGroup.PriceOut1
                 Case Dictionary.GetResource("strPriceGroup1")
-                    Return TPriceGroup.Price1
+                    Return GoodPriceGroup.PriceOut2
                 Case Dictionary.GetResource("strPriceGroup2")
-                    Return TPriceGroup.Price2
+                    Return GoodPriceGroup.PriceOut3
                 Case Dictionary.GetResource("strPriceGroup3")
-                    Return TPriceGroup.Price3
+                    Return GoodPriceGroup.PriceOut4
                 Case Dictionary.GetResource("strPriceGroup4")
-                    Return TPriceGroup.Price4
+                    Return GoodPriceGroup.PriceOut5
                 Case Dictionary.GetResource("strPriceGroup5")
-                    Return TPriceGroup.Price5
+                    Return GoodPriceGroup.PriceOut6
                 Case Dictionary.GetResource("strPriceGroup6")
-                    Return TPriceGroup.Price6
+                    Return GoodPriceGroup.PriceOut7
                 Case Dictionary.GetResource("strPriceGroup7")
-                    Return TPriceGroup.Price7
+                    Return GoodPriceGroup.PriceOut8
                 Case Dictionary.GetResource("strPriceGroup8")
-                    Return TPriceGroup.Price8
+                    Return GoodPriceGroup.PriceOut9
                 Case Dictionary.GetResource("strPriceGroup9")
-                    Return TPriceGroup.Price9
+                    Return GoodPriceGroup.PriceOut10
                 Case Dictionary.GetResource("strLastSalePrice")
                     Return 11 'TPriceGroup.LastSalePrice
                 Case Dictionary.GetResource("strLastOfferPrice")
                     Return 12 'TPriceGroup.LastOfferPrice
                 Case Else
-                    Return TPriceGroup.Price1
+                    Return GoodPriceGroup.PriceOut2
             End Select
         End If
     End Function

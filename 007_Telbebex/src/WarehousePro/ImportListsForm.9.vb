@@ -45,7 +45,7 @@ Partial Public Class ImportListsForm
         FillItemsData = ImportMode.Add
 
         If currentImportMode = ImportMode.Add _
-            OrElse currentImportMode = ImportMode.Update Then
+            OrElse currentImportMode = ImportMode.Replace Then
             Dim barcode As String = String.Empty
             Dim code As String = String.Empty
             Dim name As String = String.Empty

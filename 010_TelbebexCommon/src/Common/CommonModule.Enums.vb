@@ -590,14 +590,6 @@ Namespace Common
             Top = 1
         End Enum
 
-        ''' <summary>Data type of an exported field.</summary>
-        Public Enum enumDataType
-            DATETIME = 0
-            XTYPE_FLOAT = 1
-            XTYPE_LONG = 2
-            XTYPE_STR = 3
-        End Enum
-
         ''' <summary>Kind of partner in an import.</summary>
         Public Enum PartnerType
             Partner_Customer = 0

@@ -570,6 +570,7 @@ Namespace Setup
             PrintController = 41
             MelsatixEmail = 42
             MelsatixPassword = 43
+            PrintLot = 44
             AdditionalColumns = 101
             WarningSaveChages = 102
             SavingDraft = 103

@@ -581,9 +581,9 @@ Public Class PaymentsImportForm
   Private Sub ReleaseExcelObjects()
 
     Try
-      If Not objWorkbook Is Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objWorkbook)
-      If Not xlsApp Is Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(xlsApp)
-      If Not objWorksheet Is Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objWorksheet)
+      If Not objWorkbook Is Nothing AndAlso System.Runtime.InteropServices.Marshal.IsComObject(objWorkbook) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objWorkbook)
+      If Not xlsApp Is Nothing AndAlso System.Runtime.InteropServices.Marshal.IsComObject(xlsApp) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(xlsApp)
+      If Not objWorksheet Is Nothing AndAlso System.Runtime.InteropServices.Marshal.IsComObject(objWorksheet) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objWorksheet)
       If IO.File.Exists(m_TempFilePath) Then IO.File.Delete(m_TempFilePath)
 
     Catch ex As AccessViolationException

@@ -1267,7 +1267,7 @@ Namespace Operations.PriceRules
             End Select
         End Function
 
-        Private Enum ExpresionType
+        Friend Enum ExpresionType
             ExpressionError = 0
             Expression = 1
             Command = 2
@@ -1277,7 +1277,7 @@ Namespace Operations.PriceRules
         ''' Commands are matched by prefix and checked before assignments, so an action starting
         ''' with a command word is never read as an assignment.
         ''' </summary>
-        Private Function ExpressionType(ByVal sScript As StrVar) As ExpresionType
+        Friend Function ExpressionType(ByVal sScript As StrVar) As ExpresionType
             For Each ItmStr As StrVar In arrCommands
                 If sScript.ToLowerInvariant.StartsWith(ItmStr) Then Return ExpresionType.Command
             Next

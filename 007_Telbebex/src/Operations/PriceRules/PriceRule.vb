@@ -169,8 +169,30 @@ Namespace Operations.PriceRules
             Return result
         End Function
 
+        ''' <summary>
+        ''' True when sScript is a rule the interpreter can run: "IF (term) AND (NOT term) THEN
+        ''' action", with at least one term, every "(" before THEN closed by its own ")", each term
+        ''' naming a term the rules know (TermsCollectionClass) and the action a command or an
+        ''' assignment to price, discount or purchasepricein (PRInterpretator.ExpressionType).
+        ''' </summary>
         Public Function EvaluateScript(ByVal sScript As String) As Boolean
-            Return True
+            If sScript Is Nothing OrElse Not sScript.Trim.ToLower.StartsWith("if") Then Return False
+            Dim termsEnd As Integer = sScript.ToLower.IndexOf("then")
+            If termsEnd < 0 Then Return False
+
+            Dim ruleX As TRuleStructure
+            ruleX.Script = sScript.Trim
+            Dim parsed As New PriceRule(ruleX)
+            Dim openBrackets As Integer = sScript.Substring(0, termsEnd).Split("("c).Length - 1
+            If parsed.Terms.TermsCollection.Count = 0 OrElse parsed.Terms.TermsCollection.Count <> openBrackets Then Return False
+
+            For Each term As TPriceRuleTerm In parsed.Terms.TermsCollection
+                Dim oneTerm As New TermsCollectionClass
+                oneTerm.TermsCollection.Add(term)
+                If Not oneTerm.HasGlobalTerms AndAlso Not oneTerm.HasLocalTerms Then Return False
+            Next
+
+            Return New PRInterpretator().ExpressionType(parsed.ActionString) <> PRInterpretator.ExpresionType.ExpressionError
         End Function
 
         Public Function GetRule() As TRuleStructure
