@@ -23,7 +23,7 @@ Partial Public Class DocumentsManagerForm
 
 #End Region
 
-    Private Sub TransformDocument(ByRef frmDocTransform As MIForm)
+    Friend Sub TransformDocument(ByRef frmDocTransform As MIForm)
         Try
             ' Busy is turned off in Finally, so every exit restores it, including the Exit Sub
             ' paths and exceptions.

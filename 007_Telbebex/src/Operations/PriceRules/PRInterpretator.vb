@@ -527,13 +527,13 @@ Namespace Operations.PriceRules
                 End If
                 Select Case oper
                     Case "<"
-                        If (Param <= RuleSum) Xor trm.Logic Then Continue For
+                        If (Param <= RuleSum) = trm.Logic Then Continue For
                         Return False
                     Case ">"
-                        If (Param >= RuleSum) Xor trm.Logic Then Continue For
+                        If (Param >= RuleSum) = trm.Logic Then Continue For
                         Return False
                     Case "="
-                        If (Param = RuleSum) Xor trm.Logic Then Continue For
+                        If (Param = RuleSum) = trm.Logic Then Continue For
                         Return False
                     Case Else
                         ErrorReport.ShowError(New Exception("Comparing rule parameters error"), Me.GetType.ToString & ".CompareParameter()")
@@ -633,13 +633,13 @@ Namespace Operations.PriceRules
                 End If
                 Select Case oper
                     Case "<"
-                        If (DateVar.Compare(Param, RuleTime) <= 0) Xor trm.Logic Then Continue For
+                        If (DateVar.Compare(Param, RuleTime) <= 0) = trm.Logic Then Continue For
                         Return False
                     Case ">"
-                        If (DateVar.Compare(Param, RuleTime) >= 0) Xor trm.Logic Then Continue For
+                        If (DateVar.Compare(Param, RuleTime) >= 0) = trm.Logic Then Continue For
                         Return False
                     Case "="
-                        If (DateVar.Compare(Param, RuleTime) = 0) Xor trm.Logic Then Continue For
+                        If (DateVar.Compare(Param, RuleTime) = 0) = trm.Logic Then Continue For
                         Return False
                     Case Else
                         ErrorReport.ShowError(New Exception("Comparing rule parameters error"), Me.GetType.ToString & ".CompareParameter()")
@@ -784,13 +784,13 @@ Namespace Operations.PriceRules
                 End If
                 Select Case oper
                     Case "<"
-                        If (result <= RuleSum) Xor trm.Logic Then Continue For
+                        If (result <= RuleSum) = trm.Logic Then Continue For
                         Return False
                     Case ">"
-                        If (result >= RuleSum) Xor trm.Logic Then Continue For
+                        If (result >= RuleSum) = trm.Logic Then Continue For
                         Return False
                     Case "="
-                        If (result = RuleSum) Xor trm.Logic Then Continue For
+                        If (result = RuleSum) = trm.Logic Then Continue For
                         Return False
                     Case Else
                         ErrorReport.ShowError(New Exception("Comparing rule parameters error"), "Telbebex.Operations.PriceRule.PRInterpretator.CompareParameter()", "")

@@ -1,0 +1,147 @@
+Imports Telbebex.Common.CommonModule
+Imports Telbebex.Operations
+Imports Telbebex.Setup
+Imports Xunit
+
+''' <summary>
+''' Recipes, production, cost recalculation and revaluation on the warehouse database (MariaDB), through the classes
+''' the recipe form, the production form and the price menus drive: a cake made of 0.5 flour (2.00) and 0.25 sugar
+''' (3.00), with 10 flour and 5 sugar in a location of its own.
+''' </summary>
+Public Class ProductionTests
+    Implements IDisposable
+
+    Private ReadOnly m_Key As Integer = TestData.UniqueNumber()
+    Private ReadOnly m_Database As Data.Database = TestData.OpenDatabase()
+    Private ReadOnly m_Config As Configuration
+    Private ReadOnly m_UserID As Integer
+    Private ReadOnly m_LocationID As Integer
+    Private ReadOnly m_FlourID As Integer
+    Private ReadOnly m_SugarID As Integer
+    Private ReadOnly m_CakeID As Integer
+
+    Public Sub New()
+        m_UserID = TestData.AddUser(m_Database, m_Key)
+        m_Config = New Configuration() With {.ActiveUserID = m_UserID}
+        m_Database.ExecuteNonQuery("INSERT INTO objects (Code, Name) VALUES (?, ?)", "O" & m_Key, "Bakery " & m_Key)
+        m_LocationID = CInt(m_Database.ExecuteScalar("SELECT ID FROM objects WHERE Code = ?", "O" & m_Key))
+        m_FlourID = AddGood("F", "Flour", 2.0, 0, 10)
+        m_SugarID = AddGood("S", "Sugar", 3.0, 0, 5)
+        m_CakeID = AddGood("C", "Cake", 0, 20.0, 0)
+    End Sub
+
+    ''' <summary>A good of its own (code prefix & key) at the purchase and sale price, with qtty in the location.</summary>
+    Private Function AddGood(ByVal prefix As String, ByVal name As String, ByVal priceIn As Double, ByVal priceOut As Double, ByVal qtty As Double) As Integer
+        m_Database.ExecuteNonQuery("INSERT INTO goods (Code, Name, Name2, Measure1, PriceIn, PriceOut2) VALUES (?, ?, ?, ?, ?, ?)",
+                                   prefix & m_Key, name, name, "kg", priceIn, priceOut)
+        Dim id As Integer = CInt(m_Database.ExecuteScalar("SELECT ID FROM goods WHERE Code = ?", prefix & m_Key))
+        If qtty > 0 Then
+            m_Database.ExecuteNonQuery("INSERT INTO store (ObjectID, GoodID, Qtty, Price) VALUES (?, ?, ?, ?)", m_LocationID, id, qtty, priceIn)
+        End If
+        Return id
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Dim goods As Object() = {m_FlourID, m_SugarID, m_CakeID}
+        m_Database.ExecuteNonQuery("DELETE FROM operations WHERE GoodID IN (?, ?, ?)", goods)
+        m_Database.ExecuteNonQuery("DELETE FROM store WHERE GoodID IN (?, ?, ?)", goods)
+        m_Database.ExecuteNonQuery("DELETE FROM goods WHERE ID IN (?, ?, ?)", goods)
+        m_Database.ExecuteNonQuery("DELETE FROM objects WHERE Code = ?", "O" & m_Key)
+        TestData.Remove(m_Database, m_Key)
+        m_Database.Dispose()
+    End Sub
+
+    ''' <summary>Saves the cake's recipe as the recipe form does (materials table, Validate, Save).</summary>
+    Private Sub SaveCakeRecipe()
+        Dim recipe As New Recipe(m_Database, m_Config)
+        recipe.RecipeGoods.Load()
+        recipe.RecipeGoods.Find(m_CakeID)
+        recipe.ProductGood = recipe.RecipeGoods.Good
+        recipe.InitRawMaterialsTable()
+        For Each material As Object() In {New Object() {m_FlourID, "Flour", 0.5, 2.0}, New Object() {m_SugarID, "Sugar", 0.25, 3.0}}
+            Dim row As DataRow = recipe.RawMaterialsTable.NewRow()
+            row("ID") = material(0)
+            row("Name") = material(1)
+            row("Ratio") = 1
+            row("Quantity") = material(2)
+            row("PriceIn") = material(3)
+            recipe.RawMaterialsTable.Rows.Add(row)
+        Next
+        recipe.RawMaterialsCost = 0.5 * 2.0 + 0.25 * 3.0
+        Assert.True(recipe.Validate())
+        Assert.True(recipe.Save())
+    End Sub
+
+    ''' <summary>Produces qtty cakes in the location as the production form does (a product row, Validate, Save).</summary>
+    Private Function ProduceCakes(ByVal qtty As Double) As ProductionStandard
+        Dim production As New ProductionStandard(m_Database, m_Database, m_Config)
+        production.ObjectID = m_LocationID
+        production.OperatorID = m_UserID
+        production.DocDate = Date.Today
+        production.AddOperationRow(New OperationData With {.GoodID = m_CakeID, .Name = "Cake", .Quantity = qtty, .PriceOut = 20.0, .IsRecipe = True})
+        Return production
+    End Function
+
+    Private Function StoreQtty(ByVal goodID As Integer) As Double
+        Return CDbl(m_Database.ExecuteScalar("SELECT SUM(Qtty) FROM store WHERE ObjectID = ? AND GoodID = ?", m_LocationID, goodID))
+    End Function
+
+    Private Function PriceIn(ByVal goodID As Integer) As Double
+        Return CDbl(m_Database.ExecuteScalar("SELECT PriceIn FROM goods WHERE ID = ?", goodID))
+    End Function
+
+    <Fact>
+    Public Sub Recipe_OfTwoMaterials_Produced_TakesTheMaterialsOutAndPutsTheProductIn()
+        SaveCakeRecipe()
+        Dim production As ProductionStandard = ProduceCakes(4)
+
+        Assert.True(production.Validate())
+        Assert.True(production.Save())
+
+        Assert.Equal(8.0, StoreQtty(m_FlourID), 6)
+        Assert.Equal(4.0, StoreQtty(m_SugarID), 6)
+        Assert.Equal(4.0, StoreQtty(m_CakeID), 6)
+        ' The materials leave as the production (sign -1), the cake enters at their cost: 0.5 x 2.00 + 0.25 x 3.00.
+        Dim rows As DataTable = m_Database.ExecuteDataset("SELECT GoodID, OperType, Sign, Qtty, PriceIn FROM operations WHERE ObjectID = ? ORDER BY Sign, GoodID", m_LocationID).Tables(0)
+        Assert.Equal(3, rows.Rows.Count)
+        Assert.Equal(New Object() {m_FlourID, CInt(TOperType.Production), -1, 2.0}, New Object() {CInt(rows.Rows(0)("GoodID")), CInt(rows.Rows(0)("OperType")), CInt(rows.Rows(0)("Sign")), CDbl(rows.Rows(0)("Qtty"))})
+        Assert.Equal(New Object() {m_SugarID, CInt(TOperType.Production), -1, 1.0}, New Object() {CInt(rows.Rows(1)("GoodID")), CInt(rows.Rows(1)("OperType")), CInt(rows.Rows(1)("Sign")), CDbl(rows.Rows(1)("Qtty"))})
+        Assert.Equal(New Object() {m_CakeID, CInt(TOperType.ProductionOut), 1, 4.0}, New Object() {CInt(rows.Rows(2)("GoodID")), CInt(rows.Rows(2)("OperType")), CInt(rows.Rows(2)("Sign")), CDbl(rows.Rows(2)("Qtty"))})
+        Assert.Equal(1.75, CDbl(rows.Rows(2)("PriceIn")), 6)
+        Assert.Equal(1.75, PriceIn(m_CakeID), 6)
+    End Sub
+
+    <Fact>
+    Public Sub Production_WithTooFewMaterials_IsRefusedAndMovesNothing()
+        SaveCakeRecipe()
+        Dim production As ProductionStandard = ProduceCakes(30)
+
+        Assert.False(production.Validate())
+        Assert.Equal(10.0, StoreQtty(m_FlourID), 6)
+        Assert.Equal(0, CInt(m_Database.ExecuteScalar("SELECT COUNT(*) FROM operations WHERE ObjectID = ?", m_LocationID)))
+    End Sub
+
+    <Fact>
+    Public Sub RecalculatedRecipeCost_FollowsTheMaterialsPrice()
+        SaveCakeRecipe()
+        Assert.Equal(1.75, PriceIn(m_CakeID), 6)
+        m_Database.ExecuteNonQuery("UPDATE goods SET PriceIn = ? WHERE ID = ?", 4.0, m_FlourID)
+
+        Call New RecalculatePriceIn(m_Database, m_Config).RecalculateRecipes(Nothing)
+
+        ' 0.5 x 4.00 + 0.25 x 3.00
+        Assert.Equal(2.75, PriceIn(m_CakeID), 6)
+    End Sub
+
+    <Fact>
+    Public Sub Revaluation_OfAGoodsPurchasePrice_ChangesTheGoodAndItsStock()
+        Dim allGroups As New TGroupResult With {.ID = 0, .Code = String.Empty}
+
+        Call New Revaluation(m_Database, m_Config).RevaluatePricesInDatabase("PriceIn", "PriceIn", TRevaluation.MarkupPercent, 10, allGroups, False, m_FlourID)
+
+        Assert.Equal(2.2, PriceIn(m_FlourID), 6)
+        Assert.Equal(2.2, CDbl(m_Database.ExecuteScalar("SELECT Price FROM store WHERE GoodID = ?", m_FlourID)), 6)
+        Assert.Equal(3.0, PriceIn(m_SugarID), 6)
+    End Sub
+
+End Class
