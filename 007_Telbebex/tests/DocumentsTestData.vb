@@ -1,4 +1,3 @@
-Imports System.Threading
 Imports System.Windows.Forms
 Imports Telbebex.Common.CommonModule
 Imports Telbebex.Controls
@@ -76,7 +75,7 @@ Friend Module DocumentsTestData
         While Not condition()
             Assert.True(Date.Now < deadline, "The window did not finish in time.")
             Application.DoEvents()
-            Thread.Sleep(10)
+            Threading.Thread.Sleep(10)
         End While
     End Sub
 

@@ -43,6 +43,10 @@ Public Class ProductionTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Dim goods As Object() = {m_FlourID, m_SugarID, m_CakeID}
+        ' The document numbers the recipe and the production reserved go with their rows.
+        For Each document As DataRow In m_Database.ExecuteDataset("SELECT DISTINCT Acct FROM operations WHERE GoodID IN (?, ?, ?)", goods).Tables(0).Rows
+            m_Database.ExecuteNonQuery("DELETE FROM nextacct WHERE NextAcct IN (?, ?)", "RI" & CStr(document("Acct")), "PI" & CStr(document("Acct")))
+        Next
         m_Database.ExecuteNonQuery("DELETE FROM operations WHERE GoodID IN (?, ?, ?)", goods)
         m_Database.ExecuteNonQuery("DELETE FROM store WHERE GoodID IN (?, ?, ?)", goods)
         m_Database.ExecuteNonQuery("DELETE FROM goods WHERE ID IN (?, ?, ?)", goods)

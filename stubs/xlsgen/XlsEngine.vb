@@ -1,6 +1,6 @@
 ' Stand-in for xlsgen, a COM engine that reads and writes Excel workbooks without Excel: the engine,
 ' workbook, worksheet, range and style members the program calls, over NPOI. A workbook opened from a
-' file is read in memory; one made by New is written to its file when it is closed. A style applied
+' file (a .csv file as one sheet of text) is read in memory; one made by New is written to its file when it is closed. A style applied
 ' to a worksheet formats the cells written after it; one applied to a range formats that range.
 Option Explicit On
 Imports System.IO
@@ -117,9 +117,27 @@ Namespace xlsgen
 
         Private Shared Function Read(ByVal filename As String) As IXlsWorkbook
             If Not File.Exists(filename) Then Throw New FileNotFoundException("File not found.", filename)
+            If Path.GetExtension(filename).Equals(".csv", StringComparison.OrdinalIgnoreCase) Then Return ReadCsv(filename)
             Using stream As New FileStream(filename, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
                 Return New XlsWorkbook(WorkbookFactory.Create(stream), Nothing)
             End Using
+        End Function
+
+        ''' <summary>A file of separated values (a bank statement): one sheet, its cells as text.</summary>
+        Private Shared Function ReadCsv(ByVal filename As String) As IXlsWorkbook
+            Dim book As New HSSFWorkbook()
+            Dim sheet As ISheet = book.CreateSheet("Sheet1")
+            Dim lines() As String = File.ReadAllLines(filename)
+            Dim first As String = If(lines.Length > 0, lines(0), String.Empty)
+            Dim separator As Char = If(first.Contains(";"c), ";"c, If(first.Contains(ControlChars.Tab), ControlChars.Tab, ","c))
+            For r As Integer = 0 To lines.Length - 1
+                Dim values() As String = lines(r).Split(separator)
+                Dim row As IRow = sheet.CreateRow(r)
+                For c As Integer = 0 To values.Length - 1
+                    row.CreateCell(c).SetCellValue(values(c).Trim().Trim(ControlChars.Quote))
+                Next
+            Next
+            Return New XlsWorkbook(book, Nothing)
         End Function
     End Class
 

@@ -100,7 +100,7 @@ Public Class ImportProcessingForm
     Protected Overrides Sub IssueInvoice()
         ' if legal invoice is issued when operation is saved
         Dim frmInvoice As InvoiceDeliveryForm = New InvoiceDeliveryForm(m_operation.DatabaseApplication, _
-                                                                        OperationTypes.ImportByProcessingDoc, _
+                                                                        TOperType.ImportInvoice, _
                                                                         m_operation.DocNumber, _
                                                                         m_operation.PartnerID, _
                                                                         m_operation.Config, _

@@ -51,7 +51,7 @@ Namespace Operations
         Public Property UserRealTime As Date
         Public Property Note As String = String.Empty
         Public Property GoodType As Integer = 0
-        Public Property LabeledItemData As TLabeledItemType
+        Public Property LabeledItemData As New TLabeledItemType
         Public Property OSSVATPercent As Double = 0.0R
         Public Property OSSVATName As String = String.Empty
         Public Property VATPercent As Double = 0.0R

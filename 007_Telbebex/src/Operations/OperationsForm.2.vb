@@ -34,7 +34,7 @@ Partial Public Class OperationsForm
     Private loadingFlag As Boolean = False
     Protected m_ECRData As New ECRReceipt()
 
-    Private m_UniqueSaleNumber As String = String.Empty
+    Protected m_UniqueSaleNumber As String = String.Empty
     Private WithEvents BackgroundWorkerRestoreDataFromDraftFile As New BackgroundWorker()
     Private WithEvents bwValidatePartnerDues As New BackgroundWorker() With {
             .WorkerReportsProgress = False,

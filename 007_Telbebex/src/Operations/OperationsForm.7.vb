@@ -249,7 +249,7 @@ Partial Public Class OperationsForm
                     col.SortMode = DataGridViewColumnSortMode.Programmatic
                     ' The column is always created, so it can be found by name, and is shown only
                     ' when the Valute bit is set in AdditionalColumns.
-                    col.Visible = (m_operation.Config.AdditionalColumns And AdditionalColumns.Valute) > 0
+                    col.Visible = (m_operation.Config.AdditionalColumns And AdditionalColumns.acStdCurrency) > 0
                     arrColumns.Add(col)
 
                 Case "LotName"
@@ -432,7 +432,7 @@ Partial Public Class OperationsForm
                     col.HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
                     ' The column is created regardless and shown only when the VATPercent bit is
                     ' set in AdditionalColumns.
-                    col.Visible = (m_operation.Config.AdditionalColumns And AdditionalColumns.VATPercent) > 0
+                    col.Visible = (m_operation.Config.AdditionalColumns And AdditionalColumns.acStdVATPercent) > 0
 
                     arrColumns.Add(col)
             End Select

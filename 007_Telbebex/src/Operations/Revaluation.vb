@@ -117,9 +117,9 @@ Public Class Revaluation
                 End If
 
                 Dim expression As String = GetPriceRevaluationExpression(targetPrice, source, revaluation, revaluationValue)
-                ' SQL Server gets UPDATE ... FROM join syntax, with every PriceIn in the
-                ' expression renamed to Price. Other engines get the multi-table UPDATE form built
-                ' below.
+                ' Both forms set the store's Price, so every PriceIn in the expression is renamed
+                ' to Price. SQL Server gets UPDATE ... FROM join syntax, other engines the
+                ' multi-table UPDATE form built below.
                 sqlCommand = String.Format("UPDATE store SET {0} " & _
                                            "FROM store, goods " & _
                                            "WHERE store.GoodID = goods.ID {1} {2}", _
@@ -127,7 +127,7 @@ Public Class Revaluation
                 If dbConnection.DatabaseType <> Database.DatabaseTypes.SQLServer Then
                     sqlCommand = String.Format("UPDATE store, goods SET {0} " & _
                                                "WHERE store.GoodID = goods.ID {1} {2}", _
-                                               expression, whereGroupID, whereGoodID)
+                                               Replace(expression, "PriceIn", "Price"), whereGroupID, whereGoodID)
                 End If
 
                 dbConnection.ExecuteNonQuery(sqlCommand)

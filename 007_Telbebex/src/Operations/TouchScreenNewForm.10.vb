@@ -236,10 +236,10 @@ Partial Public Class TouchScreenNewForm
                         ' Xor clears the User flag after a successful change.
                         state = state Xor TMode.User
                     End If
-                ' This case matches whenever state holds no flags besides Select and
+                ' This case matches whenever state holds no flags besides Operation and
                 ' Authorization, since the masked value then equals state. The exact User case
                 ' above is tried first.
-                Case (TMode.Select Or TMode.Authorization) And state
+                Case (TMode.Operation Or TMode.Authorization) And state
                     Dim psw As String = tbPassword.Text
                     RestoreFromAuthorizationPanel()
                     ' The stored action runs only if Tag holds a delegate and the password passes
@@ -350,7 +350,7 @@ Partial Public Class TouchScreenNewForm
     Private Sub btnPartner_Click(sender As Object, e As EventArgs) Handles btnPartner.Click
         Select Case state
 
-            Case (TMode.Select Or TMode.User) And state
+            Case (TMode.Operation Or TMode.User) And state
                 ' The goods context is saved so its page and sort return when the partner panel
                 ' closes.
                 contextGoods = context
@@ -381,7 +381,7 @@ Partial Public Class TouchScreenNewForm
                                         = PermisionType.Available AndAlso UserSecurity.Security.GetControlSetting("mnuEditPartners") = PermisionType.Available)
                 btnPartner.Text = m_operation.GetResourceString("strGoods")
 
-            Case (TMode.Select Or TMode.Partner) And state
+            Case (TMode.Operation Or TMode.Partner) And state
 
                 contextPartners = context
                 RestoreFromPartnerPanel()

@@ -172,9 +172,9 @@ Partial Public Class TouchScreenNewForm
                 If createNewOperationFlag OrElse createAdvancedPaymentFlag Then
                     ' An advanced payment takes precedence over a plain follow-up sale.
                     If createAdvancedPaymentFlag Then
-                        rk = m_operation.GetNewOperationDataFromPriceRule(Data.Common.TOperType.AdvancedPayment)
+                        rk = m_operation.GetNewOperationDataFromPriceRule(CommonModule.TOperType.AdvancePayment)
                     Else
-                        rk = m_operation.GetNewOperationDataFromPriceRule(Data.Common.TOperType.Sale)
+                        rk = m_operation.GetNewOperationDataFromPriceRule(CommonModule.TOperType.Sale)
                     End If
                     Telbebex.Common.Delegates.CreateOperationFromReportResult.Invoke(rk)
                 End If

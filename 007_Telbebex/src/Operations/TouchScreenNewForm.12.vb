@@ -21,6 +21,9 @@ Partial Public Class TouchScreenNewForm
 
 #Region "Fields"
 
+    ''' <summary>The Windows message of a typed character, passed on to the lot form.</summary>
+    Private Const WM_CHAR As Integer = &H102
+
 #End Region
 
 
@@ -126,6 +129,16 @@ Partial Public Class TouchScreenNewForm
         User = 32
         Note = 64
         Authorization = 128
+    End Enum
+
+    ''' <summary>
+    ''' paymenttypes.PaymentMethod as stored, the TPaymentType value plus one; other is the value of
+    ''' no method, which the advance, suspend and clear rows of the payments menu carry.
+    ''' </summary>
+    Private Enum PaymentMethod As Integer
+        other = Common.CommonModule.TPaymentType.None + 1
+        cash = Common.CommonModule.TPaymentType.Cash + 1
+        card = Common.CommonModule.TPaymentType.Card + 1
     End Enum
 
     Private Enum TRow As Integer

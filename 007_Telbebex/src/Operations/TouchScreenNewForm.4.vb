@@ -382,11 +382,9 @@ Partial Public Class TouchScreenNewForm
     Private Sub Goods_Click(ByVal sender As Object, ByVal e As EventArgs)
         Try
             Select Case state
-                ' Matches only when state has no flag other than GoodsFromTable, because the case
-                ' value is GoodsFromTable masked by state itself. A state of zero also matches
-                ' here.
-                Case TMode.GoodsFromTable And state 'Добавление товара в накладную
-                    ' While Operation stays set, the case above no longer matches on later clicks.
+                ' Matches only when state has no flag other than Operation, because the case
+                ' value is Operation masked by state itself. A state of zero also matches here.
+                Case TMode.Operation And state 'Добавление товара в накладную
                     state = state Or TMode.Operation
                     ClosingFlag = True
                     DirectCast(m_goods, Nomenclature).GroupFilter = String.Empty 'нужно для заполнения полей (group figures)
@@ -457,9 +455,9 @@ Partial Public Class TouchScreenNewForm
 
                     SaveOperationState()
 
-                ' Reached when state holds Paid, with or without GoodsFromTable, and nothing else.
-                ' A GoodsFromTable-only state is taken by the case above.
-                Case (TMode.Paid Or TMode.GoodsFromTable) And state 'Изменение плательщика
+                ' Reached when state holds Partner, with or without Operation, and nothing else.
+                ' An Operation-only state is taken by the case above.
+                Case (TMode.Partner Or TMode.Operation) And state 'Изменение плательщика
                     Dim partnerId As Integer = CType(CType(sender, MITouchButton).Tag, DataRowView)("ID")
                     If m_operation.PartnerID <> partnerId AndAlso ValidatePartnerChoice(m_operation.PartnerID, partnerId) Then
                         ' Keeps the current context, with its page and group, as the partners

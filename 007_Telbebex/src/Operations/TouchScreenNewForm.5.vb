@@ -26,7 +26,7 @@ Partial Public Class TouchScreenNewForm
 			Dim oldRowFilter As String = contextGoods.Dv.RowFilter
 			Dim oldSort As String = contextGoods.Dv.Sort
 			Select Case state
-				Case TMode.Reports, TMode.Operation, TMode.PartnerSettings
+				Case TMode.Operation, TMode.Partner, TMode.Partner Or TMode.Operation
 					If m_operation.Config.MustLogAdvancedData Then
 						' This logs when the new id differs from the current partner or from the
 						' first partner recorded.
@@ -84,12 +84,12 @@ Partial Public Class TouchScreenNewForm
 	'Set Caption
 	Private Sub SetCaption()
 		Select Case state
-			Case TMode.Operation, TMode.Reports
+			Case TMode.Operation, TMode.None
 				tbNomenclaturesFilter.Visible = False
 				lblMode.Text = If(context.Groups.Selected Is Nothing, Resources.GetResource("strAll"), context.Groups.Selected("name").ToString.Trim)
 			Case TMode.Settings
 				lblMode.Text = Resources.GetResource("strObjects")
-			Case TMode.PartnerSettings
+			Case TMode.Partner, TMode.Partner Or TMode.Operation
 				lblMode.Text = Resources.GetResource("strPartners")
 		End Select
 	End Sub
@@ -353,7 +353,7 @@ Partial Public Class TouchScreenNewForm
 					Busy()
 					Dim picName As String = Nothing
 					Select Case state
-						Case TMode.Reports, TMode.Operation
+						Case TMode.None, TMode.Operation
 							m_goods.Find(CType(DirectCast(sender, ToolStripMenuItem).Tag, DataRowView).Item("ID"))
 							' A good without a code gets the highest code plus one, which is saved
 							' before it names the file. If the highest code is 57, the picture
@@ -365,7 +365,7 @@ Partial Public Class TouchScreenNewForm
 								m_goods.Edit()
 							End If
 							picName = m_goods.Good.Code & ".jpg"
-						Case TMode.PartnerSettings
+						Case TMode.Partner, TMode.Partner Or TMode.Operation
 							m_partners.Find(CType(DirectCast(sender, ToolStripMenuItem).Tag, DataRowView).Item("ID"))
 							If IsNullOrWhiteSpace(m_partners.Partner.Code) Then
 								Dim expNumb As TPartner = m_partners.Partner

@@ -17,7 +17,7 @@ Partial Public Class TouchScreenNewForm
             frmLot = New LotForm(m_operation.LotsInOperation, goodID, goodName, m_operation.Config, selectedMeasure)
             With frmLot
                 .IsTouchScreen = True
-                .Total = GetResource("strRPTQuantityShort")
+                .Total = Resources.GetResource("strRPTQuantityShort")
                 .Initialize()
 
                 'Hide unneeded columns
@@ -166,7 +166,7 @@ Partial Public Class TouchScreenNewForm
                         Dim confirm As Boolean = False
                         If MIMessageBox.Show(m_operation.GetResourceString("strConfirmExit"), m_operation.GetResourceString("strWarning"), MIMessageBox.MIMessageBoxButtons.YesNo, MIMessageBox.MIMessageBoxIcon.Question, MIMessageBox.MessageBoxDefaultButtonEx.Button2) = MIMessageBox.DialogResult.Yes Then confirm = True
                         If confirm Then
-                            If MIMessageBox.Show(GetResource("strConfirmApplicationExit"), GetResource("strLogin"), MIMessageBox.MIMessageBoxButtons.YesNo, MIMessageBox.MIMessageBoxIcon.Question) = MIMessageBox.DialogResult.Yes Then
+                            If MIMessageBox.Show(Resources.GetResource("strConfirmApplicationExit"), Resources.GetResource("strLogin"), MIMessageBox.MIMessageBoxButtons.YesNo, MIMessageBox.MIMessageBoxIcon.Question) = MIMessageBox.DialogResult.Yes Then
                                 ClosingFlag = False
                                 Me.Close()
                                 Application.Exit()

@@ -178,7 +178,7 @@ Partial Public Class TouchScreenNewForm
                             End If
                         Case TMode.Operation
                             Return DirectCast(dgView, MIDataGridView).ProcessDgvDialogKey(keyData)
-                        Case TMode.Nomenclatures
+                        Case TMode.Partner, TMode.Partner Or TMode.Operation
                             Dim btnCount As Integer = 0
                             NomenclatureFilter()
                             ' pnlGoods contains exactly one GoodButton visible after search
@@ -383,8 +383,8 @@ Partial Public Class TouchScreenNewForm
         tbPassword.Text = String.Empty
         lblPasswordChange.Visible = False
         pnlRight.Enabled = True
-        ' True only when payments are allowed and the Nomenclatures bit is clear.
-        pnlPayments.Enabled = IsPayment AndAlso Not (state And TMode.Nomenclatures) <> 0
+        ' True only when payments are allowed and the Partner bit is clear.
+        pnlPayments.Enabled = IsPayment AndAlso Not (state And TMode.Partner) <> 0
         btnUser.Enabled = (state And (TMode.User Or TMode.Settings)) = 0 OrElse Not pnlPayments.Enabled
         splLeftRight.Enabled = Not pnlPayments.Enabled
         btnPartner.Enabled = True
@@ -486,10 +486,10 @@ Partial Public Class TouchScreenNewForm
         DisableInvalidRow()
         btnSettings.Enabled = True
         btnPartner.Enabled = True
-        pnlPayments.Enabled = IsPayment AndAlso Not (state And TMode.Nomenclatures) <> 0
-        ' User switching and the splitter stay disabled while payments are enabled or goods are
-        ' being browsed.
-        btnUser.Enabled = Not pnlPayments.Enabled AndAlso Not (state And TMode.Nomenclatures) <> 0
+        pnlPayments.Enabled = IsPayment AndAlso Not (state And TMode.Partner) <> 0
+        ' User switching and the splitter stay disabled while payments are enabled or a partner is
+        ' being chosen.
+        btnUser.Enabled = Not pnlPayments.Enabled AndAlso Not (state And TMode.Partner) <> 0
         splLeftRight.Enabled = btnUser.Enabled
         pnlRight.Enabled = True
         pnlLeft.ResumeLayout()

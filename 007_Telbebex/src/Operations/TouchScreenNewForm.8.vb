@@ -432,9 +432,9 @@ Partial Public Class TouchScreenNewForm
         btnNoteOperation.Enabled = False
         btnOKOperation.Enabled = True
         tbNote.Text = m_operation.DocNote
-        tbEmail.Text = mail
-        tbPhone.Text = phone
-        tbVATNumber.Text = taxNo
+        tbEmail.Text = m_email
+        tbPhone.Text = m_phone
+        tbVATNumber.Text = m_VATNumber
         chbVATNumber.Checked = True
         frmMixedPayment.dgView.Visible = False
         pnlLeft.Controls.Remove(frmMixedPayment.dgView)
@@ -519,11 +519,11 @@ Partial Public Class TouchScreenNewForm
             tbEmail.Text = String.Empty
             tbPhone.Text = String.Empty
             tbVATNumber.Text = String.Empty
-            mail = String.Empty
-            phone = String.Empty
+            m_email = String.Empty
+            m_phone = String.Empty
             ' A missing partner tax number becomes an empty string. Otherwise the value is
             ' trimmed.
-            taxNo = If(m_partners.Partner.TaxNo Is Nothing, String.Empty, m_partners.Partner.TaxNo.Trim)
+            m_VATNumber = If(m_partners.Partner.TaxNo Is Nothing, String.Empty, m_partners.Partner.TaxNo.Trim)
 
             m_operation.PartnerID = tempSettings.PartnerID
             PerformPartnerChange(m_operation.PartnerID)

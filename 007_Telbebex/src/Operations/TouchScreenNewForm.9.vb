@@ -56,9 +56,9 @@ Partial Public Class TouchScreenNewForm
     m_partners.Find(partnerID)
     btnPartner.Text = m_partners.Partner.Company
     If m_partners.Partner.TaxNo Is Nothing Then
-      TaxNo = String.Empty
+      m_VATNumber = String.Empty
     Else
-      TaxNo = m_partners.Partner.TaxNo.Trim
+      m_VATNumber = m_partners.Partner.TaxNo.Trim
     End If
   End Sub
 
@@ -313,7 +313,7 @@ ORDER BY [AcctCount] DESC, PartnersType DESC, PartnersIsVeryUsed, Partners.ID"
 
     ' The order must match LoadControlsState: partner, stores, exit, groups, collapse, then the
     ' company and note carriers in the sixth and seventh places.
-    Save(String.Format(stateFileName, String.Empty),
+    Common.Serialization.Save(String.Format(stateFileName, String.Empty),
          m_operation.GetLockedObjectID,
          btnPartner,
          cmbObjects,
@@ -326,7 +326,7 @@ ORDER BY [AcctCount] DESC, PartnersType DESC, PartnersIsVeryUsed, Partners.ID"
          New Button With {
          .Tag = m_operation.DocNote
          })
-    Save(String.Format(stateFileName, "_groups"),
+    Common.Serialization.Save(String.Format(stateFileName, "_groups"),
          New Button With {
          .Tag = contextGoods.Groups.GetIndex
          },

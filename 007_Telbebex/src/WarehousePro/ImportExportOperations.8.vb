@@ -451,7 +451,7 @@ new_end:
         End If
         TabItemsTree.Nodes.Add(New System.Windows.Forms.TreeNode(Dictionary.GetResource("tbpExportInvoices.Text"), 3, 3))
         TabItemsTree.Nodes.Add(New System.Windows.Forms.TreeNode(Dictionary.GetResource("tbpMWPLightExchange.Text"), 4, 4))
-        If config.Country = TCountry.Macedonia Then
+        If config.Country = TCountry.Bulgaria Then
             TabItemsTree.Nodes.Add(New System.Windows.Forms.TreeNode("Одиторски файл", 5, 5))
         End If
     End Sub

@@ -43,7 +43,7 @@ Namespace Common
             ActOfTake = 100
             Admin1 = 101
             Admin2 = 102
-            Advanced = 103
+            Advanced = 36   ' Operations.PatchPaymentTable books the advance used by a sale as a due row of this type, as Payments.AddAdvancePayment does on 36
             AdvancedCPCPayment = 104
             AdvancedCreditNote = 105
             AdvancedRefund = 106
@@ -421,7 +421,7 @@ Namespace Common
             ' No SQL or list in the files fixes a number for these; they are numbered from 100 on.
             Combined = 100
             PaymentOrder = 101
-            pttAny = 102
+            pttAny = 100   ' the same as Combined: MixedPaymentForm lists every payment type and the advance for either (TouchScreenNewForm passes Combined)
             pttPrepaid = 103
         End Enum
 
@@ -592,7 +592,7 @@ Namespace Common
 
         ''' <summary>Kind of partner in an import.</summary>
         Public Enum PartnerType
-            Partner_Customer = 0
+            Partner_Customer = 1   ' not the default type 0: AdvancePaymentForm stores its advances negated, and the sale forms take only a positive advance
         End Enum
 
         ''' <summary>Result of printing a document.</summary>

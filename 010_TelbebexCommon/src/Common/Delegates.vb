@@ -21,8 +21,15 @@ Namespace Common
         ''' <summary>Opens the automatic request for the given object, operator and items.</summary>
         Public AutomaticRequest As Action(Of Integer, Integer, DataTable)
 
+        ''' <summary>Opens the input control of a saved document (its number and operation type): a delivery saved with
+        ''' inbound control asked for.</summary>
+        Public AutomaticInboundControl As Action(Of Integer, CommonModule.TOperType)
+
         ''' <summary>Tells the main window that the touch screen is shown (True) or closed (False).</summary>
         Public ShowTouchScreen As Action(Of Boolean)
+
+        ''' <summary>Shows or hides the toolbar of the main window as Configuration.ShowToolbar now says.</summary>
+        Public ToolBarVisibility As Action
 
         ''' <summary>Tells the main window that closing a form (and the change of database or exit that
         ''' asked for it) was cancelled.</summary>

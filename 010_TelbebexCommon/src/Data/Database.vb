@@ -719,9 +719,14 @@ Namespace Data
                         Select Case cast.Groups(2).Value.ToLowerInvariant()
                             Case "varchar", "nvarchar" : type = "CHAR" & cast.Groups(3).Value
                             Case "bigint" : type = "SIGNED"
+                            ' SQL Server's float has 8 bytes; MySQL's FLOAT only 4 (a 9-digit number loses digits).
+                            Case "float" : type = "DOUBLE"
                         End Select
                         If type IsNot Nothing Then Return "CAST(" & ToMySql(cast.Groups(1).Value) & " AS " & type & ")"
                     End If
+                Case "ISNUMERIC"
+                    ' 1 for a text that is a number, else 0 (as ISNUMERIC gives it).
+                    If arguments.Count = 1 Then Return "(" & ToMySql(arguments(0)) & " REGEXP '^[-+]?[0-9]+([.][0-9]+)?$')"
                 Case "DATEPART"
                     ' The week of the year: weeks start on Monday, week 1 holds 1 January.
                     If arguments.Count = 2 AndAlso arguments(0).Trim().Trim(""""c, "'"c).Equals("ww", StringComparison.OrdinalIgnoreCase) Then
@@ -736,7 +741,8 @@ Namespace Data
         ''' The program's SQL for MySQL, the one place where it is made to fit: [name] becomes
         ''' `name`; SELECT TOP n ... becomes SELECT ... LIMIT n (at the end of its own query or
         ''' subquery); GETDATE() becomes NOW(), ISNULL(a, b) IFNULL(a, b), CONVERT(char, date, 104)
-        ''' DATE_FORMAT(date, '%d.%m.%Y'), DATEPART("ww", date) the week's number; CAST takes
+        ''' DATE_FORMAT(date, '%d.%m.%Y'), DATEPART("ww", date) the week's number, ISNUMERIC(text) a
+        ''' REGEXP test; CAST takes
         ''' MySQL's names of the types. Text in quotes stays as it is; so does SQL already written
         ''' for MySQL.
         ''' </summary>

@@ -434,3 +434,10 @@ CREATE TABLE IF NOT EXISTS `egaisexcises` (
   `Date` DATETIME NULL,
   KEY `Excise` (`Excise`)
 );
+
+-- ---------------------------------------------------------------------------------------------------------------------
+-- Payments (007 PaymentsForm, PaymentsImportForm, the cash book): the payment types a new warehouse starts with
+-- (paymenttypes.PaymentMethod holds TPaymentType + 1). The payments of a document are read only under a type of this
+-- list; a bank import books its payments under type 2.
+-- ---------------------------------------------------------------------------------------------------------------------
+INSERT IGNORE INTO `paymenttypes` (`ID`, `Name`, `PaymentMethod`) VALUES (1, 'Cash', 1), (2, 'Bank', 2), (3, 'Card', 3), (4, 'Voucher', 4);

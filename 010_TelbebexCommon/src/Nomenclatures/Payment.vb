@@ -3,12 +3,12 @@ Imports Telbebex.Common.CommonModule
 Namespace Nomenclatures
 
     ''' <summary>
-    ''' The Mode of a row of the payments table: -1 a sum due (the obligation a document makes),
-    ''' 1 a payment of it, 0 neither yet.
+    ''' The Mode of a row of the payments table: -1 a sum due (the obligation a document makes;
+    ''' None is the debt line Operations.PatchPaymentTable writes), 1 a payment of it, 0 neither.
     ''' </summary>
     Public Enum PaymentMode
         Due = -1
-        None = 0
+        None = -1
         pmNone = 0
         Payment = 1
         ''' <summary>An outgoing (made) payment.</summary>

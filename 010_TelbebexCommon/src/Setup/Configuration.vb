@@ -86,10 +86,10 @@ Namespace Setup
         Public Enum TPaymentMethod
             ''' <summary>No payment dialog; the payment goes on the receipt as it stands.</summary>
             None = 0
-            ''' <summary>The payment dialog, its paid sum the debt of the document.</summary>
-            PaymentPerInvoice = 1
+            ''' <summary>The payment dialog, its paid sum the debt of the document (PaymentsEditForm: 2, "по фактура").</summary>
+            PaymentPerInvoice = 2
             ''' <summary>The payment dialog, its paid sum empty.</summary>
-            pmAlwaysEmpty = 2
+            pmAlwaysEmpty = 1
         End Enum
 
         ''' <summary>How a fiscal receipt is made up.</summary>

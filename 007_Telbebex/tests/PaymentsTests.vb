@@ -1,0 +1,219 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports NPOI.HSSF.UserModel
+Imports Telbebex.Common.CommonModule
+Imports Telbebex.Controls
+Imports Telbebex.Nomenclatures
+Imports Telbebex.Operations
+Imports Telbebex.Operations.PaymentsImport
+Imports Telbebex.Setup
+Imports Xunit
+
+''' <summary>
+''' Payments of sales on the warehouse database (MariaDB): the payment window (a part of a sale), the mixed payment of
+''' the touch screen sale (split in two, or with an advance the partner paid before in the advance payment window), and
+''' the import of a bank statement. A partner, location and user of their own; the sales are saved as the sale saves
+''' them (operations row, its due in payments).
+''' </summary>
+Public Class PaymentsTests
+    Implements IDisposable
+
+    Private Const Iban As String = "BG80BNBG96611020345678"
+    Private ReadOnly m_Key As Integer = TestData.UniqueNumber()
+    Private ReadOnly m_Database As Data.Database = TestData.OpenDatabase()
+    Private ReadOnly m_Config As Configuration
+    Private ReadOnly m_UserID As Integer
+    Private ReadOnly m_PartnerID As Integer
+    Private ReadOnly m_ObjectID As Integer
+    Private ReadOnly m_Messages As New List(Of String)
+    Private ReadOnly m_Folder As String = TestData.NewFolder()
+
+    Public Sub New()
+        m_UserID = TestData.AddUser(m_Database, m_Key)
+        m_Database.ExecuteNonQuery("INSERT INTO partners (Code, Company, Company2, BankAcct) VALUES (?, ?, ?, ?)", "P" & m_Key, "Client " & m_Key, "Client " & m_Key, Iban)
+        m_PartnerID = CInt(m_Database.ExecuteScalar("SELECT ID FROM partners WHERE Code = ?", "P" & m_Key))
+        m_Database.ExecuteNonQuery("INSERT INTO objects (Code, Name, Name2) VALUES (?, ?, ?)", "O" & m_Key, "Shop " & m_Key, "Shop " & m_Key)
+        m_ObjectID = CInt(m_Database.ExecuteScalar("SELECT ID FROM objects WHERE Code = ?", "O" & m_Key))
+        m_Database.ExecuteNonQuery("INSERT INTO vatgroups (Code, Name, VATValue) VALUES (?, ?, ?)", "B", "VAT " & m_Key, 20)
+        m_Config = New Configuration() With {.ActiveUserID = m_UserID, .ObjectID = m_ObjectID, .Country = TCountry.Bulgaria,
+                                             .PaymentMethod = Configuration.TPaymentMethod.pmAlwaysEmpty,
+                                             .StandartPrint = Configuration.TStandartPrint.Never}
+        Security.UserSecurity.Security.Database = m_Database
+        Security.UserSecurity.Security.ActiveUserID = m_UserID
+        Common.Delegates.SetMDIStatus = Sub(text As String)
+                                        End Sub
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each table As String In New String() {"payments", "cashbook", "operations"}
+            m_Database.ExecuteNonQuery("DELETE FROM " & table & " WHERE ObjectID = ?", m_ObjectID)
+        Next
+        m_Database.ExecuteNonQuery("DELETE FROM payments WHERE PartnerID = ?", m_PartnerID)
+        m_Database.ExecuteNonQuery("DELETE FROM partners WHERE ID = ?", m_PartnerID)
+        m_Database.ExecuteNonQuery("DELETE FROM objects WHERE ID = ?", m_ObjectID)
+        m_Database.ExecuteNonQuery("DELETE FROM vatgroups WHERE Name = ?", "VAT " & m_Key)
+        TestData.Remove(m_Database, m_Key)
+        m_Database.Dispose()
+        Directory.Delete(m_Folder, True)
+    End Sub
+
+    ''' <summary>A saved sale of the partner, number acct, of total (not paid): its operations row and its due.</summary>
+    Private Sub SaveSale(ByVal acct As Integer, ByVal total As Double)
+        m_Database.ExecuteNonQuery("INSERT INTO operations (OperType, Acct, GoodID, PartnerID, ObjectID, OperatorID, Qtty, Sign, PriceOut, [Date], UserID) VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?)",
+                                   CInt(TOperType.Sale), acct, 0, m_PartnerID, m_ObjectID, m_UserID, 1, -1, total, Date.Today, m_UserID)
+        Dim due As New Payment With {.Acct = acct, .OperType = TOperType.Sale, .PartnerID = m_PartnerID, .PaymentDate = Date.Today,
+                                     .EndDate = Date.Today.ToShortDateString(), .DebtSum = total, .PaymentTypeID = 1, .TransactionNumber = " "}
+        Using payment As New Payments(m_Database, m_Database, m_Config, due, m_ObjectID, m_UserID)
+            payment.CommitChanges(acct)
+        End Using
+    End Sub
+
+    ''' <summary>What is still due of a sale (its due less its payments).</summary>
+    Private Function Due(ByVal acct As Integer) As Double
+        Return CDbl(m_Database.ExecuteScalar("SELECT SUM(Qtty * Mode * -1) FROM payments WHERE Acct = ? AND OperType = ?", acct, CInt(TOperType.Sale)))
+    End Function
+
+    Private Function Paid(ByVal acct As Integer, ByVal paymentType As Integer) As Double
+        Return CDbl(m_Database.ExecuteScalar("SELECT SUM(Qtty) FROM payments WHERE Acct = ? AND OperType = ? AND Mode = 1 AND Type = ?",
+                                             acct, CInt(TOperType.Sale), paymentType))
+    End Function
+
+    ''' <summary>The cash book total of the location (in less out).</summary>
+    Private Function CashBalance() As Double
+        Return CDbl(m_Database.ExecuteScalar("SELECT SUM(Profit * Sign) FROM cashbook WHERE ObjectID = ?", m_ObjectID))
+    End Function
+
+    ''' <summary>The touch screen sale's payment (MixedPaymentForm) of a sale of debt: paid by the amounts per payment type ID.</summary>
+    Private Function MixedPayment(ByVal debt As Double, ByVal ParamArray amounts() As Double) As MixedPaymentForm
+        Dim form As New MixedPaymentForm(m_Database, m_Database, m_Config)
+        form.InitPaymentData(debt, m_PartnerID)
+        form.InitializeData(TPaymentType.Combined, 0)
+        For i As Integer = 0 To amounts.Length - 1 Step 2
+            form.PaymentsTable.Select("PaymentTypeID = " & CInt(amounts(i)))(0)("PaidAmount") = amounts(i + 1)
+        Next
+        Return form
+    End Function
+
+    ''' <summary>Books the mixed payment on the sale acct, as the touch screen sale does when it is saved.</summary>
+    Private Sub SaveSalePayment(ByVal acct As Integer, ByVal debt As Double, ByVal form As MixedPaymentForm)
+        Dim sale As New Sale(m_Database, m_Database, m_Config) With {.DocNumber = acct, .DocDate = Date.Today, .ObjectID = m_ObjectID, .OperatorID = m_UserID}
+        sale.PartnerID = m_PartnerID
+        sale.InitPayment(True, acct)
+        sale.PatchPaymentTable(debt, form.PaymentsTable)
+        sale.Payment.CommitChanges(acct)
+    End Sub
+
+    <Fact>
+    Public Sub PayingHalfOfASale_LeavesTheOtherHalfDue()
+        SaveSale(m_Key, 7.2)
+
+        ' PaymentsForm, Pay on the sale: the payment window, its paid sum typed in, OK; the payment is then saved.
+        Dim payment As New Payments(m_Database, m_Database, m_Config, m_Key, TOperType.Sale, m_PartnerID, m_ObjectID, m_UserID)
+        Using form As New PaymentsEditForm(payment)
+            form.Show()
+            Assert.Equal("7.20", Find(Of TextBox)(form, "tbDebtSum").Text)
+            Find(Of TextBox)(form, "tbPaidSum").Text = "3.60"
+            Find(Of Button)(form, "btnOK").PerformClick()
+            Assert.Equal(DialogResult.OK, form.DialogResult)
+        End Using
+        payment.CommitChanges()
+        payment.Dispose()
+
+        Assert.Equal(3.6, Due(m_Key), 6)
+        Assert.Equal(3.6, Paid(m_Key, 1), 6)
+        Assert.Equal(3.6, CashBalance(), 6)
+    End Sub
+
+    <Fact>
+    Public Sub MixedPayment_SplitsTheSaleInCashAndCard()
+        SaveSale(m_Key, 7.2)
+
+        Dim form As MixedPaymentForm = MixedPayment(7.2, 1, 4.0)
+        Assert.False(Find(Of Button)(form, "btnOK").Enabled)
+        form.PaymentsTable.Select("PaymentTypeID = 3")(0)("PaidAmount") = 3.2
+        Assert.True(Find(Of Button)(form, "btnOK").Enabled)
+        SaveSalePayment(m_Key, 7.2, form)
+        form.Dispose()
+
+        Assert.Equal(0, Due(m_Key), 6)
+        Assert.Equal(4.0, Paid(m_Key, 1), 6)
+        Assert.Equal(3.2, Paid(m_Key, 3), 6)
+        ' Only the cash goes into the cash book.
+        Assert.Equal(4.0, CashBalance(), 6)
+    End Sub
+
+    <Fact>
+    Public Sub AdvancePayment_IsUsedByALaterSale()
+        ' The advance payment window for the partner: 5.00 in cash.
+        Using form As New AdvancePaymentForm(m_Database, m_Database, m_Config, m_PartnerID)
+            form.Show()
+            Find(Of TextBox)(form, "tbDebtSum").Text = "5.00"
+            Find(Of ComboBox)(form, "cbPaymentType").SelectedValue = 1
+            Find(Of ComboBox)(form, "cbVATGroup").SelectedValue = CInt(m_Database.ExecuteScalar("SELECT ID FROM vatgroups WHERE Name = ?", "VAT " & m_Key))
+            Find(Of Button)(form, "btnOK").PerformClick()
+        End Using
+        Dim before As New MixedPaymentForm(m_Database, m_Database, m_Config)
+        before.InitPaymentData(7.2, m_PartnerID)
+        Assert.Equal(5.0, before.GetAdvancedPaymentAmount(), 6)
+
+        ' A later sale of 7.20: the mixed payment offers the advance; 5.00 of it and 2.20 in cash.
+        SaveSale(m_Key, 7.2)
+        Dim sale As MixedPaymentForm = MixedPayment(7.2, 1, 2.2)
+        sale.PaymentsTable.Select("IsAdvancedPayment")(0)("PaidAmount") = 5.0
+        Assert.True(Find(Of Button)(sale, "btnOK").Enabled)
+        SaveSalePayment(m_Key, 7.2, sale)
+
+        Assert.Equal(0, Due(m_Key), 6)
+        Assert.Equal(0, sale.GetAdvancedPaymentAmount(), 6)
+        sale.Dispose()
+        before.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub BankStatement_OfTwoRows_IsImportedAsTwoPayments()
+        SaveSale(m_Key, 7.2)
+        SaveSale(m_Key + 1, 12.3)
+        Dim statement As String = Path.Combine(m_Folder, "statement.xls")
+        WriteStatement(statement, New Object() {Date.Today.ToString("dd.MM.yyyy"), 7.2, Iban, "Client " & m_Key, "Invoice " & m_Key},
+                                  New Object() {Date.Today.ToString("dd.MM.yyyy"), 12.3, Iban, "Client " & m_Key, "Invoice " & (m_Key + 1)})
+
+        Dim closer As Timer = CloseMessages(m_Messages)
+        Using form As New PaymentsImportForm(m_Database, m_Config)
+            form.Show()
+            Find(Of TextBox)(form, "tbImportFile").Text = statement
+            Find(Of ComboBox)(form, "cmbBankName").SelectedIndex = 0
+            Find(Of Button)(form, "btnNext").PerformClick()
+            Find(Of Button)(form, "btnFinish").PerformClick()
+        End Using
+        closer.Dispose()
+
+        Assert.Equal(0, Due(m_Key), 6)
+        Assert.Equal(0, Due(m_Key + 1), 6)
+        Assert.Equal(7.2, Paid(m_Key, 2), 6)
+        Assert.Equal(12.3, Paid(m_Key + 1, 2), 6)
+    End Sub
+
+    ''' <summary>A bank statement as the bank gives it: a header, then date, sum, IBAN, company and reason a row.</summary>
+    Private Shared Sub WriteStatement(ByVal fileName As String, ByVal ParamArray rows() As Object())
+        Dim book As New HSSFWorkbook()
+        Dim sheet As NPOI.SS.UserModel.ISheet = book.CreateSheet("Statement")
+        Dim header As NPOI.SS.UserModel.IRow = sheet.CreateRow(0)
+        For Each title As String In New String() {"Date", "Amount", "IBAN", "Ordering party", "Reason"}
+            header.CreateCell(header.Cells.Count).SetCellValue(title)
+        Next
+        For r As Integer = 0 To rows.Length - 1
+            Dim row As NPOI.SS.UserModel.IRow = sheet.CreateRow(r + 1)
+            For c As Integer = 0 To rows(r).Length - 1
+                If TypeOf rows(r)(c) Is Double Then
+                    row.CreateCell(c).SetCellValue(CDbl(rows(r)(c)))
+                Else
+                    row.CreateCell(c).SetCellValue(CStr(rows(r)(c)))
+                End If
+            Next
+        Next
+        Using stream As New FileStream(fileName, FileMode.Create)
+            book.Write(stream)
+        End Using
+    End Sub
+
+End Class
