@@ -25,8 +25,8 @@ Public Class AccountingExportTests
     Private ReadOnly m_Goods As New List(Of Integer)
 
     Public Sub New()
-        ' The files write amounts with the thread's culture; the checks read them with a point.
-        Threading.Thread.CurrentThread.CurrentCulture = CultureInfo.InvariantCulture
+        ' The files write dates and amounts in the thread's culture: the program's for files (dd.MM.yyyy, a point).
+        Threading.Thread.CurrentThread.CurrentCulture = SetCultureBG()
         m_Day = New Date(1991, 1, 1).AddDays(m_Key Mod 3000)
         Dim user As Integer = TestData.AddUser(m_Database, m_Key)
         m_Database.ExecuteNonQuery("INSERT INTO objects (Code, Name) VALUES (?, ?)", "O" & m_Key, "Shop " & m_Key)
@@ -147,8 +147,8 @@ Public Class AccountingExportTests
         export.FillSaleInvoiceData(m_Day, m_Day)
         export.ExportData()
 
-        ' DocType, DocNo, DocDate, UserCode, Bulstat, SubTotal, VAT, Total
-        Dim records As List(Of String()) = ReadRecords(export.SalesFileName, ControlChars.Tab)
+        ' DocType|DocNo|DocDate|UserCode|Bulstat|SubTotal|VAT|Total
+        Dim records As List(Of String()) = ReadRecords(export.SalesFileName, "|"c)
         Dim bread As String() = RecordOf(records, 1, InvoiceNumber(0))
         Assert.Equal({"01", InvoiceNumber(0), m_Day.ToString("yyyyMMdd"), "U" & m_Key, "B" & Number(0)}, bread.Take(5))
         AssertAmount(3.0, bread(5))
@@ -163,17 +163,18 @@ Public Class AccountingExportTests
         export.FillSaleInvoiceData(m_Day, m_Day)
         export.ExportData()
 
-        Dim records As List(Of String()) = ReadRecords(export.SalesFileName, ControlChars.Tab, Encoding.UTF8)
+        ' H|InvoiceNo|Date|UserCode|Bulstat|SubTotal|Discount|DocumentType, then its lines:
+        ' D|InvoiceNo|UserCode|ItemCode|Quantity|Price|SubTotal|Discount %|Discount
+        Dim records As List(Of String()) = ReadRecords(export.SalesFileName, "|"c, Encoding.UTF8)
         Dim header As String() = RecordOf(records.Where(Function(fields) fields(0) = "H").ToList(), 1, InvoiceNumber(0))
-        Assert.Equal({"H", InvoiceNumber(0), m_Day.ToString("yyyyMMdd"), "U" & m_Key, "B" & Number(0)}, header.Take(5))
+        Assert.Equal({"H", InvoiceNumber(0), m_Day.ToString("yyyyMMdd"), "U" & m_Key, "B" & Number(0), "3.0000", "0.0000", "1"}, header)
         Dim line As String() = records(records.IndexOf(header) + 1)
-        Assert.Equal({"D", InvoiceNumber(0), "U" & m_Key, "G" & Number(0)}, line.Take(4))
-        AssertAmount(2, line(4))
-        AssertAmount(1.5, line(5))
-        Assert.Single(records.Where(Function(fields) fields(0) = "H" AndAlso fields(1) = InvoiceNumber(1)))
-        ' The payments of the invoices, in their own file.
-        Dim payments As List(Of String()) = ReadRecords(export.PaymentsFileName, ControlChars.Tab)
-        Assert.Contains(payments, Function(fields) fields.Contains(InvoiceNumber(1)) AndAlso fields.Any(Function(field) field = "5.0400"))
+        Assert.Equal({"D", InvoiceNumber(0), "U" & m_Key, "G" & Number(0), "2.000", "1.5000", "3.0000", "0", "0.0000"}, line)
+        Assert.Equal("4.2000", RecordOf(records.Where(Function(fields) fields(0) = "H").ToList(), 1, InvoiceNumber(1))(5))
+        ' The payments of the invoices, in their own file: the amount paid and the invoice.
+        Dim payment As String() = RecordOf(ReadRecords(export.PaymentsFileName, "|"c), 1, InvoiceNumber(1))
+        Assert.Equal(m_Day.ToString("yyyyMMdd"), payment(2))
+        Assert.Equal("5.0400", payment(6))
     End Sub
 
     <Fact>
@@ -182,10 +183,10 @@ Public Class AccountingExportTests
         export.FillSaleInvoiceData(m_Day, m_Day)
         export.ExportData()
 
-        ' DocNo, DocDate, Company, VAT number, Bulstat, SubTotal, VAT, Total, PayType
-        Dim records As List(Of String()) = ReadRecords(export.SalesFileName, ControlChars.Tab)
+        ' DocNo|DocDate|Company|VAT registration (BG for a registered partner)|Bulstat|SubTotal|VAT|Total|PayType
+        Dim records As List(Of String()) = ReadRecords(export.SalesFileName, "|"c)
         Dim cheese As String() = RecordOf(records, 0, InvoiceNumber(1))
-        Assert.Equal({InvoiceNumber(1), m_Day.ToString("yyyyMMdd"), "Client " & Number(1), "BGB" & Number(1), "B" & Number(1)}, cheese.Take(5))
+        Assert.Equal({InvoiceNumber(1), m_Day.ToString("yyyyMMdd"), "Client " & Number(1), "BG", "B" & Number(1)}, cheese.Take(5))
         AssertAmount(4.2, cheese(5))
         AssertAmount(0.84, cheese(6))
         AssertAmount(5.04, cheese(7))
@@ -217,7 +218,7 @@ Public Class AccountingExportTests
         Dim records As List(Of String()) = ReadRecords(export.ExportFileName, ";"c)
         Dim bread As String() = RecordOf(records, 1, CStr(Number(0)))
         Assert.Equal("1", bread(0))
-        Assert.Equal(m_Day, Date.Parse(bread(2), CultureInfo.InvariantCulture))
+        Assert.Equal(m_Day.ToString("dd.MM.yyyy"), bread(2))
         Assert.Equal({"B" & Number(0), "BGB" & Number(0), "Client " & Number(0), "1"}, bread.Skip(3).Take(4))
         AssertAmount(3.0, bread(10))
         AssertAmount(4.2, RecordOf(records, 1, CStr(Number(1)))(10))
@@ -242,21 +243,29 @@ Public Class AccountingExportTests
 
     <Fact>
     Public Sub AjurLSkladWritesEachInvoiceToTheInvoicesFile()
+        ' The export reads the payment types the user may use.
+        Telbebex.Security.UserSecurity.Security.Database = m_Database
         Dim export As New AjurLSkladExport(m_Database, False)
         export.FillSaleInvoiceData(m_Day, m_Day)
         export.ExportData()
 
-        Dim text As String = File.ReadAllText(Path.Combine(GetApplicationDataPath(), AjurLSkladExport.RTOTALFILENAME), Encoding.GetEncoding(1251))
-        For offset As Integer = 0 To 1
-            Dim record As String = Assert.Single(text.Split({";"c, ControlChars.Cr, ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries).
-                                                   Where(Function(r) r.Split("|"c).Contains(Number(offset).ToString()) OrElse r.Split("|"c).Contains(InvoiceNumber(offset))))
-            Assert.Contains("Client " & Number(offset), record.Split("|"c))
-            Assert.Contains(m_Day.ToString("dd.MM.yyyy"), record.Split("|"c))
-        Next
-        Dim details As String = File.ReadAllText(Path.Combine(GetApplicationDataPath(), AjurLSkladExport.RDETAILFILENAME), Encoding.GetEncoding(1251))
-        Assert.Contains("Bread", details)
-        Assert.Contains("Cheese", details)
+        ' Records end with ";", fields are separated by "|": InvoiceNo|0|InvoiceDate|TaxDate|Currency|Rate|InvoiceType|...|PartnerCode|PartnerName|...
+        Dim totals As List(Of String()) = ReadInvoiceRecords(AjurLSkladExport.RTOTALFILENAME)
+        Dim bread As String() = RecordOf(totals, 0, InvoiceNumber(0))
+        Assert.Equal({m_Day.ToString("dd.MM.yyyy"), m_Day.ToString("dd.MM.yyyy"), "BGN"}, bread.Skip(2).Take(3))
+        Assert.Equal({"P" & Number(0), "Client " & Number(0)}, bread.Skip(8).Take(2))
+        Assert.Contains("3.6", bread)
+        Assert.Contains("5.04", RecordOf(totals, 0, InvoiceNumber(1)))
+        ' The lines: InvoiceNo|...|ObjectCode|ItemCode|...|ItemName|Measure|Qtty|...
+        Dim line As String() = RecordOf(ReadInvoiceRecords(AjurLSkladExport.RDETAILFILENAME), 0, InvoiceNumber(1))
+        Assert.Equal({"O" & m_Key, "G" & Number(1)}, line.Skip(3).Take(2))
+        Assert.Equal({"Cheese", "pcs", "1"}, line.Skip(9).Take(3))
     End Sub
+
+    Private Shared Function ReadInvoiceRecords(ByVal name As String) As List(Of String())
+        Return File.ReadAllText(Path.Combine(GetApplicationDataPath(), name), Encoding.GetEncoding(1251)).
+            Split({";" & vbCrLf, ";" & vbLf}, StringSplitOptions.RemoveEmptyEntries).Select(Function(record) record.Split("|"c)).ToList()
+    End Function
 
     <Fact>
     Public Sub GenericXMLWritesEachInvoiceAsAnElement()
@@ -279,16 +288,24 @@ Public Class AccountingExportTests
     <Fact>
     Public Sub OneC2WritesTheDaysDocumentsGoodsAndPartners()
         Dim export As New ExportTo1C_v2(m_Database, False, True, 1) With {.ExportFileName = OutputFile("whpro.xml")}
-        export.FillPurchaseInvoiceData(m_Day, m_Day.AddDays(1))
+        export.FillPurchaseInvoiceData(m_Day, m_Day)
         export.ExportData()
 
-        Dim text As String = File.ReadAllText(export.ExportFileName, Encoding.Default)
+        Dim root As XElement = XDocument.Load(export.ExportFileName).Root
+        Dim partnerIDs As New List(Of String)
         For offset As Integer = 0 To 1
-            Assert.Contains("G" & Number(offset), text)
-            Assert.Contains("Client " & Number(offset), text)
+            Dim item As XElement = Assert.Single(root.Element("Items").Elements("Item").Where(Function(e) e.Element("Code").Value = "G" & Number(offset)))
+            Dim partner As XElement = Assert.Single(root.Element("Partners").Elements("Partner").Where(Function(e) e.Element("Code").Value = "P" & Number(offset)))
+            Assert.Equal("Client " & Number(offset), partner.Element("Company").Value)
+            Dim sale As XElement = Assert.Single(root.Element("Operations").Elements("Sale").Where(Function(e) e.Element("Number").Value = CStr(Number(offset))))
+            Assert.Equal(m_Day.ToString("yyyy-MM-ddTHH:mm:ss"), sale.Element("Date").Value)
+            Assert.Equal(partner.Element("ID").Value, sale.Element("PartnerID").Value)
+            Assert.Equal(item.Element("ID").Value, sale.Element("Items").Element("Row").Element("GoodID").Value)
         Next
-        Dim document As XDocument = XDocument.Parse(text)
-        Assert.Contains(document.Descendants(), Function(e) e.Value = CStr(Number(1)))
+        ' Prices are written with their VAT; the payment with the name of its type.
+        Assert.Equal("1.8", root.Element("Operations").Elements("Sale").First(Function(e) e.Element("Number").Value = CStr(Number(0))).Element("Items").Element("Row").Element("PriceOut").Value)
+        Dim payment As XElement = Assert.Single(root.Descendants("Payment").Where(Function(e) e.Element("Acct").Value = CStr(Number(1))))
+        Assert.Equal({"Sale", "5.04", "Cash"}, {payment.Element("OperType").Value, payment.Element("Qtty").Value, payment.Element("Type").Value})
     End Sub
 
 End Class

@@ -18,8 +18,11 @@ Public Class CashBookTests
     Private ReadOnly m_UserID As Integer
     Private ReadOnly m_ObjectID As Integer
     Private ReadOnly m_Messages As New List(Of String)
+    Private ReadOnly m_Culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
 
     Public Sub New()
+        ' The program's dates and sums as in its country (dd.MM.yyyy, a point), as the documents manager sets them.
+        Threading.Thread.CurrentThread.CurrentCulture = SetCultureBG()
         m_UserID = TestData.AddUser(m_Database, m_Key)
         m_Database.ExecuteNonQuery("INSERT INTO objects (Code, Name, Name2) VALUES (?, ?, ?)", "O" & m_Key, "Till " & m_Key, "Till " & m_Key)
         m_ObjectID = CInt(m_Database.ExecuteScalar("SELECT ID FROM objects WHERE Code = ?", "O" & m_Key))
@@ -32,6 +35,7 @@ Public Class CashBookTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        Threading.Thread.CurrentThread.CurrentCulture = m_Culture
         m_Database.ExecuteNonQuery("DELETE FROM cashbook WHERE ObjectID = ?", m_ObjectID)
         m_Database.ExecuteNonQuery("DELETE FROM payments WHERE ObjectID = ?", m_ObjectID)
         m_Database.ExecuteNonQuery("DELETE FROM paymenttypes WHERE Name = ?", "Tip " & m_Key)
@@ -66,8 +70,8 @@ Public Class CashBookTests
             AddEntry(form, "Change for the till", "100.00", 8)
             AddEntry(form, "Cleaning", "30.50", 3)
 
-            Dim entries As DataGridView = Find(Of DataGridView)(form, "dgView")
-            Assert.Equal(2, entries.Rows.Count)
+            Dim entries As DataView = CType(Find(Of DataGridView)(form, "dgView").DataSource, DataView)
+            Assert.Equal(2, entries.Count)
             Assert.Equal(69.5, MonthlyBalance(form), 6)
         End Using
         Assert.Equal(100.0, CDbl(m_Database.ExecuteScalar("SELECT Profit FROM cashbook WHERE ObjectID = ? AND Sign = 1", m_ObjectID)), 6)

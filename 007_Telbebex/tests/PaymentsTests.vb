@@ -26,9 +26,12 @@ Public Class PaymentsTests
     Private ReadOnly m_PartnerID As Integer
     Private ReadOnly m_ObjectID As Integer
     Private ReadOnly m_Messages As New List(Of String)
+    Private ReadOnly m_Culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
     Private ReadOnly m_Folder As String = TestData.NewFolder()
 
     Public Sub New()
+        ' The program's dates and sums as in its country (dd.MM.yyyy, a point), as the documents manager sets them.
+        Threading.Thread.CurrentThread.CurrentCulture = SetCultureBG()
         m_UserID = TestData.AddUser(m_Database, m_Key)
         m_Database.ExecuteNonQuery("INSERT INTO partners (Code, Company, Company2, BankAcct) VALUES (?, ?, ?, ?)", "P" & m_Key, "Client " & m_Key, "Client " & m_Key, Iban)
         m_PartnerID = CInt(m_Database.ExecuteScalar("SELECT ID FROM partners WHERE Code = ?", "P" & m_Key))
@@ -45,6 +48,11 @@ Public Class PaymentsTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        Threading.Thread.CurrentThread.CurrentCulture = m_Culture
+        ' The numbers the advance payments took.
+        For Each row As DataRow In m_Database.ExecuteDataset("SELECT Acct FROM payments WHERE PartnerID = ? AND OperType = ?", m_PartnerID, CInt(TOperType.AdvancePayment)).Tables(0).Rows
+            m_Database.ExecuteNonQuery("DELETE FROM nextacct WHERE NextAcct = ?", "AP" & CStr(row("Acct")))
+        Next
         For Each table As String In New String() {"payments", "cashbook", "operations"}
             m_Database.ExecuteNonQuery("DELETE FROM " & table & " WHERE ObjectID = ?", m_ObjectID)
         Next
@@ -57,10 +65,15 @@ Public Class PaymentsTests
         Directory.Delete(m_Folder, True)
     End Sub
 
-    ''' <summary>A saved sale of the partner, number acct, of total (not paid): its operations row and its due.</summary>
-    Private Sub SaveSale(ByVal acct As Integer, ByVal total As Double)
+    ''' <summary>The goods of a sale of the partner, number acct, of total (its operations row).</summary>
+    Private Sub AddSale(ByVal acct As Integer, ByVal total As Double)
         m_Database.ExecuteNonQuery("INSERT INTO operations (OperType, Acct, GoodID, PartnerID, ObjectID, OperatorID, Qtty, Sign, PriceOut, [Date], UserID) VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?)",
                                    CInt(TOperType.Sale), acct, 0, m_PartnerID, m_ObjectID, m_UserID, 1, -1, total, Date.Today, m_UserID)
+    End Sub
+
+    ''' <summary>A sale saved unpaid (its payment dialog left empty): its goods and its due.</summary>
+    Private Sub SaveSale(ByVal acct As Integer, ByVal total As Double)
+        AddSale(acct, total)
         Dim due As New Payment With {.Acct = acct, .OperType = TOperType.Sale, .PartnerID = m_PartnerID, .PaymentDate = Date.Today,
                                      .EndDate = Date.Today.ToShortDateString(), .DebtSum = total, .PaymentTypeID = 1, .TransactionNumber = " "}
         Using payment As New Payments(m_Database, m_Database, m_Config, due, m_ObjectID, m_UserID)
@@ -94,7 +107,7 @@ Public Class PaymentsTests
         Return form
     End Function
 
-    ''' <summary>Books the mixed payment on the sale acct, as the touch screen sale does when it is saved.</summary>
+    ''' <summary>Books the due and the mixed payment of the sale acct, as the touch screen sale does when it is saved.</summary>
     Private Sub SaveSalePayment(ByVal acct As Integer, ByVal debt As Double, ByVal form As MixedPaymentForm)
         Dim sale As New Sale(m_Database, m_Database, m_Config) With {.DocNumber = acct, .DocDate = Date.Today, .ObjectID = m_ObjectID, .OperatorID = m_UserID}
         sale.PartnerID = m_PartnerID
@@ -126,7 +139,7 @@ Public Class PaymentsTests
 
     <Fact>
     Public Sub MixedPayment_SplitsTheSaleInCashAndCard()
-        SaveSale(m_Key, 7.2)
+        AddSale(m_Key, 7.2)
 
         Dim form As MixedPaymentForm = MixedPayment(7.2, 1, 4.0)
         Assert.False(Find(Of Button)(form, "btnOK").Enabled)
@@ -157,7 +170,7 @@ Public Class PaymentsTests
         Assert.Equal(5.0, before.GetAdvancedPaymentAmount(), 6)
 
         ' A later sale of 7.20: the mixed payment offers the advance; 5.00 of it and 2.20 in cash.
-        SaveSale(m_Key, 7.2)
+        AddSale(m_Key, 7.2)
         Dim sale As MixedPaymentForm = MixedPayment(7.2, 1, 2.2)
         sale.PaymentsTable.Select("IsAdvancedPayment")(0)("PaidAmount") = 5.0
         Assert.True(Find(Of Button)(sale, "btnOK").Enabled)
@@ -194,7 +207,7 @@ Public Class PaymentsTests
     End Sub
 
     ''' <summary>A bank statement as the bank gives it: a header, then date, sum, IBAN, company and reason a row.</summary>
-    Private Shared Sub WriteStatement(ByVal fileName As String, ByVal ParamArray rows() As Object())
+    Private Shared Sub WriteStatement(ByVal fileName As String, ByVal ParamArray rows As Object()())
         Dim book As New HSSFWorkbook()
         Dim sheet As NPOI.SS.UserModel.ISheet = book.CreateSheet("Statement")
         Dim header As NPOI.SS.UserModel.IRow = sheet.CreateRow(0)

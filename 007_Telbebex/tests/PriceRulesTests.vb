@@ -87,6 +87,21 @@ Public Class PriceRulesTests
     End Sub
 
     <Fact>
+    Public Sub Interpreter_DateTerm_HoldsOnlyFromItsDate()
+        Dim parameter As New PriceRuleParameter() With {.DateTime = New Date(2024, 3, 10, 12, 0, 0)}
+        parameter.Goods.Add(Row(0, 1, 1, 2.0))
+        Dim rules As New ArrayList From {Rule("March", "IF (date>=01.03.2024) THEN discount = 5", 1),
+                                         Rule("Later", "IF (date>=20.03.2024) THEN discount = 7", 2)}
+        Dim interpreter As New PRInterpretator(parameter, rules)
+
+        interpreter.GetResult()
+
+        Assert.Equal(5.0, CType(interpreter.Parameter.Goods(0), TRowData).Discount)
+        Assert.Equal(PRInterpretator.Result.Success, CType(interpreter.Results(1), PRInterpretator.TResultStructure).RuleResult)
+        Assert.Equal(PRInterpretator.Result.NotAffected, CType(interpreter.Results(2), PRInterpretator.TResultStructure).RuleResult)
+    End Sub
+
+    <Fact>
     Public Sub Interpreter_NotTerm_AndPriceFormula_AndPriorityOrder()
         Dim parameter As New PriceRuleParameter()
         parameter.Goods.Add(Row(0, 1, 12, 2.0))

@@ -30,14 +30,13 @@ Public Class ProductionTests
         m_CakeID = AddGood("C", "Cake", 0, 20.0, 0)
     End Sub
 
-    ''' <summary>A good of its own (code prefix & key) at the purchase and sale price, with qtty in the location.</summary>
+    ''' <summary>A good of its own (code prefix &amp; key) at the purchase and sale price, with qtty in the location.</summary>
     Private Function AddGood(ByVal prefix As String, ByVal name As String, ByVal priceIn As Double, ByVal priceOut As Double, ByVal qtty As Double) As Integer
         m_Database.ExecuteNonQuery("INSERT INTO goods (Code, Name, Name2, Measure1, PriceIn, PriceOut2) VALUES (?, ?, ?, ?, ?, ?)",
                                    prefix & m_Key, name, name, "kg", priceIn, priceOut)
         Dim id As Integer = CInt(m_Database.ExecuteScalar("SELECT ID FROM goods WHERE Code = ?", prefix & m_Key))
-        If qtty > 0 Then
-            m_Database.ExecuteNonQuery("INSERT INTO store (ObjectID, GoodID, Qtty, Price) VALUES (?, ?, ?, ?)", m_LocationID, id, qtty, priceIn)
-        End If
+        ' Every good has its store row in every location, the cake one of 0.
+        m_Database.ExecuteNonQuery("INSERT INTO store (ObjectID, GoodID, Qtty, Price) VALUES (?, ?, ?, ?)", m_LocationID, id, qtty, priceIn)
         Return id
     End Function
 

@@ -5,8 +5,8 @@ Imports Xunit
 
 ''' <summary>
 ''' The stock documents on the warehouse database (MariaDB), through the model classes as their forms drive them:
-''' header (partner, location, operator), rows of two goods (bread, cheese), Validate, payment, Save; loaded back by
-''' number; the store moved.
+''' the header (partner, location, operator), rows of two goods (bread and cheese, 10 and 5 in stock), Validate, the
+''' payment, Save; then opened again by number as the documents manager opens it, and the store looked at.
 ''' </summary>
 Public Class StockDocumentsTests
     Implements IDisposable
@@ -20,6 +20,8 @@ Public Class StockDocumentsTests
     Private ReadOnly m_SecondLocationID As Integer
     Private ReadOnly m_BreadID As Integer
     Private ReadOnly m_CheeseID As Integer
+    ''' <summary>The numbers the documents of the test took, as nextacct holds them (prefix and number).</summary>
+    Private ReadOnly m_Numbers As New List(Of String)
 
     Public Sub New()
         m_UserID = TestData.AddUser(m_Database, m_Key)
@@ -36,17 +38,20 @@ Public Class StockDocumentsTests
         Return CInt(m_Database.ExecuteScalar("SELECT MAX(ID) FROM " & table & " WHERE Code = ?", values(0)))
     End Function
 
-    ''' <summary>A good of its own at the purchase and sale price, with qtty in the first location.</summary>
+    ''' <summary>A good of its own at the purchase and sale price, with qtty in the first location and none in the second.</summary>
     Private Function AddGood(ByVal prefix As String, ByVal name As String, ByVal priceIn As Double, ByVal priceOut As Double, ByVal qtty As Double) As Integer
         Dim id As Integer = Insert("goods", "INSERT INTO goods (Code, Name, Name2, Measure1, PriceIn, PriceOut2) VALUES (?, ?, ?, ?, ?, ?)",
                                    prefix & m_Key, name, name, "pcs", priceIn, priceOut)
-        m_Database.ExecuteNonQuery("INSERT INTO store (ObjectID, GoodID, Qtty, Price) VALUES (?, ?, ?, ?)", m_LocationID, id, qtty, priceIn)
+        m_Database.ExecuteNonQuery("INSERT INTO store (ObjectID, GoodID, Qtty, Price) VALUES (?, ?, ?, ?), (?, ?, 0, ?)", m_LocationID, id, qtty, priceIn, m_SecondLocationID, id, priceIn)
         Return id
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Dim goods As Object() = {m_BreadID, m_CheeseID}
         m_Database.ExecuteNonQuery("DELETE FROM payments WHERE PartnerID = ?", m_PartnerID)
+        For Each number As String In m_Numbers
+            m_Database.ExecuteNonQuery("DELETE FROM nextacct WHERE NextAcct = ?", number)
+        Next
         m_Database.ExecuteNonQuery("DELETE FROM operations WHERE GoodID IN (?, ?)", goods)
         m_Database.ExecuteNonQuery("DELETE FROM store WHERE GoodID IN (?, ?)", goods)
         m_Database.ExecuteNonQuery("DELETE FROM goods WHERE ID IN (?, ?)", goods)
@@ -56,8 +61,8 @@ Public Class StockDocumentsTests
         m_Database.Dispose()
     End Sub
 
-    ''' <summary>Fills the header and two rows (2 bread, 1 cheese) as the form does from its fields and the goods chosen.</summary>
-    Private Function Fill(Of T As Operations.operations)(ByVal document As T, Optional ByVal breadQtty As Double = 2, Optional ByVal cheeseQtty As Double = 1) As T
+    ''' <summary>Fills the header and the two rows as the form does from its fields and the goods chosen.</summary>
+    Private Function Fill(Of T As Operations.operations)(ByVal document As T, ByVal breadQtty As Double, ByVal cheeseQtty As Double) As T
         document.PartnerID = m_PartnerID
         document.ObjectID = m_LocationID
         document.OperatorID = m_UserID
@@ -67,44 +72,220 @@ Public Class StockDocumentsTests
         Return document
     End Function
 
-    ''' <summary>Validates and saves as the form's Save does (the payment taken from the document when it has one).</summary>
-    Private Sub Save(ByVal document As Operations.operations)
+    ''' <summary>Validates and saves as the form's Save does (the payment of the whole sum, when the document has one).</summary>
+    Private Sub Save(ByVal document As Operations.operations, ByVal numberPrefix As String)
         Assert.True(document.Validate(), document.InvalidData.Message)
         If document.Options.HasPayment Then
             document.InitPayment(True, document.GetSupposedNextAcct())
         End If
         Assert.True(document.Save())
         Assert.True(document.DocNumber > 0)
+        m_Numbers.Add(numberPrefix & document.DocNumber)
     End Sub
+
+    ''' <summary>Opens a saved document as the documents manager does for editing.</summary>
+    Private Function Load(Of T As Operations.operations)(ByVal document As T, ByVal number As Integer) As T
+        document.LoadOperationFromDatabase(number)
+        Assert.Equal(m_LocationID, document.ObjectID)
+        Assert.Equal(m_UserID, document.OperatorID)
+        Return document
+    End Function
 
     Private Function StoreQtty(ByVal locationID As Integer, ByVal goodID As Integer) As Double
         Dim qtty As Object = m_Database.ExecuteScalar("SELECT SUM(Qtty) FROM store WHERE ObjectID = ? AND GoodID = ?", locationID, goodID)
         Return If(IsDBNull(qtty), 0.0, CDbl(qtty))
     End Function
 
-    ''' <summary>The rows of the loaded document: (GoodID, Quantity) in order.</summary>
+    ''' <summary>The rows of the document: (GoodID, Quantity) in order.</summary>
     Private Shared Function Rows(ByVal document As Operations.operations) As Object()
         Return document.OperationTable.Rows.Cast(Of DataRow)().Where(Function(r) CInt(r("GoodID")) > 0).
             Select(Function(r) CObj(New Object() {CInt(r("GoodID")), CDbl(r("Quantity"))})).ToArray()
     End Function
 
+    ''' <summary>
+    ''' Saves a document of 2 bread and 1 cheese, looks at the stock it leaves in the location and opens it again:
+    ''' the partner and the rows come back.
+    ''' </summary>
+    Private Function SavedAndLoaded(Of T As Operations.operations)(ByVal create As Func(Of T), ByVal numberPrefix As String,
+                                                                   ByVal breadStock As Double, ByVal cheeseStock As Double) As T
+        Dim document As T = Fill(create(), 2, 1)
+        Save(document, numberPrefix)
+        Assert.Equal(breadStock, StoreQtty(m_LocationID, m_BreadID), 6)
+        Assert.Equal(cheeseStock, StoreQtty(m_LocationID, m_CheeseID), 6)
+        Dim loaded As T = Load(create(), document.DocNumber)
+        Assert.Equal(m_PartnerID, loaded.PartnerID)
+        Assert.Equal(New Object() {New Object() {m_BreadID, 2.0}, New Object() {m_CheeseID, 1.0}}, Rows(loaded))
+        Return loaded
+    End Function
+
     <Fact>
-    Public Sub Sale_OfTwoGoods_SavedAndLoaded_TakesTheStockOut()
-        Dim sale As Sale = Fill(New Sale(m_Database, m_Database, m_Config, TOperType.Sale))
-        Save(sale)
+    Public Sub Sale_OfTwoGoods_SavedAndLoaded_TakesTheStockOutAndBooksThePayment()
+        Dim sale As Sale = Fill(New Sale(m_Database, m_Database, m_Config, TOperType.Sale), 2, 1)
+        Save(sale, "S")
 
         Assert.Equal(8.0, StoreQtty(m_LocationID, m_BreadID), 6)
         Assert.Equal(4.0, StoreQtty(m_LocationID, m_CheeseID), 6)
-        Dim loaded As New Sale(m_Database, m_Database, m_Config, TOperType.Sale)
-        loaded.LoadOperationFromDatabase(sale.DocNumber)
+        Dim loaded As Sale = Load(New Sale(m_Database, m_Database, m_Config, TOperType.Sale), sale.DocNumber)
         Assert.Equal(m_PartnerID, loaded.PartnerID)
         Assert.Equal(New Object() {New Object() {m_BreadID, 2.0}, New Object() {m_CheeseID, 1.0}}, Rows(loaded))
-        IO.File.WriteAllText("/tmp/h19/dump.txt", Dump("SELECT * FROM payments WHERE Acct = ?", sale.DocNumber) & Dump("SELECT * FROM operations WHERE Acct = ?", sale.DocNumber) & Dump("SELECT * FROM nextacct") & Now.ToString("HH:mm:ss.fff"))
+        ' The debt (mode -1) and its payment (mode 1): 2 x 1.50 + 4.20 and 20% VAT.
+        Dim payments As DataTable = m_Database.ExecuteDataset("SELECT Mode, Qtty FROM payments WHERE OperType = ? AND Acct = ? ORDER BY Mode", CInt(TOperType.Sale), sale.DocNumber).Tables(0)
+        Assert.Equal(2, payments.Rows.Count)
+        Assert.Equal(8.64, CDbl(payments.Rows(0)("Qtty")), 6)
+        Assert.Equal(8.64, CDbl(payments.Rows(1)("Qtty")), 6)
     End Sub
 
-    Private Function Dump(ByVal sql As String, ByVal ParamArray values() As Object) As String
-        Dim t As DataTable = m_Database.ExecuteDataset(sql, values).Tables(0)
-        Return String.Join(vbLf, t.Rows.Cast(Of DataRow)().Select(Function(r) String.Join("|", t.Columns.Cast(Of DataColumn)().Select(Function(c) c.ColumnName & "=" & r(c).ToString())))) & vbLf
-    End Function
+    <Fact>
+    Public Sub Delivery_OfTwoGoods_SavedAndLoaded_PutsTheStockIn()
+        Dim delivery As Delivery = Fill(New Delivery(m_Database, m_Database, m_Config), 6, 4)
+        Save(delivery, "D")
+
+        Assert.Equal(16.0, StoreQtty(m_LocationID, m_BreadID), 6)
+        Assert.Equal(9.0, StoreQtty(m_LocationID, m_CheeseID), 6)
+        Dim loaded As Delivery = Load(New Delivery(m_Database, m_Database, m_Config), delivery.DocNumber)
+        Assert.Equal(m_PartnerID, loaded.PartnerID)
+        Assert.Equal(New Object() {New Object() {m_BreadID, 6.0}, New Object() {m_CheeseID, 4.0}}, Rows(loaded))
+    End Sub
+
+    <Fact>
+    Public Sub Transfer_OfTwoGoods_SavedAndLoaded_MovesTheStockToTheOtherLocation()
+        Dim transfer As Transfer = Fill(New Transfer(m_Database, m_Database, m_Config), 3, 2)
+        transfer.ObjectToID = m_SecondLocationID
+        Save(transfer, "T")
+
+        Assert.Equal(7.0, StoreQtty(m_LocationID, m_BreadID), 6)
+        Assert.Equal(3.0, StoreQtty(m_SecondLocationID, m_BreadID), 6)
+        Assert.Equal(3.0, StoreQtty(m_LocationID, m_CheeseID), 6)
+        Assert.Equal(2.0, StoreQtty(m_SecondLocationID, m_CheeseID), 6)
+        Dim loaded As Transfer = Load(New Transfer(m_Database, m_Database, m_Config), transfer.DocNumber)
+        Assert.Equal(m_SecondLocationID, loaded.ObjectToID)
+        Assert.Equal(New Object() {New Object() {m_BreadID, 3.0}, New Object() {m_CheeseID, 2.0}}, Rows(loaded))
+    End Sub
+
+    <Fact>
+    Public Sub Waste_OfTwoGoods_SavedAndLoaded_TakesTheStockOut()
+        Dim waste As Waste = Fill(New Waste(m_Database, m_Database, m_Config), 1, 2)
+        Save(waste, "WA")
+
+        Assert.Equal(9.0, StoreQtty(m_LocationID, m_BreadID), 6)
+        Assert.Equal(3.0, StoreQtty(m_LocationID, m_CheeseID), 6)
+        Dim loaded As Waste = Load(New Waste(m_Database, m_Database, m_Config), waste.DocNumber)
+        Assert.Equal(New Object() {New Object() {m_BreadID, 1.0}, New Object() {m_CheeseID, 2.0}}, Rows(loaded))
+    End Sub
+
+    <Fact>
+    Public Sub Revision_OfTwoGoods_SavedAndLoaded_SetsTheStockToTheCount()
+        ' Counted: 7 bread (10 in stock) and 6 cheese (5 in stock); the form shows the stock beside each count.
+        Dim revision As New Revision(m_Database, m_Database, m_Config)
+        revision.ObjectID = m_LocationID
+        revision.OperatorID = m_UserID
+        revision.DocDate = Date.Today
+        revision.AddOperationRow(New OperationData With {.GoodID = m_BreadID, .Name = "Bread", .Measure = "pcs", .Quantity = 7, .StoreQuantity = 10, .PriceIn = 1.0, .VATValue = 0.2})
+        revision.AddOperationRow(New OperationData With {.GoodID = m_CheeseID, .Name = "Cheese", .Measure = "pcs", .Quantity = 6, .StoreQuantity = 5, .PriceIn = 3.0, .VATValue = 0.2})
+        Save(revision, "Rev")
+
+        Assert.Equal(7.0, StoreQtty(m_LocationID, m_BreadID), 6)
+        Assert.Equal(6.0, StoreQtty(m_LocationID, m_CheeseID), 6)
+        ' The document keeps the differences.
+        Dim loaded As Revision = Load(New Revision(m_Database, m_Database, m_Config), revision.DocNumber)
+        Assert.Equal(New Object() {New Object() {m_BreadID, -3.0}, New Object() {m_CheeseID, 1.0}}, Rows(loaded))
+    End Sub
+
+    <Fact>
+    Public Sub Order_OfTwoGoods_SavedAndLoaded_LeavesTheStock()
+        Dim order As Order = Fill(New Order(m_Database, m_Database, m_Config), 20, 1)
+        Save(order, "OR")
+
+        Assert.Equal(10.0, StoreQtty(m_LocationID, m_BreadID), 6)
+        Assert.Equal(5.0, StoreQtty(m_LocationID, m_CheeseID), 6)
+        Dim loaded As Order = Load(New Order(m_Database, m_Database, m_Config), order.DocNumber)
+        Assert.Equal(m_PartnerID, loaded.PartnerID)
+        Assert.Equal(New Object() {New Object() {m_BreadID, 20.0}, New Object() {m_CheeseID, 1.0}}, Rows(loaded))
+    End Sub
+
+    <Fact>
+    Public Sub WriteOff_TakesTheStockOut()
+        SavedAndLoaded(Function() New WriteOff(m_Database, m_Database, m_Config), "WO", 8, 4)
+    End Sub
+
+    <Fact>
+    Public Sub Offer_ProformaInvoice_Request_AndWarranty_LeaveTheStock()
+        SavedAndLoaded(Function() New Offer(m_Database, m_Database, m_Config), "OF", 10, 5)
+        SavedAndLoaded(Function() New ProformInvoice(m_Database, m_Database, m_Config), "P", 10, 5)
+        SavedAndLoaded(Function() New Request(m_Database, m_Database, m_Config), "R", 10, 5)
+        SavedAndLoaded(Function() New Warranty(m_Database, m_Database, m_Config), "G", 10, 5)
+    End Sub
+
+    <Fact>
+    Public Sub DebitNote_TakesTheStockOut_AndCreditNote_PutsItBack()
+        SavedAndLoaded(Function() New DebitNote(m_Database, m_Database, m_Config, False), "DN", 8, 4)
+        SavedAndLoaded(Function() New CreditNote(m_Database, m_Database, m_Config, False), "CN", 10, 5)
+        SavedAndLoaded(Function() New AdvancedCreditNote(m_Database, m_Database, m_Config, False), "", 12, 6)
+    End Sub
+
+    <Fact>
+    Public Sub ReceivedDebitNote_PutsTheStockIn_AndReceivedCreditNote_TakesItOut()
+        SavedAndLoaded(Function() New ReceiveDebitNote(m_Database, m_Database, m_Config), "SDN", 12, 6)
+        SavedAndLoaded(Function() New ReceiveCreditNote(m_Database, m_Database, m_Config), "SCN", 10, 5)
+    End Sub
+
+    <Fact>
+    Public Sub TradeShop_AndAdvancedSale_TakeTheStockOut_AndAdvancedPurchase_PutsItIn()
+        SavedAndLoaded(Function() New TradeShop(m_Database, m_Database, m_Config), "", 8, 4)
+        SavedAndLoaded(Function() New AdvancedSale(m_Database, m_Database, m_Config), "", 6, 3)
+        SavedAndLoaded(Function() New AdvancedPurchase(m_Database, m_Database, m_Config), "", 8, 4)
+    End Sub
+
+    <Fact>
+    Public Sub Consignment_TakesTheStockOutToThePartner()
+        SavedAndLoaded(Function() New Consign(m_Database, m_Database, m_Config, False), "CG", 8, 4)
+    End Sub
+
+    <Fact>
+    Public Sub InputControl_LeavesTheStock()
+        SavedAndLoaded(Function() New InputControl(m_Database, m_Database, m_Config), "IC", 10, 5)
+    End Sub
+
+    <Fact>
+    Public Sub ZeroQuantity_OrTooLittleStock_IsRefusedAndMovesNothing()
+        Dim zero As Sale = Fill(New Sale(m_Database, m_Database, m_Config, TOperType.Sale), 0, 1)
+        Assert.False(zero.Validate())
+        Assert.Equal("Quantity", zero.InvalidData.ColumnName)
+        Assert.Equal(0, zero.InvalidData.RowIndex)
+
+        Dim tooMuch As Waste = Fill(New Waste(m_Database, m_Database, m_Config), 1, 6)
+        Assert.False(tooMuch.Validate())
+        Assert.Equal(1, tooMuch.InvalidData.RowIndex)
+
+        Assert.Equal(10.0, StoreQtty(m_LocationID, m_BreadID), 6)
+        Assert.Equal(0, CInt(m_Database.ExecuteScalar("SELECT COUNT(*) FROM operations WHERE GoodID IN (?, ?)", m_BreadID, m_CheeseID)))
+    End Sub
+
+    <Fact>
+    Public Sub DocumentNumbers_AreTakenOnce()
+        Dim first As Sale = Fill(New Sale(m_Database, m_Database, m_Config, TOperType.Sale), 1, 1)
+        Save(first, "S")
+        Dim second As Sale = Fill(New Sale(m_Database, m_Database, m_Config, TOperType.Sale), 1, 1)
+        Assert.True(second.GetSupposedNextAcct() > first.DocNumber)
+        Save(second, "S")
+
+        Assert.True(second.DocNumber > first.DocNumber)
+        ' Each number is held in nextacct under the sale's prefix, so no other session takes it.
+        Assert.Equal(1, CInt(m_Database.ExecuteScalar("SELECT COUNT(*) FROM nextacct WHERE NextAcct = ?", "S" & first.DocNumber)))
+        Assert.Equal(1, CInt(m_Database.ExecuteScalar("SELECT COUNT(*) FROM nextacct WHERE NextAcct = ?", "S" & second.DocNumber)))
+    End Sub
+
+    <Fact>
+    Public Sub DeletedDocument_GivesItsStockBack()
+        Dim sale As Sale = Fill(New Sale(m_Database, m_Database, m_Config, TOperType.Sale), 4, 2)
+        Save(sale, "S")
+        Assert.Equal(6.0, StoreQtty(m_LocationID, m_BreadID), 6)
+
+        Assert.True(New Sale(m_Database, m_Database, m_Config, TOperType.Sale).DeleteOperation(sale.DocNumber))
+
+        Assert.Equal(10.0, StoreQtty(m_LocationID, m_BreadID), 6)
+        Assert.Equal(5.0, StoreQtty(m_LocationID, m_CheeseID), 6)
+        Assert.Equal(0, CInt(m_Database.ExecuteScalar("SELECT COUNT(*) FROM operations WHERE OperType = ? AND Acct = ? AND Qtty <> 0", CInt(TOperType.Sale), sale.DocNumber)))
+    End Sub
 
 End Class

@@ -45,7 +45,7 @@ Public Class ReceiveCreditNote
         MyBase.New(dbApp, dbRepl, currentConfig, DiscountedPrice.PriceIn)
         Dim bySumTruePostCondition As Boolean = True
         'Операция открывается по умолчанию в нормальном режиме:
-        m_operType = TOperType.ReceivedCreditNoteForBalance
+        m_operType = TOperType.ReceivedCreditNote
 
         ' The two cases cover every Boolean value: quantity mode uses sign -1 and by-sum mode uses
         ' sign 0.

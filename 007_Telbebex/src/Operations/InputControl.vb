@@ -44,7 +44,7 @@ Namespace Operations
 		Public Sub New(ByVal dbApp As Database, ByVal dbRepl As Database, ByVal currentConfig As Configuration)
 			MyBase.New(dbApp, dbRepl, currentConfig, CommonModule.DiscountedPrice.PriceIn)
 
-			Me.m_operType = CommonModule.TOperType.otOperationChangeTypeOnproduction
+			Me.m_operType = CommonModule.TOperType.InputControl
 			Me.m_operSign = 0
 			Me.operOptions.HasPayment = False
 			Me.operOptions.IgnoreLots = True
@@ -403,7 +403,7 @@ Namespace Operations
 				' Note is read only when the source is another input control. For that type,
 				' InsertOperationData writes DocType into Note, so this restores the previous
 				' document type.
-				If curRow.OperType = CommonModule.TOperType.otOperationChangeTypeOnproduction Then
+				If curRow.OperType = CommonModule.TOperType.InputControl Then
 					'Document field "Note"
 					result2 = Me.dbReplication.ExecuteScalar("SELECT [Note] FROM operations WHERE Acct = ? AND OperType = ?", New Object() {curRow.DocNumber, curRow.OperType})
 					temp.DocType = If(IsDBNull(result2), " ", CStr(result2))
@@ -528,7 +528,7 @@ Namespace Operations
 
 				' The previous Note is shown as DocType only when reloading an input control.
 				' Other types get a single space.
-				If operType = CommonModule.TOperType.otOperationChangeTypeOnproduction Then
+				If operType = CommonModule.TOperType.InputControl Then
 					'Document field "Note"
 					temp.DocType = CStr(reader("DocNote")).Trim()
 				Else

@@ -662,14 +662,14 @@ Partial Public Class ImportExportOperations
                                                         "VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, GETDATE())"
                         Dim params() As Object = {intLastInvoiceAcct, _
                                                                     drPayments.Item("payments_OperType").ToString(), _
-                                                                    drPayments.Item("payments_PartnerID").ToString(), _
+                                                                    MapID(htPartners, drPayments.Item("payments_PartnerID")), _
                                                                     CDbl(drPayments.Item("payments_Qtty").ToString()), _
                                                                     drPayments.Item("payments_Mode").ToString, _
                                                                     CDate(drPayments.Item("payments_Date")), _
                                                                     drPayments.Item("payments_UserID").ToString(), _
                                                                     strPaymentType, _
                                                                     drPayments.Item("payments_TransactionNumber").ToString(), _
-                                                                    paymentObjectID, _
+                                                                    MapID(htObjects, paymentObjectID), _
                                                                     GetPaymentSign(CType( _
                                                                    drPayments.Item("payments_OperType"), CommonModule.TOperType)), _
                                                                     CDate(drPayments.Item("payments_EndDate"))}

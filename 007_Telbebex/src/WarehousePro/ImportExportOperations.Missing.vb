@@ -370,6 +370,12 @@ Partial Public Class ImportExportOperations
         row("operations_LotID") = htLots(oldID)
     End Sub
 
+    ''' <summary>The ID here of an entry of the file that the import has mapped (a payment's partner or object); else the ID as it is.</summary>
+    Private Shared Function MapID(ByVal map As Hashtable, ByVal oldID As Object) As Object
+        If map IsNot Nothing AndAlso Not IsDBNull(oldID) AndAlso IsNumeric(oldID) AndAlso map.ContainsKey(CInt(oldID)) Then Return map(CInt(oldID))
+        Return oldID
+    End Function
+
     ''' <summary>
     ''' The ID of the row of the table whose first column equals the first value (when that is not
     ''' blank), else whose second column equals the second; Nothing when there is none.

@@ -441,3 +441,8 @@ CREATE TABLE IF NOT EXISTS `egaisexcises` (
 -- list; a bank import books its payments under type 2.
 -- ---------------------------------------------------------------------------------------------------------------------
 INSERT IGNORE INTO `paymenttypes` (`ID`, `Name`, `PaymentMethod`) VALUES (1, 'Cash', 1), (2, 'Bank', 2), (3, 'Card', 3), (4, 'Voucher', 4);
+
+-- ---------------------------------------------------------------------------------------------------------------------
+-- Exchange (007 exports to accounting): the 1C export writes each user with the number of the user's card.
+-- ---------------------------------------------------------------------------------------------------------------------
+ALTER TABLE `users` ADD COLUMN IF NOT EXISTS `CardNumber` VARCHAR(255) NULL DEFAULT '';

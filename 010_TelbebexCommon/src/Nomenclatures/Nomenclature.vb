@@ -417,6 +417,7 @@ Namespace Nomenclatures
                                               String.Join(", ", columns.Select(Function(c) "?").ToArray())), parameters.ToArray())
                 id = dbApplication.Identity(m_tableName)
                 m_nomenclatureID = id
+                AddStoreRows(id)
             Else
                 parameters.Add(id)
                 dbApplication.ExecuteNonQuery(String.Format("UPDATE {0} SET {1} WHERE ID = ?", m_tableName,
@@ -446,6 +447,21 @@ Namespace Nomenclatures
             End If
             Return id
         End Function
+
+        ''' <summary>
+        ''' Without lots the store holds a row for every good in every object (Operations_DBL.HardRebuildStore
+        ''' rebuilds it so), which the documents change by quantity: a new good gets its row in each object, a new
+        ''' object a row for each good. With lots the documents make the rows of each lot.
+        ''' </summary>
+        Private Sub AddStoreRows(ByVal id As Integer)
+            If m_config IsNot Nothing AndAlso m_config.Lot Then Return
+            Select Case m_tableName
+                Case "goods"
+                    dbApplication.ExecuteNonQuery("INSERT INTO store (ObjectID, GoodID, Qtty, Price, Lot, LotID) SELECT ID, ?, 0, 0, ' ', 1 FROM objects", id)
+                Case "objects"
+                    dbApplication.ExecuteNonQuery("INSERT INTO store (ObjectID, GoodID, Qtty, Price, Lot, LotID) SELECT ?, ID, 0, PriceIn, ' ', 1 FROM goods", id)
+            End Select
+        End Sub
 
         ''' <summary>Marks the entry deleted and takes it out of the loaded list.</summary>
         Public Sub Delete(ByVal id As Integer)

@@ -10,7 +10,7 @@ Partial Class PriceRulesAdvancedEdit
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
         If disposing Then
             For Each ddButton As ToolStripDropDownButton In tsMain.Items
-                For Each tsButton As ToolStripButton In ddButton.DropDownItems
+                For Each tsButton As ToolStripItem In ddButton.DropDownItems
                     RemoveHandler tsButton.Click, AddressOf DropDownButton_Click
                 Next
             Next

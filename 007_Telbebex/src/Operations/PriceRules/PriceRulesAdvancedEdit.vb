@@ -84,9 +84,9 @@ Public Class PriceRulesAdvancedEdit
     End Sub
 
     Private Sub DropDownButton_Click(ByVal sender As Object, ByVal e As EventArgs)
-        ' Items.Add(String) on a plain ToolStripDropDown creates a ToolStripButton, so this cast
-        ' holds for the template items.
-        Dim tsButton As ToolStripButton = CType(sender, ToolStripButton)
+        ' The template items are what Items.Add(String) makes on a plain ToolStripDropDown: a
+        ' ToolStripButton under .NET, a ToolStripMenuItem under Mono; both are ToolStripItems.
+        Dim tsButton As ToolStripItem = CType(sender, ToolStripItem)
         tbRuleScript.Text = tsButton.ToolTipText
     End Sub
 

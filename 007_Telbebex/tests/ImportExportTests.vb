@@ -1,0 +1,345 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports Telbebex.Common.CommonModule
+Imports Telbebex.Controls
+Imports Telbebex.Data
+Imports Telbebex.Setup
+Imports Telbebex.WarehousePro
+Imports Xunit
+
+''' <summary>
+''' The exchange windows, driven through their controls as the user drives them: the operations of one warehouse
+''' exported to the transfer file and imported into a second warehouse (a database of its own), an items list
+''' imported from a workbook, and the auto request of a good under its minimum. The second warehouse is the
+''' database TELBEBEX_DB2_NAME (telbebex2), made here with the schema when it is not there.
+''' </summary>
+Public Class ImportExportTests
+    Implements IDisposable
+
+    Private ReadOnly m_Key As Integer = TestData.UniqueNumber()
+    Private ReadOnly m_Database As Database = TestData.OpenDatabase()
+    Private ReadOnly m_Messages As New List(Of String)
+    Private ReadOnly m_Folder As String = TestData.NewFolder()
+    Private m_Second As Database
+
+    Public Sub New()
+        Security.UserSecurity.Security.Database = m_Database
+        Common.Delegates.SetMDIStatus = Sub(text As String)
+                                        End Sub
+        Common.Delegates.SetMDIPercent = Sub(percent As Integer)
+                                         End Sub
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each db As Database In {m_Database, m_Second}
+            If db Is Nothing Then Continue For
+            For Each document As DataRow In db.ExecuteDataset("SELECT DISTINCT o.OperType, o.Acct FROM operations o, goods g WHERE o.GoodID = g.ID AND g.Code LIKE ?", "%-" & m_Key).Tables(0).Rows
+                db.ExecuteNonQuery("DELETE FROM payments WHERE OperType = ? AND Acct = ?", document("OperType"), document("Acct"))
+                db.ExecuteNonQuery("DELETE FROM nextacct WHERE NextAcct = ?", "D" & CStr(document("Acct")))
+                db.ExecuteNonQuery("DELETE FROM operations WHERE OperType = ? AND Acct = ?", document("OperType"), document("Acct"))
+            Next
+            db.ExecuteNonQuery("DELETE FROM store WHERE GoodID IN (SELECT ID FROM goods WHERE Code LIKE ?)", "%-" & m_Key)
+            db.ExecuteNonQuery("DELETE FROM goods WHERE Code LIKE ?", "%-" & m_Key)
+            db.ExecuteNonQuery("DELETE FROM partners WHERE Code = ?", "P-" & m_Key)
+            db.ExecuteNonQuery("DELETE FROM objects WHERE Code = ?", "O-" & m_Key)
+            db.ExecuteNonQuery("DELETE FROM users WHERE Code = ?", "U-" & m_Key)
+        Next
+        If m_Second IsNot Nothing Then
+            ' The payment types of the first warehouse that the import brought over.
+            m_Second.ExecuteNonQuery("DELETE FROM paymenttypes WHERE ID > 4")
+            m_Second.Dispose()
+        End If
+        m_Database.Dispose()
+        Directory.Delete(m_Folder, True)
+    End Sub
+
+    ''' <summary>A location, partner and user of the key (codes O-, P-, U-key); their IDs.</summary>
+    Private Function AddNomenclatures(ByVal db As Database) As Integer()
+        db.ExecuteNonQuery("INSERT INTO objects (Code, Name, Name2) VALUES (?, ?, ?)", "O-" & m_Key, "Store " & m_Key, "Store " & m_Key)
+        db.ExecuteNonQuery("INSERT INTO partners (Code, Company, Bulstat) VALUES (?, ?, ?)", "P-" & m_Key, "Supplier " & m_Key, "B" & m_Key)
+        db.ExecuteNonQuery("INSERT INTO users (Code, Name, Name2) VALUES (?, ?, ?)", "U-" & m_Key, "Storekeeper " & m_Key, "Storekeeper " & m_Key)
+        Return {CInt(db.ExecuteScalar("SELECT ID FROM objects WHERE Code = ?", "O-" & m_Key)),
+                CInt(db.ExecuteScalar("SELECT ID FROM partners WHERE Code = ?", "P-" & m_Key)),
+                CInt(db.ExecuteScalar("SELECT ID FROM users WHERE Code = ?", "U-" & m_Key))}
+    End Function
+
+    Private Function AddGood(ByVal db As Database, ByVal code As String, ByVal name As String, ByVal priceIn As Double,
+                             Optional ByVal minQtty As Double = 0, Optional ByVal normalQtty As Double = 0) As Integer
+        db.ExecuteNonQuery("INSERT INTO goods (Code, Name, Name2, Measure1, PriceIn, PriceOut2, MinQtty, NormalQtty, TaxGroup) VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?)",
+                           code & "-" & m_Key, name, name, "pcs", priceIn, priceIn * 2, minQtty, normalQtty, 1)
+        Return CInt(db.ExecuteScalar("SELECT ID FROM goods WHERE Code = ?", code & "-" & m_Key))
+    End Function
+
+    Private Shared Function Part(Of T As Control)(ByVal form As Form, ByVal name As String) As T
+        Return DocumentsTestData.Find(Of T)(form, name)
+    End Function
+
+    <Fact>
+    Public Sub DeliveryExportedFromOneWarehouse_IsImportedIntoAnother()
+        ' The first warehouse: a delivery (number key) of 10 x nails at 2.00 and 4 x screws at 3.00, paid.
+        Dim ids As Integer() = AddNomenclatures(m_Database)
+        Dim nails As Integer = AddGood(m_Database, "N", "Nails", 2)
+        Dim screws As Integer = AddGood(m_Database, "S", "Screws", 3)
+        Dim line As String = "INSERT INTO operations (OperType, Acct, GoodID, PartnerID, ObjectID, OperatorID, Qtty, Sign, PriceIn, PriceOut, VATIn, VATOut, " &
+                             "CurrencyID, LotID, [Date], UserID, UserRealTime) VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?)"
+        m_Database.ExecuteNonQuery(line, CInt(TOperType.Delivery), m_Key, nails, ids(1), ids(0), ids(2), 10, 1, 2, 4, 0.4, 0.8, 1, 1, Today, ids(2), Now)
+        m_Database.ExecuteNonQuery(line, CInt(TOperType.Delivery), m_Key, screws, ids(1), ids(0), ids(2), 4, 1, 3, 6, 0.6, 1.2, 1, 1, Today, ids(2), Now)
+        m_Database.ExecuteNonQuery("INSERT INTO payments (Acct, OperType, PartnerID, Qtty, Mode, Sign, [Date], UserID, ObjectID, Type, EndDate, UserRealTime) " &
+                                   "VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?)", m_Key, CInt(TOperType.Delivery), ids(1), 32, 1, -1, Today, ids(2), ids(0), 1, Today, Now)
+        Dim config As New Configuration() With {.ActiveUserID = ids(2), .Country = TCountry.Bulgaria}
+
+        ' Export: the deliveries of number key to key, OK.
+        Using messages As Timer = DocumentsTestData.CloseMessages(m_Messages)
+            Using form As New ImportExportOperations(m_Database, config, "Tester")
+                form.Show()
+                Part(Of ComboBox)(form, "cmbDeliveryDocorDate").SelectedIndex = 0
+                Part(Of TextBox)(form, "tbDeliveryFrom").Text = CStr(m_Key)
+                Part(Of TextBox)(form, "tbDeliveryTo").Text = CStr(m_Key)
+                Part(Of Button)(form, "btnOKtbpExport1").PerformClick()
+                DocumentsTestData.WaitUntil(Function() form.IsDisposed OrElse Not form.Visible)
+            End Using
+        End Using
+        Assert.Contains(m_Messages, Function(text) text.Contains("transfer.log"))
+
+        ' Import into the second warehouse, which has none of the goods, the partner, the location or the user.
+        m_Second = SecondDatabase.Open()
+        Dim secondConfig As New Configuration() With {.ActiveUserID = 1, .Country = TCountry.Bulgaria}
+        m_Messages.Clear()
+        Using messages As Timer = DocumentsTestData.CloseMessages(m_Messages)
+            Using form As New ImportExportOperations(m_Second, secondConfig, "Tester")
+                form.Show()
+                Assert.Contains("transfer.log", Part(Of TextBox)(form, "tbDescription").Text)
+                Part(Of Button)(form, "btnOKtbpImport1").PerformClick()
+                DocumentsTestData.WaitUntil(Function() form.IsDisposed OrElse Not form.Visible)
+            End Using
+        End Using
+
+        Dim imported As DataTable = m_Second.ExecuteDataset("SELECT o.OperType, o.Acct, o.Qtty, o.Sign, o.PriceIn, g.Code, p.Code AS PartnerCode, ob.Code AS ObjectCode, o.ObjectID, o.GoodID " &
+                                                            "FROM ((operations o LEFT JOIN goods g ON o.GoodID = g.ID) LEFT JOIN partners p ON o.PartnerID = p.ID) " &
+                                                            "LEFT JOIN objects ob ON o.ObjectID = ob.ID WHERE g.Code LIKE ? ORDER BY g.Code", "%-" & m_Key).Tables(0)
+        Assert.Equal(2, imported.Rows.Count)
+        Dim nailsRow As DataRow = imported.Rows(0)
+        Assert.Equal({"N-" & m_Key, "P-" & m_Key, "O-" & m_Key}, {nailsRow("Code"), nailsRow("PartnerCode"), nailsRow("ObjectCode")})
+        Assert.Equal(CInt(TOperType.Delivery), CInt(nailsRow("OperType")))
+        Assert.Equal(10.0, CDbl(nailsRow("Qtty")))
+        Assert.Equal(4.0, CDbl(imported.Rows(1)("Qtty")))
+        ' One document, under a number of the second warehouse; the goods are in its store.
+        Assert.Equal(nailsRow("Acct"), imported.Rows(1)("Acct"))
+        Assert.Equal(10.0, CDbl(m_Second.ExecuteScalar("SELECT SUM(Qtty) FROM store WHERE ObjectID = ? AND GoodID = ?", nailsRow("ObjectID"), nailsRow("GoodID"))))
+        ' Its payment, to the partner of the second warehouse.
+        Dim payment As DataRow = m_Second.ExecuteDataset("SELECT pay.Qtty, p.Code FROM payments pay LEFT JOIN partners p ON pay.PartnerID = p.ID WHERE pay.OperType = ? AND pay.Acct = ?",
+                                                         CInt(TOperType.Delivery), nailsRow("Acct")).Tables(0).Rows(0)
+        Assert.Equal(32.0, CDbl(payment("Qtty")))
+        Assert.Equal("P-" & m_Key, payment("Code"))
+    End Sub
+
+    <Fact>
+    Public Sub ItemsListOfTwoRows_IsImportedFromAWorkbook()
+        ' A workbook of two items: code, name, measure, purchase and retail price (columns A to E, from row 2).
+        Dim workbook As String = Path.Combine(m_Folder, "items.xls")
+        Dim book As xlsgen.IXlsWorkbook = New xlsgen.CoXlsEngine().[New](workbook)
+        Dim sheet As xlsgen.IXlsWorksheet = book.AddWorksheet("Items")
+        Dim rows As Object()() = {New Object() {"Code", "Name", "Measure", "Purchase", "Retail"},
+                                  New Object() {"W1-" & m_Key, "Washer " & m_Key, "pcs", 0.5, 1.2},
+                                  New Object() {"W2-" & m_Key, "Bolt " & m_Key, "kg", 7.25, 11.0}}
+        For r As Integer = 0 To rows.Length - 1
+            For c As Integer = 0 To 4
+                If TypeOf rows(r)(c) Is Double Then sheet.Float(r + 1, c + 1) = CDbl(rows(r)(c)) Else sheet.Label(r + 1, c + 1) = CStr(rows(r)(c))
+            Next
+        Next
+        book.Close()
+        Dim config As New Configuration() With {.ActiveUserID = 1, .Country = TCountry.Bulgaria}
+
+        Using messages As Timer = DocumentsTestData.CloseMessages(m_Messages)
+            Using form As New ImportListsForm(m_Database, config)
+                form.Show()
+                Part(Of TextBox)(form, "tbImportFile").Text = workbook
+                Part(Of RadioButton)(form, "rdbItems").Checked = True
+                Part(Of ComboBox)(form, "cmbImportMode").SelectedIndex = 0
+                Part(Of Button)(form, "btnNext").PerformClick()
+
+                ' The parameters as the user types them: first and last row, then the columns of
+                ' code (row 4), name (5), measure (13), purchase price (16) and retail price (18).
+                Dim parameters As DataGridView = Part(Of DataGridView)(form, "dgParams")
+                Assert.Equal("Items", CStr(parameters.Rows(0).Cells("Value").Value))
+                For Each value As KeyValuePair(Of Integer, String) In {New KeyValuePair(Of Integer, String)(1, "2"), New KeyValuePair(Of Integer, String)(2, "3"),
+                                                                        New KeyValuePair(Of Integer, String)(4, "A"), New KeyValuePair(Of Integer, String)(5, "B"),
+                                                                        New KeyValuePair(Of Integer, String)(13, "C"), New KeyValuePair(Of Integer, String)(16, "D"),
+                                                                        New KeyValuePair(Of Integer, String)(18, "E")}
+                    parameters.Rows(value.Key).Cells("Value").Value = value.Value
+                Next
+                Part(Of Button)(form, "btnNext").PerformClick()
+                Assert.Equal(2, Part(Of DataGridView)(form, "dgPreview").Rows.Count)
+                Part(Of Button)(form, "btnFinish").PerformClick()
+                DocumentsTestData.WaitUntil(Function() form.IsDisposed OrElse Not form.Visible)
+            End Using
+        End Using
+
+        Dim items As DataTable = m_Database.ExecuteDataset("SELECT Code, Name, Measure1, PriceIn, PriceOut2 FROM goods WHERE Code LIKE ? ORDER BY Code", "W_-" & m_Key).Tables(0)
+        Assert.Equal(2, items.Rows.Count)
+        Assert.Equal({"W1-" & m_Key, "Washer " & m_Key, "pcs"}, {items.Rows(0)("Code"), items.Rows(0)("Name"), items.Rows(0)("Measure1")})
+        Assert.Equal({0.5, 1.2}, {CDbl(items.Rows(0)("PriceIn")), CDbl(items.Rows(0)("PriceOut2"))})
+        Assert.Equal({"W2-" & m_Key, "Bolt " & m_Key, "kg"}, {items.Rows(1)("Code"), items.Rows(1)("Name"), items.Rows(1)("Measure1")})
+        Assert.Equal({7.25, 11.0}, {CDbl(items.Rows(1)("PriceIn")), CDbl(items.Rows(1)("PriceOut2"))})
+    End Sub
+
+    <Fact>
+    Public Sub AutoRequest_ListsTheGoodUnderItsMinimum_ForWhatIsMissing()
+        ' In the location: 4 of a good with minimum 10 (6 missing), 12 of one with minimum 10.
+        Dim ids As Integer() = AddNomenclatures(m_Database)
+        Dim flour As Integer = AddGood(m_Database, "F", "Flour", 1, 10, 20)
+        Dim sugar As Integer = AddGood(m_Database, "S", "Sugar", 1, 10, 20)
+        m_Database.ExecuteNonQuery("INSERT INTO store (ObjectID, GoodID, Qtty, Price) VALUES (?, ?, ?, ?), (?, ?, ?, ?)", ids(0), flour, 4, 1, ids(0), sugar, 12, 1)
+        Dim config As New Configuration() With {.ActiveUserID = 1, .Country = TCountry.Bulgaria}
+
+        Using messages As Timer = DocumentsTestData.CloseMessages(m_Messages)
+            Using form As New AutoRequestForm(m_Database, config)
+                form.Show()
+                Part(Of ComboBox)(form, "cmbObject").SelectedValue = ids(0)
+                Part(Of ComboBox)(form, "cmbCriteria").SelectedIndex = 0
+                Part(Of Button)(form, "btnOK").PerformClick()
+                Assert.Equal(DialogResult.OK, form.DialogResult)
+
+                Dim rows As DataRow() = form.ImportTable.Select("Code LIKE '%-" & m_Key & "'")
+                Dim row As DataRow = Assert.Single(rows)
+                Assert.Equal(flour, CInt(row("ID")))
+                Assert.Equal(6.0, CDbl(row("Quantity")))
+                Assert.Equal(ids(0), CInt(row("ObjectID")))
+            End Using
+        End Using
+    End Sub
+
+End Class
+
+''' <summary>
+''' The deletion of a period (DeletePeriodForm over Operations_DBL.DeletePeriod) works on the whole database (its
+''' document numbers too), so it runs alone, after the tests that run side by side.
+''' </summary>
+<CollectionDefinition("Whole database", DisableParallelization:=True)>
+Public Class WholeDatabaseCollection
+End Class
+
+<Collection("Whole database")>
+Public Class DeletePeriodTests
+    Implements IDisposable
+
+    Private ReadOnly m_Key As Integer = TestData.UniqueNumber()
+    Private ReadOnly m_Database As Database = TestData.OpenDatabase()
+    Private ReadOnly m_Messages As New List(Of String)
+    ' A day of its own, long ago: everything up to it is deleted.
+    Private ReadOnly m_Day As Date = New Date(1975, 1, 1).AddDays(m_Key Mod 1000)
+    Private m_ObjectID, m_GoodID As Integer
+
+    Public Sub New()
+        Security.UserSecurity.Security.Database = m_Database
+        Common.Delegates.SetMDIStatus = Sub(text As String)
+                                        End Sub
+        Common.Delegates.SetMDIPercent = Sub(percent As Integer)
+                                         End Sub
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each document As DataRow In m_Database.ExecuteDataset("SELECT DISTINCT OperType, Acct FROM operations WHERE ObjectID = ?", m_ObjectID).Tables(0).Rows
+            m_Database.ExecuteNonQuery("DELETE FROM payments WHERE OperType = ? AND Acct = ?", document("OperType"), document("Acct"))
+        Next
+        m_Database.ExecuteNonQuery("DELETE FROM operations WHERE ObjectID = ?", m_ObjectID)
+        m_Database.ExecuteNonQuery("DELETE FROM store WHERE ObjectID = ?", m_ObjectID)
+        m_Database.ExecuteNonQuery("DELETE FROM goods WHERE ID = ?", m_GoodID)
+        m_Database.ExecuteNonQuery("DELETE FROM objects WHERE ID = ?", m_ObjectID)
+        m_Database.ExecuteNonQuery("DELETE FROM partners WHERE Code = ?", "P-" & m_Key)
+        m_Database.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub DeletedPeriod_LeavesTheStockItHad()
+        ' A location with 10 delivered and 3 sold (both paid) before the day, and 2 sold after it.
+        m_Database.ExecuteNonQuery("INSERT INTO objects (Code, Name) VALUES (?, ?)", "O-" & m_Key, "Depot " & m_Key)
+        m_ObjectID = CInt(m_Database.ExecuteScalar("SELECT ID FROM objects WHERE Code = ?", "O-" & m_Key))
+        m_Database.ExecuteNonQuery("INSERT INTO partners (Code, Company) VALUES (?, ?)", "P-" & m_Key, "Partner " & m_Key)
+        Dim partner As Integer = CInt(m_Database.ExecuteScalar("SELECT ID FROM partners WHERE Code = ?", "P-" & m_Key))
+        m_Database.ExecuteNonQuery("INSERT INTO goods (Code, Name, PriceIn, PriceOut2, TaxGroup) VALUES (?, ?, ?, ?, ?)", "T-" & m_Key, "Tiles", 5, 8, 1)
+        m_GoodID = CInt(m_Database.ExecuteScalar("SELECT ID FROM goods WHERE Code = ?", "T-" & m_Key))
+        Dim documents As Object()() = {New Object() {TOperType.Delivery, 10, 1, m_Day.AddDays(-10)},
+                                       New Object() {TOperType.Sale, 3, -1, m_Day.AddDays(-5)},
+                                       New Object() {TOperType.Sale, 2, -1, m_Day.AddDays(5)}}
+        For i As Integer = 0 To documents.Length - 1
+            Dim document As Object() = documents(i)
+            m_Database.ExecuteNonQuery("INSERT INTO operations (OperType, Acct, GoodID, PartnerID, ObjectID, OperatorID, Qtty, Sign, PriceIn, PriceOut, CurrencyID, LotID, [Date], UserID, UserRealTime) " &
+                                       "VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?)",
+                                       CInt(document(0)), m_Key + i, m_GoodID, partner, m_ObjectID, 1, document(1), document(2), 5, 8, 1, 1, document(3), 1, document(3))
+            For Each mode As Integer In {-1, 1}
+                m_Database.ExecuteNonQuery("INSERT INTO payments (Acct, OperType, PartnerID, Qtty, Mode, Sign, [Date], UserID, ObjectID, Type, EndDate, UserRealTime) " &
+                                           "VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?)", m_Key + i, CInt(document(0)), partner, CInt(document(1)) * 8, mode, 1, document(3), 1, m_ObjectID, 1, document(3), document(3))
+            Next
+        Next
+        m_Database.ExecuteNonQuery("INSERT INTO store (ObjectID, GoodID, Qtty, Price) VALUES (?, ?, ?, ?)", m_ObjectID, m_GoodID, 5, 5)
+        Dim config As New Configuration() With {.ActiveUserID = 1, .Country = TCountry.Bulgaria}
+
+        ' The confirmation is answered Yes.
+        Using answer As New Timer() With {.Interval = 50}
+            AddHandler answer.Tick, Sub(sender As Object, e As EventArgs)
+                                        For Each box As MessageForm In Application.OpenForms.OfType(Of MessageForm)().Where(Function(f) f.Visible).ToList()
+                                            m_Messages.Add(box.Text)
+                                            DocumentsTestData.Find(Of Button)(box, "btnYes").PerformClick()
+                                        Next
+                                    End Sub
+            answer.Start()
+            Using form As New DeletePeriodForm(m_Database, config)
+                form.Show()
+                Dim dateBox As TextBox = DocumentsTestData.Find(Of TextBox)(form, "tbDate")
+                dateBox.Text = m_Day.ToString("d")
+                dateBox.Tag = m_Day.ToShortDateString()
+                DocumentsTestData.Find(Of Button)(form, "btnOK").PerformClick()
+                DocumentsTestData.WaitUntil(Function() form.IsDisposed OrElse Not form.Visible)
+            End Using
+        End Using
+
+        ' The documents up to the day are gone; what they left in the location (7) stands as a revision of the day.
+        Dim rows As DataTable = m_Database.ExecuteDataset("SELECT OperType, Qtty, Sign, [Date] FROM operations WHERE ObjectID = ? ORDER BY [Date]", m_ObjectID).Tables(0)
+        Assert.Equal(2, rows.Rows.Count)
+        Assert.Equal({CInt(TOperType.Revision), 7.0, 1}, {CInt(rows.Rows(0)("OperType")), CDbl(rows.Rows(0)("Qtty")), CInt(rows.Rows(0)("Sign"))})
+        Assert.Equal(m_Day, CDate(rows.Rows(0)("Date")).Date)
+        Assert.Equal(CInt(TOperType.Sale), CInt(rows.Rows(1)("OperType")))
+        ' The stock of the location is what it was.
+        Assert.Equal(5.0, CDbl(m_Database.ExecuteScalar("SELECT SUM(Qtty * Sign) FROM operations WHERE ObjectID = ?", m_ObjectID)))
+        Assert.Equal(5.0, CDbl(m_Database.ExecuteScalar("SELECT Qtty FROM store WHERE ObjectID = ? AND GoodID = ?", m_ObjectID, m_GoodID)))
+    End Sub
+
+End Class
+
+''' <summary>
+''' The second warehouse of the import test: the database TELBEBEX_DB2_NAME (telbebex2) on the server of the first,
+''' made and given the schema (010_TelbebexCommon/src/Data/warehouse.sql, which can be run again) when needed.
+''' </summary>
+Friend Module SecondDatabase
+
+    Public Function Open() As Database
+        Dim host As String = TestData.Setting("TELBEBEX_DB_HOST", "127.0.0.1")
+        Dim user As String = TestData.Setting("TELBEBEX_DB_USER", "telbebex")
+        Dim password As String = TestData.Setting("TELBEBEX_DB_PASSWORD", "telbebex")
+        Dim name As String = TestData.Setting("TELBEBEX_DB2_NAME", "telbebex2")
+        Using connection As New MySqlConnector.MySqlConnection(String.Format("Server={0};User ID={1};Password={2}", host, user, password))
+            connection.Open()
+            Using command As New MySqlConnector.MySqlCommand("CREATE DATABASE IF NOT EXISTS `" & name & "` CHARACTER SET utf8mb4", connection)
+                command.ExecuteNonQuery()
+            End Using
+            connection.ChangeDatabase(name)
+            Using command As New MySqlConnector.MySqlCommand(File.ReadAllText(Schema()), connection)
+                command.ExecuteNonQuery()
+            End Using
+        End Using
+        Return New Database(host, user, password, name, Database.DatabaseTypes.MySQL)
+    End Function
+
+    ''' <summary>The schema of the repository this test file stands in (its folder is known when it is compiled).</summary>
+    Private Function Schema(<Runtime.CompilerServices.CallerFilePath> Optional ByVal sourceFile As String = "") As String
+        Dim folder As DirectoryInfo = New FileInfo(sourceFile).Directory
+        While folder IsNot Nothing
+            Dim file As String = Path.Combine(folder.FullName, "010_TelbebexCommon", "src", "Data", "warehouse.sql")
+            If IO.File.Exists(file) Then Return file
+            folder = folder.Parent
+        End While
+        Throw New FileNotFoundException("warehouse.sql")
+    End Function
+
+End Module
