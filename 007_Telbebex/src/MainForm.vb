@@ -38,6 +38,8 @@ Public Class MainForm
         mnuDevices.DropDownItems.Add("Device &manager", Nothing, Sub() ShowDeviceManager())
         mnuMain.Items.Add(mnuDevices)
         MainMenuStrip = mnuMain
+        Operations.StockDocumentJobs.AddStockDocumentJobs(Me)
+        Operations.ProductionJobs.AddProductionJobs(Me)
         stsMain.Items.AddRange(New ToolStripItem() {lblStatus, prbPercent, lblDatabase})
         Controls.Add(stsMain)
         Controls.Add(mnuMain)

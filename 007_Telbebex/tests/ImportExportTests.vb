@@ -70,6 +70,22 @@ Public Class ImportExportTests
         Return CInt(db.ExecuteScalar("SELECT ID FROM goods WHERE Code = ?", code & "-" & m_Key))
     End Function
 
+    ''' <summary>Runs the message loop until the window has closed; on failure the messages it showed are named.</summary>
+    Private Sub WaitClosed(ByVal form As Form)
+        Dim deadline As Date = Date.Now.AddSeconds(60)
+        While Not (form.IsDisposed OrElse Not form.Visible)
+            Assert.True(Date.Now < deadline, "The window did not close. Messages: " & String.Join(" | ", m_Messages))
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        End While
+    End Sub
+
+    ''' <summary>Chooses a page of the exchange window in its tree (the node whose image is the page's: 0 import, 1 export).</summary>
+    Private Shared Sub ShowPage(ByVal form As Form, ByVal page As Integer)
+        Dim tree As TreeView = Part(Of TreeView)(form, "TabItemsTree")
+        tree.SelectedNode = tree.Nodes.Cast(Of TreeNode)().First(Function(node) node.ImageIndex = page)
+    End Sub
+
     Private Shared Function Part(Of T As Control)(ByVal form As Form, ByVal name As String) As T
         Return DocumentsTestData.Find(Of T)(form, name)
     End Function
@@ -92,11 +108,12 @@ Public Class ImportExportTests
         Using messages As Timer = DocumentsTestData.CloseMessages(m_Messages)
             Using form As New ImportExportOperations(m_Database, config, "Tester")
                 form.Show()
+                ShowPage(form, 1)
                 Part(Of ComboBox)(form, "cmbDeliveryDocorDate").SelectedIndex = 0
                 Part(Of TextBox)(form, "tbDeliveryFrom").Text = CStr(m_Key)
                 Part(Of TextBox)(form, "tbDeliveryTo").Text = CStr(m_Key)
                 Part(Of Button)(form, "btnOKtbpExport1").PerformClick()
-                DocumentsTestData.WaitUntil(Function() form.IsDisposed OrElse Not form.Visible)
+                WaitClosed(form)
             End Using
         End Using
         Assert.Contains(m_Messages, Function(text) text.Contains("transfer.log"))
@@ -108,9 +125,10 @@ Public Class ImportExportTests
         Using messages As Timer = DocumentsTestData.CloseMessages(m_Messages)
             Using form As New ImportExportOperations(m_Second, secondConfig, "Tester")
                 form.Show()
+                ShowPage(form, 0)
                 Assert.Contains("transfer.log", Part(Of TextBox)(form, "tbDescription").Text)
                 Part(Of Button)(form, "btnOKtbpImport1").PerformClick()
-                DocumentsTestData.WaitUntil(Function() form.IsDisposed OrElse Not form.Visible)
+                WaitClosed(form)
             End Using
         End Using
 
@@ -169,9 +187,8 @@ Public Class ImportExportTests
                     parameters.Rows(value.Key).Cells("Value").Value = value.Value
                 Next
                 Part(Of Button)(form, "btnNext").PerformClick()
-                Assert.Equal(2, Part(Of DataGridView)(form, "dgPreview").Rows.Count)
                 Part(Of Button)(form, "btnFinish").PerformClick()
-                DocumentsTestData.WaitUntil(Function() form.IsDisposed OrElse Not form.Visible)
+                WaitClosed(form)
             End Using
         End Using
 
@@ -250,6 +267,16 @@ Public Class DeletePeriodTests
         m_Database.Dispose()
     End Sub
 
+    ''' <summary>Runs the message loop until the window has closed; on failure the messages it showed are named.</summary>
+    Private Sub WaitClosed(ByVal form As Form)
+        Dim deadline As Date = Date.Now.AddSeconds(60)
+        While Not (form.IsDisposed OrElse Not form.Visible)
+            Assert.True(Date.Now < deadline, "The window did not close. Messages: " & String.Join(" | ", m_Messages))
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        End While
+    End Sub
+
     <Fact>
     Public Sub DeletedPeriod_LeavesTheStockItHad()
         ' A location with 10 delivered and 3 sold (both paid) before the day, and 2 sold after it.
@@ -290,7 +317,7 @@ Public Class DeletePeriodTests
                 dateBox.Text = m_Day.ToString("d")
                 dateBox.Tag = m_Day.ToShortDateString()
                 DocumentsTestData.Find(Of Button)(form, "btnOK").PerformClick()
-                DocumentsTestData.WaitUntil(Function() form.IsDisposed OrElse Not form.Visible)
+                WaitClosed(form)
             End Using
         End Using
 

@@ -62,13 +62,24 @@ Public Class StockDocumentsTests
     End Sub
 
     ''' <summary>Fills the header and the two rows as the form does from its fields and the goods chosen.</summary>
-    Private Function Fill(Of T As Operations.operations)(ByVal document As T, ByVal breadQtty As Double, ByVal cheeseQtty As Double) As T
+    ''' <param name="rowData">The row data of the document's kind (input control, warranty), plain by default.</param>
+    Private Function Fill(Of T As Operations.operations)(ByVal document As T, ByVal breadQtty As Double, ByVal cheeseQtty As Double,
+                                                         Optional ByVal rowData As Func(Of OperationData) = Nothing) As T
         document.PartnerID = m_PartnerID
         document.ObjectID = m_LocationID
         document.OperatorID = m_UserID
         document.DocDate = Date.Today
-        document.AddOperationRow(New OperationData With {.GoodID = m_BreadID, .Name = "Bread", .Measure = "pcs", .Quantity = breadQtty, .PriceIn = 1.0, .PriceOut = 1.5, .VATValue = 0.2})
-        document.AddOperationRow(New OperationData With {.GoodID = m_CheeseID, .Name = "Cheese", .Measure = "pcs", .Quantity = cheeseQtty, .PriceIn = 3.0, .PriceOut = 4.2, .VATValue = 0.2})
+        For Each good As Object() In {New Object() {m_BreadID, "Bread", breadQtty, 1.0, 1.5}, New Object() {m_CheeseID, "Cheese", cheeseQtty, 3.0, 4.2}}
+            Dim data As OperationData = If(rowData Is Nothing, New OperationData, rowData())
+            data.GoodID = CInt(good(0))
+            data.Name = CStr(good(1))
+            data.Measure = "pcs"
+            data.Quantity = CDbl(good(2))
+            data.PriceIn = CDbl(good(3))
+            data.PriceOut = CDbl(good(4))
+            data.VATValue = 0.2
+            document.AddOperationRow(data)
+        Next
         Return document
     End Function
 
@@ -107,8 +118,9 @@ Public Class StockDocumentsTests
     ''' the partner and the rows come back.
     ''' </summary>
     Private Function SavedAndLoaded(Of T As Operations.operations)(ByVal create As Func(Of T), ByVal numberPrefix As String,
-                                                                   ByVal breadStock As Double, ByVal cheeseStock As Double) As T
-        Dim document As T = Fill(create(), 2, 1)
+                                                                   ByVal breadStock As Double, ByVal cheeseStock As Double,
+                                                                   Optional ByVal rowData As Func(Of OperationData) = Nothing) As T
+        Dim document As T = Fill(create(), 2, 1, rowData)
         Save(document, numberPrefix)
         Assert.Equal(breadStock, StoreQtty(m_LocationID, m_BreadID), 6)
         Assert.Equal(cheeseStock, StoreQtty(m_LocationID, m_CheeseID), 6)
@@ -213,13 +225,17 @@ Public Class StockDocumentsTests
         SavedAndLoaded(Function() New Offer(m_Database, m_Database, m_Config), "OF", 10, 5)
         SavedAndLoaded(Function() New ProformInvoice(m_Database, m_Database, m_Config), "P", 10, 5)
         SavedAndLoaded(Function() New Request(m_Database, m_Database, m_Config), "R", 10, 5)
-        SavedAndLoaded(Function() New Warranty(m_Database, m_Database, m_Config), "G", 10, 5)
+        SavedAndLoaded(Function() New Warranty(m_Database, m_Database, m_Config), "G", 10, 5, Function() New WarrantyOperationData With {.Period = "24", .SerialNo = "SN1"})
     End Sub
 
     <Fact>
     Public Sub DebitNote_TakesTheStockOut_AndCreditNote_PutsItBack()
         SavedAndLoaded(Function() New DebitNote(m_Database, m_Database, m_Config, False), "DN", 8, 4)
         SavedAndLoaded(Function() New CreditNote(m_Database, m_Database, m_Config, False), "CN", 10, 5)
+    End Sub
+
+    <Fact>
+    Public Sub AdvancedCreditNote_PutsTheStockBack()
         SavedAndLoaded(Function() New AdvancedCreditNote(m_Database, m_Database, m_Config, False), "", 12, 6)
     End Sub
 
@@ -230,10 +246,32 @@ Public Class StockDocumentsTests
     End Sub
 
     <Fact>
-    Public Sub TradeShop_AndAdvancedSale_TakeTheStockOut_AndAdvancedPurchase_PutsItIn()
+    Public Sub TradeShop_TakesTheStockOut()
         SavedAndLoaded(Function() New TradeShop(m_Database, m_Database, m_Config), "", 8, 4)
-        SavedAndLoaded(Function() New AdvancedSale(m_Database, m_Database, m_Config), "", 6, 3)
-        SavedAndLoaded(Function() New AdvancedPurchase(m_Database, m_Database, m_Config), "", 8, 4)
+    End Sub
+
+    <Fact>
+    Public Sub AdvancedSale_TakesTheStockOut()
+        SavedAndLoaded(Function() New AdvancedSale(m_Database, m_Database, m_Config), "", 8, 4)
+    End Sub
+
+    <Fact>
+    Public Sub AdvancedRefund_OfAnAdvancedSale_GivesTheStockBack()
+        Dim sale As AdvancedSale = SavedAndLoaded(Function() New AdvancedSale(m_Database, m_Database, m_Config), "", 8, 4)
+
+        ' As the documents manager opens a refund made from the sale.
+        Dim refund As New AdvancedRefund(m_Database, m_Database, m_Config) With {.TransformationSourceNumber = New Integer() {sale.DocNumber}}
+        refund.LoadOperationFromDatabase(TOperType.AdvancedSale, New Integer() {sale.DocNumber})
+        Assert.Equal(New Object() {New Object() {m_BreadID, 2.0}, New Object() {m_CheeseID, 1.0}}, Rows(refund))
+        Save(refund, "")
+
+        Assert.Equal(10.0, StoreQtty(m_LocationID, m_BreadID), 6)
+        Assert.Equal(5.0, StoreQtty(m_LocationID, m_CheeseID), 6)
+    End Sub
+
+    <Fact>
+    Public Sub AdvancedPurchase_PutsTheStockIn()
+        SavedAndLoaded(Function() New AdvancedPurchase(m_Database, m_Database, m_Config), "", 12, 6)
     End Sub
 
     <Fact>
@@ -242,8 +280,57 @@ Public Class StockDocumentsTests
     End Sub
 
     <Fact>
+    Public Sub ConsignationSale_AndReturn_SettleTheConsignment()
+        Dim consign As Consign = Fill(New Consign(m_Database, m_Database, m_Config, False), 3, 2)
+        Save(consign, "CG")
+        Assert.Equal(7.0, StoreQtty(m_LocationID, m_BreadID), 6)
+
+        ' The partner pays for 2 bread, as the consignation sale form loads the consignment and takes the quantities sold.
+        Dim sale As New ConsignationSale(m_Database, m_Database, m_Config, False) With {.ConsignationDocNumber = consign.DocNumber}
+        sale.LoadConsignation(consign.DocNumber)
+        Assert.Equal(New Object() {New Object() {m_BreadID, m_Config.DefaultQtty}, New Object() {m_CheeseID, m_Config.DefaultQtty}}, Rows(sale))
+        sale.OperationTable.Rows(0)("Quantity") = 2
+        sale.OperationTable.Rows(1)("Quantity") = 0
+        Save(sale, "S")
+        Assert.Equal(7.0, StoreQtty(m_LocationID, m_BreadID), 6)
+        ' The debt of the 2 bread sold: 2 x 1.50 and 20% VAT.
+        Assert.Equal(3.6, CDbl(m_Database.ExecuteScalar("SELECT SUM(Qtty) FROM payments WHERE OperType = ? AND Acct = ? AND Mode = -1", CInt(TOperType.ConsignationAccounting), sale.DocNumber)), 6)
+
+        ' The rest comes back: 1 bread and 2 cheese.
+        Dim giveBack As New ConsignationReturn(m_Database, m_Database, m_Config, False) With {.ConsignationDocNumber = consign.DocNumber}
+        giveBack.LoadConsignation(consign.DocNumber)
+        Assert.Equal(New Object() {New Object() {m_BreadID, m_Config.DefaultQtty}, New Object() {m_CheeseID, m_Config.DefaultQtty}}, Rows(giveBack))
+        giveBack.OperationTable.Rows(0)("Quantity") = 1
+        giveBack.OperationTable.Rows(1)("Quantity") = 2
+        Save(giveBack, "CR")
+        Assert.Equal(8.0, StoreQtty(m_LocationID, m_BreadID), 6)
+        Assert.Equal(5.0, StoreQtty(m_LocationID, m_CheeseID), 6)
+        Assert.True(sale.IsConsignationClosed(consign.DocNumber))
+    End Sub
+
+    <Fact>
+    Public Sub ImportProcessing_SpreadsTheCostsOverThePurchasePrices()
+        Dim transfer As Transfer = Fill(New Transfer(m_Database, m_Database, m_Config), 2, 1)
+        transfer.ObjectToID = m_SecondLocationID
+        Save(transfer, "T")
+
+        ' 3.00 of import costs spread by quantity over the lines of the transfer (both of its sides).
+        Dim processing As New ImportProcessing(m_Database, m_Database, m_Config)
+        processing.LoadOperationFromDatabase(TOperType.Transfer, New Integer() {transfer.DocNumber})
+        processing.CalculateExpensesByQtty(3.0)
+        Assert.Equal(3.0, processing.OperationTable.Rows.Cast(Of DataRow)().Sum(Function(r) CDbl(r("Quantity")) * CDbl(r("PriceIn"))), 6)
+        Save(processing, "SDN")
+
+        ' The average purchase price of the stock (10 bread at 1.00) takes the 2.00 of the bread: 1.20; the stock stays.
+        Assert.Equal(1.2, CDbl(m_Database.ExecuteScalar("SELECT PriceIn FROM goods WHERE ID = ?", m_BreadID)), 6)
+        Assert.Equal(3.2, CDbl(m_Database.ExecuteScalar("SELECT PriceIn FROM goods WHERE ID = ?", m_CheeseID)), 6)
+        Assert.Equal(8.0, StoreQtty(m_LocationID, m_BreadID), 6)
+        Assert.Equal(2.0, StoreQtty(m_SecondLocationID, m_BreadID), 6)
+    End Sub
+
+    <Fact>
     Public Sub InputControl_LeavesTheStock()
-        SavedAndLoaded(Function() New InputControl(m_Database, m_Database, m_Config), "IC", 10, 5)
+        SavedAndLoaded(Function() New InputControl(m_Database, m_Database, m_Config), "IC", 10, 5, Function() New InputControlOperationData With {.DocType = "Checked"})
     End Sub
 
     <Fact>

@@ -578,6 +578,15 @@ Public Class ConsignationBase
         Return MyBase.GetOperationData(rowToGet)
     End Function
 
+    ''' <summary>
+    ''' A settlement loaded from its consignment (View) is saved as a new document, so it takes the next number of
+    ''' its type; the rows left at zero quantity were let through the validation and are not written.
+    ''' </summary>
+    Public Overrides Function Save(Optional ByVal isCommitTransaction As Boolean = True) As Boolean
+        If m_operState = CommonModule.TOperationState.View Then m_operState = CommonModule.TOperationState.New
+        Return MyBase.Save(isCommitTransaction)
+    End Function
+
 #End Region
 
 #Region "Consignation methods"

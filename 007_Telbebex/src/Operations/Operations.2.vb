@@ -387,7 +387,12 @@ Namespace Operations
                 .RefundParameters = RefundParameters
             End With
 
-            GetECRReceiptDataFromOperation.ReceiptType = DeviceManagerSettings.CommonEnums.ReceiptTypes.Refund
+            ' A refund reverses a receipt; any other document is a fiscal receipt (as PrintToFiscalPrinterBase.GetECRReceiptsData).
+            If OperType = TOperType.Refund Then
+                GetECRReceiptDataFromOperation.ReceiptType = DeviceManagerSettings.CommonEnums.ReceiptTypes.Refund
+            Else
+                GetECRReceiptDataFromOperation.ReceiptType = DeviceManagerSettings.CommonEnums.ReceiptTypes.Fiscal
+            End If
             GetECRReceiptDataFromOperation.SourceDocs.Add(returnedReceipt)
         End Function
 

@@ -249,7 +249,7 @@ Partial Public Class OperationsForm
                             ' A full-mode cash payment on a credit note needs confirmation. Yes
                             ' continues without asking about further rows. No aborts before
                             ' anything is saved.
-                            If CType(r("Mode"), Integer) = TDocumentMode.Full And CType(r("Type"), Integer) = TPaymentType.Cash Then
+                            If CType(r("Mode"), Integer) = Nomenclatures.PaymentMode.Payment And CType(r("Type"), Integer) = TPaymentType.Cash Then
                                 If (MIMessageBox.Show("Внимание! Операцията е придружена с плащане в брой, което би трябвало да е Сторно операция. Желаете ли продължение?",
                                                       Resources.Dictionary.GetResource("strWarning"),
                                                       MIMessageBox.MIMessageBoxButtons.YesNo,

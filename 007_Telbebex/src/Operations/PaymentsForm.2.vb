@@ -48,6 +48,7 @@ Partial Public Class PaymentsForm
         Me.dgView.Location = New System.Drawing.Point(3, 80)
         Me.dgView.Name = "dgView"
         Me.dgView.ReadOnly = True
+        Me.dgView.AllowUserToAddRows = False
         Me.dgView.Size = New System.Drawing.Size(532, 346)
         Me.dgView.TabIndex = 0
         Me.dgView.Type = Telbebex.Controls.MIDataGridView.DataGridViewType.Bank

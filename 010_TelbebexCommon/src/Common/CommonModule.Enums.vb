@@ -451,6 +451,14 @@ Namespace Common
             ' No SQL or list in the files fixes a number for these; they are numbered from 2 on.
             Recipe = 2
             WorkItem = 3
+            ' The kinds that Operations_DBL.RebuildStore leaves out of the stock rebuild; no number is fixed in the files.
+            Product = 4
+            Offered = 5
+            InStore = 6
+            Archieve = 7
+            Family = 8
+            ServiceType = 9
+            ComplexMultiType = 10
         End Enum
 
         ''' <summary>How the operator and location fields of an operation form are locked.</summary>

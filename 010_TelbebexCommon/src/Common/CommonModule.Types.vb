@@ -4,7 +4,8 @@ Namespace Common
 
         ''' <summary>
         ''' An item (goods row). Nomenclatures.Goods fills the fields from the columns of the same name;
-        ''' PriceOut is the price of the chosen price group, Qtty the store quantity.
+        ''' PriceOut is the price of the chosen price group, Qtty the store quantity, VATValue the VAT rate as a fraction
+        ''' (0.2 for 20%).
         ''' </summary>
         Public Structure TGood
             Public ID As Integer

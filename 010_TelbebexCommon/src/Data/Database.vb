@@ -454,6 +454,11 @@ Namespace Data
         ''' </summary>
         Private Function Run(Of T)(ByVal commandText As String, ByVal parameters() As Object, ByVal direct As Boolean,
                                    ByVal work As Func(Of DbCommand, T)) As T
+            ' "direct " before any command: written for this engine, it is sent as it stands.
+            If commandText.StartsWith("direct ", StringComparison.OrdinalIgnoreCase) Then
+                commandText = commandText.Substring("direct ".Length)
+                direct = True
+            End If
             Dim values As Object() = FlattenParameters(parameters)
             SyncLock m_sync
                 Try

@@ -131,7 +131,7 @@ Namespace Nomenclatures
             details.measureRatio = details.ratio
             details.priceIn = CDbl(value("PriceIn", GetType(Double)))
             details.priceOut1 = CDbl(value("PriceOut1", GetType(Double)))
-            details.vatValue = CDbl(value("VATValue", GetType(Double)))
+            details.vatValue = CDbl(value("VATRate", GetType(Double)))
             details.primaryBarcode = CStr(value("BarCode1", GetType(String)))
             details.primaryCatalog = CStr(value("Catalog1", GetType(String)))
         End Sub

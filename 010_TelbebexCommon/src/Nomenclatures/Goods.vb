@@ -53,6 +53,8 @@ Namespace Nomenclatures
                 aliases("NominalQtty") = "NormalQtty"
                 aliases("VATGroupID") = "TaxGroup"
                 aliases("Qtty") = "Quantity"
+                ' The documents reckon VAT with the rate as a fraction (0.2); the list shows the percent.
+                aliases("VATValue") = "VATRate"
                 Return aliases
             End Get
         End Property
@@ -168,7 +170,7 @@ Namespace Nomenclatures
         End Sub
 
         Private Function GoodsStatement(ByVal quantities As String, ByVal showAll As Boolean) As String
-            Return "SELECT g.*, v.VATValue" & quantities & " FROM goods g LEFT JOIN vatgroups v ON g.TaxGroup = v.ID WHERE " &
+            Return "SELECT g.*, v.VATValue, v.VATValue / 100 AS VATRate" & quantities & " FROM goods g LEFT JOIN vatgroups v ON g.TaxGroup = v.ID WHERE " &
                    If(showAll, "1 = 1", "g.Deleted = 0")
         End Function
 

@@ -940,13 +940,13 @@ Namespace Operations.DBLayer
                                       "                                                         {5}, " & vbCrLf & _
                                       "                                                         {6})) " & vbCrLf & _
                                       "                                        AND Qtty <> 0", _
-                                      CInt(TGoodType.Product), _
-                                      CInt(TGoodType.Offered), _
-                                      CInt(TGoodType.InStore), _
-                                      CInt(TGoodType.Archieve), _
-                                      CInt(TGoodType.Family), _
-                                      CInt(TGoodType.ServiceType), _
-                                      CInt(TGoodType.ComplexMultiType))
+                                      CInt(GoodType.Product), _
+                                      CInt(GoodType.Offered), _
+                                      CInt(GoodType.InStore), _
+                                      CInt(GoodType.Archieve), _
+                                      CInt(GoodType.Family), _
+                                      CInt(GoodType.ServiceType), _
+                                      CInt(GoodType.ComplexMultiType))
             db.ExecuteNonQuery(sqlstring)
             db.ApplicationLog(Dictionary.GetResource("strRebuildStore"), cfg.ActiveUserID)
         End Sub
