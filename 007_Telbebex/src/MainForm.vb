@@ -16,6 +16,7 @@ Public Class MainForm
     Private ReadOnly mnuMain As New MenuStrip
     Private ReadOnly mnuFile As New ToolStripMenuItem("&File")
     Private ReadOnly mnuNomenclatures As New ToolStripMenuItem("&Nomenclatures")
+    Private ReadOnly mnuPayments As New ToolStripMenuItem("P&ayments")
     Private ReadOnly mnuDevices As New ToolStripMenuItem("&Devices")
     Private m_deviceManager As DeviceManagerForm
     Private ReadOnly stsMain As New StatusStrip
@@ -29,6 +30,7 @@ Public Class MainForm
         IsMdiContainer = True
         WindowState = FormWindowState.Maximized
         MinimumSize = New Size(800, 600)
+        Size = New Size(1024, 768)
         mnuFile.DropDownItems.Add("E&xit", Nothing, Sub() Close())
         AddJob(mnuNomenclatures, "&Goods", Function() New GoodsForm(New Goods(m_dbApplication, m_dbReplication, m_config), False, False))
         AddJob(mnuNomenclatures, "&Partners", Function() New PartnersForm(New Partners(m_dbApplication, m_dbReplication, m_config), False, False))
@@ -40,6 +42,13 @@ Public Class MainForm
         MainMenuStrip = mnuMain
         Operations.StockDocumentJobs.AddStockDocumentJobs(Me)
         Operations.ProductionJobs.AddProductionJobs(Me)
+        AddJob(mnuPayments, "&Payments", Function() New Operations.PaymentsForm(m_dbApplication, m_dbReplication, m_config))
+        AddJob(mnuPayments, "&Advance payment", Function() New AdvancePaymentForm(m_dbApplication, m_dbReplication, m_config))
+        AddJob(mnuPayments, "&Bank payments import", Function() New Operations.PaymentsImport.PaymentsImportForm(m_dbApplication, m_config))
+        AddJob(mnuPayments, "Payment &types", Function() New Operations.PaymentTypesForm(m_dbApplication, m_dbReplication))
+        AddJob(mnuPayments, "&Cash book", Function() New Operations.CashBookForm(New Operations.CashBook(m_dbApplication, m_dbReplication, m_config)))
+        AddJob(mnuPayments, "T&ips by operator", Function() New Operations.GetTipsByOperatorForm(m_dbApplication, m_dbReplication, m_config))
+        mnuMain.Items.Add(mnuPayments)
         stsMain.Items.AddRange(New ToolStripItem() {lblStatus, prbPercent, lblDatabase})
         Controls.Add(stsMain)
         Controls.Add(mnuMain)

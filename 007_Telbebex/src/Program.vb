@@ -18,6 +18,8 @@ Public Module Program
     Public Sub Main(ByVal args() As String)
         Application.EnableVisualStyles()
         Application.SetCompatibleTextRenderingDefault(False)
+        ' The program reads and writes dates as dd.MM.yyyy and numbers with a point, as the documents manager sets it.
+        Threading.Thread.CurrentThread.CurrentCulture = Common.CommonModule.SetCultureBG()
         Application.Run(New MainForm(New Configuration(SettingsFileName(args))))
     End Sub
 

@@ -9,6 +9,8 @@ Imports Xunit
 ''' The cash book window (entries typed in its edit window, the totals) and the tips taken by an operator, on the
 ''' warehouse database (MariaDB): a location and users of their own.
 ''' </summary>
+' Its windows and the program's shared settings (Security, Delegates) are not used side by side with other tests.
+<Collection("Whole database")>
 Public Class CashBookTests
     Implements IDisposable
 

@@ -15,6 +15,8 @@ Imports Xunit
 ''' the import of a bank statement. A partner, location and user of their own; the sales are saved as the sale saves
 ''' them (operations row, its due in payments).
 ''' </summary>
+' Its windows and the program's shared settings (Security, Delegates) are not used side by side with other tests.
+<Collection("Whole database")>
 Public Class PaymentsTests
     Implements IDisposable
 

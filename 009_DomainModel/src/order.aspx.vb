@@ -226,7 +226,7 @@ Public Class Store_order
 
                 ' Persons see no company fields. For other user types, the name and address titles
                 ' switch to their company wording.
-                If customer.UserType = Telbebex.Common.UserType.Person Then
+                If customer.UserType = UserType.Person Then
                     lblVatNumber.Visible = False
                     lblBulstat.Visible = False
                     lblMOL.Visible = False
@@ -302,7 +302,7 @@ Public Class Store_order
 
         Try
             success = order.Save
-        Catch ex As ConcurrencyException
+        Catch ex As Telbebex.ConcurrencyException
             ErrorReport.LogErrorEx(ex, Page.Request.PhysicalPath)
             success = False
         Catch ex As Exception

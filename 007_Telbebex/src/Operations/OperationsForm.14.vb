@@ -40,8 +40,8 @@ Partial Public Class OperationsForm
                 components.Dispose()
             End If
             ' Every context menu item must be an MIMenuItem, or this loop throws
-            ' InvalidCastException.
-            For Each item As Telbebex.Controls.MIMenuItem In mnuOptionsContext.MenuItems
+            ' InvalidCastException. A disposed item leaves the menu, so the loop runs over a copy.
+            For Each item As Telbebex.Controls.MIMenuItem In mnuOptionsContext.MenuItems.Cast(Of MenuItem)().ToArray()
                 If item IsNot Nothing Then item.Dispose()
             Next
             If Not m_operation Is Nothing Then

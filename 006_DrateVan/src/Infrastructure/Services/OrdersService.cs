@@ -107,7 +107,7 @@ namespace DrateVan.Infrastructure.Services
                     ECommerceProDataContext.UserID,
                     ECommerceProDataContext.Password,
                     ECommerceProDataContext.InitialCatalog,
-                    Database.DatabaseTypes.MsSql);
+                    Database.DatabaseTypes.SQLServer);
 
                 configuration.Load(database);
             }
