@@ -16,7 +16,10 @@ run="${DRATEVAN_RUN_DIR:-/tmp/dratevan-$port}"
 stop() {
   for name in nginx fcgi; do
     if [ -f "$run/$name.pid" ]; then
-      kill "$(cat "$run/$name.pid")" 2>/dev/null || true
+      pid="$(cat "$run/$name.pid")"
+      kill "$pid" 2>/dev/null || true
+      # waits until the port is let go, so that a restart can take it
+      for _ in $(seq 1 100); do kill -0 "$pid" 2>/dev/null || break; sleep 0.1; done
       rm -f "$run/$name.pid"
     fi
   done

@@ -7,7 +7,7 @@
 # The host is mono-fastcgi-server4 behind nginx (Debian packages), both bound to 127.0.0.1.
 # The database comes from TELBEBEX_DB_HOST/_USER/_PASSWORD/_NAME (defaults 127.0.0.1, telbebex,
 # telbebex, telbebex); mails go to an SMTP stand-in at 127.0.0.1:${STORE_SMTP_PORT:-2525} that prints them
-# into $RUN/smtp.log.
+# into $RUN/smtp.log (the store's SMTP setting is pointed at it while unset or at 127.0.0.1).
 set -e
 HERE="$(cd "$(dirname "$0")" && pwd)"
 ROOT="$(cd "$HERE/.." && pwd)"
@@ -100,6 +100,15 @@ echo $! > "$RUN/nginx.pid"
 # The first request compiles the markup; wait for it.
 for i in $(seq 1 120); do
   if curl -sf -o /dev/null -m 60 "http://127.0.0.1:$PORT/GetRequestUrl.aspx"; then
+    # Mails go to the SMTP stand-in: the install page makes the store's tables, then an unset
+    # SMTP setting of the store (its admin's Config page), or one at this machine, is pointed at
+    # the stand-in, before any store page reads the settings.
+    curl -s -o /dev/null -m 300 "http://127.0.0.1:$PORT/Default.aspx" || true
+    mysql -h"${TELBEBEX_DB_HOST:-127.0.0.1}" -u"${TELBEBEX_DB_USER:-telbebex}" -p"${TELBEBEX_DB_PASSWORD:-telbebex}" \
+      "${TELBEBEX_DB_NAME:-telbebex}" -e "
+      UPDATE StoreConfigurations SET SmtpHost = '127.0.0.1:$SMTP_PORT' WHERE TRIM(SmtpHost) = '' OR SmtpHost LIKE '127.0.0.1:%';
+      UPDATE StoreConfigurations SET smtpSender = 'store@localhost' WHERE TRIM(smtpSender) = '';
+      UPDATE StoreConfigurations SET mailsList = 'orders@localhost' WHERE TRIM(mailsList) = '';" 2>/dev/null || true
     echo "store ready at http://127.0.0.1:$PORT/ (install: /Default.aspx, administration: /Store/Admin/)"
     exit 0
   fi

@@ -40,7 +40,11 @@ Public Class MainForm
         mnuDevices.DropDownItems.Add("Device &manager", Nothing, Sub() ShowDeviceManager())
         mnuMain.Items.Add(mnuDevices)
         MainMenuStrip = mnuMain
-        Operations.StockDocumentJobs.AddStockDocumentJobs(Me)
+        Dim mnuDocuments As ToolStripMenuItem = Operations.StockDocumentJobs.AddStockDocumentJobs(Me)
+        mnuDocuments.DropDownItems.Add(New ToolStripSeparator)
+        AddJob(mnuDocuments, "Documents &manager", Function() New Operations.DocumentsManagerForm(m_dbApplication, m_dbReplication, m_config))
+        mnuDocuments.DropDownItems.Add("Document &transformation", Nothing, Sub() TransformDocument(Function() New Operations.DocumentTransformationForm(m_dbApplication, m_config)))
+        mnuDocuments.DropDownItems.Add("&Quick transformation", Nothing, Sub() TransformDocument(Function() New Operations.QuickTransformationForm(m_dbApplication, m_config)))
         Operations.ProductionJobs.AddProductionJobs(Me)
         AddJob(mnuPayments, "&Payments", Function() New Operations.PaymentsForm(m_dbApplication, m_dbReplication, m_config))
         AddJob(mnuPayments, "&Advance payment", Function() New AdvancePaymentForm(m_dbApplication, m_dbReplication, m_config))
@@ -134,6 +138,17 @@ Public Class MainForm
         If m_deviceManager Is Nothing Then m_deviceManager = New DeviceManagerForm(m_dbApplication, m_config)
         m_deviceManager.Show()
         m_deviceManager.Activate()
+    End Sub
+
+    ''' <summary>
+    ''' Shows a transformation dialog; the documents manager makes the new document of the chosen kind from the chosen
+    ''' documents and opens it.
+    ''' </summary>
+    Private Sub TransformDocument(ByVal createDialog As Func(Of Controls.MIForm))
+        If m_dbApplication Is Nothing AndAlso Not OpenDatabases() Then Return
+        Using manager As New Operations.DocumentsManagerForm(m_dbApplication, m_dbReplication, m_config) With {.MdiParent = Me}
+            manager.TransformDocument(createDialog())
+        End Using
     End Sub
 
     Public Sub SetStatus(ByVal text As String)

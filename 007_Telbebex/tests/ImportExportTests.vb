@@ -21,8 +21,11 @@ Public Class ImportExportTests
     Private ReadOnly m_Messages As New List(Of String)
     Private ReadOnly m_Folder As String = TestData.NewFolder()
     Private m_Second As Database
+    Private ReadOnly m_Culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
 
     Public Sub New()
+        ' The program's culture (Program sets it at start): the windows write dates and numbers with it.
+        Threading.Thread.CurrentThread.CurrentCulture = SetCultureBG()
         Security.UserSecurity.Security.Database = m_Database
         Common.Delegates.SetMDIStatus = Sub(text As String)
                                         End Sub
@@ -51,6 +54,7 @@ Public Class ImportExportTests
         End If
         m_Database.Dispose()
         Directory.Delete(m_Folder, True)
+        Threading.Thread.CurrentThread.CurrentCulture = m_Culture
     End Sub
 
     ''' <summary>A location, partner and user of the key (codes O-, P-, U-key); their IDs.</summary>
@@ -246,8 +250,11 @@ Public Class DeletePeriodTests
     ' A day of its own, long ago: everything up to it is deleted.
     Private ReadOnly m_Day As Date = New Date(1975, 1, 1).AddDays(m_Key Mod 1000)
     Private m_ObjectID, m_GoodID As Integer
+    Private ReadOnly m_Culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
 
     Public Sub New()
+        ' The program's culture (Program sets it at start): the date box carries its date in it.
+        Threading.Thread.CurrentThread.CurrentCulture = SetCultureBG()
         Security.UserSecurity.Security.Database = m_Database
         Common.Delegates.SetMDIStatus = Sub(text As String)
                                         End Sub
@@ -265,6 +272,7 @@ Public Class DeletePeriodTests
         m_Database.ExecuteNonQuery("DELETE FROM objects WHERE ID = ?", m_ObjectID)
         m_Database.ExecuteNonQuery("DELETE FROM partners WHERE Code = ?", "P-" & m_Key)
         m_Database.Dispose()
+        Threading.Thread.CurrentThread.CurrentCulture = m_Culture
     End Sub
 
     ''' <summary>Runs the message loop until the window has closed; on failure the messages it showed are named.</summary>
@@ -302,6 +310,9 @@ Public Class DeletePeriodTests
         m_Database.ExecuteNonQuery("INSERT INTO store (ObjectID, GoodID, Qtty, Price) VALUES (?, ?, ?, ?)", m_ObjectID, m_GoodID, 5, 5)
         Dim config As New Configuration() With {.ActiveUserID = 1, .Country = TCountry.Bulgaria}
 
+        ' The window's worker reports back through the context of the window's thread, as under the program's message loop.
+        Dim context As Threading.SynchronizationContext = Threading.SynchronizationContext.Current
+        Threading.SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
         ' The confirmation is answered Yes.
         Using answer As New Timer() With {.Interval = 50}
             AddHandler answer.Tick, Sub(sender As Object, e As EventArgs)
@@ -320,6 +331,7 @@ Public Class DeletePeriodTests
                 WaitClosed(form)
             End Using
         End Using
+        Threading.SynchronizationContext.SetSynchronizationContext(context)
 
         ' The documents up to the day are gone; what they left in the location (7) stands as a revision of the day.
         Dim rows As DataTable = m_Database.ExecuteDataset("SELECT OperType, Qtty, Sign, [Date] FROM operations WHERE ObjectID = ? ORDER BY [Date]", m_ObjectID).Tables(0)

@@ -315,7 +315,7 @@ Public Class StockDocumentsTests
         Save(transfer, "T")
 
         ' 3.00 of import costs spread by quantity over the lines of the transfer (both of its sides).
-        Dim processing As New ImportProcessing(m_Database, m_Database, m_Config)
+        Dim processing As New Operations.ImportProcessing(m_Database, m_Database, m_Config)
         processing.LoadOperationFromDatabase(TOperType.Transfer, New Integer() {transfer.DocNumber})
         processing.CalculateExpensesByQtty(3.0)
         Assert.Equal(3.0, processing.OperationTable.Rows.Cast(Of DataRow)().Sum(Function(r) CDbl(r("Quantity")) * CDbl(r("PriceIn"))), 6)

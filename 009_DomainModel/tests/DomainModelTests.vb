@@ -5,7 +5,7 @@ Imports Telbebex.Common.CommonModule
 
 ''' <summary>
 ''' The store's domain classes through their own code against the warehouse database: the goods
-''' list (search, groups), hiding a group, the cart's totals, customers, banners and pages.
+''' list (search, groups), hiding a group, the cart's totals, customers, banners, pages and orders.
 ''' </summary>
 Public Class DomainModelTests
     Implements IClassFixture(Of StoreDatabase)
@@ -219,6 +219,67 @@ Public Class DomainModelTests
 
         Assert.True(reread.DeletePage(m_store.Db))
         Assert.Null(ECommercePage.PagesRepository(m_store.Db).Find(Function(p) p.ID = listed.ID))
+    End Sub
+
+    ''' <summary>A good in the cart as the store puts it there: found in the goods list, with a quantity.</summary>
+    Private Function CartProduct(ByVal id As Integer, ByVal qtty As Double) As Product
+        Dim view As ProductsDataView = LoadGoods()
+        view.PriceGroup = GoodPriceGroup.PriceOut2
+        view.Find(id)
+        Dim good As TGood = view.Good
+        good.Qtty = qtty
+        Return New Product(good)
+    End Function
+
+    <Fact>
+    Public Sub OrderIsSavedIntoStoreOrdersAndAsAWarehouseOrder()
+        Dim group As Integer = m_store.AddGroup("Order")
+        Dim kettle As Integer = m_store.AddGood("Kettle", group, 11, 5)
+        Dim cup As Integer = m_store.AddGood("Cup", group, 3.5, 5)
+        Dim customer As New ECommerceCustomer(m_store.Db)
+        Dim username As String = "o" & m_store.RunTag
+        customer.CreateCustomer(New Object() {"Olga Buyer", "2 Main St", "1000", "555", username & "@example.com",
+                                              DBNull.Value, DBNull.Value, DBNull.Value, CInt(UserType.Person), 1, username, "secret"})
+        Assert.True(customer.Load(username, "secret"))
+
+        ' The checkout's steps (order.aspx): rows from the cart, the code, the warehouse order, the store's rows.
+        Dim order As New ECommerceOrder(m_store.Db, m_store.Db, New Telbebex.Setup.Configuration())
+        order.Products = New List(Of Product) From {CartProduct(kettle, 2), CartProduct(cup, 4)}
+        order.PartnerID = customer.PartnerID
+        order.ObjectID = 1
+        order.OperatorID = 1
+        ' Without a currency the order takes no rows.
+        Assert.Throws(Of ECommerceProExceptions.CurrencyInitializationException)(Sub() order.InitOrder())
+        Dim currency As New ECommerceCurrency()
+        currency.Load(m_store.Db, "BGN")
+        order.CurrencyInformation = currency.CurrencyInformation
+        order.InitOrder()
+        Dim code As String = order.GetOrderCode()
+        Assert.True(order.Validate())
+        Assert.True(order.Save())
+        Assert.True(order.SaveEcommerceOrder(New EcommerceOrderData With {.CustomerID = customer.CustomerID, .OrderRealTime = Date.Now,
+                                                                          .DeliveryAddress = "3 Side St", .OrderComment = "ring", .OrderCode = code}))
+
+        ' The warehouse holds an order numbered with the code, at the customer's partner; the goods'
+        ' ratio (0.5) turns 2 pieces at 11 into 1 unit at 22.
+        Dim warehouse As DataTable = m_store.Db.ExecuteDataset(
+            "SELECT GoodID, Qtty, PriceOut, PartnerID FROM operations WHERE OperType = ? AND Acct = ? ORDER BY GoodID",
+            CInt(TOperType.Order), CInt(code)).Tables(0)
+        Assert.Equal(2, warehouse.Rows.Count)
+        Assert.Equal(kettle, CInt(warehouse.Rows(0)("GoodID")))
+        Assert.Equal(22.0, CDbl(warehouse.Rows(0)("Qtty")) * CDbl(warehouse.Rows(0)("PriceOut")), 6)
+        Assert.Equal(14.0, CDbl(warehouse.Rows(1)("Qtty")) * CDbl(warehouse.Rows(1)("PriceOut")), 6)
+        Assert.Equal(1, CInt(warehouse.Rows(0)("PartnerID")))
+
+        Dim stored As DataTable = m_store.Db.ExecuteDataset(
+            "SELECT GoodID, Qtty, Price, DeliveryAddress FROM StoreOrders WHERE OrderCode = ? AND CustomerID = ? ORDER BY GoodID",
+            code, customer.CustomerID).Tables(0)
+        Assert.Equal(2, stored.Rows.Count)
+        Assert.Equal(kettle, CInt(stored.Rows(0)("GoodID")))
+        Assert.Equal(2.0, CDbl(stored.Rows(0)("Qtty")))
+        Assert.Equal(11.0, CDbl(stored.Rows(0)("Price")))
+        Assert.Equal(4.0, CDbl(stored.Rows(1)("Qtty")))
+        Assert.Equal("3 Side St", CStr(stored.Rows(1)("DeliveryAddress")))
     End Sub
 
 End Class

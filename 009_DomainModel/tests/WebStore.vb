@@ -13,6 +13,8 @@ Public Class WebStore
     Inherits StoreDatabase
 
     Public ReadOnly BaseUrl As String
+    ''' <summary>The host's folder: its logs and the SMTP stand-in's smtp.log.</summary>
+    Public ReadOnly RunFolder As String = Path.Combine(Path.GetTempPath(), "telbebex-store-tests-host")
     Private ReadOnly m_runScript As String
     Private ReadOnly m_environment As New Dictionary(Of String, String)
 
@@ -28,7 +30,7 @@ Public Class WebStore
         m_environment("STORE_PORT") = port
         m_environment("STORE_FASTCGI_PORT") = Setting("STORE_TEST_FASTCGI_PORT", "9091")
         m_environment("STORE_SMTP_PORT") = Setting("STORE_TEST_SMTP_PORT", "2526")
-        m_environment("STORE_RUN_DIR") = Path.Combine(Path.GetTempPath(), "telbebex-store-tests-host")
+        m_environment("STORE_RUN_DIR") = RunFolder
         m_environment("STORE_SKIP_BUILD") = "1" ' the tests' build has built the site
         Run("start")
     End Sub

@@ -126,8 +126,8 @@ Public Class InvoiceDeliveryForm
         sSQL = _
             "SELECT type" & _
             " FROM payments" & _
-            " WHERE OperType = " & CInt(m_Accounts(0).OperType) & _
-                " AND Acct = " & CInt(operType) & _
+            " WHERE OperType = " & CInt(operType) & _
+                " AND Acct = " & m_Accounts(0).Acct & _
                 " AND Mode = 1"
 
         defaultPaymentType = CByte(dbInvoiceApplication.ExecuteScalar(sSQL))

@@ -392,12 +392,13 @@ Partial Public Class OperationsForm
     ''' <remarks>Need to fix validating when push Enter</remarks>
     Protected Sub FocusOnCell(ByVal rowIndex As Integer, ByVal colName As String)
         ' An out-of-range row is clamped to the last row. For example, with 5 rows, rowIndex 9
-        ' becomes 4. A rowIndex of -1 or an empty column name changes nothing.
+        ' becomes 4. A rowIndex of -1 (an empty grid clamps any row to it) or an empty column name
+        ' changes nothing.
         Dim nCurrentRow As Integer = dgView.Rows.GetRowCount(DataGridViewElementStates.None) - 1
 
+        'if rowIndex larger than nCurrentRow then rowIndex=nCurrentRow
+        If rowIndex > nCurrentRow Then rowIndex = nCurrentRow
         If rowIndex <> -1 AndAlso colName <> String.Empty Then
-            'if rowIndex larger than nCurrentRow then rowIndex=nCurrentRow
-            If rowIndex > nCurrentRow Then rowIndex = nCurrentRow
             If dgView.Rows.Count > rowIndex Then
                 dgView.CurrentCell = dgView.Rows(rowIndex).Cells(colName)
                 dgView.CurrentCell.Selected = True
