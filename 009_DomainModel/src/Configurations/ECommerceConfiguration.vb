@@ -228,6 +228,7 @@ Public Class ECommerceConfiguration
             With CType(CType(System.Web.HttpContext.Current.Cache("ECommerceConfiguration"), ECommerceConfiguration).Clone(), ECommerceConfiguration)
 
                 SmtpHost = .SmtpHost
+                _smtpPort = .SmtpPort
                 SmtpUser = .SmtpUser
                 SmtpPassword = .SmtpPassword
                 SmtpSender = .SmtpSender
