@@ -17,6 +17,7 @@ Public Class MainForm
     Private ReadOnly mnuFile As New ToolStripMenuItem("&File")
     Private ReadOnly mnuNomenclatures As New ToolStripMenuItem("&Nomenclatures")
     Private ReadOnly mnuPayments As New ToolStripMenuItem("P&ayments")
+    Private ReadOnly mnuExchange As New ToolStripMenuItem("E&xchange")
     Private ReadOnly mnuDevices As New ToolStripMenuItem("&Devices")
     Private m_deviceManager As DeviceManagerForm
     Private ReadOnly stsMain As New StatusStrip
@@ -53,6 +54,13 @@ Public Class MainForm
         AddJob(mnuPayments, "&Cash book", Function() New Operations.CashBookForm(New Operations.CashBook(m_dbApplication, m_dbReplication, m_config)))
         AddJob(mnuPayments, "T&ips by operator", Function() New Operations.GetTipsByOperatorForm(m_dbApplication, m_dbReplication, m_config))
         mnuMain.Items.Add(mnuPayments)
+        AddJob(mnuExchange, "Export to &accounting", Function() New WarehousePro.ExportToAccountingForm(m_dbApplication, m_config))
+        AddJob(mnuExchange, "&Import/export between sites", Function() New WarehousePro.ImportExportOperations(m_dbApplication, m_config, CStr(m_dbApplication.ExecuteScalar("SELECT Name FROM users WHERE ID = ?", m_config.ActiveUserID))))
+        AddJob(mnuExchange, "Import &lists (partners, items)", Function() New WarehousePro.ImportListsForm(m_dbApplication, m_config))
+        AddJob(mnuExchange, "Import from &Excel", Function() New WarehousePro.ImportFromExcelForm(m_dbApplication, m_config))
+        AddJob(mnuExchange, "Auto &request", Function() New WarehousePro.AutoRequestForm(m_dbApplication, m_config))
+        AddJob(mnuExchange, "&Delete period", Function() New WarehousePro.DeletePeriodForm(m_dbApplication, m_config))
+        mnuMain.Items.Add(mnuExchange)
         stsMain.Items.AddRange(New ToolStripItem() {lblStatus, prbPercent, lblDatabase})
         Controls.Add(stsMain)
         Controls.Add(mnuMain)

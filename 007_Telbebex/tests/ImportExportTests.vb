@@ -275,13 +275,13 @@ Public Class DeletePeriodTests
         Threading.Thread.CurrentThread.CurrentCulture = m_Culture
     End Sub
 
-    ''' <summary>Runs the message loop until the window has closed; on failure the messages it showed are named.</summary>
-    Private Sub WaitClosed(ByVal form As Form)
+    ''' <summary>Runs the message loop until the condition holds; on failure the messages shown are named.</summary>
+    Private Sub WaitFor(ByVal condition As Func(Of Boolean))
         Dim deadline As Date = Date.Now.AddSeconds(60)
-        While Not (form.IsDisposed OrElse Not form.Visible)
-            Assert.True(Date.Now < deadline, "The window did not close. Messages: " & String.Join(" | ", m_Messages))
+        While Not condition()
+            Assert.True(Date.Now < deadline, "The deletion did not end. Messages: " & String.Join(" | ", m_Messages))
             Application.DoEvents()
-            Threading.Thread.Sleep(10)
+            Threading.Thread.Sleep(50)
         End While
     End Sub
 
@@ -310,9 +310,6 @@ Public Class DeletePeriodTests
         m_Database.ExecuteNonQuery("INSERT INTO store (ObjectID, GoodID, Qtty, Price) VALUES (?, ?, ?, ?)", m_ObjectID, m_GoodID, 5, 5)
         Dim config As New Configuration() With {.ActiveUserID = 1, .Country = TCountry.Bulgaria}
 
-        ' The window's worker reports back through the context of the window's thread, as under the program's message loop.
-        Dim context As Threading.SynchronizationContext = Threading.SynchronizationContext.Current
-        Threading.SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
         ' The confirmation is answered Yes.
         Using answer As New Timer() With {.Interval = 50}
             AddHandler answer.Tick, Sub(sender As Object, e As EventArgs)
@@ -328,10 +325,14 @@ Public Class DeletePeriodTests
                 dateBox.Text = m_Day.ToString("d")
                 dateBox.Tag = m_Day.ToShortDateString()
                 DocumentsTestData.Find(Of Button)(form, "btnOK").PerformClick()
-                WaitClosed(form)
+                ' The deletion runs in the window's worker; its work is done when the revision is in the database (seen
+                ' from a connection of its own, so only once committed).
+                Using observer As Database = TestData.OpenDatabase()
+                    WaitFor(Function() CInt(observer.ExecuteScalar("SELECT COUNT(*) FROM operations WHERE ObjectID = ? AND OperType = ?",
+                                                                    m_ObjectID, CInt(TOperType.Revision))) > 0)
+                End Using
             End Using
         End Using
-        Threading.SynchronizationContext.SetSynchronizationContext(context)
 
         ' The documents up to the day are gone; what they left in the location (7) stands as a revision of the day.
         Dim rows As DataTable = m_Database.ExecuteDataset("SELECT OperType, Qtty, Sign, [Date] FROM operations WHERE ObjectID = ? ORDER BY [Date]", m_ObjectID).Tables(0)

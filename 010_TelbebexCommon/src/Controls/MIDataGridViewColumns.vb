@@ -109,6 +109,9 @@ Namespace Controls
                                                       ByVal valueTypeConverter As ComponentModel.TypeConverter) As Object
             Dim column As MIDataGridViewTextBoxColumn = TryCast(OwningColumn, MIDataGridViewTextBoxColumn)
             Dim text As String = TryCast(formattedValue, String)
+            ' The cell's null text (an empty cell) is the source's null value, as WinForms reads it on .NET; Mono's base
+            ' would parse it as a number and throw.
+            If text IsNot Nothing AndAlso cellStyle IsNot Nothing AndAlso Object.Equals(text, cellStyle.NullValue) Then Return cellStyle.DataSourceNullValue
             If column IsNot Nothing AndAlso column.PerformCalculation AndAlso text IsNot Nothing AndAlso IsSum(text) Then
                 Dim result As Object = New DataTable().Compute(text.Replace(","c, "."c), Nothing)
                 formattedValue = Convert.ToString(Convert.ToDecimal(result, CultureInfo.InvariantCulture), CultureInfo.CurrentCulture)
