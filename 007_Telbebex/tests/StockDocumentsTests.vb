@@ -236,7 +236,7 @@ Public Class StockDocumentsTests
 
     <Fact>
     Public Sub AdvancedCreditNote_PutsTheStockBack()
-        SavedAndLoaded(Function() New AdvancedCreditNote(m_Database, m_Database, m_Config, False), "", 12, 6)
+        SavedAndLoaded(Function() New AdvancedCreditNote(m_Database, m_Database, m_Config, False), "ACN", 12, 6)
     End Sub
 
     <Fact>
@@ -247,23 +247,23 @@ Public Class StockDocumentsTests
 
     <Fact>
     Public Sub TradeShop_TakesTheStockOut()
-        SavedAndLoaded(Function() New TradeShop(m_Database, m_Database, m_Config), "", 8, 4)
+        SavedAndLoaded(Function() New TradeShop(m_Database, m_Database, m_Config), "TS", 8, 4)
     End Sub
 
     <Fact>
     Public Sub AdvancedSale_TakesTheStockOut()
-        SavedAndLoaded(Function() New AdvancedSale(m_Database, m_Database, m_Config), "", 8, 4)
+        SavedAndLoaded(Function() New AdvancedSale(m_Database, m_Database, m_Config), "AS", 8, 4)
     End Sub
 
     <Fact>
     Public Sub AdvancedRefund_OfAnAdvancedSale_GivesTheStockBack()
-        Dim sale As AdvancedSale = SavedAndLoaded(Function() New AdvancedSale(m_Database, m_Database, m_Config), "", 8, 4)
+        Dim sale As AdvancedSale = SavedAndLoaded(Function() New AdvancedSale(m_Database, m_Database, m_Config), "AS", 8, 4)
 
         ' As the documents manager opens a refund made from the sale.
         Dim refund As New AdvancedRefund(m_Database, m_Database, m_Config) With {.TransformationSourceNumber = New Integer() {sale.DocNumber}}
         refund.LoadOperationFromDatabase(TOperType.AdvancedSale, New Integer() {sale.DocNumber})
         Assert.Equal(New Object() {New Object() {m_BreadID, 2.0}, New Object() {m_CheeseID, 1.0}}, Rows(refund))
-        Save(refund, "")
+        Save(refund, "AR")
 
         Assert.Equal(10.0, StoreQtty(m_LocationID, m_BreadID), 6)
         Assert.Equal(5.0, StoreQtty(m_LocationID, m_CheeseID), 6)
@@ -271,7 +271,7 @@ Public Class StockDocumentsTests
 
     <Fact>
     Public Sub AdvancedPurchase_PutsTheStockIn()
-        SavedAndLoaded(Function() New AdvancedPurchase(m_Database, m_Database, m_Config), "", 12, 6)
+        SavedAndLoaded(Function() New AdvancedPurchase(m_Database, m_Database, m_Config), "AD", 12, 6)
     End Sub
 
     <Fact>

@@ -730,6 +730,16 @@ No_Match:
                 prefix = "CRS"
             Case TOperType.AdvancePayment
                 prefix = "AP"
+            Case TOperType.TradeShop
+                prefix = "TS"
+            Case TOperType.AdvancedSale
+                prefix = "AS"
+            Case TOperType.AdvancedRefund
+                prefix = "AR"
+            Case TOperType.AdvancedCreditNote
+                prefix = "ACN"
+            Case TOperType.otPurchase
+                prefix = "AD"
         End Select
 
         Return prefix
