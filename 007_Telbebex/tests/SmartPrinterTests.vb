@@ -13,7 +13,7 @@ Public Class SmartPrinterTests
     ''' The smart printer stand-in (stubs/SmartPrinter) on a free port of 127.0.0.1, its records in a
     ''' folder of its own; stopped on Dispose.
     ''' </summary>
-    Private Class SmartPrinterServer
+    Friend Class SmartPrinterServer
         Implements IDisposable
 
         Public ReadOnly Folder As String = TestData.NewFolder()

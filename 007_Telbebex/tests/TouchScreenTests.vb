@@ -67,6 +67,8 @@ Public Class TouchScreenTests
         Finally
             For Each document As DataRow In m_Database.ExecuteDataset("SELECT DISTINCT OperType, Acct FROM operations WHERE ObjectID = ?", m_ObjectID).Tables(0).Rows
                 m_Database.ExecuteNonQuery("DELETE FROM ecrreceipts WHERE OperType = ? AND Acct = ?", document("OperType"), document("Acct"))
+                ' The number the sale took stays taken in nextacct until a later save; it is given back.
+                If CInt(document("OperType")) = TOperType.Sale Then m_Database.ExecuteNonQuery("DELETE FROM nextacct WHERE NextAcct = ?", "S" & CStr(document("Acct")))
                 For Each table As String In {"payments", "operations"}
                     m_Database.ExecuteNonQuery("DELETE FROM " & table & " WHERE OperType = ? AND Acct = ? AND ObjectID = ?", document("OperType"), document("Acct"), m_ObjectID)
                 Next
@@ -192,6 +194,67 @@ Public Class TouchScreenTests
         Assert.Equal({5.0, 5.5}, m_Database.ExecuteDataset("SELECT Qtty FROM payments WHERE OperType = ? AND Acct = ? AND ObjectID = ? AND Mode = 1 ORDER BY Type",
                                                            CInt(TOperType.Sale), acct, m_ObjectID).
                                    Tables(0).Rows.Cast(Of DataRow)().Select(Function(r) CDbl(r(0))).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub Refund_OfASale_GoesToTheSmartPrinterWithTheReceiptItReverses()
+        Dim key As Integer = TestData.UniqueNumber()
+        Dim refund As Refund = Nothing
+        Using server As New SmartPrinterTests.SmartPrinterServer()
+            Try
+                TestData.AddSale(m_Database, key, m_UserID)
+                Dim config As New Configuration() With {.ActiveUserID = m_UserID, .Country = TCountry.Bulgaria, .VATPrice = True, .PrintToFP = True,
+                                                        .FPPrintSource = Configuration.TPrintReceiptSource.PrintToSmartPrinter,
+                                                        .SmartPrinterAddress = server.Address}
+                ' The refund of the whole sale, saved and paid back as the refund form does it (OperationsForm.SaveOperation).
+                refund = New Refund(m_Database, m_Database, config)
+                refund.LoadOperationFromDatabase(TOperType.Sale, {key})
+                refund.InitPayment(True, refund.GetSupposedNextAcct())
+                refund.InitReceiptData()
+                refund.AddPaymentInfoToCashReceipt()
+                refund.Save(False)
+                ' The receipt it reverses, as the cashier enters it in RefundParametersForm.
+                Dim parameters As New RefundParameters With {.FMID = "50001234", .ReceiptID = "000042", .ReceiptDate = New Date(2026, 12, 1, 10, 30, 0),
+                                                             .UniqueSaleNumber = "DT123456-0001-0000042", .Reason = TRefundReason.Refund}
+                Dim ecrData As ECRReceipt = refund.GetECRReceiptDataFromOperation(parameters)
+                ecrData.SourceDocs(0).Acct = refund.DocNumber
+                ecrData.SourceDocs(0).UniqueSerialNumber = parameters.UniqueSaleNumber
+                m_Database.CommitTransaction()
+                ' OperationsForm.PrintCashReceipt: the operation's receipt (a Friend member) to the configured printer.
+                Dim receipt As CashReceipt = DirectCast(GetType(Refund).GetProperty("CashReceipt", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(refund), CashReceipt)
+                Assert.True(New PrintToSmartPrinter(m_Database, config).PrintReceipt(receipt, ecrData))
+
+                Dim sent As XElement = XDocument.Parse(File.ReadAllText(Path.Combine(server.Folder, "000001.xml"), Text.Encoding.UTF8)).Root
+                Assert.Equal(CInt(TOperType.Refund).ToString(), sent.Element("Opertype").Value)
+                Assert.Equal(refund.DocNumber.ToString(), sent.Element("Acct").Value)
+                Dim items = sent.Element("Items").Elements("Item").ToList()
+                Assert.Equal({"Bread", "Cheese"}, items.Select(Function(item) item.Element("Name").Value).ToArray())
+                Assert.Equal({2D, 1D}, items.Select(Function(item) CDec(item.Element("Quantity"))).ToArray())
+                Assert.Equal(7.2D, CDec(sent.Element("Total")))
+                Assert.Equal(7.2D, CDec(sent.Element("Payment").Element("Cash")))
+                Dim script As XElement = sent.Element("ScriptInfo")
+                Assert.Equal("50001234", script.Element("RefundFMID").Value)
+                Assert.Equal(CInt(TRefundReason.Refund).ToString(), script.Element("RefundReason").Value)
+                Assert.Equal("000042", script.Element("ReceiptID").Value)
+                Assert.Equal(New Date(2026, 12, 1, 10, 30, 0), CDate(script.Element("ReceiptDate")))
+                Assert.Equal("DT123456-0001-0000042", script.Element("UniqueSaleNumber").Value)
+
+                ' The printer's answer is recorded with the refund as a reversal receipt.
+                Dim row As DataRow = m_Database.ExecuteDataset("SELECT ECRID, ReceiptType, Total FROM ecrreceipts WHERE OperType = ? AND Acct = ?",
+                                                               CInt(TOperType.Refund), refund.DocNumber).Tables(0).Rows(0)
+                Assert.Equal("SP123456", CStr(row("ECRID")))
+                Assert.Equal(CInt(DeviceManagerSettings.CommonEnums.ReceiptTypes.Refund), CInt(row("ReceiptType")))
+                Assert.Equal(7.2, CDbl(row("Total")), 6)
+            Finally
+                If refund IsNot Nothing AndAlso refund.DocNumber > 0 Then
+                    For Each table As String In {"payments", "ecrreceipts", "operations"}
+                        m_Database.ExecuteNonQuery("DELETE FROM " & table & " WHERE OperType = ? AND Acct = ?", CInt(TOperType.Refund), refund.DocNumber)
+                    Next
+                    m_Database.ExecuteNonQuery("DELETE FROM nextacct WHERE NextAcct = ?", "Rf" & refund.DocNumber)
+                End If
+                TestData.Remove(m_Database, key)
+            End Try
+        End Using
     End Sub
 
 End Class
