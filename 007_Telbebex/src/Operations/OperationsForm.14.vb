@@ -25,6 +25,9 @@ Partial Public Class OperationsForm
     'Required by the Windows Form Designer
 
     <System.Diagnostics.DebuggerNonUserCode()> Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        ' Mono disposes a closed MDI child twice (when the MDI client lets it go and again on its
+        ' close message); the second time finds it released already.
+        If IsDisposed Then Return
 
         ' Event handlers are removed before their objects are disposed, so no handler fires on a
         ' half-released form.

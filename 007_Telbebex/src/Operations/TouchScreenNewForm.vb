@@ -114,6 +114,8 @@ Partial Public Class TouchScreenNewForm
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        ' Released already: Mono disposes a closed MDI child twice.
+        If IsDisposed Then Return
         If disposing Then
 
             If Not components Is Nothing Then
