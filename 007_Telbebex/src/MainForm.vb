@@ -23,6 +23,7 @@ Public Class MainForm
     Private ReadOnly stsMain As New StatusStrip
     Private ReadOnly lblStatus As New ToolStripStatusLabel With {.Spring = True, .TextAlign = ContentAlignment.MiddleLeft}
     Private ReadOnly lblDatabase As New ToolStripStatusLabel
+    Private ReadOnly lblObject As New ToolStripStatusLabel
     Private ReadOnly prbPercent As New ToolStripProgressBar With {.Visible = False}
 
     Public Sub New(ByVal config As Configuration)
@@ -44,6 +45,7 @@ Public Class MainForm
         Dim mnuDocuments As ToolStripMenuItem = Operations.StockDocumentJobs.AddStockDocumentJobs(Me)
         mnuDocuments.DropDownItems.Add(New ToolStripSeparator)
         AddJob(mnuDocuments, "Documents &manager", Function() New Operations.DocumentsManagerForm(m_dbApplication, m_dbReplication, m_config))
+        mnuDocuments.DropDownItems.Add("Touch-screen &POS", Nothing, Sub() ShowTouchScreen(True))
         mnuDocuments.DropDownItems.Add("Document &transformation", Nothing, Sub() TransformDocument(Function() New Operations.DocumentTransformationForm(m_dbApplication, m_config)))
         mnuDocuments.DropDownItems.Add("&Quick transformation", Nothing, Sub() TransformDocument(Function() New Operations.QuickTransformationForm(m_dbApplication, m_config)))
         Operations.ProductionJobs.AddProductionJobs(Me)
@@ -61,11 +63,20 @@ Public Class MainForm
         AddJob(mnuExchange, "Auto &request", Function() New WarehousePro.AutoRequestForm(m_dbApplication, m_config))
         AddJob(mnuExchange, "&Delete period", Function() New WarehousePro.DeletePeriodForm(m_dbApplication, m_config))
         mnuMain.Items.Add(mnuExchange)
-        stsMain.Items.AddRange(New ToolStripItem() {lblStatus, prbPercent, lblDatabase})
+        stsMain.Items.AddRange(New ToolStripItem() {lblStatus, prbPercent, lblObject, lblDatabase})
         Controls.Add(stsMain)
         Controls.Add(mnuMain)
         Delegates.SetMDIStatus = AddressOf SetStatus
         Delegates.SetMDIPercent = AddressOf SetPercent
+        Delegates.SetMDIObject = Sub(name As String) lblObject.Text = name
+        Delegates.ShowTouchScreen = AddressOf ShowTouchScreen
+        Delegates.ToolBarVisibility = AddressOf ToolBarVisibility
+        Delegates.ActiveUserChange = AddressOf ActiveUserChange
+        Delegates.ActiveUserChangeWithPassword = AddressOf ActiveUserChangeWithPassword
+        Delegates.AutomaticRequest = Sub(objectID As Integer, operatorID As Integer, items As DataTable) _
+            ShowChild(Operations.AutomaticDocuments.NewRequestForm(m_dbApplication, m_dbReplication, m_config, objectID, operatorID, items))
+        Delegates.AutomaticInboundControl = Sub(acct As Integer, operType As CommonModule.TOperType) _
+            ShowChild(Operations.AutomaticDocuments.NewInputControlForm(m_dbApplication, m_dbReplication, m_config, acct, operType))
     End Sub
 
     Public ReadOnly Property Config() As Configuration
@@ -132,7 +143,10 @@ Public Class MainForm
 
     Private Sub OpenJob(ByVal createForm As Func(Of Form))
         If m_dbApplication Is Nothing AndAlso Not OpenDatabases() Then Return
-        Dim frm As Form = createForm()
+        ShowChild(createForm())
+    End Sub
+
+    Private Sub ShowChild(ByVal frm As Form)
         frm.MdiParent = Me
         frm.Show()
     End Sub
@@ -158,6 +172,63 @@ Public Class MainForm
             manager.TransformDocument(createDialog())
         End Using
     End Sub
+
+    ''' <summary>
+    ''' The touch-screen POS takes the whole window: True opens it as an MDI child on a new sale (or brings the open one
+    ''' to the front) and hides the menu and the status bar; False, which the POS sends when it closes, shows them again.
+    ''' </summary>
+    Public Sub ShowTouchScreen(ByVal show As Boolean)
+        If show Then
+            Dim frm As Operations.TouchScreenNewForm = MdiChildren.OfType(Of Operations.TouchScreenNewForm)().FirstOrDefault()
+            If frm Is Nothing Then
+                If m_dbApplication Is Nothing AndAlso Not OpenDatabases() Then Return
+                frm = New Operations.TouchScreenNewForm(New Operations.Sale(m_dbApplication, m_dbReplication, m_config, CommonModule.TOperType.TouchScreenSales))
+                ' The POS puts the toolbar setting back as it found it when it closes.
+                frm.IsToolBar = m_config.ShowToolbar
+                frm.MdiParent = Me
+                frm.WindowState = FormWindowState.Maximized
+                frm.Show()
+            End If
+            frm.Activate()
+        End If
+        mnuMain.Visible = Not show
+        stsMain.Visible = Not show
+    End Sub
+
+    ''' <summary>The window keeps no toolbar beside its menu, which ShowTouchScreen hides and shows: nothing to do.</summary>
+    Private Sub ToolBarVisibility()
+    End Sub
+
+    ''' <summary>Asks for the password of the user who signs in next.</summary>
+    Private Sub ActiveUserChange()
+        Using dlg As New Form With {.Text = "Sign in", .FormBorderStyle = FormBorderStyle.FixedDialog, .MinimizeBox = False, .MaximizeBox = False,
+                                    .StartPosition = FormStartPosition.CenterParent, .ClientSize = New Size(260, 70)}
+            Dim tbPassword As New TextBox With {.UseSystemPasswordChar = True, .Bounds = New Rectangle(10, 10, 240, 20)}
+            Dim btnOK As New Button With {.Text = "OK", .DialogResult = DialogResult.OK, .Bounds = New Rectangle(175, 38, 75, 25)}
+            dlg.Controls.AddRange(New Control() {tbPassword, btnOK})
+            dlg.AcceptButton = btnOK
+            If dlg.ShowDialog(Me) = DialogResult.OK Then ActiveUserChangeWithPassword(False, tbPassword.Text, False)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Signs in the user (not deleted) whose password this is; True when there is one. silent: no message for a wrong
+    ''' password; checkOnly: only tells whether the password is a user's (the touch screen's settings), the active user
+    ''' stays.
+    ''' </summary>
+    Public Function ActiveUserChangeWithPassword(ByVal silent As Boolean, ByVal password As String, ByVal checkOnly As Boolean) As Boolean
+        If m_dbApplication Is Nothing AndAlso Not OpenDatabases() Then Return False
+        Dim userID As Object = m_dbApplication.ExecuteScalar("SELECT ID FROM users WHERE Password = ? AND Deleted = 0", Users.EncryptText(password))
+        If userID Is Nothing OrElse IsDBNull(userID) Then
+            If Not silent Then MessageBox.Show(Me, "No user has this password.", Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            Return False
+        End If
+        If Not checkOnly Then
+            m_config.ActiveUserID = CInt(userID)
+            Security.UserSecurity.Security.ActiveUserID = m_config.ActiveUserID
+        End If
+        Return True
+    End Function
 
     Public Sub SetStatus(ByVal text As String)
         lblStatus.Text = text
