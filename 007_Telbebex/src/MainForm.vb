@@ -73,6 +73,8 @@ Public Class MainForm
         Delegates.ToolBarVisibility = AddressOf ToolBarVisibility
         Delegates.ActiveUserChange = AddressOf ActiveUserChange
         Delegates.ActiveUserChangeWithPassword = AddressOf ActiveUserChangeWithPassword
+        ' A form that refused to close has already kept the window open (WinForms cancels the closing of the MDI parent).
+        Delegates.ExitChangeBase = Sub(cancelled As Boolean) SetStatus(If(cancelled, "Closing was cancelled.", String.Empty))
         Delegates.AutomaticRequest = Sub(objectID As Integer, operatorID As Integer, items As DataTable) _
             ShowChild(Operations.AutomaticDocuments.NewRequestForm(m_dbApplication, m_dbReplication, m_config, objectID, operatorID, items))
         Delegates.AutomaticInboundControl = Sub(acct As Integer, operType As CommonModule.TOperType) _
