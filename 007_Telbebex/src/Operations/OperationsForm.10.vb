@@ -536,7 +536,7 @@ Partial Public Class OperationsForm
             Return
         End If
 
-        If m_operation.OperType = TOperType.otInbound Then
+        If m_operation.OperType = TOperType.Delivery Then
             m_operation.OpenInboundControl()
         End If
 
