@@ -15,6 +15,8 @@ if ! mysqladmin ping --silent 2>/dev/null; then
   (service mariadb start || service mysql start) >/dev/null 2>&1 || { mkdir -p /run/mysqld; chown mysql:mysql /run/mysqld 2>/dev/null || true; (mysqld_safe >/dev/null 2>&1 &); }
   for i in $(seq 1 60); do mysqladmin ping --silent 2>/dev/null && break; sleep 1; done
 fi
+# In CI every run starts from an empty database (a machine may keep the data of earlier runs).
+if [ "${CI:-}" = "true" ]; then mysql -uroot -e "DROP DATABASE IF EXISTS \`$DB\`; DROP DATABASE IF EXISTS \`${DB}2\`"; fi
 mysql -uroot <<SQL
 CREATE DATABASE IF NOT EXISTS \`$DB\` CHARACTER SET utf8mb4;
 CREATE USER IF NOT EXISTS 'telbebex'@'localhost' IDENTIFIED BY 'telbebex';
