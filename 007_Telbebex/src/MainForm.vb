@@ -59,8 +59,8 @@ Public Class MainForm
         AddJob(mnuExchange, "Export to &accounting", Function() New WarehousePro.ExportToAccountingForm(m_dbApplication, m_config))
         AddJob(mnuExchange, "&Import/export between sites", Function() New WarehousePro.ImportExportOperations(m_dbApplication, m_config, CStr(m_dbApplication.ExecuteScalar("SELECT Name FROM users WHERE ID = ?", m_config.ActiveUserID))))
         AddJob(mnuExchange, "Import &lists (partners, items)", Function() New WarehousePro.ImportListsForm(m_dbApplication, m_config))
-        AddJob(mnuExchange, "Import from &Excel", Function() New WarehousePro.ImportFromExcelForm(m_dbApplication, m_config))
-        AddJob(mnuExchange, "Auto &request", Function() New WarehousePro.AutoRequestForm(m_dbApplication, m_config))
+        mnuExchange.DropDownItems.Add("Import from &Excel", Nothing, Sub() ImportDocument(Function() New WarehousePro.ImportFromExcelForm(m_dbApplication, m_config)))
+        mnuExchange.DropDownItems.Add("Auto &request", Nothing, Sub() ImportDocument(Function() New WarehousePro.AutoRequestForm(m_dbApplication, m_config)))
         AddJob(mnuExchange, "&Delete period", Function() New WarehousePro.DeletePeriodForm(m_dbApplication, m_config))
         mnuMain.Items.Add(mnuExchange)
         stsMain.Items.AddRange(New ToolStripItem() {lblStatus, prbPercent, lblObject, lblDatabase})
@@ -151,6 +151,20 @@ Public Class MainForm
     Private Sub ShowChild(ByVal frm As Form)
         frm.MdiParent = Me
         frm.Show()
+    End Sub
+
+    ''' <summary>
+    ''' Shows an import dialog (Excel, auto request); on OK a new document of the dialog's OperType takes the dialog's
+    ''' ImportTable (operations.ImportOperation) and opens in its form, to be saved.
+    ''' </summary>
+    Private Sub ImportDocument(ByVal createDialog As Func(Of Form))
+        If m_dbApplication Is Nothing AndAlso Not OpenDatabases() Then Return
+        Using dlg As Object = createDialog()
+            If dlg.ShowDialog(Me) <> DialogResult.OK Then Return
+            Dim frm As Operations.OperationsForm = Operations.StockDocumentJobs.NewDocumentForm(dlg.OperType)
+            frm.Operation.ImportOperation(CType(dlg.ImportTable, DataTable))
+            ShowChild(frm)
+        End Using
     End Sub
 
     ''' <summary>

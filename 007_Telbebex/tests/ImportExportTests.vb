@@ -230,6 +230,40 @@ Public Class ImportExportTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub AutoRequest_FromTheMainWindow_OpensANewRequestWithTheRows()
+        ' In the location: 4 of a good with minimum 10, so 6 are missing.
+        Dim ids As Integer() = AddNomenclatures(m_Database)
+        Dim flour As Integer = AddGood(m_Database, "F", "Flour", 1, 10, 20)
+        m_Database.ExecuteNonQuery("INSERT INTO store (ObjectID, GoodID, Qtty, Price) VALUES (?, ?, ?, ?)", ids(0), flour, 4, 1)
+        Dim config As New Configuration() With {.ActiveUserID = 1, .DatabaseType = TDBAccessType.MySQL,
+            .ServerName = TestData.Setting("TELBEBEX_DB_HOST", "127.0.0.1"), .UserName = TestData.Setting("TELBEBEX_DB_USER", "telbebex"),
+            .UserPassword = TestData.Setting("TELBEBEX_DB_PASSWORD", "telbebex"), .DatabaseName = TestData.Setting("TELBEBEX_DB_NAME", "telbebex")}
+
+        Using main As New MainForm(config)
+            Assert.True(main.OpenDatabases())
+            ' The dialog is modal: the user chooses the location and the request in it and confirms.
+            Using dialog As Timer = DocumentsTestData.WhenShown(Of AutoRequestForm)(
+                Sub(form)
+                    Part(Of ComboBox)(form, "cmbOperation").SelectedValue = CInt(TOperType.Request)
+                    Part(Of ComboBox)(form, "cmbObject").SelectedValue = ids(0)
+                    Part(Of ComboBox)(form, "cmbCriteria").SelectedIndex = 0
+                    Part(Of Button)(form, "btnOK").PerformClick()
+                End Sub, m_Messages)
+                Dim exchange As ToolStripMenuItem = main.MainMenuStrip.Items.OfType(Of ToolStripMenuItem)().First(Function(menu) menu.Text = "E&xchange")
+                exchange.DropDownItems.OfType(Of ToolStripMenuItem)().First(Function(item) item.Text = "Auto &request").PerformClick()
+            End Using
+
+            Dim document As Operations.RequestForm = Assert.Single(main.MdiChildren.OfType(Of Operations.RequestForm)())
+            Assert.Equal(TOperationState.Import, document.Operation.OperState)
+            Dim row As DataRow = Assert.Single(document.Operation.OperationTable.Select("GoodID = " & flour))
+            Assert.Equal(6.0, CDbl(row("Quantity")))
+            Using messages As Timer = DocumentsTestData.CloseMessages(m_Messages)
+                document.Close()
+            End Using
+        End Using
+    End Sub
+
 End Class
 
 ''' <summary>

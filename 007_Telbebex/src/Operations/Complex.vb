@@ -109,7 +109,7 @@ Partial Public Class ProductionComplexForm
 
                     ' Lines are written over existing grid rows from previousRow onward. Once
                     ' those run out, new rows are appended.
-                    If rowIndex <= dgView.Rows.GetRowCount(DataGridViewElementStates.None) - 1 Then
+                    If rowIndex <= dgView.Rows.Count - 1 Then
                         m_production.ModifyOperationRow(CType(dgView.Rows(rowIndex).DataBoundItem, DataRowView).Row, opData)
                     Else
                         m_production.AddOperationRow(opData)
@@ -217,7 +217,7 @@ Partial Public Class ProductionComplexForm
     End Function
 
     Protected Overrides Sub ShowRawMaterials()
-        If dgView.CurrentCell IsNot Nothing AndAlso dgView.Rows.GetRowCount(DataGridViewElementStates.None) > 0 Then
+        If dgView.CurrentCell IsNot Nothing AndAlso dgView.Rows.Count > 0 Then
             ' A quantity of zero or less clears the raw material list instead of filling it.
             Dim qty As Double = CType(dgView.Rows(dgView.CurrentRow.Index).Cells("Quantity").Value, Double)
 

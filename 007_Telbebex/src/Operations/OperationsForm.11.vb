@@ -474,9 +474,8 @@ Namespace Operations
                     End If
 
                     SetSpecificOperationDataValues(opData)
-                    ' GetRowCount with None counts every grid row, so this tests whether rowIndex
-                    ' still points at an existing row.
-                    If rowIndex <= dgView.Rows.GetRowCount(DataGridViewElementStates.None) - 1 Then
+                    ' This tests whether rowIndex still points at an existing row.
+                    If rowIndex <= dgView.Rows.Count - 1 Then
                         opRow = CType(dgView.Rows(rowIndex).DataBoundItem, DataRowView).Row
                         ' List-change events are paused while the row is modified, so the grid
                         ' refreshes once through ResetBindings(False), which signals changed

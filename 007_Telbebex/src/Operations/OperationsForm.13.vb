@@ -159,7 +159,7 @@ Partial Public Class OperationsForm
 
     Protected Sub RefreshSummaryLabels()
         Me.lblRowsCountShort.Text = Dictionary.GetResource("lblRowsCountShort.Text") _
-                                        & Me.dgView.Rows.GetRowCount(DataGridViewElementStates.None).ToString()
+                                        & Me.dgView.Rows.Count.ToString()
         Me.lblBaseMeasureShort.Text = Dictionary.GetResource("lblBaseMeasureShort.Text") & m_operation.CalculateBaseMeasureQuantity().ToString()
         ' The format shows at most two decimals and drops trailing zeros, so 2.5 gives "2.5" and 3
         ' gives "3".

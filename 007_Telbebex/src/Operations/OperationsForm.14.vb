@@ -160,6 +160,8 @@ Partial Public Class OperationsForm
                     If m_operation.CheckConnection() Then SaveOperation()
                     btnSave.Enabled = True
                 End If
+                ' F9 is the form's key: after the save the grid holds the next document and must not get it.
+                e.Handled = True
             ' Ctrl+F10 switches focus between the lines grid and the lots grid. It works only
             ' while a cell is being edited, lots are enabled and lots are not read-only.
             Case Keys.F10

@@ -103,14 +103,6 @@ Partial Public Class OperationsForm
         If (e.RowIndex > -1) AndAlso (e.ColumnIndex > -1) Then
             If paintInvalidData Then
                 PaintData(e)
-
-                ' Changing PriceIn or PriceOut repaints the cell to its right. The ColumnCount - 1
-                ' guard keeps that +1 inside the grid.
-                If (e.ColumnIndex < (dgView.ColumnCount - 1)) AndAlso (dgView.Columns.Contains("PriceIn") And dgView.Columns.Contains("PriceOut")) Then
-                    If (e.ColumnIndex = dgView.Columns("PriceIn").Index) Or (e.ColumnIndex = dgView.Columns("PriceOut").Index) Then
-                        dgView.InvalidateCell(e.ColumnIndex + 1, e.RowIndex) 'added 2010.09.15
-                    End If
-                End If
             End If
         End If
     End Sub
@@ -140,6 +132,14 @@ Partial Public Class OperationsForm
                     RefreshSummaryLabels()
                 End If
                 PriceCorrection(e.RowIndex)
+
+                ' Changing PriceIn or PriceOut repaints the cell to its right. The ColumnCount - 1
+                ' guard keeps that +1 inside the grid.
+                If (e.ColumnIndex < (dgView.ColumnCount - 1)) AndAlso (dgView.Columns.Contains("PriceIn") And dgView.Columns.Contains("PriceOut")) Then
+                    If (e.ColumnIndex = dgView.Columns("PriceIn").Index) Or (e.ColumnIndex = dgView.Columns("PriceOut").Index) Then
+                        dgView.InvalidateCell(e.ColumnIndex + 1, e.RowIndex) 'added 2010.09.15
+                    End If
+                End If
 
                 If isTouchScreen Then
 
@@ -277,9 +277,8 @@ Partial Public Class OperationsForm
                 e.Cancel = True
             Else
                 questionTitle = m_operation.GetResourceString("strWarning")
-                ' GetRowCount with no state filter counts every row, so this refuses only when the
-                ' whole grid is selected.
-                If dgView.Rows.GetRowCount(DataGridViewElementStates.None) = dgView.SelectedRows.Count Then
+                ' This refuses only when the whole grid is selected.
+                If dgView.Rows.Count = dgView.SelectedRows.Count Then
                     question = m_operation.GetResourceString("strCannotDelete")
                     Telbebex.Controls.MIMessageBox.Show(question, questionTitle, Telbebex.Controls.MIMessageBox.MIMessageBoxButtons.OK, Telbebex.Controls.MIMessageBox.MIMessageBoxIcon.Warning)
                     e.Cancel = True

@@ -273,12 +273,12 @@ Partial Public Class OperationsForm
                                                                                ProductionDate, StorLocation, barcodeItem.qtty) '20250216 task 294951
                                                 'task 17476 
                                                 'task 24288
-                                                If dgView.CurrentCell.RowIndex = (dgView.Rows.GetRowCount(DataGridViewElementStates.None) - 1) Then
+                                                If dgView.CurrentCell.RowIndex = (dgView.Rows.Count - 1) Then
                                                     m_operation.AddEmptyRow()
 
                                                     dgView.AllowNewRow = False
                                                     DisableInvalidRow()
-                                                    FocusOnCell((dgView.Rows.GetRowCount(DataGridViewElementStates.None) - 1), "Name")
+                                                    FocusOnCell((dgView.Rows.Count - 1), "Name")
                                                 End If
                                                 'task 24288
                                             ElseIf barcodeItem.IsWeightBarcode AndAlso (m_operation.Config.WorkMethod = TWorkMethod.Demand) Then
@@ -305,7 +305,7 @@ Partial Public Class OperationsForm
                                                         m_operation.AddEmptyRow()
                                                         dgView.AllowNewRow = False
                                                         DisableInvalidRow()
-                                                        FocusOnCell((dgView.Rows.GetRowCount(DataGridViewElementStates.None) - 1), "Name")
+                                                        FocusOnCell((dgView.Rows.Count - 1), "Name")
 
                                                     End If
                                                 End If
@@ -367,7 +367,7 @@ Partial Public Class OperationsForm
                                                         End If
                                                         'task 20988
                                                         If (Not isTouchScreen) Then
-                                                            FocusOnCell((dgView.Rows.GetRowCount(DataGridViewElementStates.None) - 1), "Name")
+                                                            FocusOnCell((dgView.Rows.Count - 1), "Name")
                                                         End If
                                                     End If
                                                 Else
@@ -405,7 +405,7 @@ Partial Public Class OperationsForm
                                             dgView.AllowNewRow = False
                                             DisableInvalidRow()
                                             'task 17204
-                                            FocusOnCell((dgView.Rows.GetRowCount(DataGridViewElementStates.None) - 1), "Name")
+                                            FocusOnCell((dgView.Rows.Count - 1), "Name")
                                             'task 17204
                                         Else
                                             ' Lot splitting is on but the barcode gave no lot
@@ -423,7 +423,7 @@ Partial Public Class OperationsForm
                                                     dgView.AllowNewRow = False
                                                     DisableInvalidRow()
                                                     'task 17204
-                                                    FocusOnCell((dgView.Rows.GetRowCount(DataGridViewElementStates.None) - 1), "Name")
+                                                    FocusOnCell((dgView.Rows.Count - 1), "Name")
                                                     'task 17204
                                                 End If
                                             End If
@@ -436,7 +436,7 @@ Partial Public Class OperationsForm
                                         dgView.AllowNewRow = False
                                         DisableInvalidRow()
                                         'task 17204
-                                        FocusOnCell((dgView.Rows.GetRowCount(DataGridViewElementStates.None) - 1), "Name")
+                                        FocusOnCell((dgView.Rows.Count - 1), "Name")
                                         'task 17204
                                     End If
 
@@ -473,13 +473,13 @@ Partial Public Class OperationsForm
                                         m_operation.FillGoodLots(m_goods.Good.ID, m_goods.Good.Measure1, m_goods.Good.Ratio, 1, m_goods.Good.Measure1, CType(dgView.CurrentRow.DataBoundItem, DataRowView).Row, False)
                                         Dim row As OperationData = m_operation.GetOperationRow(CType(dgView.CurrentRow.DataBoundItem, DataRowView).Row)
                                         m_operation.SplitByLotCriteria(row, CType(dgView.CurrentRow.DataBoundItem, DataRowView).Row, myItem, Date.MinValue, Date.MinValue, String.Empty, 1)
-                                        If dgView.CurrentCell.RowIndex = dgView.Rows.GetRowCount(DataGridViewElementStates.None) - 1 Then
+                                        If dgView.CurrentCell.RowIndex = dgView.Rows.Count - 1 Then
                                             m_operation.AddEmptyRow()
                                             RefreshRowNumberDisplay(True)
                                             dgView.AllowNewRow = False
                                             DisableInvalidRow()
                                             'task 17204
-                                            FocusOnCell((dgView.Rows.GetRowCount(DataGridViewElementStates.None) - 1), "Name")
+                                            FocusOnCell((dgView.Rows.Count - 1), "Name")
                                             'task 17204
                                         End If
                                     Else

@@ -178,7 +178,7 @@ Partial Public Class OperationsForm
             lastSortDirection = direction
 
             ' disable "Group" commands if this is a group row
-            Dim lastRow As Integer = dgView.Rows.GetRowCount(DataGridViewElementStates.None) - 1
+            Dim lastRow As Integer = dgView.Rows.Count - 1
 
             If dgView.Rows(lastRow).Cells("Name").Value.ToString.Trim = String.Empty Then
                 DisableInvalidRow()

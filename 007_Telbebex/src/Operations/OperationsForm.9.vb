@@ -340,7 +340,7 @@ Partial Public Class OperationsForm
         If (dgView Is Nothing = False) Then
             ' A grid holding only one row with an empty Name is treated as the blank entry row,
             ' and every cell but Name is locked.
-            If dgView.Rows.GetRowCount(DataGridViewElementStates.None) = 1 AndAlso _
+            If dgView.Rows.Count = 1 AndAlso _
                 dgView.Rows(0).Cells("Name").Value.ToString().Trim() = String.Empty Then
 
                 DisableInvalidRow()
@@ -394,7 +394,7 @@ Partial Public Class OperationsForm
         ' An out-of-range row is clamped to the last row. For example, with 5 rows, rowIndex 9
         ' becomes 4. A rowIndex of -1 (an empty grid clamps any row to it) or an empty column name
         ' changes nothing.
-        Dim nCurrentRow As Integer = dgView.Rows.GetRowCount(DataGridViewElementStates.None) - 1
+        Dim nCurrentRow As Integer = dgView.Rows.Count - 1
 
         'if rowIndex larger than nCurrentRow then rowIndex=nCurrentRow
         If rowIndex > nCurrentRow Then rowIndex = nCurrentRow
@@ -477,11 +477,11 @@ Partial Public Class OperationsForm
     ''' </summary>
     Protected Sub DisableInvalidRow()
         ' Last row needed to lock from 2nd to last column
-        For i As Integer = 0 To dgView.Columns.GetColumnCount(DataGridViewElementStates.None) - 1
+        For i As Integer = 0 To dgView.Columns.Count - 1
             ' Every cell of the last row except Name becomes read-only, so only the Name cell can
             ' be edited there.
             If dgView.Columns("Name").Index <> i Then
-                dgView.Rows(dgView.Rows.GetRowCount(DataGridViewElementStates.None) - 1).Cells(i).ReadOnly = True
+                dgView.Rows(dgView.Rows.Count - 1).Cells(i).ReadOnly = True
             End If
         Next
     End Sub
@@ -571,7 +571,7 @@ Partial Public Class OperationsForm
     ''' <param name="newPartnerID">New partner identifier</param>
     ''' <returns>True, if the partner can be set, otherwise false</returns>
     Private Function ValidatePartnerChoice(ByVal oldPartnerID As Integer, ByVal newPartnerID As Integer) As Boolean
-        If dgView.Rows.GetRowCount(DataGridViewElementStates.None) > 0 Then
+        If dgView.Rows.Count > 0 Then
             ' The price checks apply only when the first row already holds a good.
             If CInt(m_operation.OperationTable.Rows(0)("GoodID")) > 0 Then
                 ' With no previous partner the choice is accepted at once, and no report events
@@ -640,7 +640,7 @@ Partial Public Class OperationsForm
     Protected Function ValidateObjectChoice(ByVal oldObjectID As Integer, ByVal newObjectID As Integer) As Boolean
 
         ' The same rules apply to the object, but only its price group has to match.
-        If dgView.Rows.GetRowCount(DataGridViewElementStates.None) > 0 AndAlso CInt(m_operation.OperationTable.Rows(0)("GoodID")) > 0 Then
+        If dgView.Rows.Count > 0 AndAlso CInt(m_operation.OperationTable.Rows(0)("GoodID")) > 0 Then
             If oldObjectID = 0 Then
                 Return True
             End If

@@ -60,7 +60,7 @@ Partial Public Class OperationsForm
         Dim rowView As DataRowView = TryCast(dgView.CurrentRow.DataBoundItem, DataRowView)
         If rowView Is Nothing OrElse rowView.Row.RowState = DataRowState.Deleted OrElse rowView.Row.RowState = DataRowState.Detached Then Return
 
-        If CInt(rowView("GoodID")) > 0 AndAlso CStr(rowView("Name")) <> CStr(rowView("OriginalName")) Then
+        If CInt(rowView("GoodID")) > 0 AndAlso rowView("Name").ToString() <> rowView("OriginalName").ToString() Then
             rowView("Name") = rowView("OriginalName")
         End If
     End Sub

@@ -309,7 +309,7 @@ Public Class ProductionCustomForm
 	Private Sub ProductionCustomForm_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
 		Dim col As DataGridViewColumn
 
-		If dgMaterials.Columns.GetColumnCount(DataGridViewElementStates.None) > 0 Then
+		If dgMaterials.Columns.Count > 0 Then
 			col = dgMaterials.Columns(0)
 			' Each FillWeight assignment makes the grid share out its Fill-mode widths again for
 			' the new size. The +1 and -1 cancel out, so the stored weights stay the same.
@@ -318,21 +318,21 @@ Public Class ProductionCustomForm
 			col.FillWeight = col.FillWeight - 1
 		End If
 
-		If dgMaterialsLots.Columns.GetColumnCount(DataGridViewElementStates.None) > 0 Then
+		If dgMaterialsLots.Columns.Count > 0 Then
 			col = dgMaterialsLots.Columns(0)
 			col.FillWeight = col.FillWeight + 1
 			col = dgMaterialsLots.Columns(0)
 			col.FillWeight = col.FillWeight - 1
 		End If
 
-		If dgProducts.Columns.GetColumnCount(DataGridViewElementStates.None) > 0 Then
+		If dgProducts.Columns.Count > 0 Then
 			col = dgProducts.Columns(0)
 			col.FillWeight = col.FillWeight + 1
 			col = dgProducts.Columns(0)
 			col.FillWeight = col.FillWeight - 1
 		End If
 
-		If dgProductsLots.Columns.GetColumnCount(DataGridViewElementStates.None) > 0 Then
+		If dgProductsLots.Columns.Count > 0 Then
 			col = dgProductsLots.Columns(0)
 			col.FillWeight = col.FillWeight + 1
 			col = dgProductsLots.Columns(0)
@@ -653,7 +653,7 @@ Public Class ProductionCustomForm
 		' UserDeletingRow fires once for each selected row. When every row is selected, the
 		' warning is shown once, and cannotDeleteAllRowsFlag cancels the remaining rows of the
 		' same key press without showing it again.
-		If dgView.Rows.GetRowCount(DataGridViewElementStates.None) = dgView.SelectedRows.Count Then
+		If dgView.Rows.Count = dgView.SelectedRows.Count Then
 			msg = GetResource("strCannotDelete")
 			MIMessageBox.Show(msg, caption, MIMessageBoxButtons.OK, MIMessageBoxIcon.Warning)
 			e.Cancel = True
@@ -764,14 +764,14 @@ Public Class ProductionCustomForm
 
     Private Sub ProductionCustomForm_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shown
         ' set programatically
-        If dgMaterialsLots.Columns.GetColumnCount(DataGridViewElementStates.None) > 0 Then
+        If dgMaterialsLots.Columns.Count > 0 Then
             Dim col As DataGridViewColumn = dgMaterialsLots.Columns(0)
             col.FillWeight = col.FillWeight + 1
             col = dgMaterialsLots.Columns(0)
             col.FillWeight = col.FillWeight - 1
         End If
 
-        If dgProductsLots.Columns.GetColumnCount(DataGridViewElementStates.None) > 0 Then
+        If dgProductsLots.Columns.Count > 0 Then
             Dim col As DataGridViewColumn = dgProductsLots.Columns(0)
             col.FillWeight = col.FillWeight + 1
             col = dgProductsLots.Columns(0)
@@ -1311,7 +1311,7 @@ Public Class ProductionCustomForm
 
 			' Rows that already exist, such as the empty row the user is on, are overwritten.
 			' Items beyond the last row are appended as new rows.
-			If i <= targetDataGridView.Rows.GetRowCount(DataGridViewElementStates.None) - 1 Then
+			If i <= targetDataGridView.Rows.Count - 1 Then
 				Dim tableRow As CustomProductionRow = tblCustomProduction(i)
                 tableRow.BeginEdit()
                 tableRow.ItemID = selectedItem.ID
@@ -1506,9 +1506,9 @@ Public Class ProductionCustomForm
                                 ' A new empty row is added only when the split row is the last
                                 ' one, so rows already below it are not pushed down by an extra
                                 ' blank row.
-                                If targetDataGridView.CurrentCell.RowIndex = targetDataGridView.Rows.GetRowCount(DataGridViewElementStates.None) - 1 Then
+                                If targetDataGridView.CurrentCell.RowIndex = targetDataGridView.Rows.Count - 1 Then
                                     AddEmptyRow(targetDataGridView)
-                                    FocusOnCell(targetDataGridView, targetDataGridView.Rows.GetRowCount(DataGridViewElementStates.None) - 1, "ItemName")
+                                    FocusOnCell(targetDataGridView, targetDataGridView.Rows.Count - 1, "ItemName")
                                 End If
                             Else
                                 ' Under the seven-day rule, a weight barcode whose lot was not
@@ -1522,7 +1522,7 @@ Public Class ProductionCustomForm
                                     If lotsForm.ShowDialog() = DialogResult.OK Then
                                         m_productionCustom.SplitByLots(CType(targetDataGridView.DataSource, CustomProductionDataSet), targetDataGridView.CurrentRow.Index)
                                         AddEmptyRow(targetDataGridView)
-                                        FocusOnCell(targetDataGridView, targetDataGridView.Rows.GetRowCount(DataGridViewElementStates.None) - 1, "ItemName")
+                                        FocusOnCell(targetDataGridView, targetDataGridView.Rows.Count - 1, "ItemName")
                                     End If
                                 End If
                             End If
@@ -1546,28 +1546,28 @@ Public Class ProductionCustomForm
                                 parentLotRow.Location = productDetails.storageLocation
                                 AddEmptyRow(targetDataGridView)
 
-                                FocusOnCell(targetDataGridView, targetDataGridView.Rows.GetRowCount(DataGridViewElementStates.None) - 1, "ItemName")
+                                FocusOnCell(targetDataGridView, targetDataGridView.Rows.Count - 1, "ItemName")
                             Else
                                 If isSplitByLot Then
                                     FocusOnCell(targetDataGridView, "LotName")
                                 Else
                                     AddEmptyRow(targetDataGridView)
-                                    FocusOnCell(targetDataGridView, targetDataGridView.Rows.GetRowCount(DataGridViewElementStates.None) - 1, "ItemName")
+                                    FocusOnCell(targetDataGridView, targetDataGridView.Rows.Count - 1, "ItemName")
                                 End If
                             End If
                         End If
                     Else
                         AddEmptyRow(targetDataGridView)
-                        FocusOnCell(targetDataGridView, targetDataGridView.Rows.GetRowCount(DataGridViewElementStates.None) - 1, "ItemName")
+                        FocusOnCell(targetDataGridView, targetDataGridView.Rows.Count - 1, "ItemName")
                     End If
                 ElseIf isSplitByLot AndAlso m_items.FindByLot(cellText) Then
                     AddSelectedItems(targetDataGridView, m_items.Good, 0, True)
                     e.Handled = True
                     m_productionCustom.FillItemLots(m_items.Good.ID, 1)
                     m_productionCustom.SplitByLotCriteria(CType(targetDataGridView.DataSource, CustomProductionDataSet), targetDataGridView.CurrentRow.Index, cellText, 0.0)
-                    If targetDataGridView.CurrentCell.RowIndex = targetDataGridView.Rows.GetRowCount(DataGridViewElementStates.None) - 1 Then
+                    If targetDataGridView.CurrentCell.RowIndex = targetDataGridView.Rows.Count - 1 Then
                         AddEmptyRow(targetDataGridView)
-                        FocusOnCell(targetDataGridView, targetDataGridView.Rows.GetRowCount(DataGridViewElementStates.None) - 1, "ItemName")
+                        FocusOnCell(targetDataGridView, targetDataGridView.Rows.Count - 1, "ItemName")
                     End If
                 Else
                     ShowItems(targetDataGridView)
@@ -1658,7 +1658,7 @@ Public Class ProductionCustomForm
 	Protected Sub FocusOnCell(ByRef targetDataGridView As Controls.MIDataGridViewOperations, ByVal rowIndex As Integer, ByVal colName As String)
 		' A row index past the end is clamped to the last row. An index of 7 in a 5-row grid
 		' becomes 4.
-		Dim lastRowIndex As Integer = targetDataGridView.Rows.GetRowCount(DataGridViewElementStates.None) - 1
+		Dim lastRowIndex As Integer = targetDataGridView.Rows.Count - 1
 		If rowIndex > lastRowIndex Then
 			rowIndex = lastRowIndex
 		End If

@@ -8,7 +8,7 @@ Public Class ProductionStandardForm
     End Sub
 
     Protected Overrides Sub ShowRawMaterials()
-        If dgView.CurrentCell IsNot Nothing AndAlso dgView.Rows.GetRowCount(DataGridViewElementStates.None) > 0 Then
+        If dgView.CurrentCell IsNot Nothing AndAlso dgView.Rows.Count > 0 Then
             ' Raw materials are filled only for a product with positive quantity; otherwise the
             ' raw material table is emptied.
             If CDbl(dgView.Rows(dgView.CurrentRow.Index).Cells("Quantity").Value) > 0 Then

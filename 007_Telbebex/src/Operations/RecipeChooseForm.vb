@@ -97,7 +97,7 @@ Public Class RecipeChooseForm
     Private Sub dgView_RefreshGrid()
         ' OK is enabled only while at least one row is displayed. A filter with no matches
         ' disables it, and Enter then does nothing.
-        If dgView.Rows.GetRowCount(DataGridViewElementStates.Displayed) > 0 Then
+        If dgView.Rows.GetRowCount(DataGridViewElementStates.Visible) > 0 Then
             btnOK.Enabled = True
         ElseIf btnOK.Enabled Then
             btnOK.Enabled = False
@@ -178,7 +178,7 @@ Public Class RecipeChooseForm
     Private Function GetAcct(ByVal rowIndex As Integer) As Long
         Try
             ' Returns 0 when no rows are displayed.
-            If dgView.Rows.GetRowCount(DataGridViewElementStates.Displayed) <= 0 Then Return 0
+            If dgView.Rows.GetRowCount(DataGridViewElementStates.Visible) <= 0 Then Return 0
             Return CLng(m_dataView(rowIndex)("Document"))
         Catch ex As Exception
             ErrorReport.ShowError(ex, "ChooseDocumentForm.GetAcct", "")

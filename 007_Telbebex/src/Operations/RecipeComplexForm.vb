@@ -332,7 +332,7 @@ Public Class RecipeComplexForm
                                                                         MIDataGridViewOperations)
         ' At least one row must remain. SaveRecipe reads Rows(0), and new rows are only added
         ' through AddNewRow.
-        If targetDataGridView.Rows.GetRowCount(DataGridViewElementStates.None) = targetDataGridView.SelectedRows.Count Then
+        If targetDataGridView.Rows.Count = targetDataGridView.SelectedRows.Count Then
             MIMessageBox.Show(Resources.Dictionary.GetResource("strCannotDelete"), _
             Resources.Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, _
             MIMessageBox.MIMessageBoxIcon.Warning)
@@ -467,7 +467,7 @@ Public Class RecipeComplexForm
     Private Sub RestoreInvalidRow(ByVal targetDataGridView As MIDataGridViewOperations)
         Dim invalidCell As DataGridViewCell
 
-        For columnIndex As Integer = 0 To targetDataGridView.Columns.GetColumnCount(DataGridViewElementStates.None) - 1
+        For columnIndex As Integer = 0 To targetDataGridView.Columns.Count - 1
             invalidCell = targetDataGridView.CurrentRow.Cells(columnIndex)
 
 
@@ -660,11 +660,9 @@ Public Class RecipeComplexForm
     ''' previous ReadOnly state is stored in Tag so RestoreInvalidRow can put it back.
     ''' </summary>
     Private Sub DisableInvalidRow(ByVal targetDataGridView As MIDataGridViewOperations)
-        For cellIndex As Integer = 0 To targetDataGridView.Columns.GetColumnCount( _
-                DataGridViewElementStates.None) - 1
+        For cellIndex As Integer = 0 To targetDataGridView.Columns.Count - 1
             If targetDataGridView.Columns("Name").Index <> cellIndex Then
-                With targetDataGridView.Rows(targetDataGridView.Rows.GetRowCount( _
-                                             DataGridViewElementStates.None) - 1).Cells(cellIndex)
+                With targetDataGridView.Rows(targetDataGridView.Rows.Count - 1).Cells(cellIndex)
                     .Tag = .ReadOnly
                     .ReadOnly = True
                 End With
@@ -1011,9 +1009,9 @@ Public Class RecipeComplexForm
                                             & config.ActiveUserID & ", " _
                                             & (rawMaterialsTable.Rows(i).Item("Quantity") * rawMaterialsTable.Rows(i).Item("Ratio")) & ", 0, " _
                                             & PriceIn & ", " & PriceOut & ", " _
-                                            & "0, 0, 0, 1, 1, '" & Now.ToShortDateString & "', ' ', 1, " _
+                                            & "0, 0, 0, 1, 1, '" & Now.ToString("yyyy-MM-dd") & "', ' ', 1, " _
                                             & "?, 0, " & config.ActiveUserID & ", '" _
-                                            & Now.ToShortDateString & " " & Now.ToShortTimeString & "')"
+                                            & Now.ToString("yyyy-MM-dd HH:mm") & "')"
                     InsertStr = PartStr & ValuesStr
                     ' The recipe name is stored in Note through the parameter. Note plus OperType
                     ' is how recipes are found, loaded and deleted.
@@ -1032,9 +1030,9 @@ Public Class RecipeComplexForm
                                             & config.ActiveUserID & ", " _
                                             & (productionTable.Rows(i).Item("Quantity") * productionTable.Rows(i).Item("Ratio")) & ", 0, " _
                                             & PriceIn & ", " & PriceOut & ", " _
-                                            & "0, 0, 0, 1, 1, '" & Now.ToShortDateString & "', ' ', 1, " _
+                                            & "0, 0, 0, 1, 1, '" & Now.ToString("yyyy-MM-dd") & "', ' ', 1, " _
                                             & "?, 0, " & config.ActiveUserID & ", '" _
-                                            & Now.ToShortDateString & " " & Now.ToShortTimeString & "')"
+                                            & Now.ToString("yyyy-MM-dd HH:mm") & "')"
                     InsertStr = PartStr & ValuesStr
                     dbApplication.ExecuteNonQuery(InsertStr, New Object() {tbRecipe.Text})
                 End If

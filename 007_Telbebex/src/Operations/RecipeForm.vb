@@ -171,7 +171,7 @@ Public Class RecipeForm
     End Sub
 
     Private Sub RecipeForm_Resize(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Resize
-        If dgView.Columns.GetColumnCount(DataGridViewElementStates.None) > 0 Then
+        If dgView.Columns.Count > 0 Then
 
             ' Cause the data grid view to refresh its column widths
             dgView.Columns(0).FillWeight += 1
@@ -373,7 +373,7 @@ Public Class RecipeForm
         Else
             ' Every row being selected means the user is removing them all at once. The grid must
             ' keep at least one row.
-            If dgView.Rows.GetRowCount(DataGridViewElementStates.None) = dgView.SelectedRows.Count Then
+            If dgView.Rows.Count = dgView.SelectedRows.Count Then
                 'The grid should contain at least one row (the blank one). 
                 'Also, do not allow the end user deleting all rows at once.
                 MIMessageBox.Show(GetResource("strCannotDelete"), GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Error)
@@ -706,13 +706,13 @@ Public Class RecipeForm
     End Function
 
     Private Sub DisableInvalidRow()
-        For i As Integer = 0 To dgView.Columns.GetColumnCount(DataGridViewElementStates.None) - 1
+        For i As Integer = 0 To dgView.Columns.Count - 1
             If dgView.Columns("Name").Index <> i Then
                 ' The original ReadOnly value is kept in Tag so RestoreInvalidRow can put it back.
                 ' The Name cell is skipped because its Tag is the key buffer read in
                 ' dgView_OwnKeyDown.
-                dgView.Rows(dgView.Rows.GetRowCount(DataGridViewElementStates.None) - 1).Cells(i).Tag = dgView.Rows(dgView.Rows.GetRowCount(DataGridViewElementStates.None) - 1).Cells(i).ReadOnly
-                dgView.Rows(dgView.Rows.GetRowCount(DataGridViewElementStates.None) - 1).Cells(i).ReadOnly = True
+                dgView.Rows(dgView.Rows.Count - 1).Cells(i).Tag = dgView.Rows(dgView.Rows.Count - 1).Cells(i).ReadOnly
+                dgView.Rows(dgView.Rows.Count - 1).Cells(i).ReadOnly = True
             End If
         Next
     End Sub
@@ -720,7 +720,7 @@ Public Class RecipeForm
     Private Sub RestoreInvalidRow()
         Dim aCell As DataGridViewCell
 
-        For i As Integer = 0 To dgView.Columns.GetColumnCount(DataGridViewElementStates.None) - 1
+        For i As Integer = 0 To dgView.Columns.Count - 1
             aCell = dgView.CurrentRow.Cells(i)
             If Not (aCell.Tag Is Nothing) Then
                 aCell.ReadOnly = CBool(aCell.Tag)

@@ -9,32 +9,35 @@ Namespace Operations
     ''' </summary>
     Public Module StockDocumentJobs
 
+        ''' <summary>The makers of the documents that import jobs open, by their type (NewDocumentForm).</summary>
+        Private ReadOnly m_makers As New Dictionary(Of TOperType, Func(Of Form))
+
         ''' <summary>Adds the "Documents" menu with the stock documents to the main window.</summary>
         Public Function AddStockDocumentJobs(ByVal main As MainForm) As ToolStripMenuItem
             Dim menu As New ToolStripMenuItem("&Documents")
             main.MainMenuStrip.Items.Add(menu)
 
-            main.AddJob(menu, "Sale", Function() New SaleForm(New Sale(main.DatabaseApplication, main.DatabaseReplication, main.Config, TOperType.Sale)))
-            main.AddJob(menu, "Delivery", Function() New DeliveryForm(New Delivery(main.DatabaseApplication, main.DatabaseReplication, main.Config)))
+            AddDocumentJob(main, menu, "Sale", TOperType.Sale, Function() New SaleForm(New Sale(main.DatabaseApplication, main.DatabaseReplication, main.Config, TOperType.Sale)))
+            AddDocumentJob(main, menu, "Delivery", TOperType.Delivery, Function() New DeliveryForm(New Delivery(main.DatabaseApplication, main.DatabaseReplication, main.Config)))
             main.AddJob(menu, "Advanced purchase", Function() New AdvancedPurchaseForm(New AdvancedPurchase(main.DatabaseApplication, main.DatabaseReplication, main.Config)))
-            main.AddJob(menu, "Transfer", Function() New TransferForm(New Transfer(main.DatabaseApplication, main.DatabaseReplication, main.Config)))
-            main.AddJob(menu, "Waste", Function() New WasteForm(New Waste(main.DatabaseApplication, main.DatabaseReplication, main.Config)))
-            main.AddJob(menu, "Write-off", Function() New WriteOffForm(New WriteOff(main.DatabaseApplication, main.DatabaseReplication, main.Config)))
-            main.AddJob(menu, "Revision", Function() New RevisionForm(New Revision(main.DatabaseApplication, main.DatabaseReplication, main.Config)))
+            AddDocumentJob(main, menu, "Transfer", TOperType.Transfer, Function() New TransferForm(New Transfer(main.DatabaseApplication, main.DatabaseReplication, main.Config)))
+            AddDocumentJob(main, menu, "Waste", TOperType.Waste, Function() New WasteForm(New Waste(main.DatabaseApplication, main.DatabaseReplication, main.Config)))
+            AddDocumentJob(main, menu, "Write-off", TOperType.WriteOut, Function() New WriteOffForm(New WriteOff(main.DatabaseApplication, main.DatabaseReplication, main.Config)))
+            AddDocumentJob(main, menu, "Revision", TOperType.Revision, Function() New RevisionForm(New Revision(main.DatabaseApplication, main.DatabaseReplication, main.Config)))
             menu.DropDownItems.Add(New ToolStripSeparator)
-            main.AddJob(menu, "Order", Function() New OrderForm(New Order(main.DatabaseApplication, main.DatabaseReplication, main.Config)))
-            main.AddJob(menu, "Offer", Function() New OfferForm(New Offer(main.DatabaseApplication, main.DatabaseReplication, main.Config)))
-            main.AddJob(menu, "Proforma invoice", Function() New ProformInvoiceForm(New ProformInvoice(main.DatabaseApplication, main.DatabaseReplication, main.Config)))
-            main.AddJob(menu, "Request", Function() New RequestForm(New Request(main.DatabaseApplication, main.DatabaseReplication, main.Config)))
+            AddDocumentJob(main, menu, "Order", TOperType.Order, Function() New OrderForm(New Order(main.DatabaseApplication, main.DatabaseReplication, main.Config)))
+            AddDocumentJob(main, menu, "Offer", TOperType.Offer, Function() New OfferForm(New Offer(main.DatabaseApplication, main.DatabaseReplication, main.Config)))
+            AddDocumentJob(main, menu, "Proforma invoice", TOperType.ProformaInvoice, Function() New ProformInvoiceForm(New ProformInvoice(main.DatabaseApplication, main.DatabaseReplication, main.Config)))
+            AddDocumentJob(main, menu, "Request", TOperType.Request, Function() New RequestForm(New Request(main.DatabaseApplication, main.DatabaseReplication, main.Config)))
             menu.DropDownItems.Add(New ToolStripSeparator)
             main.AddJob(menu, "Debit note", Function() New DebitCreditNoteForm(New DebitNote(main.DatabaseApplication, main.DatabaseReplication, main.Config, True)))
             main.AddJob(menu, "Credit note", Function() New DebitCreditNoteForm(New CreditNote(main.DatabaseApplication, main.DatabaseReplication, main.Config, False)))
             main.AddJob(menu, "Advanced credit note", Function() New AdvancedCreditNoteForm(New AdvancedCreditNote(main.DatabaseApplication, main.DatabaseReplication, main.Config, False)))
             main.AddJob(menu, "Received debit note", Function() New ReceiveDebitCreditNotesForm(New ReceiveDebitNote(main.DatabaseApplication, main.DatabaseReplication, main.Config)))
-            main.AddJob(menu, "Received credit note", Function() New ReceiveDebitCreditNotesForm(New ReceiveCreditNote(main.DatabaseApplication, main.DatabaseReplication, main.Config)))
+            AddDocumentJob(main, menu, "Received credit note", TOperType.ReceivedCreditNote, Function() New ReceiveDebitCreditNotesForm(New ReceiveCreditNote(main.DatabaseApplication, main.DatabaseReplication, main.Config)))
             main.AddJob(menu, "Refund", Function() New RefundForm(New Refund(main.DatabaseApplication, main.DatabaseReplication, main.Config)))
             menu.DropDownItems.Add(New ToolStripSeparator)
-            main.AddJob(menu, "Consignment", Function() New OperationsForm(New Consign(main.DatabaseApplication, main.DatabaseReplication, main.Config, False)))
+            AddDocumentJob(main, menu, "Consignment", TOperType.ConsignationGiving, Function() New OperationsForm(New Consign(main.DatabaseApplication, main.DatabaseReplication, main.Config, False)))
             main.AddJob(menu, "Consignation sale", Function() New ConsignationSaleForm(New ConsignationSale(main.DatabaseApplication, main.DatabaseReplication, main.Config, False)))
             main.AddJob(menu, "Consignation return", Function() New ConsignationReturnForm(New ConsignationReturn(main.DatabaseApplication, main.DatabaseReplication, main.Config, False)))
             menu.DropDownItems.Add(New ToolStripSeparator)
@@ -45,6 +48,17 @@ Namespace Operations
             main.AddJob(menu, "Input control", Function() New InputControlForm(New InputControl(main.DatabaseApplication, main.DatabaseReplication, main.Config)))
             main.AddJob(menu, "Import processing", Function() New ImportProcessingForm(New ImportProcessing(main.DatabaseApplication, main.DatabaseReplication, main.Config)))
             Return menu
+        End Function
+
+        ''' <summary>Adds a document's job and keeps its maker for its type.</summary>
+        Private Sub AddDocumentJob(ByVal main As MainForm, ByVal menu As ToolStripMenuItem, ByVal caption As String, ByVal operType As TOperType, ByVal createForm As Func(Of Form))
+            m_makers(operType) = createForm
+            main.AddJob(menu, caption, createForm)
+        End Sub
+
+        ''' <summary>A new document of the type in its form, as its menu entry opens it; Nothing for a type with no entry.</summary>
+        Public Function NewDocumentForm(ByVal operType As TOperType) As OperationsForm
+            Return If(m_makers.ContainsKey(operType), CType(m_makers(operType)(), OperationsForm), Nothing)
         End Function
 
     End Module

@@ -78,7 +78,7 @@ Namespace Operations
                     .RaiseListChangedEvents = True
                     If withFocus Then
                         ' Puts focus on the Name cell of the last grid row, counting all rows.
-                        FocusOnCell(dgView.Rows.GetRowCount(DataGridViewElementStates.None) - 1, "Name")
+                        FocusOnCell(dgView.Rows.Count - 1, "Name")
                     End If
                 End With
             End If

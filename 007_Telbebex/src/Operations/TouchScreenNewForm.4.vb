@@ -441,7 +441,7 @@ Partial Public Class TouchScreenNewForm
 
                     DisableInvalidRow()
 
-                    FocusOnCell(dgView.Rows.GetRowCount(DataGridViewElementStates.None) - 1, "Name")
+                    FocusOnCell(dgView.Rows.Count - 1, "Name")
 
                     ' The old Index is passed so that the group strip is redrawn only if the new
                     ' Index differs.

@@ -501,7 +501,7 @@ Partial Public Class TouchScreenNewForm
             If (state And TMode.Operation) = TMode.Operation AndAlso dgView.Rows.Count < 2 Then
                 state = state Xor TMode.Operation
             End If
-            FocusOnCell(dgView.Rows.GetRowCount(DataGridViewElementStates.None) - 1, "Name")
+            FocusOnCell(dgView.Rows.Count - 1, "Name")
         Catch ex As Exception
             WriteError(ex, "TouchScreenNewForm.DeleteOperationRow")
         End Try

@@ -28,9 +28,9 @@ Partial Public Class TouchScreenNewForm
   ''' a first row with GoodID 0 or less) and an unset old partner (0) always pass.
   ''' </summary>
   Private Function ValidatePartnerChoice(oldPartnerID As Integer, newPartnerID As Integer) As Boolean
-    ' A count taken with DataGridViewElementStates.None includes every row. The first row needs a
+    ' The count includes every row. The first row needs a
     ' positive GoodID for the sale to count as holding goods.
-    If dgView.Rows.GetRowCount(DataGridViewElementStates.None) > 0 AndAlso CInt(m_operation.OperationTable.Rows(0)("GoodID")) > 0 Then
+    If dgView.Rows.Count > 0 AndAlso CInt(m_operation.OperationTable.Rows(0)("GoodID")) > 0 Then
       If oldPartnerID = 0 Then Return True
       ' FindWithGroupChange changes the current partner, so the old partner is kept before the new
       ' one is looked up.

@@ -239,7 +239,7 @@ Partial Public Class TouchScreenNewForm
         RefreshRowNumberDisplay(False)
 
         ' With no current row, focus falls back to the last row of the grid.
-        Dim index As Integer = If(dgView.CurrentRow IsNot Nothing, dgView.CurrentRow.Index, dgView.Rows.GetRowCount(DataGridViewElementStates.None) - 1)
+        Dim index As Integer = If(dgView.CurrentRow IsNot Nothing, dgView.CurrentRow.Index, dgView.Rows.Count - 1)
         FocusOnCell(index, "Name")
         controlOnFocus = dgView.CurrentCell
     End Sub

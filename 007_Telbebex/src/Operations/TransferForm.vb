@@ -494,7 +494,7 @@ Namespace Operations
         ''' <remarks></remarks>
         Protected Overrides Sub FocusOnDataGridView()
             'ако има невалидни редове в таблицата да се коригират
-            If dgView.Rows.GetRowCount(DataGridViewElementStates.None) = 1 AndAlso
+            If dgView.Rows.Count = 1 AndAlso
                 dgView.Rows(0).Cells("Name").Value.ToString.Trim = String.Empty Then
                 ' A single row with an empty Name is a blank placeholder. It is handled before
                 ' focus moves into the grid.

@@ -380,7 +380,7 @@ Partial Public Class ImportListsForm
 
         ' NomenclatureID is added after the type-specific columns, so it is the last preview
         ' column.
-        dtPreview.Columns.Add("NomenclatureID", GetType(Integer))
+        AddDataColumn("NomenclatureID", GetType(Integer), 0)
 
         dgPreview.DataSource = dtPreview
     End Sub

@@ -143,9 +143,9 @@ Namespace Common
             Return New String(text.Where(Function(c) Char.IsDigit(c)).ToArray())
         End Function
 
-        ''' <summary>True when the text has letters only (an Excel column name such as "AB").</summary>
+        ''' <summary>True when the text has letters only (an Excel column name such as "AB"); so does an empty text (a column not set).</summary>
         Public Function IsOnlyText(ByVal text As String) As Boolean
-            Return Not String.IsNullOrEmpty(text) AndAlso text.All(Function(c) Char.IsLetter(c))
+            Return text IsNot Nothing AndAlso text.All(Function(c) Char.IsLetter(c))
         End Function
 
         Public Function ConvertLongToString(ByVal value As Long) As String

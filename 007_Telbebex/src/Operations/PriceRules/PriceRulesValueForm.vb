@@ -714,9 +714,9 @@ Partial Public Class PriceRulesValueForm
     ''' back.
     ''' </summary>
     Private Sub DisableInvalidRow()
-        For i As Integer = 0 To dgView.Columns.GetColumnCount(DataGridViewElementStates.None) - 1
+        For i As Integer = 0 To dgView.Columns.Count - 1
             If dgView.Columns("Name").Index <> i Then
-                Dim invalidCell As DataGridViewCell = dgView.Rows(dgView.Rows.GetRowCount(DataGridViewElementStates.None) - 1).Cells(i)
+                Dim invalidCell As DataGridViewCell = dgView.Rows(dgView.Rows.Count - 1).Cells(i)
                 invalidCell.Tag = invalidCell.ReadOnly
                 invalidCell.ReadOnly = True
             End If
@@ -725,7 +725,7 @@ Partial Public Class PriceRulesValueForm
 
     Private Sub RestoreInvalidRow()
         Dim invalidCell As DataGridViewCell
-        For i As Integer = 0 To dgView.Columns.GetColumnCount(DataGridViewElementStates.None) - 1
+        For i As Integer = 0 To dgView.Columns.Count - 1
             invalidCell = dgView.CurrentRow.Cells(i)
             If invalidCell.Tag IsNot Nothing Then
                 invalidCell.ReadOnly = CBool(invalidCell.Tag)
