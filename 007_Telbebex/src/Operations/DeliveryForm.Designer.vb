@@ -62,7 +62,6 @@ Partial Class DeliveryForm
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(888, 506)
         Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.Default
         Me.Name = "DeliveryForm"
         Me.ResumeLayout(False)

@@ -28,7 +28,6 @@ Namespace Operations
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(888, 506)
         Me.Name = "SaleForm"
         Resources.Dictionary.ApplyResources(Me)
         Me.ResumeLayout(False)

@@ -21,6 +21,8 @@ Namespace Operations
             AddDocumentJob(main, menu, "Delivery", TOperType.Delivery, Function() New DeliveryForm(New Delivery(main.DatabaseApplication, main.DatabaseReplication, main.Config)))
             main.AddJob(menu, "Advanced purchase", Function() New AdvancedPurchaseForm(New AdvancedPurchase(main.DatabaseApplication, main.DatabaseReplication, main.Config)))
             AddDocumentJob(main, menu, "Transfer", TOperType.Transfer, Function() New TransferForm(New Transfer(main.DatabaseApplication, main.DatabaseReplication, main.Config)))
+            AddEditJob(main, menu, "Edit delivery", DocumentType.EditDelivery, Function(acct) New DeliveryForm(Loaded(New Delivery(main.DatabaseApplication, main.DatabaseReplication, main.Config), acct)))
+            AddEditJob(main, menu, "Edit transfer", DocumentType.EditTransfer, Function(acct) New TransferForm(Loaded(New Transfer(main.DatabaseApplication, main.DatabaseReplication, main.Config), acct)))
             AddDocumentJob(main, menu, "Waste", TOperType.Waste, Function() New WasteForm(New Waste(main.DatabaseApplication, main.DatabaseReplication, main.Config)))
             AddDocumentJob(main, menu, "Write-off", TOperType.WriteOut, Function() New WriteOffForm(New WriteOff(main.DatabaseApplication, main.DatabaseReplication, main.Config)))
             AddDocumentJob(main, menu, "Revision", TOperType.Revision, Function() New RevisionForm(New Revision(main.DatabaseApplication, main.DatabaseReplication, main.Config)))
@@ -55,6 +57,31 @@ Namespace Operations
             m_makers(operType) = createForm
             main.AddJob(menu, caption, createForm)
         End Sub
+
+        ''' <summary>
+        ''' Adds a job that opens a saved document: the chooser (ChooseDocumentForm) of the document type lists the
+        ''' documents, and the one picked opens in its form (Edit state), as the documents manager's Edit opens it.
+        ''' </summary>
+        Private Sub AddEditJob(ByVal main As MainForm, ByVal menu As ToolStripMenuItem, ByVal caption As String, ByVal documentType As DocumentType, ByVal createForm As Func(Of Integer, Form))
+            menu.DropDownItems.Add(caption, Nothing,
+                Sub()
+                    If main.DatabaseApplication Is Nothing AndAlso Not main.OpenDatabases() Then Return
+                    Using chooser As New ChooseDocumentForm(main.DatabaseApplication, main.DatabaseReplication, main.Config) With {.ChosenDocumentType = documentType}
+                        ' OK with no document picked (an empty list) opens nothing.
+                        If chooser.ShowDialog(main) <> DialogResult.OK OrElse chooser.SelectedDocNumber = 0 Then Return
+                        Dim frm As Form = createForm(CInt(chooser.SelectedDocNumber))
+                        frm.MdiParent = main
+                        frm.Show()
+                    End Using
+                End Sub)
+        End Sub
+
+        ''' <summary>The document with its number and its saved lines loaded.</summary>
+        Private Function Loaded(Of T As operations)(ByVal document As T, ByVal acct As Integer) As T
+            document.DocNumber = acct
+            document.LoadOperationFromDatabase(acct)
+            Return document
+        End Function
 
         ''' <summary>A new document of the type in its form, as its menu entry opens it; Nothing for a type with no entry.</summary>
         Public Function NewDocumentForm(ByVal operType As TOperType) As OperationsForm
