@@ -59,8 +59,8 @@ Public Class MainForm
         AddJob(mnuExchange, "Export to &accounting", Function() New WarehousePro.ExportToAccountingForm(m_dbApplication, m_config))
         AddJob(mnuExchange, "&Import/export between sites", Function() New WarehousePro.ImportExportOperations(m_dbApplication, m_config, CStr(m_dbApplication.ExecuteScalar("SELECT Name FROM users WHERE ID = ?", m_config.ActiveUserID))))
         AddJob(mnuExchange, "Import &lists (partners, items)", Function() New WarehousePro.ImportListsForm(m_dbApplication, m_config))
-        mnuExchange.DropDownItems.Add("Import from &Excel", Nothing, Sub() ImportDocument(Function() New WarehousePro.ImportFromExcelForm(m_dbApplication, m_config)))
-        mnuExchange.DropDownItems.Add("Auto &request", Nothing, Sub() ImportDocument(Function() New WarehousePro.AutoRequestForm(m_dbApplication, m_config)))
+        AddJob(mnuExchange, "Import from &Excel", Function() ImportedDocument(New WarehousePro.ImportFromExcelForm(m_dbApplication, m_config)))
+        AddJob(mnuExchange, "Auto &request", Function() ImportedDocument(New WarehousePro.AutoRequestForm(m_dbApplication, m_config)))
         AddJob(mnuExchange, "&Delete period", Function() New WarehousePro.DeletePeriodForm(m_dbApplication, m_config))
         mnuMain.Items.Add(mnuExchange)
         stsMain.Items.AddRange(New ToolStripItem() {lblStatus, prbPercent, lblObject, lblDatabase})
@@ -135,7 +135,8 @@ Public Class MainForm
     End Function
 
     ''' <summary>
-    ''' Adds a job to the menu: its entry opens the form that createForm makes, as an MDI child.
+    ''' Adds a job to the menu: its entry opens the form that createForm makes, as an MDI child (none when it makes
+    ''' none, e.g. a dialog before it was cancelled).
     ''' </summary>
     Public Function AddJob(ByVal menu As ToolStripMenuItem, ByVal caption As String, ByVal createForm As Func(Of Form)) As ToolStripMenuItem
         Dim item As ToolStripMenuItem = CType(menu.DropDownItems.Add(caption), ToolStripMenuItem)
@@ -145,7 +146,8 @@ Public Class MainForm
 
     Private Sub OpenJob(ByVal createForm As Func(Of Form))
         If m_dbApplication Is Nothing AndAlso Not OpenDatabases() Then Return
-        ShowChild(createForm())
+        Dim frm As Form = createForm()
+        If frm IsNot Nothing Then ShowChild(frm)
     End Sub
 
     Private Sub ShowChild(ByVal frm As Form)
@@ -155,17 +157,16 @@ Public Class MainForm
 
     ''' <summary>
     ''' Shows an import dialog (Excel, auto request); on OK a new document of the dialog's OperType takes the dialog's
-    ''' ImportTable (operations.ImportOperation) and opens in its form, to be saved.
+    ''' ImportTable (operations.ImportOperation), and its form is returned, to be saved; Nothing when cancelled.
     ''' </summary>
-    Private Sub ImportDocument(ByVal createDialog As Func(Of Form))
-        If m_dbApplication Is Nothing AndAlso Not OpenDatabases() Then Return
-        Using dlg As Object = createDialog()
-            If dlg.ShowDialog(Me) <> DialogResult.OK Then Return
+    Private Function ImportedDocument(ByVal dialog As Form) As Form
+        Using dlg As Object = dialog
+            If dlg.ShowDialog(Me) <> DialogResult.OK Then Return Nothing
             Dim frm As Operations.OperationsForm = Operations.StockDocumentJobs.NewDocumentForm(dlg.OperType)
             frm.Operation.ImportOperation(CType(dlg.ImportTable, DataTable))
-            ShowChild(frm)
+            Return frm
         End Using
-    End Sub
+    End Function
 
     ''' <summary>
     ''' Shows the device manager (reports, pay in and out of the fiscal printer), a window of its own beside the main

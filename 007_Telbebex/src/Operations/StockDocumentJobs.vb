@@ -63,17 +63,14 @@ Namespace Operations
         ''' documents, and the one picked opens in its form (Edit state), as the documents manager's Edit opens it.
         ''' </summary>
         Private Sub AddEditJob(ByVal main As MainForm, ByVal menu As ToolStripMenuItem, ByVal caption As String, ByVal documentType As DocumentType, ByVal createForm As Func(Of Integer, Form))
-            menu.DropDownItems.Add(caption, Nothing,
-                Sub()
-                    If main.DatabaseApplication Is Nothing AndAlso Not main.OpenDatabases() Then Return
+            main.AddJob(menu, caption,
+                Function() As Form
                     Using chooser As New ChooseDocumentForm(main.DatabaseApplication, main.DatabaseReplication, main.Config) With {.ChosenDocumentType = documentType}
                         ' OK with no document picked (an empty list) opens nothing.
-                        If chooser.ShowDialog(main) <> DialogResult.OK OrElse chooser.SelectedDocNumber = 0 Then Return
-                        Dim frm As Form = createForm(CInt(chooser.SelectedDocNumber))
-                        frm.MdiParent = main
-                        frm.Show()
+                        If chooser.ShowDialog(main) <> DialogResult.OK OrElse chooser.SelectedDocNumber = 0 Then Return Nothing
+                        Return createForm(CInt(chooser.SelectedDocNumber))
                     End Using
-                End Sub)
+                End Function)
         End Sub
 
         ''' <summary>The document with its number and its saved lines loaded.</summary>
