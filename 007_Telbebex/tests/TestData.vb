@@ -13,7 +13,12 @@ Friend Module TestData
         Return If(String.IsNullOrEmpty(value), defaultValue, value)
     End Function
 
+    ''' <summary>
+    ''' Opens the test database. The tests begin behind the security key check: no key is attached here, so the
+    ''' licence's block data is emptied first, in the tests' own code (the program's own start keeps the check).
+    ''' </summary>
     Public Function OpenDatabase() As Database
+        Telbebex.OfflineLicense.BlockData = String.Empty
         Return New Database(Setting("TELBEBEX_DB_HOST", "127.0.0.1"), Setting("TELBEBEX_DB_USER", "telbebex"),
                             Setting("TELBEBEX_DB_PASSWORD", "telbebex"), Setting("TELBEBEX_DB_NAME", "telbebex"),
                             Database.DatabaseTypes.MySQL)
