@@ -79,31 +79,63 @@ namespace DrateVan.Tests
             }
         }
 
+        /// <summary>
+        /// The warehouse program's App.config: SQL Server (OLE) at the server given, values
+        /// encrypted as the program writes them, posted to the setup page.
+        /// </summary>
+        private static HttpResponseMessage PostAppConfig(HttpClient http, string server)
+        {
+            var appConfig = "<?xml version=\"1.0\"?><configuration><appSettings>" +
+                            string.Concat(new[] { "Language=1", "DatabaseType=3", "ServerName=" + server, "DatabaseName=telbebex", "UserName=sa", "UserPassword=x" }
+                                .Select(x => x.Split('='))
+                                .Select(x => "<add key=\"" + x[0] + "\" value=\"" + Telbebex.Common.Crypto.EncryptText(x[1]) + "\" />")) +
+                            "</appSettings></configuration>";
+            var form = new MultipartFormDataContent();
+            form.Add(new StringContent(appConfig), "appConfigFile", "App.config");
+            return http.PostAsync("http://127.0.0.1:" + Port + "/", form).Result;
+        }
+
+        private static HttpClient Client()
+        {
+            return new HttpClient(new HttpClientHandler { AllowAutoRedirect = false }) { Timeout = TimeSpan.FromSeconds(120) };
+        }
+
         [Fact]
         public void BeforeSetupThePagesAskForTheAppConfigAndTakeIt()
         {
-            using (var http = new HttpClient(new HttpClientHandler { AllowAutoRedirect = false }) { Timeout = TimeSpan.FromSeconds(120) })
+            using (var http = Client())
             {
                 var page = http.GetAsync("http://127.0.0.1:" + Port + "/Admin/License").Result;
                 Assert.Equal(HttpStatusCode.OK, page.StatusCode);
                 Assert.Contains("Store setup", page.Content.ReadAsStringAsync().Result);
 
-                // The warehouse program's App.config: SQL Server (OLE) at 127.0.0.1, values encrypted
-                // as the program writes them. No SQL Server answers here, so the store keeps asking.
-                var appConfig = "<?xml version=\"1.0\"?><configuration><appSettings>" +
-                                string.Concat(new[] { "Language=1", "DatabaseType=3", "ServerName=127.0.0.1", "DatabaseName=telbebex", "UserName=sa", "UserPassword=x" }
-                                    .Select(x => x.Split('='))
-                                    .Select(x => "<add key=\"" + x[0] + "\" value=\"" + Telbebex.Common.Crypto.EncryptText(x[1]) + "\" />")) +
-                                "</appSettings></configuration>";
-                var form = new MultipartFormDataContent();
-                form.Add(new StringContent(appConfig), "appConfigFile", "App.config");
-                var posted = http.PostAsync("http://127.0.0.1:" + Port + "/", form).Result;
+                // No SQL Server answers at 127.0.0.1 here, so the store keeps asking.
+                var posted = PostAppConfig(http, "127.0.0.1");
 
                 Assert.Equal(HttpStatusCode.Found, posted.StatusCode);
                 Assert.EndsWith("/Home/Config", posted.Headers.Location.ToString());
                 Assert.True(File.Exists(Path.Combine(site, "Config", "App.config")));
                 var again = http.GetAsync(new Uri(new Uri("http://127.0.0.1:" + Port), posted.Headers.Location)).Result.Content.ReadAsStringAsync().Result;
                 Assert.Contains("Store setup", again);
+                Assert.Contains("cannot be reached", again);
+            }
+        }
+
+        /// <summary>A server that is not SQL Server (MariaDB's port): the old App.config is put back.</summary>
+        [Fact]
+        public void AnAppConfigNamingAnotherServerIsRefusedAndTheOldOneKept()
+        {
+            using (var http = Client())
+            {
+                PostAppConfig(http, "127.0.0.1");
+                var old = File.ReadAllText(Path.Combine(site, "Config", "App.config"));
+
+                var posted = PostAppConfig(http, "127.0.0.1,3306");
+
+                Assert.Equal(HttpStatusCode.Found, posted.StatusCode);
+                Assert.EndsWith("/Home/Config", posted.Headers.Location.ToString());
+                Assert.Equal(old, File.ReadAllText(Path.Combine(site, "Config", "App.config")));
+                var again = http.GetAsync(new Uri(new Uri("http://127.0.0.1:" + Port), posted.Headers.Location)).Result.Content.ReadAsStringAsync().Result;
                 Assert.Contains("cannot be reached", again);
             }
         }

@@ -305,10 +305,10 @@ namespace DrateVan.Models.DBContext
                 // This tests the Open flag bit rather than comparing the state for equality.
                 return (dbConnection.State & System.Data.ConnectionState.Open) > 0;
             }
-            catch (SqlException ex)
+            catch (Exception ex) when (ex is SqlException || ex is InvalidOperationException)
             {
-                // Only SqlException is caught; an invalid builder value or other failure still
-                // propagates.
+                // Mono's client throws InvalidOperationException for a server that is not SQL
+                // Server (e.g. MariaDB's port); an invalid builder value still propagates.
                 ErrorReport.LogError(ex);
                 return false;
             }
