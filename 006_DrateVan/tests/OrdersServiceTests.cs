@@ -23,23 +23,6 @@ namespace DrateVan.Tests
 {
     public class OrdersServiceTests
     {
-        /// <summary>A repository over a list, for the store's own tables.</summary>
-        private sealed class ListRepository<T> : IGenericRepository<T> where T : class
-        {
-            public readonly List<T> Rows = new List<T>();
-            public IQueryable<T> GetAll() => Rows.AsQueryable();
-            public IQueryable<T> FindBy(Expression<Func<T, bool>> predicate) => Rows.AsQueryable().Where(predicate);
-            public IQueryable<T> FindBy(Expression<Func<T, bool>> predicate, params string[] navigationProperties) => FindBy(predicate);
-            public void Add(T entity) => Rows.Add(entity);
-            public void Delete(T entity) => Rows.Remove(entity);
-            public void Edit(T entity) { }
-            public bool Save() => true;
-            public void Refresh() { }
-            public int RunRawQuery(string sql, params object[] parameters) => throw new NotSupportedException();
-            public IEnumerable<K> RunQuery<K>(string sql, params object[] parameters) => throw new NotSupportedException();
-            public void Dispose() { }
-        }
-
         private static ShoppingCart Cart()
         {
             WarehouseProConfiguration.ExchangeRate = 1;

@@ -38,6 +38,7 @@ namespace DrateVan.Controllers
         private IDeliveryPointsService deliveryPointsService { get; set; }
         private IStoreLayoutConfigurationService slConfService { get; set; }
         private IChatService chatService { get; set; }
+        private ISeoService seoService { get; set; }
 
         public AdminController(IOrdersService _ordersService,
                                IReportsService _reportsService,
@@ -46,7 +47,8 @@ namespace DrateVan.Controllers
                                INomenclaturesService _nomenclaturesService,
                                IPaymentsService _paymentsService,
                                IStoreLayoutConfigurationService _slConfService,
-                               IChatService _chatService)
+                               IChatService _chatService,
+                               ISeoService _seoService)
             : base()
         {
             reportsService = _reportsService;
@@ -57,6 +59,7 @@ namespace DrateVan.Controllers
             paymentsService = _paymentsService;
             slConfService = _slConfService;
             chatService = _chatService;
+            seoService = _seoService;
             // The delivery points service comes from the shipping factory for DeliveryPoint, not
             // from the constructor parameters.
             deliveryPointsService = (IDeliveryPointsService)ShippingServiceFactory.GetInstance(DeliveryMethod.DeliveryPoint);
@@ -92,12 +95,11 @@ namespace DrateVan.Controllers
             if (storeItemRed == null)
             {
                 //Check if item exists in current database. If not - get first item referenced.
-                if (!storeService.ItemExists(itemId))
-                {
-                    var firstReference = storeService.GetSingleItem(itemId, GoodPriceGroup.PriceOut1);
-                    itemId = firstReference.ID;
-                }
-                storeItemRed = storeService.AddStoreItemReference(itemId);
+                storeItemRed = storeService.ItemExists(itemId) ? storeService.AddStoreItemReference(itemId) : storeService.GetFirstStoreItemReference();
+            }
+            if (storeItemRed == null)
+            {
+                return HttpNotFound();
             }
 
             ViewData["Culture"] = GetCultureName();
@@ -111,6 +113,26 @@ namespace DrateVan.Controllers
         public void UpdateProductDescription([System.Web.Http.FromBody]ItemForCourierParams CourierParams, StoreItemReference itemRef)
         {
             storeService.UpdateStoreItemReference(itemRef, CourierParams);
+        }
+
+        /// <summary>The SEO of a product group, kept on the group's menu item.</summary>
+        public ActionResult GroupSeo(int groupID = -1)
+        {
+            ViewData["ItemsGroups"] = nomenclaturesService.ItemGroupsList.Select(x => new SelectListItem()
+            {
+                Text = x.Name,
+                Value = x.ID.ToString(),
+                Selected = x.ID == groupID
+            })
+                .ToList();
+            return View(seoService.GetSeoByItemsGroupID(groupID) ?? new Models.Menu.StoreMenuItem { WHPGroupID = groupID });
+        }
+
+        [HttpPost]
+        public ActionResult GroupSeo(Models.Menu.StoreMenuItem model)
+        {
+            TempData["message"] = seoService.SaveItemsGroupsSEO(model) ? Resources.Dictionary.strAlertEditSuccessful : Resources.Dictionary.strAlertEditError;
+            return RedirectToAction("GroupSeo", new { groupID = model.WHPGroupID });
         }
 
         public ActionResult Galleries(int groupID = -1)

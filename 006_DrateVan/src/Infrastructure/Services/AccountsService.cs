@@ -375,14 +375,8 @@ namespace DrateVan.Infrastructure.Services
         // Public - non administrative
         public OperationStatus LoginPublic(LoginModel model)
         {
-            bool status = false;
-
-            status = IsDeleted(model.UserName);
-            
-            if (!status)
-            {
-                status = WebSecurity.Login(model.UserName, model.Password, persistCookie: model.RememberMe);
-            }
+            // A deleted account does not sign in.
+            bool status = !IsDeleted(model.UserName) && WebSecurity.Login(model.UserName, model.Password, persistCookie: model.RememberMe);
             
             return new OperationStatus
             {

@@ -54,6 +54,10 @@ namespace DrateVan.Infrastructure.Services
         bool UpdateStoreItemReference(StoreItemReference itemRef, Models.ViewModels.ItemForCourierParams prms);
         StoreItemReference AddStoreItemReference(int itemId);
         /// <summary>
+        /// The reference of the lowest item ID, with its StoreItem; null while none exists.
+        /// </summary>
+        StoreItemReference GetFirstStoreItemReference();
+        /// <summary>
         /// Checks cart quantities against item minimums.
         /// </summary>
         OperationStatus ValidateMinQtty(ShoppingCart cart);

@@ -430,6 +430,11 @@ namespace DrateVan.Infrastructure.Services
             return dbItemRef;
         }
 
+        public StoreItemReference GetFirstStoreItemReference()
+        {
+            return storeItemsRefRepo.FindBy(x => true, "StoreItem").OrderBy(x => x.ItemID).FirstOrDefault();
+        }
+
         public bool UpdateStoreItemReference(StoreItemReference itemRef, ItemForCourierParams prms)
         {
             // First() throws when no reference exists, so AddStoreItemReference must be called
