@@ -1,8 +1,9 @@
 // Stand-in for the Speedy courier's SOAP client (SpeedyServices.SpeedyClient over the
 // Speedy_Services service reference). The courier's web service is a server outside this program
 // and cannot be had here, so this client takes the account as the real one does and answers every
-// call as an unreachable service would: prices throw, bills of lading and pickup orders come back
-// refused with the reason, so the store's own error paths run.
+// shipment call as an unreachable service would: prices throw, bills of lading and pickup orders
+// come back refused with the reason, so the store's own error paths run. Its list of service types
+// is its own single one, so the bill of lading's form has a service to offer.
 using System;
 using System.Collections.Generic;
 using ShippingDetails.Contracts;
@@ -63,6 +64,12 @@ namespace SpeedyServices
         public OperationStatus CreateOrder(List<long> BolIds, string ContactName, string phoneNumber, DateTime pickupDate, object additionalParams = null)
         {
             return new OperationStatus { Status = false, Message = Unreachable };
+        }
+
+        /// <summary>The courier's service types for a bill of lading: its ID and name.</summary>
+        public Dictionary<int, string> ListServices()
+        {
+            return new Dictionary<int, string> { { 1, "Standard" } };
         }
 
         /// <summary>The PDF of a bill of lading, which only the courier's server renders.</summary>

@@ -102,6 +102,10 @@ namespace DrateVan.Infrastructure.Services.Shipping
                 new SelectListItem { Text = Resources.Dictionary.strReceiver, Value = "1", Selected = true }
             };
             model.HasError = Client == null || model.Order == null;
+            if (Client != null)
+            {
+                model.ServiceTypes = Client.ListServices().Select(x => new SelectListItem { Text = x.Value, Value = x.Key.ToString() }).ToList();
+            }
             return model;
         }
 
