@@ -1,12 +1,35 @@
 // Stand-in for ASP.NET SignalR's server side (Microsoft.AspNet.SignalR): only HubConfiguration,
 // DefaultDependencyResolver and RouteCollection.MapHubs, which 006_DrateVan's RouteConfig and
-// NinjectSignalRDependencyResolver use. No hub host runs here: the hub route "signalr/..." is
-// registered and answers 503 Service Unavailable, so the rest of the routes work as ordered.
+// NinjectSignalRDependencyResolver use, and the Hub members its ChatHub calls. No hub host runs
+// here: the hub route "signalr/..." is registered and answers 503 Service Unavailable, so the rest
+// of the routes work as ordered, and no hub is ever made.
 using System;
 using System.Collections.Generic;
 using System.Linq;
+using System.Security.Principal;
+using System.Threading.Tasks;
 using System.Web;
 using System.Web.Routing;
+using Microsoft.AspNet.SignalR.Hubs;
+
+namespace Microsoft.AspNet.SignalR.Hubs
+{
+    public class HubCallerContext
+    {
+        public string ConnectionId { get; set; }
+
+        public IPrincipal User { get; set; }
+
+        public IDictionary<string, Cookie> RequestCookies { get; set; }
+    }
+
+    public interface IHubCallerConnectionContext
+    {
+        dynamic Caller { get; }
+
+        dynamic Group(string groupName, params string[] excludeConnectionIds);
+    }
+}
 
 namespace Microsoft.AspNet.SignalR
 {
@@ -21,6 +44,33 @@ namespace Microsoft.AspNet.SignalR
         public virtual IEnumerable<object> GetServices(Type serviceType)
         {
             return Enumerable.Empty<object>();
+        }
+    }
+
+    public class Cookie
+    {
+        public string Name { get; set; }
+
+        public string Value { get; set; }
+    }
+
+    public interface IGroupManager
+    {
+        Task Add(string connectionId, string groupName);
+    }
+
+    /// <summary>The base of a hub; the host sets the caller, its clients and the groups.</summary>
+    public abstract class Hub
+    {
+        public IHubCallerConnectionContext Clients { get; set; }
+
+        public HubCallerContext Context { get; set; }
+
+        public IGroupManager Groups { get; set; }
+
+        public virtual Task OnDisconnected()
+        {
+            return Task.FromResult<object>(null);
         }
     }
 
