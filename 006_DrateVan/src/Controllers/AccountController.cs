@@ -35,7 +35,7 @@ namespace DrateVan.Controllers
         {
             if (ModelState.IsValid)
             {
-                var status = Roles.IsUserInRole(model.UserName, "User") ? accountsService.LoginPublic(model) : accountsService.LoginAdmin(model);
+                var status = WebSecurity.UserExists(model.UserName) && Roles.IsUserInRole(model.UserName, "User") ? accountsService.LoginPublic(model) : accountsService.LoginAdmin(model);
                 if (status.Status)
                 {
                     return Url.IsLocalUrl(returnUrl) ? (ActionResult)Redirect(returnUrl) : Redirect("~/");
