@@ -10,7 +10,6 @@ Imports System.Drawing.Printing
 Imports System.IO
 Imports Telbebex.Common
 Imports System.Xml
-Imports System.Net.Mail
 
 Public Class PrintCenter
     Implements IDisposable

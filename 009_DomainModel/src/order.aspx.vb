@@ -15,7 +15,6 @@ Imports System.Data
 Imports MySql.Data.MySqlClient
 Imports Telbebex.CommonTools.Tools
 Imports Telbebex.Common
-Imports Tools
 Imports System.Collections.Generic
 
 Public Class Store_order

@@ -2,7 +2,6 @@ Imports Telbebex.Common
 Imports Telbebex.Common.Delegates
 Imports Telbebex.Resources
 Imports Telbebex.Controls
-Imports Telbebex.Nomenclatures
 Imports Telbebex.WarehousePro.Entities
 Imports System.Globalization
 

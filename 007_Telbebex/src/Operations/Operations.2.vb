@@ -2,7 +2,6 @@ Imports Telbebex.Common.CommonModule
 
 Imports Telbebex.Common
 Imports Telbebex.Data
-Imports Telbebex.Nomenclatures
 Imports Telbebex.Data.Classes
 Imports Telbebex.Common.Classes
 Imports Telbebex.Operations.PriceRules

@@ -1,5 +1,5 @@
 Imports Telbebex.Operations
-Imports Telbebex.Common.CommonModule
+Imports Telbebex.CommonModule
 Imports Telbebex.ModuleCollection
 Imports System.ComponentModel
 Imports Telbebex.Security.UserSecurity

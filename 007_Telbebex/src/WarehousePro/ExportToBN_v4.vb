@@ -1,4 +1,4 @@
-Imports Telbebex.Data.Database.DatabaseTypes
+Imports Telbebex.Data.Database.DBTypes
 Imports Telbebex.Common.CommonModule
 Imports System.Data
 Imports Telbebex.CommonDatabase

@@ -1,7 +1,6 @@
 Imports Telbebex.Common
 Imports Telbebex.Common.CommonModule
 Imports Telbebex.Resources
-Imports Telbebex.Setup.Configuration
 
 Namespace WarehousePro
 Partial Class ImportFromExcelForm

@@ -2,7 +2,7 @@ Imports Telbebex.Data
 Imports Telbebex.Common
 Imports Telbebex.Common.CommonModule
 Imports Telbebex.Setup
-Imports Telbebex.Operations.PriceRules.PRInterpretator
+Imports Telbebex.PRInterpretator
 Imports Telbebex.Controls
 
 Namespace Operations.PriceRules

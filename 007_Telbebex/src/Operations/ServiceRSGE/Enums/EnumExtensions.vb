@@ -1,4 +1,3 @@
-Imports System.Runtime.CompilerServices
 Imports Telbebex.Common.CommonModule
 
 Namespace Operations.ServiceRSGE.Enums
