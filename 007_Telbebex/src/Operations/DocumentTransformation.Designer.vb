@@ -355,7 +355,7 @@ Partial Class DocumentTransformation
         Me.Controls.Add(Me.btnOK)
         Me.Controls.Add(Me.cbTransformTo)
         Me.Controls.Add(Me.cbTransformFrom)
-        Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.Bulgarian
+        Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.BG
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.KeyPreview = True
         Me.MinimizeBox = False

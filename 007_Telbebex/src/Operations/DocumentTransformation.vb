@@ -88,7 +88,7 @@ Namespace Operations
 			Dim itemIndex As Integer
 			For itemIndex = 0 To ind.GetLength(0) - 1
 				Select Case ind(itemIndex)
-					Case CommonModule.TOperType.Delivery
+					Case CommonModule.TOperType.OPER_DELIVERY
 						cmb.Items.Add(Dictionary.GetResource("strDeliveryOp"))
 						' Only the target list gets the advanced purchase entry, placed right
 						' after delivery. btnOK_Click maps it to OPER_DELIVERY with
@@ -97,39 +97,39 @@ Namespace Operations
 						If cmb.Name = "cbTransformTo" Then
 							cmb.Items.Add(Dictionary.GetResource("mnuEditDocsAdvancedPurchase.Text"))
 						End If
-					Case CommonModule.TOperType.Sale
+					Case CommonModule.TOperType.OPER_SALE
 						cmb.Items.Add(Dictionary.GetResource("strSaleOp"))
-					Case CommonModule.TOperType.ConsignationAccounting
+					Case CommonModule.TOperType.OPER_HELPCONSIGNMENT
 						cmb.Items.Add(Dictionary.GetResource("strHelpConsigAcct"))
-					Case CommonModule.TOperType.Request
+					Case CommonModule.TOperType.OPER_REQUEST
 						cmb.Items.Add(Dictionary.GetResource("strRequest"))
-					Case CommonModule.TOperType.Offer
+					Case CommonModule.TOperType.OPER_OFFER
 						cmb.Items.Add(Dictionary.GetResource("strOffer"))
-					Case CommonModule.TOperType.ProformaInvoice
+					Case CommonModule.TOperType.OPER_PROFORM
 						cmb.Items.Add(Dictionary.GetResource("strProformInvoice"))
-					Case CommonModule.TOperType.Order
+					Case CommonModule.TOperType.OPER_ORDER
 						cmb.Items.Add(Dictionary.GetResource("strOrderOp"))
-					Case CommonModule.TOperType.WarrantyCard
+					Case CommonModule.TOperType.OPER_GUARANTEE_CARD
 						cmb.Items.Add(Dictionary.GetResource("strWarrantyCard"))
-					Case CommonModule.TOperType.ConsignationGiving
+					Case CommonModule.TOperType.OPER_CONSIGNMENT
 						cmb.Items.Add(Dictionary.GetResource("strConsigGivingTooltip"))
-					Case CommonModule.TOperType.Transfer
+					Case CommonModule.TOperType.OPER_TRANSFER
 						cmb.Items.Add(Dictionary.GetResource("strTransferOp"))
-					Case CommonModule.TOperType.Waste
+					Case CommonModule.TOperType.OPER_WASTE
 						cmb.Items.Add(Dictionary.GetResource("strWasteOp"))
-					Case CommonModule.TOperType.WriteOut
+					Case CommonModule.TOperType.OPER_WRITEOFF
 						cmb.Items.Add(Dictionary.GetResource("strWriteOutToolbar"))
-					Case CommonModule.TOperType.DebitNote
+					Case CommonModule.TOperType.OPER_DEBIT_NOTE
 						cmb.Items.Add(Dictionary.GetResource("strDebitNote"))
-					Case CommonModule.TOperType.CreditNote
+					Case CommonModule.TOperType.OPER_CREDIT_NOTE
 						cmb.Items.Add(Dictionary.GetResource("strCreditNote"))
-					Case CommonModule.TOperType.Refund
+					Case CommonModule.TOperType.OPER_REFUND
 						cmb.Items.Add(Dictionary.GetResource("strRefund"))
-					Case CommonModule.TOperType.Production
+					Case CommonModule.TOperType.OPER_PRODUCTION
 						cmb.Items.Add(Dictionary.GetResource("strProductionToolbar"))
-					Case CommonModule.TOperType.ComplexProduction
+					Case CommonModule.TOperType.OPER_COMPLEX_PRODUCTION
 						cmb.Items.Add(Dictionary.GetResource("strComplexProductionTooltip"))
-					Case CommonModule.TOperType.Revision
+					Case CommonModule.TOperType.OPER_REVISION
 						cmb.Items.Add(Dictionary.GetResource("strRevisionOp"))
 					Case Else
 						Debug.Assert(False, "The resource for the target operation is not set!")
@@ -143,12 +143,12 @@ Namespace Operations
 		''' </summary>
 		Private Sub LocalizeControlsByLanguage()
 			Select Case CType(m_config.Language, CommonModule.TLanguage)
-				Case CommonModule.TLanguage.English
+				Case CommonModule.TLanguage.liEnglish
 					lblInto.Width = 36
-				Case CommonModule.TLanguage.French
+				Case CommonModule.TLanguage.liFrench
 					lblInto.Width = 42
 					lblInto.Location = New System.Drawing.Point(lblInto.Location.X - 2, lblInto.Location.Y)
-				Case CommonModule.TLanguage.Bulgarian
+				Case CommonModule.TLanguage.liBulgarian
 					lblTrans.Width -= 10
 					ucDateFilter.Width -= 10
 					dgView.Width -= 10
@@ -173,7 +173,7 @@ Namespace Operations
 					lbSearchText.Location = New System.Drawing.Point(482, 325)
 					lbSearch.Location = New System.Drawing.Point(482, 341)
 					chbFilter.Location = New System.Drawing.Point(482, 357)
-				Case CommonModule.TLanguage.Russian
+				Case CommonModule.TLanguage.liRussian
 					grpSortOrder.Width = 96
 					rdbByDocument.Width = 88
 					rdbByCompany.Width = 88
@@ -190,7 +190,7 @@ Namespace Operations
 					rdbByDate.Location = New System.Drawing.Point(4, 60)
 					rdbByOperator.Location = New System.Drawing.Point(4, 77)
 					rdbBySum.Location = New System.Drawing.Point(4, 94)
-				Case CommonModule.TLanguage.German
+				Case CommonModule.TLanguage.liGerman
 					lbSearchText.Height = 26
 
 					grpSortOrder.Location = New System.Drawing.Point(492, 202)
@@ -212,43 +212,43 @@ Namespace Operations
 			' must be the ones FillCombo adds.
 			Dim operation As String = cbTransformFrom.SelectedItem.ToString()
 			If operation = Dictionary.GetResource("strDeliveryOp") Then
-				LoadOperations(CommonModule.TOperType.Delivery, "PriceIn")
+				LoadOperations(CommonModule.TOperType.OPER_DELIVERY, "PriceIn")
 			ElseIf operation = Dictionary.GetResource("strSaleOp") Then
-				LoadOperations(CommonModule.TOperType.Sale, "PriceOut")
+				LoadOperations(CommonModule.TOperType.OPER_SALE, "PriceOut")
 			ElseIf operation = Dictionary.GetResource("strConsigGivingTooltip") Then
-				LoadOperations(CommonModule.TOperType.ConsignationGiving, "PriceOut")
+				LoadOperations(CommonModule.TOperType.OPER_CONSIGNMENT, "PriceOut")
 			ElseIf operation = Dictionary.GetResource("strHelpConsigAcct") Then
-				LoadOperations(CommonModule.TOperType.ConsignationAccounting, "PriceOut")
+				LoadOperations(CommonModule.TOperType.OPER_HELPCONSIGNMENT, "PriceOut")
 			ElseIf operation = Dictionary.GetResource("strRequest") Then
 				cbModifySourceDoc.Enabled = True
-				LoadOperations(CommonModule.TOperType.Request, "PriceIn")
+				LoadOperations(CommonModule.TOperType.OPER_REQUEST, "PriceIn")
 			ElseIf operation = Dictionary.GetResource("strOffer") Then
 				cbModifySourceDoc.Enabled = True
-				LoadOperations(CommonModule.TOperType.Offer, "PriceOut")
+				LoadOperations(CommonModule.TOperType.OPER_OFFER, "PriceOut")
 			ElseIf operation = Dictionary.GetResource("strProformInvoice") Then
 				cbModifySourceDoc.Enabled = True
-				LoadOperations(CommonModule.TOperType.ProformaInvoice, "PriceOut")
+				LoadOperations(CommonModule.TOperType.OPER_PROFORM, "PriceOut")
 			ElseIf operation = Dictionary.GetResource("strOrderOp") Then
 				cbModifySourceDoc.Enabled = True
-				LoadOperations(CommonModule.TOperType.Order, "PriceOut")
+				LoadOperations(CommonModule.TOperType.OPER_ORDER, "PriceOut")
 			ElseIf operation = Dictionary.GetResource("strWasteOp") Then
-				LoadOperations(CommonModule.TOperType.Waste, "PriceIn")
+				LoadOperations(CommonModule.TOperType.OPER_WASTE, "PriceIn")
 			ElseIf operation = Dictionary.GetResource("strWriteOutToolbar") Then
-				LoadOperations(CommonModule.TOperType.WriteOut, "PriceIn")
+				LoadOperations(CommonModule.TOperType.OPER_WRITEOFF, "PriceIn")
 			ElseIf operation = Dictionary.GetResource("strTransferOp") Then
-				LoadOperations(CommonModule.TOperType.Transfer, "PriceIn")
+				LoadOperations(CommonModule.TOperType.OPER_TRANSFER, "PriceIn")
 			ElseIf operation = Dictionary.GetResource("strDebitNote") Then
-				LoadOperations(CommonModule.TOperType.DebitNote, "PriceOut")
+				LoadOperations(CommonModule.TOperType.OPER_DEBIT_NOTE, "PriceOut")
 			ElseIf operation = Dictionary.GetResource("strCreditNote") Then
-				LoadOperations(CommonModule.TOperType.CreditNote, "PriceIn")
+				LoadOperations(CommonModule.TOperType.OPER_CREDIT_NOTE, "PriceIn")
 			ElseIf operation = Dictionary.GetResource("strRefund") Then
-				LoadOperations(CommonModule.TOperType.Refund, "PriceOut")
+				LoadOperations(CommonModule.TOperType.OPER_REFUND, "PriceOut")
 			ElseIf operation = Dictionary.GetResource("strProductionToolbar") Then
-				LoadOperations(CommonModule.TOperType.Production, "PriceIn")
+				LoadOperations(CommonModule.TOperType.OPER_PRODUCTION, "PriceIn")
 			ElseIf operation = Dictionary.GetResource("strComplexProductionTooltip") Then
-				LoadOperations(CommonModule.TOperType.ComplexProduction, "PriceIn")
+				LoadOperations(CommonModule.TOperType.OPER_COMPLEX_PRODUCTION, "PriceIn")
 			ElseIf operation = Dictionary.GetResource("strRevisionOp") Then
-				LoadOperations(CommonModule.TOperType.Revision, "PriceIn")
+				LoadOperations(CommonModule.TOperType.OPER_REVISION, "PriceIn")
 			Else
 				' An unrecognised source leaves the grid empty.
 				dgView.DataSource = Nothing
@@ -498,7 +498,7 @@ Namespace Operations
 
 			ucDateFilter.DateRangeSelectedIndex = CType(_statePersistency.ReadState("DateFilter", "SelectedIndex", 1), Integer)
 			' Only the range with ID 5 has its stored dates restored and the grid reloaded here.
-			If ucDateFilter.SelectedDateRange.Value = 5 Then
+			If ucDateFilter.SelectedDateRange.ID = 5 Then
 				ucDateFilter.DateFrom = CType(_statePersistency.ReadState("FilterByDate", "DateFrom", Date.Now), Date)
 				ucDateFilter.DateTo = CType(_statePersistency.ReadState("FilterByDate", "DateTo", Date.Now), Date)
 				LoadData()
@@ -730,7 +730,7 @@ Namespace Operations
 				LocalizeControlsByLanguage()
 				CommonModule.SetHelpKeyword(Me, Dictionary.GetResource("strHelpDocTransform"))
 
-				dgView.Type = Telbebex.Controls.MIDataGridView.DataGridViewType.ComboBoxDataGridView
+				dgView.Type = Controls.MIDataGridView.DataGridViewType.ComboBoxDataGridView
 
 				stateFileName = String.Concat("Transformation2_XML.dat")
 
@@ -741,24 +741,24 @@ Namespace Operations
 
 				cbTransformTo.Items.Clear()
 
-				FillCombo(cbTransformFrom, CommonModule.TOperType.Sale, _
-				  CommonModule.TOperType.Delivery, CommonModule.TOperType.Production, _
-				  CommonModule.TOperType.ComplexProduction, CommonModule.TOperType.Transfer, _
-					CommonModule.TOperType.Waste, CommonModule.TOperType.WriteOut, _
-				  CommonModule.TOperType.Refund, CommonModule.TOperType.DebitNote, CommonModule.TOperType.CreditNote, _
-				  CommonModule.TOperType.ConsignationGiving, CommonModule.TOperType.ConsignationAccounting, _
-				  CommonModule.TOperType.Order, CommonModule.TOperType.Offer, _
-				  CommonModule.TOperType.ProformaInvoice, CommonModule.TOperType.Request, CommonModule.TOperType.Revision)
+				FillCombo(cbTransformFrom, CommonModule.TOperType.OPER_SALE, _
+				  CommonModule.TOperType.OPER_DELIVERY, CommonModule.TOperType.OPER_PRODUCTION, _
+				  CommonModule.TOperType.OPER_COMPLEX_PRODUCTION, CommonModule.TOperType.OPER_TRANSFER, _
+					CommonModule.TOperType.OPER_WASTE, CommonModule.TOperType.OPER_WRITEOFF, _
+				  CommonModule.TOperType.OPER_REFUND, CommonModule.TOperType.OPER_DEBIT_NOTE, CommonModule.TOperType.OPER_CREDIT_NOTE, _
+				  CommonModule.TOperType.OPER_CONSIGNMENT, CommonModule.TOperType.OPER_HELPCONSIGNMENT, _
+				  CommonModule.TOperType.OPER_ORDER, CommonModule.TOperType.OPER_OFFER, _
+				  CommonModule.TOperType.OPER_PROFORM, CommonModule.TOperType.OPER_REQUEST, CommonModule.TOperType.OPER_REVISION)
 
 
-				FillCombo(cbTransformTo, CommonModule.TOperType.Sale, _
-				CommonModule.TOperType.Delivery, CommonModule.TOperType.Transfer, _
-				CommonModule.TOperType.Waste, CommonModule.TOperType.WriteOut, _
-				CommonModule.TOperType.Refund, CommonModule.TOperType.DebitNote, CommonModule.TOperType.CreditNote, _
-				CommonModule.TOperType.ConsignationGiving, CommonModule.TOperType.Order, _
-				CommonModule.TOperType.Offer, CommonModule.TOperType.ProformaInvoice, _
-				CommonModule.TOperType.Request, CommonModule.TOperType.WarrantyCard, _
-				CommonModule.TOperType.Revision)
+				FillCombo(cbTransformTo, CommonModule.TOperType.OPER_SALE, _
+				CommonModule.TOperType.OPER_DELIVERY, CommonModule.TOperType.OPER_TRANSFER, _
+				CommonModule.TOperType.OPER_WASTE, CommonModule.TOperType.OPER_WRITEOFF, _
+				CommonModule.TOperType.OPER_REFUND, CommonModule.TOperType.OPER_DEBIT_NOTE, CommonModule.TOperType.OPER_CREDIT_NOTE, _
+				CommonModule.TOperType.OPER_CONSIGNMENT, CommonModule.TOperType.OPER_ORDER, _
+				CommonModule.TOperType.OPER_OFFER, CommonModule.TOperType.OPER_PROFORM, _
+				CommonModule.TOperType.OPER_REQUEST, CommonModule.TOperType.OPER_GUARANTEE_CARD, _
+				CommonModule.TOperType.OPER_REVISION)
 
 				' The modify-source list must be filled before LoadControlsState restores its
 				' index.
@@ -811,106 +811,106 @@ Namespace Operations
 			' have to cover the same source types.
 			Dim srcOp As String = cbTransformFrom.SelectedItem.ToString()
 			If srcOp = Dictionary.GetResource("strDeliveryOp") Then
-				m_srcOperType = CommonModule.TOperType.Delivery
+				m_srcOperType = CommonModule.TOperType.OPER_DELIVERY
 			ElseIf srcOp = Dictionary.GetResource("strSaleOp") Then
-				m_srcOperType = CommonModule.TOperType.Sale
+				m_srcOperType = CommonModule.TOperType.OPER_SALE
 			ElseIf srcOp = Dictionary.GetResource("strConsigGivingTooltip") Then
-				m_srcOperType = CommonModule.TOperType.ConsignationGiving
+				m_srcOperType = CommonModule.TOperType.OPER_CONSIGNMENT
 			ElseIf srcOp = Dictionary.GetResource("strHelpConsigAcct") Then
-				m_srcOperType = CommonModule.TOperType.ConsignationAccounting
+				m_srcOperType = CommonModule.TOperType.OPER_HELPCONSIGNMENT
 			ElseIf srcOp = Dictionary.GetResource("strRequest") Then
-				m_srcOperType = CommonModule.TOperType.Request
+				m_srcOperType = CommonModule.TOperType.OPER_REQUEST
 			ElseIf srcOp = Dictionary.GetResource("strOffer") Then
-				m_srcOperType = CommonModule.TOperType.Offer
+				m_srcOperType = CommonModule.TOperType.OPER_OFFER
 			ElseIf srcOp = Dictionary.GetResource("strProformInvoice") Then
-				m_srcOperType = CommonModule.TOperType.ProformaInvoice
+				m_srcOperType = CommonModule.TOperType.OPER_PROFORM
 			ElseIf srcOp = Dictionary.GetResource("strOrderOp") Then
-				m_srcOperType = CommonModule.TOperType.Order
+				m_srcOperType = CommonModule.TOperType.OPER_ORDER
 			ElseIf srcOp = Dictionary.GetResource("strWasteOp") Then
-				m_srcOperType = CommonModule.TOperType.Waste
+				m_srcOperType = CommonModule.TOperType.OPER_WASTE
 			ElseIf srcOp = Dictionary.GetResource("strWriteOutToolbar") Then
-				m_srcOperType = CommonModule.TOperType.WriteOut
+				m_srcOperType = CommonModule.TOperType.OPER_WRITEOFF
 			ElseIf srcOp = Dictionary.GetResource("strTransferOp") Then
 				m_srcOperType = 7
 			ElseIf srcOp = Dictionary.GetResource("strRefund") Then
-				m_srcOperType = CommonModule.TOperType.Refund
+				m_srcOperType = CommonModule.TOperType.OPER_REFUND
 			ElseIf srcOp = Dictionary.GetResource("strDebitNote") Then
-				m_srcOperType = CommonModule.TOperType.DebitNote
+				m_srcOperType = CommonModule.TOperType.OPER_DEBIT_NOTE
 			ElseIf srcOp = Dictionary.GetResource("strCreditNote") Then
-				m_srcOperType = CommonModule.TOperType.CreditNote
+				m_srcOperType = CommonModule.TOperType.OPER_CREDIT_NOTE
 			ElseIf srcOp = Dictionary.GetResource("strProductionToolbar") Then
-				m_srcOperType = CommonModule.TOperType.Production
+				m_srcOperType = CommonModule.TOperType.OPER_PRODUCTION
 			ElseIf srcOp = Dictionary.GetResource("strComplexProductionTooltip") Then
-				m_srcOperType = CommonModule.TOperType.ComplexProduction
+				m_srcOperType = CommonModule.TOperType.OPER_COMPLEX_PRODUCTION
 			ElseIf srcOp = Dictionary.GetResource("strRevisionOp") Then
-				m_srcOperType = CommonModule.TOperType.Revision
+				m_srcOperType = CommonModule.TOperType.OPER_REVISION
 			Else
 				Debug.Assert(False, "Source OperType for the selected operation is not set!")
 			End If
 
 			Dim destOp As String = cbTransformTo.SelectedItem.ToString()
 			If destOp = Dictionary.GetResource("strDeliveryOp") Then
-				m_ToOperType = CommonModule.TOperType.Delivery
+				m_ToOperType = CommonModule.TOperType.OPER_DELIVERY
 
 				formsToActivate = New String() {"mnuOperations", "mnuOperDeliveries"}
 			ElseIf destOp = Dictionary.GetResource("mnuEditDocsAdvancedPurchase.Text") Then
-				m_ToOperType = CommonModule.TOperType.Delivery
+				m_ToOperType = CommonModule.TOperType.OPER_DELIVERY
 				m_isAdvancedPurchase = True
 
 				formsToActivate = New String() {"mnuOperations", "mnuOperManagement", "mnuOperManagementAdvancedPurchase"}
 			ElseIf destOp = Dictionary.GetResource("strSaleOp") Then
-				m_ToOperType = CommonModule.TOperType.Sale
+				m_ToOperType = CommonModule.TOperType.OPER_SALE
 
 				formsToActivate = New String() {"mnuOperations", "mnuOperSales"}
 			ElseIf destOp = Dictionary.GetResource("strRequest") Then
-				m_ToOperType = CommonModule.TOperType.Request
+				m_ToOperType = CommonModule.TOperType.OPER_REQUEST
 
 				formsToActivate = New String() {"mnuOperations", "mnuOperManagement", "mnuOperManagementRequests"}
 			ElseIf destOp = Dictionary.GetResource("strOffer") Then
-				m_ToOperType = CommonModule.TOperType.Offer
+				m_ToOperType = CommonModule.TOperType.OPER_OFFER
 				formsToActivate = New String() {"mnuOperations", "mnuOperManagement", "mnuOperManagementOffers"}
 			ElseIf destOp = Dictionary.GetResource("strProformInvoice") Then
-				m_ToOperType = CommonModule.TOperType.ProformaInvoice
+				m_ToOperType = CommonModule.TOperType.OPER_PROFORM
 
 				formsToActivate = New String() {"mnuOperations", "mnuOperManagement", "mnuOperManagementProforms"}
 			ElseIf destOp = Dictionary.GetResource("strOrderOp") Then
-				m_ToOperType = CommonModule.TOperType.Order
+				m_ToOperType = CommonModule.TOperType.OPER_ORDER
 
 				formsToActivate = New String() {"mnuOperations", "mnuOperManagement", "mnuOperManagementOrders"}
 			ElseIf destOp = Dictionary.GetResource("strWarrantyCard") Then
-				m_ToOperType = CommonModule.TOperType.WarrantyCard
+				m_ToOperType = CommonModule.TOperType.OPER_GUARANTEE_CARD
 
 				formsToActivate = New String() {"mnuOperations", "mnuOperManagement", "mnuOperManagementGuarantees"}
 			ElseIf destOp = Dictionary.GetResource("strConsigGivingTooltip") Then
-				m_ToOperType = CommonModule.TOperType.ConsignationGiving
+				m_ToOperType = CommonModule.TOperType.OPER_CONSIGNMENT
 
 				formsToActivate = New String() {"mnuOperations", "mnuOperConsignation", "mnuOperConsignationGive"}
 			ElseIf destOp = Dictionary.GetResource("strTransferOp") Then
-				m_ToOperType = CommonModule.TOperType.Transfer
+				m_ToOperType = CommonModule.TOperType.OPER_TRANSFER
 
 				formsToActivate = New String() {"mnuOperations", "mnuOperTransfer"}
 			ElseIf destOp = Dictionary.GetResource("strWasteOp") Then
-				m_ToOperType = CommonModule.TOperType.Waste
+				m_ToOperType = CommonModule.TOperType.OPER_WASTE
 
 				formsToActivate = New String() {"mnuOperations", "mnuOperWaste"}
 			ElseIf destOp = Dictionary.GetResource("strWriteOutToolbar") Then
-				m_ToOperType = CommonModule.TOperType.WriteOut
+				m_ToOperType = CommonModule.TOperType.OPER_WRITEOFF
 
 				formsToActivate = New String() {"mnuOperations", "mnuOperWriteOut"}
 			ElseIf destOp = Dictionary.GetResource("strRefund") Then
-				m_ToOperType = CommonModule.TOperType.Refund
+				m_ToOperType = CommonModule.TOperType.OPER_REFUND
 
 				formsToActivate = New String() {"mnuOperations", "mnuOperRefund"}
 			ElseIf destOp = Dictionary.GetResource("strDebitNote") Then
-				m_ToOperType = CommonModule.TOperType.DebitNote
+				m_ToOperType = CommonModule.TOperType.OPER_DEBIT_NOTE
 
 				formsToActivate = New String() {"mnuOperations", "mnuOperNotes", "mnuOperDebitNote"}
 			ElseIf destOp = Dictionary.GetResource("strCreditNote") Then
-				m_ToOperType = CommonModule.TOperType.CreditNote
+				m_ToOperType = CommonModule.TOperType.OPER_CREDIT_NOTE
 
 				formsToActivate = New String() {"mnuOperations", "mnuOperNotes", "mnuOperCreditNote"}
 			ElseIf destOp = Dictionary.GetResource("strRevision") Then
-				m_ToOperType = CommonModule.TOperType.Revision
+				m_ToOperType = CommonModule.TOperType.OPER_REVISION
 
 				formsToActivate = New String() {"mnuEdit", "mnuEditAdministrate", "mnuEditAdminRevision"}
 			Else
@@ -922,7 +922,7 @@ Namespace Operations
 			' with a warning.
 			Dim allowTransform As Boolean = True
 			For Each pageName In formsToActivate
-				allowTransform = (UserSecurity.Security.GetControlSetting(pageName) = PermisionType.Available)
+				allowTransform = (UserSecurity.Security.GetControlSetting(pageName) = PermisionType.increasing)
 				If Not allowTransform Then
 					Exit For
 				End If

@@ -92,41 +92,41 @@ Partial Public Class QuickTransformation
         Dim I As Integer
         For I = 0 To ind.GetLength(0) - 1
             Select Case ind(I)
-                Case TOperType.Sale
+                Case TOperType.optSales
                     cmb.Items.Add(Dictionary.GetResource("strSaleOp"))
-                Case TOperType.Delivery
+                Case TOperType.optDelivery
                     cmb.Items.Add(Dictionary.GetResource("strDeliveryOp"))
-                Case TOperType.ConsignationAccounting
+                Case TOperType.optHelpingConsignmentAccounting
                     cmb.Items.Add(Dictionary.GetResource("strHelpConsigAcct"))
-                Case TOperType.Request
+                Case TOperType.optRequest
                     cmb.Items.Add(Dictionary.GetResource("strRequest"))
-                Case TOperType.Offer
+                Case TOperType.optOffer
                     cmb.Items.Add(Dictionary.GetResource("strOffer"))
-                Case TOperType.ProformaInvoice
+                Case TOperType.optProformInvoice
                     cmb.Items.Add(Dictionary.GetResource("strProformInvoice"))
-                Case TOperType.Order
+                Case TOperType.optOrder
                     cmb.Items.Add(Dictionary.GetResource("strOrderOp"))
-                Case TOperType.WarrantyCard
+                Case TOperType.optWarrantyCard
                     cmb.Items.Add(Dictionary.GetResource("strWarrantyCard"))
-                Case TOperType.ConsignationGiving
+                Case TOperType.optConsignmentGroup
                     cmb.Items.Add(Dictionary.GetResource("strConsigGivingTooltip"))
-                Case TOperType.Transfer
+                Case TOperType.optTranfers
                     cmb.Items.Add(Dictionary.GetResource("strTransferOp"))
-                Case TOperType.Waste
+                Case TOperType.optWaste
                     cmb.Items.Add(Dictionary.GetResource("strWasteOp"))
-                Case TOperType.WriteOut
+                Case TOperType.optWriteOff
                     cmb.Items.Add(Dictionary.GetResource("strWriteOutToolbar"))
-                Case TOperType.DebitNote
+                Case TOperType.optDebitNote
                     cmb.Items.Add(Dictionary.GetResource("strDebitNote"))
-                Case TOperType.CreditNote
+                Case TOperType.optCreditNote
                     cmb.Items.Add(Dictionary.GetResource("strCreditNote"))
-                Case TOperType.Refund
+                Case TOperType.optRefund
                     cmb.Items.Add(Dictionary.GetResource("strRefund"))
-                Case TOperType.Production
+                Case TOperType.optProduction
                     cmb.Items.Add(Dictionary.GetResource("strProductionToolbar"))
-                Case TOperType.ComplexProduction
+                Case TOperType.optProductionRecipe
                     cmb.Items.Add(Dictionary.GetResource("strComplexProductionTooltip"))
-                Case TOperType.Revision
+                Case TOperType.optRevision
                     cmb.Items.Add(Dictionary.GetResource("strRevisionOp"))
                 Case Else
                     Debug.Assert(False, "The resource for the target operation is not set!")
@@ -164,12 +164,12 @@ Partial Public Class QuickTransformation
             ' Only cmbTransformTo is cleared before filling. cmbTransformFrom is filled without
             ' clearing, so it relies on Load running once per form instance.
             cmbTransformTo.Items.Clear()
-            QuickFillCombo(cmbTransformFrom, TOperType.Sale, TOperType.Delivery, TOperType.Production, TOperType.ComplexProduction, _
-                                    TOperType.Transfer, TOperType.Waste, TOperType.WriteOut, TOperType.Refund, TOperType.DebitNote, _
-                                    TOperType.CreditNote, TOperType.ConsignationGiving, TOperType.ConsignationAccounting, TOperType.Order, TOperType.Offer, TOperType.ProformaInvoice, TOperType.Request, TOperType.Revision)
-            QuickFillCombo(cmbTransformTo, TOperType.Sale, TOperType.Delivery, TOperType.Transfer, TOperType.Waste, TOperType.WriteOut, _
-                                    TOperType.Refund, TOperType.DebitNote, TOperType.CreditNote, TOperType.ConsignationGiving, TOperType.Order, TOperType.Offer, TOperType.ProformaInvoice, _
-                                    TOperType.Request, TOperType.WarrantyCard, TOperType.Revision)
+            QuickFillCombo(cmbTransformFrom, TOperType.optSales, TOperType.optDelivery, TOperType.optProduction, TOperType.optProductionRecipe, _
+                                    TOperType.optTranfers, TOperType.optWaste, TOperType.optWriteOff, TOperType.optRefund, TOperType.optDebitNote, _
+                                    TOperType.optCreditNote, TOperType.optConsignmentGroup, TOperType.optHelpingConsignmentAccounting, TOperType.optOrder, TOperType.optOffer, TOperType.optProformInvoice, TOperType.optRequest, TOperType.optRevision)
+            QuickFillCombo(cmbTransformTo, TOperType.optSales, TOperType.optDelivery, TOperType.optTranfers, TOperType.optWaste, TOperType.optWriteOff, _
+                                    TOperType.optRefund, TOperType.optDebitNote, TOperType.optCreditNote, TOperType.optConsignmentGroup, TOperType.optOrder, TOperType.optOffer, TOperType.optProformInvoice, _
+                                    TOperType.optRequest, TOperType.optWarrantyCard, TOperType.optRevision)
             ' Both combos must be non-empty here, or setting SelectedIndex throws and the catch
             ' below reports it. The defaults are set before SerializationRestore so that a
             ' restored selection takes precedence.
@@ -236,15 +236,15 @@ Partial Public Class QuickTransformation
                 Case Dictionary.GetResource("strTransferOp")
                     m_srcOperType = 7
                 Case Dictionary.GetResource("strRefund")
-                    m_srcOperType = TOperType.Refund
+                    m_srcOperType = TOperType.optRefund
                 Case Dictionary.GetResource("strDebitNote")
-                    m_srcOperType = TOperType.DebitNote
+                    m_srcOperType = TOperType.optDebitNote
                 Case Dictionary.GetResource("strCreditNote")
-                    m_srcOperType = TOperType.CreditNote
+                    m_srcOperType = TOperType.optCreditNote
                 Case Dictionary.GetResource("strProductionToolbar")
-                    m_srcOperType = TOperType.Production
+                    m_srcOperType = TOperType.optProduction
                 Case Dictionary.GetResource("strComplexProductionTooltip")
-                    m_srcOperType = TOperType.ComplexProduction
+                    m_srcOperType = TOperType.optProductionRecipe
                 Case Dictionary.GetResource("strRevisionOp")
                     m_srcOperType = 4
                 Case Else
@@ -255,49 +255,49 @@ Partial Public Class QuickTransformation
             ' loop below requires every entry in the path to be OpenFull.
             Select Case cmbTransformTo.Text
                 Case Dictionary.GetResource("strDeliveryOp")
-                    m_ToOperType = TOperType.Delivery
+                    m_ToOperType = TOperType.optDelivery
                     listOperations = New String() {"mnuOperations", "mnuOperDeliveries"}
                 Case Dictionary.GetResource("strSaleOp")
-                    m_ToOperType = TOperType.Sale
+                    m_ToOperType = TOperType.optSales
                     listOperations = New String() {"mnuOperations", "mnuOperSales"}
                 Case Dictionary.GetResource("strRequest")
-                    m_ToOperType = TOperType.Request
+                    m_ToOperType = TOperType.optRequest
                     listOperations = New String() {"mnuOperations", "mnuOperManagement", "mnuOperManagementRequests"}
                 Case Dictionary.GetResource("strOffer")
-                    m_ToOperType = TOperType.Offer
+                    m_ToOperType = TOperType.optOffer
                     listOperations = New String() {"mnuOperations", "mnuOperManagement", "mnuOperManagementOffers"}
                 Case Dictionary.GetResource("strProformInvoice")
-                    m_ToOperType = TOperType.ProformaInvoice
+                    m_ToOperType = TOperType.optProformInvoice
                     listOperations = New String() {"mnuOperations", "mnuOperManagement", "mnuOperManagementProforms"}
                 Case Dictionary.GetResource("strOrderOp")
-                    m_ToOperType = TOperType.Order
+                    m_ToOperType = TOperType.optOrder
                     listOperations = New String() {"mnuOperations", "mnuOperManagement", "mnuOperManagementOrders"}
                 Case Dictionary.GetResource("strWarrantyCard")
-                    m_ToOperType = TOperType.WarrantyCard
+                    m_ToOperType = TOperType.optWarrantyCard
                     listOperations = New String() {"mnuOperations", "mnuOperManagement", "mnuOperManagementGuarantees"}
                 Case Dictionary.GetResource("strConsigGivingTooltip")
-                    m_ToOperType = TOperType.ConsignationGiving
+                    m_ToOperType = TOperType.optConsignmentGroup
                     listOperations = New String() {"mnuOperations", "mnuOperConsignation", "mnuOperConsignationGive"}
                 Case Dictionary.GetResource("strTransferOp")
-                    m_ToOperType = TOperType.Transfer
+                    m_ToOperType = TOperType.optTranfers
                     listOperations = New String() {"mnuOperations", "mnuOperTransfer"}
                 Case Dictionary.GetResource("strWasteOp")
-                    m_ToOperType = TOperType.Waste
+                    m_ToOperType = TOperType.optWaste
                     listOperations = New String() {"mnuOperations", "mnuOperWaste"}
                 Case Dictionary.GetResource("strWriteOutToolbar")
-                    m_ToOperType = TOperType.WriteOut
+                    m_ToOperType = TOperType.optWriteOff
                     listOperations = New String() {"mnuOperations", "mnuOperWriteOut"}
                 Case Dictionary.GetResource("strRefund")
-                    m_ToOperType = TOperType.Refund
+                    m_ToOperType = TOperType.optRefund
                     listOperations = New String() {"mnuOperations", "mnuOperRefund"}
                 Case Dictionary.GetResource("strDebitNote")
-                    m_ToOperType = TOperType.DebitNote
+                    m_ToOperType = TOperType.optDebitNote
                     listOperations = New String() {"mnuOperations", "mnuOperNotes", "mnuOperDebitNote"}
                 Case Dictionary.GetResource("strCreditNote")
-                    m_ToOperType = TOperType.CreditNote
+                    m_ToOperType = TOperType.optCreditNote
                     listOperations = New String() {"mnuOperations", "mnuOperNotes", "mnuOperCreditNote"}
                 Case Dictionary.GetResource("strRevision")
-                    m_ToOperType = TOperType.Revision
+                    m_ToOperType = TOperType.optRevision
                     listOperations = New String() {"mnuEdit", "mnuEditAdministrate", "mnuEditAdminRevision"}
                 Case Else
                     listOperations = New String() {}
@@ -310,7 +310,7 @@ Partial Public Class QuickTransformation
 
             Dim p As String
             For Each p In listOperations
-                blnAllowed = Security.UserSecurity.Security.GetControlSetting(p) = PermisionType.Available
+                blnAllowed = Security.UserSecurity.Security.GetControlSetting(p) = PermisionType.OpenFull
                 If Not blnAllowed Then Exit For
             Next p
 

@@ -153,9 +153,9 @@ Public Class TouchScreenForm
     Public Overrides Function ShowPaymentDialog(ByRef paymentPrintDoc As Boolean, ByRef printReceipt As Boolean?) As DialogResult
         ' These countries use the mixed payment dialog. All others use the base one.
         Select Case m_operation.Config.Country
-            Case CommonModule.TCountry.Russia, CommonModule.TCountry.Greece, CommonModule.TCountry.Kazakhstan, _
-             CommonModule.TCountry.Macedonia, CommonModule.TCountry.Moldova, CommonModule.TCountry.Georgia, _
-             CommonModule.TCountry.Armenia, CommonModule.TCountry.Tajikistan
+            Case CommonModule.TCountry.cntRussia, CommonModule.TCountry.cntGreece, CommonModule.TCountry.cntKazakhstan, _
+             CommonModule.TCountry.cntMacedonia, CommonModule.TCountry.cntMoldova, CommonModule.TCountry.cntGeorgia, _
+             CommonModule.TCountry.cntArmenia, CommonModule.TCountry.cntTajikistan
                 Dim payForm As MixedPaymentForm
                 payForm = New MixedPaymentForm(m_operation.DatabaseApplication, m_operation.DatabaseReplication, m_operation.Config)
                 Busy(True)
@@ -226,9 +226,9 @@ Public Class TouchScreenForm
 
         Dim MyOperatorLock As CommonModule.OperatorLockMode = operatorLock
         Select Case MyOperatorLock
-            Case CommonModule.OperatorLockMode.OperatorLockSet
+            Case CommonModule.OperatorLockMode.Operators
                 m_operation.FillOperator(m_operation.Config.ActiveUserID)
-            Case CommonModule.OperatorLockMode.OperatorLockReadOnly
+            Case CommonModule.OperatorLockMode.Objects
                 m_operation.FillOperatorAndLocation(m_operation.Config.GetObjectID(m_sale.DatabaseApplication, True), m_operation.Config.ActiveUserID)
             Case Else
                 ' Нищо, дошло е с различна стойност. OK.
@@ -256,27 +256,27 @@ Public Class TouchScreenForm
         ' и дава възможност за друг език)
         Select Case m_operation.Config.Country
             ' For Bulgaria and Russia, an English culture is replaced by the local language.
-            Case CommonModule.TCountry.Bulgaria
+            Case CommonModule.TCountry.cntBulgaria
                 If touchLanguage = "BG" Then
                     btnLanguage.Text = "EN"
                 ElseIf touchLanguage = "EN" Then
                     touchLanguage = "BG"
                     btnLanguage.Text = touchLanguage
                 End If
-            Case CommonModule.TCountry.Russia
+            Case CommonModule.TCountry.cntRussia
                 If touchLanguage = "RU" Then
                     btnLanguage.Text = "EN"
                 ElseIf touchLanguage = "EN" Then
                     touchLanguage = "RU"
                     btnLanguage.Text = "RU"
                 End If
-            Case CommonModule.TCountry.Belarus, CommonModule.TCountry.Kyrgyzstan, _
-             CommonModule.TCountry.Ukraine, _
-             CommonModule.TCountry.Estonia, CommonModule.TCountry.Romania, _
-             CommonModule.TCountry.Serbia, CommonModule.TCountry.Azerbaijan, _
-             CommonModule.TCountry.USA, CommonModule.TCountry.Uzbekistan, _
-             CommonModule.TCountry.Mongolia, CommonModule.TCountry.Philippines, _
-             CommonModule.TCountry.Indonesia
+            Case CommonModule.TCountry.cntBelarus, CommonModule.TCountry.cntKyrgyzstan, _
+             CommonModule.TCountry.cntUkraine, _
+             CommonModule.TCountry.cntEstonia, CommonModule.TCountry.cntRomania, _
+             CommonModule.TCountry.cntSerbia, CommonModule.TCountry.cntAzerbaijan, _
+             CommonModule.TCountry.cntUSA, CommonModule.TCountry.cntUzbekistan, _
+             CommonModule.TCountry.cntMongolia, CommonModule.TCountry.cntPhilippines, _
+             CommonModule.TCountry.cntIndonesia
                 ' For these countries only the caption is set. SwitchLanguage does not toggle
                 ' them, so touchLanguage stays the culture abbreviation.
                 btnLanguage.Text = "EN"
@@ -484,7 +484,7 @@ Public Class TouchScreenForm
         ' Switches to the Objects lock only when the config has an object. Otherwise the lock mode
         ' stays as it was.
         If m_operation.Config.GetObjectID(m_sale.DatabaseApplication, True) > 0 Then
-            operatorLock = CommonModule.OperatorLockMode.OperatorLockReadOnly
+            operatorLock = CommonModule.OperatorLockMode.Objects
             m_operation.FillOperatorAndLocation(m_operation.Config.GetObjectID(m_sale.DatabaseApplication, True), m_operation.Config.ActiveUserID)
         End If
         SetSelectedPartner(m_sale.PartnerID)
@@ -575,7 +575,7 @@ Public Class TouchScreenForm
         ' unchanged.
         Select Case m_operation.Config.Country
 
-            Case CommonModule.TCountry.Bulgaria
+            Case CommonModule.TCountry.cntBulgaria
                 If touchLanguage = "BG" Then
                     ' The button caption names the language the next press switches to.
                     touchLanguage = "EN"
@@ -584,7 +584,7 @@ Public Class TouchScreenForm
                     touchLanguage = "BG"
                     btnLanguage.Text = "EN"
                 End If
-            Case CommonModule.TCountry.Russia
+            Case CommonModule.TCountry.cntRussia
                 If touchLanguage = "RU" Then
                     touchLanguage = "EN"
                     btnLanguage.Text = "RU"
@@ -650,7 +650,7 @@ Public Class TouchScreenForm
     Private Sub SetSelectedObject(ByVal objectID As Integer)
         ' Under the Objects lock the name comes from the sale, and the caption is disabled so the
         ' object cannot be picked.
-        If (operatorLock = CommonModule.OperatorLockMode.OperatorLockReadOnly) Then
+        If (operatorLock = CommonModule.OperatorLockMode.Objects) Then
             Me.lblObjectCaption.Text = m_sale.GetResourceString("lblObjectCaption.Text") + ": " + m_sale.ObjectName
             Me.lblObjectCaption.Enabled = False
         Else
@@ -704,7 +704,7 @@ Public Class TouchScreenForm
         For persCnt As Integer = 0 To persList.Length - 1
             ' Enabled only if all three permissions are enabled. The loop stops at the first one
             ' that is not, so a later entry cannot enable it again.
-            btnChangeUser.Enabled = (UserSecurity.Security.GetControlSetting(persList(persCnt)) = PermisionType.Available)
+            btnChangeUser.Enabled = (UserSecurity.Security.GetControlSetting(persList(persCnt)) = PermisionType.ptEnabled)
             If Not btnChangeUser.Enabled Then Exit For
         Next
     End Sub
