@@ -400,10 +400,6 @@ Namespace Setup
             Return Date.MinValue
         End Function
 
-        Public Sub SetOperationsLockDate(ByVal lockDate As Date)
-            SetDbValue(Key.OperationsLockDate, lockDate.ToString("yyyy-MM-dd", CultureInfo.InvariantCulture))
-        End Sub
-
         ''' <summary>An invoice may be issued once more for documents that have one (2: yes).</summary>
         Public Property DocumentModifyIsAllowed() As Integer
             Get

@@ -30,7 +30,6 @@ namespace Microsoft.Office.Interop.Excel
 
         public bool Visible { get; set; }
         public bool DisplayAlerts { get; set; } = true;
-        public bool ScreenUpdating { get; set; } = true;
         public Workbooks Workbooks { get; }
 
         public Workbook ActiveWorkbook

@@ -84,11 +84,6 @@ namespace Microsoft.Office.Interop.Excel
             get { return new Range(_sheet, Row, 1, LastRow, MaxColumns(_sheet)); }
         }
 
-        public Range EntireColumn
-        {
-            get { return new Range(_sheet, 1, Column, MaxRows(_sheet), LastColumn); }
-        }
-
         /// <summary>One cell gives its value; a block gives a 1-based array of values. Setting fills every cell.</summary>
         public object Value
         {
@@ -112,12 +107,6 @@ namespace Microsoft.Office.Interop.Excel
                 }
                 ForEachCell(true, cell => SetCell(cell, value));
             }
-        }
-
-        public object Value2
-        {
-            get { return Value; }
-            set { Value = value; }
         }
 
         public string Text

@@ -117,8 +117,6 @@ namespace Microsoft.Office.Interop.Word
             _widths = new double[columns];
         }
 
-        public int RowsCount { get { return _cells.GetLength(0); } }
-
         /// <summary>Cell(row, column), both counted from 1.</summary>
         public Cell Cell(int Row, int Column)
         {
