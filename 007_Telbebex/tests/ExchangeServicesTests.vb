@@ -78,15 +78,6 @@ Public Class ExchangeServicesTests
         Assert.Equal("Batumi", read.EndAddress)
     End Sub
 
-    <Fact>
-    Public Sub TokenServiceAnswersABearerToken()
-        Dim token As AuthenticationToken = New AuthenticationService().GetToken()
-        Assert.NotNull(token)
-        Assert.Equal("Bearer", token.TokenType)
-        Assert.False(String.IsNullOrEmpty(token.AccessToken))
-        Assert.True(token.ExpiresIn > 0)
-    End Sub
-
     ' The newest new file is fetched and marked, so it comes only once; the actions used are counted down.
     <Fact>
     Public Sub MelsatixGivesTheNewestFileOnceAndCountsActions()

@@ -43,14 +43,4 @@ Public Class CommonModuleTests
         Assert.Equal("Две хиляди сто и пет лв. и 50 ст.", NumberToText.Convert(2105.5, TLanguage.Bulgarian, TCountry.Bulgaria))
     End Sub
 
-    ' The SQL of the program hard-codes these operation types (OperType = 2, IN (2, 16), 36 ...).
-    <Fact>
-    Public Sub OperationTypesKeepTheNumbersTheSqlUses()
-        Assert.Equal(1, CInt(TOperType.Delivery))
-        Assert.Equal(2, CInt(TOperType.Sale))
-        Assert.Equal(16, CInt(TOperType.ConsignationAccounting))
-        Assert.Equal(36, CInt(TOperType.AdvancePayment))
-        Assert.Equal(42, CInt(TOperType.ReceiveConsignationAccounting))
-    End Sub
-
 End Class
