@@ -253,11 +253,11 @@ Partial Public MustInherit Class operations
             Case CommonModule.GoodPriceGroup.lastSold
                 Dim objGoods As New Nomenclatures.Goods(dbOperations, dbReplication, m_config)
                 objGoods.PartnerIDLastPrice = m_partnerID
-                priceGoodsOut = dbReplication.ExecuteDataset(String.Format("SELECT goods.ID AS GoodID, {0} AS PriceOut FROM goods WHERE ID " & condition, objGoods.GetLastSalePriceStatement(m_partnerID)))
+                priceGoodsOut = dbReplication.ExecuteDataset(String.Format("SELECT goods.ID AS GoodID, {0} AS PriceOut FROM goods WHERE ID " & condition, objGoods.GetLastSalePriceStatement(m_partnerID)), m_partnerID)
             Case CommonModule.GoodPriceGroup.lastOffered
                 Dim objGoods As New Nomenclatures.Goods(dbOperations, dbReplication, m_config)
                 objGoods.PartnerIDLastPrice = m_partnerID
-                priceGoodsOut = dbReplication.ExecuteDataset(String.Format("SELECT goods.ID AS GoodID, {0} AS PriceOut FROM goods WHERE ID " & condition, objGoods.GetLastOfferPriceStatement(m_partnerID)))
+                priceGoodsOut = dbReplication.ExecuteDataset(String.Format("SELECT goods.ID AS GoodID, {0} AS PriceOut FROM goods WHERE ID " & condition, objGoods.GetLastOfferPriceStatement(m_partnerID)), m_partnerID)
         End Select
 
         For Each row In zeroPriceRows

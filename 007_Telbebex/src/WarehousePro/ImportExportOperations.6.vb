@@ -29,6 +29,7 @@ Partial Public Class ImportExportOperations
                                     "documents.OperType = operations.OperType AND " & _
                                     "documents.Acct = operations.Acct "
         Dim chrDocumentsWhere As String
+        m_documentsParameters.Clear()
         chrDocumentsWhere = GenerateDocumentsWHERE(tbSaleInvoiceFrom, tbSaleInvoiceTo)
         chrDocumentsWhere &= GenerateDocumentsWHERE(tbDeliveryInvoiceFrom, tbDeliveryInvoiceTo)
         chrDocumentsWhere &= GenerateDocumentsWHERE(tbDebitNoteFrom, tbDebitNoteTo)
@@ -169,7 +170,7 @@ Partial Public Class ImportExportOperations
         'Order by the ending
         select_operations &= " ORDER BY operations.OperType, operations.Acct, operations.ID"
         Try
-            dsImportExport = dbApplication.ExecuteDataset(select_operations, "OperationsRelated")
+            dsImportExport = dbApplication.ExecuteDataset(select_operations, "OperationsRelated", m_documentsParameters.ToArray())
             dsImportExport.DataSetName = "Telbebex"
 
             If dsImportExport.Tables("OperationsRelated").Rows.Count = 0 Then

@@ -136,10 +136,13 @@ Partial Public Class ImportExportOperations
         Return label.Text.Replace("&", String.Empty).TrimEnd(":"c, " "c)
     End Function
 
+    Private ReadOnly m_documentsParameters As New List(Of Object)
+
     ''' <summary>
     ''' The condition of one kind of tax document for the invoices export, as GenerateWHEREClause
     ''' gives the operations': by invoice date (the boxes in date mode) or by invoice number, one
-    ''' parenthesised condition followed by " OR ". A pair left empty adds nothing.
+    ''' parenthesised condition followed by " OR ". A pair left empty adds nothing. The dates and
+    ''' numbers stand in it as `?`, their values added in order to m_documentsParameters.
     ''' </summary>
     Private Function GenerateDocumentsWHERE(ByVal tbFrom As MITextBox, ByVal tbTo As MITextBox) As String
         Dim operType As Integer = CInt(GetOperType(tbTo))
@@ -157,8 +160,8 @@ Partial Public Class ImportExportOperations
             Dim hasFrom As Boolean = IsDate(tbFrom.Tag) AndAlso CDate(tbFrom.Tag) > Date.MinValue
             Dim hasTo As Boolean = IsDate(tbTo.Tag) AndAlso CDate(tbTo.Tag) > Date.MinValue
             If Not hasFrom AndAlso Not hasTo Then Return String.Empty
-            If hasFrom Then where &= " AND documents.InvoiceDate >= '" & CDate(tbFrom.Tag).ToString("yyyy-MM-dd") & "'"
-            If hasTo Then where &= " AND documents.InvoiceDate < '" & CDate(tbTo.Tag).AddDays(1).ToString("yyyy-MM-dd") & "'"
+            If hasFrom Then where &= " AND documents.InvoiceDate >= ?" : m_documentsParameters.Add(CDate(tbFrom.Tag).Date)
+            If hasTo Then where &= " AND documents.InvoiceDate < ?" : m_documentsParameters.Add(CDate(tbTo.Tag).Date.AddDays(1))
             AddRowToDescription(description & Dictionary.GetResource("strHeaderTextDate") & " " & tbFrom.Text & Dictionary.GetResource("strRangeTo") & tbTo.Text)
         Else
             Dim numberFrom, numberTo As Integer
@@ -166,8 +169,8 @@ Partial Public Class ImportExportOperations
             Dim hasTo As Boolean = Integer.TryParse(tbTo.Text, numberTo) AndAlso numberTo > 0
             If Not hasFrom AndAlso Not hasTo Then Return String.Empty
             ' Invoice numbers are text; they are compared as numbers.
-            If hasFrom Then where &= " AND CAST(documents.InvoiceNumber AS bigint) >= " & numberFrom
-            If hasTo Then where &= " AND CAST(documents.InvoiceNumber AS bigint) <= " & numberTo
+            If hasFrom Then where &= " AND CAST(documents.InvoiceNumber AS bigint) >= ?" : m_documentsParameters.Add(numberFrom)
+            If hasTo Then where &= " AND CAST(documents.InvoiceNumber AS bigint) <= ?" : m_documentsParameters.Add(numberTo)
             AddRowToDescription(description & Dictionary.GetResource("strDocNum") & tbFrom.Text.Trim() & Dictionary.GetResource("strRangeTo") & tbTo.Text.Trim())
         End If
         Return where & ") OR "

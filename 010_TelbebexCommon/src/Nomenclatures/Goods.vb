@@ -234,9 +234,9 @@ Namespace Nomenclatures
             Dim price As Object = Nothing
             Select Case m_displayPriceOut
                 Case GoodPriceGroup.lastSold
-                    price = dbReplication.ExecuteScalar("SELECT " & GetLastSalePriceStatement(m_partnerIDLastPrice) & " FROM goods WHERE ID = ?", row("ID"))
+                    price = dbReplication.ExecuteScalar("SELECT " & GetLastSalePriceStatement(m_partnerIDLastPrice) & " FROM goods WHERE ID = ?", m_partnerIDLastPrice, row("ID"))
                 Case GoodPriceGroup.lastOffered
-                    price = dbReplication.ExecuteScalar("SELECT " & GetLastOfferPriceStatement(m_partnerIDLastPrice) & " FROM goods WHERE ID = ?", row("ID"))
+                    price = dbReplication.ExecuteScalar("SELECT " & GetLastOfferPriceStatement(m_partnerIDLastPrice) & " FROM goods WHERE ID = ?", m_partnerIDLastPrice, row("ID"))
                 Case GoodPriceGroup.lastReceived
                     price = row("PriceIn")
                 Case Else
@@ -249,21 +249,21 @@ Namespace Nomenclatures
 
         ''' <summary>
         ''' The SQL expression of the last price at which a good of the goods table was sold to a
-        ''' partner.
+        ''' partner. The partner stands in it as a `?`: the command gives partnerID as that value.
         ''' </summary>
         Public Function GetLastSalePriceStatement(ByVal partnerID As Integer) As String
-            Return LastPriceStatement(partnerID, TOperType.Sale)
+            Return LastPriceStatement(TOperType.Sale)
         End Function
 
-        ''' <summary>The SQL expression of the last price at which a good was offered to a partner.</summary>
+        ''' <summary>The SQL expression of the last price at which a good was offered to a partner (a `?`, as above).</summary>
         Public Function GetLastOfferPriceStatement(ByVal partnerID As Integer) As String
-            Return LastPriceStatement(partnerID, TOperType.Offer)
+            Return LastPriceStatement(TOperType.Offer)
         End Function
 
-        Private Shared Function LastPriceStatement(ByVal partnerID As Integer, ByVal operType As TOperType) As String
+        Private Shared Function LastPriceStatement(ByVal operType As TOperType) As String
             Return String.Format(CultureInfo.InvariantCulture,
                                  "(SELECT lp.PriceOut FROM operations lp WHERE lp.ID = (SELECT MAX(lo.ID) FROM operations lo " &
-                                 "WHERE lo.GoodID = goods.ID AND lo.PartnerID = {0} AND lo.OperType = {1}))", partnerID, CInt(operType))
+                                 "WHERE lo.GoodID = goods.ID AND lo.PartnerID = ? AND lo.OperType = {0}))", CInt(operType))
         End Function
 
 #End Region
