@@ -167,10 +167,10 @@ Namespace Data
                     Dim sqlString As String = "SELECT DATEPART(""ww"",Date) AS xWeek, YEAR(Date) AS xYear, " &
                         "SUM(CASE Sign WHEN - 1 THEN Profit ELSE 0 END) AS Expenses, " &
                         "SUM(CASE Sign WHEN 1 THEN Profit ELSE 0 END) AS Profits FROM cashbook" &
-                        " WHERE [Desc] = '" & desc & "'" &
+                        " WHERE [Desc] = ?" &
                         " GROUP BY DATEPART(""ww"",Date), YEAR(Date)" &
                         " ORDER BY YEAR(Date) DESC, DATEPART(""ww"",Date) DESC"
-                    Dim rows As DataRowCollection = db.ExecuteDataset(sqlString, "total").Tables("total").Rows
+                    Dim rows As DataRowCollection = db.ExecuteDataset(sqlString, "total", desc).Tables("total").Rows
                     ' Sunday 1 January is week 1; Monday 2 January to Sunday 8 January is week 2.
                     Assert.Equal(2, rows.Count)
                     Assert.Equal(2, CInt(rows(0)("xWeek")))
