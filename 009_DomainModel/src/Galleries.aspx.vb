@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Web.UI.WebControls
 
 ''' <summary>
-''' Admin page for a product's picture files, kept under Store\images\&lt;good id&gt;. The session
+''' Admin page for a product's picture files, kept under Store/images/&lt;good id&gt;. The session
 ''' keys SearchFilter, goodID, goodName and goodCode carry the search and the selected product
 ''' between postbacks.
 ''' </summary>
@@ -72,7 +72,7 @@ Public Class Store_Admin_Galleries
     End Sub
 
     Private Sub LoadImages(ByVal GoodID As Long)
-        Dim strGoodImagesDir As String = Server.MapPath("~") + "\Store\images\" & GoodID
+        Dim strGoodImagesDir As String = Server.MapPath("~") + "/Store/images/" & GoodID
         Dim dt As New DataTable
         dt.Columns.Add(New DataColumn("ID", GetType(Long)))
         dt.Columns.Add(New DataColumn("ImageFilePath", GetType(String)))
@@ -99,7 +99,7 @@ Public Class Store_Admin_Galleries
 
             ' The image is disposed after its size is read. Image.FromFile locks the file until
             ' then, which would block the move and delete below.
-            Dim imgFile As System.Drawing.Image = System.Drawing.Image.FromFile(strGoodImagesDir & "\" & fiImage.Name)
+            Dim imgFile As System.Drawing.Image = System.Drawing.Image.FromFile(strGoodImagesDir & "/" & fiImage.Name)
             Dim imageWidth As Integer
             Dim imageHeight As Integer
             GetImageSmallSize(imgFile, imageWidth, imageHeight)
@@ -195,7 +195,7 @@ Public Class Store_Admin_Galleries
             If imageUpload.PostedFile.ContentLength <= CInt(Configuration.ConfigurationManager.AppSettings("maxImageSize")) _
                 And mimyTypes.Contains(imageUpload.PostedFile.ContentType) Then
                 Try
-                    Dim strGoodImagesDir As String = Server.MapPath("~\Store\images\" & Session("goodID") & "\")
+                    Dim strGoodImagesDir As String = Server.MapPath("~/Store/images/" & Session("goodID") & "/")
                     If Not Directory.Exists(strGoodImagesDir) Then
                         Directory.CreateDirectory(strGoodImagesDir)
                     End If
@@ -210,7 +210,7 @@ Public Class Store_Admin_Galleries
                         ' Gives a name like 4821_<ticks>.jpg. Its first character is the slot that
                         ' btnReorder_Click replaces with the position.
                         Dim filename As String = rnd.Next(1000, 9999) & "_" & DateTime.Now.Ticks.ToString() & fileExtension
-                        imageUpload.PostedFile.SaveAs(strGoodImagesDir & "\" & filename)
+                        imageUpload.PostedFile.SaveAs(strGoodImagesDir & "/" & filename)
                     End If
                 Catch ex As Exception
                     messageBox.Visible = True
@@ -252,7 +252,7 @@ Public Class Store_Admin_Galleries
     Protected Sub btnReorder_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnReorder.Click
 
         Dim goodId As String = Session("goodID")
-        Dim strGoodImagesDir As String = Server.MapPath("~") + "\Store\images\" & goodId
+        Dim strGoodImagesDir As String = Server.MapPath("~") + "/Store/images/" & goodId
 
         Dim dlItem As DataListItem
         Dim selPosInd As DropDownList
@@ -274,7 +274,7 @@ Public Class Store_Admin_Galleries
                 If Not fiImage.Name.Equals(imgName) Then
                     ' File.Move throws if the target exists. The error is logged and the remaining
                     ' items are still processed.
-                    File.Move(strGoodImagesDir & "\" & fiImage.Name, strGoodImagesDir & "\" & imgName)
+                    File.Move(strGoodImagesDir & "/" & fiImage.Name, strGoodImagesDir & "/" & imgName)
                 End If
             Catch ex As Exception
                 ErrorReport.LogErrorEx(ex, Request.PhysicalPath & ": btnReorder_Click")
@@ -288,11 +288,11 @@ Public Class Store_Admin_Galleries
         Dim strImagePath As String = e.CommandArgument
         strImagePath = Path.GetFullPath(Server.MapPath(strImagePath))
         ' Session keys are case-insensitive, so this reads the value stored as goodID.
-        Dim strGoodImagesDir As String = Path.GetFullPath(Server.MapPath("~") + "\Store\images\" & Session("GoodID")).TrimEnd("\"c)
+        Dim strGoodImagesDir As String = Path.GetFullPath(Server.MapPath("~") + "/Store/images/" & Session("GoodID")).TrimEnd("/"c)
         Dim strImageDir As String = Path.GetDirectoryName(strImagePath)
         ' Deletes only when the file's folder is the selected product's folder, compared without
-        ' case and without trailing backslashes.
-        If strImageDir IsNot Nothing AndAlso String.Equals(strImageDir.TrimEnd("\"c), strGoodImagesDir, StringComparison.OrdinalIgnoreCase) Then
+        ' case and without trailing slashes.
+        If strImageDir IsNot Nothing AndAlso String.Equals(strImageDir.TrimEnd("/"c), strGoodImagesDir, StringComparison.OrdinalIgnoreCase) Then
             File.Delete(strImagePath)
         End If
         LoadImages(Session("GoodID"))

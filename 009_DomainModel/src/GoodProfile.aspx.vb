@@ -27,8 +27,8 @@ Partial Public Class Store_GoodProfile
         Dim webCommons As New WebCommon()
         Dim imageTransform As New ImageTransform()
         ' Each item has its own image folder named after its ID, e.g. item 42 uses <site
-        ' root>\Store\images\42. No folder means no gallery.
-        Dim dirImagesPath As String = Server.MapPath("~") + "\Store\images\" + itemID.ToString
+        ' root>/Store/images/42. No folder means no gallery.
+        Dim dirImagesPath As String = Server.MapPath("~") + "/Store/images/" + itemID.ToString
         If Directory.Exists(dirImagesPath) Then
             ' All thumbnails go into a single table row.
             strGallery.Append("<table><tr>")

@@ -49,9 +49,9 @@ Partial Public Class Store_Admin_Pages
     ''' <param name="fullName">The pathname of the file or the directory</param>
     ''' <remarks>No physical I/O is performed</remarks>
     Private Function GetFileSysEntryName(ByVal fullName As String) As String
-        ' With no backslash LastIndexOf gives -1 and Substring(0) returns the whole string, e.g.
-        ' "C:\site\a.png" gives "a.png" and "a.png" stays "a.png".
-        Dim slashPosition As Integer = fullName.LastIndexOf("\")
+        ' With no separator LastIndexOf gives -1 and Substring(0) returns the whole string, e.g.
+        ' "/site/a.png" gives "a.png" and "a.png" stays "a.png".
+        Dim slashPosition As Integer = fullName.LastIndexOf(Path.DirectorySeparatorChar)
         Dim entryName As String = fullName.Substring(slashPosition + 1)
         Return entryName
     End Function
@@ -217,7 +217,7 @@ Partial Public Class Store_Admin_Pages
                uploadName.Length > 0 AndAlso _
                webImageExtensions.Contains(GetFileExtension(uploadName)) Then
                 Try
-                    flupd.SaveAs(Server.MapPath("~/") & "Store\images\" & PAGE_IMAGES_DIR & "\" & _
+                    flupd.SaveAs(Server.MapPath("~/") & "Store/images/" & PAGE_IMAGES_DIR & "/" & _
                                  uploadName)
                 Catch ex As Exception
                     ErrorReport.LogErrorEx(ex, Page.Request.PhysicalPath)
@@ -246,7 +246,7 @@ Partial Public Class Store_Admin_Pages
 
         For Each node As TreeNode In treeImages.Nodes
             If node.Checked Then
-                Dim picture As String = targetFolder & "\" & node.Text
+                Dim picture As String = targetFolder & "/" & node.Text
                 ' File.Delete does not raise an exception when the file is already gone.
                 System.IO.File.Delete(picture)
             End If
