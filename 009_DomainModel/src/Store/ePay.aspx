@@ -1,1 +1,2 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="Store_ePay" %>
+<head runat="server" />
