@@ -1,13 +1,14 @@
 #!/bin/bash
 # Starts the web store (009_DomainModel) against the warehouse database in MariaDB:
-#   bash 009_DomainModel/run.sh          start (MariaDB + schema, build, config, SMTP stand-in, host)
+#   bash 009_DomainModel/run.sh          start (MariaDB + schema, build, config, SMTP and courier stand-ins, host)
 #   bash 009_DomainModel/run.sh stop     stop what it started
 # The store is then at http://127.0.0.1:${STORE_PORT:-8090}/ : Default.aspx installs it (creates the
 # Store* tables) and leads to /Store/Default.aspx; the administration is /Store/Admin/.
 # The host is mono-fastcgi-server4 behind nginx (Debian packages), both bound to 127.0.0.1.
 # The database comes from TELBEBEX_DB_HOST/_USER/_PASSWORD/_NAME (defaults 127.0.0.1, telbebex,
 # telbebex, telbebex); mails go to an SMTP stand-in at 127.0.0.1:${STORE_SMTP_PORT:-2525} that prints them
-# into $RUN/smtp.log (the store's SMTP setting is pointed at it while unset or at 127.0.0.1).
+# into $RUN/smtp.log (the store's SMTP setting is pointed at it while unset or at 127.0.0.1); the delivery
+# price calculator asks the courier's stand-in (stubs/SpeedyCalculator) at 127.0.0.1:8092, as Web.config says.
 set -e
 HERE="$(cd "$(dirname "$0")" && pwd)"
 ROOT="$(cd "$HERE/.." && pwd)"
@@ -18,7 +19,7 @@ FCGI_PORT="${STORE_FASTCGI_PORT:-9090}"
 SMTP_PORT="${STORE_SMTP_PORT:-2525}"
 
 stop() {
-  for name in nginx fastcgi smtp; do
+  for name in nginx fastcgi smtp speedy; do
     if [ -f "$RUN/$name.pid" ]; then
       kill "$(cat "$RUN/$name.pid")" 2>/dev/null || true
       rm -f "$RUN/$name.pid"
@@ -63,6 +64,10 @@ CONFIG
 # SMTP stand-in: prints every mail it receives.
 nohup python3 -u -m smtpd -n -c DebuggingServer "127.0.0.1:$SMTP_PORT" > "$RUN/smtp.log" 2>&1 &
 echo $! > "$RUN/smtp.pid"
+
+# The courier's price calculator stand-in: settlements, services and prices (port as in Web.config).
+nohup python3 -u "$ROOT/stubs/SpeedyCalculator/speedy_calculator.py" --port 8092 > "$RUN/logs/speedy.log" 2>&1 &
+echo $! > "$RUN/speedy.pid"
 
 MONO_IOMAP=all nohup fastcgi-mono-server4 --applications="/:$SITE" --socket="tcp:127.0.0.1:$FCGI_PORT" \
   > "$RUN/logs/fastcgi.log" 2>&1 &
