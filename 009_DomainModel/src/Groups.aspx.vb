@@ -35,7 +35,9 @@ Partial Public Class Store_Admin_Groups
     End Sub
 
     Protected Sub tvGroups_SelectedNodeChanged() Handles menuGroups.SelectedNodeChanged
-        Dim config As New Configurations.ECommerceConfiguration
+        ' Unselecting the node below raises this event again, with no node selected.
+        If menuGroups.SelectedNode Is Nothing Then Exit Sub
+        Dim config As Configurations.ECommerceConfiguration = m_configuration
 
         ' The configured default group can never be hidden; selecting it only shows an alert.
         If menuGroups.SelectedNode.Value = config.DefaultGroupID Then
