@@ -43,13 +43,14 @@ namespace Navigation
             set;
         }
         /// <summary>
-        /// Gets js loader
+        /// Gets js loader: the menu script (Scripts/menu.js beside the page, which defines
+        /// buildsubmenus) and its call on load
         /// </summary>
         public string JavaScriptLoader
         {
             get
             {
-                return jScriptLoader;
+                return "<script type=\"text/javascript\" src=\"" + javaScriptPath + "\"></script>" + jScriptLoader;
             }
         }
         /// <summary>
