@@ -22,6 +22,7 @@ Namespace Common
             ' Licence.AddLicence refuses a code that decrypts to "Bad Data".
             Assert.Equal("Bad Data", Crypto.DecryptText("not a cipher text"))
             Assert.Equal("Bad Data", Crypto.DecryptText(Convert.ToBase64String(New Byte(15) {})))
+            Assert.Equal("Bad Data", Crypto.DecryptText("ABCDEF123456")) ' Base64 of 9 bytes, no whole block
         End Sub
 
     End Class

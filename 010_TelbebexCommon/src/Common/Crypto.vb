@@ -37,6 +37,8 @@ Namespace Common
                 Return BadData
             Catch ex As CryptographicException
                 Return BadData
+            Catch ex As ArgumentException ' Mono: a length that is no whole number of blocks
+                Return BadData
             End Try
         End Function
 
