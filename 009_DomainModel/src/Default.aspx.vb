@@ -4,9 +4,10 @@ Public Partial Class _Default
 #Region " On Page Init "
 
     ''' <summary>
-    ''' Empty override: PageBase's OnPreInit is never called for this page.
+    ''' PageBase's OnPreInit is never called for this page; only the messages' resources are set.
     ''' </summary>
     Protected Overrides Sub OnPreInit(ByVal e As EventArgs)
+        m_locator = New System.Resources.ResourceManager("Resources.Dictionary", GetType(Resources.Dictionary).Assembly)
     End Sub
 
 #End Region
