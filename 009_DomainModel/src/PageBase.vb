@@ -40,6 +40,10 @@ Public Class PageBase
                 Exit Select
         End Select
 
+        ' Mono names no charset in Content-Type unless the response's is set: the response encoding
+        ' of Web.config's globalization section, which the page is written in.
+        Response.Charset = Response.ContentEncoding.WebName
+
         ' The culture is set before the base call, so the base class sees it.
         MyBase.InitializeCulture()
     End Sub
