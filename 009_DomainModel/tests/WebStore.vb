@@ -75,8 +75,12 @@ Public Class Visit
         Return Send(path, Nothing)
     End Function
 
-    ''' <summary>Posts the last page's form (its hidden and text fields) with these fields changed.</summary>
-    Public Function Post(ByVal path As String, ByVal fields As Dictionary(Of String, String)) As String
+    ''' <summary>
+    ''' Posts the last page's form (its hidden and text fields) with these fields changed; with a file,
+    ''' as multipart/form-data with the file in the field fileField.
+    ''' </summary>
+    Public Function Post(ByVal path As String, ByVal fields As Dictionary(Of String, String), Optional ByVal fileField As String = Nothing,
+                         Optional ByVal fileName As String = Nothing, Optional ByVal fileType As String = Nothing, Optional ByVal file As Byte() = Nothing) As String
         Dim form As New Dictionary(Of String, String)
         For Each input As Match In Regex.Matches(Html, "<input[^>]*>")
             Dim type As Match = Regex.Match(input.Value, "type=""([^""]*)""")
@@ -90,29 +94,43 @@ Public Class Visit
             form(pair.Key) = pair.Value
         Next
         Dim body As New StringBuilder()
+        If fileField IsNot Nothing Then
+            Dim boundary As String = "----" & Guid.NewGuid().ToString("N")
+            For Each pair As KeyValuePair(Of String, String) In form
+                body.Append("--" & boundary & vbCrLf & "Content-Disposition: form-data; name=""" & pair.Key & """" & vbCrLf & vbCrLf & pair.Value & vbCrLf)
+            Next
+            body.Append("--" & boundary & vbCrLf & "Content-Disposition: form-data; name=""" & fileField & """; filename=""" & fileName & """" & vbCrLf)
+            body.Append("Content-Type: " & fileType & vbCrLf & vbCrLf)
+            Dim head As Byte() = Encoding.UTF8.GetBytes(body.ToString())
+            Dim tail As Byte() = Encoding.UTF8.GetBytes(vbCrLf & "--" & boundary & "--" & vbCrLf)
+            Dim parts As New MemoryStream()
+            parts.Write(head, 0, head.Length)
+            parts.Write(file, 0, file.Length)
+            parts.Write(tail, 0, tail.Length)
+            Return Send(path, parts.ToArray(), "multipart/form-data; boundary=" & boundary)
+        End If
         For Each pair As KeyValuePair(Of String, String) In form
             If body.Length > 0 Then body.Append("&")
             body.Append(HttpUtility.UrlEncode(pair.Key)).Append("=").Append(HttpUtility.UrlEncode(pair.Value))
         Next
-        Return Send(path, body.ToString())
+        Return Send(path, Encoding.UTF8.GetBytes(body.ToString()), "application/x-www-form-urlencoded")
     End Function
 
     Public Function FieldName(ByVal endsWith As String) As String
         Return HttpUtility.HtmlDecode(Regex.Match(Html, "name=""([^""]*" & Regex.Escape(endsWith) & ")""").Groups(1).Value)
     End Function
 
-    Private Function Send(ByVal path As String, ByVal body As String) As String
+    Private Function Send(ByVal path As String, ByVal body As Byte(), Optional ByVal contentType As String = Nothing) As String
         Dim request As HttpWebRequest = CType(WebRequest.Create(m_baseUrl & path), HttpWebRequest)
         request.CookieContainer = m_cookies
         request.AllowAutoRedirect = False
         request.Timeout = 300000
         If body IsNot Nothing Then
             request.Method = "POST"
-            request.ContentType = "application/x-www-form-urlencoded"
-            Dim bytes As Byte() = Encoding.UTF8.GetBytes(body)
-            request.ContentLength = bytes.Length
+            request.ContentType = contentType
+            request.ContentLength = body.Length
             Using stream As Stream = request.GetRequestStream()
-                stream.Write(bytes, 0, bytes.Length)
+                stream.Write(body, 0, body.Length)
             End Using
         End If
         Dim response As HttpWebResponse

@@ -5,7 +5,9 @@ Imports System.Text.RegularExpressions
 ''' <summary>
 ''' Requests through the running store: the install page leads to the store, which lists a group's
 ''' goods, opens a product card, fills the cart, takes an order that is mailed and listed in the
-''' reports, and answers an empty registration with the page's own messages.
+''' reports, and answers an empty registration with the page's own messages; saved banners rotate,
+''' gallery pictures are uploaded, shown and deleted, the delivery calculator prices an order, and
+''' the store's master links the content pages.
 ''' </summary>
 Public Class WebStoreTests
     Implements IClassFixture(Of WebStore)
@@ -104,6 +106,148 @@ Public Class WebStoreTests
         admin.Get("/Store/Admin/Reports.aspx")
         Assert.Equal(HttpStatusCode.OK, admin.Status)
         Assert.Matches("<td>" & code & "</td><td>[^<]*</td><td>Web Buyer " & m_store.RunTag & "</td><td>" & good & "</td>", admin.Html)
+    End Sub
+
+    <Fact>
+    Public Sub SavedBannersRotateInTheLeftColumnAndTheLargePanel()
+        m_store.NewRequest()
+        Dim tag As String = m_store.RunTag
+        Dim standard As New PageModel.Banner With {.Url = "http://example.com/left" & tag, .ImageUrl = "~/Store/images/banners/left" & tag & ".png",
+                                                   .Description = "Left " & tag, .Impressions = 1, .Company = "Shop", .ContactPerson = "Ann",
+                                                   .Telephone = "555", .Address = "Street", .Email = "ann@example.com",
+                                                   .ExpiredDate = Date.Now.AddDays(10), .Position = 1, .Keyword = Nothing}
+        Dim large As PageModel.Banner = standard
+        large.Url = "http://example.com/large" & tag
+        large.ImageUrl = "~/Store/images/banners/large" & tag & ".png"
+        large.Description = "Large " & tag
+        large.Keyword = "1"
+        Dim banners As New PageModel.Banners(m_store.Db)
+        Assert.True(banners.CreateBanner(m_store.Db, standard))
+        Assert.True(banners.CreateBanner(m_store.Db, large))
+        Dim standardID As Integer = CInt(m_store.Db.ExecuteScalar("SELECT ID FROM StoreBanners WHERE ClientUrl = ?", standard.Url))
+        Dim largeID As Integer = CInt(m_store.Db.ExecuteScalar("SELECT ID FROM StoreBanners WHERE ClientUrl = ?", large.Url))
+        Try
+            Dim visit As New Visit(m_store.BaseUrl)
+            visit.Get("/ClearCache.aspx")
+            visit.Get("/Store/Default.aspx")
+            Assert.Equal(HttpStatusCode.OK, visit.Status)
+            ' Each shows its picture, linked through the clicks counter: the large one in the large
+            ' panel, the other one in the left column at its position.
+            Assert.Matches("class=""largeBanner"">\s*<a [^>]*href=""/Store/Admin/ClicksCounter\.aspx\?bannerid=" & largeID & "&amp;[^""]*"" target=""_blank"">" &
+                           "<img src=""/Store/images/banners/large" & tag & "\.png"" alt=""Large " & tag & """", visit.Html)
+            Assert.Matches("<div class=""banner"">\s*<a [^>]*href=""/Store/Admin/ClicksCounter\.aspx\?bannerid=" & standardID & "&amp;[^""]*"" target=""_blank"">" &
+                           "<img src=""/Store/images/banners/left" & tag & "\.png"" alt=""Left " & tag & """", visit.Html)
+        Finally
+            banners.DeleteBanner(m_store.Db, standardID)
+            banners.DeleteBanner(m_store.Db, largeID)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub PictureUploadedInTheGalleriesShowsOnTheCardAndIsDeleted()
+        Dim id As Integer = m_store.AddGood("Vase", m_store.AddGroup("Gallery"), 9, 1)
+        m_store.Db.ExecuteNonQuery("INSERT INTO users (Name, Password, UserLevel) VALUES (?, ?, 1)",
+                                   "Editor " & m_store.RunTag, Telbebex.Common.Crypto.EncryptText("pass"))
+        Dim admin As New Visit(m_store.BaseUrl)
+        admin.Get("/ClearCache.aspx") ' the goods another test's requests left in the store's cache
+        admin.Get("/Store/Admin/Login.aspx")
+        admin.Post("/Store/Admin/Login.aspx", New Dictionary(Of String, String) From {
+                   {"tbUser", "Editor " & m_store.RunTag}, {"tbPassword", "pass"}, {"btnLogin", "Sign in"}})
+        Assert.Equal("/Store/Admin/Default.aspx", admin.Location)
+
+        ' The galleries page: the good is searched for by its name and chosen, then a picture is uploaded.
+        admin.Get("/Store/Admin/Default.aspx")
+        admin.Post("/Store/Admin/Default.aspx", New Dictionary(Of String, String) From {
+                   {admin.FieldName("tbSearch"), "Vase " & m_store.RunTag}, {admin.FieldName("btnSearch"), "Search"}})
+        admin.Post("/Store/Admin/Default.aspx", New Dictionary(Of String, String) From {
+                   {"__EVENTTARGET", "ctl00$ContentPlaceHolder1$gvGoods"}, {"__EVENTARGUMENT", "Select$0"}})
+        Dim picture As New MemoryStream()
+        Using bitmap As New Drawing.Bitmap(40, 30)
+            bitmap.Save(picture, Drawing.Imaging.ImageFormat.Png)
+        End Using
+        admin.Post("/Store/Admin/Default.aspx", New Dictionary(Of String, String) From {{admin.FieldName("btnUploadImage"), "Upload"}},
+                   admin.FieldName("imageUpload"), "vase.png", "image/png", picture.ToArray())
+        Assert.Equal(HttpStatusCode.OK, admin.Status)
+        Dim file As String = Regex.Match(admin.Html, "<img src='\.\./images/" & id & "/([^']+\.png)' width='40' height='30'").Groups(1).Value
+        Assert.NotEqual("", file)
+
+        ' It lies in the site's Store/images/<id>/ and shows in the good's card.
+        Dim visit As New Visit(m_store.BaseUrl)
+        visit.Get("/Store/images/" & id & "/" & file)
+        Assert.Equal(HttpStatusCode.OK, visit.Status)
+        visit.Get("/Store/GoodProfile.aspx?ID=" & id)
+        Assert.Contains("src='./images/" & id & "/" & file & "'", visit.Html)
+
+        admin.Post("/Store/Admin/Default.aspx", New Dictionary(Of String, String) From {
+                   {"__EVENTTARGET", "ctl00$ContentPlaceHolder1$dlPreview$ctl00$btnDelete"}, {"__EVENTARGUMENT", ""}})
+        Assert.DoesNotContain(file, admin.Html)
+        visit.Get("/Store/images/" & id & "/" & file)
+        Assert.Equal(HttpStatusCode.NotFound, visit.Status)
+    End Sub
+
+    <Fact>
+    Public Sub DeliveryCalculatorListsTheCouriersPlacesAndPutsItsPriceOnTheOrder()
+        Dim group As Integer = m_store.AddGroup("Parcel")
+        m_store.AddGood("Parcel", group, 10, 5)
+        Dim username As String = "d" & m_store.RunTag
+        Dim customer As New DomainModel.ECommerceCustomer(m_store.Db)
+        customer.CreateCustomer(New Object() {"Parcel Buyer", "5 Main St", "1000", "555", username & "@example.com",
+                                              DBNull.Value, DBNull.Value, DBNull.Value, CInt(UserType.Person), 1, username, "secret"})
+        Dim visit As New Visit(m_store.BaseUrl)
+        visit.Get("/ClearCache.aspx")
+        visit.Get("/Store/Default.aspx?groupid=" & group)
+        Dim login As String = visit.FieldName("tbUsername")
+        visit.Post("/Store/Default.aspx", New Dictionary(Of String, String) From {
+                   {login, username}, {login.Replace("tbUsername", "tbPassword"), "secret"},
+                   {"__EVENTTARGET", login.Replace("tbUsername", "btnLogin")}, {"__EVENTARGUMENT", ""}})
+        ' Two pieces of a good of ratio 0.5: 1 kg in the cart.
+        Dim button As String = visit.FieldName("btnAddToCart")
+        visit.Post("/Store/Default.aspx", New Dictionary(Of String, String) From {
+                   {button & ".x", "1"}, {button & ".y", "1"}, {button.Replace("btnAddToCart", "tbQtty"), "2"}})
+
+        ' The order page hands the cart's weight to the calculator, which lists the courier's places
+        ' after its own Sofia entry, and its services.
+        visit.Get("/Store/order.aspx")
+        visit.Get("/Store/DeliveryCalculator.aspx")
+        Assert.Equal(HttpStatusCode.OK, visit.Status)
+        Assert.Contains("<option value=""68134"">гр. софия</option>", visit.Html)
+        Assert.Contains("<option value=""56784"">гр. пловдив</option>", visit.Html)
+        Assert.Contains("value=""2"">стандарт 24 часа</option>", visit.Html)
+
+        ' The standard service to Plovdiv: 4.80 and 0.60 a kilogram.
+        Dim submit As String = Regex.Match(visit.Html, "__doPostBack\(&#39;([^&]*Submit\$mainButton)&#39;").Groups(1).Value
+        visit.Post("/Store/DeliveryCalculator.aspx", New Dictionary(Of String, String) From {
+                   {visit.FieldName("$RCPT"), "56784"}, {visit.FieldName("$SERVICE"), "2"}, {visit.FieldName("$WEIGHT"), "1"},
+                   {"__EVENTTARGET", submit}, {"__EVENTARGUMENT", ""}})
+        Assert.Contains("Price: 5.40 лв.", visit.Html)
+
+        visit.Post("/Store/DeliveryCalculator.aspx", New Dictionary(Of String, String) From {
+                   {"__EVENTTARGET", submit.Replace("Submit", "btnBack")}, {"__EVENTARGUMENT", ""}})
+        Assert.Equal("/Store/order.aspx", visit.Location)
+        visit.Get("/Store/order.aspx")
+        Assert.Contains("Delivery: 5.40 BGN", visit.Html)
+    End Sub
+
+    <Fact>
+    Public Sub StoresMasterLinksTheContentPagesByPosition()
+        m_store.NewRequest()
+        Dim page As New DomainModel.ECommercePage() With {.MenuText = "Tea guide " & m_store.RunTag, .PageHtml = "<p>Steep it.</p>", .Position = 1}
+        Assert.True(page.SubmitNewPage(m_store.Db))
+        page.ID = CInt(m_store.Db.ExecuteScalar("SELECT MAX(ID) FROM StorePages"))
+        Try
+            Dim visit As New Visit(m_store.BaseUrl)
+            visit.Get("/ClearCache.aspx")
+            visit.Get("/Store/Register.aspx")
+            ' Position 1 comes before the Feedback page (Position 3); each links to ViewPage.aspx.
+            Dim link As String = "<a href=""/Store/ViewPage.aspx?pid=" & page.ID & """>Tea guide " & m_store.RunTag & "</a>"
+            Assert.Contains(link, visit.Html)
+            Assert.Matches("(?s)" & Regex.Escape(link) & ".*<a href=""/Store/ViewPage\.aspx\?pid=\d+"">Feedback</a>", visit.Html)
+
+            visit.Get("/Store/ViewPage.aspx?pid=" & page.ID)
+            Assert.Contains("<p>Steep it.</p>", visit.Html)
+        Finally
+            page.DeletePage(m_store.Db)
+        End Try
     End Sub
 
 End Class
