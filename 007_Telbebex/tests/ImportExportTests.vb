@@ -21,17 +21,7 @@ Public Class ImportExportTests
     Private ReadOnly m_Messages As New List(Of String)
     Private ReadOnly m_Folder As String = TestData.NewFolder()
     Private m_Second As Database
-    Private ReadOnly m_Culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
-
-    Public Sub New()
-        ' The program's culture (Program sets it at start): the windows write dates and numbers with it.
-        Threading.Thread.CurrentThread.CurrentCulture = SetCultureBG()
-        Security.UserSecurity.Security.Database = m_Database
-        Common.Delegates.SetMDIStatus = Sub(text As String)
-                                        End Sub
-        Common.Delegates.SetMDIPercent = Sub(percent As Integer)
-                                         End Sub
-    End Sub
+    Private ReadOnly m_Culture As Globalization.CultureInfo = ExchangeWindows.Begin(m_Database)
 
     Public Sub Dispose() Implements IDisposable.Dispose
         For Each db As Database In {m_Database, m_Second}
@@ -156,6 +146,52 @@ Public Class ImportExportTests
     End Sub
 
     <Fact>
+    Public Sub SaleMadeOnMWPLight_IsImportedWithItsAmountDueAndItsPayment()
+        ' A sale made on the device: 2 x nails at 3.00 and 0.60 VAT, paid 7.20, in a transfer file of the exchange folder
+        ' (the application data folder, here the test's own).
+        Dim ids As Integer() = AddNomenclatures(m_Database)
+        Dim nails As Integer = AddGood(m_Database, "N", "Nails", 2)
+        Dim data As New DataSet("MWPLight")
+        Dim operations As DataTable = data.Tables.Add("operations")
+        For Each column As String In {"OperType", "Acct", "GoodID", "PartnerID", "ObjectID", "OperatorID", "Qtty", "PriceIn", "PriceOut", "VATOut", "Date"}
+            operations.Columns.Add(column, If(column = "Date", GetType(Date), GetType(Double)))
+        Next
+        operations.Rows.Add(CInt(TOperType.Sale), 1, nails, ids(1), ids(0), ids(2), 2, 2, 3, 0.6, Today)
+        Dim payments As DataTable = data.Tables.Add("payments")
+        For Each column As String In {"OperType", "Acct", "Qtty", "Type", "Date"}
+            payments.Columns.Add(column, If(column = "Date", GetType(Date), GetType(Double)))
+        Next
+        payments.Rows.Add(CInt(TOperType.Sale), 1, 7.2, 1, Today)
+        Dim config As New Configuration() With {.ActiveUserID = ids(2), .Country = TCountry.Bulgaria, .VATPrice = False}
+
+        Dim configHome As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", m_Folder)
+        Try
+            data.WriteXml(Path.Combine(GetApplicationDataPath(), "Transfer_" & m_Key & ".imp"), XmlWriteMode.WriteSchema)
+            Using messages As Timer = DocumentsTestData.CloseMessages(m_Messages)
+                Using form As New ImportExportOperations(m_Database, config, "Tester")
+                    form.Show()
+                    ShowPage(form, 4)
+                    Part(Of Button)(form, "btnImportFromMWPLight").PerformClick()
+                    DocumentsTestData.WaitUntil(Function() m_Messages.Count > 0)
+                End Using
+            End Using
+        Finally
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", configHome)
+        End Try
+
+        ' The sale is saved as the program saves its own: the amount due (Mode -1) and the payment (Mode 1), so the
+        ' partner owes nothing; the nails have left the store.
+        Dim acct As Object = m_Database.ExecuteScalar("SELECT Acct FROM operations WHERE OperType = ? AND GoodID = ?", CInt(TOperType.Sale), nails)
+        Assert.True(acct IsNot Nothing, "No sale was imported. Messages: " & String.Join(" | ", m_Messages))
+        Dim rows As DataTable = m_Database.ExecuteDataset("SELECT Mode, Qtty, PartnerID FROM payments WHERE OperType = ? AND Acct = ? ORDER BY Mode", CInt(TOperType.Sale), acct).Tables(0)
+        Assert.Equal({-1, 1}, rows.Rows.Cast(Of DataRow)().Select(Function(row) CInt(row("Mode"))))
+        Assert.Equal({7.2, 7.2}, rows.Rows.Cast(Of DataRow)().Select(Function(row) CDbl(row("Qtty"))))
+        Assert.Equal(0.0, CDbl(m_Database.ExecuteScalar("SELECT SUM(Qtty * Mode) FROM payments WHERE PartnerID = ?", ids(1))))
+        Assert.Equal(-2.0, CDbl(m_Database.ExecuteScalar("SELECT SUM(Qtty) FROM store WHERE ObjectID = ? AND GoodID = ?", ids(0), nails)))
+    End Sub
+
+    <Fact>
     Public Sub ItemsListOfTwoRows_IsImportedFromAWorkbook()
         ' A workbook of two items: code, name, measure, purchase and retail price (columns A to E, from row 2).
         Dim workbook As String = Path.Combine(m_Folder, "items.xls")
@@ -202,6 +238,69 @@ Public Class ImportExportTests
         Assert.Equal({0.5, 1.2}, {CDbl(items.Rows(0)("PriceIn")), CDbl(items.Rows(0)("PriceOut2"))})
         Assert.Equal({"W2-" & m_Key, "Bolt " & m_Key, "kg"}, {items.Rows(1)("Code"), items.Rows(1)("Name"), items.Rows(1)("Measure1")})
         Assert.Equal({7.25, 11.0}, {CDbl(items.Rows(1)("PriceIn")), CDbl(items.Rows(1)("PriceOut2"))})
+    End Sub
+
+    <Fact>
+    Public Sub DeliveryFromAWorkbook_WithNewItems_MakesTheGoodsAndOpensTheDocument()
+        ' A workbook of three goods this warehouse has not got: code, name, quantity and purchase price (rows 2 to 4).
+        Dim ids As Integer() = AddNomenclatures(m_Database)
+        Dim workbook As String = Path.Combine(m_Folder, "delivery.xls")
+        Dim book As xlsgen.IXlsWorkbook = New xlsgen.CoXlsEngine().[New](workbook)
+        Dim sheet As xlsgen.IXlsWorksheet = book.AddWorksheet("Delivery")
+        For r As Integer = 1 To 3
+            sheet.Label(r + 1, 1) = "X" & r & "-" & m_Key
+            sheet.Label(r + 1, 2) = "Hinge " & r & " " & m_Key
+            sheet.Float(r + 1, 3) = r * 10
+            sheet.Float(r + 1, 4) = r + 0.5
+        Next
+        book.Close()
+        Dim config As New Configuration() With {.ActiveUserID = 1, .DatabaseType = TDBAccessType.MySQL,
+            .ServerName = TestData.Setting("TELBEBEX_DB_HOST", "127.0.0.1"), .UserName = TestData.Setting("TELBEBEX_DB_USER", "telbebex"),
+            .UserPassword = TestData.Setting("TELBEBEX_DB_PASSWORD", "telbebex"), .DatabaseName = TestData.Setting("TELBEBEX_DB_NAME", "telbebex")}
+
+        Using main As New MainForm(config)
+            Assert.True(main.OpenDatabases())
+            ' The user picks the workbook, the delivery and the partner, asks for new items and a preview, and maps
+            ' rows 2 to 4 and the columns A to D on the parameters page.
+            Using dialog As Timer = DocumentsTestData.WhenShown(Of ImportFromExcelForm)(
+                Sub(form)
+                    Part(Of TextBox)(form, "tbImportFile").Text = workbook
+                    Part(Of ComboBox)(form, "cmbOperation").SelectedValue = CInt(TOperType.Delivery)
+                    Part(Of ComboBox)(form, "cmbObject").SelectedValue = ids(0)
+                    Dim partner As TextBox = Part(Of TextBox)(form, "tbPartners")
+                    partner.Text = "Supplier " & m_Key
+                    GetType(Control).GetMethod("OnPreviewKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(partner, {New PreviewKeyDownEventArgs(Keys.Enter)})
+                    Part(Of CheckBox)(form, "chbAddNewItems").Checked = True
+                    Part(Of CheckBox)(form, "chbPreview").Checked = True
+                    Part(Of Button)(form, "btnNext").PerformClick()
+                    Dim parameters As DataTable = CType(Part(Of DataGridView)(form, "dgParams").DataSource, DataTable)
+                    Dim values As New Dictionary(Of String, String) From {{"strFirstRow", "2"}, {"strLastRow", "4"}, {"strColumnNameItemCode", "A"},
+                        {"strColumnNameItem", "B"}, {"strHeaderQtty", "C"}, {"strDeliveryPrice", "D"}}
+                    For Each value As KeyValuePair(Of String, String) In values
+                        parameters.Select("Param = '" & Resources.Dictionary.GetResource(value.Key) & "'")(0)("Value") = value.Value
+                    Next
+                    Part(Of Button)(form, "btnNext").PerformClick()
+                    Part(Of Button)(form, "btnNext").PerformClick()
+                    Part(Of Button)(form, "btnFinish").PerformClick()
+                End Sub, m_Messages)
+                Dim exchange As ToolStripMenuItem = main.MainMenuStrip.Items.OfType(Of ToolStripMenuItem)().First(Function(menu) menu.Text = "E&xchange")
+                exchange.DropDownItems.OfType(Of ToolStripMenuItem)().First(Function(item) item.Text = "Import from &Excel").PerformClick()
+            End Using
+
+            ' The three goods are made, at their purchase prices, and the delivery opens with them.
+            Dim goods As DataTable = m_Database.ExecuteDataset("SELECT ID, Name, PriceIn FROM goods WHERE Code LIKE ? ORDER BY Code", "X_-" & m_Key).Tables(0)
+            Assert.Equal(3, goods.Rows.Count)
+            Assert.Equal({1.5, 2.5, 3.5}, goods.Rows.Cast(Of DataRow)().Select(Function(good) CDbl(good("PriceIn"))))
+            Dim document As Operations.OperationsForm = Assert.Single(main.MdiChildren.OfType(Of Operations.OperationsForm)())
+            Assert.Equal(CInt(TOperType.Delivery), CInt(document.Operation.OperType))
+            For r As Integer = 1 To 3
+                Dim row As DataRow = Assert.Single(document.Operation.OperationTable.Select("GoodID = " & CInt(goods.Rows(r - 1)("ID"))))
+                Assert.Equal(r * 10.0, CDbl(row("Quantity")))
+            Next
+            Using messages As Timer = DocumentsTestData.CloseMessages(m_Messages)
+                document.Close()
+            End Using
+        End Using
     End Sub
 
     <Fact>
@@ -284,17 +383,7 @@ Public Class DeletePeriodTests
     ' A day of its own, long ago: everything up to it is deleted.
     Private ReadOnly m_Day As Date = New Date(1975, 1, 1).AddDays(m_Key Mod 1000)
     Private m_ObjectID, m_GoodID As Integer
-    Private ReadOnly m_Culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
-
-    Public Sub New()
-        ' The program's culture (Program sets it at start): the date box carries its date in it.
-        Threading.Thread.CurrentThread.CurrentCulture = SetCultureBG()
-        Security.UserSecurity.Security.Database = m_Database
-        Common.Delegates.SetMDIStatus = Sub(text As String)
-                                        End Sub
-        Common.Delegates.SetMDIPercent = Sub(percent As Integer)
-                                         End Sub
-    End Sub
+    Private ReadOnly m_Culture As Globalization.CultureInfo = ExchangeWindows.Begin(m_Database)
 
     Public Sub Dispose() Implements IDisposable.Dispose
         For Each document As DataRow In m_Database.ExecuteDataset("SELECT DISTINCT OperType, Acct FROM operations WHERE ObjectID = ?", m_ObjectID).Tables(0).Rows
@@ -380,6 +469,26 @@ Public Class DeletePeriodTests
     End Sub
 
 End Class
+
+''' <summary>The exchange windows as the program starts them.</summary>
+Friend Module ExchangeWindows
+
+    ''' <summary>
+    ''' The program's culture (Program sets it at start: the windows write dates and numbers with it), the user
+    ''' rights over the database and the main window's status delegates; the culture the thread had.
+    ''' </summary>
+    Public Function Begin(ByVal db As Database) As Globalization.CultureInfo
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = SetCultureBG()
+        Security.UserSecurity.Security.Database = db
+        Common.Delegates.SetMDIStatus = Sub(text As String)
+                                        End Sub
+        Common.Delegates.SetMDIPercent = Sub(percent As Integer)
+                                         End Sub
+        Return culture
+    End Function
+
+End Module
 
 ''' <summary>
 ''' The second warehouse of the import test: the database TELBEBEX_DB2_NAME (telbebex2) on the server of the first,

@@ -100,7 +100,7 @@ Partial Public Class ImportExportOperations
     ''' <summary>
     ''' Reads in every Transfer_*.imp of the exchange folder, each file in a transaction of its own:
     ''' each document takes the next number of its kind here, its goods leave (a sale) or enter (a
-    ''' delivery) the store, its payments follow it.
+    ''' delivery) the store, its amount due and its payments follow it.
     ''' </summary>
     Private Sub ImportAllDataWHPL()
         If pathToDBFile Is Nothing Then SetExchangeFolder()
@@ -130,6 +130,11 @@ Partial Public Class ImportExportOperations
                         htDocNumbers(key) = If(IsDBNull(acct) OrElse acct Is Nothing, 1, CInt(acct))
                         currentDocIndex += 1
                         ReportWHPL(Path.GetFileName(file), CInt(100 * currentDocIndex / Math.Max(docsCount, 1)))
+                        ' Its amount due: a delivery at its purchase prices, other documents at their prices with VAT.
+                        Dim due As Double = operationsTable.Select("OperType = " & operType & " AND Acct = " & CInt(row("Acct"))).Sum(
+                            Function(line) CDbl(line("Qtty")) * If(operType = TOperType.Delivery, CDbl(Field(line, "PriceIn", 0)),
+                                                                   CDbl(Field(line, "PriceOut", 0)) + If(config.VATPrice, 0, CDbl(Field(line, "VATOut", 0)))))
+                        InsertDuePayment(htDocNumbers(key), operType, ResolveWHPLPartner(row("PartnerID")), CInt(row("ObjectID")), CDate(row("Date")), due)
                     End If
                     Dim goodID As Integer = ResolveWHPLItem(row("GoodID"))
                     Dim partnerID As Integer = ResolveWHPLPartner(row("PartnerID"))

@@ -519,6 +519,7 @@ Partial Public Class ImportExportOperations
                     Case Else : method = 4
                 End Select
                 Dim paymentType As Object = dbApplication.ExecuteScalar("SELECT MIN(ID) FROM paymenttypes WHERE PaymentMethod = ?", method)
+                InsertDuePayment(docNumber, operType, partnerID, objectID, docDate, total)
                 dbApplication.ExecuteNonQuery("INSERT INTO payments (Acct, OperType, PartnerID, Qtty, Mode, Sign, [Date], UserID, ObjectID, Type, TransactionNumber, EndDate, UserRealTime) " &
                                               "VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?)",
                                               docNumber, operType, partnerID, MIRound(total, 2), 1, GetPaymentSign(CType(operType, TOperType)), docDate,
@@ -532,6 +533,18 @@ Partial Public Class ImportExportOperations
             Return False
         End Try
     End Function
+
+    ''' <summary>
+    ''' The amount due of an imported document, as the program saves its own (Operations.InitPayment, Payments.AddRecord):
+    ''' a row of Mode -1 and type 1 for the document's total, due after the partner's payment days, beside what is paid.
+    ''' </summary>
+    Private Sub InsertDuePayment(ByVal acct As Object, ByVal operType As Integer, ByVal partnerID As Integer, ByVal objectID As Integer, ByVal docDate As Date, ByVal total As Double)
+        Dim days As Object = dbApplication.ExecuteScalar("SELECT PaymentDays FROM partners WHERE ID = ?", partnerID)
+        dbApplication.ExecuteNonQuery("INSERT INTO payments (Acct, OperType, PartnerID, Qtty, Mode, Sign, [Date], UserID, ObjectID, Type, TransactionNumber, EndDate, UserRealTime) " &
+                                      "VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?)",
+                                      acct, operType, partnerID, MIRound(total, 2), -1, GetPaymentSign(CType(operType, TOperType)), docDate, config.ActiveUserID,
+                                      objectID, 1, " ", docDate.AddDays(If(IsDBNull(days) OrElse days Is Nothing, 0, CInt(days))), Now)
+    End Sub
 
     ''' <summary>The good an article names (by its second name, as the export writes it, or its name); a new one at the article's VAT rate otherwise.</summary>
     Private Function FindOrAddAuditorGood(ByVal art As ArtFields, ByVal priceOut As Double) As Integer

@@ -639,6 +639,8 @@ Namespace WarehousePro
             Dim secondColumn As New MIDataGridViewTextBoxColumn
 
             dgParams.AllowNewRow = False
+            ' The preview shows the rows of the workbook alone (the colours below go row by row with the table).
+            dgPreview.AllowUserToAddRows = False
 
             dgParams.MultiSelect = False
 

@@ -195,7 +195,7 @@ Partial Class ImportFromExcelForm
         ' record only the indices for rows it actually adds, because later rows take their
         ' positions from rowIndex.
         Select Case Me.m_OperType
-            Case TOperType.otInvoiceOutgoing, TOperType.otConsignmentOut, TOperType.otInvoiceOutgoingFixedAssets
+            Case TOperType.Delivery, TOperType.otInvoiceOutgoing, TOperType.otConsignmentOut, TOperType.otInvoiceOutgoingFixedAssets
                 'Incoming price
                 row = Me.dtOperationDetails.NewRow()
                 row("Param") = Dictionary.GetResource("strDeliveryPrice")
@@ -454,13 +454,13 @@ Partial Class ImportFromExcelForm
         Me.arrPreviewColumns.Add(column)
 
         ' Lot, serial number, expiry date, production date and location are offered only when lots
-        ' are enabled and the document is an outgoing invoice or an outgoing fixed-assets invoice.
+        ' are enabled and the document is a delivery, an outgoing invoice or an outgoing fixed-assets invoice.
         ' Consignment out is not included. Otherwise their m_rowIndices fields are not assigned by
         ' this method.
         If Me.m_Config.Lot Then
             ' Fields of m_rowIndices that this call does not assign are not reset here, so they
             ' keep any value they already had.
-            If Me.m_OperType = TOperType.otInvoiceOutgoing OrElse Me.m_OperType = TOperType.otInvoiceOutgoingFixedAssets Then
+            If Me.m_OperType = TOperType.Delivery OrElse Me.m_OperType = TOperType.otInvoiceOutgoing OrElse Me.m_OperType = TOperType.otInvoiceOutgoingFixedAssets Then
                 'Lot
                 row = Me.dtOperationDetails.NewRow()
                 row("Param") = Dictionary.GetResource("strLot")

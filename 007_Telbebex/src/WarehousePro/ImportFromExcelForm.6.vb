@@ -318,7 +318,7 @@ Partial Public Class ImportFromExcelForm
                 ' Purchase-side operations total with PriceIn and VATIn, all others with PriceOut
                 ' and VATOut. Discount is a percentage: quantity 3, price 10 and discount 20 give
                 ' 3 × (10 − 2) = 24.
-                Case TOperType.otPurchase, TOperType.otPreturnToSupplier, TOperType.otProduce, TOperType.otConversionOut, _
+                Case TOperType.Delivery, TOperType.otPurchase, TOperType.otPreturnToSupplier, TOperType.otProduce, TOperType.otConversionOut, _
                      TOperType.otProfit, TOperType.otProfitFromMake, TOperType.otPurchaseFromMake, TOperType.otConversionIn
                     colSum.Expression = "Quantity * (PriceIn - (PriceIn * (Discount / 100)))"
                     colSumVAT.Expression = "Quantity * (VATIn - (VATIn * (Discount / 100)))"
@@ -400,7 +400,7 @@ Partial Public Class ImportFromExcelForm
                     purchaseCol = CStr(dtOperationDetails.Rows(m_rowIndices.PriceIn)("Value"))
                     sellCol = String.Empty
                     discountCol = CStr(dtOperationDetails.Rows(m_rowIndices.Discount)("Value"))
-                Case TOperType.otPurchase, TOperType.otPurchaseFromMake, TOperType.otConversionIn
+                Case TOperType.Delivery, TOperType.otPurchase, TOperType.otPurchaseFromMake, TOperType.otConversionIn
                     purchaseCol = CStr(dtOperationDetails.Rows(m_rowIndices.PriceIn)("Value"))
                     sellCol = CStr(dtOperationDetails.Rows(m_rowIndices.PriceOut)("Value"))
                     discountCol = CStr(dtOperationDetails.Rows(m_rowIndices.Discount)("Value"))

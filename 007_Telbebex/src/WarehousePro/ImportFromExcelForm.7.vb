@@ -203,7 +203,8 @@ Partial Public Class ImportFromExcelForm
         End If
         ''PriceIn
         row("PriceIn") = newPreviewTableRow("PriceIn")
-        row("PriceOut") = newPreviewTableRow(priceOutCol)
+        ' A new good (no ID) has only the sale price of the sheet (PriceOut2, NonExistDatabaseGood).
+        row("PriceOut") = newPreviewTableRow(If(IsDBNull(newPreviewTableRow("ID")), "PriceOut2", priceOutCol))
         row("Discount") = partnersInstance.Partner.Discount
 
         'Quantity

@@ -12,7 +12,7 @@ Namespace Common
     ''' A value in the list that is not a control, such as the locked object ID that
     ''' TouchScreenNewForm passes first, is not kept and takes no place.
     ''' </summary>
-    ''' <remarks>What is kept: a form's size, place and window state; the Text of a text box; the
+    ''' <remarks>What is kept: a form's size, place and window state; the Text and Tag of a text box; the
     ''' chosen item of a combo box (its SelectedValue when the combo is bound, else its index); the
     ''' Checked state of check boxes, radio buttons and menu items; the chosen page of a tab control;
     ''' and the Tag of any other control, such as a grid, where the callers leave a Hashtable of
@@ -112,6 +112,8 @@ Namespace Common
                 End If
             ElseIf TypeOf element Is TextBoxBase Then
                 state(key & ".Text") = DirectCast(element, TextBoxBase).Text
+                ' A date box shows its date in Text and holds it in Tag, where the forms read it.
+                If CanBeWritten(DirectCast(element, TextBoxBase).Tag) Then state(key & ".Tag") = DirectCast(element, TextBoxBase).Tag
             ElseIf TypeOf element Is CheckBox Then
                 state(key & ".Checked") = DirectCast(element, CheckBox).Checked
             ElseIf TypeOf element Is RadioButton Then
@@ -161,6 +163,7 @@ Namespace Common
                 End If
             ElseIf TypeOf element Is TextBoxBase Then
                 If state.ContainsKey(key & ".Text") Then DirectCast(element, TextBoxBase).Text = CStr(state(key & ".Text"))
+                If state.ContainsKey(key & ".Tag") Then DirectCast(element, TextBoxBase).Tag = state(key & ".Tag")
             ElseIf TypeOf element Is CheckBox Then
                 If state.ContainsKey(key & ".Checked") Then DirectCast(element, CheckBox).Checked = CBool(state(key & ".Checked"))
             ElseIf TypeOf element Is RadioButton Then
