@@ -32,10 +32,9 @@ Partial Class ImportFromExcelForm
 
         Telbebex.Common.Serialization.Restore("ImportFromExcel2.dat", _
             Me, tbImportFile, cmbOperation)
-        ' The size is set after Restore, so this fixed DPI-scaled size applies whatever was
-        ' restored. With a ratio of 1.5 it becomes 960 x 830, because CInt rounds 829.5 to the
-        ' even number.
-        Me.Size = New Size(CInt(640.0F * DpiXRatio), CInt(553.0F * DpiYRatio))
+        ' The size is set after Restore, so the size the form was laid out in (scaled as its font
+        ' scaled its controls, 1.5 times at 144 DPI on Windows) applies whatever was restored.
+        Me.Size = Me.initialFormSize
 
         Me.ValidateImportFile()
         Me.ValidatePartner()

@@ -89,6 +89,8 @@ Partial Public Class ImportListsForm
             .Add("Value", GetType(String))
         End With
 
+        ' The grid keeps the two columns of InitDataGridViewColumns; a second pass (Back, Next) makes none of its own.
+        dgParams.AutoGenerateColumns = False
         dgParams.DataSource = dtParameters
     End Sub
 

@@ -78,8 +78,28 @@ Namespace Controls
             MyBase.New(text, onClick)
         End Sub
 
-        ''' <summary>The picture of the menu item. A plain menu shows its text only.</summary>
+        ''' <summary>The picture of the menu item, drawn in the check place of an owner-drawn item.</summary>
         Public Property MenuIcon As Image
+
+        ''' <summary>
+        ''' Draws an owner-drawn item (the forms' option menus set OwnerDraw) as a plain menu draws its own: the check
+        ''' or the picture, then the text; the menu measures it by its text.
+        ''' </summary>
+        Protected Overrides Sub OnDrawItem(ByVal e As DrawItemEventArgs)
+            MyBase.OnDrawItem(e)
+            Dim selected As Boolean = (e.State And DrawItemState.Selected) = DrawItemState.Selected
+            e.Graphics.FillRectangle(If(selected, SystemBrushes.Highlight, SystemBrushes.Menu), e.Bounds)
+            Dim mark As New Rectangle(e.Bounds.Left + 2, e.Bounds.Top + 2, e.Bounds.Height - 4, e.Bounds.Height - 4)
+            If MenuIcon IsNot Nothing Then
+                e.Graphics.DrawImage(MenuIcon, mark)
+            ElseIf Checked Then
+                ControlPaint.DrawMenuGlyph(e.Graphics, mark, If(RadioCheck, MenuGlyph.Bullet, MenuGlyph.Checkmark))
+            End If
+            Dim color As Color = If(Not Enabled, SystemColors.GrayText, If(selected, SystemColors.HighlightText, SystemColors.MenuText))
+            TextRenderer.DrawText(e.Graphics, Text, If(e.Font, SystemInformation.MenuFont),
+                                  New Rectangle(mark.Right + 4, e.Bounds.Top, e.Bounds.Right - mark.Right - 4, e.Bounds.Height), color,
+                                  TextFormatFlags.Left Or TextFormatFlags.VerticalCenter)
+        End Sub
     End Class
 
     ''' <summary>A button of MISkinnedToolBar, with the settings its customizing keeps.</summary>
