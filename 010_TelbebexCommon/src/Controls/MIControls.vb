@@ -87,6 +87,8 @@ Namespace Controls
         ''' </summary>
         Protected Overrides Sub OnDrawItem(ByVal e As DrawItemEventArgs)
             MyBase.OnDrawItem(e)
+            ' A hidden item is laid out with no room; Mono asks it to draw all the same.
+            If Not Visible Then Return
             Dim selected As Boolean = (e.State And DrawItemState.Selected) = DrawItemState.Selected
             e.Graphics.FillRectangle(If(selected, SystemBrushes.Highlight, SystemBrushes.Menu), e.Bounds)
             Dim mark As New Rectangle(e.Bounds.Left + 2, e.Bounds.Top + 2, e.Bounds.Height - 4, e.Bounds.Height - 4)
