@@ -1,3 +1,4 @@
+Imports System.Windows.Forms
 Imports Telbebex.Common.CommonModule
 Imports Telbebex.Operations
 Imports Telbebex.Setup
@@ -145,6 +146,28 @@ Public Class ProductionTests
         Assert.Equal(2.2, PriceIn(m_FlourID), 6)
         Assert.Equal(2.2, CDbl(m_Database.ExecuteScalar("SELECT Price FROM store WHERE GoodID = ?", m_FlourID)), 6)
         Assert.Equal(3.0, PriceIn(m_SugarID), 6)
+    End Sub
+
+    <Fact>
+    Public Sub CustomProduction_EnterAfterAQuantity_MovesToANewLineForTheNextItem()
+        m_Config.ObjectID = m_LocationID
+        Using form As New ProductionCustomForm(m_Database, m_Database, m_Config)
+            form.Show()
+            Dim materials As Controls.MIDataGridViewOperations = Find(Of Controls.MIDataGridViewOperations)(form, "dgMaterials")
+            For Each material As Object() In {New Object() {"F" & m_Key, "2"}, New Object() {"S" & m_Key, "1"}}
+                ' The item's code, Enter; its quantity, Enter: the next item goes on a new line.
+                materials.CurrentCell = materials.Rows(materials.RowCount - 1).Cells("ItemName")
+                materials.BeginEdit(False)
+                materials.EditingControl.Text = CStr(material(0))
+                materials.ProcessDgvDialogKey(Keys.Enter)
+                Assert.Equal("Quantity", materials.CurrentCell.OwningColumn.Name)
+                materials.BeginEdit(False)
+                materials.EditingControl.Text = CStr(material(1))
+                materials.ProcessDgvDialogKey(Keys.Enter)
+            Next
+            Assert.Equal(3, materials.RowCount)
+            Assert.Equal(2, materials.CurrentCell.RowIndex)
+        End Using
     End Sub
 
 End Class

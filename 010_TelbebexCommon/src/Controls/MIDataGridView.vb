@@ -119,6 +119,11 @@ Namespace Controls
             If Not e.Handled Then MyBase.OnKeyDown(e)
         End Sub
 
+        ''' <summary>A child rows grid (DataMember "Table.Relation") leaves a cell of a row its new parent row has not.</summary>
+        Protected Overrides Sub OnCellLeave(ByVal e As DataGridViewCellEventArgs)
+            If e.RowIndex < RowCount Then MyBase.OnCellLeave(e)
+        End Sub
+
         Protected Overrides Sub OnKeyUp(ByVal e As KeyEventArgs)
             m_enterRaised = False
             MyBase.OnKeyUp(e)
