@@ -78,7 +78,6 @@ Partial Class ProductionBaseForm
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(888, 506)
         Me.Controls.Add(Me.dgViewRaw)
         Me.Name = "ProductionBaseForm"
         Me.Controls.SetChildIndex(Me.dgViewRaw, 0)
