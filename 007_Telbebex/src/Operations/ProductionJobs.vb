@@ -44,6 +44,7 @@ Namespace Operations
             Busy(True)
             Try
                 run(New RecalculatePriceIn(main.DatabaseApplication, main.Config))
+                Finished()
             Catch ex As Exception
                 ErrorReport.ShowError(ex, "ProductionJobs.Recalculate", String.Empty)
             Finally
@@ -60,12 +61,19 @@ Namespace Operations
                 Busy(True)
                 Try
                     Call New RecalculatePriceIn(main.DatabaseApplication, main.Config).RecalculateDocument(TOperType.Delivery, CInt(chooser.SelectedDocNumber))
+                    Finished()
                 Catch ex As Exception
                     ErrorReport.ShowError(ex, "ProductionJobs.RecalculateDelivery", String.Empty)
                 Finally
                     Busy(False)
                 End Try
             End Using
+        End Sub
+
+        ''' <summary>Tells the user the recalculation is done.</summary>
+        Private Sub Finished()
+            MIMessageBox.Show(Dictionary.GetResource("strFinishSuccess"), Dictionary.GetResource("strRecalculatePriceIn"),
+                              MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Information)
         End Sub
 
     End Module

@@ -338,8 +338,11 @@ Public Class RecalculatePriceIn
                     Case TOperType.Production
                         Dim zeroSign As Boolean = CInt(rec("Sign")) = 0
                         ' Production rows with Sign 0 leave both the price and the stock
-                        ' unchanged.
-                        If Not zeroSign Then
+                        ' unchanged; its materials (Sign -1) leave at the average, as every other row.
+                        If sign < 0 Then
+                            AddOperationRowForUpdate(operationID, opDate, assignedValue, docDate)
+                            totalQty += qty * sign
+                        ElseIf Not zeroSign Then
                             If MIRound(totalQty, 3) > 0.01 AndAlso MIRound(Math.Abs(totalQty + qty), 3) > 0.1 Then
                                 If zeroSign Then
                                     PriceIn = (totalQty * assignedValue + qty * pIn) / totalQty
@@ -824,7 +827,7 @@ Public Class RecalculatePriceIn
             For Each row As DataRow In dt.Rows
                 If [Enum].IsDefined(GetType(TOperType), row("OperType")) Then
                     Select Case CInt(row("OperType"))
-                        Case TOperType.Invoice2, TOperType.ProductionOut, TOperType.ComplexProductionOut, TOperType.Production
+                        Case TOperType.Invoice2, TOperType.ProductionOut, TOperType.ComplexProductionOut
                             PriceIn = CDbl(row("PriceIn"))
                         Case Else
                             AddOperationRowForUpdate(CInt(row("ID")), CDate(row("Date")), PriceIn)

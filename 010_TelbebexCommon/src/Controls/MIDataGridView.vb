@@ -124,6 +124,12 @@ Namespace Controls
             If e.RowIndex < RowCount Then MyBase.OnCellLeave(e)
         End Sub
 
+        ''' <summary>A read-only grid offers no new row to add (as under .NET), so Enter on its last row adds none.</summary>
+        Protected Overrides Sub OnReadOnlyChanged(ByVal e As EventArgs)
+            If [ReadOnly] Then AllowUserToAddRows = False
+            MyBase.OnReadOnlyChanged(e)
+        End Sub
+
         Protected Overrides Sub OnKeyUp(ByVal e As KeyEventArgs)
             m_enterRaised = False
             MyBase.OnKeyUp(e)
