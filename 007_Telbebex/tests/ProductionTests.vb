@@ -138,14 +138,31 @@ Public Class ProductionTests
     End Sub
 
     <Fact>
-    Public Sub Revaluation_OfAGoodsPurchasePrice_ChangesTheGoodAndItsStock()
-        Dim allGroups As New TGroupResult With {.ID = 0, .Code = String.Empty}
-
-        Call New Revaluation(m_Database, m_Config).RevaluatePricesInDatabase("PriceIn", "PriceIn", TRevaluation.MarkupPercent, 10, allGroups, False, m_FlourID)
+    Public Sub Revaluation_FromTheProductionMenu_RaisesThePurchasePriceOfTheGoodsAndTheirStock()
+        Dim config As New Configuration() With {.ActiveUserID = m_UserID, .DatabaseType = TDBAccessType.MySQL,
+            .ServerName = TestData.Setting("TELBEBEX_DB_HOST", "127.0.0.1"), .UserName = TestData.Setting("TELBEBEX_DB_USER", "telbebex"),
+            .UserPassword = TestData.Setting("TELBEBEX_DB_PASSWORD", "telbebex"), .DatabaseName = TestData.Setting("TELBEBEX_DB_NAME", "telbebex")}
+        Dim messages As New List(Of String)
+        Using main As New MainForm(config)
+            Assert.True(main.OpenDatabases())
+            ' Production > Revaluation...: the purchase price from itself, 10 percent up, OK.
+            Using dialog As Timer = DocumentsTestData.WhenShown(Of RevaluationForm)(
+                Sub(form)
+                    DocumentsTestData.Find(Of ComboBox)(form, "cmbTargetPrice").SelectedItem = "PriceIn"
+                    DocumentsTestData.Find(Of ComboBox)(form, "cmbSourcePrice").SelectedItem = "PriceIn"
+                    DocumentsTestData.Find(Of ComboBox)(form, "cmbRevaluation").SelectedItem = TRevaluation.MarkupPercent.ToString()
+                    DocumentsTestData.Find(Of TextBox)(form, "tbValue").Text = "10"
+                    DocumentsTestData.Find(Of Button)(form, "btnOK").PerformClick()
+                End Sub, messages)
+                Dim production As ToolStripMenuItem = main.MainMenuStrip.Items.OfType(Of ToolStripMenuItem)().First(Function(menu) menu.Text = "&Production")
+                production.DropDownItems.OfType(Of ToolStripMenuItem)().First(Function(item) item.Text = "Revaluation...").PerformClick()
+            End Using
+        End Using
 
         Assert.Equal(2.2, PriceIn(m_FlourID), 6)
         Assert.Equal(2.2, CDbl(m_Database.ExecuteScalar("SELECT Price FROM store WHERE GoodID = ?", m_FlourID)), 6)
-        Assert.Equal(3.0, PriceIn(m_SugarID), 6)
+        Assert.Equal(3.3, PriceIn(m_SugarID), 6)
+        Assert.Single(messages)
     End Sub
 
     <Fact>

@@ -33,6 +33,9 @@ Namespace Operations
                                    Sub() Recalculate(main, Sub(recalc) recalc.RecalculateStandartProductionCost()))
             menu.DropDownItems.Add("Recalculate complex production cost", Nothing,
                                    Sub() Recalculate(main, Sub(recalc) recalc.RecalculateComplexProductionCost()))
+            menu.DropDownItems.Add(New ToolStripSeparator)
+            menu.DropDownItems.Add("Revaluation...", Nothing, Sub() Revaluate(main))
+            menu.DropDownItems.Add("Revaluation of the open document...", Nothing, Sub() RevaluateDocument(main))
             Return menu
         End Function
 
@@ -67,6 +70,26 @@ Namespace Operations
                 Finally
                     Busy(False)
                 End Try
+            End Using
+        End Sub
+
+        ''' <summary>Revalues the goods' prices in the database (all groups) as the user asks in RevaluationForm.</summary>
+        Private Sub Revaluate(ByVal main As MainForm)
+            If main.DatabaseApplication Is Nothing AndAlso Not main.OpenDatabases() Then Return
+            Using dialog As New RevaluationForm({"PriceIn", "PriceOut1", "PriceOut2", "PriceOut3", "PriceOut4", "PriceOut5", "PriceOut6", "PriceOut7", "PriceOut8", "PriceOut9", "PriceOut10"})
+                If dialog.ShowDialog(main) <> DialogResult.OK Then Return
+                Call New Revaluation(main.DatabaseApplication, main.Config).RevaluatePricesInDatabase(dialog.TargetPrice, dialog.SourcePrice, dialog.Revaluation, CDbl(dialog.Value),
+                                                                                                     New TGroupResult With {.Code = String.Empty}, True, 0)
+                Finished()
+            End Using
+        End Sub
+
+        ''' <summary>Revalues the prices of the rows of the document open in the main window (OperationsForm.Revaluate).</summary>
+        Private Sub RevaluateDocument(ByVal main As MainForm)
+            Dim document As OperationsForm = TryCast(main.ActiveMdiChild, OperationsForm)
+            If document Is Nothing Then Return
+            Using dialog As New RevaluationForm({"PriceIn", "PriceOut"})
+                If dialog.ShowDialog(main) = DialogResult.OK Then document.Revaluate(dialog.TargetPrice, dialog.SourcePrice, dialog.Revaluation, dialog.Value, Nothing, Nothing)
             End Using
         End Sub
 
