@@ -59,6 +59,7 @@ Public Class PaymentsTests
             m_Database.ExecuteNonQuery("DELETE FROM " & table & " WHERE ObjectID = ?", m_ObjectID)
         Next
         m_Database.ExecuteNonQuery("DELETE FROM payments WHERE PartnerID = ?", m_PartnerID)
+        m_Database.ExecuteNonQuery("DELETE FROM paymenttypes WHERE Name = ?", "Gift voucher " & m_Key)
         m_Database.ExecuteNonQuery("DELETE FROM partners WHERE ID = ?", m_PartnerID)
         m_Database.ExecuteNonQuery("DELETE FROM objects WHERE ID = ?", m_ObjectID)
         m_Database.ExecuteNonQuery("DELETE FROM vatgroups WHERE Name = ?", "VAT " & m_Key)
@@ -206,6 +207,37 @@ Public Class PaymentsTests
         Assert.Equal(0, Due(m_Key + 1), 6)
         Assert.Equal(7.2, Paid(m_Key, 2), 6)
         Assert.Equal(12.3, Paid(m_Key + 1, 2), 6)
+    End Sub
+
+    <Fact>
+    Public Sub NewPaymentType_IsSavedAndSelected_AndCanBeEdited()
+        Using form As New PaymentTypesForm(m_Database, m_Database)
+            form.Show()
+            ' New: the edit window, a name and its method, Save.
+            Using dialog As Timer = WhenShown(Of PaymentTypesEditForm)(
+                Sub(box)
+                    Find(Of TextBox)(box, "tbName").Text = "Gift card " & m_Key
+                    Find(Of ComboBox)(box, "cmbPaymentType").SelectedIndex = CInt(TPaymentType.Card)
+                    Find(Of Button)(box, "btnSave").PerformClick()
+                End Sub, m_Messages)
+                Find(Of Button)(form, "btnNew").PerformClick()
+            End Using
+            Dim types As DataGridView = Find(Of DataGridView)(form, "dgView")
+            Dim added As DataGridViewRow = Assert.Single(types.SelectedRows.Cast(Of DataGridViewRow)())
+            Assert.Equal("Gift card " & m_Key, CStr(CType(added.DataBoundItem, DataRowView)("Name")))
+
+            ' The type the user added is not a built-in one: Edit opens it.
+            types.CurrentCell = added.Cells(types.Columns.Cast(Of DataGridViewColumn)().First(Function(c) c.Visible).Index)
+            Using dialog As Timer = WhenShown(Of PaymentTypesEditForm)(
+                Sub(box)
+                    Find(Of TextBox)(box, "tbName").Text = "Gift voucher " & m_Key
+                    Find(Of Button)(box, "btnSave").PerformClick()
+                End Sub, m_Messages)
+                Find(Of Button)(form, "btnEdit").PerformClick()
+            End Using
+        End Using
+        Assert.Empty(m_Messages)
+        Assert.Equal(CInt(TPaymentType.Card) + 1, CInt(m_Database.ExecuteScalar("SELECT PaymentMethod FROM paymenttypes WHERE Name = ?", "Gift voucher " & m_Key)))
     End Sub
 
     ''' <summary>A bank statement as the bank gives it: a header, then date, sum, IBAN, company and reason a row.</summary>

@@ -173,7 +173,7 @@ Public Class PaymentTypesForm
 		If selectItem Then
 			' Selects the last row, for example index 5 of 6 rows, on the assumption that the
 			' newly added type comes back last.
-			dgView.Rows(dgView.Rows.GetRowCount(DataGridViewElementStates.None) - 1).Selected = True
+			dgView.Rows(dgView.Rows.Count - If(dgView.NewRowIndex >= 0, 2, 1)).Selected = True
 		End If
     End Sub
 

@@ -440,7 +440,7 @@ CREATE TABLE IF NOT EXISTS `egaisexcises` (
 -- (paymenttypes.PaymentMethod holds TPaymentType + 1). The payments of a document are read only under a type of this
 -- list; a bank import books its payments under type 2.
 -- ---------------------------------------------------------------------------------------------------------------------
-INSERT IGNORE INTO `paymenttypes` (`ID`, `Name`, `PaymentMethod`) VALUES (1, 'Cash', 1), (2, 'Bank', 2), (3, 'Card', 3), (4, 'Voucher', 4);
+INSERT IGNORE INTO `paymenttypes` (`ID`, `Name`, `PaymentMethod`) VALUES (1, 'Cash', 1), (2, 'Bank', 2), (3, 'Card', 3), (4, 'Voucher', 4), (5, 'Electronic points', 5);
 
 -- ---------------------------------------------------------------------------------------------------------------------
 -- Exchange (007 exports to accounting): the 1C export writes each user with the number of the user's card.
