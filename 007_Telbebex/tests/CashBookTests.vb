@@ -69,14 +69,17 @@ Public Class CashBookTests
     Public Sub EntriesInAndOut_GiveTheBalance()
         Using form As New CashBookForm(New CashBook(m_Database, m_Database, m_Config))
             form.Show()
+            Assert.Equal("Cash book", Find(Of Label)(form, "lblTitle").Text)
             AddEntry(form, "Change for the till", "100.00", 8)
+            AddEntry(form, "Hall rent", "20.00", 7)
             AddEntry(form, "Cleaning", "30.50", 3)
 
             Dim entries As DataView = CType(Find(Of DataGridView)(form, "dgView").DataSource, DataView)
-            Assert.Equal(2, entries.Count)
-            Assert.Equal(69.5, MonthlyBalance(form), 6)
+            Assert.Equal(3, entries.Count)
+            Assert.Equal(89.5, MonthlyBalance(form), 6)
         End Using
-        Assert.Equal(100.0, CDbl(m_Database.ExecuteScalar("SELECT Profit FROM cashbook WHERE ObjectID = ? AND Sign = 1", m_ObjectID)), 6)
+        ' Paid in and revenue go in, the expense out.
+        Assert.Equal(120.0, CDbl(m_Database.ExecuteScalar("SELECT SUM(Profit) FROM cashbook WHERE ObjectID = ? AND Sign = 1", m_ObjectID)), 6)
         Assert.Equal(30.5, CDbl(m_Database.ExecuteScalar("SELECT Profit FROM cashbook WHERE ObjectID = ? AND Sign = -1", m_ObjectID)), 6)
     End Sub
 

@@ -280,7 +280,7 @@ Public Class CashBookEditForm
             Select Case .OperType
                 Case TExpenceType.Order
                     .Sign = 0
-                Case TExpenceType.PaidIn, TExpenceType.WithdrawnFromBank
+                Case TExpenceType.PaidIn, TExpenceType.WithdrawnFromBank, TExpenceType.Revenue
                     .Sign = 1
                 Case Else
                     .Sign = -1

@@ -171,6 +171,7 @@ Public Class CashBookForm
     Private Sub CashBookForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Try
             SetHelpKeyword(Me, Dictionary.GetResource("strCashBookTooltip"))
+            lblTitle.Text = Dictionary.GetResource("strCashBookTooltip")
 
             FillLocations()
             FillUsers()

@@ -124,7 +124,7 @@ Namespace Common
             otBeginInput = 181
             otCashIncomeOrder = 182
             otCashInOffice = 183
-            otCashOrder = 184
+            otCashOrder = 1000   ' a cash order of the till (GetTipsByOperatorForm): no document, so at 1000 and above, out of the payments' lists (OperType < 1000)
             otCashOutcomeOrder = 185
             otCashOutOffice = 186
             otCashPayment = 187
@@ -527,8 +527,8 @@ Namespace Common
             Expense = 3
             Salary = 4
             Sale = 5
-            Revenue = 6
-            Order = 7
+            Order = 6   ' sign 0: CashBookEditForm's type 6 prints no cash order
+            Revenue = 7   ' income (Operations_DBL books it with sign 1), as PaidIn and WithdrawnFromBank
             PaidIn = 8
             WithdrawnFromBank = 9
             AdvancePayment = 10   ' CashBookForm: cashbook.OperType 10 is strAdvancePayment
