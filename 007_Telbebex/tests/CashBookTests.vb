@@ -28,12 +28,8 @@ Public Class CashBookTests
         m_UserID = TestData.AddUser(m_Database, m_Key)
         m_Database.ExecuteNonQuery("INSERT INTO objects (Code, Name, Name2) VALUES (?, ?, ?)", "O" & m_Key, "Till " & m_Key, "Till " & m_Key)
         m_ObjectID = CInt(m_Database.ExecuteScalar("SELECT ID FROM objects WHERE Code = ?", "O" & m_Key))
-        m_Config = New Configuration() With {.ActiveUserID = m_UserID, .ObjectID = m_ObjectID, .Country = TCountry.Bulgaria,
-                                             .StandartPrint = Configuration.TStandartPrint.Never}
-        Security.UserSecurity.Security.Database = m_Database
-        Security.UserSecurity.Security.ActiveUserID = m_UserID
-        Common.Delegates.SetMDIStatus = Sub(text As String)
-                                        End Sub
+        m_Config = DocumentsTestData.NewConfig(m_Database, m_UserID, Configuration.TStandartPrint.Never)
+        m_Config.ObjectID = m_ObjectID
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

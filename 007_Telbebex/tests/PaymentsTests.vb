@@ -40,13 +40,9 @@ Public Class PaymentsTests
         m_Database.ExecuteNonQuery("INSERT INTO objects (Code, Name, Name2) VALUES (?, ?, ?)", "O" & m_Key, "Shop " & m_Key, "Shop " & m_Key)
         m_ObjectID = CInt(m_Database.ExecuteScalar("SELECT ID FROM objects WHERE Code = ?", "O" & m_Key))
         m_Database.ExecuteNonQuery("INSERT INTO vatgroups (Code, Name, VATValue) VALUES (?, ?, ?)", "B", "VAT " & m_Key, 20)
-        m_Config = New Configuration() With {.ActiveUserID = m_UserID, .ObjectID = m_ObjectID, .Country = TCountry.Bulgaria,
-                                             .PaymentMethod = Configuration.TPaymentMethod.pmAlwaysEmpty,
-                                             .StandartPrint = Configuration.TStandartPrint.Never}
-        Security.UserSecurity.Security.Database = m_Database
-        Security.UserSecurity.Security.ActiveUserID = m_UserID
-        Common.Delegates.SetMDIStatus = Sub(text As String)
-                                        End Sub
+        m_Config = DocumentsTestData.NewConfig(m_Database, m_UserID, Configuration.TStandartPrint.Never)
+        m_Config.ObjectID = m_ObjectID
+        m_Config.PaymentMethod = Configuration.TPaymentMethod.pmAlwaysEmpty
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
