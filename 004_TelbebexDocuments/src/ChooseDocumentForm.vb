@@ -143,11 +143,11 @@ Public Class ChooseDocumentForm
             End If
 
             Dim sFolder As String = CType(Serialization.SerializationIndex, String)
-            If Not Directory.Exists(Serialization.SerializationFolder & "\" & sFolder) Then
-                Directory.CreateDirectory(Serialization.SerializationFolder & "\" & sFolder)
+            If Not Directory.Exists(Serialization.SerializationFolder & "/" & sFolder) Then
+                Directory.CreateDirectory(Serialization.SerializationFolder & "/" & sFolder)
             End If
 
-            Dim sFilePath As String = Serialization.SerializationFolder & "\" & sFolder & "\" & sId
+            Dim sFilePath As String = Serialization.SerializationFolder & "/" & sFolder & "/" & sId
             Dim settings As XmlWriterSettings = New XmlWriterSettings
             settings.Indent = True
             settings.NewLineOnAttributes = True
@@ -194,7 +194,7 @@ Public Class ChooseDocumentForm
             ' found.
             Dim sId As String = "ChooseDocumentForm" & CType(m_entryID, String)
             Dim sFolder As String = CType(Serialization.SerializationIndex, String)
-            Dim sFilePath As String = Serialization.SerializationFolder & "\" & sFolder & "\" & sId
+            Dim sFilePath As String = Serialization.SerializationFolder & "/" & sFolder & "/" & sId
 
             Dim settings As XmlReaderSettings = New XmlReaderSettings
             ' Fragment conformance lets the reader skip the declaration checks, and

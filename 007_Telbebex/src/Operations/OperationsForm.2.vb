@@ -89,12 +89,12 @@ Partial Public Class OperationsForm
             Directory.CreateDirectory(SerializationFolder)
         End If
 
-        If Not Directory.Exists(String.Format("{0}\{1}", SerializationFolder, DatabaseName)) Then
-            Directory.CreateDirectory(String.Format("{0}\{1}", SerializationFolder, DatabaseName))
+        If Not Directory.Exists(String.Format("{0}/{1}", SerializationFolder, DatabaseName)) Then
+            Directory.CreateDirectory(String.Format("{0}/{1}", SerializationFolder, DatabaseName))
         End If
 
-        If Not Directory.Exists(String.Format("{0}\{1}\{2}", SerializationFolder, DatabaseName, SerializationIndex)) Then
-            Directory.CreateDirectory(String.Format("{0}\{1}\{2}", SerializationFolder, DatabaseName, SerializationIndex))
+        If Not Directory.Exists(String.Format("{0}/{1}/{2}", SerializationFolder, DatabaseName, SerializationIndex)) Then
+            Directory.CreateDirectory(String.Format("{0}/{1}/{2}", SerializationFolder, DatabaseName, SerializationIndex))
         End If
 
         ' This semaphore has one slot and starts free, so only one holder can be inside the

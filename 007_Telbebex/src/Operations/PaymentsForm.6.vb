@@ -397,7 +397,7 @@ Partial Public Class PaymentsForm
 
         If excelFileName.Trim() = String.Empty Then Exit Sub
 
-        dueNoticeTempFile = Path.Combine(config.ApplicationPath, "templates\Due_notice.dat")
+        dueNoticeTempFile = Path.Combine(config.ApplicationPath, "Templates", "Due_notice.dat")
         If Not File.Exists(dueNoticeTempFile) Then
             MIMessageBox.Show(Dictionary.GetResource("strExportErrorFile"), Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Information)
             Exit Sub

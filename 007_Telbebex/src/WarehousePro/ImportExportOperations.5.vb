@@ -16,7 +16,7 @@ Partial Public Class ImportExportOperations
 			' With several removable drives, only the last one returned is read. With none, the
 			' application data folder is kept.
 			For Each objDrive In GetRemovableDrives()
-				ExportDataPath = objDrive & "\"
+				ExportDataPath = objDrive & IO.Path.DirectorySeparatorChar
 			Next
 		End If
 

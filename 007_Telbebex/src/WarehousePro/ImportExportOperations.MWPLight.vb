@@ -24,7 +24,7 @@ Partial Public Class ImportExportOperations
         pathToDBFile = GetApplicationDataPath()
         If chbCopyFromRemovable.Checked Then
             For Each drive As String In GetRemovableDrives()
-                pathToDBFile = drive & "\"
+                pathToDBFile = drive & IO.Path.DirectorySeparatorChar
             Next
         End If
     End Sub

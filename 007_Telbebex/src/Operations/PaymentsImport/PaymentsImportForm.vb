@@ -540,7 +540,7 @@ Public Class PaymentsImportForm
       If File.Exists(tbImportFile.Text) Then
 
         xlsApp = New CoXlsEngine
-        objWorkbook = xlsApp.Open(m_TempFilePath, String.Format("{0}\{1}.html", Path.GetTempPath, Guid.NewGuid))
+        objWorkbook = xlsApp.Open(m_TempFilePath, String.Format("{0}/{1}.html", Path.GetTempPath, Guid.NewGuid))
         objWorksheet = objWorkbook.WorksheetByIndex(1)
 
       End If
