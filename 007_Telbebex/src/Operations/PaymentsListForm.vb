@@ -27,6 +27,7 @@ Public Class PaymentsListForm
         SetHelpKeyword(Me, GetResource("strPaymentToolbar"))
         Restore("PaymentListForm.dat", Me, chbPrintDocument)
         CreateDataGridViewColumns()
+        dgPayments.AutoGenerateColumns = False
         dgPayments.DataSource = editpayment.PaymentTable
         ' Row 0 holds the document itself, and the labels, dates and debt base are read from it,
         ' so it is kept uneditable.

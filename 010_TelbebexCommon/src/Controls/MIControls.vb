@@ -25,6 +25,19 @@ Namespace Controls
 
         ''' <summary>Marks a field that belongs to the data of an operation (document).</summary>
         Public Property IsOperational As Boolean
+
+        ''' <summary>
+        ''' The height of the items; as under .NET, items the system draws (DrawMode Normal) keep the height of their
+        ''' font (Mono draws them blank at the height the designers set).
+        ''' </summary>
+        Public Shadows Property ItemHeight As Integer
+            Get
+                Return MyBase.ItemHeight
+            End Get
+            Set(ByVal value As Integer)
+                If DrawMode <> DrawMode.Normal Then MyBase.ItemHeight = value
+            End Set
+        End Property
     End Class
 
     Public Class MICheckBox

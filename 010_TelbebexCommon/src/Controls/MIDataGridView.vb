@@ -130,6 +130,15 @@ Namespace Controls
             MyBase.OnReadOnlyChanged(e)
         End Sub
 
+        ''' <summary>A row header click makes its row the current one (in the current column), as under .NET.</summary>
+        Protected Overrides Sub OnMouseUp(ByVal e As MouseEventArgs)
+            MyBase.OnMouseUp(e)
+            Dim hit As HitTestInfo = HitTest(e.X, e.Y)
+            If hit.Type = DataGridViewHitTestType.RowHeader AndAlso ModifierKeys = Keys.None AndAlso CurrentCell IsNot Nothing AndAlso CurrentCell.RowIndex <> hit.RowIndex Then
+                CurrentCell = Rows(hit.RowIndex).Cells(CurrentCell.ColumnIndex)
+            End If
+        End Sub
+
         Protected Overrides Sub OnKeyUp(ByVal e As KeyEventArgs)
             m_enterRaised = False
             MyBase.OnKeyUp(e)
