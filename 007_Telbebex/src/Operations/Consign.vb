@@ -351,12 +351,12 @@ Namespace Operations
             Dim queryPart As String
             ' The sort order decides which lots are offered, and consumed, first.
             Select Case lotWorkType
-                Case Configuration.TWorkMethod.LIFO
+                Case Configuration.TWorkMethod.wmLIFO
                     ' LIFO offers the most recent lot order first. Every other method except
                     ' by-date offers the lowest lot order first.
                     queryPart = " ORDER BY MIN(s.LotOrder) DESC"
 
-                Case Configuration.TWorkMethod.FEFO
+                Case Configuration.TWorkMethod.wmGoodByDate
                     ' Lots without an end date are treated as expiring on 2050-01-01, so they sort
                     ' after dated lots with earlier dates.
                     queryPart = " ORDER BY ISNULL(l.EndDate, '2050-01-01'), l.EndDate ASC"
@@ -471,7 +471,7 @@ Namespace Operations
                     ' if the goods' lots are not active
                     If Not IsLotsActive Then
                         Select Case lotWorkType
-                            Case Configuration.TWorkMethod.FIFO
+                            Case Configuration.TWorkMethod.wmAverage
                                 'Formula: ActivePrice = (GoodQtty(ExceptInCurrentOperation) * OldPriceIn + SupplyQtty * PriceIn + GoodForm) / GoodQtty
                                 'Check if good qtty equals 0 (Division by zero is forbídden)
                                 Dim goodQtty As Double
@@ -523,7 +523,7 @@ Namespace Operations
                                 parameters = New Object() {activePriceIn, goodID, oldPriceIn}
                                 dbOperations.ExecuteNonQuery(query, parameters)
 
-                            Case Configuration.TWorkMethod.LIFO
+                            Case Configuration.TWorkMethod.wmLastPrice
                                 ' Last price overwrites the goods price and every store row of the
                                 ' good with this row's price.
                                 query = "UPDATE goods SET PriceIn = ?" & _

@@ -170,11 +170,11 @@ Public Class ConsignForm
                 Case TOperationState.Edit
                     If Not isLotActive Then
                         Select Case m_operation.Config.WorkMethod
-                            Case Setup.Configuration.TWorkMethod.FIFO
+                            Case Setup.Configuration.TWorkMethod.Stock
                                 If MIMessageBox.Show(question, m_operation.GetResourceString("strWarning"), MIMessageBox.MIMessageBoxButtons.YesNo, MIMessageBox.MIMessageBoxIcon.Question, MIMessageBox.MessageBoxDefaultButtonEx.Button2) = MIMessageBox.DialogResult.Yes Then
                                     recalculate.RecalculateDocument(TOperType.ReceiveConsignationGiving, m_operation.DocNumber, False)
                                 End If
-                            Case Setup.Configuration.TWorkMethod.LIFO
+                            Case Setup.Configuration.TWorkMethod.ObjectStore
                                 If Not m_operation.Config.DocsByObjects AndAlso IsLastPurchase(m_operation.DocNumber) Then
                                     If MIMessageBox.Show(question, m_operation.GetResourceString("strWarning"), MIMessageBox.MIMessageBoxButtons.YesNo, MIMessageBox.MIMessageBoxIcon.Question, MIMessageBox.MessageBoxDefaultButtonEx.Button2) = MIMessageBox.DialogResult.Yes Then
                                         'Recalculate purchase prices accordingly to consign

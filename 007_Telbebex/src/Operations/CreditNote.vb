@@ -471,7 +471,7 @@ Public Class CreditNote
                                 dbOperations.ExecuteNonQuery(sql, params)
 
                             ' WAVE overwrites with the returned price and takes no average.
-                            Case Setup.Configuration.TWorkMethod.LIFO
+                            Case Setup.Configuration.TWorkMethod.WAVE
                                 ' price in goods is per item not per package
                                 sql = "UPDATE goods SET PriceIn = ? WHERE ID = ?"
                                 params = New Object() {buyingPrice, goodID}

@@ -581,7 +581,7 @@ Namespace Operations
                         ' Only FIFO and LIFO write prices here. Any other work method leaves goods
                         ' and store prices unchanged.
                         Select Case lotWorkType
-                            Case Configuration.TWorkMethod.FIFO
+                            Case Configuration.TWorkMethod.wmFIFO
                                 Dim dbSum As Double
                                 Dim temp As Object
                                 Dim newPrice As Double
@@ -636,7 +636,7 @@ Namespace Operations
                                 dbOperations.ExecuteNonQuery(sCmd, args)
                             ' LIFO overwrites the purchase price of the good and of every store
                             ' row with the newest delivery price.
-                            Case Configuration.TWorkMethod.LIFO
+                            Case Configuration.TWorkMethod.wmLIFO
                                 sCmd = "UPDATE goods SET PriceIn = ? WHERE ID = ?"
                                 args = New Object() {priceIn, goodID}
                                 dbOperations.ExecuteNonQuery(sCmd, args)

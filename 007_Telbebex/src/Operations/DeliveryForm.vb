@@ -135,13 +135,13 @@ Public Class DeliveryForm
                 ' When lots are active, recalculation is skipped entirely.
                 If isLotActive Then Exit Sub
                 Select Case m_operation.Config.WorkMethod
-                    Case TWorkMethod.FIFO
+                    Case TWorkMethod.wmProductMethod
                         ' The second button is the default, so pressing Enter declines the
                         ' recalculation.
                         If Telbebex.Controls.MIMessageBox.Show(message, m_operation.GetResourceString("strWarning"), Telbebex.Controls.MIMessageBox.MIMessageBoxButtons.YesNo, Telbebex.Controls.MIMessageBox.MIMessageBoxIcon.Question, Telbebex.Controls.MIMessageBox.MessageBoxDefaultButtonEx.Button2) = DialogResult.Yes Then
                             recalc.RecalculateDocument(1, m_operation.DocNumber, False)
                         End If
-                    Case TWorkMethod.LIFO
+                    Case TWorkMethod.wmObjectMethod
                         ' With the object method, the offer appears only when documents are not
                         ' kept by objects and this delivery is the latest purchase.
                         If Not m_operation.Config.DocsByObjects AndAlso IsLastPurchase(m_operation.DocNumber) Then

@@ -538,7 +538,7 @@ Public Class ReceiveCreditNote
                     params = New Object() {idealPrice, goodID, oldPrice}
                     Me.dbOperations.ExecuteNonQuery(query, params)
 
-                Case Setup.Configuration.TWorkMethod.LIFO ' режим LIFO (last price)
+                Case Setup.Configuration.TWorkMethod.Average ' режим Average
 
                     'обновляем входную цену товара
                     query = "UPDATE goods SET PriceIn = ? WHERE ID = ?"

@@ -365,7 +365,7 @@ Public Class MixedPaymentForm
         End If
 
         If m_IsTouchScreen AndAlso Not IsAdvancedPayment Then
-            If config.PaymentMethod = Telbebex.Setup.Configuration.TPaymentMethod.PaymentPerInvoice OrElse
+            If config.PaymentMethod = Telbebex.Setup.Configuration.TPaymentMethod.pmUseDefaultValue OrElse
                     config.PaymentMethod = Telbebex.Setup.Configuration.TPaymentMethod.pmAlwaysEmpty OrElse
                     CByte(tablePayments.Rows(0)("PaymentTypeID")) = Telbebex.Common.CommonModule.TPaymentType.Cash Then
                 ' Pre-fills the first row with the debt minus the advance that AutoPrepaid already

@@ -207,7 +207,7 @@ Partial Public Class OperationsForm
                         m_operation.Payment.PaymentTable.Rows(1)("Type") =
                                 m_operation.Payment.PaymentTable.Rows(0)("Type")
                     Else
-                        If paymentMethod = TPaymentMethod.PaymentPerInvoice OrElse paymentMethod = TPaymentMethod.pmAlwaysEmpty Then   ' show only dialog for cash and noncash 
+                        If paymentMethod = TPaymentMethod.Cash OrElse paymentMethod = TPaymentMethod.NonCash Then   ' show only dialog for cash and noncash 
                             ' The dialog is skipped only for an auto-saved draft whose operation
                             ' is deleted.
                             If m_operation.OperState <> TOperationState.AutoSaveDraft OrElse Not m_operation.IsOperationDeleted Then

@@ -136,9 +136,9 @@ Public Class Payments
 
         currentPayment.PaymentMode = PaymentMode.Payment
         Select Case m_config.PaymentMethod
-            Case Setup.Configuration.TPaymentMethod.pmAlwaysEmpty
+            Case Setup.Configuration.TPaymentMethod.SAMEASPAYED, Setup.Configuration.TPaymentMethod.CORRECTLY
                 currentPayment.PaidSum = 0
-            Case Setup.Configuration.TPaymentMethod.PaymentPerInvoice
+            Case Setup.Configuration.TPaymentMethod.SAMEASAPPORTIONED, Setup.Configuration.TPaymentMethod.INCORRECTLY
                 currentPayment.PaidSum = currentPayment.DebtSum
         End Select
         AddNew(currentPayment)

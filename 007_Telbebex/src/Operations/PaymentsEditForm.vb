@@ -375,7 +375,7 @@ Partial Public Class PaymentsEditForm
 
                 Select Case editPayment.GetPaymentMethod(CInt(cbPaymentType.SelectedValue))
                     ' Only card, check and voucher payments enable the transaction number.
-                    Case TPaymentType.Card, TPaymentType.Bank, TPaymentType.Voucher
+                    Case TPaymentType.Card, TPaymentType.Check, TPaymentType.Voucher
                         tbCardNumber.Enabled = True
                     Case Else
                         tbCardNumber.Enabled = False

@@ -597,7 +597,7 @@ Namespace Operations
 
                 If Not IsLotsActive Then
                     Select Case lotWorkType
-                        Case Setup.Configuration.TWorkMethod.FIFO
+                        Case Setup.Configuration.TWorkMethod.MovingAverage
                             'Calculations for price average
                             Dim res As Object
                             sql = "SELECT SUM(Qtty) FROM store WHERE GoodID = ?"
@@ -646,7 +646,7 @@ Namespace Operations
                             parameterValues = New Object() {newPrice, goodID, currentPriceIn}
 
                             dbOperations.ExecuteNonQuery(sql, parameterValues)
-                        Case Setup.Configuration.TWorkMethod.LIFO
+                        Case Setup.Configuration.TWorkMethod.FIFO
 
                             'Set the new PriceIn value to the goods table
                             sql = "UPDATE goods SET PriceIn = ? WHERE ID = ?"

@@ -154,10 +154,10 @@ ByVal productQtty As Double, ByVal goodType As GoodType, ByVal priceIn As Double
         ' fixed late date so they come last. Any other method takes ascending LotOrder.
         ' OperationID is the first key so the lots of each recipe line stay together.
         Select Case Me.lotWorkType
-            Case Configuration.TWorkMethod.LIFO
+            Case Configuration.TWorkMethod.FIFO
                 lotOrder = " ORDER BY " & _
                 "RawMaterialsByObjects.OperationID, store.LotOrder DESC"
-            Case Configuration.TWorkMethod.FEFO
+            Case Configuration.TWorkMethod.Expiry
                 lotOrder = " ORDER BY " & _
                 "RawMaterialsByObjects.OperationID, ISNULL(lots.EndDate, '2050-01-01'), lots.EndDate ASC"
             Case Else
@@ -730,9 +730,9 @@ ByVal productQtty As Double, ByVal goodType As GoodType, ByVal priceIn As Double
             Me.rawMaterialsTable.Clear()
 
             Select Case Me.lotWorkType
-                Case Configuration.TWorkMethod.LIFO
+                Case Configuration.TWorkMethod.FIFO
                     lotOrder = " ORDER BY matbyobj.OperationID, s.LotOrder DESC"
-                Case Configuration.TWorkMethod.FEFO
+                Case Configuration.TWorkMethod.Expiry
                     lotOrder = " ORDER BY matbyobj.OperationID, " & _
                     "ISNULL(l.EndDate,'2050-01-01'), l.EndDate ASC"
                 Case Else

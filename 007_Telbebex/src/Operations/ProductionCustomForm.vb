@@ -1514,7 +1514,7 @@ Public Class ProductionCustomForm
                                 ' Under the seven-day rule, a weight barcode whose lot was not
                                 ' found opens the lot dialog to choose lots for the weighed
                                 ' quantity.
-                                If productDetails.IsWeightBarcode AndAlso m_productionCustom.Config.WorkMethod = TWorkMethod.Demand Then
+                                If productDetails.IsWeightBarcode AndAlso m_productionCustom.Config.WorkMethod = TWorkMethod.SevenDayRule Then
                                     m_productionCustom.FillItemLots(productDetails.goodID, productDetails.qtty)
                                     Dim lotsTable As DataTable = m_productionCustom.LotsInOperation
                                     Dim lotsForm As New LotForm(lotsTable, productDetails.goodID, productDetails.goodName, m_productionCustom.Config, productDetails.qtty, productDetails.measure)
@@ -1595,7 +1595,7 @@ Public Class ProductionCustomForm
 			' Under the seven-day rule, non-inventoriable items are split without asking. Other
 			' items need the lot dialog to be confirmed. With any other work method the row is
 			' split directly.
-			If m_productionCustom.Config.WorkMethod = TWorkMethod.Demand Then
+			If m_productionCustom.Config.WorkMethod = TWorkMethod.SevenDayRule Then
 				If IsNonInventoriableItem(itemType) Then
 					result = DialogResult.OK
 				Else

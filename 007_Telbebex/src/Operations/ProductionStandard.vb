@@ -265,9 +265,9 @@ Namespace Operations
             ' first, and lots without an end date sort as if they expire on the fixed date given.
             ' OperationID comes first so each material's lots stay together.
             Select Case materialsByLots
-                Case Setup.Configuration.TWorkMethod.LIFO
+                Case Setup.Configuration.TWorkMethod.LotsLIFO
                     sortString = " ORDER BY RawMaterialsByObjects.OperationID, store.LotOrder DESC"
-                Case Setup.Configuration.TWorkMethod.FEFO
+                Case Setup.Configuration.TWorkMethod.LotsFEFO
                     sortString = " ORDER BY RawMaterialsByObjects.OperationID, ISNULL(lots.EndDate,'2050-01-01'), lots.EndDate ASC"
                 Case Else
                     sortString = " ORDER BY RawMaterialsByObjects.OperationID, store.LotOrder ASC"
@@ -624,9 +624,9 @@ Namespace Operations
                 Dim currentEndDate As Date
                 Dim materialsByLots = lotWorkType
                 Select Case materialsByLots
-                    Case Setup.Configuration.TWorkMethod.LIFO
+                    Case Setup.Configuration.TWorkMethod.LotsLIFO
                         sortString = " ORDER BY RawMaterialsByObjects.OperationID, store.LotOrder DESC"
-                    Case Setup.Configuration.TWorkMethod.FEFO
+                    Case Setup.Configuration.TWorkMethod.LotsFEFO
                         sortString = " ORDER BY RawMaterialsByObjects.OperationID, ISNULL(lots.EndDate,'2050-01-01'), lots.EndDate ASC"
                     Case Else
                         sortString = " ORDER BY RawMaterialsByObjects.OperationID, store.LotOrder ASC"

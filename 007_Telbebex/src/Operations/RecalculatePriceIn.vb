@@ -149,9 +149,9 @@ Public Class RecalculatePriceIn
         For Each itemID As Integer In itemsList
             Dim avgPriceIn As Double
             Select Case config.WorkMethod
-                Case Setup.Configuration.TWorkMethod.FIFO
+                Case Setup.Configuration.TWorkMethod.Weighted
                     avgPriceIn = GetRecalculatedWeightedAveragePriceToDate(itemID, excludeOperType33)
-                Case Setup.Configuration.TWorkMethod.LIFO
+                Case Setup.Configuration.TWorkMethod.Last
                     avgPriceIn = GetLastPrice(itemID)
             End Select
             'update operations and VAT

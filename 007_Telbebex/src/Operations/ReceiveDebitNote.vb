@@ -342,7 +342,7 @@ Public Class ReceiveDebitNote : Inherits Operations
                     If Not Me.IsLotsActive Then ' Lots are not active
                         Select Case lotWorkType
                             ' Average cost
-                            Case TWorkMethod.FIFO
+                            Case TWorkMethod.Middle
                                 Dim sQuery As String
                                 sQuery = "SELECT SUM(Qtty) FROM store WHERE GoodID = ?"
                                 paramValues = New Object() {GoodID}
@@ -386,7 +386,7 @@ Public Class ReceiveDebitNote : Inherits Operations
                                 dbOperations.ExecuteNonQuery(updatePriceIn, paramValues)
 
                                 ' Last cost
-                            Case TWorkMethod.LIFO
+                            Case TWorkMethod.Last
                                 ' Last cost overwrites the price in goods and in every store row
                                 ' of the good, whatever their current price.
                                 updatePriceIn = "UPDATE goods SET PriceIn = ?" & _

@@ -73,7 +73,7 @@ Namespace Operations
                 queryOrder = " ORDER BY MIN(s.LotOrder) ASC"
             Else
                 Select Case lotWorkType
-                    Case TWorkMethod.LIFO
+                    Case TWorkMethod.FIFO
                         queryOrder = " ORDER BY MIN(s.LotOrder) DESC"
                     Case TWorkMethod.FEFO
                         ' Lots with no expiry date are sorted as if they expire on 2050-01-01, so
@@ -261,7 +261,7 @@ Namespace Operations
 
             Dim queryOrder As String
             Select Case lotWorkType
-                Case TWorkMethod.LIFO
+                Case TWorkMethod.FIFO
                     queryOrder = " ORDER BY MIN(s.LotOrder) DESC"
                 Case TWorkMethod.FEFO
                     queryOrder = " ORDER BY ISNULL(l.EndDate, '2050-01-01'), l.EndDate ASC"

@@ -1193,7 +1193,7 @@ Public Class AjurLSkladExport
                 Return 0
             Case TPaymentType.Cash
                 Return 1
-            Case TPaymentType.Bank, TPaymentType.PaymentOrder
+            Case TPaymentType.Check, TPaymentType.PaymentOrder
                 Return 2
             Case TPaymentType.Card
                 Return 3

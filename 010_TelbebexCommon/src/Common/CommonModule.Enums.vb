@@ -421,6 +421,7 @@ Namespace Common
             ' No SQL or list in the files fixes a number for these; they are numbered from 100 on.
             Combined = 100
             PaymentOrder = 101
+            Check = 102   ' a cheque: like a card or a voucher, it takes a transaction number (PaymentsEditForm)
             pttAny = 100   ' the same as Combined: MixedPaymentForm lists every payment type and the advance for either (TouchScreenNewForm passes Combined)
             pttPrepaid = 103
         End Enum

@@ -71,15 +71,36 @@ Namespace Setup
         End Enum
 
         ''' <summary>
-        ''' The work method of the warehouse. Without lots, FIFO keeps an average purchase price
-        ''' and LIFO the last one; with lots, it is the order in which lots are taken (FEFO: by end
-        ''' date; Demand: the user chooses).
+        ''' The work method of the warehouse, under each name the code gives it. Without lots, 0 keeps the weighted
+        ''' (moving) average purchase price and 1 the last one; with lots, it is the order in which lots are taken (1: the
+        ''' newest first; 2, FEFO: by end date; 3, Demand: the user chooses under the seven-day rule; else by their order).
         ''' </summary>
         Public Enum TWorkMethod
-            FIFO = 0
+            Weighted = 0
+            MovingAverage = 0
+            Average = 0
+            Middle = 0
+            WAVE = 0
+            Stock = 0
+            wmAverage = 0
+            wmFIFO = 0
+            wmProductMethod = 0
+            FIFO = 1
             LIFO = 1
+            Last = 1
+            ObjectStore = 1
+            LotsLIFO = 1
+            WORK_METOD_LIFO = 1
+            wmLIFO = 1
+            wmLastPrice = 1
+            wmObjectMethod = 1
             FEFO = 2
+            Expiry = 2
+            LotsFEFO = 2
+            WORK_METOD_FEFO = 2
+            wmGoodByDate = 2
             Demand = 3
+            SevenDayRule = 3
         End Enum
 
         ''' <summary>How a document's payment is taken when it is saved.</summary>
@@ -90,6 +111,14 @@ Namespace Setup
             PaymentPerInvoice = 2
             ''' <summary>The payment dialog, its paid sum empty.</summary>
             pmAlwaysEmpty = 1
+            ' The same methods under the other names the code gives them.
+            pmUseDefaultValue = PaymentPerInvoice
+            Cash = PaymentPerInvoice
+            SAMEASAPPORTIONED = PaymentPerInvoice
+            INCORRECTLY = PaymentPerInvoice
+            NonCash = pmAlwaysEmpty
+            SAMEASPAYED = pmAlwaysEmpty
+            CORRECTLY = pmAlwaysEmpty
         End Enum
 
         ''' <summary>How a fiscal receipt is made up.</summary>
