@@ -433,7 +433,7 @@ Public Class CreditNote
                     ' A by-sum note changes no purchase price when lots are off.
                     If Not m_isBySum Then
                         Select Case lotWorkType
-                            Case Setup.Configuration.TWorkMethod.FIFO
+                            Case Setup.Configuration.TWorkMethod.Weighted
                                 sql = "SELECT SUM(Qtty) FROM store WHERE GoodID = ?"
                                 params = New Object() {goodID}
                                 vRow = dbOperations.ExecuteScalar(sql, params)
@@ -470,8 +470,8 @@ Public Class CreditNote
                                 params = New Object() {newPrice, goodID, oldPrice}
                                 dbOperations.ExecuteNonQuery(sql, params)
 
-                            ' WAVE overwrites with the returned price and takes no average.
-                            Case Setup.Configuration.TWorkMethod.WAVE
+                            ' Last overwrites with the returned price and takes no average.
+                            Case Setup.Configuration.TWorkMethod.Last
                                 ' price in goods is per item not per package
                                 sql = "UPDATE goods SET PriceIn = ? WHERE ID = ?"
                                 params = New Object() {buyingPrice, goodID}

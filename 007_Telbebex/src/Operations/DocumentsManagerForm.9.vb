@@ -478,7 +478,7 @@ Public Class ReceiveCreditNote
 
             Select Case lotWorkType
 
-                Case Setup.Configuration.TWorkMethod.FIFO ' режим FIFO
+                Case Setup.Configuration.TWorkMethod.Weighted ' режим Weighted
                     ' SUM returns NULL when the good has no store rows; that case is read below as
                     ' 0.
                     query = "SELECT SUM(Qtty) FROM store WHERE GoodID = ?"
@@ -538,7 +538,7 @@ Public Class ReceiveCreditNote
                     params = New Object() {idealPrice, goodID, oldPrice}
                     Me.dbOperations.ExecuteNonQuery(query, params)
 
-                Case Setup.Configuration.TWorkMethod.Average ' режим Average
+                Case Setup.Configuration.TWorkMethod.Last ' режим Last
 
                     'обновляем входную цену товара
                     query = "UPDATE goods SET PriceIn = ? WHERE ID = ?"

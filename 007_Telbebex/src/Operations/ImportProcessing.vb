@@ -143,7 +143,7 @@ Namespace Operations
 
                         If Not IsLotsActive Then
                             Select Case lotWorkType
-                                Case Setup.Configuration.TWorkMethod.FIFO
+                                Case Setup.Configuration.TWorkMethod.Weighted
                                     sqlQuery = "SELECT SUM(Qtty) FROM store WHERE GoodID = ?"
                                     params = New Object() {goodID}
                                     priceInTotal = dbOperations.ExecuteScalar(sqlQuery, params)
@@ -188,9 +188,9 @@ Namespace Operations
                       "AND Price = ?"
                                     params = New Object() {newAverangeCost, goodID, currentPrice}
                                     dbOperations.ExecuteNonQuery(sqlQuery, params)
-                                ' LIFO sets the extra cost plus the original price on the good and
+                                ' Last sets the extra cost plus the original price on the good and
                                 ' on all of its store rows, without averaging.
-                                Case Setup.Configuration.TWorkMethod.LIFO
+                                Case Setup.Configuration.TWorkMethod.Last
                                     sqlQuery = "UPDATE goods SET PriceIn = ? WHERE ID = ?"
                                     params = New Object() {newPriceIn + newPriceIn2, goodID}
                                     dbOperations.ExecuteNonQuery(sqlQuery, params)
