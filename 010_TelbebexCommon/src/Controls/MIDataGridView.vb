@@ -88,14 +88,25 @@ Namespace Controls
         Protected Overridable Sub OnMovingToNextRow()
         End Sub
 
+        ''' <summary>
+        ''' Puts the current cell back on the row a key was pressed on: a change to the grid's list (an edit ended, a row
+        ''' added) leaves it on the first row under Mono, and Enter or Down goes on from the row the user was on.
+        ''' </summary>
+        Private Sub ReturnToRow(ByVal row As Integer)
+            If row > 0 AndAlso row < RowCount AndAlso CurrentCell IsNot Nothing AndAlso CurrentCell.RowIndex = 0 Then CurrentCell = Rows(row).Cells(CurrentCell.ColumnIndex)
+        End Sub
+
         Protected Overrides Function ProcessDialogKey(ByVal keyData As Keys) As Boolean
+            Dim row As Integer = If(CurrentCell Is Nothing, -1, CurrentCell.RowIndex)
             If (keyData And Keys.KeyCode) = Keys.Enter Then
                 Dim e As New KeyEventArgs(keyData)
                 OnOwnKeyDown(e)
                 m_enterRaised = True
                 If e.Handled Then Return True
             End If
+            ReturnToRow(row)
             If keyData = Keys.Enter OrElse keyData = Keys.Down Then OnMovingToNextRow()
+            ReturnToRow(row)
             m_inDialogKey = True
             Try
                 Return MyBase.ProcessDialogKey(keyData)
