@@ -31,6 +31,7 @@ Public Class PaymentTypesForm
 		' Columns are added here, before Load sets the DataSource. They bind by name to the Name
 		' and TypeName columns that GetPaymentTypes returns.
 		CreateDataGridViewColumns()
+		dgView.AutoGenerateColumns = False
 	End Sub
 
 #End Region

@@ -38,6 +38,14 @@ Namespace Controls
                 If DrawMode <> DrawMode.Normal Then MyBase.ItemHeight = value
             End Set
         End Property
+
+        ''' <summary>Draws an item of an owner-drawn list as the system draws it (no form draws them itself).</summary>
+        Protected Overrides Sub OnDrawItem(ByVal e As DrawItemEventArgs)
+            e.DrawBackground()
+            If e.Index >= 0 Then TextRenderer.DrawText(e.Graphics, GetItemText(Items(e.Index)), e.Font, e.Bounds, e.ForeColor, TextFormatFlags.Left Or TextFormatFlags.VerticalCenter)
+            e.DrawFocusRectangle()
+            MyBase.OnDrawItem(e)
+        End Sub
     End Class
 
     Public Class MICheckBox
