@@ -52,7 +52,13 @@ Public Class MainForm
         AddJob(mnuPayments, "&Payments", Function() New Operations.PaymentsForm(m_dbApplication, m_dbReplication, m_config))
         AddJob(mnuPayments, "&Advance payment", Function() New AdvancePaymentForm(m_dbApplication, m_dbReplication, m_config))
         AddJob(mnuPayments, "&Bank payments import", Function() New Operations.PaymentsImport.PaymentsImportForm(m_dbApplication, m_config))
-        AddJob(mnuPayments, "Payment &types", Function() New Operations.PaymentTypesForm(m_dbApplication, m_dbReplication))
+        ' The payment types are a dialog (its OK and Cancel close it).
+        AddJob(mnuPayments, "Payment &types", Function()
+                                                   Using types As New Operations.PaymentTypesForm(m_dbApplication, m_dbReplication)
+                                                       types.ShowDialog(Me)
+                                                   End Using
+                                                   Return Nothing
+                                               End Function)
         AddJob(mnuPayments, "&Cash book", Function() New Operations.CashBookForm(New Operations.CashBook(m_dbApplication, m_dbReplication, m_config)))
         AddJob(mnuPayments, "T&ips by operator", Function() New Operations.GetTipsByOperatorForm(m_dbApplication, m_dbReplication, m_config))
         mnuMain.Items.Add(mnuPayments)
