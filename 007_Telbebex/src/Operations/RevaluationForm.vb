@@ -17,7 +17,7 @@ Namespace Operations
         ''' <param name="prices">The price columns to choose from (goods: PriceIn, PriceOut1...; a document: PriceIn, PriceOut).</param>
         Public Sub New(ByVal prices As String())
             Text = "Revaluation"
-            Size = New Size(360, 200)
+            Size = New Size(360, 250)
             StartPosition = FormStartPosition.CenterParent
             FormBorderStyle = FormBorderStyle.FixedDialog
             MinimizeBox = False
@@ -33,7 +33,11 @@ Namespace Operations
             Dim btnOK As New Button With {.Text = "OK", .DialogResult = DialogResult.OK, .Name = "btnOK"}
             buttons.Controls.Add(btnCancel)
             buttons.Controls.Add(btnOK)
-            For Each field As Control In New Control() {tbValue, cmbRevaluation, cmbSourcePrice, cmbTargetPrice}
+            ' Docked to the top in reverse: each field under its caption.
+            For Each field As Control In New Control() {tbValue, New Label With {.Text = "Value", .Dock = DockStyle.Top, .Height = 16},
+                                                        cmbRevaluation, New Label With {.Text = "Revaluation", .Dock = DockStyle.Top, .Height = 16},
+                                                        cmbSourcePrice, New Label With {.Text = "From the price", .Dock = DockStyle.Top, .Height = 16},
+                                                        cmbTargetPrice, New Label With {.Text = "Price to set", .Dock = DockStyle.Top, .Height = 16}}
                 Controls.Add(field)
             Next
             Controls.Add(buttons)
