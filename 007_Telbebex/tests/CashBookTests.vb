@@ -28,12 +28,8 @@ Public Class CashBookTests
         m_UserID = TestData.AddUser(m_Database, m_Key)
         m_Database.ExecuteNonQuery("INSERT INTO objects (Code, Name, Name2) VALUES (?, ?, ?)", "O" & m_Key, "Till " & m_Key, "Till " & m_Key)
         m_ObjectID = CInt(m_Database.ExecuteScalar("SELECT ID FROM objects WHERE Code = ?", "O" & m_Key))
-        m_Config = New Configuration() With {.ActiveUserID = m_UserID, .ObjectID = m_ObjectID, .Country = TCountry.Bulgaria,
-                                             .StandartPrint = Configuration.TStandartPrint.Never}
-        Security.UserSecurity.Security.Database = m_Database
-        Security.UserSecurity.Security.ActiveUserID = m_UserID
-        Common.Delegates.SetMDIStatus = Sub(text As String)
-                                        End Sub
+        m_Config = DocumentsTestData.NewConfig(m_Database, m_UserID, Configuration.TStandartPrint.Never)
+        m_Config.ObjectID = m_ObjectID
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -69,14 +65,17 @@ Public Class CashBookTests
     Public Sub EntriesInAndOut_GiveTheBalance()
         Using form As New CashBookForm(New CashBook(m_Database, m_Database, m_Config))
             form.Show()
+            Assert.Equal("Cash book", Find(Of Label)(form, "lblTitle").Text)
             AddEntry(form, "Change for the till", "100.00", 8)
+            AddEntry(form, "Hall rent", "20.00", 7)
             AddEntry(form, "Cleaning", "30.50", 3)
 
             Dim entries As DataView = CType(Find(Of DataGridView)(form, "dgView").DataSource, DataView)
-            Assert.Equal(2, entries.Count)
-            Assert.Equal(69.5, MonthlyBalance(form), 6)
+            Assert.Equal(3, entries.Count)
+            Assert.Equal(89.5, MonthlyBalance(form), 6)
         End Using
-        Assert.Equal(100.0, CDbl(m_Database.ExecuteScalar("SELECT Profit FROM cashbook WHERE ObjectID = ? AND Sign = 1", m_ObjectID)), 6)
+        ' Paid in and revenue go in, the expense out.
+        Assert.Equal(120.0, CDbl(m_Database.ExecuteScalar("SELECT SUM(Profit) FROM cashbook WHERE ObjectID = ? AND Sign = 1", m_ObjectID)), 6)
         Assert.Equal(30.5, CDbl(m_Database.ExecuteScalar("SELECT Profit FROM cashbook WHERE ObjectID = ? AND Sign = -1", m_ObjectID)), 6)
     End Sub
 

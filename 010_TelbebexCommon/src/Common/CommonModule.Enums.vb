@@ -124,7 +124,7 @@ Namespace Common
             otBeginInput = 181
             otCashIncomeOrder = 182
             otCashInOffice = 183
-            otCashOrder = 184
+            otCashOrder = 1000   ' a cash order of the till (GetTipsByOperatorForm): no document, so at 1000 and above, out of the payments' lists (OperType < 1000)
             otCashOutcomeOrder = 185
             otCashOutOffice = 186
             otCashPayment = 187
@@ -421,6 +421,7 @@ Namespace Common
             ' No SQL or list in the files fixes a number for these; they are numbered from 100 on.
             Combined = 100
             PaymentOrder = 101
+            Check = 102   ' a cheque: like a card or a voucher, it takes a transaction number (PaymentsEditForm)
             pttAny = 100   ' the same as Combined: MixedPaymentForm lists every payment type and the advance for either (TouchScreenNewForm passes Combined)
             pttPrepaid = 103
         End Enum
@@ -527,8 +528,8 @@ Namespace Common
             Expense = 3
             Salary = 4
             Sale = 5
-            Revenue = 6
-            Order = 7
+            Order = 6   ' sign 0: CashBookEditForm's type 6 prints no cash order
+            Revenue = 7   ' income (Operations_DBL books it with sign 1), as PaidIn and WithdrawnFromBank
             PaidIn = 8
             WithdrawnFromBank = 9
             AdvancePayment = 10   ' CashBookForm: cashbook.OperType 10 is strAdvancePayment

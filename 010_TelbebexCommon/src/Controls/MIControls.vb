@@ -25,6 +25,27 @@ Namespace Controls
 
         ''' <summary>Marks a field that belongs to the data of an operation (document).</summary>
         Public Property IsOperational As Boolean
+
+        ''' <summary>
+        ''' The height of the items; as under .NET, items the system draws (DrawMode Normal) keep the height of their
+        ''' font (Mono draws them blank at the height the designers set).
+        ''' </summary>
+        Public Shadows Property ItemHeight As Integer
+            Get
+                Return MyBase.ItemHeight
+            End Get
+            Set(ByVal value As Integer)
+                If DrawMode <> DrawMode.Normal Then MyBase.ItemHeight = value
+            End Set
+        End Property
+
+        ''' <summary>Draws an item of an owner-drawn list as the system draws it (no form draws them itself).</summary>
+        Protected Overrides Sub OnDrawItem(ByVal e As DrawItemEventArgs)
+            e.DrawBackground()
+            If e.Index >= 0 Then TextRenderer.DrawText(e.Graphics, GetItemText(Items(e.Index)), e.Font, e.Bounds, e.ForeColor, TextFormatFlags.Left Or TextFormatFlags.VerticalCenter)
+            e.DrawFocusRectangle()
+            MyBase.OnDrawItem(e)
+        End Sub
     End Class
 
     Public Class MICheckBox

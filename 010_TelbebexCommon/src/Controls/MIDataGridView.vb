@@ -88,14 +88,25 @@ Namespace Controls
         Protected Overridable Sub OnMovingToNextRow()
         End Sub
 
+        ''' <summary>
+        ''' Puts the current cell back on the row a key was pressed on: a change to the grid's list (an edit ended, a row
+        ''' added) leaves it on the first row under Mono, and Enter or Down goes on from the row the user was on.
+        ''' </summary>
+        Private Sub ReturnToRow(ByVal row As Integer)
+            If row > 0 AndAlso row < RowCount AndAlso CurrentCell IsNot Nothing AndAlso CurrentCell.RowIndex = 0 Then CurrentCell = Rows(row).Cells(CurrentCell.ColumnIndex)
+        End Sub
+
         Protected Overrides Function ProcessDialogKey(ByVal keyData As Keys) As Boolean
+            Dim row As Integer = If(CurrentCell Is Nothing, -1, CurrentCell.RowIndex)
             If (keyData And Keys.KeyCode) = Keys.Enter Then
                 Dim e As New KeyEventArgs(keyData)
                 OnOwnKeyDown(e)
                 m_enterRaised = True
                 If e.Handled Then Return True
             End If
+            ReturnToRow(row)
             If keyData = Keys.Enter OrElse keyData = Keys.Down Then OnMovingToNextRow()
+            ReturnToRow(row)
             m_inDialogKey = True
             Try
                 Return MyBase.ProcessDialogKey(keyData)
@@ -117,6 +128,26 @@ Namespace Controls
                 OnOwnKeyDown(e)
             End If
             If Not e.Handled Then MyBase.OnKeyDown(e)
+        End Sub
+
+        ''' <summary>A child rows grid (DataMember "Table.Relation") leaves a cell of a row its new parent row has not.</summary>
+        Protected Overrides Sub OnCellLeave(ByVal e As DataGridViewCellEventArgs)
+            If e.RowIndex < RowCount Then MyBase.OnCellLeave(e)
+        End Sub
+
+        ''' <summary>A read-only grid offers no new row to add (as under .NET), so Enter on its last row adds none.</summary>
+        Protected Overrides Sub OnReadOnlyChanged(ByVal e As EventArgs)
+            If [ReadOnly] Then AllowUserToAddRows = False
+            MyBase.OnReadOnlyChanged(e)
+        End Sub
+
+        ''' <summary>A row header click makes its row the current one (in the current column), as under .NET.</summary>
+        Protected Overrides Sub OnMouseUp(ByVal e As MouseEventArgs)
+            MyBase.OnMouseUp(e)
+            Dim hit As HitTestInfo = HitTest(e.X, e.Y)
+            If hit.Type = DataGridViewHitTestType.RowHeader AndAlso ModifierKeys = Keys.None AndAlso CurrentCell IsNot Nothing AndAlso CurrentCell.RowIndex <> hit.RowIndex Then
+                CurrentCell = Rows(hit.RowIndex).Cells(CurrentCell.ColumnIndex)
+            End If
         End Sub
 
         Protected Overrides Sub OnKeyUp(ByVal e As KeyEventArgs)
