@@ -67,7 +67,6 @@ http {
 }
 CONF
 
-export MONO_IOMAP=all
 setsid fastcgi-mono-server4 /applications=/:"$site" /socket=tcp:127.0.0.1:"$fcgi" /printlog=True \
   > "$run/fcgi.log" 2>&1 < /dev/null &
 echo $! > "$run/fcgi.pid"

@@ -69,7 +69,7 @@ echo $! > "$RUN/smtp.pid"
 nohup python3 -u "$ROOT/stubs/SpeedyCalculator/speedy_calculator.py" --port 8092 > "$RUN/logs/speedy.log" 2>&1 &
 echo $! > "$RUN/speedy.pid"
 
-MONO_IOMAP=all nohup fastcgi-mono-server4 --applications="/:$SITE" --socket="tcp:127.0.0.1:$FCGI_PORT" \
+nohup fastcgi-mono-server4 --applications="/:$SITE" --socket="tcp:127.0.0.1:$FCGI_PORT" \
   > "$RUN/logs/fastcgi.log" 2>&1 &
 echo $! > "$RUN/fastcgi.pid"
 
