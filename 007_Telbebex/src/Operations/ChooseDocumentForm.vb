@@ -123,6 +123,7 @@ Partial Public Class ChooseDocumentForm
         Me.dgView.Location = New System.Drawing.Point(4, 80)
         Me.dgView.Name = "dgView"
         Me.dgView.ReadOnly = True
+        Me.dgView.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
         Me.dgView.Size = New System.Drawing.Size(522, 344)
         Me.dgView.TabIndex = 0
         Me.dgView.Type = Telbebex.Controls.MIDataGridView.DataGridViewType.All

@@ -76,8 +76,8 @@ Public Class DeliveryForm
 
 
                 ' PerformClick raises the Click event, so its handler reacts instead of the mark
-                ' simply being cleared.
-                If ((.Config.Country = TCountry.Bulgaria) Or (.Config.Country = TCountry.Serbia) Or (.Config.Country = TCountry.Bosnia)) AndAlso mnuIncludeVAT.Checked Then mnuIncludeVAT.PerformClick()
+                ' simply being cleared. A Bulgarian delivery keeps the VAT it was saved with.
+                If ((.Config.Country = TCountry.Serbia) Or (.Config.Country = TCountry.Bosnia)) AndAlso mnuIncludeVAT.Checked Then mnuIncludeVAT.PerformClick()
                 ' A disabled VAT option must never stay checked.
                 If Not mnuIncludeVAT.Enabled Then mnuIncludeVAT.Checked = False
 

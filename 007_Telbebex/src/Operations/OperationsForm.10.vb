@@ -144,7 +144,7 @@ Partial Public Class OperationsForm
             ' Price rules never run on an edited draft. ProcessPriceRules returning False aborts
             ' the save.
             If m_operation.Config.PriceRulesActive AndAlso
-                    m_operation.OperState <> TOperationState.EditDraft AndAlso
+                    m_operation.OperState <> TOperationState.Edit AndAlso
                     m_operation.Options.ApplyPriceRules Then
                 If Not ProcessPriceRules() Then
                     Return
@@ -194,7 +194,7 @@ Partial Public Class OperationsForm
             SetPrintReceiptFlag()
 
             If m_operation.Options.HasPayment Then
-                If m_operation.OperState <> TOperationState.EditDraft Then
+                If m_operation.OperState <> TOperationState.Edit Then
                     m_operation.InitPayment(True, nextAcct)
                     m_operation.InitReceiptData()
 
@@ -237,7 +237,7 @@ Partial Public Class OperationsForm
 
             If paymentDialogResult = Windows.Forms.DialogResult.OK Then
 
-                If m_operation.Options.HasPayment AndAlso m_operation.OperState <> TOperationState.EditDraft Then
+                If m_operation.Options.HasPayment AndAlso m_operation.OperState <> TOperationState.Edit Then
                     ' Payment details go on the cash receipt when a receipt must print or no
                     ' payment method is set.
                     If mustPrintReceipt = True OrElse paymentMethod = TPaymentMethod.None Then
@@ -380,7 +380,7 @@ Partial Public Class OperationsForm
             End If
 
             ' Make BON
-            If m_operation.OperState <> TOperationState.EditDraft Then
+            If m_operation.OperState <> TOperationState.Edit Then
                 RequestPrintCashReceipt()
             Else
                 ' Edited drafts print no receipt. BONCreated is set so the rollback check below
@@ -530,7 +530,7 @@ Partial Public Class OperationsForm
     ''' instead.
     ''' </summary>
     Protected Overridable Sub ProcessOperationAfterSaveOperation()
-        If (m_operation.OperState = TOperationState.EditDraft) OrElse (m_operation.OperState = TOperationState.AutoSaveDraft) OrElse (m_operation.OperType = TOperType.otActiveOperationsListItem) Then
+        If (m_operation.OperState = TOperationState.Edit) OrElse (m_operation.OperState = TOperationState.AutoSaveDraft) OrElse (m_operation.OperType = TOperType.otActiveOperationsListItem) Then
             ClosingFlag = False
             Me.Close()
             Return

@@ -53,8 +53,8 @@ Public Class RefundForm
             mnuIncludeVAT.Enabled = m_operation.Config.VATRegistration AndAlso (Security.UserSecurity.Security.GetControlSetting("mnuOperSales" & mnuIncludeVAT.Name) = Common.PermisionType.Available)
             mnuPrintReceipt.Visible = False
             ' In these countries VAT inclusion is switched through the menu's click handling
-            ' rather than by setting Checked.
-            If (m_operation.Config.Country = CommonModule.TCountry.Belarus Or m_operation.Config.Country = CommonModule.TCountry.Russia Or m_operation.Config.Country = CommonModule.TCountry.Bulgaria) AndAlso mnuIncludeVAT.Checked Then
+            ' rather than by setting Checked. A Bulgarian refund gives back the VAT of the sale.
+            If (m_operation.Config.Country = CommonModule.TCountry.Belarus Or m_operation.Config.Country = CommonModule.TCountry.Russia) AndAlso mnuIncludeVAT.Checked Then
                 mnuIncludeVAT.PerformClick()
             End If
 

@@ -496,11 +496,11 @@ Namespace Common
             Return String.Format("({0} % 1000)", column)
         End Function
 
-        ''' <summary>The English name of an operation type ("ReceivedDebitNote" gives "Received debit note").</summary>
+        ''' <summary>The English name of an operation type ("ReceivedDebitNote" gives "Received debit note", "otPurchase" "Purchase").</summary>
         Public Function GetOperationName(ByVal operType As TOperType) As String
             Dim name As String = [Enum].GetName(GetType(TOperType), operType)
             If name Is Nothing Then Return CInt(operType).ToString(CultureInfo.InvariantCulture)
-            Dim words As String = Regex.Replace(name.Replace("_", " "), "(?<=[a-z])(?=[A-Z])", " ")
+            Dim words As String = Regex.Replace(Regex.Replace(name, "^ot(?=[A-Z])", "").Replace("_", " "), "(?<=[a-z])(?=[A-Z])", " ")
             Return words.Substring(0, 1).ToUpperInvariant() & words.Substring(1).ToLowerInvariant()
         End Function
 

@@ -80,6 +80,8 @@ Namespace Controls
 
         ''' <summary>The picture of the menu item. A plain menu shows its text only.</summary>
         Public Property MenuIcon As Image
+        ''' <summary>Kept for the designers; the item is drawn by the system menu, which shows its text.</summary>
+        Public Shadows Property OwnerDraw As Boolean
     End Class
 
     ''' <summary>A button of MISkinnedToolBar, with the settings its customizing keeps.</summary>

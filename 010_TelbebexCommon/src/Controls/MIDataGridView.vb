@@ -61,7 +61,7 @@ Namespace Controls
         Public Property BackgroundImageOpacity As Single
 
         ''' <summary>The menu shown on a right click on the column headers.</summary>
-        Public Property HeaderContextMenu As ContextMenuStrip
+        Public Property HeaderContextMenu As ContextMenuStrip = New ContextMenuStrip()
 
         Public ReadOnly Property IsHorizontalScrollBar As Boolean
             Get
@@ -126,7 +126,7 @@ Namespace Controls
 
         Protected Overrides Sub OnCellMouseClick(ByVal e As DataGridViewCellMouseEventArgs)
             MyBase.OnCellMouseClick(e)
-            If e.Button = MouseButtons.Right AndAlso e.RowIndex = -1 AndAlso HeaderContextMenu IsNot Nothing Then
+            If e.Button = MouseButtons.Right AndAlso e.RowIndex = -1 AndAlso HeaderContextMenu IsNot Nothing AndAlso HeaderContextMenu.Items.Count > 0 Then
                 HeaderContextMenu.Show(Me, PointToClient(Cursor.Position))
             End If
         End Sub

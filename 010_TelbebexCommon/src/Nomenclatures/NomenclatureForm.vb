@@ -211,6 +211,7 @@ Namespace Nomenclatures
 
         Private Sub btnCancel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnCancel.Click
             DialogResult = DialogResult.Cancel
+            Close()
         End Sub
 
         Private Sub btnNew_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnNew.Click
