@@ -128,4 +128,20 @@ Public Class DocumentEditTests
         Assert.Equal(2L, CLng(m_Database.ExecuteScalar("SELECT COUNT(*) FROM payments WHERE OperType = ? AND Acct = ? AND PartnerID = ?", CInt(TOperType.Delivery), acct, m_Key)))
     End Sub
 
+    <Fact>
+    Public Sub Refund_FromTheMainWindow_GivesBackTheVAT()
+        ' Documents > Refund: apples 1 and pears 1 of a sale at 20 % VAT in the refund the window holds, saved as the
+        ' window saves it.
+        Open("Refund")
+        Dim refund As Refund = DirectCast(Assert.Single(m_Main.MdiChildren.OfType(Of RefundForm)()).Operation, Refund)
+        AddRows(refund)
+        refund.DocDate = Date.Today
+        Assert.Equal(18.0, refund.TotalSum, 6)
+        Assert.True(refund.Validate(), refund.InvalidData.Message)
+        refund.InitPayment(True, refund.GetSupposedNextAcct())
+        Assert.True(refund.Save())
+
+        Assert.Equal(3.0, CDbl(m_Database.ExecuteScalar("SELECT SUM(Qtty * VATOut) FROM operations WHERE OperType = ? AND Acct = ?", CInt(TOperType.Refund), refund.DocNumber)), 6)
+    End Sub
+
 End Class
