@@ -60,8 +60,17 @@ Namespace Controls
         Public Property IsBackgroundImage As Boolean
         Public Property BackgroundImageOpacity As Single
 
-        ''' <summary>The menu shown on a right click on the column headers.</summary>
-        Public Property HeaderContextMenu As ContextMenuStrip = New ContextMenuStrip()
+        ''' <summary>The menu shown on a right click on the column headers; an empty one until items are added.</summary>
+        Public Property HeaderContextMenu As ContextMenuStrip
+            Get
+                If m_headerContextMenu Is Nothing Then m_headerContextMenu = New ContextMenuStrip()
+                Return m_headerContextMenu
+            End Get
+            Set(ByVal value As ContextMenuStrip)
+                m_headerContextMenu = value
+            End Set
+        End Property
+        Private m_headerContextMenu As ContextMenuStrip
 
         Public ReadOnly Property IsHorizontalScrollBar As Boolean
             Get
@@ -126,7 +135,7 @@ Namespace Controls
 
         Protected Overrides Sub OnCellMouseClick(ByVal e As DataGridViewCellMouseEventArgs)
             MyBase.OnCellMouseClick(e)
-            If e.Button = MouseButtons.Right AndAlso e.RowIndex = -1 AndAlso HeaderContextMenu IsNot Nothing AndAlso HeaderContextMenu.Items.Count > 0 Then
+            If e.Button = MouseButtons.Right AndAlso e.RowIndex = -1 AndAlso HeaderContextMenu.Items.Count > 0 Then
                 HeaderContextMenu.Show(Me, PointToClient(Cursor.Position))
             End If
         End Sub
