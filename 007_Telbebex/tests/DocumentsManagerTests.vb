@@ -96,4 +96,39 @@ Public Class DocumentsManagerTests
         Assert.Equal(number, CStr(grid.Rows(0).Cells("InvoiceNumber").Value))
     End Sub
 
+    <Fact>
+    Public Sub Pick_ShowsTheListsTextAndThePickedDocumentsItems()
+        DocumentsTestData.Find(Of ComboBox)(m_Form, "cmbOperType").SelectedIndex = 0
+        DocumentsTestData.Find(Of TextBox)(m_Form, "tbDocNumberFrom").Text = CStr(m_Key)
+        DocumentsTestData.Find(Of TextBox)(m_Form, "tbDocNumberTo").Text = CStr(m_Key + 1)
+        Assert.Equal(New Integer() {m_Key, m_Key + 1}, Search())
+
+        ' The period list stands above the two date boxes, each on a line of its own.
+        Dim period As MIDateFilter = DocumentsTestData.Find(Of MIDateFilter)(m_Form, "dateFilter")
+        Assert.True(period.MyCmbPeriod.Bottom <= period.DateFrom_Object.Top AndAlso period.DateFrom_Object.Bottom <= period.DateTo_Object.Top)
+
+        Dim grid As DataGridView = DocumentsTestData.Find(Of DataGridView)(m_Form, "dgvOperations")
+        grid.CurrentCell = grid.Rows(1).Cells("PartnerName")
+        Dim items As DataGridView = DocumentsTestData.Find(Of DataGridView)(m_Form, "dgvItems")
+        Assert.Equal(New String() {"Apples", "Pears"}, items.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells("GoodName").Value)).OrderBy(Function(n) n).ToArray())
+        Assert.True(TextDrawn(grid, 0, "PartnerName"), "The partner of the list is not drawn.")
+        Assert.True(TextDrawn(items, 0, "GoodName"), "The item of the picked document is not drawn.")
+    End Sub
+
+    ''' <summary>Whether the grid draws something in the cell besides its background (its text).</summary>
+    Private Shared Function TextDrawn(ByVal grid As DataGridView, ByVal row As Integer, ByVal column As String) As Boolean
+        Using picture As New Drawing.Bitmap(grid.Width, grid.Height)
+            grid.DrawToBitmap(picture, New Drawing.Rectangle(0, 0, grid.Width, grid.Height))
+            Dim cell As Drawing.Rectangle = grid.GetCellDisplayRectangle(grid.Columns(column).Index, row, True)
+            cell.Inflate(-2, -2)
+            Dim colours As New HashSet(Of Integer)
+            For x As Integer = cell.Left To cell.Right - 1
+                For y As Integer = cell.Top To cell.Bottom - 1
+                    colours.Add(picture.GetPixel(x, y).ToArgb())
+                Next
+            Next
+            Return colours.Count > 1
+        End Using
+    End Function
+
 End Class

@@ -54,13 +54,13 @@ Partial Public Class DocumentsManagerForm
             .LabelPeriod.Text = Dictionary.GetResource("strPeriod")
             .MyCmbPeriod.Size = New System.Drawing.Size(CInt((miWidth - dateFilter.LabelPeriod.Width - fstep) * DpiXRatio), CInt(dateFilter.MyCmbPeriod.Height * DpiYRatio))
             .MyCmbPeriod.Location = New System.Drawing.Point(dateFilter.LabelPeriod.Width + CInt(fstep / 2), dateFilter.MyCmbPeriod.Location.Y)
-            .MyCmbPeriod.Anchor = AnchorStyles.Right
+            .MyCmbPeriod.Anchor = AnchorStyles.Top Or AnchorStyles.Right
 
             .LabelDate.Text = Dictionary.GetResource("strFromDate")
             .LabelDate.Size = New System.Drawing.Size(CInt(toDateLabel.Width * DpiXRatio), dateFilter.LabelDate.Height)
             ' New Date(0) is zero ticks, the minimum Date value.
             .DateFrom = New Date(0)
-            .DateFrom_Object.Anchor = AnchorStyles.Right
+            .DateFrom_Object.Anchor = AnchorStyles.Top Or AnchorStyles.Right
             ' The date pickers start after the wider of the two labels. CInt(fstep / 2) is 8, not
             ' 7, because VB rounds 7.5 to the even number.
             .DateFrom_Object.Location = New System.Drawing.Point(If(dateFilter.LabelDate.Width > toDateLabel.Width, dateFilter.LabelDate.Width, toDateLabel.Width) + CInt(fstep / 2), dateFilter.DateFrom_Object.Location.Y)
@@ -69,7 +69,7 @@ Partial Public Class DocumentsManagerForm
             .MyGrpFilter.Controls.Add(toDateLabel)
 
             .DateTo = New Date(0)
-            .DateTo_Object.Anchor = AnchorStyles.Right
+            .DateTo_Object.Anchor = AnchorStyles.Top Or AnchorStyles.Right
             ' DateTo sits one label height plus 3 px below LabelDate, the same offset used for
             ' toDateLabel, so the two stay on one line.
             .DateTo_Object.Location = New System.Drawing.Point(dateFilter.DateFrom_Object.Location.X, dateFilter.LabelDate.Location.Y + dateFilter.LabelDate.Height + 3)

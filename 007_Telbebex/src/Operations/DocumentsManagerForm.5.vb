@@ -68,7 +68,7 @@ Partial Public Class DocumentsManagerForm
 		Invoke(New MethodInvoker(Sub()
 
 									 bsItems.DataSource = Nothing
-									 bsItems.DataSource = ls
+									 UpdateItemsDataSource(ls)
 
 								 End Sub))
 

@@ -408,7 +408,7 @@ Partial Class DocumentsManagerForm
         Me.dgvOperations.ReadOnly = True
         Me.dgvOperations.RowHeadersWidth = 16
         Me.dgvOperations.RowHeadersWidthSizeMode = System.Windows.Forms.DataGridViewRowHeadersWidthSizeMode.DisableResizing
-        Me.dgvOperations.RowTemplate.Height = 17
+        Me.dgvOperations.RowTemplate.Height = 18
         Me.dgvOperations.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
         Me.dgvOperations.ShowCellToolTips = False
         Me.dgvOperations.Size = New System.Drawing.Size(791, 224)
@@ -436,7 +436,7 @@ Partial Class DocumentsManagerForm
         Me.dgvItems.ReadOnly = True
         Me.dgvItems.RowHeadersWidth = 16
         Me.dgvItems.RowHeadersWidthSizeMode = System.Windows.Forms.DataGridViewRowHeadersWidthSizeMode.DisableResizing
-        Me.dgvItems.RowTemplate.Height = 17
+        Me.dgvItems.RowTemplate.Height = 18
         Me.dgvItems.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
         Me.dgvItems.ShowCellToolTips = False
         Me.dgvItems.Size = New System.Drawing.Size(791, 216)
