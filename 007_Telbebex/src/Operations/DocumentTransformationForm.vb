@@ -779,7 +779,7 @@ Partial Public Class DocumentTransformationForm
 
             ' The PL country group gets a shorter target list, and saved target indexes refer to
             ' whichever list was built.
-            If CountryGroup(m_config.Country, TCountryGroups.Bulgaria) Then
+            If CountryGroup(m_config.Country, TCountryGroups.PL) Then
                 FillCombo(cbTransformTo, TOperType.Delivery, TOperType.Transfer, TOperType.Waste, TOperType.WriteOut, TOperType.ReceivedDebitNote, TOperType.ReceivedCreditNote, TOperType.ReceiveConsignationGiving, TOperType.Order, TOperType.Offer, TOperType.Request, TOperType.WarrantyCard, TOperType.Revision)
             Else
                 FillCombo(cbTransformTo, TOperType.Sale, TOperType.Delivery, TOperType.Transfer, TOperType.Waste, TOperType.WriteOut, TOperType.Refund, TOperType.DebitNote, TOperType.CreditNote, TOperType.ReceivedDebitNote, TOperType.ReceivedCreditNote, TOperType.ConsignationGiving, TOperType.ReceiveConsignationGiving, TOperType.Order, TOperType.Offer, _

@@ -590,6 +590,7 @@ Namespace Common
             CIS = 1
             eCountryGroupLabeledItemsExport = 2
             tcgFiscalECRs = 3
+            PL = 4
         End Enum
 
         ''' <summary>Where the second text of a touch button stands.</summary>

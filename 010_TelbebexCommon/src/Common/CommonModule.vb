@@ -514,6 +514,9 @@ Namespace Common
                 Case TCountryGroups.Bulgaria
                     ' The fiscal rules of Bulgaria (Regulation 18) keep sales out of the transformation targets.
                     Return country = TCountry.Bulgaria
+                Case TCountryGroups.PL
+                    ' Poland: the document transformation offers it the shorter target list.
+                    Return country = TCountry.Poland
                 Case TCountryGroups.CIS
                     Return {TCountry.Russia, TCountry.Belarus, TCountry.Ukraine, TCountry.Moldova, TCountry.Kazakhstan, TCountry.Kyrgyzstan,
                             TCountry.Uzbekistan, TCountry.Tajikistan, TCountry.Armenia, TCountry.Azerbaijan}.Contains(country)
