@@ -115,6 +115,50 @@ Public Class DocumentsManagerTests
         Assert.True(TextDrawn(items, 0, "GoodName"), "The item of the picked document is not drawn.")
     End Sub
 
+    <Fact>
+    Public Sub QuickTransformation_FromTheMainWindow_OpensTheOrderAsANewOffer()
+        DocumentsTestData.AddDocument(m_Database, m_Key, m_Key + 4, Date.Today, TOperType.Order)
+        Dim config As New Configuration() With {.ActiveUserID = m_Key, .DatabaseType = TDBAccessType.MySQL,
+            .ServerName = TestData.Setting("TELBEBEX_DB_HOST", "127.0.0.1"), .UserName = TestData.Setting("TELBEBEX_DB_USER", "telbebex"),
+            .UserPassword = TestData.Setting("TELBEBEX_DB_PASSWORD", "telbebex"), .DatabaseName = TestData.Setting("TELBEBEX_DB_NAME", "telbebex")}
+        Using main As New MainForm(config)
+            Assert.True(main.OpenDatabases())
+            main.Show()
+            ' The dialog is modal: the user chooses the order, the offer and the number, and confirms.
+            Using dialog As Timer = DocumentsTestData.WhenShown(Of QuickTransformationForm)(
+                Sub(form)
+                    Choose(DocumentsTestData.Find(Of ComboBox)(form, "cmbTransformFrom"), TOperType.Order)
+                    Choose(DocumentsTestData.Find(Of ComboBox)(form, "cmbTransformTo"), TOperType.Offer)
+                    DocumentsTestData.Find(Of TextBox)(form, "tbNumber").Text = CStr(m_Key + 4)
+                    DocumentsTestData.Find(Of Button)(form, "btnOK").PerformClick()
+                End Sub, m_Messages)
+                Dim documents As ToolStripMenuItem = main.MainMenuStrip.Items.OfType(Of ToolStripMenuItem)().First(Function(menu) menu.Text = "&Documents")
+                documents.DropDownItems.OfType(Of ToolStripMenuItem)().First(Function(item) item.Text = "&Quick transformation").PerformClick()
+                Application.DoEvents()
+            End Using
+            Assert.Empty(m_Messages)
+
+            ' A new offer of the order's goods, to be saved.
+            Dim offer As OperationsForm = Assert.Single(main.MdiChildren.OfType(Of OperationsForm)())
+            Assert.Equal(TOperType.Offer, offer.Operation.OperType)
+            Assert.Equal(TOperationState.Transformation, offer.Operation.OperState)
+            Assert.Equal(New Integer() {m_Key, m_Key + 1}, offer.Operation.OperationTable.Select("GoodID > 0").Select(Function(r) CInt(r("GoodID"))).OrderBy(Function(id) id).ToArray())
+            Dim lines As DataGridView = DocumentsTestData.Find(Of DataGridView)(offer, "dgView")
+            Assert.Equal(2, lines.Rows.Cast(Of DataGridViewRow)().Count(Function(r) CInt(r.Cells("GoodID").Value) > 0))
+            ' Closing asks whether to leave the unsaved document: Yes.
+            Using answer As Timer = DocumentsTestData.WhenShown(Of MessageForm)(
+                Sub(box) box.Controls.OfType(Of Button)().First(Function(button) button.Text = "Yes").PerformClick(), m_Messages)
+                offer.Close()
+            End Using
+            Assert.Empty(main.MdiChildren.OfType(Of OperationsForm)())
+        End Using
+        DocumentsTestData.Remove(m_Database, m_Key, m_Key + 4)
+    End Sub
+
+    Private Shared Sub Choose(ByVal list As ComboBox, ByVal operType As TOperType)
+        list.SelectedItem = list.Items.Cast(Of Common.ComboItem)().First(Function(item) CInt(item.Value) = CInt(operType))
+    End Sub
+
     ''' <summary>Whether the grid draws something in the cell besides its background (its text).</summary>
     Private Shared Function TextDrawn(ByVal grid As DataGridView, ByVal row As Integer, ByVal column As String) As Boolean
         Using picture As New Drawing.Bitmap(grid.Width, grid.Height)

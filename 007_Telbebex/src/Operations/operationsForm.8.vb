@@ -188,7 +188,7 @@ Namespace Operations
                     mnuPrintReceipt.Checked = False
                     frmNote = New NoteForm(m_operation.OperType, m_operation.DatabaseApplication, m_operation.Config.Country, Nothing, Nothing, Nothing)
                     dgView.AllowUserToDeleteRows = False
-                Case TOperationState.Edit, TOperationState.Copy, TOperationState.Import
+                Case TOperationState.Edit, TOperationState.Copy, TOperationState.Import, TOperationState.Transformation
                     frmNote = New NoteForm(m_operation.OperType, m_operation.DatabaseApplication, m_operation.Config.Country, Nothing, Nothing, Nothing)
             End Select
 
