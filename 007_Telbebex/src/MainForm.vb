@@ -45,6 +45,7 @@ Public Class MainForm
         Dim mnuDocuments As ToolStripMenuItem = Operations.StockDocumentJobs.AddStockDocumentJobs(Me)
         mnuDocuments.DropDownItems.Add(New ToolStripSeparator)
         AddJob(mnuDocuments, "Documents &manager", Function() New Operations.DocumentsManagerForm(m_dbApplication, m_dbReplication, m_config))
+        AddJob(mnuDocuments, "Quick &search", Function() New Operations.QuickSearchForm(m_dbApplication, m_config)).Name = "mnuOpenDocQuickSearch"
         mnuDocuments.DropDownItems.Add("Touch-screen &POS", Nothing, Sub() ShowTouchScreen(True))
         mnuDocuments.DropDownItems.Add("Document &transformation", Nothing, Sub() TransformDocument(Function() New Operations.DocumentTransformationForm(m_dbApplication, m_config)))
         mnuDocuments.DropDownItems.Add("&Quick transformation", Nothing, Sub() TransformDocument(Function() New Operations.QuickTransformationForm(m_dbApplication, m_config)))
