@@ -45,9 +45,10 @@ Public Class DraftCreator
     Sub New(ByRef m_operation As operations, isLotActive As Boolean)
         operation = m_operation
         lotActive = isLotActive
-        ' Drafts are kept per database and per user. The trailing backslash matters because
+        ' Drafts are kept per database and per user. The trailing separator matters because
         ' RenameDamagedFile joins this path to a bare file name.
-        pathDirectory = String.Format("{0}\{1}\{2}\", Serialization.SerializationFolder, Serialization.DatabaseName, CType(operation.Config.ActiveUserID, String))
+        pathDirectory = Path.Combine(Serialization.SerializationFolder, Serialization.DatabaseName, CType(operation.Config.ActiveUserID, String)) & Path.DirectorySeparatorChar
+        Directory.CreateDirectory(pathDirectory)
         ' This prefix separates drafts of different operation types that share the directory.
         ' Every file search matches on it.
         pathOperType = String.Format("Operation_{0}_", operation.OperType)

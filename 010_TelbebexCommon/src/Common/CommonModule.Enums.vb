@@ -282,7 +282,7 @@ Namespace Common
             OperLiked = 105
             osCheck = 106
             osLogged = 107
-            osNormal = 108
+            osNormal = 0   ' a new document (New): the state OperationsForm.CheckPermissionToDraft keeps drafts for
             osWeb = 109
             PrintDraft = 110
             REVIEWING_DELIVERY = 111
