@@ -197,6 +197,29 @@ Public Class TouchScreenTests
     End Sub
 
     <Fact>
+    Public Sub FourSales_OnTheSmartPrinter_EachPostItsReceipt()
+        AddGoods()
+        Using server As New SmartPrinterTests.SmartPrinterServer()
+            Dim config As New Configuration() With {.ActiveUserID = m_UserID, .Country = TCountry.Bulgaria, .VATPrice = True, .PrintToFP = True,
+                                                    .FPPrintSource = Configuration.TPrintReceiptSource.PrintToSmartPrinter,
+                                                    .SmartPrinterAddress = server.Address}
+            Dim form As TouchScreenNewForm = OpenTouchScreen(config)
+            While Not Find(Of Control)(form, "pnlGoodsGroups").Controls.OfType(Of RadioButton)().Any(Function(b) b.Visible AndAlso b.Text.Trim() = "Deli " & m_Key)
+                Tap(Find(Of Button)(form, "btnGroupsPageDown"))
+            End While
+            For sale As Integer = 1 To 4
+                NomenclatureButton(Of RadioButton)(form, "pnlGoodsGroups", "Deli " & m_Key).PerformClick()
+                NomenclatureButton(Of Button)(form, "pnlGoods", "Bread " & m_Key).PerformClick()
+                Find(Of Button)(form, "btnPaymentCombined").PerformClick()
+                Pay(Find(Of DataGridView)(form, "dgView"), 1, 1.5)
+                Tap(Find(Of Button)(form, "btnOKOperation"))
+                Assert.True(File.Exists(Path.Combine(server.Folder, sale.ToString("000000") & ".xml")), "Receipt " & sale & " was not posted.")
+            Next
+            Assert.Empty(m_Messages)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Refund_OfASale_GoesToTheSmartPrinterWithTheReceiptItReverses()
         Dim key As Integer = TestData.UniqueNumber()
         Dim refund As Refund = Nothing

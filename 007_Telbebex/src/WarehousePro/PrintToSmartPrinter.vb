@@ -577,7 +577,7 @@ Namespace WarehousePro
                 requestStream.Close()
                 ' GetResponse throws WebException for connection failures and HTTP error statuses.
                 ' It is caught below and becomes result.Error, which callers treat as not printed.
-                reader = New StreamReader(request.GetResponse.GetResponseStream)
+                reader = New StreamReader(ResponseOf(request).GetResponseStream)
 
                 Dim response As String = reader.ReadToEnd()
                 response = response.Replace("<\/", "</")
@@ -611,6 +611,20 @@ Namespace WarehousePro
             End If
 
             Return result
+        End Function
+
+        ''' <summary>
+        ''' The answer to a request. Under Mono the answer reaches a waiting call only through the window's message
+        ''' loop once the POS has run, so a GetResponse that blocks the window's thread waited for ever (the receipt
+        ''' was never posted): the request is answered on a pool thread while the window's messages are handled.
+        ''' </summary>
+        Private Shared Function ResponseOf(request As System.Net.WebRequest) As System.Net.WebResponse
+            Dim answer As Threading.Tasks.Task(Of System.Net.WebResponse) = Threading.Tasks.Task.Run(Function() request.GetResponse())
+            While Not answer.IsCompleted
+                Application.DoEvents()
+                Threading.Thread.Sleep(10)
+            End While
+            Return answer.GetAwaiter().GetResult()
         End Function
 
         ''' <summary>
@@ -874,7 +888,7 @@ Namespace WarehousePro
 
             Try
                 Dim serRequest As XmlSerializer
-                Using reader As StreamReader = New StreamReader(request.GetResponse.GetResponseStream)
+                Using reader As StreamReader = New StreamReader(ResponseOf(request).GetResponseStream)
                     json = reader.ReadToEnd()
                 End Using
 
