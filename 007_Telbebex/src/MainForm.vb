@@ -33,6 +33,7 @@ Public Class MainForm
         WindowState = FormWindowState.Maximized
         MinimumSize = New Size(800, 600)
         Size = New Size(1024, 768)
+        AddJob(mnuFile, "&Print settings", Function() New Documents.PrintController(m_dbApplication, m_config))
         mnuFile.DropDownItems.Add("E&xit", Nothing, Sub() Close())
         AddJob(mnuNomenclatures, "&Goods", Function() New GoodsForm(New Goods(m_dbApplication, m_dbReplication, m_config), False, False))
         AddJob(mnuNomenclatures, "&Partners", Function() New PartnersForm(New Partners(m_dbApplication, m_dbReplication, m_config), False, False))
