@@ -153,7 +153,7 @@ Partial Class PrintController
         Me.dgOperations.RowHeadersVisible = False
         Me.dgOperations.RowHeadersWidth = 16
         Me.dgOperations.RowHeadersWidthSizeMode = System.Windows.Forms.DataGridViewRowHeadersWidthSizeMode.DisableResizing
-        Me.dgOperations.RowTemplate.Height = 17
+        Me.dgOperations.RowTemplate.Height = 18
         Me.dgOperations.ScrollBars = System.Windows.Forms.ScrollBars.Vertical
         Me.dgOperations.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
         Me.dgOperations.ShowCellErrors = False

@@ -50,11 +50,6 @@ Public Class PrintController
             'Set Help Keyword 
             SetHelpKeyword(Me, GetResource("strHelpPrintController"))
 
-            'bind datasources to gridviews.
-            dgOperations.DataSource = sourceOperations
-            dgDocuments.DataSource = Me.sourceDocuments
-            dgPrinters.DataSource = Me.sourcePrinters
-
             'load printCenter obj
             m_printCenter = New PrintCenter(Me.m_dbApp, m_config)
             ' The configuration must be loaded before the missing-file and missing-printer checks
@@ -78,6 +73,12 @@ Public Class PrintController
             Me.sourceDocuments.DataMember = "Entry_Document"
             Me.sourcePrinters.DataSource = Me.sourceDocuments
             Me.sourcePrinters.DataMember = "Document_Printer"
+
+            'bind datasources to gridviews (once the sources have their lists: Mono's grid maps its columns to the
+            'list's fields when it is bound).
+            dgOperations.DataSource = sourceOperations
+            dgDocuments.DataSource = Me.sourceDocuments
+            dgPrinters.DataSource = Me.sourcePrinters
 
             ' The combo columns store the ID and show the Name. clnUserName is bound to UserID, so
             ' stored values must exist as IDs in ActiveUsersTable to be displayed.
