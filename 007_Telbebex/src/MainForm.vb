@@ -33,6 +33,7 @@ Public Class MainForm
         WindowState = FormWindowState.Maximized
         MinimumSize = New Size(800, 600)
         Size = New Size(1024, 768)
+        AddJob(mnuFile, "&Print settings", Function() New Documents.PrintController(m_dbApplication, m_config))
         mnuFile.DropDownItems.Add("E&xit", Nothing, Sub() Close())
         AddJob(mnuNomenclatures, "&Goods", Function() New GoodsForm(New Goods(m_dbApplication, m_dbReplication, m_config), False, False))
         AddJob(mnuNomenclatures, "&Partners", Function() New PartnersForm(New Partners(m_dbApplication, m_dbReplication, m_config), False, False))
@@ -45,6 +46,7 @@ Public Class MainForm
         Dim mnuDocuments As ToolStripMenuItem = Operations.StockDocumentJobs.AddStockDocumentJobs(Me)
         mnuDocuments.DropDownItems.Add(New ToolStripSeparator)
         AddJob(mnuDocuments, "Documents &manager", Function() New Operations.DocumentsManagerForm(m_dbApplication, m_dbReplication, m_config))
+        AddJob(mnuDocuments, "Quick &search", Function() New Operations.QuickSearchForm(m_dbApplication, m_config)).Name = "mnuOpenDocQuickSearch"
         mnuDocuments.DropDownItems.Add("Touch-screen &POS", Nothing, Sub() ShowTouchScreen(True))
         mnuDocuments.DropDownItems.Add("Document &transformation", Nothing, Sub() TransformDocument(Function() New Operations.DocumentTransformationForm(m_dbApplication, m_config)))
         mnuDocuments.DropDownItems.Add("&Quick transformation", Nothing, Sub() TransformDocument(Function() New Operations.QuickTransformationForm(m_dbApplication, m_config)))

@@ -96,4 +96,83 @@ Public Class DocumentsManagerTests
         Assert.Equal(number, CStr(grid.Rows(0).Cells("InvoiceNumber").Value))
     End Sub
 
+    <Fact>
+    Public Sub Pick_ShowsTheListsTextAndThePickedDocumentsItems()
+        DocumentsTestData.Find(Of ComboBox)(m_Form, "cmbOperType").SelectedIndex = 0
+        DocumentsTestData.Find(Of TextBox)(m_Form, "tbDocNumberFrom").Text = CStr(m_Key)
+        DocumentsTestData.Find(Of TextBox)(m_Form, "tbDocNumberTo").Text = CStr(m_Key + 1)
+        Assert.Equal(New Integer() {m_Key, m_Key + 1}, Search())
+
+        ' The period list stands above the two date boxes, each on a line of its own.
+        Dim period As MIDateFilter = DocumentsTestData.Find(Of MIDateFilter)(m_Form, "dateFilter")
+        Assert.True(period.MyCmbPeriod.Bottom <= period.DateFrom_Object.Top AndAlso period.DateFrom_Object.Bottom <= period.DateTo_Object.Top)
+
+        Dim grid As DataGridView = DocumentsTestData.Find(Of DataGridView)(m_Form, "dgvOperations")
+        grid.CurrentCell = grid.Rows(1).Cells("PartnerName")
+        Dim items As DataGridView = DocumentsTestData.Find(Of DataGridView)(m_Form, "dgvItems")
+        Assert.Equal(New String() {"Apples", "Pears"}, items.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells("GoodName").Value)).OrderBy(Function(n) n).ToArray())
+        Assert.True(TextDrawn(grid, 0, "PartnerName"), "The partner of the list is not drawn.")
+        Assert.True(TextDrawn(items, 0, "GoodName"), "The item of the picked document is not drawn.")
+    End Sub
+
+    <Fact>
+    Public Sub QuickTransformation_FromTheMainWindow_OpensTheOrderAsANewOffer()
+        DocumentsTestData.AddDocument(m_Database, m_Key, m_Key + 4, Date.Today, TOperType.Order)
+        Dim config As New Configuration() With {.ActiveUserID = m_Key, .DatabaseType = TDBAccessType.MySQL,
+            .ServerName = TestData.Setting("TELBEBEX_DB_HOST", "127.0.0.1"), .UserName = TestData.Setting("TELBEBEX_DB_USER", "telbebex"),
+            .UserPassword = TestData.Setting("TELBEBEX_DB_PASSWORD", "telbebex"), .DatabaseName = TestData.Setting("TELBEBEX_DB_NAME", "telbebex")}
+        Using main As New MainForm(config)
+            Assert.True(main.OpenDatabases())
+            main.Show()
+            ' The dialog is modal: the user chooses the order, the offer and the number, and confirms.
+            Using dialog As Timer = DocumentsTestData.WhenShown(Of QuickTransformationForm)(
+                Sub(form)
+                    Choose(DocumentsTestData.Find(Of ComboBox)(form, "cmbTransformFrom"), TOperType.Order)
+                    Choose(DocumentsTestData.Find(Of ComboBox)(form, "cmbTransformTo"), TOperType.Offer)
+                    DocumentsTestData.Find(Of TextBox)(form, "tbNumber").Text = CStr(m_Key + 4)
+                    DocumentsTestData.Find(Of Button)(form, "btnOK").PerformClick()
+                End Sub, m_Messages)
+                Dim documents As ToolStripMenuItem = main.MainMenuStrip.Items.OfType(Of ToolStripMenuItem)().First(Function(menu) menu.Text = "&Documents")
+                documents.DropDownItems.OfType(Of ToolStripMenuItem)().First(Function(item) item.Text = "&Quick transformation").PerformClick()
+                Application.DoEvents()
+            End Using
+            Assert.Empty(m_Messages)
+
+            ' A new offer of the order's goods, to be saved.
+            Dim offer As OperationsForm = Assert.Single(main.MdiChildren.OfType(Of OperationsForm)())
+            Assert.Equal(TOperType.Offer, offer.Operation.OperType)
+            Assert.Equal(TOperationState.Transformation, offer.Operation.OperState)
+            Assert.Equal(New Integer() {m_Key, m_Key + 1}, offer.Operation.OperationTable.Select("GoodID > 0").Select(Function(r) CInt(r("GoodID"))).OrderBy(Function(id) id).ToArray())
+            Dim lines As DataGridView = DocumentsTestData.Find(Of DataGridView)(offer, "dgView")
+            Assert.Equal(2, lines.Rows.Cast(Of DataGridViewRow)().Count(Function(r) CInt(r.Cells("GoodID").Value) > 0))
+            ' Closing asks whether to leave the unsaved document: Yes.
+            Using answer As Timer = DocumentsTestData.WhenShown(Of MessageForm)(
+                Sub(box) box.Controls.OfType(Of Button)().First(Function(button) button.Text = "Yes").PerformClick(), m_Messages)
+                offer.Close()
+            End Using
+            Assert.Empty(main.MdiChildren.OfType(Of OperationsForm)())
+        End Using
+        DocumentsTestData.Remove(m_Database, m_Key, m_Key + 4)
+    End Sub
+
+    Private Shared Sub Choose(ByVal list As ComboBox, ByVal operType As TOperType)
+        list.SelectedItem = list.Items.Cast(Of Common.ComboItem)().First(Function(item) CInt(item.Value) = CInt(operType))
+    End Sub
+
+    ''' <summary>Whether the grid draws something in the cell besides its background (its text).</summary>
+    Private Shared Function TextDrawn(ByVal grid As DataGridView, ByVal row As Integer, ByVal column As String) As Boolean
+        Using picture As New Drawing.Bitmap(grid.Width, grid.Height)
+            grid.DrawToBitmap(picture, New Drawing.Rectangle(0, 0, grid.Width, grid.Height))
+            Dim cell As Drawing.Rectangle = grid.GetCellDisplayRectangle(grid.Columns(column).Index, row, True)
+            cell.Inflate(-2, -2)
+            Dim colours As New HashSet(Of Integer)
+            For x As Integer = cell.Left To cell.Right - 1
+                For y As Integer = cell.Top To cell.Bottom - 1
+                    colours.Add(picture.GetPixel(x, y).ToArgb())
+                Next
+            Next
+            Return colours.Count > 1
+        End Using
+    End Function
+
 End Class

@@ -282,7 +282,7 @@ Namespace Common
             OperLiked = 105
             osCheck = 106
             osLogged = 107
-            osNormal = 108
+            osNormal = 0   ' a new document (New): the state OperationsForm.CheckPermissionToDraft keeps drafts for
             osWeb = 109
             PrintDraft = 110
             REVIEWING_DELIVERY = 111
@@ -591,6 +591,7 @@ Namespace Common
             CIS = 1
             eCountryGroupLabeledItemsExport = 2
             tcgFiscalECRs = 3
+            PL = 4
         End Enum
 
         ''' <summary>Where the second text of a touch button stands.</summary>
