@@ -69,15 +69,15 @@ Public Class ErrorReport
     End Function
 
     ''' <summary>
-    ''' In directory mode the returned folder ends with a directory separator.
+    ''' In directory mode the returned folder ends with a backslash.
     ''' </summary>
     Public Shared Function GetPath2LogFile(Optional ByVal bDirictoryOnly As Boolean = False) As String
         Dim appPath As String = HttpContext.Current.Server.MapPath("~")
         If bDirictoryOnly Then
-            Return IO.Path.Combine(appPath, "Config") & IO.Path.DirectorySeparatorChar
+            Return appPath & "\Config\"
         End If
 
-        Return IO.Path.Combine(appPath, "Config", "Telbebex Warehouse.exe.Log")
+        Return appPath & "\Config\Telbebex Warehouse.exe.Log"
 
     End Function
 
