@@ -34,7 +34,6 @@ Namespace Operations
             '
             Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
             Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-            Me.ClientSize = New System.Drawing.Size(888, 506)
             Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.Bulgarian
             Me.Name = "AdvancedCreditNoteForm"
             Me.ResumeLayout(False)

@@ -540,6 +540,9 @@ Partial Public Class OperationsForm
             m_operation.OpenInboundControl()
         End If
 
+        ' The grid leaves its current cell while the rows are there: Mono keeps it when the rows are
+        ' cleared, and leaving it later (unbinding in Dispose) finds no row.
+        dgView.CurrentCell = Nothing
         m_operation.ClearOperation()
         Me.ClearControls()
 

@@ -147,6 +147,18 @@ Partial Public Class OperationsForm
         btnNote.Enabled = BtnNoteEnabled()
     End Sub
 
+    ''' <summary>
+    ''' Under Mono the grid keeps the keys of a cell being edited from the form's key preview, so F9
+    ''' (the form's save key) is handed to the form here, as a header field hands it on.
+    ''' </summary>
+    Protected Overrides Function ProcessCmdKey(ByRef msg As Message, ByVal keyData As Keys) As Boolean
+        If keyData = Keys.F9 AndAlso dgView.IsCurrentCellInEditMode AndAlso Not isTouchScreen Then
+            OnOperationsFormKeyDown(New KeyEventArgs(keyData))
+            Return True
+        End If
+        Return MyBase.ProcessCmdKey(msg, keyData)
+    End Function
+
     Protected Overridable Sub OnOperationsFormKeyDown(ByVal e As KeyEventArgs)
         'action when functional keys pressed
 

@@ -29,7 +29,6 @@ Partial Class ProformInvoiceForm
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(888, 506)
         Me.Culture = Telbebex.Resources.MILocalizableForm.SupportedCultures.Bulgarian
         Me.Name = "DebitCreditNoteForm"
         Me.ResumeLayout(False)
