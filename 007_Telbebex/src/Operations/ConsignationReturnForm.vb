@@ -48,12 +48,13 @@ Namespace Operations
             End If
 
             ' Document navigation and the options button are complementary: consignment receipts
-            ' and returns get options but no navigation, and every other type gets the reverse.
-            btnDocLast.Visible = (m_consignReturn.OperType <> TOperType.ReceiveConsignationReturn AndAlso m_consignReturn.OperType <> TOperType.ConsignationReturn)
-            btnDocNext.Visible = (m_consignReturn.OperType <> TOperType.ReceiveConsignationReturn AndAlso m_consignReturn.OperType <> TOperType.ConsignationReturn)
-            btnDocFirst.Visible = (m_consignReturn.OperType <> TOperType.ReceiveConsignationReturn AndAlso m_consignReturn.OperType <> TOperType.ConsignationReturn)
-            btnDocPrevious.Visible = (m_consignReturn.OperType <> TOperType.ReceiveConsignationReturn AndAlso m_consignReturn.OperType <> TOperType.ConsignationReturn)
-            btnOptions.Visible = (m_consignReturn.OperType = TOperType.ReceiveConsignationReturn OrElse m_consignReturn.OperType = TOperType.ConsignationReturn)
+            ' (ConsignationInc) get options but no navigation, and the returns get the reverse: the
+            ' navigation loads the consignment a return gives back (GoToNextDocument).
+            btnDocLast.Visible = (m_consignReturn.OperType <> TOperType.ConsignationInc)
+            btnDocNext.Visible = (m_consignReturn.OperType <> TOperType.ConsignationInc)
+            btnDocFirst.Visible = (m_consignReturn.OperType <> TOperType.ConsignationInc)
+            btnDocPrevious.Visible = (m_consignReturn.OperType <> TOperType.ConsignationInc)
+            btnOptions.Visible = (m_consignReturn.OperType = TOperType.ConsignationInc)
 
             ' Every options menu item is hidden, then auto-fill is shown, so auto-fill is the only
             ' option offered.

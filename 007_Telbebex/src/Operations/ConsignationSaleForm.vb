@@ -27,13 +27,13 @@ Public Class ConsignationSaleForm
         tbPartner.Enabled = False
         tbObject.Enabled = False
         ' Document navigation is hidden for annulment and mobile synchronization.
-        btnDocLast.Visible = (m_consignSale.OperType <> TOperType.ConsignationAccounting) AndAlso (m_consignSale.OperType <> TOperType.ReceiveConsignationAccounting)
-        btnDocNext.Visible = m_consignSale.OperType <> TOperType.ConsignationAccounting AndAlso (m_consignSale.OperType <> TOperType.ReceiveConsignationAccounting)
-        btnDocFirst.Visible = m_consignSale.OperType <> TOperType.ConsignationAccounting AndAlso (m_consignSale.OperType <> TOperType.ReceiveConsignationAccounting)
-        btnDocPrevious.Visible = m_consignSale.OperType <> TOperType.ConsignationAccounting AndAlso (m_consignSale.OperType <> TOperType.ReceiveConsignationAccounting)
+        btnDocLast.Visible = (m_consignSale.OperType <> TOperType.ConsignationAnnulate) AndAlso (m_consignSale.OperType <> TOperType.MobileSynchronization)
+        btnDocNext.Visible = m_consignSale.OperType <> TOperType.ConsignationAnnulate AndAlso (m_consignSale.OperType <> TOperType.MobileSynchronization)
+        btnDocFirst.Visible = m_consignSale.OperType <> TOperType.ConsignationAnnulate AndAlso (m_consignSale.OperType <> TOperType.MobileSynchronization)
+        btnDocPrevious.Visible = m_consignSale.OperType <> TOperType.ConsignationAnnulate AndAlso (m_consignSale.OperType <> TOperType.MobileSynchronization)
 
-        btnOptions.Visible = (m_consignSale.OperType = TOperType.ConsignationAccounting) OrElse _
-                             (m_consignSale.OperType = TOperType.ReceiveConsignationAccounting)
+        btnOptions.Visible = (m_consignSale.OperType = TOperType.ConsignationAnnulate) OrElse _
+                             (m_consignSale.OperType = TOperType.MobileSynchronization)
         ' Every option is hidden first so that only auto-fill and receipt printing are offered.
         If btnOptions.Visible Then
             For Each mi As MIMenuItem In mnuOptionsContext.MenuItems
@@ -128,7 +128,7 @@ Public Class ConsignationSaleForm
         ' Invoices are issued only with QuickInvoice on and only for operations that are not
         ' deleted.
         If m_operation.Config.QuickInvoice AndAlso (Not m_operation.IsOperationDeleted) Then
-            If m_operation.OperType = TOperType.ReceiveConsignationAccounting Then
+            If m_operation.OperType = TOperType.MobileSynchronization Then
                 ' Outside Russia the delivery invoice dialog is used. In Russia a tax document is
                 ' built for this single document.
                 If m_operation.Config.Country <> TCountry.Russia Then
@@ -189,7 +189,7 @@ Public Class ConsignationSaleForm
     End Sub
 
     Protected Overrides Sub SetPrintReceiptFlag()
-        If m_operation.OperType = TOperType.ReceiveConsignationAccounting Then
+        If m_operation.OperType = TOperType.MobileSynchronization Then
             ' Nothing, rather than False, marks that the receipt choice does not apply to mobile
             ' synchronization.
             mustPrintReceipt = Nothing
@@ -206,7 +206,7 @@ Public Class ConsignationSaleForm
     ''' file and the flag is set. GetValueOrDefault treats a Nothing flag as False.
     ''' </summary>
     Protected Overrides Sub RequestPrintCashReceipt()
-        If m_operation.OperType <> TOperType.ReceiveConsignationAccounting AndAlso _
+        If m_operation.OperType <> TOperType.MobileSynchronization AndAlso _
            (Not m_consignSale.BONCreated AndAlso mustPrintReceipt.GetValueOrDefault) Then
             PrintCashReceipt()
         End If

@@ -219,7 +219,7 @@ Namespace Operations
                             tbObject.Text = m_operation.ObjectName
                             tbOperator.Text = m_operation.OperatorName
                     End Select
-                Case TOperationState.Copy, TOperationState.Edit, TOperationState.Transformation, TOperationState.Import
+                Case TOperationState.Copy, TOperationState.Edit, TOperationState.Transformation, TOperationState.Import, TOperationState.View
                     Select Case operatorLock
                         Case CommonModule.OperatorLockMode.OperatorLockSet
                             m_operation.FillOperator(m_operation.Config.ActiveUserID)

@@ -258,6 +258,11 @@ Namespace Common
             WarrantyOut = 315
             WPCashPlus = 316
             WPReturnFromInvoice = 317
+            ' The consignation forms tell these apart from their own document types (first commit): the consignation
+            ' sale offers its options, not the navigation, to annulment and mobile synchronization, the return to ConsignationInc.
+            ConsignationAnnulate = 318
+            MobileSynchronization = 319
+            ConsignationInc = 320
         End Enum
 
         ''' <summary>The state an operation is in (operations.OperState).</summary>
