@@ -118,6 +118,8 @@ Namespace Operations
                         m_consignReturn.ConsignationDocNumber = nextDocNumber
                         m_consignReturn.LoadConsignation(m_consignReturn.ConsignationDocNumber)
                         FillOperationFields()
+                        ' The goods of the consignment's location, as a location chosen in its field loads them.
+                        LoadGoods(False)
                         lblCaption.Text = m_operation.GetCaptionText
                     End If
                 Case Else

@@ -109,6 +109,8 @@ Public Class ConsignationSaleForm
                     m_consignSale.ConsignationDocNumber = nextDocNumber
                     m_consignSale.LoadConsignation(m_consignSale.ConsignationDocNumber)
                     FillOperationFields()
+                    ' The goods of the consignment's location, as a location chosen in its field loads them.
+                    LoadGoods(False)
                     lblCaption.Text = m_operation.GetCaptionText
                 End If
             Case Else

@@ -119,9 +119,8 @@ Namespace Operations
                 inputGoods.Location = If(IsDBNull(location), String.Empty, CStr(location))
                 inputGoods.DocType = m_inputControl.DocType
 
-                ' GetRowCount with None counts every row, so this holds while index still points
-                ' at an existing row.
-                If index <= dgView.Rows.GetRowCount(DataGridViewElementStates.None) - 1 Then
+                ' This holds while index still points at an existing row.
+                If index <= dgView.Rows.Count - 1 Then
                     m_inputControl.ModifyOperationRow(CType(dgView.Rows(index).DataBoundItem, DataRowView).Row, inputGoods)
                 Else
                     m_inputControl.AddOperationRow(inputGoods)

@@ -485,7 +485,7 @@ Namespace Operations
                         ' GetRowCount(None) counts every row. currentRow inside that range
                         ' replaces the bound row there; otherwise the split starts with no row to
                         ' replace.
-                        If currentRow <= dgView.Rows.GetRowCount(DataGridViewElementStates.None) - 1 Then
+                        If currentRow <= dgView.Rows.Count - 1 Then
                             splittedRow = DirectCast(dgView.Rows(currentRow).DataBoundItem, DataRowView).Row
                         Else
                             splittedRow = Nothing
@@ -504,7 +504,7 @@ Namespace Operations
                         If lotsView.Count = 0 Then 'good does not have remaining qtty in stock
                             operRow.IsSplitted = False
                             operRow.StoreQuantity = 0.0
-                            If currentRow <= dgView.Rows.GetRowCount(DataGridViewElementStates.None) - 1 Then
+                            If currentRow <= dgView.Rows.Count - 1 Then
                                 BindingSourceOperations.RaiseListChangedEvents = False
                                 m_revision.ModifyOperationRow(DirectCast(dgView.Rows(currentRow).DataBoundItem, DataRowView).Row, operRow)
                                 BindingSourceOperations.RaiseListChangedEvents = True
@@ -520,7 +520,7 @@ Namespace Operations
                         ' A good already in the document gets an extra line with no stock, so its
                         ' stock appears only on the existing lines.
                         operRow.StoreQuantity = 0.0
-                        If currentRow <= (dgView.Rows.GetRowCount(DataGridViewElementStates.None) - 1) Then
+                        If currentRow <= (dgView.Rows.Count - 1) Then
                             BindingSourceOperations.RaiseListChangedEvents = False
                             m_revision.ModifyOperationRow(DirectCast(dgView.Rows(currentRow).DataBoundItem, DataRowView).Row, operRow)
                             BindingSourceOperations.RaiseListChangedEvents = True
@@ -529,7 +529,7 @@ Namespace Operations
                             m_revision.AddOperationRow(operRow)
                         End If
                     End If
-                ElseIf currentRow <= dgView.Rows.GetRowCount(DataGridViewElementStates.None) - 1 Then
+                ElseIf currentRow <= dgView.Rows.Count - 1 Then
                     BindingSourceOperations.RaiseListChangedEvents = False
                     m_operation.ModifyOperationRow(DirectCast(dgView.Rows(currentRow).DataBoundItem, DataRowView).Row, operRow)
                     BindingSourceOperations.RaiseListChangedEvents = True
@@ -629,7 +629,7 @@ Namespace Operations
                     If lotsView.Count = 0 Then 'good does not have remaining qtty in stock
                         operRow.IsSplitted = False
                         operRow.StoreQuantity = 0.0
-                        If dgView.CurrentRow.Index <= (dgView.Rows.GetRowCount(DataGridViewElementStates.None) - 1) Then
+                        If dgView.CurrentRow.Index <= (dgView.Rows.Count - 1) Then
                             BindingSourceOperations.RaiseListChangedEvents = False
                             m_revision.ModifyOperationRow(DirectCast(dgView.CurrentRow.DataBoundItem, DataRowView).Row, operRow)
                             BindingSourceOperations.RaiseListChangedEvents = True
@@ -643,7 +643,7 @@ Namespace Operations
                     ' if good is already joined goodCount is saved
                     operRow.IsSplitted = False
                     operRow.StoreQuantity = 0.0
-                    If dgView.CurrentRow.Index <= (dgView.Rows.GetRowCount(DataGridViewElementStates.None) - 1) Then
+                    If dgView.CurrentRow.Index <= (dgView.Rows.Count - 1) Then
                         BindingSourceOperations.RaiseListChangedEvents = False
                         m_revision.ModifyOperationRow(DirectCast(dgView.CurrentRow.DataBoundItem, DataRowView).Row, operRow)
                         BindingSourceOperations.RaiseListChangedEvents = True
@@ -653,7 +653,7 @@ Namespace Operations
                     End If
                 End If
             Else
-                If dgView.CurrentRow.Index <= (dgView.Rows.GetRowCount(DataGridViewElementStates.None) - 1) Then
+                If dgView.CurrentRow.Index <= (dgView.Rows.Count - 1) Then
                     BindingSourceOperations.RaiseListChangedEvents = False
                     m_operation.ModifyOperationRow(DirectCast(dgView.CurrentRow.DataBoundItem, DataRowView).Row, operRow)
                     BindingSourceOperations.RaiseListChangedEvents = True

@@ -76,7 +76,7 @@ Public Class WarrantyForm
             opData.Period = String.Empty
 
             ' Update or Add row has different approaches
-            If modifyRowIndex <= dgView.Rows.GetRowCount(DataGridViewElementStates.None) - 1 Then
+            If modifyRowIndex <= dgView.Rows.Count - 1 Then
                 ' Insert data in appropriate row index
                 m_warranty.ModifyOperationRow(CType(dgView.Rows(modifyRowIndex).DataBoundItem, DataRowView).Row, opData)
             Else

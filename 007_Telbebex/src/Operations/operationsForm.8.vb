@@ -188,7 +188,7 @@ Namespace Operations
                     mnuPrintReceipt.Checked = False
                     frmNote = New NoteForm(m_operation.OperType, m_operation.DatabaseApplication, m_operation.Config.Country, Nothing, Nothing, Nothing)
                     dgView.AllowUserToDeleteRows = False
-                Case TOperationState.Edit, TOperationState.Copy, TOperationState.Import
+                Case TOperationState.Edit, TOperationState.Copy, TOperationState.Import, TOperationState.Transformation
                     frmNote = New NoteForm(m_operation.OperType, m_operation.DatabaseApplication, m_operation.Config.Country, Nothing, Nothing, Nothing)
             End Select
 
@@ -279,6 +279,9 @@ Namespace Operations
             End If
 
             'dgView
+            ' The grid shows the columns CreateOperationColumns made, not one more for every other field of
+            ' the table: those would take the fill width from the document's own columns.
+            dgView.AutoGenerateColumns = False
             dgView.DataSource = BindingSourceOperations
 
         End Sub

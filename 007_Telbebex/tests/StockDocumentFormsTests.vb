@@ -1,0 +1,240 @@
+Imports System.Windows.Forms
+Imports Telbebex.Common.CommonModule
+Imports Telbebex.Controls
+Imports Telbebex.Operations
+Imports Telbebex.Setup
+Imports Telbebex.WarehousePro
+Imports Xunit
+
+''' <summary>
+''' The stock document windows as the main window opens them from its Documents menu, filled and saved as the user
+''' does it (header fields, a good's name and its quantity typed in the grid, F9), behind the security key check.
+''' </summary>
+Public Class StockDocumentFormsTests
+    Implements IDisposable
+
+    Private ReadOnly m_Key As Integer = TestData.UniqueNumber()
+    ''' <summary>The key in letters (a for 0 ... j for 9), for names that the goods search does not take for codes.</summary>
+    Private ReadOnly m_Letters As String = String.Concat(CStr(m_Key).Select(Function(c) ChrW(AscW(c) + 49)))
+    Private ReadOnly m_Database As Data.Database = TestData.OpenDatabase()
+    Private ReadOnly m_Messages As New List(Of String)
+    Private ReadOnly m_UserID As Integer
+    Private ReadOnly m_LocationID As Integer
+    Private ReadOnly m_PartnerID As Integer
+    Private ReadOnly m_Goods As New List(Of Integer)
+    Private ReadOnly m_Main As MainForm
+    Private ReadOnly m_Culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+
+    Public Sub New()
+        Threading.Thread.CurrentThread.CurrentCulture = SetCultureBG()
+        m_UserID = TestData.AddUser(m_Database, m_Key)
+        m_Database.ExecuteNonQuery("INSERT INTO objects (Code, Name, Name2) VALUES (?, ?, ?)", "O" & m_Key, "Shop" & m_Key, "Shop" & m_Key)
+        m_LocationID = CInt(m_Database.ExecuteScalar("SELECT MAX(ID) FROM objects WHERE Code = ?", "O" & m_Key))
+        m_Database.ExecuteNonQuery("INSERT INTO partners (Code, Company, Company2) VALUES (?, ?, ?)", "P" & m_Key, "Client" & m_Key, "Client" & m_Key)
+        m_PartnerID = CInt(m_Database.ExecuteScalar("SELECT MAX(ID) FROM partners WHERE Code = ?", "P" & m_Key))
+        For Each good As Object() In {New Object() {"A", "Apple", 1.0, 1.5}, New Object() {"B", "Pear", 2.0, 3.0}}
+            m_Database.ExecuteNonQuery("INSERT INTO goods (Code, Name, Name2, Measure1, PriceIn, PriceOut2, TaxGroup) VALUES (?, ?, ?, ?, ?, ?, ?)",
+                                       good(0) & CStr(m_Key), good(1) & m_Letters, good(1) & m_Letters, "pcs", good(2), good(3), 1)
+            m_Goods.Add(CInt(m_Database.ExecuteScalar("SELECT MAX(ID) FROM goods WHERE Code = ?", good(0) & CStr(m_Key))))
+            m_Database.ExecuteNonQuery("INSERT INTO store (ObjectID, GoodID, Qtty, Price) VALUES (?, ?, ?, ?)", m_LocationID, m_Goods.Last(), 10, good(2))
+        Next
+        Dim config As New Configuration() With {.ActiveUserID = m_UserID, .DatabaseType = TDBAccessType.MySQL,
+            .ServerName = TestData.Setting("TELBEBEX_DB_HOST", "127.0.0.1"), .UserName = TestData.Setting("TELBEBEX_DB_USER", "telbebex"),
+            .UserPassword = TestData.Setting("TELBEBEX_DB_PASSWORD", "telbebex"), .DatabaseName = TestData.Setting("TELBEBEX_DB_NAME", "telbebex")}
+        m_Main = New MainForm(config)
+        Assert.True(m_Main.OpenDatabases())
+        m_Main.Show()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Using Answer("Yes")
+            m_Main.Dispose()
+        End Using
+        For Each document As DataRow In m_Database.ExecuteDataset("SELECT DISTINCT OperType, Acct FROM operations WHERE ObjectID = ?", m_LocationID).Tables(0).Rows
+            m_Database.ExecuteNonQuery("DELETE FROM payments WHERE OperType = ? AND Acct = ?", document("OperType"), document("Acct"))
+            ' The numbers the documents took (write-off, consignment, its return, delivery, input control).
+            For Each prefix As String In {"WO", "CG", "CR", "D", "IC"}
+                m_Database.ExecuteNonQuery("DELETE FROM nextacct WHERE NextAcct = ?", prefix & CStr(document("Acct")))
+            Next
+        Next
+        m_Database.ExecuteNonQuery("DELETE FROM operations WHERE ObjectID = ?", m_LocationID)
+        m_Database.ExecuteNonQuery("DELETE FROM store WHERE ObjectID = ?", m_LocationID)
+        m_Database.ExecuteNonQuery("DELETE FROM goods WHERE ID IN (?, ?)", m_Goods(0), m_Goods(1))
+        m_Database.ExecuteNonQuery("DELETE FROM objects WHERE ID = ?", m_LocationID)
+        m_Database.ExecuteNonQuery("DELETE FROM partners WHERE ID = ?", m_PartnerID)
+        m_Database.ExecuteNonQuery("DELETE FROM users WHERE ID = ?", m_UserID)
+        m_Database.Dispose()
+        Threading.Thread.CurrentThread.CurrentCulture = m_Culture
+    End Sub
+
+    ''' <summary>Opens the document of the Documents menu entry; its window.</summary>
+    Private Function Open(Of T As OperationsForm)(ByVal caption As String) As T
+        Dim documents As ToolStripMenuItem = m_Main.MainMenuStrip.Items.OfType(Of ToolStripMenuItem)().First(Function(menu) menu.Text = "&Documents")
+        documents.DropDownItems.OfType(Of ToolStripMenuItem)().First(Function(item) item.Text = caption).PerformClick()
+        Application.DoEvents()
+        Return Assert.Single(m_Main.MdiChildren.OfType(Of T)())
+    End Function
+
+    ''' <summary>A key pressed in the control, as the control raises it.</summary>
+    Private Shared Sub Press(ByVal control As Control, ByVal key As Keys)
+        GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(control, {New KeyEventArgs(key)})
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Types text into the cell of the column in the current row of the grid and presses Enter.</summary>
+    Private Shared Sub Type(ByVal grid As MIDataGridView, ByVal column As String, ByVal text As String)
+        grid.CurrentCell = grid.CurrentRow.Cells(column)
+        grid.BeginEdit(True)
+        grid.EditingControl.Text = text
+        grid.ProcessDgvDialogKey(Keys.Enter)
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>
+    ''' Fills the header and two lines (apple 1, pear 2) as the user types them: the location and operator, then the
+    ''' partner and Enter, which loads the goods of the location and moves on to the grid.
+    ''' </summary>
+    Private Sub Fill(ByVal form As OperationsForm)
+        For Each field As String() In {New String() {"tbPartner", "Client" & m_Key}, New String() {"tbObject", "Shop" & m_Key}, New String() {"tbOperator", "Cashier " & m_Key}}
+            Dim box As TextBox = DocumentsTestData.Find(Of TextBox)(form, field(0))
+            box.Select()
+            box.Text = field(1)
+            Press(box, Keys.Enter)
+        Next
+        Dim grid As MIDataGridView = DocumentsTestData.Find(Of MIDataGridView)(form, "dgView")
+        Assert.False(grid.ReadOnly, "The header was not taken. Messages: " & String.Join(" | ", m_Messages))
+        For Each line As Object() In {New Object() {m_Goods(0), 1.0}, New Object() {m_Goods(1), 2.0}}
+            form.Operation.AddOperationRow(New OperationData With {.GoodID = CInt(line(0)), .Name = "Good", .Measure = "pcs", .Quantity = CDbl(line(1)), .StoreQuantity = 10, .PriceIn = 1, .VATValue = 0.2})
+        Next
+    End Sub
+
+    ''' <summary>Answers every question the program asks with the button of that text, keeping the question.</summary>
+    Private Function Answer(ByVal button As String) As Timer
+        Dim timer As New Timer() With {.Interval = 50}
+        AddHandler timer.Tick,
+            Sub(sender As Object, e As EventArgs)
+                For Each box As MessageForm In Application.OpenForms.OfType(Of MessageForm)().Where(Function(f) f.Visible).ToList()
+                    m_Messages.Add(String.Join(" ", box.Controls.Cast(Of Control)().Select(Function(c) c.Text)))
+                    Dim choice As Button = box.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Text = button)
+                    If choice IsNot Nothing Then choice.PerformClick() Else box.Close()
+                Next
+            End Sub
+        timer.Start()
+        Return timer
+    End Function
+
+    ''' <summary>F9 pressed while the quantity of the last line is being edited, where the user is (the print question is closed).</summary>
+    Private Sub SaveWithF9(ByVal form As OperationsForm)
+        Dim grid As MIDataGridView = DocumentsTestData.Find(Of MIDataGridView)(form, "dgView")
+        grid.Select()
+        grid.CurrentCell = grid.Rows(grid.Rows.Count - 1).Cells("Quantity")
+        grid.BeginEdit(True)
+        Assert.True(grid.IsCurrentCellInEditMode)
+        Using Answer("No")
+            Dim args As Object() = {New Message(), Keys.F9}
+            Assert.True(CBool(GetType(OperationsForm).GetMethod("ProcessCmdKey", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(form, args)))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub WriteOff_Saved_ClosesAndTheProgramStays()
+        Dim form As WriteOffForm = Open(Of WriteOffForm)("Write-off")
+        Using Answer("Yes")
+            form.Close()
+        End Using
+        Assert.True(form.IsDisposed)
+        form = Open(Of WriteOffForm)("Write-off")
+        Fill(form)
+        SaveWithF9(form)
+        Assert.True(8.0 = CDbl(m_Database.ExecuteScalar("SELECT Qtty FROM store WHERE ObjectID = ? AND GoodID = ?", m_LocationID, m_Goods(1))), String.Join(" | ", m_Messages))
+        Using Answer("Yes")
+            form.Close()
+        End Using
+        Assert.True(form.IsDisposed)
+    End Sub
+
+    ''' <summary>The stock of the good in the location.</summary>
+    Private Function StoreQtty(ByVal goodID As Integer) As Double
+        Return CDbl(m_Database.ExecuteScalar("SELECT Qtty FROM store WHERE ObjectID = ? AND GoodID = ?", m_LocationID, goodID))
+    End Function
+
+    ''' <summary>Goes to the last open consignment with the window's navigation (Last), as the user does; the window's document.</summary>
+    Private Function LastConsignment(Of T As ConsignationBase)(ByVal form As OperationsForm) As T
+        Dim last As Button = DocumentsTestData.Find(Of Button)(form, "btnDocLast")
+        Assert.True(last.Visible)
+        last.PerformClick()
+        Application.DoEvents()
+        Return CType(form.Operation, T)
+    End Function
+
+    <Fact>
+    Public Sub ConsignationSale_AndReturn_LoadTheConsignmentWithTheNavigation()
+        ' A consignment of 3 apples and 2 pears to the partner, as the Consignment window saves it.
+        Dim consign As New Consign(m_Main.DatabaseApplication, m_Main.DatabaseReplication, m_Main.Config, False) With
+            {.PartnerID = m_PartnerID, .ObjectID = m_LocationID, .OperatorID = m_UserID, .DocDate = Date.Today}
+        For Each line As Object() In {New Object() {m_Goods(0), 3.0}, New Object() {m_Goods(1), 2.0}}
+            consign.AddOperationRow(New OperationData With {.GoodID = CInt(line(0)), .Name = "Good", .Measure = "pcs", .Quantity = CDbl(line(1)), .StoreQuantity = 10, .PriceIn = 1, .PriceOut = 1.5, .VATValue = 0.2})
+        Next
+        Assert.True(consign.Validate())
+        Assert.True(consign.Save())
+
+        ' The sale window loads the consignment with its partner and lines, for the quantities sold.
+        Dim saleForm As ConsignationSaleForm = Open(Of ConsignationSaleForm)("Consignation sale")
+        Dim sale As ConsignationSale = LastConsignment(Of ConsignationSale)(saleForm)
+        Assert.Equal(consign.DocNumber, sale.ConsignationDocNumber)
+        Assert.Equal(m_PartnerID, sale.PartnerID)
+        Assert.Equal("Client" & m_Key, DocumentsTestData.Find(Of TextBox)(saleForm, "tbPartner").Text)
+        Assert.Equal(2, sale.OperationTable.Rows.Count)
+        ' The quantities sold can be typed.
+        Assert.False(DocumentsTestData.Find(Of MIDataGridView)(saleForm, "dgView").ReadOnly)
+        Using Answer("Yes")
+            saleForm.Close()
+        End Using
+
+        ' The return window loads it too: 1 apple and 2 pears come back, saved with F9.
+        Dim returnForm As ConsignationReturnForm = Open(Of ConsignationReturnForm)("Consignation return")
+        Dim giveBack As ConsignationReturn = LastConsignment(Of ConsignationReturn)(returnForm)
+        Assert.Equal(consign.DocNumber, giveBack.ConsignationDocNumber)
+        Assert.Equal(m_PartnerID, giveBack.PartnerID)
+        giveBack.OperationTable.Rows(0)("Quantity") = 1
+        giveBack.OperationTable.Rows(1)("Quantity") = 2
+        SaveWithF9(returnForm)
+        Assert.True(8.0 = StoreQtty(m_Goods(0)), String.Join(" | ", m_Messages))
+        Assert.Equal(10.0, StoreQtty(m_Goods(1)), 6)
+        Using Answer("Yes")
+            returnForm.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub InboundControl_OfASavedDelivery_OpensWithItsLines_AndSavesThem()
+        ' A delivery of 4 apples and 6 pears with inbound control asked for, saved as the delivery window saves it.
+        Dim delivery As New Delivery(m_Main.DatabaseApplication, m_Main.DatabaseReplication, m_Main.Config) With
+            {.PartnerID = m_PartnerID, .ObjectID = m_LocationID, .OperatorID = m_UserID, .DocDate = Date.Today, .InboundControl = True}
+        For Each line As Object() In {New Object() {m_Goods(0), 4.0}, New Object() {m_Goods(1), 6.0}}
+            delivery.AddOperationRow(New OperationData With {.GoodID = CInt(line(0)), .Name = "Good", .Measure = "pcs", .Quantity = CDbl(line(1)), .PriceIn = 1, .VATValue = 0.2})
+        Next
+        Assert.True(delivery.Validate())
+        delivery.InitPayment(True, delivery.GetSupposedNextAcct())
+        Assert.True(delivery.Save())
+
+        ' After the save the delivery window asks the main window for the input control of the delivery.
+        Using Answer("No")
+            delivery.OpenInboundControl()
+            Application.DoEvents()
+        End Using
+        Dim form As InputControlForm = Assert.Single(m_Main.MdiChildren.OfType(Of InputControlForm)())
+        Assert.True(form.Visible, String.Join(" | ", m_Messages))
+        Assert.Equal(New Integer() {m_Goods(0), m_Goods(1)}, form.Operation.OperationTable.Rows.Cast(Of DataRow)().Select(Function(r) CInt(r("GoodID"))).Where(Function(id) id > 0).ToArray())
+
+        SaveWithF9(form)
+        Dim saved As DataTable = m_Database.ExecuteDataset("SELECT GoodID, Qtty FROM operations WHERE OperType = ? AND ObjectID = ? ORDER BY GoodID", CInt(TOperType.InputControl), m_LocationID).Tables(0)
+        Assert.True(2 = saved.Rows.Count, String.Join(" | ", m_Messages))
+        Assert.Equal(4.0, CDbl(saved.Rows(0)("Qtty")), 6)
+        Assert.Equal(6.0, CDbl(saved.Rows(1)("Qtty")), 6)
+        Using Answer("Yes")
+            form.Close()
+        End Using
+    End Sub
+
+End Class
