@@ -47,7 +47,7 @@ Namespace Operations
             main.AddJob(menu, "Trade shop", Function() New TradeShopForm(New TradeShop(main.DatabaseApplication, main.DatabaseReplication, main.Config)))
             main.AddJob(menu, "Advanced sale", Function() New AdvancedSaleForm(New AdvancedSale(main.DatabaseApplication, main.DatabaseReplication, main.Config)))
             main.AddJob(menu, "Advanced refund", Function() New AdvancedRefundForm(New AdvancedRefund(main.DatabaseApplication, main.DatabaseReplication, main.Config)))
-            main.AddJob(menu, "Input control", Function() New InputControlForm(New InputControl(main.DatabaseApplication, main.DatabaseReplication, main.Config)))
+            AddEditJob(main, menu, "Input control", DocumentType.DeliveryForInputControl, Function(acct) AutomaticDocuments.NewInputControlForm(main.DatabaseApplication, main.DatabaseReplication, main.Config, acct, TOperType.Delivery))
             main.AddJob(menu, "Import processing", Function() New ImportProcessingForm(New ImportProcessing(main.DatabaseApplication, main.DatabaseReplication, main.Config)))
             Return menu
         End Function
@@ -60,7 +60,8 @@ Namespace Operations
 
         ''' <summary>
         ''' Adds a job that opens a saved document: the chooser (ChooseDocumentForm) of the document type lists the
-        ''' documents, and the one picked opens in its form (Edit state), as the documents manager's Edit opens it.
+        ''' documents, and the one picked opens in its form (Edit state), as the documents manager's Edit opens it; the
+        ''' input control opens a new control of the delivery picked.
         ''' </summary>
         Private Sub AddEditJob(ByVal main As MainForm, ByVal menu As ToolStripMenuItem, ByVal caption As String, ByVal documentType As DocumentType, ByVal createForm As Func(Of Integer, Form))
             main.AddJob(menu, caption,
