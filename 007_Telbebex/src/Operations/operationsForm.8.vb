@@ -279,6 +279,9 @@ Namespace Operations
             End If
 
             'dgView
+            ' The grid shows the columns CreateOperationColumns made, not one more for every other field of
+            ' the table: those would take the fill width from the document's own columns.
+            dgView.AutoGenerateColumns = False
             dgView.DataSource = BindingSourceOperations
 
         End Sub
