@@ -144,7 +144,7 @@ Public Class DocumentsManagerTests
             Assert.Equal(TOperationState.Transformation, offer.Operation.OperState)
             Assert.Equal(New Integer() {m_Key, m_Key + 1}, offer.Operation.OperationTable.Select("GoodID > 0").Select(Function(r) CInt(r("GoodID"))).OrderBy(Function(id) id).ToArray())
             Dim lines As DataGridView = DocumentsTestData.Find(Of DataGridView)(offer, "dgView")
-            Assert.Equal(2, lines.Rows.Cast(Of DataGridViewRow)().Count(Function(r) CInt(r.Cells("GoodID").Value) > 0))
+            Assert.Equal(2, lines.Rows.Cast(Of DataGridViewRow)().Count(Function(r) TypeOf r.DataBoundItem Is DataRowView AndAlso CInt(DirectCast(r.DataBoundItem, DataRowView)("GoodID")) > 0))
             ' Closing asks whether to leave the unsaved document: Yes.
             Using answer As Timer = DocumentsTestData.WhenShown(Of MessageForm)(
                 Sub(box) box.Controls.OfType(Of Button)().First(Function(button) button.Text = "Yes").PerformClick(), m_Messages)
