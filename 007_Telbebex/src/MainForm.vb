@@ -46,7 +46,7 @@ Public Class MainForm
         Dim mnuDocuments As ToolStripMenuItem = Operations.StockDocumentJobs.AddStockDocumentJobs(Me)
         mnuDocuments.DropDownItems.Add(New ToolStripSeparator)
         AddJob(mnuDocuments, "Documents &manager", Function() New Operations.DocumentsManagerForm(m_dbApplication, m_dbReplication, m_config))
-        AddJob(mnuDocuments, "Quick &search", Function() New Operations.QuickSearchForm(m_dbApplication, m_config)).Name = "mnuOpenDocQuickSearch"
+        AddJob(mnuDocuments, "Quick &search", Function() QuickSearch(New Operations.QuickSearchForm(m_dbApplication, m_config))).Name = "mnuOpenDocQuickSearch"
         mnuDocuments.DropDownItems.Add("Touch-screen &POS", Nothing, Sub() ShowTouchScreen(True))
         mnuDocuments.DropDownItems.Add("Document &transformation", Nothing, Sub() TransformDocument(Function() New Operations.DocumentTransformationForm(m_dbApplication, m_config)))
         mnuDocuments.DropDownItems.Add("&Quick transformation", Nothing, Sub() TransformDocument(Function() New Operations.QuickTransformationForm(m_dbApplication, m_config)))
@@ -174,6 +174,18 @@ Public Class MainForm
             frm.Operation.ImportOperation(CType(dlg.ImportTable, DataTable))
             Return frm
         End Using
+    End Function
+
+    ''' <summary>
+    ''' The quick search's Edit, Print and Transform buttons act as the documents manager's on the document found.
+    ''' </summary>
+    Private Function QuickSearch(ByVal search As Operations.QuickSearchForm) As Form
+        AddHandler search.ButtonClickEvent, Sub(buttonName As String, operTypeIndex As Integer, docNumber As Integer, ByRef curForm As Controls.MIForm)
+                                                Using manager As New Operations.DocumentsManagerForm(m_dbApplication, m_dbReplication, m_config) With {.MdiParent = Me}
+                                                    manager.QuickSearchButtonClick(buttonName, operTypeIndex, docNumber, curForm)
+                                                End Using
+                                            End Sub
+        Return search
     End Function
 
     ''' <summary>

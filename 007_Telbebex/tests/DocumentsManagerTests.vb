@@ -155,6 +155,39 @@ Public Class DocumentsManagerTests
         DocumentsTestData.Remove(m_Database, m_Key, m_Key + 4)
     End Sub
 
+    <Fact>
+    Public Sub QuickSearch_FromTheMainWindow_EditOpensTheFoundSale()
+        Dim config As New Configuration() With {.ActiveUserID = m_Key, .DatabaseType = TDBAccessType.MySQL,
+            .ServerName = TestData.Setting("TELBEBEX_DB_HOST", "127.0.0.1"), .UserName = TestData.Setting("TELBEBEX_DB_USER", "telbebex"),
+            .UserPassword = TestData.Setting("TELBEBEX_DB_PASSWORD", "telbebex"), .DatabaseName = TestData.Setting("TELBEBEX_DB_NAME", "telbebex")}
+        Using main As New MainForm(config)
+            Assert.True(main.OpenDatabases())
+            main.Show()
+            Dim documents As ToolStripMenuItem = main.MainMenuStrip.Items.OfType(Of ToolStripMenuItem)().First(Function(menu) menu.Text = "&Documents")
+            documents.DropDownItems.Find("mnuOpenDocQuickSearch", False).Single().PerformClick()
+            Dim search As QuickSearchForm = Assert.Single(main.MdiChildren.OfType(Of QuickSearchForm)())
+            ' The number of today's sale, then its type: the search finds it.
+            DocumentsTestData.Find(Of TextBox)(search, "tbNumber").Text = CStr(m_Key + 1)
+            Choose(DocumentsTestData.Find(Of ComboBox)(search, "cmbOperType"), TOperType.Sale)
+            Dim edit As Button = DocumentsTestData.Find(Of Button)(search, "btnEdit")
+            Assert.True(edit.Enabled)
+            Using DocumentsTestData.CloseMessages(m_Messages)
+                edit.PerformClick()
+                Application.DoEvents()
+            End Using
+            Assert.Empty(m_Messages)
+
+            Dim sale As OperationsForm = Assert.Single(main.MdiChildren.OfType(Of OperationsForm)())
+            Assert.Equal(TOperType.Sale, sale.Operation.OperType)
+            Assert.Equal(TOperationState.Edit, sale.Operation.OperState)
+            Assert.Equal(m_Key + 1, sale.Operation.DocNumber)
+            Using answer As Timer = DocumentsTestData.WhenShown(Of MessageForm)(
+                Sub(box) box.Controls.OfType(Of Button)().First(Function(button) button.Text = "Yes").PerformClick(), m_Messages)
+                sale.Close()
+            End Using
+        End Using
+    End Sub
+
     Private Shared Sub Choose(ByVal list As ComboBox, ByVal operType As TOperType)
         list.SelectedItem = list.Items.Cast(Of Common.ComboItem)().First(Function(item) CInt(item.Value) = CInt(operType))
     End Sub

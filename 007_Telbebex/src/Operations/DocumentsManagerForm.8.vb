@@ -23,6 +23,19 @@ Partial Public Class DocumentsManagerForm
 
 #End Region
 
+    ''' <summary>
+    ''' The quick search's Edit, Print and Transform (QuickSearchForm.ButtonClickEvent): this manager's own button of
+    ''' that name on the document the search found.
+    ''' </summary>
+    Friend Sub QuickSearchButtonClick(ByVal buttonName As String, ByVal operTypeIndex As Integer, ByVal docNumber As Integer, ByRef curForm As MIForm)
+        m_SelectedOperations = New List(Of OperationResultInfo) From {New OperationResultInfo With {.OperType = CType(operTypeIndex, TOperType), .Acct = docNumber}}
+        Select Case buttonName
+            Case btnEdit.Name : btnEdit_Click(Me, EventArgs.Empty)
+            Case btnPrint.Name : btnPrint_Click(Me, EventArgs.Empty)
+            Case btnTransform.Name : btnTransform_Click(Me, EventArgs.Empty)
+        End Select
+    End Sub
+
     Friend Sub TransformDocument(ByRef frmDocTransform As MIForm)
         Try
             ' Busy is turned off in Finally, so every exit restores it, including the Exit Sub
