@@ -544,7 +544,8 @@ Public Class DocumentDetailsCache
                 Dim dataSetX As New DataSet
                 dataSetX.ReadXml(DocumentDetailsCacheFilePath)
 
-                Dim tableX As DataTable = dataSetX.Tables("Documents")
+                ' A cache written with no documents has no Documents table: no Excel row either.
+                Dim tableX As DataTable = If(dataSetX.Tables("Documents"), New DataTable())
                 Dim lastChange As String = String.Empty
 
                 templatesDir = System.IO.Path.Combine( _

@@ -74,12 +74,6 @@ Public Class PrintController
             Me.sourcePrinters.DataSource = Me.sourceDocuments
             Me.sourcePrinters.DataMember = "Document_Printer"
 
-            'bind datasources to gridviews (once the sources have their lists: Mono's grid maps its columns to the
-            'list's fields when it is bound).
-            dgOperations.DataSource = sourceOperations
-            dgDocuments.DataSource = Me.sourceDocuments
-            dgPrinters.DataSource = Me.sourcePrinters
-
             ' The combo columns store the ID and show the Name. clnUserName is bound to UserID, so
             ' stored values must exist as IDs in ActiveUsersTable to be displayed.
             CType(Me.dgDocuments.Columns("clnUserName"), DataGridViewComboBoxColumn).DataSource = m_printCenter.ActiveUsersTable
@@ -93,6 +87,12 @@ Public Class PrintController
             CType(Me.dgPrinters.Columns("clnPrinterName"), DataGridViewComboBoxColumn).DataSource = m_printCenter.InstalledPrintersTable
             CType(Me.dgPrinters.Columns("clnPrinterName"), DataGridViewComboBoxColumn).DisplayMember = "Name"
             CType(Me.dgPrinters.Columns("clnPrinterName"), DataGridViewComboBoxColumn).ValueMember = "ID"
+
+            'bind datasources to gridviews (once the sources have their lists: Mono's grid maps its columns to the
+            'list's fields when it is bound; Mono gives the combo columns' lists only to the cells made after).
+            dgOperations.DataSource = sourceOperations
+            dgDocuments.DataSource = Me.sourceDocuments
+            dgPrinters.DataSource = Me.sourcePrinters
 
             ' Apply starts disabled, so a freshly loaded configuration counts as saved.
             Me.btnApply.Enabled = False
@@ -238,6 +238,38 @@ Public Class PrintController
     End Sub
 
     '**********************************************************
+    'Handles the CellFormatting event of the datagrids: a combo cell (mode, user, printer) shows the name of its value
+    '(Mono's combo cells show the value itself)
+    '**********************************************************
+    Private Sub comboCells_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles dgDocuments.CellFormatting, dgPrinters.CellFormatting
+        Dim column As DataGridViewComboBoxColumn = TryCast(CType(sender, DataGridView).Columns(e.ColumnIndex), DataGridViewComboBoxColumn)
+        Dim name As Object = ComboListItem(column, e.Value, True)
+        If name IsNot Nothing Then
+            e.Value = name
+            e.FormattingApplied = True
+        End If
+    End Sub
+
+    '**********************************************************
+    'Handles the EditingControlShowing event of the datagrids: a combo cell's list opens on the cell's value (Mono's
+    'list opens on its first row, which leaving the cell would keep)
+    '**********************************************************
+    Private Sub comboCells_EditingControlShowing(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewEditingControlShowingEventArgs) Handles dgDocuments.EditingControlShowing, dgPrinters.EditingControlShowing
+        If TypeOf e.Control Is ComboBox Then CType(e.Control, ComboBox).SelectedValue = CType(sender, DataGridView).CurrentCell.Value
+    End Sub
+
+    '**********************************************************
+    'The name (toName) or the value of the combo column's list row whose value or name is given; Nothing when none
+    '**********************************************************
+    Private Shared Function ComboListItem(ByVal column As DataGridViewComboBoxColumn, ByVal given As Object, ByVal toName As Boolean) As Object
+        If column Is Nothing OrElse given Is Nothing OrElse column.DataSource Is Nothing Then Return Nothing
+        For Each row As DataRow In CType(column.DataSource, DataTable).Rows
+            If row(If(toName, column.ValueMember, column.DisplayMember)).ToString() = given.ToString() Then Return row(If(toName, column.DisplayMember, column.ValueMember))
+        Next
+        Return Nothing
+    End Function
+
+    '**********************************************************
     'Handles the EditingControlShowing event of the printers datagridview
     '**********************************************************
     Private Sub dgPrinters_EditingControlShowing(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewEditingControlShowingEventArgs) Handles dgPrinters.EditingControlShowing
@@ -308,6 +340,11 @@ Public Class PrintController
     Private Sub dataGrids_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgDocuments.CellValueChanged, dgPrinters.CellValueChanged
         'Ignore event if suppressed
         If suppressEvents Then Exit Sub
+
+        ' Mono's combo cell keeps the name picked in its list: the cell takes the name's value.
+        Dim cell As DataGridViewCell = CType(sender, DataGridView).Rows(e.RowIndex).Cells(e.ColumnIndex)
+        Dim value As Object = ComboListItem(TryCast(cell.OwningColumn, DataGridViewComboBoxColumn), cell.Value, False)
+        If value IsNot Nothing AndAlso value.ToString() <> cell.Value.ToString() Then cell.Value = value
 
         If loadedFlag Then btnApply.Enabled = True
     End Sub

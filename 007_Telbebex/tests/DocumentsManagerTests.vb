@@ -157,10 +157,7 @@ Public Class DocumentsManagerTests
 
     <Fact>
     Public Sub QuickSearch_FromTheMainWindow_EditOpensTheFoundSale()
-        Dim config As New Configuration() With {.ActiveUserID = m_Key, .DatabaseType = TDBAccessType.MySQL,
-            .ServerName = TestData.Setting("TELBEBEX_DB_HOST", "127.0.0.1"), .UserName = TestData.Setting("TELBEBEX_DB_USER", "telbebex"),
-            .UserPassword = TestData.Setting("TELBEBEX_DB_PASSWORD", "telbebex"), .DatabaseName = TestData.Setting("TELBEBEX_DB_NAME", "telbebex")}
-        Using main As New MainForm(config)
+        Using main As New MainForm(MainConfig())
             Assert.True(main.OpenDatabases())
             main.Show()
             Dim documents As ToolStripMenuItem = main.MainMenuStrip.Items.OfType(Of ToolStripMenuItem)().First(Function(menu) menu.Text = "&Documents")
@@ -187,6 +184,59 @@ Public Class DocumentsManagerTests
             End Using
         End Using
     End Sub
+
+    <Fact>
+    Public Sub PrintSettings_SaleSetToChoose_PrintingTheSaleAsksWhichDocuments()
+        Using main As New MainForm(MainConfig())
+            Assert.True(main.OpenDatabases())
+            main.Show()
+            Dim configFile As String = New Documents.PrintCenter(main.DatabaseApplication, main.Config).ConfigFileName
+            Dim kept As String = If(IO.File.Exists(configFile), IO.File.ReadAllText(configFile), Nothing)
+            Try
+                main.MainMenuStrip.Items.OfType(Of ToolStripMenuItem)().First(Function(menu) menu.Text = "&File").
+                    DropDownItems.OfType(Of ToolStripMenuItem)().First(Function(item) item.Text = "&Print settings").PerformClick()
+                Dim settings As Documents.PrintController = Assert.Single(main.MdiChildren.OfType(Of Documents.PrintController)())
+                Dim operations As DataGridView = DocumentsTestData.Find(Of DataGridView)(settings, "dgOperations")
+                operations.CurrentCell = operations.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells("clnKey").Value) = "Sale").Cells("clnOperationName")
+                ' The sale's document: its Mode shows its name and drops down its list; the user picks the users' choice.
+                Dim list As DataGridView = DocumentsTestData.Find(Of DataGridView)(settings, "dgDocuments")
+                list.CurrentCell = list.Rows(0).Cells("clnAction")
+                Assert.Equal(Resources.Dictionary.GetResource("strAutoPrint"), CStr(list.CurrentCell.FormattedValue))
+                list.BeginEdit(True)
+                Dim mode As ComboBox = CType(list.EditingControl, ComboBox)
+                mode.SelectedIndex = mode.FindStringExact(Resources.Dictionary.GetResource("strUsersChoise"))
+                list.EndEdit()
+                Assert.Equal(CStr(CInt(Documents.PrintCenter.TDocumentAction.Choose)), CStr(list.CurrentCell.Value))
+                DocumentsTestData.Find(Of Button)(settings, "btnSave").PerformClick()
+
+                ' Printing the sale (Quick search's Print) asks which documents to print.
+                main.MainMenuStrip.Items.OfType(Of ToolStripMenuItem)().First(Function(menu) menu.Text = "&Documents").
+                    DropDownItems.Find("mnuOpenDocQuickSearch", False).Single().PerformClick()
+                Dim search As QuickSearchForm = Assert.Single(main.MdiChildren.OfType(Of QuickSearchForm)())
+                DocumentsTestData.Find(Of TextBox)(search, "tbNumber").Text = CStr(m_Key + 1)
+                Choose(DocumentsTestData.Find(Of ComboBox)(search, "cmbOperType"), TOperType.Sale)
+                Dim asked As Boolean = False
+                Using DocumentsTestData.WhenShown(Of Documents.ChooseDocumentForm)(
+                    Sub(form)
+                        asked = True
+                        DocumentsTestData.Find(Of Button)(form, "btnCancel").PerformClick()
+                    End Sub, m_Messages)
+                    DocumentsTestData.Find(Of Button)(search, "btnPrint").PerformClick()
+                End Using
+                Assert.True(asked, "Printing the sale did not ask which documents to print.")
+                Assert.Empty(m_Messages)
+            Finally
+                If kept Is Nothing Then IO.File.Delete(configFile) Else IO.File.WriteAllText(configFile, kept)
+            End Try
+        End Using
+    End Sub
+
+    ''' <summary>The settings of the main window: this machine's database, signed in as this test's user.</summary>
+    Private Function MainConfig() As Configuration
+        Return New Configuration() With {.ActiveUserID = m_Key, .DatabaseType = TDBAccessType.MySQL,
+            .ServerName = TestData.Setting("TELBEBEX_DB_HOST", "127.0.0.1"), .UserName = TestData.Setting("TELBEBEX_DB_USER", "telbebex"),
+            .UserPassword = TestData.Setting("TELBEBEX_DB_PASSWORD", "telbebex"), .DatabaseName = TestData.Setting("TELBEBEX_DB_NAME", "telbebex")}
+    End Function
 
     Private Shared Sub Choose(ByVal list As ComboBox, ByVal operType As TOperType)
         list.SelectedItem = list.Items.Cast(Of Common.ComboItem)().First(Function(item) CInt(item.Value) = CInt(operType))
