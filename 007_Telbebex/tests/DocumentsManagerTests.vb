@@ -192,6 +192,8 @@ Public Class DocumentsManagerTests
             main.Show()
             Dim configFile As String = New Documents.PrintCenter(main.DatabaseApplication, main.Config).ConfigFileName
             Dim kept As String = If(IO.File.Exists(configFile), IO.File.ReadAllText(configFile), Nothing)
+            ' The program's own default settings: the sale's document printed automatically.
+            IO.File.Delete(configFile)
             Try
                 main.MainMenuStrip.Items.OfType(Of ToolStripMenuItem)().First(Function(menu) menu.Text = "&File").
                     DropDownItems.OfType(Of ToolStripMenuItem)().First(Function(item) item.Text = "&Print settings").PerformClick()
