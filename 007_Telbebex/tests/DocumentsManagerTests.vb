@@ -155,6 +155,91 @@ Public Class DocumentsManagerTests
         DocumentsTestData.Remove(m_Database, m_Key, m_Key + 4)
     End Sub
 
+    <Fact>
+    Public Sub QuickSearch_FromTheMainWindow_EditOpensTheFoundSale()
+        Using main As New MainForm(MainConfig())
+            Assert.True(main.OpenDatabases())
+            main.Show()
+            Dim documents As ToolStripMenuItem = main.MainMenuStrip.Items.OfType(Of ToolStripMenuItem)().First(Function(menu) menu.Text = "&Documents")
+            documents.DropDownItems.Find("mnuOpenDocQuickSearch", False).Single().PerformClick()
+            Dim search As QuickSearchForm = Assert.Single(main.MdiChildren.OfType(Of QuickSearchForm)())
+            ' The number of today's sale, then its type: the search finds it.
+            DocumentsTestData.Find(Of TextBox)(search, "tbNumber").Text = CStr(m_Key + 1)
+            Choose(DocumentsTestData.Find(Of ComboBox)(search, "cmbOperType"), TOperType.Sale)
+            Dim edit As Button = DocumentsTestData.Find(Of Button)(search, "btnEdit")
+            Assert.True(edit.Enabled)
+            Using DocumentsTestData.CloseMessages(m_Messages)
+                edit.PerformClick()
+                Application.DoEvents()
+            End Using
+            Assert.Empty(m_Messages)
+
+            Dim sale As OperationsForm = Assert.Single(main.MdiChildren.OfType(Of OperationsForm)())
+            Assert.Equal(TOperType.Sale, sale.Operation.OperType)
+            Assert.Equal(TOperationState.Edit, sale.Operation.OperState)
+            Assert.Equal(m_Key + 1, sale.Operation.DocNumber)
+            Using answer As Timer = DocumentsTestData.WhenShown(Of MessageForm)(
+                Sub(box) box.Controls.OfType(Of Button)().First(Function(button) button.Text = "Yes").PerformClick(), m_Messages)
+                sale.Close()
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PrintSettings_SaleSetToChoose_PrintingTheSaleAsksWhichDocuments()
+        Using main As New MainForm(MainConfig())
+            Assert.True(main.OpenDatabases())
+            main.Show()
+            Dim configFile As String = New Documents.PrintCenter(main.DatabaseApplication, main.Config).ConfigFileName
+            Dim kept As String = If(IO.File.Exists(configFile), IO.File.ReadAllText(configFile), Nothing)
+            ' The program's own default settings: the sale's document printed automatically.
+            IO.File.Delete(configFile)
+            Try
+                main.MainMenuStrip.Items.OfType(Of ToolStripMenuItem)().First(Function(menu) menu.Text = "&File").
+                    DropDownItems.OfType(Of ToolStripMenuItem)().First(Function(item) item.Text = "&Print settings").PerformClick()
+                Dim settings As Documents.PrintController = Assert.Single(main.MdiChildren.OfType(Of Documents.PrintController)())
+                Dim operations As DataGridView = DocumentsTestData.Find(Of DataGridView)(settings, "dgOperations")
+                operations.CurrentCell = operations.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells("clnKey").Value) = "Sale").Cells("clnOperationName")
+                ' The sale's document: its Mode shows its name and drops down its list; the user picks the users' choice.
+                Dim list As DataGridView = DocumentsTestData.Find(Of DataGridView)(settings, "dgDocuments")
+                list.CurrentCell = list.Rows(0).Cells("clnAction")
+                Assert.Equal(Resources.Dictionary.GetResource("strAutoPrint"), CStr(list.CurrentCell.FormattedValue))
+                list.BeginEdit(True)
+                Dim mode As ComboBox = CType(list.EditingControl, ComboBox)
+                mode.SelectedIndex = mode.FindStringExact(Resources.Dictionary.GetResource("strUsersChoise"))
+                list.EndEdit()
+                Assert.Equal(CStr(CInt(Documents.PrintCenter.TDocumentAction.Choose)), CStr(list.CurrentCell.Value))
+                DocumentsTestData.Find(Of Button)(settings, "btnSave").PerformClick()
+
+                ' Printing the sale (Quick search's Print) asks which documents to print.
+                main.MainMenuStrip.Items.OfType(Of ToolStripMenuItem)().First(Function(menu) menu.Text = "&Documents").
+                    DropDownItems.Find("mnuOpenDocQuickSearch", False).Single().PerformClick()
+                Dim search As QuickSearchForm = Assert.Single(main.MdiChildren.OfType(Of QuickSearchForm)())
+                DocumentsTestData.Find(Of TextBox)(search, "tbNumber").Text = CStr(m_Key + 1)
+                Choose(DocumentsTestData.Find(Of ComboBox)(search, "cmbOperType"), TOperType.Sale)
+                Dim asked As Boolean = False
+                Using DocumentsTestData.WhenShown(Of Documents.ChooseDocumentForm)(
+                    Sub(form)
+                        asked = True
+                        DocumentsTestData.Find(Of Button)(form, "btnCancel").PerformClick()
+                    End Sub, m_Messages)
+                    DocumentsTestData.Find(Of Button)(search, "btnPrint").PerformClick()
+                End Using
+                Assert.True(asked, "Printing the sale did not ask which documents to print.")
+                Assert.Empty(m_Messages)
+            Finally
+                If kept Is Nothing Then IO.File.Delete(configFile) Else IO.File.WriteAllText(configFile, kept)
+            End Try
+        End Using
+    End Sub
+
+    ''' <summary>The settings of the main window: this machine's database, signed in as this test's user.</summary>
+    Private Function MainConfig() As Configuration
+        Return New Configuration() With {.ActiveUserID = m_Key, .DatabaseType = TDBAccessType.MySQL,
+            .ServerName = TestData.Setting("TELBEBEX_DB_HOST", "127.0.0.1"), .UserName = TestData.Setting("TELBEBEX_DB_USER", "telbebex"),
+            .UserPassword = TestData.Setting("TELBEBEX_DB_PASSWORD", "telbebex"), .DatabaseName = TestData.Setting("TELBEBEX_DB_NAME", "telbebex")}
+    End Function
+
     Private Shared Sub Choose(ByVal list As ComboBox, ByVal operType As TOperType)
         list.SelectedItem = list.Items.Cast(Of Common.ComboItem)().First(Function(item) CInt(item.Value) = CInt(operType))
     End Sub
