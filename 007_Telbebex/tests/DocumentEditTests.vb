@@ -25,9 +25,7 @@ Public Class DocumentEditTests
         Threading.Thread.CurrentThread.CurrentCulture = SetCultureBG()
         DocumentsTestData.AddNomenclatures(m_Database, m_Key)
         m_Database.ExecuteNonQuery("INSERT INTO store (ObjectID, GoodID, Qtty, Price) VALUES (?, ?, 10, 10), (?, ?, 10, 5)", m_Key, m_Key, m_Key, m_Key + 1)
-        Dim config As New Configuration() With {.ActiveUserID = m_Key, .DatabaseType = TDBAccessType.MySQL,
-            .ServerName = TestData.Setting("TELBEBEX_DB_HOST", "127.0.0.1"), .UserName = TestData.Setting("TELBEBEX_DB_USER", "telbebex"),
-            .UserPassword = TestData.Setting("TELBEBEX_DB_PASSWORD", "telbebex"), .DatabaseName = TestData.Setting("TELBEBEX_DB_NAME", "telbebex")}
+        Dim config As Configuration = TestData.MainWindowConfig(m_Key)
         m_Main = New MainForm(config)
         Assert.True(m_Main.OpenDatabases())
         m_Main.Show()

@@ -118,9 +118,7 @@ Public Class DocumentsManagerTests
     <Fact>
     Public Sub QuickTransformation_FromTheMainWindow_OpensTheOrderAsANewOffer()
         DocumentsTestData.AddDocument(m_Database, m_Key, m_Key + 4, Date.Today, TOperType.Order)
-        Dim config As New Configuration() With {.ActiveUserID = m_Key, .DatabaseType = TDBAccessType.MySQL,
-            .ServerName = TestData.Setting("TELBEBEX_DB_HOST", "127.0.0.1"), .UserName = TestData.Setting("TELBEBEX_DB_USER", "telbebex"),
-            .UserPassword = TestData.Setting("TELBEBEX_DB_PASSWORD", "telbebex"), .DatabaseName = TestData.Setting("TELBEBEX_DB_NAME", "telbebex")}
+        Dim config As Configuration = TestData.MainWindowConfig(m_Key)
         Using main As New MainForm(config)
             Assert.True(main.OpenDatabases())
             main.Show()
@@ -157,7 +155,7 @@ Public Class DocumentsManagerTests
 
     <Fact>
     Public Sub QuickSearch_FromTheMainWindow_EditOpensTheFoundSale()
-        Using main As New MainForm(MainConfig())
+        Using main As New MainForm(TestData.MainWindowConfig(m_Key))
             Assert.True(main.OpenDatabases())
             main.Show()
             Dim documents As ToolStripMenuItem = main.MainMenuStrip.Items.OfType(Of ToolStripMenuItem)().First(Function(menu) menu.Text = "&Documents")
@@ -187,7 +185,7 @@ Public Class DocumentsManagerTests
 
     <Fact>
     Public Sub PrintSettings_SaleSetToChoose_PrintingTheSaleAsksWhichDocuments()
-        Using main As New MainForm(MainConfig())
+        Using main As New MainForm(TestData.MainWindowConfig(m_Key))
             Assert.True(main.OpenDatabases())
             main.Show()
             Dim configFile As String = New Documents.PrintCenter(main.DatabaseApplication, main.Config).ConfigFileName
@@ -232,13 +230,6 @@ Public Class DocumentsManagerTests
             End Try
         End Using
     End Sub
-
-    ''' <summary>The settings of the main window: this machine's database, signed in as this test's user.</summary>
-    Private Function MainConfig() As Configuration
-        Return New Configuration() With {.ActiveUserID = m_Key, .DatabaseType = TDBAccessType.MySQL,
-            .ServerName = TestData.Setting("TELBEBEX_DB_HOST", "127.0.0.1"), .UserName = TestData.Setting("TELBEBEX_DB_USER", "telbebex"),
-            .UserPassword = TestData.Setting("TELBEBEX_DB_PASSWORD", "telbebex"), .DatabaseName = TestData.Setting("TELBEBEX_DB_NAME", "telbebex")}
-    End Function
 
     Private Shared Sub Choose(ByVal list As ComboBox, ByVal operType As TOperType)
         list.SelectedItem = list.Items.Cast(Of Common.ComboItem)().First(Function(item) CInt(item.Value) = CInt(operType))

@@ -254,9 +254,7 @@ Public Class ImportExportTests
             sheet.Float(r + 1, 4) = r + 0.5
         Next
         book.Close()
-        Dim config As New Configuration() With {.ActiveUserID = 1, .DatabaseType = TDBAccessType.MySQL,
-            .ServerName = TestData.Setting("TELBEBEX_DB_HOST", "127.0.0.1"), .UserName = TestData.Setting("TELBEBEX_DB_USER", "telbebex"),
-            .UserPassword = TestData.Setting("TELBEBEX_DB_PASSWORD", "telbebex"), .DatabaseName = TestData.Setting("TELBEBEX_DB_NAME", "telbebex")}
+        Dim config As Configuration = TestData.MainWindowConfig(1)
 
         Using main As New MainForm(config)
             Assert.True(main.OpenDatabases())
@@ -335,9 +333,7 @@ Public Class ImportExportTests
         Dim ids As Integer() = AddNomenclatures(m_Database)
         Dim flour As Integer = AddGood(m_Database, "F", "Flour", 1, 10, 20)
         m_Database.ExecuteNonQuery("INSERT INTO store (ObjectID, GoodID, Qtty, Price) VALUES (?, ?, ?, ?)", ids(0), flour, 4, 1)
-        Dim config As New Configuration() With {.ActiveUserID = 1, .DatabaseType = TDBAccessType.MySQL,
-            .ServerName = TestData.Setting("TELBEBEX_DB_HOST", "127.0.0.1"), .UserName = TestData.Setting("TELBEBEX_DB_USER", "telbebex"),
-            .UserPassword = TestData.Setting("TELBEBEX_DB_PASSWORD", "telbebex"), .DatabaseName = TestData.Setting("TELBEBEX_DB_NAME", "telbebex")}
+        Dim config As Configuration = TestData.MainWindowConfig(1)
 
         Using main As New MainForm(config)
             Assert.True(main.OpenDatabases())

@@ -139,9 +139,7 @@ Public Class ProductionTests
 
     <Fact>
     Public Sub Revaluation_FromTheProductionMenu_RaisesThePurchasePriceOfTheGoodsAndTheirStock()
-        Dim config As New Configuration() With {.ActiveUserID = m_UserID, .DatabaseType = TDBAccessType.MySQL,
-            .ServerName = TestData.Setting("TELBEBEX_DB_HOST", "127.0.0.1"), .UserName = TestData.Setting("TELBEBEX_DB_USER", "telbebex"),
-            .UserPassword = TestData.Setting("TELBEBEX_DB_PASSWORD", "telbebex"), .DatabaseName = TestData.Setting("TELBEBEX_DB_NAME", "telbebex")}
+        Dim config As Configuration = TestData.MainWindowConfig(m_UserID)
         Dim messages As New List(Of String)
         Using main As New MainForm(config)
             Assert.True(main.OpenDatabases())

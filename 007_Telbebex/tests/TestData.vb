@@ -24,6 +24,13 @@ Friend Module TestData
                             Database.DatabaseTypes.MySQL)
     End Function
 
+    ''' <summary>The settings with which the main window opens the test database, for the user.</summary>
+    Public Function MainWindowConfig(ByVal userID As Integer) As Setup.Configuration
+        Return New Setup.Configuration() With {.ActiveUserID = userID, .DatabaseType = Common.TDBAccessType.MySQL,
+            .ServerName = Setting("TELBEBEX_DB_HOST", "127.0.0.1"), .UserName = Setting("TELBEBEX_DB_USER", "telbebex"),
+            .UserPassword = Setting("TELBEBEX_DB_PASSWORD", "telbebex"), .DatabaseName = Setting("TELBEBEX_DB_NAME", "telbebex")}
+    End Function
+
     ''' <summary>A number no other test run uses, for the rows a test writes.</summary>
     Public Function UniqueNumber() As Integer
         Return 100000000 + New Random().Next(0, 900000000)
