@@ -232,6 +232,8 @@ Public Class StockDocumentFormsTests
         Assert.True(2 = saved.Rows.Count, String.Join(" | ", m_Messages))
         Assert.Equal(4.0, CDbl(saved.Rows(0)("Qtty")), 6)
         Assert.Equal(6.0, CDbl(saved.Rows(1)("Qtty")), 6)
+        ' The cleared window takes the next document: a key pressed in its grid finds the grid's current row.
+        Press(DocumentsTestData.Find(Of MIDataGridView)(form, "dgView"), Keys.Down)
         Using Answer("Yes")
             form.Close()
         End Using

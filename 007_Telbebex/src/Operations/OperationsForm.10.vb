@@ -541,9 +541,11 @@ Partial Public Class OperationsForm
         End If
 
         ' The grid leaves its current cell while the rows are there: Mono keeps it when the rows are
-        ' cleared, and leaving it later (unbinding in Dispose) finds no row.
+        ' cleared, and leaving it later (unbinding in Dispose) finds no row. The new empty row then takes it, so a key
+        ' pressed in the grid (Ctrl+F4) has its row.
         dgView.CurrentCell = Nothing
         m_operation.ClearOperation()
+        If dgView.Rows.Count > 0 Then dgView.CurrentCell = dgView.Rows(0).Cells("Name")
         Me.ClearControls()
 
         aw = String.Empty
