@@ -71,7 +71,7 @@ Partial Class InvoiceDeliveryForm
         Me.lblDate.ImeMode = System.Windows.Forms.ImeMode.NoControl
         Me.lblDate.Location = New System.Drawing.Point(6, 48)
         Me.lblDate.Name = "lblDate"
-        Me.lblDate.Size = New System.Drawing.Size(60, 13)
+        Me.lblDate.Size = New System.Drawing.Size(60, 17)
         Me.lblDate.TabIndex = 6
         Me.lblDate.Text = "Дата"
         '
@@ -80,7 +80,7 @@ Partial Class InvoiceDeliveryForm
         Me.lblNumber.ImeMode = System.Windows.Forms.ImeMode.NoControl
         Me.lblNumber.Location = New System.Drawing.Point(6, 21)
         Me.lblNumber.Name = "lblNumber"
-        Me.lblNumber.Size = New System.Drawing.Size(60, 13)
+        Me.lblNumber.Size = New System.Drawing.Size(60, 17)
         Me.lblNumber.TabIndex = 7
         Me.lblNumber.Text = "Номер"
         '
@@ -116,7 +116,7 @@ Partial Class InvoiceDeliveryForm
         Me.lblPayment.ImeMode = System.Windows.Forms.ImeMode.NoControl
         Me.lblPayment.Location = New System.Drawing.Point(6, 127)
         Me.lblPayment.Name = "lblPayment"
-        Me.lblPayment.Size = New System.Drawing.Size(80, 13)
+        Me.lblPayment.Size = New System.Drawing.Size(80, 17)
         Me.lblPayment.TabIndex = 3
         Me.lblPayment.Text = "Плащане"
         '
@@ -213,7 +213,7 @@ Partial Class InvoiceDeliveryForm
         Me.lbExternalInvoiceDate.ImeMode = System.Windows.Forms.ImeMode.NoControl
         Me.lbExternalInvoiceDate.Location = New System.Drawing.Point(6, 101)
         Me.lbExternalInvoiceDate.Name = "lbExternalInvoiceDate"
-        Me.lbExternalInvoiceDate.Size = New System.Drawing.Size(90, 13)
+        Me.lbExternalInvoiceDate.Size = New System.Drawing.Size(90, 17)
         Me.lbExternalInvoiceDate.TabIndex = 9
         Me.lbExternalInvoiceDate.Text = "От дата"
         '
@@ -222,7 +222,7 @@ Partial Class InvoiceDeliveryForm
         Me.lbExternalInvoiceNumber.ImeMode = System.Windows.Forms.ImeMode.NoControl
         Me.lbExternalInvoiceNumber.Location = New System.Drawing.Point(6, 75)
         Me.lbExternalInvoiceNumber.Name = "lbExternalInvoiceNumber"
-        Me.lbExternalInvoiceNumber.Size = New System.Drawing.Size(90, 13)
+        Me.lbExternalInvoiceNumber.Size = New System.Drawing.Size(90, 17)
         Me.lbExternalInvoiceNumber.TabIndex = 8
         Me.lbExternalInvoiceNumber.Text = "Към фактура"
         '
