@@ -128,6 +128,8 @@ Namespace Operations
         End Sub
 
         Protected Overrides Sub FocusOnDataGridView()
+            ' A header field's Leave as an edit in the grid ends (Mono passes the focus through it) keeps the cell the user is on.
+            If ActiveControl Is dgView AndAlso dgView.CurrentCell IsNot Nothing Then Return
             dgView.Focus()
             ' This assumes the grid has at least one row.
             dgView.CurrentCell = dgView.Rows(0).Cells("Quantity")

@@ -119,6 +119,8 @@ Public Class ConsignationSaleForm
     End Sub
 
     Protected Overrides Sub FocusOnDataGridView()
+        ' A header field's Leave as an edit in the grid ends (Mono passes the focus through it) keeps the cell the user is on.
+        If ActiveControl Is dgView AndAlso dgView.CurrentCell IsNot Nothing Then Return
         dgView.Focus()
         ' Needs at least one row, because Rows(0) throws on an empty grid.
         dgView.CurrentCell = dgView.Rows(0).Cells("Quantity")
