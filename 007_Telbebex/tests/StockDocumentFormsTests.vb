@@ -38,9 +38,7 @@ Public Class StockDocumentFormsTests
             m_Goods.Add(CInt(m_Database.ExecuteScalar("SELECT MAX(ID) FROM goods WHERE Code = ?", good(0) & CStr(m_Key))))
             m_Database.ExecuteNonQuery("INSERT INTO store (ObjectID, GoodID, Qtty, Price) VALUES (?, ?, ?, ?)", m_LocationID, m_Goods.Last(), 10, good(2))
         Next
-        Dim config As New Configuration() With {.ActiveUserID = m_UserID, .DatabaseType = TDBAccessType.MySQL,
-            .ServerName = TestData.Setting("TELBEBEX_DB_HOST", "127.0.0.1"), .UserName = TestData.Setting("TELBEBEX_DB_USER", "telbebex"),
-            .UserPassword = TestData.Setting("TELBEBEX_DB_PASSWORD", "telbebex"), .DatabaseName = TestData.Setting("TELBEBEX_DB_NAME", "telbebex")}
+        Dim config As Configuration = TestData.MainWindowConfig(m_UserID)
         m_Main = New MainForm(config)
         Assert.True(m_Main.OpenDatabases())
         m_Main.Show()
