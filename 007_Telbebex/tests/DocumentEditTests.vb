@@ -25,10 +25,7 @@ Public Class DocumentEditTests
         Threading.Thread.CurrentThread.CurrentCulture = SetCultureBG()
         DocumentsTestData.AddNomenclatures(m_Database, m_Key)
         m_Database.ExecuteNonQuery("INSERT INTO store (ObjectID, GoodID, Qtty, Price) VALUES (?, ?, 10, 10), (?, ?, 10, 5)", m_Key, m_Key, m_Key, m_Key + 1)
-        Dim config As Configuration = TestData.MainWindowConfig(m_Key)
-        m_Main = New MainForm(config)
-        Assert.True(m_Main.OpenDatabases())
-        m_Main.Show()
+        m_Main = TestData.OpenMainWindow(m_Key)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

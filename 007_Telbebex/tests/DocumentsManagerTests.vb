@@ -118,10 +118,7 @@ Public Class DocumentsManagerTests
     <Fact>
     Public Sub QuickTransformation_FromTheMainWindow_OpensTheOrderAsANewOffer()
         DocumentsTestData.AddDocument(m_Database, m_Key, m_Key + 4, Date.Today, TOperType.Order)
-        Dim config As Configuration = TestData.MainWindowConfig(m_Key)
-        Using main As New MainForm(config)
-            Assert.True(main.OpenDatabases())
-            main.Show()
+        Using main As MainForm = TestData.OpenMainWindow(m_Key)
             ' The dialog is modal: the user chooses the order, the offer and the number, and confirms.
             Using dialog As Timer = DocumentsTestData.WhenShown(Of QuickTransformationForm)(
                 Sub(form)
@@ -155,9 +152,7 @@ Public Class DocumentsManagerTests
 
     <Fact>
     Public Sub QuickSearch_FromTheMainWindow_EditOpensTheFoundSale()
-        Using main As New MainForm(TestData.MainWindowConfig(m_Key))
-            Assert.True(main.OpenDatabases())
-            main.Show()
+        Using main As MainForm = TestData.OpenMainWindow(m_Key)
             Dim documents As ToolStripMenuItem = main.MainMenuStrip.Items.OfType(Of ToolStripMenuItem)().First(Function(menu) menu.Text = "&Documents")
             documents.DropDownItems.Find("mnuOpenDocQuickSearch", False).Single().PerformClick()
             Dim search As QuickSearchForm = Assert.Single(main.MdiChildren.OfType(Of QuickSearchForm)())
@@ -185,9 +180,7 @@ Public Class DocumentsManagerTests
 
     <Fact>
     Public Sub PrintSettings_SaleSetToChoose_PrintingTheSaleAsksWhichDocuments()
-        Using main As New MainForm(TestData.MainWindowConfig(m_Key))
-            Assert.True(main.OpenDatabases())
-            main.Show()
+        Using main As MainForm = TestData.OpenMainWindow(m_Key)
             Dim configFile As String = New Documents.PrintCenter(main.DatabaseApplication, main.Config).ConfigFileName
             Dim kept As String = If(IO.File.Exists(configFile), IO.File.ReadAllText(configFile), Nothing)
             ' The program's own default settings: the sale's document printed automatically.

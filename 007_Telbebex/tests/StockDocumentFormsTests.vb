@@ -38,10 +38,7 @@ Public Class StockDocumentFormsTests
             m_Goods.Add(CInt(m_Database.ExecuteScalar("SELECT MAX(ID) FROM goods WHERE Code = ?", good(0) & CStr(m_Key))))
             m_Database.ExecuteNonQuery("INSERT INTO store (ObjectID, GoodID, Qtty, Price) VALUES (?, ?, ?, ?)", m_LocationID, m_Goods.Last(), 10, good(2))
         Next
-        Dim config As Configuration = TestData.MainWindowConfig(m_UserID)
-        m_Main = New MainForm(config)
-        Assert.True(m_Main.OpenDatabases())
-        m_Main.Show()
+        m_Main = TestData.OpenMainWindow(m_UserID)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

@@ -31,6 +31,14 @@ Friend Module TestData
             .UserPassword = Setting("TELBEBEX_DB_PASSWORD", "telbebex"), .DatabaseName = Setting("TELBEBEX_DB_NAME", "telbebex")}
     End Function
 
+    ''' <summary>The main window over the test database for the user, its databases opened, shown.</summary>
+    Public Function OpenMainWindow(ByVal userID As Integer) As MainForm
+        Dim main As New MainForm(MainWindowConfig(userID))
+        Xunit.Assert.True(main.OpenDatabases())
+        main.Show()
+        Return main
+    End Function
+
     ''' <summary>A number no other test run uses, for the rows a test writes.</summary>
     Public Function UniqueNumber() As Integer
         Return 100000000 + New Random().Next(0, 900000000)

@@ -18,6 +18,27 @@ Public Class WebStoreTests
         m_store = store
     End Sub
 
+    ''' <summary>
+    ''' A customer of the store made for the test, signed in on the group's page with two pieces of its good in the
+    ''' cart (the store's own cache page first, so that the new group shows at once).
+    ''' </summary>
+    Private Function CustomerWithCart(ByVal name As String, ByVal address As String, ByVal username As String, ByVal group As Integer) As Visit
+        Dim customer As New DomainModel.ECommerceCustomer(m_store.Db)
+        customer.CreateCustomer(New Object() {name, address, "1000", "555", username & "@example.com",
+                                              DBNull.Value, DBNull.Value, DBNull.Value, CInt(UserType.Person), 1, username, "secret"})
+        Dim visit As New Visit(m_store.BaseUrl)
+        visit.Get("/ClearCache.aspx")
+        visit.Get("/Store/Default.aspx?groupid=" & group)
+        Dim login As String = visit.FieldName("tbUsername")
+        visit.Post("/Store/Default.aspx", New Dictionary(Of String, String) From {
+                   {login, username}, {login.Replace("tbUsername", "tbPassword"), "secret"},
+                   {"__EVENTTARGET", login.Replace("tbUsername", "btnLogin")}, {"__EVENTARGUMENT", ""}})
+        Dim button As String = visit.FieldName("btnAddToCart")
+        visit.Post("/Store/Default.aspx", New Dictionary(Of String, String) From {
+                   {button & ".x", "1"}, {button & ".y", "1"}, {button.Replace("btnAddToCart", "tbQtty"), "2"}})
+        Return visit
+    End Function
+
     <Fact>
     Public Sub StoreIsInstalledListsAGroupOpensAGoodAndFillsTheCart()
         Dim group As Integer = m_store.AddGroup("Web")
@@ -66,21 +87,7 @@ Public Class WebStoreTests
         m_store.AddGood("Kettle", group, 11, 5)
         Dim good As String = "Kettle " & m_store.RunTag
         Dim username As String = "w" & m_store.RunTag
-        Dim customer As New DomainModel.ECommerceCustomer(m_store.Db)
-        customer.CreateCustomer(New Object() {"Web Buyer " & m_store.RunTag, "4 Main St", "1000", "555", username & "@example.com",
-                                              DBNull.Value, DBNull.Value, DBNull.Value, CInt(UserType.Person), 1, username, "secret"})
-        Dim visit As New Visit(m_store.BaseUrl)
-
-        ' The store's own cache page, so that the new group shows at once; then sign in and fill the cart.
-        visit.Get("/ClearCache.aspx")
-        visit.Get("/Store/Default.aspx?groupid=" & group)
-        Dim login As String = visit.FieldName("tbUsername")
-        visit.Post("/Store/Default.aspx", New Dictionary(Of String, String) From {
-                   {login, username}, {login.Replace("tbUsername", "tbPassword"), "secret"},
-                   {"__EVENTTARGET", login.Replace("tbUsername", "btnLogin")}, {"__EVENTARGUMENT", ""}})
-        Dim button As String = visit.FieldName("btnAddToCart")
-        visit.Post("/Store/Default.aspx", New Dictionary(Of String, String) From {
-                   {button & ".x", "1"}, {button & ".y", "1"}, {button.Replace("btnAddToCart", "tbQtty"), "2"}})
+        Dim visit As Visit = CustomerWithCart("Web Buyer " & m_store.RunTag, "4 Main St", username, group)
 
         visit.Get("/Store/order.aspx")
         Assert.Equal(HttpStatusCode.OK, visit.Status)
@@ -190,20 +197,8 @@ Public Class WebStoreTests
         Dim group As Integer = m_store.AddGroup("Parcel")
         m_store.AddGood("Parcel", group, 10, 5)
         Dim username As String = "d" & m_store.RunTag
-        Dim customer As New DomainModel.ECommerceCustomer(m_store.Db)
-        customer.CreateCustomer(New Object() {"Parcel Buyer", "5 Main St", "1000", "555", username & "@example.com",
-                                              DBNull.Value, DBNull.Value, DBNull.Value, CInt(UserType.Person), 1, username, "secret"})
-        Dim visit As New Visit(m_store.BaseUrl)
-        visit.Get("/ClearCache.aspx")
-        visit.Get("/Store/Default.aspx?groupid=" & group)
-        Dim login As String = visit.FieldName("tbUsername")
-        visit.Post("/Store/Default.aspx", New Dictionary(Of String, String) From {
-                   {login, username}, {login.Replace("tbUsername", "tbPassword"), "secret"},
-                   {"__EVENTTARGET", login.Replace("tbUsername", "btnLogin")}, {"__EVENTARGUMENT", ""}})
         ' Two pieces of a good of ratio 0.5: 1 kg in the cart.
-        Dim button As String = visit.FieldName("btnAddToCart")
-        visit.Post("/Store/Default.aspx", New Dictionary(Of String, String) From {
-                   {button & ".x", "1"}, {button & ".y", "1"}, {button.Replace("btnAddToCart", "tbQtty"), "2"}})
+        Dim visit As Visit = CustomerWithCart("Parcel Buyer", "5 Main St", username, group)
 
         ' The order page hands the cart's weight to the calculator, which lists the courier's places
         ' after its own Sofia entry, and its services.

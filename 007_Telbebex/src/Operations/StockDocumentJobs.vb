@@ -21,8 +21,8 @@ Namespace Operations
             AddDocumentJob(main, menu, "Delivery", TOperType.Delivery, Function() New DeliveryForm(New Delivery(main.DatabaseApplication, main.DatabaseReplication, main.Config)))
             main.AddJob(menu, "Advanced purchase", Function() New AdvancedPurchaseForm(New AdvancedPurchase(main.DatabaseApplication, main.DatabaseReplication, main.Config)))
             AddDocumentJob(main, menu, "Transfer", TOperType.Transfer, Function() New TransferForm(New Transfer(main.DatabaseApplication, main.DatabaseReplication, main.Config)))
-            AddEditJob(main, menu, "Edit delivery", DocumentType.EditDelivery, Function(acct) Opened(Loaded(New Delivery(main.DatabaseApplication, main.DatabaseReplication, main.Config), acct), Function(document) New DeliveryForm(document)))
-            AddEditJob(main, menu, "Edit transfer", DocumentType.EditTransfer, Function(acct) Opened(Loaded(New Transfer(main.DatabaseApplication, main.DatabaseReplication, main.Config), acct), Function(document) New TransferForm(document)))
+            AddEditJob(main, menu, "Edit delivery", DocumentType.EditDelivery, Function(acct) Edited(New Delivery(main.DatabaseApplication, main.DatabaseReplication, main.Config), acct, Function(document) New DeliveryForm(document)))
+            AddEditJob(main, menu, "Edit transfer", DocumentType.EditTransfer, Function(acct) Edited(New Transfer(main.DatabaseApplication, main.DatabaseReplication, main.Config), acct, Function(document) New TransferForm(document)))
             AddDocumentJob(main, menu, "Waste", TOperType.Waste, Function() New WasteForm(New Waste(main.DatabaseApplication, main.DatabaseReplication, main.Config)))
             AddDocumentJob(main, menu, "Write-off", TOperType.WriteOut, Function() New WriteOffForm(New WriteOff(main.DatabaseApplication, main.DatabaseReplication, main.Config)))
             AddDocumentJob(main, menu, "Revision", TOperType.Revision, Function() New RevisionForm(New Revision(main.DatabaseApplication, main.DatabaseReplication, main.Config)))
@@ -75,22 +75,17 @@ Namespace Operations
         End Sub
 
         ''' <summary>
-        ''' The document with its number and its saved lines loaded; Nothing (the reason shown) when its edit is not
-        ''' allowed, as the documents manager's Edit checks it (IsDocumentEditAllowed).
+        ''' The form of the document with its number and its saved lines loaded; Nothing (the reason shown) when its edit
+        ''' is not allowed, as the documents manager's Edit checks it (IsDocumentEditAllowed).
         ''' </summary>
-        Private Function Loaded(Of T As operations)(ByVal document As T, ByVal acct As Integer) As T
+        Private Function Edited(Of T As operations)(ByVal document As T, ByVal acct As Integer, ByVal createForm As Func(Of T, Form)) As Form
             document.DocNumber = acct
             If Not document.IsDocumentEditAllowed(acct, String.Empty, False) Then
                 Telbebex.Controls.MIMessageBox.Show(document.InvalidData.Message, Resources.Dictionary.GetResource("strWarning"), Telbebex.Controls.MIMessageBox.MIMessageBoxButtons.OK, Telbebex.Controls.MIMessageBox.MIMessageBoxIcon.Warning)
                 Return Nothing
             End If
             document.LoadOperationFromDatabase(acct)
-            Return document
-        End Function
-
-        ''' <summary>The form of a loaded document; Nothing when its edit is not allowed.</summary>
-        Private Function Opened(Of T As operations)(ByVal document As T, ByVal createForm As Func(Of T, Form)) As Form
-            Return If(document Is Nothing, Nothing, createForm(document))
+            Return createForm(document)
         End Function
 
         ''' <summary>A new document of the type in its form, as its menu entry opens it; Nothing for a type with no entry.</summary>
