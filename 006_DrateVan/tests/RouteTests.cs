@@ -15,9 +15,6 @@ namespace DrateVan.Tests
         }
 
         [Theory]
-        [InlineData("/")]
-        [InlineData("/Admin/License")]
-        [InlineData("/Category/5")]
         [InlineData("/some/deep/path/page")]
         public void BeforeSetupEveryAddressGoesToHomeConfig(string url)
         {

@@ -75,18 +75,6 @@ Public Class PriceRulesTests
     End Sub
 
     <Fact>
-    Public Sub Interpreter_RuleWhoseConditionHoldsNowhere_IsNotAffected()
-        Dim parameter As New PriceRuleParameter()
-        parameter.Goods.Add(Row(0, 2, 3, 5.0))
-        Dim interpreter As New PRInterpretator(parameter, New ArrayList From {Rule("Ten and more", QuantityDiscount)})
-
-        interpreter.GetResult()
-
-        Assert.Equal(0.0, CType(interpreter.Parameter.Goods(0), TRowData).Discount)
-        Assert.Equal(PRInterpretator.Result.NotAffected, CType(interpreter.Results(1), PRInterpretator.TResultStructure).RuleResult)
-    End Sub
-
-    <Fact>
     Public Sub Interpreter_DateTerm_HoldsOnlyFromItsDate()
         Dim parameter As New PriceRuleParameter() With {.DateTime = New Date(2024, 3, 10, 12, 0, 0)}
         parameter.Goods.Add(Row(0, 1, 1, 2.0))

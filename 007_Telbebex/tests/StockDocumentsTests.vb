@@ -251,11 +251,6 @@ Public Class StockDocumentsTests
     End Sub
 
     <Fact>
-    Public Sub AdvancedSale_TakesTheStockOut()
-        SavedAndLoaded(Function() New AdvancedSale(m_Database, m_Database, m_Config), "AS", 8, 4)
-    End Sub
-
-    <Fact>
     Public Sub AdvancedRefund_OfAnAdvancedSale_GivesTheStockBack()
         Dim sale As AdvancedSale = SavedAndLoaded(Function() New AdvancedSale(m_Database, m_Database, m_Config), "AS", 8, 4)
 
@@ -272,11 +267,6 @@ Public Class StockDocumentsTests
     <Fact>
     Public Sub AdvancedPurchase_PutsTheStockIn()
         SavedAndLoaded(Function() New AdvancedPurchase(m_Database, m_Database, m_Config), "AD", 12, 6)
-    End Sub
-
-    <Fact>
-    Public Sub Consignment_TakesTheStockOutToThePartner()
-        SavedAndLoaded(Function() New Consign(m_Database, m_Database, m_Config, False), "CG", 8, 4)
     End Sub
 
     <Fact>

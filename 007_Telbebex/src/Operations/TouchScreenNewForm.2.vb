@@ -235,7 +235,7 @@ Partial Public Class TouchScreenNewForm
         DisableInvalidRow()
         ' Adding this column to OperationTable a second time throws a duplicate-name error, so
         ' this method must run once per table.
-        Dim RowNumberDisplay As DataColumn = New DataColumn("RowNumberDisplay", GetType(System.Int32))
+        Dim RowNumberDisplay As DataColumn = New DataColumn(m_operation.RowNumberDisplay, GetType(System.Int32))
 
         RowNumberDisplay.ReadOnly = True
         m_operation.OperationTable.Columns.Add(RowNumberDisplay)
@@ -259,51 +259,51 @@ Partial Public Class TouchScreenNewForm
         dgView.Columns.Insert(dgView.Columns.Count, buttonColumn)
 
         Dim RowNumberColumn As DataGridViewColumn = New MIDataGridViewTextBoxColumn()
-        RowNumberColumn.DataPropertyName = "RowNumberDisplay"
-        RowNumberColumn.Name = "RowNumberDisplay"
+        RowNumberColumn.DataPropertyName = m_operation.RowNumberDisplay
+        RowNumberColumn.Name = m_operation.RowNumberDisplay
         RowNumberColumn.HeaderText = m_operation.GetResourceString("strNo")
         RowNumberColumn.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
-        RowNumberColumn.FillWeight = GetColumnWeight("RowNumberDisplay", 7)
+        RowNumberColumn.FillWeight = GetColumnWeight(m_operation.RowNumberDisplay, 7)
         RowNumberColumn.SortMode = DataGridViewColumnSortMode.Programmatic
 
         ' The row number goes first. Inserting at 0 shifts every other column's index by one.
         dgView.Columns.Insert(0, RowNumberColumn)
 
-        If dgView.Columns.Contains("RowNumber") Then dgView.Columns("RowNumber").Visible = False
-        If dgView.Columns.Contains("Measure") Then dgView.Columns("Measure").Visible = False
-        If dgView.Columns.Contains("Currency") Then dgView.Columns("Currency").Visible = False
+        If dgView.Columns.Contains(m_operation.RowNumber) Then dgView.Columns(m_operation.RowNumber).Visible = False
+        If dgView.Columns.Contains(m_operation.Measure) Then dgView.Columns(m_operation.Measure).Visible = False
+        If dgView.Columns.Contains(m_operation.Currency) Then dgView.Columns(m_operation.Currency).Visible = False
 
-        If dgView.Columns.Contains("Code") Then dgView.Columns("Code").Visible = False
-        If dgView.Columns.Contains("Barcode1") Then dgView.Columns("Barcode1").Visible = False
-        If dgView.Columns.Contains("Catalog1") Then dgView.Columns("Catalog1").Visible = False
-        If dgView.Columns.Contains("LotName") Then dgView.Columns("LotName").Visible = False
-        If dgView.Columns.Contains("Note") Then dgView.Columns("Note").Visible = False
+        If dgView.Columns.Contains(m_operation.Code) Then dgView.Columns(m_operation.Code).Visible = False
+        If dgView.Columns.Contains(m_operation.Barcode1) Then dgView.Columns(m_operation.Barcode1).Visible = False
+        If dgView.Columns.Contains(m_operation.Catalog1) Then dgView.Columns(m_operation.Catalog1).Visible = False
+        If dgView.Columns.Contains(m_operation.LotName) Then dgView.Columns(m_operation.LotName).Visible = False
+        If dgView.Columns.Contains(m_operation.Note) Then dgView.Columns(m_operation.Note).Visible = False
 
-        If dgView.Columns.Contains("Name") Then dgView.Columns("Name").Visible = True
+        If dgView.Columns.Contains(m_operation.Name) Then dgView.Columns(m_operation.Name).Visible = True
         If dgView.Columns.Contains("Quantity") Then dgView.Columns("Quantity").Visible = True
-        If dgView.Columns.Contains("PriceOut") Then dgView.Columns("PriceOut").Visible = True
-        If dgView.Columns.Contains("DisplaySum") Then dgView.Columns("DisplaySum").Visible = True
+        If dgView.Columns.Contains(m_operation.PriceOut) Then dgView.Columns(m_operation.PriceOut).Visible = True
+        If dgView.Columns.Contains(m_operation.DisplaySum) Then dgView.Columns(m_operation.DisplaySum).Visible = True
         ' Discount, Quantity, Name, PriceOut and DisplaySum are used without a Contains check from
         ' here on. They must already exist in dgView, or these lines fail.
         dgView.Columns("Discount").Visible = tempSettings.IsDiscount
-        If dgView.Columns.Contains("StoreQuantity") Then
-            dgView.Columns("StoreQuantity").Visible = tempSettings.IsStoreQuantity
+        If dgView.Columns.Contains(m_operation.StoreQuantity) Then
+            dgView.Columns(m_operation.StoreQuantity).Visible = tempSettings.IsStoreQuantity
         Else
             ' A missing StoreQuantity column is created and placed right after Quantity.
-            dgView.Columns.Insert(dgView.Columns("Quantity").Index + 1, InitDataGridViewColumns(New String() {"StoreQuantity"})(0))
-            dgView.Columns("StoreQuantity").Visible = tempSettings.IsStoreQuantity
+            dgView.Columns.Insert(dgView.Columns("Quantity").Index + 1, InitDataGridViewColumns(New String() {m_operation.StoreQuantity})(0))
+            dgView.Columns(m_operation.StoreQuantity).Visible = tempSettings.IsStoreQuantity
         End If
         ' DisplayIndex is set in both branches because a column's Index and its display position
         ' can differ.
-        dgView.Columns("StoreQuantity").DisplayIndex = dgView.Columns("Quantity").DisplayIndex + 1
-        dgView.Columns("StoreQuantity").HeaderText = m_operation.GetResourceString("strHeaderStoreQtty")
-        dgView.Columns("StoreQuantity").FillWeight = GetColumnWeight("StoreQuantity", 25)
-        dgView.Columns("StoreQuantity").DefaultCellStyle.Format = qttyStringFormat
-        dgView.Columns("StoreQuantity").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
-        dgView.Columns("StoreQuantity").SortMode = DataGridViewColumnSortMode.Programmatic
+        dgView.Columns(m_operation.StoreQuantity).DisplayIndex = dgView.Columns("Quantity").DisplayIndex + 1
+        dgView.Columns(m_operation.StoreQuantity).HeaderText = m_operation.GetResourceString("strHeaderStoreQtty")
+        dgView.Columns(m_operation.StoreQuantity).FillWeight = GetColumnWeight(m_operation.StoreQuantity, 25)
+        dgView.Columns(m_operation.StoreQuantity).DefaultCellStyle.Format = qttyStringFormat
+        dgView.Columns(m_operation.StoreQuantity).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
+        dgView.Columns(m_operation.StoreQuantity).SortMode = DataGridViewColumnSortMode.Programmatic
 
         'дадим больше пространства
-        dgView.Columns("Name").DefaultCellStyle.Alignment = DataGridViewContentAlignment.TopLeft
+        dgView.Columns(m_operation.Name).DefaultCellStyle.Alignment = DataGridViewContentAlignment.TopLeft
         '\дадим больше пространства
         dgView.AutoSizeRowsMode = DataGridViewAutoSizeRowsMode.AllCells
         dgView.BorderStyle = BorderStyle.None
@@ -318,12 +318,12 @@ Partial Public Class TouchScreenNewForm
         dgView.Visible = True
 
         dgView.Columns("Quantity").FillWeight = GetColumnWeight("Quantity", 21)
-        dgView.Columns("PriceOut").FillWeight = GetColumnWeight("PriceOut", 18)
-        dgView.Columns("PriceOut").HeaderText = m_operation.GetResourceString("strPrice")
+        dgView.Columns(m_operation.PriceOut).FillWeight = GetColumnWeight(m_operation.PriceOut, 18)
+        dgView.Columns(m_operation.PriceOut).HeaderText = m_operation.GetResourceString("strPrice")
         dgView.Columns("Discount").FillWeight = GetColumnWeight("Discount", 12)
         dgView.Columns("Discount").HeaderText = m_operation.GetResourceString("strRPTDiscountShort")
-        dgView.Columns("DisplaySum").FillWeight = GetColumnWeight("DisplaySum", 21)
-        dgView.Columns("DisplaySum").HeaderText = m_operation.GetResourceString("strRPTValueShort")
+        dgView.Columns(m_operation.DisplaySum).FillWeight = GetColumnWeight(m_operation.DisplaySum, 21)
+        dgView.Columns(m_operation.DisplaySum).HeaderText = m_operation.GetResourceString("strRPTValueShort")
 
         ' Xor flips bold: a bold header font becomes regular, and a regular one becomes bold.
         Dim HeaderFont As New System.Drawing.Font(dgView.ColumnHeadersDefaultCellStyle.Font, dgView.ColumnHeadersDefaultCellStyle.Font.Style Xor FontStyle.Bold)

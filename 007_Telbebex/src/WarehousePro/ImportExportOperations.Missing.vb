@@ -146,13 +146,14 @@ Partial Public Class ImportExportOperations
     ''' </summary>
     Private Function GenerateDocumentsWHERE(ByVal tbFrom As MITextBox, ByVal tbTo As MITextBox) As String
         Dim operType As Integer = CInt(GetOperType(tbTo))
+        Dim firstParameter As Integer = m_documentsParameters.Count
         Dim where As String
         If GetOperType(tbTo) = TOperType.Sale Then
             where = "(documents.OperType IN (" & CInt(TOperType.Sale) & "," & CInt(TOperType.ConsignationAccounting) & ")"
         ElseIf GetOperType(tbTo) = TOperType.Delivery Then
             where = "(documents.OperType IN (" & CInt(TOperType.Delivery) & "," & CInt(TOperType.ReceiveConsignationAccounting) & ")"
         Else
-            where = "(documents.OperType = " & operType
+            where = "(documents.OperType = ?"
         End If
         Dim description As String = GetOperationResource(tbTo) & " " & Dictionary.GetResource("strFrom") & " "
 
@@ -173,6 +174,8 @@ Partial Public Class ImportExportOperations
             If hasTo Then where &= " AND CAST(documents.InvoiceNumber AS bigint) <= ?" : m_documentsParameters.Add(numberTo)
             AddRowToDescription(description & Dictionary.GetResource("strDocNum") & tbFrom.Text.Trim() & Dictionary.GetResource("strRangeTo") & tbTo.Text.Trim())
         End If
+        ' The document type's value stands before the dates or numbers that follow it.
+        If where.StartsWith("(documents.OperType = ?") Then m_documentsParameters.Insert(firstParameter, operType)
         Return where & ") OR "
     End Function
 

@@ -375,8 +375,15 @@ namespace DrateVan.Infrastructure.Services
         // Public - non administrative
         public OperationStatus LoginPublic(LoginModel model)
         {
-            // A deleted account does not sign in.
-            bool status = !IsDeleted(model.UserName) && WebSecurity.Login(model.UserName, model.Password, persistCookie: model.RememberMe);
+            bool status = false;
+
+            status = IsDeleted(model.UserName);
+            
+            if (!status)
+            {
+                status = WebSecurity.Login(model.UserName, model.Password, persistCookie: model.RememberMe);
+            }
+            else status = false;
             
             return new OperationStatus
             {
