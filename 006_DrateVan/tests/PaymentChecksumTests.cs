@@ -1,4 +1,5 @@
 using System;
+using System.Globalization;
 using System.Linq;
 using System.Security.Cryptography;
 using System.Text;
@@ -51,14 +52,19 @@ namespace DrateVan.Tests
         [Fact]
         public void InterkassaSignatureIsMd5OfTheSortedFieldsAndTheSecretKey()
         {
-            var payment = new InterkassaPayment(Configuration(), 42, 100m, 100m, "RUB", "Order No 7", 0m, false, "http://127.0.0.1:8061");
+            // A bg-BG request signs the amount the form posts (the details' JSON text), not "2049,87".
+            var culture = CultureInfo.CurrentCulture;
+            CultureInfo.CurrentCulture = new CultureInfo("bg-BG");
+            var payment = new InterkassaPayment(Configuration(), 42, 2049.87m, 2049.87m, "RUB", "Order No 7", 0m, false, "http://127.0.0.1:8061");
+            var signature = payment.Signature;
+            CultureInfo.CurrentCulture = culture;
 
             Assert.Equal("http://127.0.0.1:8061/Infrastructure/Services/InterkassaPaymentService.ashx", payment.InterractionUrl);
             // ik_am, ik_co_id, ik_cur, ik_desc, ik_fal_m, ik_fal_u, ik_ia_u, ik_pm_no, ik_suc_m, ik_suc_u.
-            var source = string.Join(":", 100m.ToString(), "KASSA1", "RUB", "Order No 7", "get", "http://127.0.0.1/fail",
+            var source = string.Join(":", "2049.87", "KASSA1", "RUB", "Order No 7", "get", "http://127.0.0.1/fail",
                 payment.InterractionUrl, "42", "get", "http://127.0.0.1/ok") + ":IKSECRET";
             var expected = Convert.ToBase64String(MD5.Create().ComputeHash(Encoding.UTF8.GetBytes(source)));
-            Assert.Equal(expected, payment.Signature);
+            Assert.Equal(expected, signature);
         }
     }
 }

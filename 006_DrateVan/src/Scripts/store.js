@@ -30,7 +30,7 @@
         if (status !== 200) return "The store did not take it (" + status + ").";
         if (answer === "" || answer === true || answer === "True") return "Saved.";
         if (answer === false || answer === "False") return "Not saved.";
-        return answer.Message || answer.message || String(answer);
+        return answer.Message || answer.message || (answer.Status === undefined ? String(answer) : answer.Status ? "Saved." : "Not saved.");
     }
 
     // An amount as the server wrote it (the signatures are made of that text, not of a float).

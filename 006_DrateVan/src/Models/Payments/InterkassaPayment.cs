@@ -1,6 +1,7 @@
 using DrateVan.Models.Configuration;
 using System;
 using System.Collections.Generic;
+using System.Globalization;
 using System.Linq;
 using System.Security.Cryptography;
 using System.Text;
@@ -102,9 +103,8 @@ namespace DrateVan.Models.Payments
                 Dictionary<String, String> dataDictionary = new Dictionary<String, String>();
                 dataDictionary.Add("ik_co_id", this.KassaID);
                 dataDictionary.Add("ik_pm_no", ProformInvoiceNumber.ToString());
-                // Uses the current culture, so the decimal separator may be a comma, unlike the
-                // fixed "0.00" format used for ePay.
-                dataDictionary.Add("ik_am", TotalInPaymentProcessorCurrency.ToString());
+                // The invariant text, as the details' JSON gives the form its amount.
+                dataDictionary.Add("ik_am", TotalInPaymentProcessorCurrency.ToString(CultureInfo.InvariantCulture));
                 dataDictionary.Add("ik_cur", InterkassaCurrency);
                 dataDictionary.Add("ik_desc", this.Description);
                 dataDictionary.Add("ik_suc_u", this.SuccessUrl);
