@@ -1,6 +1,7 @@
-// The operator's side of the live chat (Admin/ChatRoom): SignalR's long-polling protocol over the
-// hub route (data-hub, "signalr") to ChatHub. It joins, shows each message the hub sends
-// (addMessage), answers a visitor and reads a visitor's stored conversations (GetHistory).
+// The live chat, the operator's side (Admin/ChatRoom) and the visitor's (the store's layout):
+// SignalR's long-polling protocol over the hub route (data-hub, "signalr") to ChatHub. It joins,
+// shows each message the hub sends (addMessage), sends a visitor's messages, answers a visitor and
+// reads a visitor's stored conversations (GetHistory).
 (function () {
     var room = document.getElementById("chat"), hub = room.getAttribute("data-hub");
     var token, cursor = "", call = 0, data = encodeURIComponent(JSON.stringify([{ name: "chathub" }]));
@@ -46,6 +47,17 @@
             receive(first);
         });
     });
+
+    // The visitor's box (the store's layout) sends to the operators and has no other form.
+    var send = room.querySelector(".send");
+    if (send) {
+        send.onsubmit = function (event) {
+            event.preventDefault();
+            invoke("Send", [this.text.value]);
+            this.text.value = "";
+        };
+        return;
+    }
 
     room.querySelector(".reply").onsubmit = function (event) {
         event.preventDefault();
