@@ -69,15 +69,15 @@ Public Class ErrorReport
     End Function
 
     ''' <summary>
-    ''' In directory mode the returned folder ends with a backslash.
+    ''' In directory mode the returned folder ends with the system's separator.
     ''' </summary>
     Public Shared Function GetPath2LogFile(Optional ByVal bDirictoryOnly As Boolean = False) As String
         Dim appPath As String = HttpContext.Current.Server.MapPath("~")
         If bDirictoryOnly Then
-            Return appPath & "\Config\"
+            Return Path.Combine(appPath, "Config") & Path.DirectorySeparatorChar
         End If
 
-        Return appPath & "\Config\Telbebex Warehouse.exe.Log"
+        Return Path.Combine(appPath, "Config", "Telbebex Warehouse.exe.Log")
 
     End Function
 

@@ -115,6 +115,7 @@ Public Class UserData
                     Me.userDatabase = userDataObject.userDatabase
                     Me.userConfiguration = userDataObject.userConfiguration
                     Me.testConnection = userDataObject.testConnection
+                    HttpContext.Current.Items(Me) = Me
 
                     Return
                 Else
@@ -163,6 +164,7 @@ Public Class UserData
     End Property
 
     Private Sub SaveState()
+        HttpContext.Current.Items(Me) = Me
         HttpContext.Current.Session("ECommerceProUserData") = Me
     End Sub
 

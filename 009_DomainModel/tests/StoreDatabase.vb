@@ -48,8 +48,7 @@ Public Class StoreDatabase
 
     ''' <summary>A new request with an empty session; the application cache is emptied too.</summary>
     Public Sub NewRequest()
-        Dim context As New HttpContext(New HttpRequest("Default.aspx", "http://127.0.0.1/Store/Default.aspx", ""),
-                                       New HttpResponse(TextWriter.Null))
+        Dim context As New HttpContext(New Hosting.SimpleWorkerRequest("Store/Default.aspx", "", TextWriter.Null))
         SessionStateUtility.AddHttpSessionStateToContext(context,
             New HttpSessionStateContainer("test", New SessionStateItemCollection(), New HttpStaticObjectsCollection(),
                                           20, True, HttpCookieMode.UseCookies, SessionStateMode.InProc, False))

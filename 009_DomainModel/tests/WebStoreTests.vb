@@ -115,9 +115,8 @@ Public Class WebStoreTests
         Assert.Matches("<td>" & code & "</td><td>[^<]*</td><td>Web Buyer " & m_store.RunTag & "</td><td>" & good & "</td>", admin.Html)
     End Sub
 
-    <Fact>
-    Public Sub SavedBannersRotateInTheLeftColumnAndTheLargePanel()
-        m_store.NewRequest()
+    ''' <summary>A standard banner at position 1 and a large one, saved for the test (tagged with its RunTag); their IDs.</summary>
+    Private Function SaveBanners(ByVal banners As PageModel.Banners) As Integer()
         Dim tag As String = m_store.RunTag
         Dim standard As New PageModel.Banner With {.Url = "http://example.com/left" & tag, .ImageUrl = "~/Store/images/banners/left" & tag & ".png",
                                                    .Description = "Left " & tag, .Impressions = 1, .Company = "Shop", .ContactPerson = "Ann",
@@ -128,11 +127,20 @@ Public Class WebStoreTests
         large.ImageUrl = "~/Store/images/banners/large" & tag & ".png"
         large.Description = "Large " & tag
         large.Keyword = "1"
-        Dim banners As New PageModel.Banners(m_store.Db)
         Assert.True(banners.CreateBanner(m_store.Db, standard))
         Assert.True(banners.CreateBanner(m_store.Db, large))
-        Dim standardID As Integer = CInt(m_store.Db.ExecuteScalar("SELECT ID FROM StoreBanners WHERE ClientUrl = ?", standard.Url))
-        Dim largeID As Integer = CInt(m_store.Db.ExecuteScalar("SELECT ID FROM StoreBanners WHERE ClientUrl = ?", large.Url))
+        Return New Integer() {CInt(m_store.Db.ExecuteScalar("SELECT ID FROM StoreBanners WHERE ClientUrl = ?", standard.Url)),
+                              CInt(m_store.Db.ExecuteScalar("SELECT ID FROM StoreBanners WHERE ClientUrl = ?", large.Url))}
+    End Function
+
+    <Fact>
+    Public Sub SavedBannersRotateInTheLeftColumnAndTheLargePanel()
+        m_store.NewRequest()
+        Dim tag As String = m_store.RunTag
+        Dim banners As New PageModel.Banners(m_store.Db)
+        Dim ids As Integer() = SaveBanners(banners)
+        Dim standardID As Integer = ids(0)
+        Dim largeID As Integer = ids(1)
         Try
             Dim visit As New Visit(m_store.BaseUrl)
             visit.Get("/ClearCache.aspx")
@@ -147,6 +155,35 @@ Public Class WebStoreTests
         Finally
             banners.DeleteBanner(m_store.Db, standardID)
             banners.DeleteBanner(m_store.Db, largeID)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub VisitorsAtOnceGetTheirBannersAndVisitorsOneAfterAnotherLeaveNoConnectionOpen()
+        m_store.NewRequest()
+        Dim banners As New PageModel.Banners(m_store.Db)
+        Dim ids As Integer() = SaveBanners(banners)
+        Dim connections As String = "SELECT COUNT(*) FROM information_schema.PROCESSLIST WHERE DB = DATABASE()"
+        Try
+            Call New Visit(m_store.BaseUrl).Get("/ClearCache.aspx")
+            ServicePointManager.DefaultConnectionLimit = 20
+            Dim pages(19) As String
+            Dim visitors As List(Of Threading.Thread) = Enumerable.Range(0, 20).Select(
+                Function(i) New Threading.Thread(Sub() pages(i) = New Visit(m_store.BaseUrl).Get("/Store/Default.aspx"))).ToList()
+            visitors.ForEach(Sub(visitor) visitor.Start())
+            visitors.ForEach(Sub(visitor) visitor.Join())
+            Assert.All(pages, Sub(page) Assert.Contains("/Store/images/banners/left" & m_store.RunTag & ".png", page))
+            Assert.All(pages, Sub(page) Assert.Contains("/Store/images/banners/large" & m_store.RunTag & ".png", page))
+
+            ' Each visitor one after another has a session of its own; the store's connections go back to its pool.
+            Dim before As Long = CLng(m_store.Db.ExecuteScalar(connections))
+            For i As Integer = 1 To 30
+                Call New Visit(m_store.BaseUrl).Get("/Store/Default.aspx")
+            Next
+            Assert.InRange(CLng(m_store.Db.ExecuteScalar(connections)), 0, before + 5)
+        Finally
+            banners.DeleteBanner(m_store.Db, ids(0))
+            banners.DeleteBanner(m_store.Db, ids(1))
         End Try
     End Sub
 

@@ -39,5 +39,14 @@ Public Class global_asax
 
     End Sub
 
+    ''' <summary>
+    ''' The request's databases give their connections back to the pool: a session holds none between requests.
+    ''' </summary>
+    Sub Application_EndRequest(ByVal sender As Object, ByVal e As EventArgs)
+        For Each data As Object In Context.Items.Values
+            If TypeOf data Is UserData AndAlso data.userDatabase IsNot Nothing Then data.userDatabase.Dispose()
+        Next
+    End Sub
+
 End Class
 End Namespace

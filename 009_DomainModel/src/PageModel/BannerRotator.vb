@@ -16,7 +16,16 @@ Namespace PageModel
             banners.ToTable("Ad").WriteXml(ads)
             AdvertisementFile = New Banners().BannersPath & ClientID & ".xml"
             Dim file As String = Page.MapPath(AdvertisementFile)
-            If Not IO.File.Exists(file) OrElse IO.File.ReadAllText(file) <> ads.ToString() Then IO.File.WriteAllText(file, ads.ToString())
+            SyncLock GetType(BannerRotator)
+                If Not IO.File.Exists(file) OrElse IO.File.ReadAllText(file) <> ads.ToString() Then IO.File.WriteAllText(file, ads.ToString())
+            End SyncLock
+        End Sub
+
+        ''' <summary>The rotator reads its file here, while no other request writes it.</summary>
+        Protected Overrides Sub OnPreRender(ByVal e As EventArgs)
+            SyncLock GetType(BannerRotator)
+                MyBase.OnPreRender(e)
+            End SyncLock
         End Sub
 
     End Class

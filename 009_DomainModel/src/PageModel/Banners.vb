@@ -28,22 +28,19 @@ Namespace PageModel
 
         Public ReadOnly Property GetStandartBanners() As DataView
             Get
-                dtBannersRepository.DefaultView.RowFilter = " Keyword IS NULL "
-                Return dtBannersRepository.DefaultView
+                Return New DataView(dtBannersRepository, " Keyword IS NULL ", "", DataViewRowState.CurrentRows)
             End Get
         End Property
         'Read-Only Indexer property used for getting a collection of banners by their Position.
         Default Public ReadOnly Property GetStandartBannersByPosition(ByVal position As Integer) As DataView
             Get
-                dtBannersRepository.DefaultView.RowFilter = " Keyword IS NULL AND Position = " & position
-                Return dtBannersRepository.DefaultView
+                Return New DataView(dtBannersRepository, " Keyword IS NULL AND Position = " & position, "", DataViewRowState.CurrentRows)
             End Get
         End Property
 
         Public ReadOnly Property GetLargeBanners() As DataView
             Get
-                dtBannersRepository.DefaultView.RowFilter = " Keyword = '1' "
-                Return dtBannersRepository.DefaultView
+                Return New DataView(dtBannersRepository, " Keyword = '1' ", "", DataViewRowState.CurrentRows)
             End Get
         End Property
 

@@ -5,7 +5,7 @@
 <asp:HyperLink ID="lnkSpeedy" runat="server" NavigateUrl="http://www.speedy.bg" Target="_blank"><asp:Image ID="imgSpeedy" runat="server" AlternateText="Speedy" /></asp:HyperLink>
 <p><asp:Label ID="lblYourWeight" runat="server" /><br /><asp:Label ID="lblYourInsPrice" runat="server" /></p>
 <table>
-  <tr><td><asp:Label ID="lblSNDR" runat="server" /></td><td><asp:DropDownList ID="SNDR" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="lblSNDR" runat="server" /></td><td><asp:DropDownList ID="SNDR" runat="server"><asp:ListItem Value="68134">гр. София</asp:ListItem></asp:DropDownList></td></tr>
   <tr><td><asp:Label ID="lblRCPT" runat="server" /></td><td><asp:DropDownList ID="RCPT" runat="server" /></td></tr>
   <tr><td><asp:Label ID="lblSERVICE" runat="server" /></td><td><asp:DropDownList ID="SERVICE" runat="server" AutoPostBack="true" /></td></tr>
   <tr><td><asp:Label ID="lblDOC" runat="server" /></td><td><input type="checkbox" id="chkDOC" runat="server" /></td></tr>
