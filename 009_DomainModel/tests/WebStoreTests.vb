@@ -5,9 +5,10 @@ Imports System.Text.RegularExpressions
 ''' <summary>
 ''' Requests through the running store: the install page leads to the store, which lists a group's
 ''' goods, opens a product card, fills the cart, takes an order that is mailed and listed in the
-''' reports, and answers an empty registration with the page's own messages; saved banners rotate,
-''' gallery pictures are uploaded, shown and deleted, the delivery calculator prices an order, and
-''' the store's master links the content pages.
+''' reports, and answers an empty registration with the page's own messages; saved banners rotate (for
+''' visitors at once too, while visitors one after another leave no connection open), gallery pictures
+''' are uploaded, shown and deleted, the delivery calculator prices an order, and the store's master
+''' links the content pages.
 ''' </summary>
 Public Class WebStoreTests
     Implements IClassFixture(Of WebStore)
