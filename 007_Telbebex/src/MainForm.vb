@@ -177,9 +177,11 @@ Public Class MainForm
     End Function
 
     ''' <summary>
-    ''' The quick search's Edit, Print and Transform buttons act as the documents manager's on the document found.
+    ''' The quick search's Edit, Print and Transform buttons act as the documents manager's on the document found; its
+    ''' Cancel closes it (a window, not a dialog).
     ''' </summary>
     Private Function QuickSearch(ByVal search As Operations.QuickSearchForm) As Form
+        AddHandler search.btnCancel.Click, Sub() search.Close()
         AddHandler search.ButtonClickEvent, Sub(buttonName As String, operTypeIndex As Integer, docNumber As Integer, ByRef curForm As Controls.MIForm)
                                                 Using manager As New Operations.DocumentsManagerForm(m_dbApplication, m_dbReplication, m_config) With {.MdiParent = Me}
                                                     manager.QuickSearchButtonClick(buttonName, operTypeIndex, docNumber, curForm)

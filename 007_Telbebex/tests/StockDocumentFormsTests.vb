@@ -76,12 +76,12 @@ Public Class StockDocumentFormsTests
         Application.DoEvents()
     End Sub
 
-    ''' <summary>Types text into the cell of the column in the current row of the grid and presses Enter.</summary>
-    Private Shared Sub Type(ByVal grid As MIDataGridView, ByVal column As String, ByVal text As String)
+    ''' <summary>Types text into the cell of the column in the current row of the grid and presses Enter (or the key given).</summary>
+    Private Shared Sub Type(ByVal grid As MIDataGridView, ByVal column As String, ByVal text As String, Optional ByVal key As Keys = Keys.Enter)
         grid.CurrentCell = grid.CurrentRow.Cells(column)
         grid.BeginEdit(True)
         grid.EditingControl.Text = text
-        grid.ProcessDgvDialogKey(Keys.Enter)
+        grid.ProcessDgvDialogKey(key)
         Application.DoEvents()
     End Sub
 
@@ -89,7 +89,7 @@ Public Class StockDocumentFormsTests
     ''' Fills the header and two lines (apple 1, pear 2) as the user types them: the location and operator, then the
     ''' partner and Enter, which loads the goods of the location and moves on to the grid.
     ''' </summary>
-    Private Sub Fill(ByVal form As OperationsForm)
+    Private Sub Fill(ByVal form As OperationsForm, Optional ByVal lines As Boolean = True)
         For Each field As String() In {New String() {"tbPartner", "Client" & m_Key}, New String() {"tbObject", "Shop" & m_Key}, New String() {"tbOperator", "Cashier " & m_Key}}
             Dim box As TextBox = DocumentsTestData.Find(Of TextBox)(form, field(0))
             box.Select()
@@ -98,7 +98,7 @@ Public Class StockDocumentFormsTests
         Next
         Dim grid As MIDataGridView = DocumentsTestData.Find(Of MIDataGridView)(form, "dgView")
         Assert.False(grid.ReadOnly, "The header was not taken. Messages: " & String.Join(" | ", m_Messages))
-        For Each line As Object() In {New Object() {m_Goods(0), 1.0}, New Object() {m_Goods(1), 2.0}}
+        For Each line As Object() In If(lines, {New Object() {m_Goods(0), 1.0}, New Object() {m_Goods(1), 2.0}}, {})
             form.Operation.AddOperationRow(New OperationData With {.GoodID = CInt(line(0)), .Name = "Good", .Measure = "pcs", .Quantity = CDbl(line(1)), .StoreQuantity = 10, .PriceIn = 1, .VATValue = 0.2})
         Next
     End Sub
@@ -232,6 +232,26 @@ Public Class StockDocumentFormsTests
         Using Answer("Yes")
             form.Close()
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub Warranty_OfTwoGoodsTyped_IsSavedWithItsPeriod()
+        ' Each line as the user fills it: the code (Enter picks the good in the goods list), then quantity, serial
+        ' number and period; Enter after line 1 starts line 2.
+        Dim form As WarrantyForm = Open(Of WarrantyForm)("Warranty")
+        Fill(form, False)
+        Dim grid As MIDataGridView = DocumentsTestData.Find(Of MIDataGridView)(form, "dgView")
+        Using pick As New Timer() With {.Interval = 50, .Enabled = True}
+            AddHandler pick.Tick, Sub() Application.OpenForms.OfType(Of Nomenclatures.GoodsForm)().ToList().ForEach(Sub(f) DocumentsTestData.Find(Of Button)(f, "btnOK").PerformClick())
+            For Each good As String In {"A", "B"}
+                Type(grid, "Name", good & m_Key)
+                Type(grid, "Quantity", "1", Keys.Tab)
+                Type(grid, "SerialNo", "SN" & good, Keys.Tab)
+                Type(grid, "Period", "24 months", If(good = "A", Keys.Enter, Keys.Tab))
+            Next
+        End Using
+        SaveWithF9(form)
+        Assert.Equal(New Object() {"24 months", "24 months"}, m_Database.ExecuteDataset("SELECT Note FROM operations WHERE OperType = ? AND ObjectID = ? ORDER BY GoodID", CInt(TOperType.WarrantyCard), m_LocationID).Tables(0).Rows.Cast(Of DataRow)().Select(Function(r) r(0)).ToArray())
     End Sub
 
 End Class

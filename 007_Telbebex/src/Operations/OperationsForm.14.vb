@@ -148,11 +148,11 @@ Partial Public Class OperationsForm
     End Sub
 
     ''' <summary>
-    ''' Under Mono the grid keeps the keys of a cell being edited from the form's key preview, so F9
+    ''' Under Mono the grid keeps the keys of a cell being edited, and its own, from the form's key preview, so F9
     ''' (the form's save key) is handed to the form here, as a header field hands it on.
     ''' </summary>
     Protected Overrides Function ProcessCmdKey(ByRef msg As Message, ByVal keyData As Keys) As Boolean
-        If keyData = Keys.F9 AndAlso dgView.IsCurrentCellInEditMode AndAlso Not isTouchScreen Then
+        If keyData = Keys.F9 AndAlso (dgView.IsCurrentCellInEditMode OrElse dgView.Focused) AndAlso Not isTouchScreen Then
             OnOperationsFormKeyDown(New KeyEventArgs(keyData))
             Return True
         End If

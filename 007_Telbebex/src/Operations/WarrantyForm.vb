@@ -79,6 +79,7 @@ Public Class WarrantyForm
             If modifyRowIndex <= dgView.Rows.Count - 1 Then
                 ' Insert data in appropriate row index
                 m_warranty.ModifyOperationRow(CType(dgView.Rows(modifyRowIndex).DataBoundItem, DataRowView).Row, opData)
+                Me.BindingSourceOperations.ResetBindings(False) ' the row takes input: its cells were read-only as the empty entry line's
             Else
                 m_warranty.AddOperationRow(opData)
             End If
@@ -155,6 +156,12 @@ Public Class WarrantyForm
         RestoreInvalidRow()
     End Sub
 #End Region
+
+    Protected Overrides Sub FocusOnDataGridView()
+        ' A header field's Leave as an edit in a line of a good ends (Mono passes the focus through it) keeps the cell the user is on.
+        If ActiveControl Is dgView AndAlso dgView.CurrentRow IsNot Nothing AndAlso CInt(CType(dgView.CurrentRow.DataBoundItem, DataRowView)("GoodID")) <> 0 Then Return
+        MyBase.FocusOnDataGridView()
+    End Sub
 
     ''' <summary>
     ''' Left empty so no totals are calculated. The total labels are hidden on load.

@@ -44,7 +44,7 @@ Namespace Controls
         End Enum
 
         ''' <summary>
-        ''' A key pressed in the grid: any key while the grid has the focus, and Enter also while a
+        ''' A key pressed in the grid: any key while the grid has the focus, and Enter and Ctrl+F (the scale) also while a
         ''' cell is being edited (the editing text can then still be read from EditingControl).
         ''' </summary>
         Public Event OwnKeyDown As KeyEventHandler
@@ -107,11 +107,11 @@ Namespace Controls
 
         Protected Overrides Function ProcessDialogKey(ByVal keyData As Keys) As Boolean
             Dim row As Integer = If(CurrentCell Is Nothing, -1, CurrentCell.RowIndex)
-            If (keyData And Keys.KeyCode) = Keys.Enter Then
+            If (keyData And Keys.KeyCode) = Keys.Enter OrElse keyData = (Keys.Control Or Keys.F) Then
                 Dim e As New KeyEventArgs(keyData)
                 OnOwnKeyDown(e)
                 m_enterRaised = True
-                If e.Handled Then Return True
+                If e.Handled OrElse e.KeyCode = Keys.F Then Return True
             End If
             ReturnToRow(row)
             If keyData = Keys.Enter OrElse keyData = Keys.Down Then OnMovingToNextRow()
@@ -126,7 +126,10 @@ Namespace Controls
 
         Protected Overrides Function ProcessDataGridViewKey(ByVal e As KeyEventArgs) As Boolean
             If e.KeyData = Keys.Down AndAlso Not m_inDialogKey Then OnMovingToNextRow()
-            Return MyBase.ProcessDataGridViewKey(e)
+            Dim processed As Boolean = MyBase.ProcessDataGridViewKey(e)
+            ' Escape ends an edit and leaves the focus with no control under Mono (F9 then reaches no form): the grid takes it.
+            If e.KeyData = Keys.Escape AndAlso Not Focused Then Focus()
+            Return processed
         End Function
 
         Protected Overrides Sub OnKeyDown(ByVal e As KeyEventArgs)
@@ -164,10 +167,12 @@ Namespace Controls
             MyBase.OnKeyUp(e)
         End Sub
 
-        Protected Overrides Sub OnCellMouseClick(ByVal e As DataGridViewCellMouseEventArgs)
-            MyBase.OnCellMouseClick(e)
-            If e.Button = MouseButtons.Right AndAlso e.RowIndex = -1 AndAlso HeaderContextMenu.Items.Count > 0 Then
+        ''' <summary>A right click on a column header shows the header menu (and does not sort); Mono raises no cell click for a header.</summary>
+        Protected Overrides Sub OnColumnHeaderMouseClick(ByVal e As DataGridViewCellMouseEventArgs)
+            If e.Button = MouseButtons.Right AndAlso HeaderContextMenu.Items.Count > 0 Then
                 HeaderContextMenu.Show(Me, PointToClient(Cursor.Position))
+            Else
+                MyBase.OnColumnHeaderMouseClick(e)
             End If
         End Sub
     End Class
