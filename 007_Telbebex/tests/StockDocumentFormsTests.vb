@@ -254,4 +254,16 @@ Public Class StockDocumentFormsTests
         Assert.Equal(New Object() {"24 months", "24 months"}, m_Database.ExecuteDataset("SELECT Note FROM operations WHERE OperType = ? AND ObjectID = ? ORDER BY GoodID", CInt(TOperType.WarrantyCard), m_LocationID).Tables(0).Rows.Cast(Of DataRow)().Select(Function(r) r(0)).ToArray())
     End Sub
 
+    <Fact>
+    Public Sub Sale_CtrlFInAQuantity_TakesTheScaleWeight()
+        ' Ctrl+F in the quantity of line 2 being typed: the weight on the scale (its stand-in) becomes the quantity.
+        Environment.SetEnvironmentVariable("TELBEBEX_SCALE_WEIGHT", "1.234")
+        Dim form As SaleForm = Open(Of SaleForm)("Sale")
+        Fill(form)
+        Dim grid As MIDataGridView = DocumentsTestData.Find(Of MIDataGridView)(form, "dgView")
+        grid.CurrentCell = grid.Rows(1).Cells("Quantity")
+        Type(grid, "Quantity", "3", Keys.Control Or Keys.F)
+        Assert.Equal(1.234, CDbl(form.Operation.OperationTable.Rows(1)("Quantity")), 3)
+    End Sub
+
 End Class

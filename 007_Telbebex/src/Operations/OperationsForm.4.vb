@@ -631,6 +631,7 @@ Partial Public Class OperationsForm
                     Case Keys.F
                         If e.Control Then
                             ' Ctrl+F writes the scale reading into the current row.
+                            dgView.EndEdit() ' an edit of the quantity ends first, so its text does not overwrite the weight
                             m_operation.GetQttyFromScale(CType(dgView.CurrentRow.DataBoundItem, DataRowView).Row)
                         End If
                         '20160608 task 19292
