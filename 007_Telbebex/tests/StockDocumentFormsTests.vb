@@ -47,8 +47,8 @@ Public Class StockDocumentFormsTests
         End Using
         For Each document As DataRow In m_Database.ExecuteDataset("SELECT DISTINCT OperType, Acct FROM operations WHERE ObjectID = ?", m_LocationID).Tables(0).Rows
             m_Database.ExecuteNonQuery("DELETE FROM payments WHERE OperType = ? AND Acct = ?", document("OperType"), document("Acct"))
-            ' The numbers the documents took (write-off, consignment, its return, delivery, input control).
-            For Each prefix As String In {"WO", "CG", "CR", "D", "IC"}
+            ' The numbers the documents took (write-off, consignment, its return, delivery, input control, warranty card).
+            For Each prefix As String In {"WO", "CG", "CR", "D", "IC", "G"}
                 m_Database.ExecuteNonQuery("DELETE FROM nextacct WHERE NextAcct = ?", prefix & CStr(document("Acct")))
             Next
         Next
