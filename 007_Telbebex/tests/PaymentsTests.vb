@@ -203,6 +203,10 @@ Public Class PaymentsTests
         Assert.Equal(0, Due(m_Key + 1), 6)
         Assert.Equal(7.2, Paid(m_Key, 2), 6)
         Assert.Equal(12.3, Paid(m_Key + 1, 2), 6)
+        ' The partner owes nothing more, as the next sale's payment window counts it.
+        Using payment As New Payments(m_Database, m_Database, m_Config, m_Key, TOperType.Sale, m_PartnerID, m_ObjectID, m_UserID)
+            Assert.Equal(0, payment.CalculatePartnerDueFromDatabase(m_PartnerID, TOperType.Sale), 6)
+        End Using
     End Sub
 
     <Fact>

@@ -134,10 +134,10 @@ Partial Public Class OperationsForm
 
             SetOperationNote()
 
-            ' Plan and draft states take their document date from CommonModule.statusBarTag. Other
-            ' states keep their stored date.
+            ' Plan, draft and imported states take their document date from CommonModule.statusBarTag.
+            ' Other states keep their stored date.
             Select Case m_operation.OperState
-                Case TOperationState.New, TOperationState.Draft, TOperationState.PrintDraft, TOperationState.AutoSaveDraft
+                Case TOperationState.New, TOperationState.Draft, TOperationState.PrintDraft, TOperationState.AutoSaveDraft, TOperationState.Import
                     m_operation.DocDate = CommonModule.statusBarTag
             End Select
 

@@ -427,6 +427,8 @@ Namespace Operations
                     ' оновлення собівартості
                     If (DBLayer.Operations_DBL.ItemQttyFromOperations(dbApplication, ProductGood.ID) <= 0) Then
                         dbApplication.ExecuteNonQuery("UPDATE goods SET PriceIn = ? WHERE ID = ?", RawMaterialsCost, ProductGood.ID)
+                        ' The store rows keep the good's price, which the production's average then finds in them.
+                        If Not m_Config.Lot Then dbApplication.ExecuteNonQuery("UPDATE store SET Price = ? WHERE GoodID = ?", RawMaterialsCost, ProductGood.ID)
                         currentGood.PriceIn = RawMaterialsCost
                     End If
 

@@ -202,7 +202,8 @@ Partial Public Class ImportExportOperations
                     End If
                     Dim artField As New ArtFields
 
-                    artField.Name = CStr(row.Item("name2"))
+                    ' A good without a second name (the goods editor leaves it empty) is named by its name.
+                    artField.Name = If(CStr(row.Item("name2")).Trim() = String.Empty, CStr(dbApplication.ExecuteScalar("SELECT Name FROM goods WHERE ID = ?", row.Item("goodid"))), CStr(row.Item("name2")))
                     artField.Quantity = CDec(CommonModule.MIRound(CDbl(row.Item("qtty")), 2)).ToString("F2") '1.00 
                     ' With config.VATPrice set, priceout includes VAT, so vatout is subtracted.
                     ' For example, 12.00 - 2.00 = 10.00. Without it, priceout is used as is.

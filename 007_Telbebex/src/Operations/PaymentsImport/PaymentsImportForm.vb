@@ -1416,7 +1416,7 @@ Public Class PaymentsImportForm
               2, _
               Mid(String.Format("Imported from {0}", tbImportFile.Text), 1, 254), _
               CInt(irow("ObjectID")), _
-              -1, _
+              1, _
               CDate(irow("EndDate")))
 
             End If
