@@ -145,6 +145,86 @@ Public Class ImportExportTests
         Assert.Equal("P-" & m_Key, payment("Code"))
     End Sub
 
+    ''' <summary>Answers every question the program asks with the button of that text, keeping the question.</summary>
+    Private Function Answer(ByVal button As String) As Timer
+        Dim timer As New Timer() With {.Interval = 50}
+        AddHandler timer.Tick,
+            Sub()
+                For Each box As MessageForm In Application.OpenForms.OfType(Of MessageForm)().Where(Function(f) f.Visible).ToList()
+                    m_Messages.Add(String.Join(" ", box.Controls.Cast(Of Control)().Select(Function(c) c.Text)))
+                    Dim choice As Button = box.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Text = button)
+                    If choice IsNot Nothing Then choice.PerformClick() Else box.Close()
+                Next
+            End Sub
+        timer.Start()
+        Return timer
+    End Function
+
+    ''' <summary>Types the file's name in the next file window (Mono's open or save window) and confirms it, as the user does.</summary>
+    Private Shared Function ChooseFile(ByVal fileName As String) As Timer
+        Dim timer As New Timer() With {.Interval = 100}
+        AddHandler timer.Tick,
+            Sub()
+                Dim window As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Visible AndAlso f.GetType().Name = "DialogForm")
+                If window Is Nothing Then Return
+                timer.Stop()
+                Dim parts As Control() = Descendants(window).ToArray()
+                parts.OfType(Of ComboBox)().First(Function(box) box.GetType() Is GetType(ComboBox) AndAlso box.DropDownStyle = ComboBoxStyle.DropDown).Text = fileName
+                parts.OfType(Of Button)().First(Function(button) button.Text = "Save" OrElse button.Text = "Open").PerformClick()
+            End Sub
+        timer.Start()
+        Return timer
+    End Function
+
+    Private Shared Function Descendants(ByVal parent As Control) As IEnumerable(Of Control)
+        Return parent.Controls.Cast(Of Control)().SelectMany(Function(child) {child}.Concat(Descendants(child)))
+    End Function
+
+    <Fact>
+    Public Sub AuditorFile_ExportedAndImportedIntoAnother_MovesTheStockOfTheGoodItNames()
+        ' Both warehouses have the cake as the goods editor makes it (no second name); the second has 5 of it.
+        Dim ids As Integer() = AddNomenclatures(m_Database)
+        m_Second = SecondDatabase.Open()
+        Dim second As Integer() = AddNomenclatures(m_Second)
+        Dim cake As Integer = AddGood(m_Database, "C", "Cake " & m_Key, 2)
+        Dim secondCake As Integer = AddGood(m_Second, "C", "Cake " & m_Key, 2)
+        m_Database.ExecuteNonQuery("UPDATE goods SET Name2 = '' WHERE ID = ?", cake)
+        m_Second.ExecuteNonQuery("UPDATE goods SET Name2 = '' WHERE ID = ?", secondCake)
+        m_Second.ExecuteNonQuery("INSERT INTO store (ObjectID, GoodID, Qtty, Price) VALUES (?, ?, ?, ?)", second(0), secondCake, 5, 2)
+        ' The first sold 3 cakes to the partner today.
+        m_Database.ExecuteNonQuery("INSERT INTO operations (OperType, Acct, GoodID, PartnerID, ObjectID, OperatorID, Qtty, Sign, PriceIn, PriceOut, VATOut, CurrencyID, LotID, [Date], UserID, UserRealTime) " &
+                                   "VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?)", CInt(TOperType.Sale), m_Key, cake, ids(1), ids(0), ids(2), 3, -1, 2, 4, 0.8, 1, 1, Today, ids(2), Now)
+        Dim file As String = Path.Combine(m_Folder, "auditor.xml")
+
+        ' The auditor page: the first warehouse's location and today, Export, the file; the second's partner, location
+        ' and operator, Import, the file, Yes.
+        For Each db As Database In {m_Database, m_Second}
+            Using answers As Timer = Answer("Yes"), chooser As Timer = ChooseFile(file)
+                Using form As New ImportExportOperations(db, New Configuration() With {.ActiveUserID = ids(2), .Country = TCountry.Bulgaria}, "Tester")
+                    form.Show()
+                    ShowPage(form, 5)
+                    If db Is m_Database Then
+                        Part(Of TextBox)(form, "tbAuditorExportObject").Text = "Store " & m_Key
+                        Part(Of TextBox)(form, "tbAuditorExportDateFrom").Text = Today.ToString("d")
+                        Part(Of TextBox)(form, "tbAuditorExportDateTo").Text = Today.ToString("d")
+                        Part(Of Button)(form, "btnAuditorExport").PerformClick()
+                    Else
+                        Part(Of TextBox)(form, "tbAuditorImportPartner").Text = "Supplier " & m_Key
+                        Part(Of TextBox)(form, "tbAuditorImportObject").Text = "Store " & m_Key
+                        Part(Of TextBox)(form, "tbAuditorImportOperator").Text = "Storekeeper " & m_Key
+                        Part(Of Button)(form, "btnAuditorImport").PerformClick()
+                    End If
+                End Using
+            End Using
+        Next
+
+        ' The sale of the second warehouse is of its cake, which has left its store; no good was made.
+        Dim line As DataRow = Assert.Single(m_Second.ExecuteDataset("SELECT GoodID, Qtty FROM operations WHERE OperType = ? AND ObjectID = ?", CInt(TOperType.Sale), second(0)).Tables(0).Rows.Cast(Of DataRow)())
+        Assert.Equal({secondCake, 3}, {CInt(line("GoodID")), CInt(line("Qtty"))})
+        Assert.Equal(2.0, CDbl(m_Second.ExecuteScalar("SELECT Qtty FROM store WHERE ObjectID = ? AND GoodID = ?", second(0), secondCake)))
+        Assert.Equal(0L, CLng(m_Second.ExecuteScalar("SELECT COUNT(*) FROM goods WHERE ID > ?", secondCake)))
+    End Sub
+
     <Fact>
     Public Sub SaleMadeOnMWPLight_IsImportedWithItsAmountDueAndItsPayment()
         ' A sale made on the device: 2 x nails at 3.00 and 0.60 VAT, paid 7.20, in a transfer file of the exchange folder
@@ -333,10 +413,8 @@ Public Class ImportExportTests
         Dim ids As Integer() = AddNomenclatures(m_Database)
         Dim flour As Integer = AddGood(m_Database, "F", "Flour", 1, 10, 20)
         m_Database.ExecuteNonQuery("INSERT INTO store (ObjectID, GoodID, Qtty, Price) VALUES (?, ?, ?, ?)", ids(0), flour, 4, 1)
-        Dim config As Configuration = TestData.MainWindowConfig(1)
 
-        Using main As New MainForm(config)
-            Assert.True(main.OpenDatabases())
+        Using main As MainForm = TestData.OpenMainWindow(1)
             ' The dialog is modal: the user chooses the location and the request in it and confirms.
             Using dialog As Timer = DocumentsTestData.WhenShown(Of AutoRequestForm)(
                 Sub(form)
@@ -353,9 +431,12 @@ Public Class ImportExportTests
             Assert.Equal(TOperationState.Import, document.Operation.OperState)
             Dim row As DataRow = Assert.Single(document.Operation.OperationTable.Select("GoodID = " & flour))
             Assert.Equal(6.0, CDbl(row("Quantity")))
-            Using messages As Timer = DocumentsTestData.CloseMessages(m_Messages)
+            ' Saved, it is dated as the program's own documents are: the day, without the time.
+            Using Answer("No")
+                Part(Of Button)(document, "btnSave").PerformClick()
                 document.Close()
             End Using
+            Assert.Equal(Today, CDate(m_Database.ExecuteScalar("SELECT [Date] FROM operations WHERE GoodID = ?", flour)))
         End Using
     End Sub
 
