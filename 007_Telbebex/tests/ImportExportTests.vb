@@ -28,7 +28,7 @@ Public Class ImportExportTests
             If db Is Nothing Then Continue For
             For Each document As DataRow In db.ExecuteDataset("SELECT DISTINCT o.OperType, o.Acct FROM operations o, goods g WHERE o.GoodID = g.ID AND g.Code LIKE ?", "%-" & m_Key).Tables(0).Rows
                 db.ExecuteNonQuery("DELETE FROM payments WHERE OperType = ? AND Acct = ?", document("OperType"), document("Acct"))
-                db.ExecuteNonQuery("DELETE FROM nextacct WHERE NextAcct = ?", "D" & CStr(document("Acct")))
+                db.ExecuteNonQuery("DELETE FROM nextacct WHERE NextAcct IN (?, ?)", "D" & CStr(document("Acct")), "R" & CStr(document("Acct")))
                 db.ExecuteNonQuery("DELETE FROM operations WHERE OperType = ? AND Acct = ?", document("OperType"), document("Acct"))
             Next
             db.ExecuteNonQuery("DELETE FROM store WHERE GoodID IN (SELECT ID FROM goods WHERE Code LIKE ?)", "%-" & m_Key)
