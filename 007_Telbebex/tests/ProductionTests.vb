@@ -113,6 +113,8 @@ Public Class ProductionTests
         Assert.Equal(New Object() {m_CakeID, CInt(TOperType.ProductionOut), 1, 4.0}, New Object() {CInt(rows.Rows(2)("GoodID")), CInt(rows.Rows(2)("OperType")), CInt(rows.Rows(2)("Sign")), CDbl(rows.Rows(2)("Qtty"))})
         Assert.Equal(1.75, CDbl(rows.Rows(2)("PriceIn")), 6)
         Assert.Equal(1.75, PriceIn(m_CakeID), 6)
+        ' The cake's stock has its price.
+        Assert.Equal(1.75, CDbl(m_Database.ExecuteScalar("SELECT Price FROM store WHERE GoodID = ?", m_CakeID)), 6)
     End Sub
 
     <Fact>
