@@ -153,7 +153,8 @@ Partial Class PrintController
         Me.dgOperations.RowHeadersVisible = False
         Me.dgOperations.RowHeadersWidth = 16
         Me.dgOperations.RowHeadersWidthSizeMode = System.Windows.Forms.DataGridViewRowHeadersWidthSizeMode.DisableResizing
-        Me.dgOperations.RowTemplate.Height = 18
+        ' Mono draws no text in the first row of a grid without column headers whose rows are lower than 20.
+        Me.dgOperations.RowTemplate.Height = 20
         Me.dgOperations.ScrollBars = System.Windows.Forms.ScrollBars.Vertical
         Me.dgOperations.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
         Me.dgOperations.ShowCellErrors = False
