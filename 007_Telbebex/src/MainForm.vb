@@ -87,6 +87,7 @@ Public Class MainForm
             ShowChild(Operations.AutomaticDocuments.NewRequestForm(m_dbApplication, m_dbReplication, m_config, objectID, operatorID, items))
         Delegates.AutomaticInboundControl = Sub(acct As Integer, operType As CommonModule.TOperType) _
             ShowChild(Operations.AutomaticDocuments.NewInputControlForm(m_dbApplication, m_dbReplication, m_config, acct, operType))
+        Delegates.CreateOperationFromReportResult = AddressOf OpenReportResult
     End Sub
 
     Public ReadOnly Property Config() As Configuration
@@ -175,6 +176,17 @@ Public Class MainForm
             Return frm
         End Using
     End Function
+
+    ''' <summary>
+    ''' A new document from a price rule or a received RS.GE waybill: an advanced purchase where the result says so, else
+    ''' the form of its OperType, takes the result's rows and their partner (operations.ImportOperation), to be saved.
+    ''' </summary>
+    Private Sub OpenReportResult(ByVal result As CommonModule.ReportsResultStructure)
+        If result Is Nothing Then Return
+        Dim frm As Operations.OperationsForm = If(result.IsAdvancedPurchase, New Operations.AdvancedPurchaseForm(New Operations.AdvancedPurchase(m_dbApplication, m_dbReplication, m_config)), Operations.StockDocumentJobs.NewDocumentForm(result.OperType))
+        frm.Operation.ImportOperation(CType(result.ResultTable, ImportOperationTable))
+        ShowChild(frm)
+    End Sub
 
     ''' <summary>
     ''' The quick search's Edit, Print and Transform buttons act as the documents manager's on the document found.

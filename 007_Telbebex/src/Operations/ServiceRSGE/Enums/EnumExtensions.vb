@@ -2,33 +2,36 @@ Imports Telbebex.Common.CommonModule
 
 Namespace Operations.ServiceRSGE.Enums
 
-    ''' <summary>
-    ''' How the waybill enums are sent to RS.GE and taken into the warehouse.
-    ''' </summary>
-    Module EnumExtensions
+	Friend Module EnumExtensions
+		''' <summary>
+		''' CByte throws OverflowException for values outside 0 to 255.
+		''' </summary>
+		<Extension>
+		Public Function ToStringAsIndex(ByVal myEnum As WaybillTypes) As String
+			Return CByte(myEnum).ToString()
+		End Function
 
-        ''' <summary>The number of a waybill type as the service writes it ("1" for Inner).</summary>
-        <Extension>
-        Public Function ToStringAsIndex(ByVal value As WaybillTypes) As String
-            Return CInt(value).ToString()
-        End Function
+		Public Function ToStringAsIndex(ByVal myEnum As WaybillTransports) As String
+			Return CInt(myEnum).ToString()
+		End Function
 
-        ''' <summary>The number of a waybill status as the service writes it ("-2" for Revoked).</summary>
-        <Extension>
-        Public Function ToStringAsIndex(ByVal value As WaybillStatuses) As String
-            Return CInt(value).ToString()
-        End Function
+		''' <summary>
+		''' CSByte keeps negative values negative; values outside -128 to 127 throw
+		''' OverflowException.
+		''' </summary>
+		<Extension>
+		Public Function ToStringAsIndex(ByVal myEnum As WaybillStatuses) As String
+			Return CSByte(myEnum).ToString()
+		End Function
 
         ''' <summary>
-        ''' The document a received waybill becomes: a waybill for an inner move is a transfer,
-        ''' the others deliver goods.
+        ''' Convert a waybill type to Common.TOperType.
         ''' </summary>
-        <Extension>
-        Public Function AsOperType(ByVal value As WaybillTypes) As TOperType
-            If value = WaybillTypes.Inner Then Return TOperType.Transfer
-            Return TOperType.Delivery
-        End Function
+		<Extension>
+		Public Function AsOperType(ByVal myEnum As WaybillTypes) As TOperType
+			Return CType(TOperType.otWaybillRSGE, TOperType)
+		End Function
 
-    End Module
+	End Module
 
 End Namespace
