@@ -47,12 +47,13 @@ Public Class StockDocumentFormsTests
         End Using
         For Each document As DataRow In m_Database.ExecuteDataset("SELECT DISTINCT OperType, Acct FROM operations WHERE ObjectID = ?", m_LocationID).Tables(0).Rows
             m_Database.ExecuteNonQuery("DELETE FROM payments WHERE OperType = ? AND Acct = ?", document("OperType"), document("Acct"))
-            ' The numbers the documents took (write-off, consignment, its return, delivery, input control).
-            For Each prefix As String In {"WO", "CG", "CR", "D", "IC"}
+            ' The numbers the documents took (write-off, consignment, its return, delivery, input control, sale, order).
+            For Each prefix As String In {"WO", "CG", "CR", "D", "IC", "S", "OR"}
                 m_Database.ExecuteNonQuery("DELETE FROM nextacct WHERE NextAcct = ?", prefix & CStr(document("Acct")))
             Next
         Next
         m_Database.ExecuteNonQuery("DELETE FROM operations WHERE ObjectID = ?", m_LocationID)
+        m_Database.ExecuteNonQuery("DELETE FROM pricerules WHERE Name = ?", "Rule " & m_Key)
         m_Database.ExecuteNonQuery("DELETE FROM store WHERE ObjectID = ?", m_LocationID)
         m_Database.ExecuteNonQuery("DELETE FROM goods WHERE ID IN (?, ?)", m_Goods(0), m_Goods(1))
         m_Database.ExecuteNonQuery("DELETE FROM objects WHERE ID = ?", m_LocationID)
@@ -99,11 +100,11 @@ Public Class StockDocumentFormsTests
         Dim grid As MIDataGridView = DocumentsTestData.Find(Of MIDataGridView)(form, "dgView")
         Assert.False(grid.ReadOnly, "The header was not taken. Messages: " & String.Join(" | ", m_Messages))
         For Each line As Object() In {New Object() {m_Goods(0), 1.0}, New Object() {m_Goods(1), 2.0}}
-            form.Operation.AddOperationRow(New OperationData With {.GoodID = CInt(line(0)), .Name = "Good", .Measure = "pcs", .Quantity = CDbl(line(1)), .StoreQuantity = 10, .PriceIn = 1, .VATValue = 0.2})
+            form.Operation.AddOperationRow(New OperationData With {.GoodID = CInt(line(0)), .Name = "Good", .Measure = "pcs", .Quantity = CDbl(line(1)), .StoreQuantity = 10, .PriceIn = 1, .PriceOut = 2, .VATValue = 0.2})
         Next
     End Sub
 
-    ''' <summary>Answers every question the program asks with the button of that text, keeping the question.</summary>
+    ''' <summary>Answers every question the program asks with the button of that text, keeping the question; OKs a payment.</summary>
     Private Function Answer(ByVal button As String) As Timer
         Dim timer As New Timer() With {.Interval = 50}
         AddHandler timer.Tick,
@@ -113,6 +114,8 @@ Public Class StockDocumentFormsTests
                     Dim choice As Button = box.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Text = button)
                     If choice IsNot Nothing Then choice.PerformClick() Else box.Close()
                 Next
+                ' A sale's payment is taken as the window offers it.
+                Application.OpenForms.OfType(Of PaymentsEditForm)().Where(Function(f) f.Visible).ToList().ForEach(Sub(f) DocumentsTestData.Find(Of Button)(f, "btnOK").PerformClick())
             End Sub
         timer.Start()
         Return timer
@@ -232,6 +235,24 @@ Public Class StockDocumentFormsTests
         Using Answer("Yes")
             form.Close()
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub Sale_WhosePriceRuleCreatesAnOrder_OpensTheOrderWithTheRulesGood_AndItSaves()
+        ' With price rules on (configkey33), a rule on the apple sold makes an order of 5 pears (createglobaloperation).
+        m_Database.ExecuteNonQuery("INSERT INTO pricerules (Name, Formula, Enabled, Priority) VALUES (?, ?, ?, ?)", "Rule " & m_Key,
+                                   String.Format("IF (good={0}) THEN createglobaloperation {1};{2};5;3", m_Goods(0), CInt(TOperType.Order), m_Goods(1)), -1, 1)
+        m_Main.Config.PriceRulesActive = True
+        Dim sale As SaleForm = Open(Of SaleForm)("Sale")
+        Fill(sale)
+        SaveWithF9(sale)
+        Assert.True(9.0 = StoreQtty(m_Goods(0)), String.Join(" | ", m_Messages))
+        ' The main window opened the order with the rule's good, to be saved.
+        Dim order As OrderForm = Assert.Single(m_Main.MdiChildren.OfType(Of OrderForm)())
+        Dim line As DataRow = Assert.Single(order.Operation.OperationTable.Rows.Cast(Of DataRow)().Where(Function(r) CInt(r("GoodID")) > 0))
+        Assert.Equal(m_Goods(1), CInt(line("GoodID")))
+        SaveWithF9(order)
+        Assert.True(5.0 = CDbl(m_Database.ExecuteScalar("SELECT Qtty FROM operations WHERE OperType = ? AND ObjectID = ? AND GoodID = ?", CInt(TOperType.Order), m_LocationID, m_Goods(1))), String.Join(" | ", m_Messages))
     End Sub
 
 End Class

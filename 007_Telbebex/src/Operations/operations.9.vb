@@ -44,7 +44,7 @@ Partial Public MustInherit Class operations : Implements IDisposable
         Dim dateNow As String
         'using real update time if calling from OpenInvoiceForm() or automatic transformation
         If rowData.UserRealTime <> Nothing Then
-            dateNow = "'" & rowData.UserRealTime.ToString("dd.MM.yyyy HH:mm:ss") & "'"
+            dateNow = "'" & rowData.UserRealTime.ToString("yyyy-MM-dd HH:mm:ss") & "'"
         Else
             dateNow = "GETDATE()"
         End If
