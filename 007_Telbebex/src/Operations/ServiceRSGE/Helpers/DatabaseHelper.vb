@@ -125,8 +125,8 @@ Namespace Operations.ServiceRSGE.Helpers
             ' The new code is the highest existing code plus one, for example 120 becomes "121".
             ' Both measures hold the same unit with a ratio of 1, and missing text becomes an
             ' empty string.
-            Dim goodNomenclature As New Nomenclatures.Goods(_database, _database, New Setup.Configuration()) With {
-                .Good = New TGood() With {
+            Dim goodNomenclature As New Nomenclatures.Goods(_database, _database, New Setup.Configuration())
+            goodNomenclature.Good = New TGood() With {
                     .Code = (goodNomenclature.GetMaxCode() + 1).ToString(),
                     .Name = newGood.Name,
                     .DisplayName = newGood.Name,
@@ -143,7 +143,6 @@ Namespace Operations.ServiceRSGE.Helpers
 					.Description = String.Empty,
 					.Ratio = 1.0
 				}
-            }
 
             Return goodNomenclature.Add(True)
         End Function
@@ -155,8 +154,8 @@ Namespace Operations.ServiceRSGE.Helpers
             End If
 
             ' The TIN is stored as Bulstat, the column that GetPartnerIdByTIN searches.
-            Dim partnersNomenclature As New Nomenclatures.Partners(_database, _database, New Setup.Configuration()) With {
-                .Partner = New TPartner() With {
+            Dim partnersNomenclature As New Nomenclatures.Partners(_database, _database, New Setup.Configuration())
+            partnersNomenclature.Partner = New TPartner() With {
                     .Code = (partnersNomenclature.GetMaxCode() + 1).ToString(),
                     .Company = partner.Name,
                     .DisplayCompany = partner.Name,
@@ -181,7 +180,6 @@ Namespace Operations.ServiceRSGE.Helpers
                     .Note1 = String.Empty,
                     .Note2 = String.Empty
                 }
-            }
 
             Return partnersNomenclature.Add(True)
         End Function
