@@ -45,7 +45,7 @@ Public Class StockDocumentFormsTests
         Using Answer("Yes")
             m_Main.Dispose()
         End Using
-        For Each document As DataRow In m_Database.ExecuteDataset("SELECT DISTINCT OperType, Acct FROM operations WHERE ObjectID = ?", m_LocationID).Tables(0).Rows
+        For Each document As DataRow In m_Database.ExecuteDataset("SELECT DISTINCT OperType, Acct FROM operations WHERE ObjectID = ? OR PartnerID = ?", m_LocationID, m_PartnerID).Tables(0).Rows
             m_Database.ExecuteNonQuery("DELETE FROM payments WHERE OperType = ? AND Acct = ?", document("OperType"), document("Acct"))
             ' The numbers the documents took (write-off, consignment, its return, delivery, input control, warranty card, sale,
             ' order, advanced purchase).
@@ -53,9 +53,9 @@ Public Class StockDocumentFormsTests
                 m_Database.ExecuteNonQuery("DELETE FROM nextacct WHERE NextAcct = ?", prefix & CStr(document("Acct")))
             Next
         Next
-        m_Database.ExecuteNonQuery("DELETE FROM operations WHERE ObjectID = ?", m_LocationID)
+        m_Database.ExecuteNonQuery("DELETE FROM operations WHERE ObjectID = ? OR PartnerID = ?", m_LocationID, m_PartnerID)
         m_Database.ExecuteNonQuery("DELETE FROM pricerules WHERE Name = ?", "Rule " & m_Key)
-        m_Database.ExecuteNonQuery("DELETE FROM store WHERE ObjectID = ?", m_LocationID)
+        m_Database.ExecuteNonQuery("DELETE FROM store WHERE GoodID IN (?, ?)", m_Goods(0), m_Goods(1))
         m_Database.ExecuteNonQuery("DELETE FROM goods WHERE ID IN (?, ?)", m_Goods(0), m_Goods(1))
         m_Database.ExecuteNonQuery("DELETE FROM objects WHERE ID = ?", m_LocationID)
         m_Database.ExecuteNonQuery("DELETE FROM partners WHERE ID = ?", m_PartnerID)
@@ -286,6 +286,42 @@ Public Class StockDocumentFormsTests
         Assert.Equal(m_Goods(1), CInt(line("GoodID")))
         SaveWithF9(order)
         Assert.True(5.0 = CDbl(m_Database.ExecuteScalar("SELECT Qtty FROM operations WHERE OperType = ? AND ObjectID = ? AND GoodID = ?", CInt(TOperType.Order), m_LocationID, m_Goods(1))), String.Join(" | ", m_Messages))
+    End Sub
+
+    <Fact>
+    Public Sub ReceivedRSGEWaybill_OpensAsAnAdvancedPurchaseWithItsGoods_AndItSaves()
+        ' The partner is the seller (its TIN), the goods are known by their barcodes and kept at the first location too.
+        m_Database.ExecuteNonQuery("UPDATE partners SET Bulstat = ? WHERE ID = ?", "206322102", m_PartnerID)
+        m_Database.ExecuteNonQuery("UPDATE goods SET BarCode1 = Code WHERE ID IN (?, ?)", m_Goods(0), m_Goods(1))
+        m_Database.ExecuteNonQuery("INSERT INTO store (ObjectID, GoodID, Qtty, Price) SELECT 1, ID, 0, PriceIn FROM goods WHERE ID IN (?, ?)", m_Goods(0), m_Goods(1))
+        Using services As New ExchangeServicesFixture(), answers As Timer = Answer("Yes")
+            ' The seller sends the buyer a waybill of 3 apples and 4 pears.
+            Dim goods As New List(Of ServiceRSGE.Models.Good) From {New ServiceRSGE.Models.Good("0", "Apple", "1", "pcs", "3", "1.5", "4.5", "A" & m_Key, "0", "0"),
+                                                                   New ServiceRSGE.Models.Good("0", "Pear", "1", "pcs", "4", "3", "12", "B" & m_Key, "0", "0")}
+            Dim waybill As New ServiceRSGE.Models.Waybill With {.Id = 0, .Type = "2", .BuyerTIN = "204378869", .CheckBuyerTIN = "1", .SellerUnId = "731", .Status = "1",
+                                                                .BeginDate = Date.Now.ToString("yyyy-MM-ddTHH:mm:ss"), .GoodsList = New ServiceRSGE.Models.GoodsList(goods)}
+            Dim document As New Xml.XmlDocument()
+            document.LoadXml(XMLSerialize(waybill).Replace("xmlns:xsi=""http://www.w3.org/2001/XMLSchema-instance""", "").Replace("xmlns:xsd=""http://www.w3.org/2001/XMLSchema""", ""))
+            Call New ge.rs.services.WayBills().save_waybill("seller:206322102", "s-pass", document("WAYBILL"))
+            ' The buyer signs in on the RS.GE window's settings page; its download page lists the waybill and takes it in.
+            Dim exchange As New ServiceRSGE.DataExchangeRSGEForm(m_Main.DatabaseApplication)
+            exchange.Show()
+            DocumentsTestData.Find(Of Button)(exchange, "btnSettings").PerformClick()
+            DocumentsTestData.Find(Of TextBox)(exchange, "tbUserName").Text = "buyer:204378869"
+            DocumentsTestData.Find(Of MaskedTextBox)(exchange, "tbPassword").Text = "b-pass"
+            DocumentsTestData.Find(Of Button)(exchange, "btnInitialize").PerformClick()
+            DocumentsTestData.Find(Of Button)(exchange, "btnSettings").PerformClick()
+            DocumentsTestData.WaitUntil(Function() DocumentsTestData.Find(Of DataGridView)(exchange, "dgvWaybills").Rows.Count = 1)
+            DocumentsTestData.Find(Of Button)(exchange, "btnDownload").PerformClick()
+            exchange.Dispose()
+            IO.File.Delete("ServiceUserRSGE.xml")
+        End Using
+        ' The main window opened the advanced purchase from the seller with both goods, to be saved.
+        Dim purchase As AdvancedPurchaseForm = Assert.Single(m_Main.MdiChildren.OfType(Of AdvancedPurchaseForm)())
+        Assert.Equal(m_PartnerID, purchase.Operation.PartnerID)
+        Assert.Equal(2, purchase.Operation.OperationTable.Rows.Cast(Of DataRow)().Count(Function(r) CInt(r("GoodID")) > 0))
+        SaveWithF9(purchase)
+        Assert.True(4.0 = CDbl(m_Database.ExecuteScalar("SELECT Qtty FROM store WHERE ObjectID = 1 AND GoodID = ?", m_Goods(1))), String.Join(" | ", m_Messages))
     End Sub
 
 End Class
