@@ -1,9 +1,5 @@
 Imports System.IO
-Imports System.Xml
 Imports ExchangeServices
-Imports Telbebex.Common.CommonModule
-Imports Telbebex.Operations.ServiceRSGE.Models
-Imports Xunit
 
 ''' <summary>
 ''' The stand-in of the outside services (stubs/ExchangeServices) at the addresses the program's
@@ -41,12 +37,4 @@ Public Class ExchangeServicesFixture
         m_server.Dispose()
         File.Delete(m_dataFile)
     End Sub
-End Class
-
-Public Class ExchangeServicesTests
-    Implements IClassFixture(Of ExchangeServicesFixture)
-
-    Public Sub New(ByVal services As ExchangeServicesFixture)
-    End Sub
-
 End Class
