@@ -179,10 +179,12 @@ Public Class MainForm
 
     ''' <summary>
     ''' A new document from a price rule or a received RS.GE waybill: an advanced purchase where the result says so, else
-    ''' the form of its OperType, takes the result's rows and their partner (operations.ImportOperation), to be saved.
+    ''' the form of its OperType, takes the result's rows and their partner (operations.ImportOperation), to be saved; an
+    ''' advance payment opens the advance payment window of its partner.
     ''' </summary>
     Private Sub OpenReportResult(ByVal result As CommonModule.ReportsResultStructure)
         If result Is Nothing Then Return
+        If result.OperType = TOperType.AdvancePayment Then ShowChild(New AdvancePaymentForm(m_dbApplication, m_dbReplication, m_config, result.PartnerID)) : Return
         Dim frm As Operations.OperationsForm = If(result.IsAdvancedPurchase, New Operations.AdvancedPurchaseForm(New Operations.AdvancedPurchase(m_dbApplication, m_dbReplication, m_config)), Operations.StockDocumentJobs.NewDocumentForm(result.OperType))
         frm.Operation.ImportOperation(CType(result.ResultTable, ImportOperationTable))
         ShowChild(frm)
