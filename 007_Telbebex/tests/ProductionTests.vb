@@ -164,6 +164,25 @@ Public Class ProductionTests
     End Sub
 
     <Fact>
+    Public Sub Revaluation_WithAnEmptyValue_IsAnsweredWithAMessageAndChangesNothing()
+        Dim messages As New List(Of String)
+        Using main As MainForm = TestData.OpenMainWindow(m_UserID)
+            ' Production > Revaluation..., OK with the Value box empty: a message, the dialog stays open; Cancel.
+            Using dialog As Timer = DocumentsTestData.WhenShown(Of RevaluationForm)(
+                Sub(form)
+                    DocumentsTestData.Find(Of Button)(form, "btnOK").PerformClick()
+                    DocumentsTestData.Find(Of Button)(form, "btnCancel").PerformClick()
+                End Sub, messages), boxes As Timer = DocumentsTestData.CloseMessages(messages)
+                Dim production As ToolStripMenuItem = main.MainMenuStrip.Items.OfType(Of ToolStripMenuItem)().First(Function(menu) menu.Text = "&Production")
+                production.DropDownItems.OfType(Of ToolStripMenuItem)().First(Function(item) item.Text = "Revaluation...").PerformClick()
+            End Using
+        End Using
+
+        Assert.Contains("Value is not a number.", Assert.Single(messages))
+        Assert.Equal(2.0, PriceIn(m_FlourID), 6)
+    End Sub
+
+    <Fact>
     Public Sub CustomProduction_EnterAfterAQuantity_MovesToANewLineForTheNextItem()
         m_Config.ObjectID = m_LocationID
         Using form As New ProductionCustomForm(m_Database, m_Database, m_Config)

@@ -45,6 +45,15 @@ Namespace Operations
             CancelButton = btnCancel
         End Sub
 
+        ''' <summary>An OK (Enter too) with a value that is no number is answered with a message; the dialog stays open.</summary>
+        Protected Overrides Sub OnFormClosing(ByVal e As FormClosingEventArgs)
+            If DialogResult = DialogResult.OK AndAlso Not IsNumeric(tbValue.Text) Then
+                e.Cancel = True
+                Global.Telbebex.Controls.MIMessageBox.Show(Resources.Dictionary.GetResource("strNotNumeric", "Value"), Text, Global.Telbebex.Controls.MIMessageBox.MIMessageBoxButtons.OK, Global.Telbebex.Controls.MIMessageBox.MIMessageBoxIcon.Warning)
+            End If
+            MyBase.OnFormClosing(e)
+        End Sub
+
         Public ReadOnly Property TargetPrice As String
             Get
                 Return CStr(cmbTargetPrice.SelectedItem)
