@@ -174,6 +174,7 @@ Public Class PaymentTypesForm
 		If selectItem Then
 			' Selects the last row, for example index 5 of 6 rows, on the assumption that the
 			' newly added type comes back last.
+			dgView.CurrentCell = dgView.Rows(dgView.Rows.Count - If(dgView.NewRowIndex >= 0, 2, 1)).Cells(0)
 			dgView.Rows(dgView.Rows.Count - If(dgView.NewRowIndex >= 0, 2, 1)).Selected = True
 		End If
     End Sub
