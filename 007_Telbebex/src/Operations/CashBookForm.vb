@@ -629,6 +629,7 @@ Public Class CashBookForm
             m_Dataset.Tables(0).TableName = "cashbook"
             m_Dataview = m_Dataset.Tables("cashbook").DefaultView
 
+            dgView.AutoGenerateColumns = False
             dgView.DataSource = m_Dataview
             ' FilterData applies the client-side row filter and reloads all three totals.
             FilterData()

@@ -351,6 +351,7 @@ Public Partial Class ProductionBaseForm
         dgViewRaw.Columns.Add(col)
         ' The DataSource is bound after all columns are added, so the grid uses these columns with
         ' their formats.
+        dgViewRaw.AutoGenerateColumns = False
         dgViewRaw.DataSource = m_Production.RawMaterialsData
     End Sub
 

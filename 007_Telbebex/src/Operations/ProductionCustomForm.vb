@@ -1204,9 +1204,11 @@ Public Class ProductionCustomForm
 		m_productionCustom.MaterialsDataSet.CustomProduction.AddEmptyCustomProductionRow()
         m_productionCustom.ProductsDataSet.CustomProduction.AddEmptyCustomProductionRow()
 
+        dgMaterials.AutoGenerateColumns = False
         dgMaterials.DataSource = m_productionCustom.MaterialsDataSet
         dgMaterials.DataMember = m_productionCustom.MaterialsDataSet.CustomProduction.TableName
 
+        dgProducts.AutoGenerateColumns = False
         dgProducts.DataSource = m_productionCustom.ProductsDataSet
         dgProducts.DataMember = m_productionCustom.ProductsDataSet.CustomProduction.TableName
 

@@ -488,6 +488,7 @@ Public Class RecipeForm
         dgView.Columns.Add(col)
 
 
+        dgView.AutoGenerateColumns = False
         dgView.DataSource = operation.RawMaterialsTable
 
         DataGridViewSetColumnHeadersWidth(dgView, False)

@@ -47,6 +47,8 @@ Namespace Controls
             column.IsWholeNumber = IsWholeNumber
             column.PerformCalculation = PerformCalculation
             column.IsCustomizable = IsCustomizable
+            ' A header cell of its own, as under .NET (Mono's clone shares it: the copy's header text was the original's too).
+            column.HeaderCell = DirectCast(HeaderCell.Clone(), DataGridViewColumnHeaderCell)
             Return column
         End Function
     End Class

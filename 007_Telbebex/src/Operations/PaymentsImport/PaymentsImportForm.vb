@@ -646,9 +646,11 @@ Public Class PaymentsImportForm
     dtPaymentMatrix.Columns.Add("PaymentID", GetType(Integer))
     dtPaymentMatrix.Columns.Add("Value", GetType(Boolean))
 
+    dgvImportPreview.AutoGenerateColumns = False
     dgvImportPreview.DataSource = dtPaymentMatrix
 
     bsExternalPayments.DataSource = externalPayments
+    dgvPaymentsPreview.AutoGenerateColumns = False
     dgvPaymentsPreview.DataSource = bsExternalPayments
   End Sub
 
