@@ -125,7 +125,7 @@ Partial Class PaymentsEditForm
         Me.lblSum.ImeMode = System.Windows.Forms.ImeMode.NoControl
         Me.lblSum.Location = New System.Drawing.Point(267, 91)
         Me.lblSum.Name = "lblSum"
-        Me.lblSum.Size = New System.Drawing.Size(58, 13)
+        Me.lblSum.Size = New System.Drawing.Size(58, 17)
         Me.lblSum.TabIndex = 5
         Me.lblSum.Text = "Сума"
         '
@@ -134,7 +134,7 @@ Partial Class PaymentsEditForm
         Me.lblPayment.ImeMode = System.Windows.Forms.ImeMode.NoControl
         Me.lblPayment.Location = New System.Drawing.Point(267, 144)
         Me.lblPayment.Name = "lblPayment"
-        Me.lblPayment.Size = New System.Drawing.Size(57, 13)
+        Me.lblPayment.Size = New System.Drawing.Size(57, 17)
         Me.lblPayment.TabIndex = 6
         Me.lblPayment.Text = "Плащане"
         '
@@ -153,7 +153,7 @@ Partial Class PaymentsEditForm
         Me.lblRemaining.ImeMode = System.Windows.Forms.ImeMode.NoControl
         Me.lblRemaining.Location = New System.Drawing.Point(267, 172)
         Me.lblRemaining.Name = "lblRemaining"
-        Me.lblRemaining.Size = New System.Drawing.Size(58, 13)
+        Me.lblRemaining.Size = New System.Drawing.Size(58, 17)
         Me.lblRemaining.TabIndex = 8
         Me.lblRemaining.Text = "Остатък"
         '
@@ -197,7 +197,7 @@ Partial Class PaymentsEditForm
         Me.lbPaymentType.ImeMode = System.Windows.Forms.ImeMode.NoControl
         Me.lbPaymentType.Location = New System.Drawing.Point(6, 91)
         Me.lbPaymentType.Name = "lbPaymentType"
-        Me.lbPaymentType.Size = New System.Drawing.Size(104, 13)
+        Me.lbPaymentType.Size = New System.Drawing.Size(104, 17)
         Me.lbPaymentType.TabIndex = 12
         Me.lbPaymentType.Text = "Начин на плащане"
         '
@@ -274,7 +274,7 @@ Partial Class PaymentsEditForm
         '
         Me.lblPayDate.Location = New System.Drawing.Point(6, 117)
         Me.lblPayDate.Name = "lblPayDate"
-        Me.lblPayDate.Size = New System.Drawing.Size(100, 13)
+        Me.lblPayDate.Size = New System.Drawing.Size(100, 17)
         Me.lblPayDate.TabIndex = 87
         Me.lblPayDate.Text = "Дата на падеж"
         '
@@ -292,7 +292,7 @@ Partial Class PaymentsEditForm
         Me.lblTransactionNo.ImeMode = System.Windows.Forms.ImeMode.NoControl
         Me.lblTransactionNo.Location = New System.Drawing.Point(6, 172)
         Me.lblTransactionNo.Name = "lblTransactionNo"
-        Me.lblTransactionNo.Size = New System.Drawing.Size(100, 13)
+        Me.lblTransactionNo.Size = New System.Drawing.Size(100, 17)
         Me.lblTransactionNo.TabIndex = 91
         Me.lblTransactionNo.Text = "Транзакция №"
         '
@@ -354,7 +354,7 @@ Partial Class PaymentsEditForm
         Me.lblPaymentWarning.ImeMode = System.Windows.Forms.ImeMode.NoControl
         Me.lblPaymentWarning.Location = New System.Drawing.Point(4, 70)
         Me.lblPaymentWarning.Name = "lblPaymentWarning"
-        Me.lblPaymentWarning.Size = New System.Drawing.Size(400, 13)
+        Me.lblPaymentWarning.Size = New System.Drawing.Size(400, 17)
         Me.lblPaymentWarning.TabIndex = 94
         Me.lblPaymentWarning.Text = "NOT TRANSLATED"
         Me.lblPaymentWarning.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
