@@ -8,6 +8,22 @@ Namespace Controls
 
         Public Sub New()
             MaxSelectionCount = 1
+            ' Mono draws no day in a cell lower than a line of the font: at the default 8.25 pt the day grid was blank.
+            Font = New Font(Font.FontFamily, 8.0!)
+        End Sub
+
+        ''' <summary>Drawn in English (month and day names) as the program's other texts; dates and the first day of the week (where a click finds its day) as the program's.</summary>
+        Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
+            Dim culture As CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+            Dim english As CultureInfo = CType(CultureInfo.GetCultureInfo("en-US").Clone(), CultureInfo)
+            english.DateTimeFormat.ShortDatePattern = culture.DateTimeFormat.ShortDatePattern
+            english.DateTimeFormat.FirstDayOfWeek = culture.DateTimeFormat.FirstDayOfWeek
+            Threading.Thread.CurrentThread.CurrentCulture = english
+            Try
+                MyBase.OnPaint(e)
+            Finally
+                Threading.Thread.CurrentThread.CurrentCulture = culture
+            End Try
         End Sub
 
         ''' <summary>The chosen date.</summary>
