@@ -222,8 +222,7 @@ Public Class PaymentsTests
             Dim added As DataGridViewRow = Assert.Single(types.SelectedRows.Cast(Of DataGridViewRow)())
             Assert.Equal("Gift card " & m_Key, CStr(CType(added.DataBoundItem, DataRowView)("Name")))
 
-            ' The type the user added is not a built-in one: Edit opens it.
-            types.CurrentCell = added.Cells(types.Columns.Cast(Of DataGridViewColumn)().First(Function(c) c.Visible).Index)
+            ' The type the user added is the current one and not a built-in one: Edit opens it.
             Using dialog As Timer = WhenShown(Of PaymentTypesEditForm)(
                 Sub(box)
                     Find(Of TextBox)(box, "tbName").Text = "Gift voucher " & m_Key
