@@ -105,6 +105,21 @@ Friend Module DocumentsTestData
         Return timer
     End Function
 
+    ''' <summary>Answers every question the program asks with the button of that text (else closes it), keeping its text.</summary>
+    Public Function Answer(ByVal button As String, ByVal messages As List(Of String)) As Timer
+        Dim timer As New Timer() With {.Interval = 50}
+        AddHandler timer.Tick,
+            Sub(sender As Object, e As EventArgs)
+                For Each box As MessageForm In Application.OpenForms.OfType(Of MessageForm)().Where(Function(f) f.Visible).ToList()
+                    messages.Add(String.Join(" ", box.Controls.Cast(Of Control)().Select(Function(c) c.Text)))
+                    Dim choice As Button = box.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Text = button)
+                    If choice IsNot Nothing Then choice.PerformClick() Else box.Close()
+                Next
+            End Sub
+        timer.Start()
+        Return timer
+    End Function
+
     ''' <summary>Closes every message box shown (an error report too), keeping its text.</summary>
     Public Function CloseMessages(ByVal messages As List(Of String)) As Timer
         Return WhenShown(Of MessageForm)(Sub(box)

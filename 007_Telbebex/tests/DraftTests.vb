@@ -36,20 +36,6 @@ Public Class DraftTests
         m_Database.Dispose()
     End Sub
 
-    ''' <summary>Answers every question of the program with the button given, keeping its text.</summary>
-    Private Function Answer(ByVal button As String) As Timer
-        Dim timer As New Timer() With {.Interval = 50}
-        AddHandler timer.Tick,
-            Sub()
-                For Each box As MessageForm In Application.OpenForms.OfType(Of MessageForm)().Where(Function(f) f.Visible).ToList()
-                    m_Messages.Add(String.Join(" ", box.Controls.Cast(Of Control)().Select(Function(c) c.Text)))
-                    box.Controls.OfType(Of Button)().First(Function(b) b.Text = button).PerformClick()
-                Next
-            End Sub
-        timer.Start()
-        Return timer
-    End Function
-
     <Fact>
     Public Sub NewSale_IsWrittenAsADraftEvery30Seconds_AndOfferedOnReopen()
         Dim sale As New SaleForm(New Sale(m_Database, m_Database, m_Config, TOperType.Sale))
@@ -64,20 +50,20 @@ Public Class DraftTests
             Application.DoEvents()
             Threading.Thread.Sleep(50)
         End While
-        Using answers As Timer = Answer("Yes")
+        Using answers As Timer = DocumentsTestData.Answer("Yes", m_Messages)
             sale.Close()
         End Using
 
         ' The next sale offers the unfinished one: Yes brings the apples back.
         Dim again As SaleForm
-        Using answers As Timer = Answer("Yes")
+        Using answers As Timer = DocumentsTestData.Answer("Yes", m_Messages)
             again = New SaleForm(New Sale(m_Database, m_Database, m_Config, TOperType.Sale))
             again.Show()
             DocumentsTestData.WaitUntil(Function() CInt(again.Operation.OperationTable.Rows(0)("GoodID")) = m_Key)
         End Using
         Assert.Equal(2.0, CDbl(again.Operation.OperationTable.Rows(0)("Quantity")))
         Assert.NotEmpty(m_Messages)
-        Using answers As Timer = Answer("Yes")
+        Using answers As Timer = DocumentsTestData.Answer("Yes", m_Messages)
             again.Close()
         End Using
     End Sub

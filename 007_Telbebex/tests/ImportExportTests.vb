@@ -145,21 +145,6 @@ Public Class ImportExportTests
         Assert.Equal("P-" & m_Key, payment("Code"))
     End Sub
 
-    ''' <summary>Answers every question the program asks with the button of that text, keeping the question.</summary>
-    Private Function Answer(ByVal button As String) As Timer
-        Dim timer As New Timer() With {.Interval = 50}
-        AddHandler timer.Tick,
-            Sub()
-                For Each box As MessageForm In Application.OpenForms.OfType(Of MessageForm)().Where(Function(f) f.Visible).ToList()
-                    m_Messages.Add(String.Join(" ", box.Controls.Cast(Of Control)().Select(Function(c) c.Text)))
-                    Dim choice As Button = box.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Text = button)
-                    If choice IsNot Nothing Then choice.PerformClick() Else box.Close()
-                Next
-            End Sub
-        timer.Start()
-        Return timer
-    End Function
-
     ''' <summary>Types the file's name in the next file window (Mono's open or save window) and confirms it, as the user does.</summary>
     Private Shared Function ChooseFile(ByVal fileName As String) As Timer
         Dim timer As New Timer() With {.Interval = 100}
@@ -199,7 +184,7 @@ Public Class ImportExportTests
         ' The auditor page: the first warehouse's location and today, Export, the file; the second's partner, location
         ' and operator, Import, the file, Yes.
         For Each db As Database In {m_Database, m_Second}
-            Using answers As Timer = Answer("Yes"), chooser As Timer = ChooseFile(file)
+            Using answers As Timer = DocumentsTestData.Answer("Yes", m_Messages), chooser As Timer = ChooseFile(file)
                 Using form As New ImportExportOperations(db, New Configuration() With {.ActiveUserID = ids(2), .Country = TCountry.Bulgaria}, "Tester")
                     form.Show()
                     ShowPage(form, 5)
@@ -432,7 +417,7 @@ Public Class ImportExportTests
             Dim row As DataRow = Assert.Single(document.Operation.OperationTable.Select("GoodID = " & flour))
             Assert.Equal(6.0, CDbl(row("Quantity")))
             ' Saved, it is dated as the program's own documents are: the day, without the time.
-            Using Answer("No")
+            Using DocumentsTestData.Answer("No", m_Messages)
                 Part(Of Button)(document, "btnSave").PerformClick()
                 document.Close()
             End Using

@@ -107,18 +107,12 @@ Public Class StockDocumentFormsTests
 
     ''' <summary>Answers every question the program asks with the button of that text, keeping the question; OKs a payment.</summary>
     Private Function Answer(ByVal button As String) As Timer
-        Dim timer As New Timer() With {.Interval = 50}
+        Dim timer As Timer = DocumentsTestData.Answer(button, m_Messages)
         AddHandler timer.Tick,
             Sub(sender As Object, e As EventArgs)
-                For Each box As MessageForm In Application.OpenForms.OfType(Of MessageForm)().Where(Function(f) f.Visible).ToList()
-                    m_Messages.Add(String.Join(" ", box.Controls.Cast(Of Control)().Select(Function(c) c.Text)))
-                    Dim choice As Button = box.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Text = button)
-                    If choice IsNot Nothing Then choice.PerformClick() Else box.Close()
-                Next
                 ' A sale's payment is taken as the window offers it.
                 Application.OpenForms.OfType(Of PaymentsEditForm)().Where(Function(f) f.Visible).ToList().ForEach(Sub(f) DocumentsTestData.Find(Of Button)(f, "btnOK").PerformClick())
             End Sub
-        timer.Start()
         Return timer
     End Function
 
