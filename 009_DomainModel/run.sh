@@ -21,7 +21,10 @@ SMTP_PORT="${STORE_SMTP_PORT:-2525}"
 stop() {
   for name in nginx fastcgi smtp speedy; do
     if [ -f "$RUN/$name.pid" ]; then
-      kill "$(cat "$RUN/$name.pid")" 2>/dev/null || true
+      pid="$(cat "$RUN/$name.pid")"
+      kill "$pid" 2>/dev/null || true
+      # waits until the process has ended and let go of its port, so that a start right after takes it
+      for _ in $(seq 1 100); do kill -0 "$pid" 2>/dev/null || break; sleep 0.1; done
       rm -f "$RUN/$name.pid"
     fi
   done
