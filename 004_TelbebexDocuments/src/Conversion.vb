@@ -113,6 +113,19 @@ Public Class Conversion
                     m_changeFlag = True
                 End If
 
+                ' A setup written while the dictionary above ended at entry 31 has the documents
+                ' of entries 32-35 without a printer row: they get the default printer.
+                For Each rowDocument As DataRow In m_dsConfig.Tables("Document").Rows
+                    If (CInt(rowDocument("EntryID")) >= 32) AndAlso (rowDocument.GetChildRows("Document_Printer").Length = 0) Then
+                        Dim rowPrinter As DataRow = m_dsConfig.Tables("Printer").NewRow
+                        rowPrinter("Document_Id") = rowDocument("Document_Id")
+                        rowPrinter("Path") = "0"
+                        rowPrinter("Copies") = 1
+                        m_dsConfig.Tables("Printer").Rows.Add(rowPrinter)
+                        m_changeFlag = True
+                    End If
+                Next
+
                 ' The stored version becomes the assembly's version, not the last step
                 ' reached. It is only written when some step ran.
                 If m_changeFlag Then _
@@ -516,6 +529,10 @@ Public Class Conversion
         sqlQueryID2OperType.Add(29, 0)
         sqlQueryID2OperType.Add(30, 0)
         sqlQueryID2OperType.Add(31, 0)
+        sqlQueryID2OperType.Add(32, 0)
+        sqlQueryID2OperType.Add(33, 0)
+        sqlQueryID2OperType.Add(34, 0)
+        sqlQueryID2OperType.Add(35, 0)
         Return sqlQueryID2OperType
     End Function
 

@@ -1,4 +1,5 @@
 Imports System.Windows.Forms
+Imports System.Xml.Linq
 Imports Telbebex.Common.CommonModule
 Imports Telbebex.Controls
 Imports Telbebex.Operations
@@ -218,6 +219,45 @@ Public Class DocumentsManagerTests
                 End Using
                 Assert.True(asked, "Printing the sale did not ask which documents to print.")
                 Assert.Empty(m_Messages)
+            Finally
+                If kept Is Nothing Then IO.File.Delete(configFile) Else IO.File.WriteAllText(configFile, kept)
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PrintSettings_TheLastFourOperations_ShowTheirPrinter_AlsoInASettingsFileWrittenWithout()
+        Dim lastFour As String() = {"ConsigGivingBySupplier", "ConsigReturnBySupplier", "ReceivedDebitNote", "ReceivedCreditNote"}
+        Using main As MainForm = TestData.OpenMainWindow(m_Key)
+            Dim configFile As String = New Documents.PrintCenter(main.DatabaseApplication, main.Config).ConfigFileName
+            Dim kept As String = If(IO.File.Exists(configFile), IO.File.ReadAllText(configFile), Nothing)
+            IO.File.Delete(configFile)
+            Try
+                ' The first opening writes the settings file; then the same file as it was written without their printer rows.
+                For Each written As Boolean In {False, True}
+                    If written Then
+                        Dim file As XDocument = XDocument.Load(configFile)
+                        file.Root.Elements("Document").Where(Function(d) CInt(d.Element("EntryID")) >= 32).Elements("Printer").Remove()
+                        file.Save(configFile)
+                    End If
+                    main.MainMenuStrip.Items.OfType(Of ToolStripMenuItem)().First(Function(menu) menu.Text = "&File").
+                        DropDownItems.OfType(Of ToolStripMenuItem)().First(Function(item) item.Text = "&Print settings").PerformClick()
+                    Dim settings As Documents.PrintController = Assert.Single(main.MdiChildren.OfType(Of Documents.PrintController)())
+                    Dim operations As DataGridView = DocumentsTestData.Find(Of DataGridView)(settings, "dgOperations")
+                    Dim printers As DataGridView = DocumentsTestData.Find(Of DataGridView)(settings, "dgPrinters")
+                    For Each key As String In lastFour
+                        operations.CurrentCell = operations.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells("clnKey").Value) = key).Cells("clnOperationName")
+                        Assert.Equal("0", CStr(printers.Rows(0).Cells("clnPrinterName").Value))
+                    Next
+                    ' Received credit note, the last one chosen: two copies on the default printer, Save.
+                    printers.CurrentCell = printers.Rows(0).Cells("clnCopies")
+                    printers.BeginEdit(True)
+                    printers.EditingControl.Text = "2"
+                    printers.EndEdit()
+                    DocumentsTestData.Find(Of Button)(settings, "btnSave").PerformClick()
+                    Dim saved As XElement = XDocument.Load(configFile).Root.Elements("Document").Single(Function(d) CInt(d.Element("EntryID")) = 35)
+                    Assert.Equal({"0", "2"}, {CStr(saved.Element("Printer").Element("Path")), CStr(saved.Element("Printer").Element("Copies"))})
+                Next
             Finally
                 If kept Is Nothing Then IO.File.Delete(configFile) Else IO.File.WriteAllText(configFile, kept)
             End Try
