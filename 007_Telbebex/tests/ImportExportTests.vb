@@ -211,9 +211,9 @@ Public Class ImportExportTests
     End Sub
 
     <Fact>
-    Public Sub SaleMadeOnMWPLight_IsImportedWithItsAmountDueAndItsPayment()
-        ' A sale made on the device: 2 x nails at 3.00 and 0.60 VAT, paid 7.20, in a transfer file of the exchange folder
-        ' (the application data folder, here the test's own).
+    Public Sub SaleMadeOnMWPLight_IsImportedOnItsDayWithItsAmountDueAndItsPayment()
+        ' A sale made on the device at 14:32:10: 2 x nails at 3.00 and 0.60 VAT, paid 7.20, in a transfer file of the
+        ' exchange folder (the application data folder, here the test's own).
         Dim ids As Integer() = AddNomenclatures(m_Database)
         Dim nails As Integer = AddGood(m_Database, "N", "Nails", 2)
         Dim data As New DataSet("MWPLight")
@@ -221,12 +221,13 @@ Public Class ImportExportTests
         For Each column As String In {"OperType", "Acct", "GoodID", "PartnerID", "ObjectID", "OperatorID", "Qtty", "PriceIn", "PriceOut", "VATOut", "Date"}
             operations.Columns.Add(column, If(column = "Date", GetType(Date), GetType(Double)))
         Next
-        operations.Rows.Add(CInt(TOperType.Sale), 1, nails, ids(1), ids(0), ids(2), 2, 2, 3, 0.6, Today)
+        Dim made As Date = Today.Add(New TimeSpan(14, 32, 10))
+        operations.Rows.Add(CInt(TOperType.Sale), 1, nails, ids(1), ids(0), ids(2), 2, 2, 3, 0.6, made)
         Dim payments As DataTable = data.Tables.Add("payments")
         For Each column As String In {"OperType", "Acct", "Qtty", "Type", "Date"}
             payments.Columns.Add(column, If(column = "Date", GetType(Date), GetType(Double)))
         Next
-        payments.Rows.Add(CInt(TOperType.Sale), 1, 7.2, 1, Today)
+        payments.Rows.Add(CInt(TOperType.Sale), 1, 7.2, 1, made)
         Dim config As New Configuration() With {.ActiveUserID = ids(2), .Country = TCountry.Bulgaria, .VATPrice = False}
 
         Dim configHome As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
@@ -245,11 +246,13 @@ Public Class ImportExportTests
             Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", configHome)
         End Try
 
-        ' The sale is saved as the program saves its own: the amount due (Mode -1) and the payment (Mode 1), so the
-        ' partner owes nothing; the nails have left the store.
+        ' The sale is saved as the program saves its own: on its day (as the auditor export and Delete period take a day),
+        ' the amount due (Mode -1) and the payment (Mode 1), so the partner owes nothing; the nails have left the store.
         Dim acct As Object = m_Database.ExecuteScalar("SELECT Acct FROM operations WHERE OperType = ? AND GoodID = ?", CInt(TOperType.Sale), nails)
         Assert.True(acct IsNot Nothing, "No sale was imported. Messages: " & String.Join(" | ", m_Messages))
-        Dim rows As DataTable = m_Database.ExecuteDataset("SELECT Mode, Qtty, PartnerID FROM payments WHERE OperType = ? AND Acct = ? ORDER BY Mode", CInt(TOperType.Sale), acct).Tables(0)
+        Assert.Equal(Today, CDate(m_Database.ExecuteScalar("SELECT [Date] FROM operations WHERE OperType = ? AND Acct = ?", CInt(TOperType.Sale), acct)))
+        Dim rows As DataTable = m_Database.ExecuteDataset("SELECT Mode, Qtty, PartnerID, [Date] FROM payments WHERE OperType = ? AND Acct = ? ORDER BY Mode", CInt(TOperType.Sale), acct).Tables(0)
+        Assert.Equal({Today, Today}, rows.Rows.Cast(Of DataRow)().Select(Function(row) CDate(row("Date"))))
         Assert.Equal({-1, 1}, rows.Rows.Cast(Of DataRow)().Select(Function(row) CInt(row("Mode"))))
         Assert.Equal({7.2, 7.2}, rows.Rows.Cast(Of DataRow)().Select(Function(row) CDbl(row("Qtty"))))
         Assert.Equal(0.0, CDbl(m_Database.ExecuteScalar("SELECT SUM(Qtty * Mode) FROM payments WHERE PartnerID = ?", ids(1))))

@@ -134,7 +134,7 @@ Partial Public Class ImportExportOperations
                         Dim due As Double = operationsTable.Select("OperType = " & operType & " AND Acct = " & CInt(row("Acct"))).Sum(
                             Function(line) CDbl(line("Qtty")) * If(operType = TOperType.Delivery, CDbl(Field(line, "PriceIn", 0)),
                                                                    CDbl(Field(line, "PriceOut", 0)) + If(config.VATPrice, 0, CDbl(Field(line, "VATOut", 0)))))
-                        InsertDuePayment(htDocNumbers(key), operType, ResolveWHPLPartner(row("PartnerID")), CInt(row("ObjectID")), CDate(row("Date")), due)
+                        InsertDuePayment(htDocNumbers(key), operType, ResolveWHPLPartner(row("PartnerID")), CInt(row("ObjectID")), CDate(row("Date")).Date, due)
                     End If
                     Dim goodID As Integer = ResolveWHPLItem(row("GoodID"))
                     Dim partnerID As Integer = ResolveWHPLPartner(row("PartnerID"))
@@ -146,7 +146,7 @@ Partial Public Class ImportExportOperations
                                                   "VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?)",
                                                   operType, htDocNumbers(key), goodID, partnerID, objectID, Field(row, "OperatorID", config.ActiveUserID),
                                                   qtty, sign, Field(row, "PriceIn", 0), Field(row, "PriceOut", 0), 0, Field(row, "VATOut", 0),
-                                                  Field(row, "Discount", 0), 1, 1, CDate(row("Date")), " ", 1, Field(row, "Note", String.Empty),
+                                                  Field(row, "Discount", 0), 1, 1, CDate(row("Date")).Date, " ", 1, Field(row, "Note", String.Empty),
                                                   0, config.ActiveUserID, Now)
                     If sign <> 0 Then
                         If config.Lot Then
@@ -169,8 +169,8 @@ Partial Public Class ImportExportOperations
                         dbApplication.ExecuteNonQuery("INSERT INTO payments (Acct, OperType, PartnerID, Qtty, Mode, Sign, [Date], UserID, ObjectID, Type, EndDate, UserRealTime) " &
                                                       "VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?)",
                                                       htDocNumbers(key), CInt(payment("OperType")), ResolveWHPLPartner(document("PartnerID")), CDbl(payment("Qtty")), 1,
-                                                      GetPaymentSign(CType(CInt(payment("OperType")), TOperType)), CDate(payment("Date")), config.ActiveUserID,
-                                                      CInt(document("ObjectID")), Field(payment, "Type", 1), CDate(payment("Date")), Now)
+                                                      GetPaymentSign(CType(CInt(payment("OperType")), TOperType)), CDate(payment("Date")).Date, config.ActiveUserID,
+                                                      CInt(document("ObjectID")), Field(payment, "Type", 1), CDate(payment("Date")).Date, Now)
                     Next
                 End If
                 dbApplication.CommitTransaction()
