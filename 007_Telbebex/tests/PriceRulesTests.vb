@@ -1,3 +1,4 @@
+Imports System.Windows.Forms
 Imports Telbebex.Common.CommonModule
 Imports Telbebex.Operations
 Imports Telbebex.Operations.PriceRules
@@ -6,7 +7,7 @@ Imports Xunit
 
 ''' <summary>
 ''' Price rules: a rule of the price rules table applied to a sale line on the warehouse database (MariaDB), as the
-''' sale form applies them, and the interpreter on the rows of a document.
+''' sale form applies them, the interpreter on the rows of a document, and the price rules window of the main window.
 ''' </summary>
 Public Class PriceRulesTests
     Implements IDisposable
@@ -18,7 +19,7 @@ Public Class PriceRulesTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         If m_Database Is Nothing Then Return
-        m_Database.ExecuteNonQuery("DELETE FROM pricerules WHERE Name = ?", "Rule " & m_Key)
+        m_Database.ExecuteNonQuery("DELETE FROM pricerules WHERE Name LIKE ?", "Rule " & m_Key & "%")
         m_Database.ExecuteNonQuery("DELETE FROM goods WHERE Code = ?", "G" & m_Key)
         TestData.Remove(m_Database, m_Key)
         m_Database.Dispose()
@@ -54,6 +55,40 @@ Public Class PriceRulesTests
 
         Assert.Equal(10.0, CDbl(sale.OperationTable.Rows(0)("Discount")), 6)
         Assert.Equal(12.0, CDbl(sale.OperationTable.Rows(0)("Quantity")), 6)
+    End Sub
+
+    <Fact>
+    Public Sub PriceRulesWindow_OfTwoRules_OpensFromTheProductionMenu_AndARuleEditedThereSaves()
+        m_Database = TestData.OpenDatabase()
+        Dim userID As Integer = TestData.AddUser(m_Database, m_Key)
+        For Each name As String In {"Rule " & m_Key, "Rule " & m_Key & " b"}
+            m_Database.ExecuteNonQuery("INSERT INTO pricerules (Name, Formula, Enabled, Priority) VALUES (?, ?, ?, ?)", name, "IF (goodqttysum>=10) THEN Discount=10", -1, 1)
+        Next
+        Dim messages As New List(Of String)
+        Using main As MainForm = TestData.OpenMainWindow(userID)
+            ' Production > Price rules: the window fills its list of the rules as it opens (with two it ended the program).
+            Dim production As ToolStripMenuItem = main.MainMenuStrip.Items.OfType(Of ToolStripMenuItem)().First(Function(menu) menu.Text = "&Production")
+            production.DropDownItems.OfType(Of ToolStripMenuItem)().First(Function(item) item.Text = "Price rules").PerformClick()
+            Dim window As PriceRulesForm = Assert.Single(main.MdiChildren.OfType(Of PriceRulesForm)())
+            ' The first rule, Edit rule: Next through the wizard to its last step, Is active off, Finish; then OK.
+            Dim rules As CheckedListBox = DocumentsTestData.Find(Of CheckedListBox)(window, "clbRulesNames")
+            rules.SelectedIndex = rules.Items.Cast(Of DataRowView)().ToList().FindIndex(Function(row) CStr(row("Name")) = "Rule " & m_Key)
+            Using DocumentsTestData.WhenShown(Of PriceRulesEditForm)(
+                Sub(edit)
+                    For stepNumber As Integer = 1 To 3
+                        DocumentsTestData.Find(Of Button)(edit, "btnNext").PerformClick()
+                    Next
+                    DocumentsTestData.Find(Of CheckBox)(edit, "cbIsActive").Checked = False
+                    DocumentsTestData.Find(Of Button)(edit, "btnFinish").PerformClick()
+                End Sub, messages)
+                Dim toolbar As ToolBar = DocumentsTestData.Find(Of ToolBar)(window, "tsRules")
+                GetType(ToolBar).GetMethod("OnButtonClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(toolbar, {New ToolBarButtonClickEventArgs(toolbar.Buttons(1))})
+            End Using
+            DocumentsTestData.Find(Of Button)(window, "btnOK").PerformClick()
+        End Using
+
+        Assert.True(0 = CInt(m_Database.ExecuteScalar("SELECT Enabled FROM pricerules WHERE Name = ?", "Rule " & m_Key)), String.Join(" | ", messages))
+        Assert.Equal(-1, CInt(m_Database.ExecuteScalar("SELECT Enabled FROM pricerules WHERE Name = ?", "Rule " & m_Key & " b")))
     End Sub
 
     <Fact>

@@ -519,7 +519,8 @@ Public Class PriceRulesForm
 
     ''' <summary>
     ''' Rebuilds the bound table from arrRules in priority order. bListLoadFlag keeps
-    ''' clbRulesNames_ItemCheck from treating the check updates below as user edits.
+    ''' clbRulesNames_ItemCheck from treating the check updates below as user edits, and
+    ''' clbRulesNames_SelectedIndexChanged from describing a row the refill removed.
     ''' </summary>
     Private Sub ShowRules()
         bListLoadFlag = True
@@ -1118,7 +1119,7 @@ Public Class PriceRulesForm
     End Sub
 
     Private Sub clbRulesNames_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles clbRulesNames.SelectedIndexChanged
-        SetSelectedRuleDescription()
+        If Not bListLoadFlag Then SetSelectedRuleDescription()
     End Sub
 
 #Region " Toolbar buttons "
