@@ -83,7 +83,7 @@ Partial Class OperationsForm
         Me.dgView.RowHeadersWidth = 21
         Me.dgView.RowHeadersWidthSizeMode = System.Windows.Forms.DataGridViewRowHeadersWidthSizeMode.DisableResizing
         Me.dgView.RowTemplate.Height = 18
-        Me.dgView.Size = New System.Drawing.Size(864, 335)
+        Me.dgView.Size = New System.Drawing.Size(864, 317)
         Me.dgView.TabIndex = 3
         '
         'tbPartner
@@ -440,7 +440,7 @@ Partial Class OperationsForm
         Me.SummaryInfoLayoutPanel.Controls.Add(Me.lblRowsCountShort, 0, 0)
         Me.SummaryInfoLayoutPanel.Controls.Add(Me.lblBaseMeasureShort, 1, 0)
         Me.SummaryInfoLayoutPanel.Controls.Add(Me.lblAdditionalMeasureShort, 2, 0)
-        Me.SummaryInfoLayoutPanel.Location = New System.Drawing.Point(152, 478)
+        Me.SummaryInfoLayoutPanel.Location = New System.Drawing.Point(152, 449)
         Me.SummaryInfoLayoutPanel.Name = "SummaryInfoLayoutPanel"
         Me.SummaryInfoLayoutPanel.RowCount = 1
         Me.SummaryInfoLayoutPanel.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 100.0!))

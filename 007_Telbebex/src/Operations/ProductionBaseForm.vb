@@ -159,7 +159,7 @@ Public Partial Class ProductionBaseForm
     Private Sub ProductionForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' The margins are scaled by the DPI ratios so the main grid keeps its place below the
         ' raw-material grid at any display scaling.
-        Dim newSize As New Size(Me.Width - CInt(40 * CommonModule.DpiXRatio), Me.Height - dgViewRaw.Height - CInt(228 * CommonModule.DpiYRatio))
+        Dim newSize As New Size(Me.Width - CInt(40 * CommonModule.DpiXRatio), Me.Height - dgViewRaw.Height - CInt(246 * CommonModule.DpiYRatio))
         Dim newLocation = dgView.Location
         ' The main grid starts 5 pixels below the raw-material grid.
         newLocation = New Point(newLocation.X, dgViewRaw.Bottom + 5)
