@@ -20,7 +20,7 @@ Partial Public Class TouchScreenNewForm
     Inherits OperationsForm
 
     Private Sub TouchScreenForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        ResizePanelButtons(pnlNumPad, MillimetresToPixels(NumPadButtonSize), MillimetresToPoints(NUMPAD_FONT_SIZE))
+        ResizePanelButtons(pnlNumPad, MillimetresToPixels(NumPadButtonSize), MillimetresToPoints(11)) ' a line of 12 mm is taller than the button's text area: Mono drew no digit
         ResizePanelButtons(pnlTop, MillimetresToPixels(TopButtonsSize), MillimetresToPoints(PARTNER_FONT_SIZE))
 
         ResizePanelButtons(pnlPayments, MillimetresToPixels(NumPadButtonSize), MillimetresToPoints(4.5))
