@@ -135,7 +135,7 @@ Partial Class PaymentsListForm
         '
         Me.lblPayDate.Location = New System.Drawing.Point(3, 91)
         Me.lblPayDate.Name = "lblPayDate"
-        Me.lblPayDate.Size = New System.Drawing.Size(100, 13)
+        Me.lblPayDate.Size = New System.Drawing.Size(100, 17)
         Me.lblPayDate.TabIndex = 87
         Me.lblPayDate.Text = "Дата на падеж"
         '
