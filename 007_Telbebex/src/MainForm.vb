@@ -53,7 +53,12 @@ Public Class MainForm
         Operations.ProductionJobs.AddProductionJobs(Me)
         AddJob(mnuPayments, "&Payments", Function() New Operations.PaymentsForm(m_dbApplication, m_dbReplication, m_config))
         AddJob(mnuPayments, "&Advance payment", Function() New AdvancePaymentForm(m_dbApplication, m_dbReplication, m_config))
-        AddJob(mnuPayments, "&Bank payments import", Function() New Operations.PaymentsImport.PaymentsImportForm(m_dbApplication, m_config))
+        ' The bank payments import is a window: its Cancel (a dialog's DialogResult) closes it.
+        AddJob(mnuPayments, "&Bank payments import", Function()
+                                                          Dim import As New Operations.PaymentsImport.PaymentsImportForm(m_dbApplication, m_config)
+                                                          AddHandler import.btnCancel.Click, Sub() import.Close()
+                                                          Return import
+                                                      End Function)
         ' The payment types are a dialog (its OK and Cancel close it).
         AddJob(mnuPayments, "Payment &types", Function()
                                                    Using types As New Operations.PaymentTypesForm(m_dbApplication, m_dbReplication)

@@ -210,6 +210,17 @@ Public Class PaymentsTests
     End Sub
 
     <Fact>
+    Public Sub BankPaymentsImport_FromThePaymentsMenu_IsClosedByCancel()
+        Using main As MainForm = TestData.OpenMainWindow(m_UserID)
+            Dim payments As ToolStripMenuItem = main.MainMenuStrip.Items.OfType(Of ToolStripMenuItem)().First(Function(menu) menu.Text = "P&ayments")
+            payments.DropDownItems.OfType(Of ToolStripMenuItem)().First(Function(item) item.Text = "&Bank payments import").PerformClick()
+            Find(Of Button)(Assert.Single(main.MdiChildren.OfType(Of PaymentsImportForm)()), "btnCancel").PerformClick()
+            Application.DoEvents()
+            Assert.Empty(main.MdiChildren.OfType(Of PaymentsImportForm)())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub NewPaymentType_IsSavedAndSelected_AndCanBeEdited()
         Using form As New PaymentTypesForm(m_Database, m_Database)
             form.Show()
