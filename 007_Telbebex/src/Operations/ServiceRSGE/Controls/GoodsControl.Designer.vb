@@ -53,7 +53,8 @@ Namespace Operations.ServiceRSGE.Controls
             Me.dataGridView.ReadOnly = True
             Me.dataGridView.RowHeadersWidth = 16
             Me.dataGridView.RowHeadersWidthSizeMode = System.Windows.Forms.DataGridViewRowHeadersWidthSizeMode.DisableResizing
-            Me.dataGridView.RowTemplate.Height = 17
+            ' Mono draws no text in rows lower than 20.
+            Me.dataGridView.RowTemplate.Height = 20
             Me.dataGridView.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
             Me.dataGridView.ShowCellToolTips = False
             Me.dataGridView.Size = New System.Drawing.Size(715, 328)

@@ -105,7 +105,8 @@ Partial Class DownloadingPage
         Me.dgvWaybills.RowHeadersWidthSizeMode = System.Windows.Forms.DataGridViewRowHeadersWidthSizeMode.DisableResizing
         DataGridViewCellStyle2.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleCenter
         Me.dgvWaybills.RowsDefaultCellStyle = DataGridViewCellStyle2
-        Me.dgvWaybills.RowTemplate.Height = 17
+        ' Mono draws no text in rows lower than 20.
+        Me.dgvWaybills.RowTemplate.Height = 20
         Me.dgvWaybills.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
         Me.dgvWaybills.ShowCellToolTips = False
         Me.dgvWaybills.Size = New System.Drawing.Size(768, 253)

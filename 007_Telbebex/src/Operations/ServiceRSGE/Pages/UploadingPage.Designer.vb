@@ -595,7 +595,8 @@ Partial Class UploadingPage
         Me.dataGridView.RowHeadersWidthSizeMode = System.Windows.Forms.DataGridViewRowHeadersWidthSizeMode.DisableResizing
         DataGridViewCellStyle2.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleCenter
         Me.dataGridView.RowsDefaultCellStyle = DataGridViewCellStyle2
-        Me.dataGridView.RowTemplate.Height = 17
+        ' Mono draws no text in rows lower than 20.
+        Me.dataGridView.RowTemplate.Height = 20
         Me.dataGridView.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.CellSelect
         Me.dataGridView.ShowCellToolTips = False
         Me.dataGridView.Size = New System.Drawing.Size(895, 311)
