@@ -299,6 +299,8 @@ Public Class UploadingPage
     Private Sub DataGridView_KeyDown(sender As System.Object, e As System.Windows.Forms.KeyEventArgs) Handles dataGridView.KeyDown
         If e.KeyCode = Keys.Escape Then
             If dataGridView.DataSource Is _detailsSource Then
+                ' The Measure combo column inserted for the goods does not belong to the list of sales.
+                dataGridView.Columns.Remove(Telbebex.Resources.Dictionary.GetResource("strMeasure"))
                 dataGridView.Display(Me._waybillSource)
             End If
         End If
