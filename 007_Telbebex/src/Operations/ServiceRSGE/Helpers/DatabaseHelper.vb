@@ -87,8 +87,8 @@ Namespace Operations.ServiceRSGE.Helpers
         End Function
 
         Friend Shared Sub LoadWaybillDetails(ByRef dataTable As System.Data.DataTable, acct As Integer)
-            ' Total is worked out per row, for example 3 × 2.50 = 7.50.
-            Dim commandText As String = "SELECT Acct as WaybillNumber, Goods.Name2 as ProductName, Goods.BarCode1 as Barcode, Goods.Measure1 as Measure, " &
+            ' Total is worked out per row, for example 3 × 2.50 = 7.50. A good without a second name goes by its name.
+            Dim commandText As String = "SELECT Acct as WaybillNumber, ISNULL(NULLIF(Goods.Name2, ''), Goods.Name) as ProductName, Goods.BarCode1 as Barcode, Goods.Measure1 as Measure, " &
                                         "Operations.Qtty as Quantity, Operations.PriceOut as Price, Operations.PriceOut * Operations.Qtty as Total " &
                                         "FROM Operations, Goods " &
                                         $"WHERE Operations.GoodID = Goods.ID AND Operations.Acct = {acct}"
