@@ -127,9 +127,9 @@ Namespace Operations.ServiceRSGE.Helpers
 			Dim result As New ImportOperationTable()
 			goods.ForEach(Sub(good)
 							  Dim convertedGoodRow As ImportOperationRow = result.NewImportOperationRow()
-							  ' The lookup uses BarCode1 only, so the good must already exist
-							  ' locally under that barcode.
-							  convertedGoodRow.ItemID = Helpers.DatabaseHelper.GetGoodIdByBarcode(good.Barcode)
+							  ' The lookup uses BarCode1 only (the name for a good without a barcode), so
+							  ' the good must already exist locally.
+							  convertedGoodRow.ItemID = Helpers.DatabaseHelper.GetGoodIdByBarcode(good.Barcode, good.Name)
 							  convertedGoodRow.PriceOut = CType(good.Price, Double?)
 							  convertedGoodRow.Quantity = CType(good.Quantity, Double)
 							  convertedGoodRow.PartnerID = partnerId

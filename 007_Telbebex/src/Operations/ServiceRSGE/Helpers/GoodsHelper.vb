@@ -22,9 +22,10 @@ Namespace Operations.ServiceRSGE.Helpers
         End Sub
 
         Private Shared Sub FindGoodInDatabase(good As GoodDTO)
+            ' A good with no barcode matches no row (it is added as a new good).
+            If String.IsNullOrEmpty(good.Barcode) Then Return
             For Each dataRow As DataRow In _databaseGoods.Rows
-                ' In VB string = treats Nothing as empty, so a good with no barcode matches the
-                ' first row that has any empty barcode. The first matching row wins.
+                ' The first matching row wins.
                 If dataRow.Field(Of String)("BarCode1") = good.Barcode Or
                     dataRow.Field(Of String)("BarCode2") = good.Barcode Or
                     dataRow.Field(Of String)("BarCode3") = good.Barcode Then
