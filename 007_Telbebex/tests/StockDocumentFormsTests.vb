@@ -55,8 +55,9 @@ Public Class StockDocumentFormsTests
         Next
         m_Database.ExecuteNonQuery("DELETE FROM operations WHERE ObjectID = ? OR PartnerID = ?", m_LocationID, m_PartnerID)
         m_Database.ExecuteNonQuery("DELETE FROM pricerules WHERE Name = ?", "Rule " & m_Key)
-        m_Database.ExecuteNonQuery("DELETE FROM store WHERE GoodID IN (?, ?)", m_Goods(0), m_Goods(1))
-        m_Database.ExecuteNonQuery("DELETE FROM goods WHERE ID IN (?, ?)", m_Goods(0), m_Goods(1))
+        ' The goods and those of their names that the RS.GE download added.
+        m_Database.ExecuteNonQuery("DELETE FROM store WHERE GoodID IN (SELECT ID FROM goods WHERE Name IN (?, ?))", "Apple" & m_Letters, "Pear" & m_Letters)
+        m_Database.ExecuteNonQuery("DELETE FROM goods WHERE Name IN (?, ?)", "Apple" & m_Letters, "Pear" & m_Letters)
         m_Database.ExecuteNonQuery("DELETE FROM objects WHERE ID = ?", m_LocationID)
         m_Database.ExecuteNonQuery("DELETE FROM partners WHERE ID = ?", m_PartnerID)
         m_Database.ExecuteNonQuery("DELETE FROM users WHERE ID = ?", m_UserID)
@@ -283,39 +284,79 @@ Public Class StockDocumentFormsTests
     End Sub
 
     <Fact>
-    Public Sub ReceivedRSGEWaybill_OpensAsAnAdvancedPurchaseWithItsGoods_AndItSaves()
-        ' The partner is the seller (its TIN), the goods are known by their barcodes and kept at the first location too.
-        m_Database.ExecuteNonQuery("UPDATE partners SET Bulstat = ? WHERE ID = ?", "206322102", m_PartnerID)
-        m_Database.ExecuteNonQuery("UPDATE goods SET BarCode1 = Code WHERE ID IN (?, ?)", m_Goods(0), m_Goods(1))
-        m_Database.ExecuteNonQuery("INSERT INTO store (ObjectID, GoodID, Qtty, Price) SELECT 1, ID, 0, PriceIn FROM goods WHERE ID IN (?, ?)", m_Goods(0), m_Goods(1))
-        Using services As New ExchangeServicesFixture(), answers As Timer = Answer("Yes")
-            ' The seller sends the buyer a waybill of 3 apples and 4 pears.
-            Dim goods As New List(Of ServiceRSGE.Models.Good) From {New ServiceRSGE.Models.Good("0", "Apple", "1", "pcs", "3", "1.5", "4.5", "A" & m_Key, "0", "0"),
-                                                                   New ServiceRSGE.Models.Good("0", "Pear", "1", "pcs", "4", "3", "12", "B" & m_Key, "0", "0")}
-            Dim waybill As New ServiceRSGE.Models.Waybill With {.Id = 0, .Type = "2", .BuyerTIN = "204378869", .CheckBuyerTIN = "1", .SellerUnId = "731", .Status = "1",
-                                                                .BeginDate = Date.Now.ToString("yyyy-MM-ddTHH:mm:ss"), .GoodsList = New ServiceRSGE.Models.GoodsList(goods)}
-            Dim document As New Xml.XmlDocument()
-            document.LoadXml(XMLSerialize(waybill).Replace("xmlns:xsi=""http://www.w3.org/2001/XMLSchema-instance""", "").Replace("xmlns:xsd=""http://www.w3.org/2001/XMLSchema""", ""))
-            Call New ge.rs.services.WayBills().save_waybill("seller:206322102", "s-pass", document("WAYBILL"))
-            ' The buyer signs in on the RS.GE window's settings page; its download page lists the waybill and takes it in.
-            Dim exchange As New ServiceRSGE.DataExchangeRSGEForm(m_Main.DatabaseApplication)
-            exchange.Show()
-            DocumentsTestData.Find(Of Button)(exchange, "btnSettings").PerformClick()
-            DocumentsTestData.Find(Of TextBox)(exchange, "tbUserName").Text = "buyer:204378869"
-            DocumentsTestData.Find(Of MaskedTextBox)(exchange, "tbPassword").Text = "b-pass"
-            DocumentsTestData.Find(Of Button)(exchange, "btnInitialize").PerformClick()
-            DocumentsTestData.Find(Of Button)(exchange, "btnSettings").PerformClick()
-            DocumentsTestData.WaitUntil(Function() DocumentsTestData.Find(Of DataGridView)(exchange, "dgvWaybills").Rows.Count = 1)
-            DocumentsTestData.Find(Of Button)(exchange, "btnDownload").PerformClick()
-            exchange.Dispose()
+    Public Sub SaleUploadedToRSGE_IsDownloadedAsAnAdvancedPurchaseThatAddsItsGoods_AndItSaves()
+        ' Goods made in the Goods screen (no second name, no barcode), sold in Georgia to the partner, the buyer (its TIN).
+        m_Database.ExecuteNonQuery("UPDATE goods SET Name2 = '' WHERE ID IN (?, ?)", m_Goods(0), m_Goods(1))
+        m_Database.ExecuteNonQuery("UPDATE partners SET Bulstat = ? WHERE ID = ?", "204378869", m_PartnerID)
+        m_Main.Config.Country = TCountry.Georgia
+        Using services As New ExchangeServicesFixture()
+            ' The sale with Options > Data exchange RS.GE: saved, it opens the RS.GE window, where the seller uploads it.
+            Dim sale As SaleForm = Open(Of SaleForm)("Sale")
+            Dim options As ContextMenu = CType(GetType(OperationsForm).GetProperty("mnuOptionsContext", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(sale), ContextMenu)
+            options.MenuItems("RSGE").PerformClick()
+            Fill(sale)
+            Using upload As New Timer() With {.Interval = 50, .Enabled = True}
+                AddHandler upload.Tick, Sub()
+                                            Dim exchange As ServiceRSGE.DataExchangeRSGEForm = Application.OpenForms.OfType(Of ServiceRSGE.DataExchangeRSGEForm)().FirstOrDefault(Function(f) f.Visible)
+                                            If exchange IsNot Nothing Then upload.Stop() : UploadSale(exchange)
+                                        End Sub
+                SaveWithF9(sale)
+            End Using
+            Assert.False(m_Messages.Any(Function(message) message.Contains("Exception")), String.Join(" | ", m_Messages))
+            ' The buyer's side (this database, where the partner is the seller): the download page lists the waybill and
+            ' takes it in, adding its goods (Yes).
+            m_Database.ExecuteNonQuery("UPDATE partners SET Bulstat = ? WHERE ID = ?", "206322102", m_PartnerID)
+            Using answers As Timer = Answer("Yes"), exchange As New ServiceRSGE.DataExchangeRSGEForm(m_Main.DatabaseApplication)
+                exchange.Show()
+                SignIn(exchange, "buyer:204378869", "b-pass")
+                DocumentsTestData.WaitUntil(Function() DocumentsTestData.Find(Of DataGridView)(exchange, "dgvWaybills").Rows.Count = 1)
+                DocumentsTestData.Find(Of Button)(exchange, "btnDownload").PerformClick()
+            End Using
             IO.File.Delete("ServiceUserRSGE.xml")
         End Using
-        ' The main window opened the advanced purchase from the seller with both goods, to be saved.
+        ' The main window opened the advanced purchase from the seller with both goods, added under their names, to be saved.
         Dim purchase As AdvancedPurchaseForm = Assert.Single(m_Main.MdiChildren.OfType(Of AdvancedPurchaseForm)())
         Assert.Equal(m_PartnerID, purchase.Operation.PartnerID)
-        Assert.Equal(2, purchase.Operation.OperationTable.Rows.Cast(Of DataRow)().Count(Function(r) CInt(r("GoodID")) > 0))
+        Dim goods As Integer() = purchase.Operation.OperationTable.Rows.Cast(Of DataRow)().Select(Function(r) CInt(r("GoodID"))).Where(Function(id) id > 0).ToArray()
+        Assert.True(2 = goods.Length, String.Join(" | ", m_Messages))
+        Assert.Equal({"Apple" & m_Letters, "Pear" & m_Letters}, goods.Select(Function(id) CStr(m_Database.ExecuteScalar("SELECT Name FROM goods WHERE ID = ? AND ID NOT IN (?, ?)", id, m_Goods(0), m_Goods(1)))))
         SaveWithF9(purchase)
-        Assert.True(4.0 = CDbl(m_Database.ExecuteScalar("SELECT Qtty FROM store WHERE ObjectID = 1 AND GoodID = ?", m_Goods(1))), String.Join(" | ", m_Messages))
+        Assert.True(2.0 = CDbl(m_Database.ExecuteScalar("SELECT Qtty FROM store WHERE ObjectID = 1 AND GoodID = ?", goods(1))), String.Join(" | ", m_Messages))
+    End Sub
+
+    ''' <summary>Signs in on the RS.GE window's settings page and goes back to the page shown before.</summary>
+    Private Shared Sub SignIn(ByVal exchange As Form, ByVal user As String, ByVal password As String)
+        DocumentsTestData.Find(Of Button)(exchange, "btnSettings").PerformClick()
+        DocumentsTestData.Find(Of TextBox)(exchange, "tbUserName").Text = user
+        DocumentsTestData.Find(Of MaskedTextBox)(exchange, "tbPassword").Text = password
+        DocumentsTestData.Find(Of Button)(exchange, "btnInitialize").PerformClick()
+        DocumentsTestData.Find(Of Button)(exchange, "btnSettings").PerformClick()
+    End Sub
+
+    ''' <summary>
+    ''' The seller's upload in the RS.GE window: signed in, on the upload page the user looks at the sale's goods
+    ''' (double-click), goes back to the sales (Escape), picks the sale (click) and uploads it as a transport waybill.
+    ''' </summary>
+    Private Sub UploadSale(ByVal exchange As ServiceRSGE.DataExchangeRSGEForm)
+        Try
+            SignIn(exchange, "seller:206322102", "s-pass")
+            DocumentsTestData.Find(Of Button)(exchange, "btnSwitch").PerformClick()
+            Dim grid As DataGridView = DocumentsTestData.Find(Of DataGridView)(exchange, "dataGridView")
+            Dim acct As Integer = CInt(m_Database.ExecuteScalar("SELECT MAX(Acct) FROM operations WHERE OperType = ? AND ObjectID = ?", CInt(TOperType.Sale), m_LocationID))
+            Dim row As Integer = grid.Rows.Cast(Of DataGridViewRow)().First(Function(r) CInt(r.Cells("WaybillNumber").Value) = acct).Index
+            Dim raise As Action(Of String) = Sub(handler) GetType(DataGridView).GetMethod(handler, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, {New DataGridViewCellEventArgs(1, row)})
+            raise("OnCellClick")
+            raise("OnCellDoubleClick")
+            Press(grid, Keys.Escape)
+            raise("OnCellClick")
+            DocumentsTestData.Find(Of ComboBox)(exchange, "cmbType").SelectedIndex = 1
+            DocumentsTestData.Find(Of Button)(exchange, "btnUpload").PerformClick()
+            Dim status As Control = DocumentsTestData.Find(Of Panel)(exchange, "pnlStatus").Controls("lblStatus")
+            DocumentsTestData.WaitUntil(Function() status.Text.StartsWith(Telbebex.Resources.Dictionary.GetResource("strSuccessfullyUploaded")))
+        Catch ex As Exception
+            m_Messages.Add(ex.ToString())
+        End Try
+        exchange.Close()
     End Sub
 
 End Class
