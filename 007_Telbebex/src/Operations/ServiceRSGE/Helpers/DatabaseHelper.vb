@@ -91,7 +91,7 @@ Namespace Operations.ServiceRSGE.Helpers
             Dim commandText As String = "SELECT Acct as WaybillNumber, ISNULL(NULLIF(Goods.Name2, ''), Goods.Name) as ProductName, Goods.BarCode1 as Barcode, Goods.Measure1 as Measure, " &
                                         "Operations.Qtty as Quantity, Operations.PriceOut as Price, Operations.PriceOut * Operations.Qtty as Total " &
                                         "FROM Operations, Goods " &
-                                        $"WHERE Operations.GoodID = Goods.ID AND Operations.Acct = {acct}"
+                                        $"WHERE Operations.GoodID = Goods.ID AND Operations.Acct = {acct} AND Operations.OperType IN (2, 39, 7)"
             Dim dataReader As System.Data.IDataReader = _database.ExecuteReader(commandText)
             dataTable.Load(dataReader)
             dataReader.Close()
@@ -102,7 +102,7 @@ Namespace Operations.ServiceRSGE.Helpers
             ' joined without any condition.
             Dim commandText As String = "SELECT Partners.Bulstat, Registration.Bulstat " &
                                         "FROM Operations, Partners, Registration " &
-                                        $"WHERE Operations.PartnerID = Partners.ID AND Operations.Acct = {acct}"
+                                        $"WHERE Operations.PartnerID = Partners.ID AND Operations.Acct = {acct} AND Operations.OperType IN (2, 39, 7)"
             Dim dataReader As System.Data.IDataReader = _database.ExecuteReader(commandText)
             ' Only the first row is read.
             dataReader.Read()
