@@ -267,20 +267,22 @@ Public Class StockDocumentFormsTests
 
     <Fact>
     Public Sub Sale_WhosePriceRuleCreatesAnOrder_OpensTheOrderWithTheRulesGood_AndItSaves()
-        ' With price rules on (configkey33), a rule on the apple sold makes an order of 5 pears (createglobaloperation).
+        ' With price rules on (configkey33), a rule on the apple sold makes an order of 5 pears at their own price (priceout,
+        ' the good's PriceOut2) and 2 apples at 4 (createglobaloperation).
         m_Database.ExecuteNonQuery("INSERT INTO pricerules (Name, Formula, Enabled, Priority) VALUES (?, ?, ?, ?)", "Rule " & m_Key,
-                                   String.Format("IF (good={0}) THEN createglobaloperation {1};{2};5;3", m_Goods(0), CInt(TOperType.Order), m_Goods(1)), -1, 1)
+                                   String.Format("IF (good={0}) THEN createglobaloperation {1};{2};5;priceout|{1};{0};2;4", m_Goods(0), CInt(TOperType.Order), m_Goods(1)), -1, 1)
         m_Main.Config.PriceRulesActive = True
         Dim sale As SaleForm = Open(Of SaleForm)("Sale")
         Fill(sale)
         SaveWithF9(sale)
         Assert.True(9.0 = StoreQtty(m_Goods(0)), String.Join(" | ", m_Messages))
-        ' The main window opened the order with the rule's good, to be saved.
+        ' The main window opened the order with the rule's goods, to be saved.
         Dim order As OrderForm = Assert.Single(m_Main.MdiChildren.OfType(Of OrderForm)())
-        Dim line As DataRow = Assert.Single(order.Operation.OperationTable.Rows.Cast(Of DataRow)().Where(Function(r) CInt(r("GoodID")) > 0))
-        Assert.Equal(m_Goods(1), CInt(line("GoodID")))
+        Assert.Equal(New Integer() {m_Goods(1), m_Goods(0)}, order.Operation.OperationTable.Rows.Cast(Of DataRow)().Select(Function(r) CInt(r("GoodID"))).Where(Function(id) id > 0).ToArray())
         SaveWithF9(order)
-        Assert.True(5.0 = CDbl(m_Database.ExecuteScalar("SELECT Qtty FROM operations WHERE OperType = ? AND ObjectID = ? AND GoodID = ?", CInt(TOperType.Order), m_LocationID, m_Goods(1))), String.Join(" | ", m_Messages))
+        Dim saved As DataTable = m_Database.ExecuteDataset("SELECT Qtty, PriceOut FROM operations WHERE OperType = ? AND ObjectID = ? ORDER BY GoodID DESC", CInt(TOperType.Order), m_LocationID).Tables(0)
+        Assert.True(2 = saved.Rows.Count, String.Join(" | ", m_Messages))
+        Assert.Equal({5.0, 3.0, 2.0, 4.0}, {CDbl(saved.Rows(0)("Qtty")), CDbl(saved.Rows(0)("PriceOut")), CDbl(saved.Rows(1)("Qtty")), CDbl(saved.Rows(1)("PriceOut"))})
     End Sub
 
     <Fact>

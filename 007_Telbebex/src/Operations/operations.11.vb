@@ -403,7 +403,8 @@ Partial Public MustInherit Class operations
                 newRow.OperatorID = OperatorID
                 newRow.ItemID = rowZ.GoodID
                 newRow.Quantity = rowZ.Qtty
-                newRow.PriceOut = rowZ.Price
+                ' A negative rule price (the word priceout) leaves the price unset: the import takes the good's PriceOut2.
+                If rowZ.Price >= 0 Then newRow.PriceOut = rowZ.Price
                 newRow.UserRealTime = Now
 
                 result.OperType = rowZ.OperType
