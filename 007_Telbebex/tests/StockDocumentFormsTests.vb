@@ -56,8 +56,8 @@ Public Class StockDocumentFormsTests
         m_Database.ExecuteNonQuery("DELETE FROM operations WHERE ObjectID = ? OR PartnerID = ?", m_LocationID, m_PartnerID)
         m_Database.ExecuteNonQuery("DELETE FROM pricerules WHERE Name = ?", "Rule " & m_Key)
         ' The goods and those of their names that the RS.GE download added.
-        m_Database.ExecuteNonQuery("DELETE FROM store WHERE GoodID IN (SELECT ID FROM goods WHERE Name IN (?, ?))", "Apple" & m_Letters, "Pear" & m_Letters)
-        m_Database.ExecuteNonQuery("DELETE FROM goods WHERE Name IN (?, ?)", "Apple" & m_Letters, "Pear" & m_Letters)
+        m_Database.ExecuteNonQuery("DELETE FROM store WHERE GoodID IN (SELECT ID FROM goods WHERE Name IN (?, ?) OR ID IN (?, ?))", "Apple" & m_Letters, "Pear" & m_Letters, m_Goods(0), m_Goods(1))
+        m_Database.ExecuteNonQuery("DELETE FROM goods WHERE Name IN (?, ?) OR ID IN (?, ?)", "Apple" & m_Letters, "Pear" & m_Letters, m_Goods(0), m_Goods(1))
         m_Database.ExecuteNonQuery("DELETE FROM objects WHERE ID = ?", m_LocationID)
         m_Database.ExecuteNonQuery("DELETE FROM partners WHERE ID = ?", m_PartnerID)
         m_Database.ExecuteNonQuery("DELETE FROM users WHERE ID = ?", m_UserID)
@@ -303,26 +303,42 @@ Public Class StockDocumentFormsTests
                 SaveWithF9(sale)
             End Using
             Assert.False(m_Messages.Any(Function(message) message.Contains("Exception")), String.Join(" | ", m_Messages))
-            ' The buyer's side (this database, where the partner is the seller): the download page lists the waybill and
-            ' takes it in, adding its goods (Yes).
+            ' The buyer's side (this database, where the partner is the seller and the seller's goods have other names):
+            ' the download page takes the waybill in, adding its goods (Yes), to the purchase saved.
             m_Database.ExecuteNonQuery("UPDATE partners SET Bulstat = ? WHERE ID = ?", "206322102", m_PartnerID)
-            Using answers As Timer = Answer("Yes"), exchange As New ServiceRSGE.DataExchangeRSGEForm(m_Main.DatabaseApplication)
-                exchange.Show()
-                SignIn(exchange, "buyer:204378869", "b-pass")
-                DocumentsTestData.WaitUntil(Function() DocumentsTestData.Find(Of DataGridView)(exchange, "dgvWaybills").Rows.Count = 1)
-                DocumentsTestData.Find(Of Button)(exchange, "btnDownload").PerformClick()
-            End Using
+            m_Database.ExecuteNonQuery("UPDATE goods SET Name = Code WHERE ID IN (?, ?)", m_Goods(0), m_Goods(1))
+            Dim goods As Integer() = DownloadPurchase()
+            Assert.Equal({"Apple" & m_Letters, "Pear" & m_Letters}, goods.Select(Function(id) CStr(m_Database.ExecuteScalar("SELECT Name FROM goods WHERE ID = ? AND ID NOT IN (?, ?)", id, m_Goods(0), m_Goods(1)))))
+            Assert.True(2.0 = CDbl(m_Database.ExecuteScalar("SELECT Qtty FROM store WHERE ObjectID = 1 AND GoodID = ?", goods(1))), String.Join(" | ", m_Messages))
+            ' Taken in again, its goods (no barcodes) are those added, found by name: no question, no good added.
+            Dim count As Object = m_Database.ExecuteScalar("SELECT COUNT(*) FROM goods")
+            m_Messages.Clear()
+            Assert.Equal(goods, DownloadPurchase())
+            Assert.Equal(count, m_Database.ExecuteScalar("SELECT COUNT(*) FROM goods"))
+            Assert.DoesNotContain(m_Messages, Function(message) message.Contains(Telbebex.Resources.Dictionary.GetResource("strAddNewGoodsQuestion")))
             IO.File.Delete("ServiceUserRSGE.xml")
         End Using
-        ' The main window opened the advanced purchase from the seller with both goods, added under their names, to be saved.
+    End Sub
+
+    ''' <summary>
+    ''' The buyer's download in the RS.GE window (questions answered Yes): the main window opens the advanced purchase
+    ''' from the seller with both goods, saved and closed. Its goods.
+    ''' </summary>
+    Private Function DownloadPurchase() As Integer()
+        Using answers As Timer = Answer("Yes"), exchange As New ServiceRSGE.DataExchangeRSGEForm(m_Main.DatabaseApplication)
+            exchange.Show()
+            SignIn(exchange, "buyer:204378869", "b-pass")
+            DocumentsTestData.WaitUntil(Function() DocumentsTestData.Find(Of DataGridView)(exchange, "dgvWaybills").Rows.Count = 1)
+            DocumentsTestData.Find(Of Button)(exchange, "btnDownload").PerformClick()
+        End Using
         Dim purchase As AdvancedPurchaseForm = Assert.Single(m_Main.MdiChildren.OfType(Of AdvancedPurchaseForm)())
         Assert.Equal(m_PartnerID, purchase.Operation.PartnerID)
         Dim goods As Integer() = purchase.Operation.OperationTable.Rows.Cast(Of DataRow)().Select(Function(r) CInt(r("GoodID"))).Where(Function(id) id > 0).ToArray()
         Assert.True(2 = goods.Length, String.Join(" | ", m_Messages))
-        Assert.Equal({"Apple" & m_Letters, "Pear" & m_Letters}, goods.Select(Function(id) CStr(m_Database.ExecuteScalar("SELECT Name FROM goods WHERE ID = ? AND ID NOT IN (?, ?)", id, m_Goods(0), m_Goods(1)))))
         SaveWithF9(purchase)
-        Assert.True(2.0 = CDbl(m_Database.ExecuteScalar("SELECT Qtty FROM store WHERE ObjectID = 1 AND GoodID = ?", goods(1))), String.Join(" | ", m_Messages))
-    End Sub
+        purchase.Close()
+        Return goods
+    End Function
 
     ''' <summary>Signs in on the RS.GE window's settings page and goes back to the page shown before.</summary>
     Private Shared Sub SignIn(ByVal exchange As Form, ByVal user As String, ByVal password As String)

@@ -22,13 +22,14 @@ Namespace Operations.ServiceRSGE.Helpers
         End Sub
 
         Private Shared Sub FindGoodInDatabase(good As GoodDTO)
-            ' A good with no barcode matches no row (it is added as a new good).
-            If String.IsNullOrEmpty(good.Barcode) Then Return
+            ' A good with no barcode is matched by its name, as the purchase finds it (DatabaseHelper.GetGoodIdByBarcode).
+            Dim byName As Boolean = String.IsNullOrEmpty(good.Barcode)
             For Each dataRow As DataRow In _databaseGoods.Rows
                 ' The first matching row wins.
-                If dataRow.Field(Of String)("BarCode1") = good.Barcode Or
+                If If(byName, dataRow.Field(Of String)("Name") = good.Name,
+                    dataRow.Field(Of String)("BarCode1") = good.Barcode Or
                     dataRow.Field(Of String)("BarCode2") = good.Barcode Or
-                    dataRow.Field(Of String)("BarCode3") = good.Barcode Then
+                    dataRow.Field(Of String)("BarCode3") = good.Barcode) Then
                     good.LocalMeasurement = dataRow.Field(Of String)("Measure1")
                     good.LocalName = dataRow.Field(Of String)("Name")
                     good.ExistingLocally = True
