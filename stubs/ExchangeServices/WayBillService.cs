@@ -156,7 +156,8 @@ namespace ExchangeServices
 
         /// <summary>
         /// Keeps a new waybill (ID 0) or replaces the seller's waybill of that ID. The waybill gets
-        /// the seller from the service user; an active or closed one gets its number.
+        /// the seller from the service user, its full amount from its goods' amounts; an active or
+        /// closed one gets its number.
         /// </summary>
         private XmlElement SaveWaybill(Dictionary<string, XmlElement> args)
         {
@@ -187,6 +188,7 @@ namespace ExchangeServices
             var result = Status(0);
             result.AppendChild(_store.CreateElement("ID")).InnerText = id.ToString(CultureInfo.InvariantCulture);
             var goodsResult = result.AppendChild(_store.CreateElement("GOODS_LIST"));
+            decimal fullAmount = 0;
             foreach (var good in waybill.GetElementsByTagName("GOODS").OfType<XmlElement>().ToList())
             {
                 int.TryParse(Child(good, "ID"), out var goodId);
@@ -195,7 +197,10 @@ namespace ExchangeServices
                 var line = goodsResult.AppendChild(_store.CreateElement("GOODS"));
                 line.AppendChild(_store.CreateElement("ID")).InnerText = goodId.ToString(CultureInfo.InvariantCulture);
                 line.AppendChild(_store.CreateElement("ERROR")).InnerText = "0";
+                decimal.TryParse(Child(good, "AMOUNT"), NumberStyles.Number, CultureInfo.InvariantCulture, out var amount);
+                fullAmount += amount;
             }
+            SetChild(waybill, "FULL_AMOUNT", fullAmount.ToString(CultureInfo.InvariantCulture));
 
             if (kept != null) _waybills.Remove(kept);
             _waybills.Add(waybill);

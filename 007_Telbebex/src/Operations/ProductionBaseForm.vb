@@ -119,6 +119,7 @@ Public Partial Class ProductionBaseForm
         lblTotalVAT.Visible = False
         lblTotalSum.Visible = False
         tbObject.Focus()
+        RefreshSummaryLabels()
     End Sub
 
     Protected Overrides Sub SetProductionColumnNote(isChecked As Boolean)
