@@ -189,9 +189,9 @@ Namespace Operations.ServiceRSGE.Helpers
         ''' <param name="name">The good's name, for a good without a barcode.</param>
         ''' <returns>The ID of the found good.</returns>
         Friend Shared Function GetGoodIdByBarcode(barcode As String, name As String) As Integer
-            ' Only BarCode1 is searched, while GoodsHelper also matches BarCode2 and BarCode3. An empty barcode matches
-            ' no good: the good without one is the one last added under its name (as the downloading page adds it).
-            If String.IsNullOrEmpty(barcode) Then Return CType(_database.ExecuteScalar("SELECT TOP 1 ID FROM Goods WHERE [Name] = ? ORDER BY ID DESC", name), Integer)
+            ' Only BarCode1 is searched, while GoodsHelper also matches BarCode2 and BarCode3. A good without a barcode
+            ' is the first of its name, the one the downloading page shows (GoodsHelper.FindGoodInDatabase).
+            If String.IsNullOrEmpty(barcode) Then Return CType(_database.ExecuteScalar("SELECT TOP 1 ID FROM Goods WHERE [Name] = ? ORDER BY ID", name), Integer)
             Dim commandText As String = $"SELECT ID FROM Goods WHERE BarCode1 = '{EscapeText(barcode)}'"
             Return CType(_database.ExecuteScalar(commandText), Integer)
         End Function
