@@ -762,6 +762,7 @@ Namespace Operations
             lblTotalVAT.Visible = False
             lblTotalSum.Visible = False
             tbObject.Focus()
+            RefreshSummaryLabels()
         End Sub
 
         Protected Overrides Sub ProcessOperationAfterSaveOperation()
