@@ -172,7 +172,10 @@ namespace CustomActions
 
                         // SysNative lets a 32-bit installer process reach the 64-bit DISM instead
                         // of being redirected by WOW64 to SysWOW64.
-                        RunCommandLineTask("C:\\Windows\\SysNative\\DISM.EXE", arguments);
+                        String dismDir = (Environment.Is64BitOperatingSystem && !Environment.Is64BitProcess)
+                            ? Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Windows), "SysNative")
+                            : Environment.SystemDirectory;
+                        RunCommandLineTask(Path.Combine(dismDir, "DISM.EXE"), arguments);
                     }
                     break;                
             }
