@@ -102,6 +102,10 @@ namespace DrateVan.Controllers
         [HttpPost]
         public ActionResult Config(HttpPostedFileBase appConfigFile)
         {
+            if (ECommerceProDataContext.Initialized && !Request.IsAuthenticated)
+            {
+                return new HttpUnauthorizedResult();
+            }
             return ConfigHelper(appConfigFile, "Config", "Config");
         }
 
