@@ -28,7 +28,7 @@ namespace DrateVan.Controllers
             }
             else
             {
-                return File("/Content/Gallery/" + itemID + "/" + imgFileName, "image/jpeg");
+                return File("/Content/Gallery/" + itemID + "/" + System.IO.Path.GetFileName(imgFileName), "image/jpeg");
             }
         }
 
