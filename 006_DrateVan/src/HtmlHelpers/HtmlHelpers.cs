@@ -19,13 +19,14 @@ namespace DrateVan.HtmlHelpers
         private static int currentRowID;
         public static MvcHtmlString CheckBoxListFor<TModel, TValue>(this HtmlHelper<TModel> htmlHelper, Expression<Func<TModel, TValue>> expression) where TValue : System.Collections.Generic.IEnumerable<object>
         {
+            string name;
             if (!(expression.Body is ParameterExpression))
             {
-                ((MemberExpression)expression.Body).Member.Name.ToString();
+                name = ((MemberExpression)expression.Body).Member.Name.ToString();
             }
             else
             {
-                ((ParameterExpression)expression.Body).Name.ToString();
+                name = ((ParameterExpression)expression.Body).Name.ToString();
             }
 
             System.Text.StringBuilder sb = new System.Text.StringBuilder("<ul class='checkboxlist'>");
@@ -35,7 +36,7 @@ namespace DrateVan.HtmlHelpers
             foreach (var s in loList)
             {
                 var encoded = HttpUtility.HtmlEncode(s);
-                sb.Append(String.Format("<li><input type='checkbox' name='{0}' value='{1}' />{2}</li>", encoded, encoded, encoded));
+                sb.Append(String.Format("<li><input type='checkbox' name='{0}' value='{1}' />{2}</li>", HttpUtility.HtmlEncode(name), encoded, encoded));
             }
 
             return new MvcHtmlString(sb.Append("</ul>").ToString());
