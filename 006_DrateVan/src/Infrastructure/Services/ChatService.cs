@@ -13,6 +13,7 @@ namespace DrateVan.Infrastructure.Services
         private IGenericRepository<ChatConversation> chatRepo;
         private System.Web.Script.Serialization.JavaScriptSerializer javaScriptSerializer = new System.Web.Script.Serialization.JavaScriptSerializer();
         private static List<ChatConversation> conversationsCache = new List<ChatConversation>();
+        private static readonly object conversationsCacheLock = new object();
 
         public ChatService(IGenericRepository<ChatConversation> _chatRepo)
         {
@@ -54,23 +55,29 @@ namespace DrateVan.Infrastructure.Services
 
         public void SaveConversationsForUser(string user)
         {
-            ChatConversation[] conversationsToSave =
-                conversationsCache.Where(conv => conv.FirstUser == user || conv.SecondUser == user).ToArray();
-
-            foreach (ChatConversation conversation in conversationsToSave)
+            lock (conversationsCacheLock)
             {
-                conversation.EndTime = DateTime.Now;
-                chatRepo.Add(conversation);
-                conversationsCache.Remove(conversation);
+                ChatConversation[] conversationsToSave =
+                    conversationsCache.Where(conv => conv.FirstUser == user || conv.SecondUser == user).ToArray();
+
+                foreach (ChatConversation conversation in conversationsToSave)
+                {
+                    conversation.EndTime = DateTime.Now;
+                    chatRepo.Add(conversation);
+                    conversationsCache.Remove(conversation);
+                }
+                chatRepo.Save();
             }
-            chatRepo.Save();
         }
 
         public void AddMessageToConversation(string first, string second, string from, string data)
         {
-            var conv = GetConversationFromCache(first, second);
-            string sender = (conv.FirstUser == from) ? "1" : "2";
-            conv.Messages.Add(new ChatMessage() { Sender = sender, Data = data });
+            lock (conversationsCacheLock)
+            {
+                var conv = GetConversationFromCache(first, second);
+                string sender = (conv.FirstUser == from) ? "1" : "2";
+                conv.Messages.Add(new ChatMessage() { Sender = sender, Data = data });
+            }
         }
 
         public string GetConversationHistory(string first, string second, string cookieName)
