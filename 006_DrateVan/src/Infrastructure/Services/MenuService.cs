@@ -165,8 +165,8 @@ namespace DrateVan.Infrastructure.Services
                     // Group codes grow by three characters per level, so cutting the last three
                     // gives the parent's code. Example: "001002" has the parent "001".
                     var parentMenuCode = prodCategory.Code.Substring(0, prodCategory.Code.Length - 3);
-                    // The parent is matched by code alone, across all menu groups.
-                    var parentMenuItem = storeMenuItemsRepo.FindBy(x => x.Code == parentMenuCode).FirstOrDefault();
+                    // The parent is matched by code within the menu group being imported.
+                    var parentMenuItem = storeMenuItemsRepo.FindBy(x => x.Code == parentMenuCode && x.MenuGroupID == menuID).FirstOrDefault();
                     if (parentMenuItem != null)
                     {
                         ImportMenuItemHelper(parentMenuItem.ID, prodCategory.Code, prodCategory.Name, prodCategory.ID, menuID);
