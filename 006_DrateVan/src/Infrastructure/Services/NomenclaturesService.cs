@@ -31,18 +31,22 @@ namespace DrateVan.Infrastructure.Services
         }
 
         /// <summary>
-        /// Fills node.StoreMenuChild with every group whose code starts with this node's code and
-        /// is longer, then recurses into each. Recursion stops at a node whose code no group
+        /// Fills node.StoreMenuChild with the groups whose code starts with this node's code, is
+        /// longer, and extends no other such group, then recurses into each. Recursion stops at a node whose code no group
         /// extends. Each node costs one repository query.
         /// </summary>
         private void BuildItemsGroupsSubTree(StoreMenuItem node)
         {
-            // The match is any longer code with this prefix, not only codes one level deeper, so a
-            // group can appear under each of its ancestors.
-            node.StoreMenuChild = warehouseProItemsGroupsRepo
+            // Of the longer codes with this prefix, only those not extending another such code are
+            // kept, so a group appears under its nearest ancestor only.
+            var descendants = warehouseProItemsGroupsRepo
                 .FindBy(x => x.Code.StartsWith(node.Code) && x.Code.Length > node.Code.Length)
                 .OrderBy(x => x.Name)
-                .AsEnumerable()
+                .ToList();
+
+            node.StoreMenuChild = descendants
+                .Where(x => !descendants.Any(y => y.Code.Length < x.Code.Length
+                                                  && x.Code.StartsWith(y.Code, StringComparison.Ordinal)))
                 .Select(x =>
                             new StoreMenuItem
                             {
