@@ -498,8 +498,8 @@ namespace DrateVan.Infrastructure.Services
             newOrder.IsDeleted = false;
             storeOrdersRepo.Add(newOrder);
 
-            // orderID stays -1 if the order save throws. The payment is still attempted with that
-            // ID.
+            // orderID stays -1 until the order save succeeds. If that save throws, no payment is
+            // stored.
             int orderID = -1;
             // The order save and the payment save share one ReadCommitted transaction.
             using (TransactionScope transactionScope =
@@ -510,10 +510,9 @@ namespace DrateVan.Infrastructure.Services
                 try
                 {
                     storeOrdersRepo.Save();
-                    // The new order's ID is read back as the highest ID in the table after the
-                    // save. It goes into the session so the payment steps that follow can find
-                    // this order.
-                    orderID = storeOrdersRepo.GetAll().ToList().Max(x => x.ID);
+                    // The new order's ID is read from the saved entity. It goes into the
+                    // session so the payment steps that follow can find this order.
+                    orderID = newOrder.ID;
                     this.OrderID = orderID;
                 }
                 catch (Exception ex)
@@ -521,6 +520,7 @@ namespace DrateVan.Infrastructure.Services
                     status.Status = false;
                     status.Message = ex.Message;
                     ErrorReport.LogError(ex);
+                    return status;
                 }
 
                 // stores the new order payment into database
@@ -568,7 +568,7 @@ namespace DrateVan.Infrastructure.Services
                     ErrorReport.LogError(ex);
                 }
 
-                // Complete is called even when a save above threw. Failure is reported only
+                // Complete is called even when the payment save threw. Failure is reported only
                 // through status.Status and status.Message, so callers must check the returned
                 // status.
                 transactionScope.Complete();
@@ -690,8 +690,8 @@ namespace DrateVan.Infrastructure.Services
             model.Entity.IsDeleted = false;
             storeQuickOrderRepo.Add(model.Entity);
 
-            // A failed save is recorded in status, but the email and the warehouse save below
-            // still run. The warehouse result then replaces status.Status.
+            // A failed save is recorded in status and returned; the email and the warehouse save
+            // below do not run.
             try
             {
                 storeQuickOrderRepo.Save();
@@ -701,6 +701,7 @@ namespace DrateVan.Infrastructure.Services
                 status.Status = false;
                 status.Message = ex.Message;
                 ErrorReport.LogError(ex);
+                return status;
             }
 
             // Send notification email to store.
