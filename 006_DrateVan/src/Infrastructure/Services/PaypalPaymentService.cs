@@ -6,6 +6,7 @@ using System.Collections.Specialized;
 using System.Net;
 using DrateVan.Infrastructure.Services.Payments;
 using System.Text;
+using System.Globalization;
 using DrateVan.Models.Common;
 using System.Web.Script.Serialization;
 using DrateVan.Models.Payments;
@@ -109,15 +110,20 @@ namespace DrateVan.Infrastructure.Services
                         int convertedSumFromPaypalLength = invoiceNumberStartIndex - convertedSumFromPaypalStartIndex;
                         string tempTotalSumFromPaypal = responseString.Substring(convertedSumFromPaypalStartIndex, convertedSumFromPaypalLength).Replace("mc_gross=", "");
 
-                        decimal convertedSumFromPaypal = Decimal.Parse(tempTotalSumFromPaypal);
+                        decimal convertedSumFromPaypal = Decimal.Parse(tempTotalSumFromPaypal, CultureInfo.InvariantCulture);
 
                         //get order payment details in order to convert the price back to the order currency
                         var paymentDetails = paymentsService.GetPaymentDetailsByInvoiceNumber(invoiceNumberFromPaypal);
 
                         CurrencyService cs = new CurrencyService();
                         decimal currentRateFromPaypal = Convert.ToDecimal(cs.GetCurrencyRate(paymentDetails.Currency, paymentsService.PaymentConfiguration.PaypalCurrencyCode));
+                        if (currentRateFromPaypal == 0)
+                        {
+                            ErrorReport.LogMessage("Paypal currency rate unavailable for invoice " + invoiceNumberFromPaypal);
+                            return false;
+                        }
                         
-                        decimal convertedTotalValueToOriginal = decimal.Round(convertedSumFromPaypal * currentRateFromPaypal, 2);
+                        decimal convertedTotalValueToOriginal = decimal.Round(convertedSumFromPaypal / currentRateFromPaypal, 2);
                         //the paid value must cover the whole order total
 
                         PaymentStatus newOrderStatus = PaymentStatus.Rejected;
