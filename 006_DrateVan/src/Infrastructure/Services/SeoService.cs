@@ -47,7 +47,7 @@ namespace DrateVan.Infrastructure.Services
         {
             SEOMetaTags result = new SEOMetaTags();
 
-            var currentGroup = warehouseProItemsGroupsRepo.FindBy(x => x.ID == groupID).First();
+            var currentGroup = warehouseProItemsGroupsRepo.FindBy(x => x.ID == groupID).FirstOrDefault();
 
             var citems = storeItemsRepo.FindBy(x => x.GroupID == groupID).ToList();
 
