@@ -38,10 +38,13 @@ namespace DrateVan.Infrastructure.Services
                 .Distinct(layoutComparer)
                 .ToList();
 
-            // First throws when no row is active.
-            var activeConfiguration = storeLayoutConfRepo.FindBy(e => e.Active == true).First();
-            list.RemoveAll(delegate(StoreLayoutConfiguration e) { return e.Name.Equals(activeConfiguration.Name); });
-            list.Add(activeConfiguration);
+            // When no row is active, the reduced list is returned as it is.
+            var activeConfiguration = storeLayoutConfRepo.FindBy(e => e.Active == true).FirstOrDefault();
+            if (activeConfiguration != null)
+            {
+                list.RemoveAll(delegate(StoreLayoutConfiguration e) { return e.Name.Equals(activeConfiguration.Name); });
+                list.Add(activeConfiguration);
+            }
 
             // The list is sorted newest first, so the position of the active entry depends on its
             // date.
@@ -54,8 +57,12 @@ namespace DrateVan.Infrastructure.Services
          * */
         public List<StoreLayoutConfiguration> BackupVersions()
         {
-            var activeName = storeLayoutConfRepo.FindBy(e => e.Active == true).SingleOrDefault().Name;
-            return storeLayoutConfRepo.FindBy(e => e.Name.Equals(activeName)).ToList();
+            var activeConfiguration = storeLayoutConfRepo.FindBy(e => e.Active == true).SingleOrDefault();
+            if (activeConfiguration == null)
+            {
+                return new List<StoreLayoutConfiguration>();
+            }
+            return storeLayoutConfRepo.FindBy(e => e.Name.Equals(activeConfiguration.Name)).ToList();
         }
         
 
@@ -113,7 +120,8 @@ namespace DrateVan.Infrastructure.Services
          **/
         public DateTime GetActiveConfigurationVersion()
         {
-            return this.storeLayoutConfRepo.FindBy(e => e.Active == true).SingleOrDefault().Version;
+            var activeConfiguration = this.storeLayoutConfRepo.FindBy(e => e.Active == true).SingleOrDefault();
+            return activeConfiguration != null ? activeConfiguration.Version : DateTime.MinValue;
         }
 
 
@@ -219,15 +227,17 @@ namespace DrateVan.Infrastructure.Services
         * */
         public bool DeleteConfiguration(string name)
         {
-            // Only the first row found for the name is checked and removed. Other versions with
-            // the same name stay in the store.
-            var layoutEntity = this.storeLayoutConfRepo.FindBy(x => x.Name == name).First();
-            if (layoutEntity.Active)
+            // Every version with the name is checked and removed; none is removed if any is active.
+            var layoutEntities = this.storeLayoutConfRepo.FindBy(x => x.Name == name).ToList();
+            if (layoutEntities.Any(x => x.Active))
             {
                 return false;
             }
 
-            this.storeLayoutConfRepo.Delete(layoutEntity);       
+            foreach (StoreLayoutConfiguration layoutEntity in layoutEntities)
+            {
+                this.storeLayoutConfRepo.Delete(layoutEntity);
+            }
             // The result of Save is passed straight back to the caller.
             return this.storeLayoutConfRepo.Save();
         }
@@ -273,7 +283,8 @@ namespace DrateVan.Infrastructure.Services
                                                     TransactionScopeOption.Required,
                                                     new TransactionOptions { IsolationLevel = System.Transactions.IsolationLevel.Serializable }))
             {
-                var activeName = this.storeLayoutConfRepo.FindBy(e => e.Active == true).First().Name;
+                var activeConf = this.storeLayoutConfRepo.FindBy(e => e.Active == true).FirstOrDefault();
+                var activeName = activeConf != null ? activeConf.Name : null;
 
                 bool active = false;
                 // Saving under the active name moves the active flag from the current row to the
