@@ -19,22 +19,25 @@ namespace DrateVan.Infrastructure
             try
             {
                 HttpWebRequest request = (HttpWebRequest)WebRequest.Create(url);
-                HttpWebResponse response = (HttpWebResponse)request.GetResponse();
-                Stream resStream = response.GetResponseStream();
-
-                int count = 0;
-                do
+                using (HttpWebResponse response = (HttpWebResponse)request.GetResponse())
+                using (Stream resStream = response.GetResponseStream())
                 {
-                    count = resStream.Read(buf, 0, buf.Length);
-                    if (count != 0)
+                    Decoder decoder = Encoding.UTF8.GetDecoder();
+                    char[] chars = new char[Encoding.UTF8.GetMaxCharCount(buf.Length)];
+                    int count = 0;
+                    do
                     {
-                        // Each chunk is decoded on its own as ASCII, so bytes above 127 do not
-                        // come through as the original characters.
-                        tempString = System.Text.Encoding.ASCII.GetString(buf, 0, count);
-                        sb.Append(tempString);
+                        count = resStream.Read(buf, 0, buf.Length);
+                        if (count != 0)
+                        {
+                            // Chunks are decoded as UTF-8 through one decoder, so characters split
+                            // across chunk boundaries come through intact.
+                            int charCount = decoder.GetChars(buf, 0, count, chars, 0);
+                            sb.Append(chars, 0, charCount);
+                        }
                     }
+                    while (count > 0);
                 }
-                while (count > 0);
 
                 tempString = sb.ToString();
             }
