@@ -67,7 +67,7 @@ namespace DrateVan.Models.Chat
             get
             {
                 // Stays null if there is no stored conversation, so later reads try again.
-                if (_messages == null)
+                if (_messages == null && _conversation != null)
                     DeserializeConversationToMessages();
                 return _messages;
             }
