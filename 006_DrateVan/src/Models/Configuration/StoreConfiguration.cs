@@ -56,8 +56,8 @@ namespace DrateVan.Models.Configuration
         public StoreConfiguration(String filePath)
         {
             this.configFilePath = filePath;
-            // A file that is missing or unreadable is replaced with an empty "store" root, and the
-            // load then runs again.
+            // A file that is missing is created with an empty "store" root; an existing file that
+            // cannot be loaded raises its error.
             this.LoadConfiguration();
         }
         #region Mail Settings
@@ -291,21 +291,22 @@ namespace DrateVan.Models.Configuration
 
             try
             {
-                // Any failure here, not only a missing file, recreates the file and overwrites its
-                // old content.
+                // Only a missing file is recreated; an existing file is never overwritten here.
                 doc.Load(configFilePath);
             }
             catch (Exception)
             {
+                if (System.IO.File.Exists(configFilePath))
+                    throw;
+
                 // Create the XMLDocument and save it with the provided path
                 XmlDocument tempDoc = new XmlDocument();
                 XmlNode node =  tempDoc.CreateNode(XmlNodeType.Element, "store", tempDoc.NamespaceURI);
                 tempDoc.AppendChild(node);
                 tempDoc.Save(configFilePath);
 
-                // If saving works but loading still fails, this recursion does not stop.
-                LoadConfiguration();
-                return;
+                // The new empty document is used directly, so every setting takes its default.
+                doc = tempDoc;
             }
 
              
