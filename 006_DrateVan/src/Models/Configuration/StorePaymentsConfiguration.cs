@@ -198,6 +198,9 @@ namespace DrateVan.Models.Configuration
                     // The submit URL and data format are seeded defaults, so only the fields the
                     // shop owner must supply are checked.
                     return !String.IsNullOrEmpty(EPayOkURL) && !String.IsNullOrEmpty(EPayCancelURL) && !String.IsNullOrEmpty(EPaySecretKey) && !String.IsNullOrEmpty(EPayMIN);
+
+                case PaymentProcessor_.Interkassa:
+                    return !String.IsNullOrEmpty(InkterkassaID) && !String.IsNullOrEmpty(InterkassaSecretKey);
                     
             }
 
