@@ -72,7 +72,7 @@ namespace DrateVan.Models.Couriers
         }
 
         /// <summary>
-        /// Nullable with a default of true; Use_DDP throws if the stored value was never set.
+        /// Nullable with a default of true; Use_DDP returns true if the stored value was never set.
         /// </summary>
         [DefaultValue(true)]
         public bool? ddp_Activated { get; set; }
@@ -85,7 +85,7 @@ namespace DrateVan.Models.Couriers
 
         public bool Use_DDP()
         {
-            return ddp_Activated.Value;
+            return ddp_Activated ?? true;
         }
 
         public ShipmentInfo GetShipmentInfo()

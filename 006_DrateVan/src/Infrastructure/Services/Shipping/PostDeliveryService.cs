@@ -25,7 +25,7 @@ namespace DrateVan.Infrastructure.Services.Shipping
         public override decimal CalculateDeliveryPrice(Address destionatonAddress, ShoppingCart cart)
         {
             var settings = CouriersSettings.GetInstance();
-            return settings.ddp_Activated == true ? (decimal)settings.ddp_Price : 0m;
+            return settings.Use_DDP() ? (decimal)settings.ddp_Price : 0m;
         }
     }
 }
