@@ -507,13 +507,14 @@ namespace DrateVan.Models.DBContext
                 // Create the database objects based on the SQL script
                 context.Database.ExecuteSqlCommand(sToExecute);
 
-                // This runs before InitCurrencies, so it reads the currencies already in the
-                // warehouse table and throws if there are none.
+                // The currencies are seeded and saved first, so that the default currency can be
+                // read from the warehouse table.
+                InitCurrencies(context);
+                SaveChanges(context);
                 InitDefaultConfigurations(context);
                 InitDefaultPaymentConfigurations(context);
-                InitCurrencies(context);
 
-                // This writes the payment configuration and the currencies in one batch.
+                // This writes the payment configuration.
                 SaveChanges(context);
 
                 // This must run before roles or accounts are created; the final true lets it
