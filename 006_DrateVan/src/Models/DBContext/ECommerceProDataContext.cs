@@ -296,7 +296,7 @@ namespace DrateVan.Models.DBContext
                 PersistSecurityInfo = true
             };
 
-            // The connection is never closed or disposed on the success path.
+            // The connection is disposed when the check ends, on every path.
             SqlConnection dbConnection = new SqlConnection(builder.ConnectionString);
 
             try
@@ -311,6 +311,10 @@ namespace DrateVan.Models.DBContext
                 // Server (e.g. MariaDB's port); an invalid builder value still propagates.
                 ErrorReport.LogError(ex);
                 return false;
+            }
+            finally
+            {
+                dbConnection.Dispose();
             }
         }
     }
