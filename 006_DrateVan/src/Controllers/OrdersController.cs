@@ -62,7 +62,10 @@ namespace DrateVan.Controllers
             {
                 if (Session[sessKeyTake] == null)
                 {
-                    int.TryParse(ConfigurationManager.AppSettings["ReportItemsPerPage"], out take);
+                    if (!int.TryParse(ConfigurationManager.AppSettings["ReportItemsPerPage"], out take))
+                    {
+                        take = 10;
+                    }
                 }
                 else
                 {

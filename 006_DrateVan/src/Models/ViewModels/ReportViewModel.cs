@@ -26,9 +26,12 @@ namespace DrateVan.Models.ViewModels
         {
             this._hasActivatedCourier = CouriersSettings.GetInstance().sp_Activated;
             this._report = new List<ReportItemViewModel>();
-            // A missing or non-numeric setting leaves the page size at 0, because TryParse writes
-            // 0 on failure.
-            int.TryParse(ConfigurationManager.AppSettings["ReportItemsPerPage"], out this._reportItemsPerPage);
+            // A missing or non-numeric setting keeps the default page size.
+            int reportItemsPerPage;
+            if (int.TryParse(ConfigurationManager.AppSettings["ReportItemsPerPage"], out reportItemsPerPage))
+            {
+                this._reportItemsPerPage = reportItemsPerPage;
+            }
         }
 
         /// <summary>
