@@ -36,7 +36,7 @@ namespace DrateVan.Models.WarehousePro
             var dirs = dir.GetDirectories();
 
             // With serverPath "C:\site" and path "C:\site\img\a", the link base is "/img/a".
-            var dirPath = ("\\" + path.Substring(serverPath.Length)).Replace('\\', '/');
+            var dirPath = ("\\" + path.Substring(serverPath.Length).TrimStart('\\', '/')).Replace('\\', '/');
 
             foreach (var file in files)
             {
