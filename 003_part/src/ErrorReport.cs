@@ -78,7 +78,7 @@ public static string LogFilePath
             sw.WriteLine("--------------------------  " + DateTime.Now.ToString("dd.MM.yyyy HH:mm:ss") + " ----------------------");
             sw.WriteLine("WebLog: ");
             sw.WriteLine("");
-            sw.WriteLine("Exception: " + ex.Message.ToString()+System.Environment.NewLine);
+            sw.WriteLine("Exception: " + ex.Message+System.Environment.NewLine);
             if (ex.InnerException != null)
             {
                 sw.WriteLine("InnerException: " + ex.InnerException.Message + System.Environment.NewLine);
