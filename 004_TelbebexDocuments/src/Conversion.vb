@@ -14,7 +14,7 @@ Public Class Conversion
 
     Private m_dsConfig As DataSet
 
-    Public ReadOnly Property ConvеrsionLog() As String
+    Public ReadOnly Property ConversionLog() As String
         Get
             Return m_log
         End Get
