@@ -652,7 +652,7 @@ Public Class DocumentsSource
 
     ' Receipt (document) main info
     Dim placeExpression As String = "d.Place"
-    Dim iissuedByExpression As String = "d.Provider"
+    Dim issuedByExpression As String = "d.Provider"
     Dim srcDocID As String = "MIN(o.SrcDocID)"
     ' If a lookup fails, Place and IssuedBy fall back to a single-space literal, and SrcDocID
     ' keeps its default.
@@ -666,14 +666,14 @@ Public Class DocumentsSource
           ' Cash and bank payments show the active user as the issuer, not the provider stored
           ' on the document.
           Dim user As String = CStr(dbConnection.ExecuteScalar("SELECT Name FROM users WHERE ID = ?", config.ActiveUserID)).Trim
-          iissuedByExpression = "'" & dbConnection.ParseInputParameter(user, False) & "'"
+          issuedByExpression = "'" & dbConnection.ParseInputParameter(user, False) & "'"
       End Select
       If config.Country = TCountry.USA AndAlso paymentDocNo > -1 Then
         srcDocID = paymentDocNo.ToString
       End If
     Catch ex As Exception
       placeExpression = "' '"
-      iissuedByExpression = "' '"
+      issuedByExpression = "' '"
     End Try
 
     ' {0} is the note column and already ends with a comma, which is why no comma follows it
@@ -686,7 +686,7 @@ Public Class DocumentsSource
                                      "{4} AS IssuedBy, d.Reason, d.Description AS [Description], {5} AS Place, '{6}' AS ReceiptsInfo, '{7}' AS OperDescription, " &
                                      "'{8}' AS VATToWords",
                               GetNoteExpression(isInvoice, operType, params), resultTotal, resultToWords, resultToWordsEnglish,
-                              iissuedByExpression, placeExpression, receiptsInfo.ToString, GetOperDescription(operType), resultVATToWords, srcDocID)
+                              issuedByExpression, placeExpression, receiptsInfo.ToString, GetOperDescription(operType), resultVATToWords, srcDocID)
 
     ' Every non-aggregated header column is listed here, so all line rows of one operation
     ' collapse into one header row.

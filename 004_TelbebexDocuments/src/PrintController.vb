@@ -205,10 +205,10 @@ Public Class PrintController
             cellValueBuffer = m_printCenter.GetCurrentDocumentDetails(dgDocuments.Rows(e.RowIndex).Cells("clnDocument_Id").Value)
             ' The action is read from the grid before the dialog opens and passed to EditDocument
             ' with the edited details.
-            Dim typeInercept As Integer = dgDocuments.Rows(e.RowIndex).Cells("clnAction").Value
+            Dim previousAction As Integer = dgDocuments.Rows(e.RowIndex).Cells("clnAction").Value
             docSelector.SelectedDocument = cellValueBuffer
             If (docSelector.ShowDialog() = DialogResult.OK) Then
-                m_printCenter.EditDocument(docSelector.SelectedDocument, typeInercept)
+                m_printCenter.EditDocument(docSelector.SelectedDocument, previousAction)
             End If
         End If
 
