@@ -395,8 +395,7 @@ Public Class DocumentDetailsCache
                     documentDetailsX.DatabaseType = CType(CInt(row("DatabaseType")), _
                                                           CommonModule.TDBAccessType)
                 Else
-                    documentDetailsX.DatabaseType = CType(-1, _
-                                              CommonModule.TDBAccessType)
+                    documentDetailsX.DatabaseType = CommonModule.TDBAccessType.dbUnknown
 
                 End If
 
@@ -779,7 +778,7 @@ Public Class DocumentDetailsCache
         val.VisualStyle = value.VisualStyle
         ' Excel and Crystal documents carry no database type or user level, so they get the same
         ' defaults DocumentDetails uses.
-        val.DatabaseType = CType(-1, CommonModule.TDBAccessType)
+        val.DatabaseType = CommonModule.TDBAccessType.dbUnknown
         val.UserLevel = 0
         val.ID = 0
         val.Author = value.Author
@@ -797,7 +796,7 @@ Public Class DocumentDetailsCache
         val.DocumentType = PrintCenter.TExternalElementType.CrystalDocument
         val.Country = value.Country
         val.VisualStyle = value.VisualStyle
-        val.DatabaseType = CType(-1, CommonModule.TDBAccessType)
+        val.DatabaseType = CommonModule.TDBAccessType.dbUnknown
         val.UserLevel = 0
         val.ID = 0
         val.Author = value.Author

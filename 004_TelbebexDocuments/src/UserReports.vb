@@ -105,7 +105,7 @@ Public Class UserReport
                 info.DatabaseType = CType(.Item("DatabaseType"), TDBAccessType)
             Else
                 ' -1 marks a definition without a DatabaseType column.
-                info.DatabaseType = CType(-1, TDBAccessType)
+                info.DatabaseType = TDBAccessType.dbUnknown
             End If
 
             If .Table.Columns.Contains("UserLevel") Then
