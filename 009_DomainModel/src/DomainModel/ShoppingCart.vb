@@ -164,7 +164,7 @@ Public Class ShoppingCart
         For Each p As Product In Items
             Weight += CType(p.Good.Ratio * p.Good.Qtty, Decimal)
         Next
-        Return CType(Weight, Decimal)
+        Return Weight
     End Function
 End Class
 End Namespace

@@ -105,7 +105,7 @@ Namespace PageModel
         Public Function GetBannerPathByID(ByVal id As Integer) As String
             Dim foundedBanners() As DataRow = dtBannersRepository.Select("ID = " & id)
 
-            Return CStr(foundedBanners(0)("ImageUrl").ToString)
+            Return foundedBanners(0)("ImageUrl").ToString
         End Function
 
         Public Function CreateBanner(ByVal db As Database, ByVal bannerInfo As Banner) As Boolean
