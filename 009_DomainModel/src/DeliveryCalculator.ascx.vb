@@ -219,7 +219,7 @@ Public Class DeliveryCalculator
             lblVolumeAlert.Text = res.GetString("strAlertVolume")
 
             lblYourWeight.Text = res.GetString("strWeight") + "  " + Details.CalculatedWeight.ToString() + " kg."
-            lblYourInsPrice.Text = res.GetString("lblYourInsPrice") + "  " + Format(Details.CalculatedPrice, "0.00").ToString() + " " + Details.Currency
+            lblYourInsPrice.Text = res.GetString("lblYourInsPrice") + "  " + Format(Details.CalculatedPrice, "0.00") + " " + Details.Currency
 
             lblSNDR.Text = res.GetString("lblSNDR")
             lblRCPT.Text = res.GetString("lblRCPT")

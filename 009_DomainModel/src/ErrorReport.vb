@@ -43,7 +43,7 @@ Public Class ErrorReport
             swError.WriteLine("Location: " + Where)
             swError.WriteLine("")
 
-            swError.WriteLine("Exception: " + ex.Message.ToString() + vbNewLine)
+            swError.WriteLine("Exception: " + ex.Message + vbNewLine)
             swError.WriteLine("Stack: " + ex.StackTrace + vbNewLine)
 
             swError.WriteLine("---------------------------------------------------------------------------------------")

@@ -180,8 +180,8 @@ Public Class Store_Admin_Galleries
         LoadImages(gvGoods.SelectedValue)
         ' Upload, reorder and delete read the product id from here.
         Session("goodID") = gvGoods.SelectedValue
-        Session("goodName") = gvGoods.SelectedRow.Cells(2).Text.ToString()
-        Session("goodCode") = gvGoods.SelectedRow.Cells(1).Text.ToString()
+        Session("goodName") = gvGoods.SelectedRow.Cells(2).Text
+        Session("goodCode") = gvGoods.SelectedRow.Cells(1).Text
     End Sub
 
     Protected Sub btnUploadImage_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnUploadImage.Click

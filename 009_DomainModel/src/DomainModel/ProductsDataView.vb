@@ -189,7 +189,7 @@ Public Class ProductsDataView
         ' The search and quantity filters go in as raw expressions, so they must already be valid
         ' RowFilter syntax.
         If m_searchFilter <> String.Empty Then
-            filters.Add(m_searchFilter.ToString)
+            filters.Add(m_searchFilter)
         End If
 
         ' 0 means all groups except the hidden ones, 1 means goods with no group (stored as -1),
