@@ -449,8 +449,7 @@ Public Class DeliveryCalculator
                 temp = String.Empty
                 temp = res.GetString("strPrice")
             End If
-            Dim msg As String = temp + " " + temp1
-            lblAlert.Text = msg
+            lblAlert.Text = temp + " " + temp1
 
             streamTextReader.Close()
             stream.Close()

@@ -52,8 +52,7 @@ Partial Public Class Store_Admin_Pages
         ' With no separator LastIndexOf gives -1 and Substring(0) returns the whole string, e.g.
         ' "/site/a.png" gives "a.png" and "a.png" stays "a.png".
         Dim slashPosition As Integer = fullName.LastIndexOf(Path.DirectorySeparatorChar)
-        Dim entryName As String = fullName.Substring(slashPosition + 1)
-        Return entryName
+        Return fullName.Substring(slashPosition + 1)
     End Function
 
     ''' <summary>
