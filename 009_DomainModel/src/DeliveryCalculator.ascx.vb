@@ -404,52 +404,52 @@ Public Class DeliveryCalculator
             Dim streamTextReader As StreamReader
             streamTextReader = New StreamReader(stream, Encoding.GetEncoding(1251), False)
             Dim output As String = streamTextReader.ReadToEnd()
-            Dim temp As String = output
+            Dim message As String = output
 
             ' The response must hold both ErrorMsg tags; if either is missing, IndexOf gives -1
-            ' and Remove throws. For "<r><ErrorMsg>OK</ErrorMsg></r>" the steps below leave temp =
+            ' and Remove throws. For "<r><ErrorMsg>OK</ErrorMsg></r>" the steps below leave message =
             ' "OK".
-            Dim index As Integer = temp.IndexOf("<ErrorMsg>")
+            Dim index As Integer = message.IndexOf("<ErrorMsg>")
             ':://///// ErrorMsg
-            temp = temp.Remove(0, index)
+            message = message.Remove(0, index)
 
-            temp = temp.Replace("<ErrorMsg>", "")
+            message = message.Replace("<ErrorMsg>", "")
 
-            index = temp.IndexOf("</ErrorMsg>")
-            Dim length As Integer = temp.Length
-            temp = temp.Remove(index, length - index)
+            index = message.IndexOf("</ErrorMsg>")
+            Dim length As Integer = message.Length
+            message = message.Remove(index, length - index)
 
             ':://///// SpeedyPrice
-            Dim temp1 As String = output
+            Dim price As String = output
             ' This is the same cut as for ErrorMsg, applied to the price element: drop everything
             ' before the opening tag, strip that tag, then drop everything from the closing tag
             ' on. A body of "4.80" comes out as "4.80".
-            index = temp1.IndexOf("<SpeedyPrice>")
-            temp1 = temp1.Remove(0, index)
+            index = price.IndexOf("<SpeedyPrice>")
+            price = price.Remove(0, index)
 
-            temp1 = temp1.Replace("<SpeedyPrice>", "")
+            price = price.Replace("<SpeedyPrice>", "")
 
-            index = temp1.IndexOf("</SpeedyPrice>")
-            length = temp1.Length
-            temp1 = temp1.Remove(index, length - index)
+            index = price.IndexOf("</SpeedyPrice>")
+            length = price.Length
+            price = price.Remove(index, length - index)
 
             ' The raw price text is stored before display formatting, so a zero result stays in
             ' session as "0.00", not blank.
-            Session("DeliveryPrice") = temp1
+            Session("DeliveryPrice") = price
             ' A zero price is shown as nothing, leaving only the message text.
-            If temp1 = "0.00" Then
-                temp1 = String.Empty
+            If price = "0.00" Then
+                price = String.Empty
             Else
-                temp1 = temp1 + " лв."
+                price = price + " лв."
             End If
             ' "OK" marks success and is replaced by the resource caption, so the label reads
             ' caption plus price. Any other message is shown as it stands, followed by the price
             ' part.
-            If temp = "OK" Then
-                temp = String.Empty
-                temp = res.GetString("strPrice")
+            If message = "OK" Then
+                message = String.Empty
+                message = res.GetString("strPrice")
             End If
-            lblAlert.Text = temp + " " + temp1
+            lblAlert.Text = message + " " + price
 
             streamTextReader.Close()
             stream.Close()

@@ -188,12 +188,12 @@ Public Class Store_Admin_Galleries
         If imageUpload.HasFile Then
             'check the Post file for size and type and name it unique          
             Dim startVal As Integer = 1
-            Dim mimyTypes As ArrayList = WebCommon.GetImageMimeTypes()
+            Dim mimeTypes As ArrayList = WebCommon.GetImageMimeTypes()
 
             ' Size and MIME type are checked first, then the file extension. Any failure only
             ' shows an alert.
             If imageUpload.PostedFile.ContentLength <= CInt(Configuration.ConfigurationManager.AppSettings("maxImageSize")) _
-                And mimyTypes.Contains(imageUpload.PostedFile.ContentType) Then
+                And mimeTypes.Contains(imageUpload.PostedFile.ContentType) Then
                 Try
                     Dim strGoodImagesDir As String = Server.MapPath("~/Store/images/" & Session("goodID") & "/")
                     If Not Directory.Exists(strGoodImagesDir) Then

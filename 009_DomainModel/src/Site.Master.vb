@@ -49,13 +49,13 @@ Partial Class Store_Admin_MasterPage
         ' CInt(Nothing) is 0, so a signed-in user with no UserLevel in session is treated as
         ' restricted.
         If CInt(Session("UserLevel")) = 0 Then
-            Dim prementCurrentPage As String = System.IO.Path.GetFileName(System.Web.HttpContext.Current.Request.FilePath)
-            prementCurrentPage = prementCurrentPage.ToLower
+            Dim currentPage As String = System.IO.Path.GetFileName(System.Web.HttpContext.Current.Request.FilePath)
+            currentPage = currentPage.ToLower
 
             ' Entries in AllowedPagesList must be all lowercase, because the page name is
             ' lowercased before this case-sensitive Contains check, e.g. "Reports.aspx" becomes
             ' "reports.aspx".
-            If Not AllowedPagesList.Contains(prementCurrentPage) Then
+            If Not AllowedPagesList.Contains(currentPage) Then
                 ' logout.aspx is in the allowed list, so this redirect cannot send a restricted
                 ' user into a loop.
                 Response.Redirect("Logout.aspx",True)
