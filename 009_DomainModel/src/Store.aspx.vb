@@ -239,18 +239,18 @@ Partial Class Store
     End Sub
 
     Protected Sub AddToCart() Handles ctrlItemsList.AddToTheCart
-        Dim item1, item2 As New TGood
+        Dim good, item2 As New TGood
 
         m_dvGoods.Find(ctrlItemsList.ItemID)
 
-        item1 = m_dvGoods.Good
-        item1.ID = ctrlItemsList.ItemID
-        item1.Ratio = m_dvGoods.Good.Ratio
-        item1.Name = m_dvGoods.Good.Name
-        item1.PriceOut = m_dvGoods.Good.PriceOut
-        item1.Qtty = ctrlItemsList.ItemQuantity
+        good = m_dvGoods.Good
+        good.ID = ctrlItemsList.ItemID
+        good.Ratio = m_dvGoods.Good.Ratio
+        good.Name = m_dvGoods.Good.Name
+        good.PriceOut = m_dvGoods.Good.PriceOut
+        good.Qtty = ctrlItemsList.ItemQuantity
 
-        Dim newProduct As New Product(item1)
+        Dim newProduct As New Product(good)
 
         ShoppingCartCtrl.ShoppingCart.AddItem(newProduct)
 
