@@ -34,9 +34,7 @@ namespace DrateVan.Chat
         /// </summary>
         public HashSet<string> GetOperatorsClients(string name)
         {
-            var clients = channels[name];
-
-            return clients;
+            return channels[name];
         }
 
         /// <summary>

@@ -742,8 +742,7 @@ namespace DrateVan.Controllers
         public string GetAllItemsInGroup(int groupId)
         {
             var storeItems = this.storeService.GetAllItemsInGroup(groupId);
-            var result = javascriptSerializer.Serialize(storeItems);
-            return result;
+            return javascriptSerializer.Serialize(storeItems);
         }
 
         public string GetConfigurationNames()

@@ -113,8 +113,7 @@ namespace DrateVan.Controllers
         {
             var deliveryPoints = deliveryPointsService.GetDeliveryPoints();
             var serializer = new JavaScriptSerializer();
-            var json = serializer.Serialize(deliveryPoints);
-            return json;
+            return serializer.Serialize(deliveryPoints);
         }
 
         private static JavaScriptSerializer _serializer = new JavaScriptSerializer();

@@ -50,8 +50,7 @@ namespace DrateVan.Controllers
 
         public FileResult QRGen(int itemID)
         {
-            var res = mediaService.QRcodesGenerator(Request.Url.Host, itemID);
-            return res;
+            return mediaService.QRcodesGenerator(Request.Url.Host, itemID);
 
         }
     }

@@ -165,8 +165,7 @@ namespace DrateVan.Controllers
         {
             List<ReportItemViewModel> report = ordersService.GetUserOrdersReport(WebSecurity.CurrentUserId);
             report.ForEach(x => { x.UserDetails = null; });
-            string json = serializer.Serialize(report);
-            return json;
+            return serializer.Serialize(report);
         }
 
         #region Reports Actions

@@ -533,8 +533,7 @@ namespace DrateVan.HtmlHelpers
 
         public static MvcHtmlString InputText(string valueName, string defaultValue = "")
         {
-            var result = new MvcHtmlString(String.Format("{0}<input type='text' value='{1}' />", "str" + valueName, defaultValue));
-            return result;
+            return new MvcHtmlString(String.Format("{0}<input type='text' value='{1}' />", "str" + valueName, defaultValue));
         }
 
         // LayoutSelector

@@ -37,14 +37,12 @@ namespace DrateVan.Infrastructure.Repositories
 
         public virtual IQueryable<T> GetAll()
         {
-            IQueryable<T> query = _entities.Set<T>();
-            return query;
+            return _entities.Set<T>();
         }
 
         public virtual IQueryable<T> FindBy(System.Linq.Expressions.Expression<Func<T, bool>> predicate)
         {
-            IQueryable<T> query = _entities.Set<T>().Where(predicate);
-            return query;
+            return _entities.Set<T>().Where(predicate);
         }
 
         public virtual IQueryable<T> FindBy(Expression<Func<T, bool>> predicate, params string[] navigationProperties)

@@ -167,8 +167,7 @@ namespace DrateVan.Infrastructure.Services
 
         public StoreMenuItem GetSeoByItemsGroupID(int selectedGroupID)
         {
-            var seoInfo = storeMenuItemsRepo.FindBy(x => x.WHPGroupID == selectedGroupID).FirstOrDefault();
-            return seoInfo;
+            return storeMenuItemsRepo.FindBy(x => x.WHPGroupID == selectedGroupID).FirstOrDefault();
         }
 
         public bool SaveItemsGroupsSEO(StoreMenuItem model)

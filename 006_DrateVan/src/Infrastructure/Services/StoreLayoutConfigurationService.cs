@@ -173,8 +173,7 @@ namespace DrateVan.Infrastructure.Services
             // Matches on Version.ToString(), so the caller must pass the string in the same format
             // that GetConfigurationVersions produced under the same culture. First throws when
             // nothing matches.
-            var result = this.storeLayoutConfRepo.GetAll().ToList().Where(e => e.Version.ToString().Equals(version)).First().Configuration;
-            return result;
+            return this.storeLayoutConfRepo.GetAll().ToList().Where(e => e.Version.ToString().Equals(version)).First().Configuration;
         }
         
 
@@ -184,8 +183,7 @@ namespace DrateVan.Infrastructure.Services
         public string[] GetConfigurationVersions(string name)
         {
             // Returns at most 15 versions as strings, newest first among those taken.
-            var result = this.storeLayoutConfRepo.FindBy(x=>x.Name.Equals(name)).Take(15).OrderByDescending(x => x.Version).ToList().Select(x => x.Version.ToString()).ToArray() ;
-            return result;
+            return this.storeLayoutConfRepo.FindBy(x=>x.Name.Equals(name)).Take(15).OrderByDescending(x => x.Version).ToList().Select(x => x.Version.ToString()).ToArray() ;
         }    
 
         /* 
@@ -193,8 +191,7 @@ namespace DrateVan.Infrastructure.Services
         * */
         public string[] GetConfigurationNames()
         {
-            var result = this.storeLayoutConfRepo.GetAll().Select(conf => conf.Name).Distinct().ToArray();
-            return result;
+            return this.storeLayoutConfRepo.GetAll().Select(conf => conf.Name).Distinct().ToArray();
         }
 
 

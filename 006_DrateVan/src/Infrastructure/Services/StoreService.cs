@@ -317,10 +317,8 @@ namespace DrateVan.Infrastructure.Services
             }
 
 
-            var items = storeItemsRepo.GetAll()
+            return storeItemsRepo.GetAll()
                                         .Where(item => item.GroupID == itemsGroupId && item.Deleted != -1).ToList();
-
-            return items;
         }
 
 
@@ -425,9 +423,7 @@ namespace DrateVan.Infrastructure.Services
 
             // Loads the related StoreItem with the reference; null when the item has no reference
             // yet.
-            var dbItemRef = storeItemsRefRepo.FindBy(x => x.ItemID == itemId, "StoreItem").FirstOrDefault();
-
-            return dbItemRef;
+            return storeItemsRefRepo.FindBy(x => x.ItemID == itemId, "StoreItem").FirstOrDefault();
         }
 
         public StoreItemReference GetFirstStoreItemReference()
