@@ -22,7 +22,7 @@ namespace DrateVan.HtmlHelpers
             string name;
             if (!(expression.Body is ParameterExpression))
             {
-                name = ((MemberExpression)expression.Body).Member.Name.ToString();
+                name = ((MemberExpression)expression.Body).Member.Name;
             }
             else
             {
