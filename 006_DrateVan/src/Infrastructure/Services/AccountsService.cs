@@ -326,7 +326,7 @@ namespace DrateVan.Infrastructure.Services
                         UserName = warehouseUser.Name,
                         Password = Telbebex.Common.Crypto.DecryptText(warehouseUser.Password),
                         Email = GetRandomEmail(),
-                        UserType = 2,
+                        UserType = (byte)UserTypes.Person,
                         Address = " - ",
                         Phone = " - ",
                         PartnerID = StoreConfiguration.Configuration.DefaultPartnerID

@@ -486,7 +486,7 @@ namespace DrateVan.Infrastructure.Services
             newOrder.OrderRealTime = DateTime.Now;
             newOrder.ShoppingCartContent = cart.ToString();
             // New orders start with status 0, and payments likewise at 512.
-            newOrder.Status = 0;
+            newOrder.Status = (byte)OrderStatus.NotProcessed;
             newOrder.DeliveryCountry = deliveryDetails.DeliveryCountry;
             newOrder.DeliveryCity = deliveryDetails.DeliveryCity;
             newOrder.DeliveryPostCode = deliveryDetails.DeliveryPostCode;
@@ -549,7 +549,7 @@ namespace DrateVan.Infrastructure.Services
                     }
                 }
 
-                paymentDetails.Status = 0;
+                paymentDetails.Status = (byte)PaymentStatus.Open;
                 paymentDetails.Description = string.Format(Dictionary.strOrdersDescriptionFormat, newOrder.OrderNumber);
                 // The cart discount is a percentage of the total before VAT. For example, Discount
                 // 10 with Total 200.00 gives 20.00.
@@ -686,7 +686,7 @@ namespace DrateVan.Infrastructure.Services
 
             // saves the new order to the databases
             model.Entity.OrderRealTime = DateTime.Now;
-            model.Entity.Status = 0;
+            model.Entity.Status = (byte)OrderStatus.NotProcessed;
             model.Entity.IsDeleted = false;
             storeQuickOrderRepo.Add(model.Entity);
 

@@ -84,7 +84,7 @@ namespace DrateVan.Infrastructure.Services
                         calculatedKeywords.Add(currToken);
                     }
 
-                    if (calculatedKeywords.Count > 80)
+                    if (calculatedKeywords.Count > MAX_KEYWORDS)
                     {
                         break; //browsers can't read more than 80 keywords
                     }
