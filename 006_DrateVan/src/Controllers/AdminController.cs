@@ -91,19 +91,19 @@ namespace DrateVan.Controllers
         public ActionResult ProductDescription(int itemId = 1)
         {
             // Returns the existing reference for the item, or creates one when none exists yet.
-            var storeItemRed = storeService.GetStoreItemReference(itemId);
-            if (storeItemRed == null)
+            var storeItemRef = storeService.GetStoreItemReference(itemId);
+            if (storeItemRef == null)
             {
                 //Check if item exists in current database. If not - get first item referenced.
-                storeItemRed = storeService.ItemExists(itemId) ? storeService.AddStoreItemReference(itemId) : storeService.GetFirstStoreItemReference();
+                storeItemRef = storeService.ItemExists(itemId) ? storeService.AddStoreItemReference(itemId) : storeService.GetFirstStoreItemReference();
             }
-            if (storeItemRed == null)
+            if (storeItemRef == null)
             {
                 return HttpNotFound();
             }
 
             ViewData["Culture"] = GetCultureName();
-            return View(storeItemRed);
+            return View(storeItemRef);
         }
 
         /// <summary>

@@ -107,8 +107,8 @@ namespace DrateVan.Infrastructure.Services
                     {
                         if (adminUser != first)
                         {
-                            var histories1 = GetConversationsFromDataBase(adminUser, second);
-                            histories = histories.Concat(histories1);
+                            var adminHistories = GetConversationsFromDataBase(adminUser, second);
+                            histories = histories.Concat(adminHistories);
                         }
                     }
                     histories = histories.OrderBy(x => x.ID);

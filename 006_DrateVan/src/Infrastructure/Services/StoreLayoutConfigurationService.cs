@@ -208,10 +208,10 @@ namespace DrateVan.Infrastructure.Services
             // Milliseconds are dropped from the stored Version before comparing, so a
             // second-precision value such as one parsed from GetConfigurationVersions still
             // matches. For example, 13:14:01.357 stored matches 13:14:01.000 passed in.
-            StoreLayoutConfiguration temp = configurationsList.Find(e => e.Version.AddMilliseconds(-e.Version.Millisecond).Equals(version));
+            StoreLayoutConfiguration selectedVersion = configurationsList.Find(e => e.Version.AddMilliseconds(-e.Version.Millisecond).Equals(version));
             // If no version of the active setup matches, Find returns null and this line throws
             // before anything is saved.
-            temp.Active = true;
+            selectedVersion.Active = true;
 
             this.storeLayoutConfRepo.Save(); 
         }

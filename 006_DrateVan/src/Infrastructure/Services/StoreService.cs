@@ -62,7 +62,7 @@ namespace DrateVan.Infrastructure.Services
                 select new
                 {
                     GoodID = storeGr.Key,
-                    Qtty = storeGr.Sum(xxx => xxx.Qtty)
+                    Qtty = storeGr.Sum(row => row.Qtty)
                 };
 
             var qttyList = qttyInStore.ToList();
@@ -477,14 +477,14 @@ namespace DrateVan.Infrastructure.Services
             // collected. Their names are joined as "Name; " and the status is set to false.
             OperationStatus opStatus = new OperationStatus() { Status = true };
 
-            List<StoreItem> item = GetItemsQtty(cart);
+            List<StoreItem> items = GetItemsQtty(cart);
 
             foreach (ShoppingCartItem cartItem in cart.Items)
             {
-                StoreItem isFound = item.Find(x => x.ID == cartItem.WarehouseProItem.ID);
-                if (isFound.StoreQtty < StoreConfiguration.Configuration.UnavailableQuantity)
+                StoreItem storeItem = items.Find(x => x.ID == cartItem.WarehouseProItem.ID);
+                if (storeItem.StoreQtty < StoreConfiguration.Configuration.UnavailableQuantity)
                 {
-                    opStatus.Message += isFound.Name + "; ";
+                    opStatus.Message += storeItem.Name + "; ";
                     opStatus.Status = false;
                 }
             }
