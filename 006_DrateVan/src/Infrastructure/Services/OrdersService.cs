@@ -485,7 +485,7 @@ namespace DrateVan.Infrastructure.Services
             // saves the new order to the databases
             newOrder.OrderRealTime = DateTime.Now;
             newOrder.ShoppingCartContent = cart.ToString();
-            // New orders start with status 0, and payments likewise at 512.
+            // New orders start as not processed, and their payments as open.
             newOrder.Status = (byte)OrderStatus.NotProcessed;
             newOrder.DeliveryCountry = deliveryDetails.DeliveryCountry;
             newOrder.DeliveryCity = deliveryDetails.DeliveryCity;
