@@ -192,10 +192,8 @@ Public Class MelsatixService
         If String.IsNullOrEmpty(Email) = True Or String.IsNullOrEmpty(Password) = True Then
             Return False
         End If
-        Dim result As Boolean
         Try
-            result = SendBasicAuthGetRequest(url, Email, Password)
-            Return result
+            Return SendBasicAuthGetRequest(url, Email, Password)
         Catch ex As Exception
             Return False
         End Try

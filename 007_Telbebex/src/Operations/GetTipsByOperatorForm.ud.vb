@@ -319,8 +319,7 @@ Namespace Operations
             query &= " FROM  registration "
             query &= regCondition
 
-            Dim ds As DataSet = dbReplication.ExecuteDataset(query, "registration")
-            Return ds
+            Return dbReplication.ExecuteDataset(query, "registration")
         End Function
 
 #End Region

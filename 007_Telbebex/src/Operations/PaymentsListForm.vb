@@ -193,10 +193,8 @@ Public Class PaymentsListForm
         dgPayments.Columns.Add(column)
     End Sub
     Private Function CalculateDays() As Integer
-        Dim days As Integer
         ' TimeSpan.Days drops the fractional day, so 2 days 20 hours gives 2.
-        days = (CDate(editpayment.PaymentTable.Rows(0)("EndDate")) - CDate(editpayment.PaymentTable.Rows(0)("CurrentDate"))).Days
-        Return days
+        Return (CDate(editpayment.PaymentTable.Rows(0)("EndDate")) - CDate(editpayment.PaymentTable.Rows(0)("CurrentDate"))).Days
     End Function
     Private Sub CalculateDebt()
         Dim debt As Double = 0

@@ -552,12 +552,10 @@ Namespace Operations
 
         Public Function GetOperationSign(ByVal OperType As Common.CommonModule.TOperType, acct As Integer) As Integer
             Dim query As String
-            Dim sign As Integer
             ' Grouping by Sign expects one sign per document. When there are several,
             ' ExecuteScalar takes the first group.
             query = <sql>SELECT [Sign] FROM operations WHERE OperType=? And Acct=? GROUP BY [Sign]</sql>.Value
-            sign = CInt(dbReplication.ExecuteScalar(query, New Object() {CInt(OperType), acct}))
-            Return sign
+            Return CInt(dbReplication.ExecuteScalar(query, New Object() {CInt(OperType), acct}))
         End Function
 
         Public Overridable Sub ClearOperation()

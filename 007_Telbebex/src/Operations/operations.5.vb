@@ -444,8 +444,7 @@ Namespace Operations
             ' Gross unit price in the row's currency, kept to two decimals through the Int32
             ' conversion. For example, rate 1, price 10 and VAT 0.2 give 12.00. The Int32
             ' conversion limits the result to about 21,474,836.47; larger values overflow.
-            Dim result As String = String.Format("Convert(100 * (CurrencyRate * {0} * (1 + VATValue)), System.Int32) / 100", price)
-            Return result
+            Return String.Format("Convert(100 * (CurrencyRate * {0} * (1 + VATValue)), System.Int32) / 100", price)
         End Function
 
         Protected Function GetAdjustedDiscountedAmountExpression(ByVal price As String, ByVal isDiscountAlternative As Boolean) As String

@@ -107,13 +107,11 @@ new_end:
 
     Private Function GetDateSetPayments() As DataSet
         Dim sql As String
-        Dim dataSet As DataSet
         sql = "SELECT paymentTypes.ID AS paymentTypes_ID, " & _
                     "paymentTypes.Name AS paymentTypes_Name, " & _
                     "paymentTypes.PaymentMethod AS paymentTypes_PaymentMethod " & _
               "FROM paymentTypes"
-        dataSet = dbApplication.ExecuteDataset(sql, "PaymentTypes")
-        Return dataSet
+        Return dbApplication.ExecuteDataset(sql, "PaymentTypes")
     End Function
 
     ''' <summary>

@@ -369,8 +369,7 @@ Partial Public Class ImportListsForm
     End Function
 
     Private Function InsertAndGetNewGroup(groupPath As String) As Integer
-        Dim groupId As Integer = groupsInstance.AddGroupPath(groupPath)
-        Return groupId
+        Return groupsInstance.AddGroupPath(groupPath)
     End Function
 
     ''' <summary>
