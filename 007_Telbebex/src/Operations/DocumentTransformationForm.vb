@@ -1029,7 +1029,7 @@ Partial Public Class DocumentTransformationForm
     ''' </summary>
     Private Sub chbFilter_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chbFilter.CheckedChanged
         If lbSearch.Text <> String.Empty Then
-            Find(CType(lbSearch.Text, String))
+            Find(lbSearch.Text)
         End If
         dgView.Focus()
     End Sub

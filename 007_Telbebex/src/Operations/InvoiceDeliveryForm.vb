@@ -420,7 +420,7 @@ Public Class InvoiceDeliveryForm
     Private Sub tbToInvoiceNo_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles tbToInvoiceNo.LostFocus
         Try
             If config.Country = TCountry.Ukraine Then
-                tbToInvoiceNo.Text = StrDup(10 - tbToInvoiceNo.Text.ToString.Length, "0") + tbToInvoiceNo.Text
+                tbToInvoiceNo.Text = StrDup(10 - tbToInvoiceNo.Text.Length, "0") + tbToInvoiceNo.Text
             Else
                 tbToInvoiceNo.Text = StrDup(10 - CDbl(tbToInvoiceNo.Text).ToString.Length, "0") & CLng(tbToInvoiceNo.Text)
             End If
@@ -511,7 +511,7 @@ Public Class InvoiceDeliveryForm
             Case TOperType.ReceivedDebitNote, TOperType.ReceivedCreditNote
                 Try
                     If config.Country = TCountry.Ukraine Then
-                        tbToInvoiceNo.Text = StrDup(10 - tbToInvoiceNo.Text.ToString.Length, "0") + tbToInvoiceNo.Text
+                        tbToInvoiceNo.Text = StrDup(10 - tbToInvoiceNo.Text.Length, "0") + tbToInvoiceNo.Text
                     Else
                         tbToInvoiceNo.Text = StrDup(10 - CDbl(tbToInvoiceNo.Text).ToString.Length, "0") & CLng(tbToInvoiceNo.Text)
                     End If

@@ -263,7 +263,7 @@ Namespace Operations
                                 Dim strFromDate As String = fromDate.ToShortDateString()
                                 ' The request number is zero-padded to 10 characters the same way
                                 ' as the document number, e.g. 57 becomes "0000000057".
-                                cbReason.Text = "по счету № " & StrDup(10 - fromAcct.ToString().Length, "0") & fromAcct.ToString().ToString()
+                                cbReason.Text = "по счету № " & StrDup(10 - fromAcct.ToString().Length, "0") & fromAcct.ToString()
                                 cbReason.Text = cbReason.Text & " от " & strFromDate
                             End If
                         End If
