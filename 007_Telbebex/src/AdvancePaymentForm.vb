@@ -394,7 +394,7 @@ Public Class AdvancePaymentForm
                 src.Acct = 0 'Temp source acct
                 src.OperType = TOperType.AdvancePayment  'True OperType
                 src.Total = 0
-                rcp.ReceiptType = 1
+                rcp.ReceiptType = DeviceManagerSettings.CommonEnums.ReceiptTypes.Fiscal
                 rcp.SourceDocs.Add(src)
                 Dim fp As WarehousePro.PrintToFiscalPrinterBase
                 ' If FPPrintSource matches no case, fp stays Nothing, and the IsConnected call
@@ -613,7 +613,7 @@ Public Class AdvancePaymentForm
         src.Acct = m_payments.AdvancePaymentAcct
         src.OperType = TOperType.AdvancePayment  'True OperType
         src.Total = amount
-        OFFrcp.ReceiptType = 1
+        OFFrcp.ReceiptType = DeviceManagerSettings.CommonEnums.ReceiptTypes.Fiscal
         OFFrcp.SourceDocs.Add(src)
 
         Select Case m_config.FPPrintSource

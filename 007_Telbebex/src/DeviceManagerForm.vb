@@ -295,7 +295,7 @@ Partial Public Class DeviceManagerForm
 
         ' Passing a description here skips the receipt-type lookup in UpdateTextBox. The log line
         ' then shows the chosen report name and the date range.
-        UpdateTextBox(New WarehousePro.ReceiptResult With {.Total = total, .ReceiptType = 6, .ECRID = printManager.ECRID, .ReceiptID = printManager.ReceiptID.ToString(), .ReceiptDate = printManager.ReceiptDate}, cmbReportType.Text & ": " & tbDateFrom.Text & " - " & tbDateTo.Text)
+        UpdateTextBox(New WarehousePro.ReceiptResult With {.Total = total, .ReceiptType = DeviceManagerSettings.CommonEnums.ReceiptTypes.PrintReport, .ECRID = printManager.ECRID, .ReceiptID = printManager.ReceiptID.ToString(), .ReceiptDate = printManager.ReceiptDate}, cmbReportType.Text & ": " & tbDateFrom.Text & " - " & tbDateTo.Text)
     End Sub
 
     Private Sub btnPrintAgain_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPrintAgain.Click

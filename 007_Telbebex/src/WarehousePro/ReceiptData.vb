@@ -126,12 +126,12 @@ Public Class ReceiptResult
   Public ReadOnly Property OperationType As TOperType
     Get
       Select Case Opertype
-        Case 34
-          Return 34
-        Case 36
-          Return 36
+        Case TOperType.Refund
+          Return TOperType.Refund
+        Case TOperType.AdvancePayment
+          Return TOperType.AdvancePayment
         Case Else
-          Return 2
+          Return TOperType.Sale
       End Select
     End Get
   End Property
