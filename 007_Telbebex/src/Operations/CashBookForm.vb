@@ -896,17 +896,17 @@ Public Class CashBookForm
             dr("Profits") = m_TotalMonthlyDataview.Table.Compute("Sum(Profits)", "")
             ' Compute returns DBNull when the table is empty, so zero is shown instead.
             If IsDBNull(dr("Profits")) Then
-                dr("Profits") = CStr("0")
+                dr("Profits") = "0"
             End If
 
             dr("Expenses") = m_TotalMonthlyDataview.Table.Compute("Sum(Expenses)", "")
             If IsDBNull(dr("Expenses")) Then
-                dr("Expenses") = CStr("0")
+                dr("Expenses") = "0"
             End If
 
             dr("Remaining") = m_TotalMonthlyDataview.Table.Compute("Sum(Remaining)", "")
             If IsDBNull(dr("Remaining")) Then
-                dr("Remaining") = CStr("0")
+                dr("Remaining") = "0"
             End If
 
             ' The total row goes on top. Compute ran over every row, so these sums include the
@@ -958,17 +958,17 @@ Public Class CashBookForm
 
             dr("Profits") = m_TotalWeeklyDataview.Table.Compute("Sum(Profits)", "")
             If IsDBNull(dr("Profits")) Then
-                dr("Profits") = CStr("0")
+                dr("Profits") = "0"
             End If
 
             dr("Expenses") = m_TotalWeeklyDataview.Table.Compute("Sum(Expenses)", "")
             If IsDBNull(dr("Expenses")) Then
-                dr("Expenses") = CStr("0")
+                dr("Expenses") = "0"
             End If
 
             dr("Remaining") = m_TotalWeeklyDataview.Table.Compute("Sum(Remaining)", "")
             If IsDBNull(dr("Remaining")) Then
-                dr("Remaining") = CStr("0")
+                dr("Remaining") = "0"
             End If
 
             m_TotalWeeklyDataview.Table.Rows.InsertAt(dr, 0)
@@ -1012,17 +1012,17 @@ Public Class CashBookForm
 
             dr("Profits") = m_TotalDailyDataview.Table.Compute("Sum(Profits)", "")
             If IsDBNull(dr("Profits")) Then
-                dr("Profits") = CStr("0")
+                dr("Profits") = "0"
             End If
 
             dr("Expenses") = m_TotalDailyDataview.Table.Compute("Sum(Expenses)", "")
             If IsDBNull(dr("Expenses")) Then
-                dr("Expenses") = CStr("0")
+                dr("Expenses") = "0"
             End If
 
             dr("Remaining") = m_TotalDailyDataview.Table.Compute("Sum(Remaining)", "")
             If IsDBNull(dr("Remaining")) Then
-                dr("Remaining") = CStr("0")
+                dr("Remaining") = "0"
             End If
 
             m_TotalDailyDataview.Table.Rows.InsertAt(dr, 0)

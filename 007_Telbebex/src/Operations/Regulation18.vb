@@ -286,21 +286,21 @@ Namespace Operations
                                         CInt(TFiscalReceiptType.rtFinal), fiscalRegisterNumber)
 
                 If IsDBNull(receiptId) Then
-                    Return String.Format(USNPattern, USNDelimiter, CStr(fiscalRegisterNumber), CStr(m_OperatorCode), CStr(Format(CLng(DefaultSaleNumber) + m_AutoIncrement, "0000000")))
+                    Return String.Format(USNPattern, USNDelimiter, fiscalRegisterNumber, m_OperatorCode, Format(CLng(DefaultSaleNumber) + m_AutoIncrement, "0000000"))
                 Else
                     ' A maximum of zero or less falls through to the default counter below.
                     If CLng(receiptId) > 0 Then
                         ' Counters above 9999999 format to more than 7 digits, so the number is no
                         ' longer 21 characters and GetNextUniqueSaleNumber will keep rebuilding
                         ' it.
-                        Return String.Format(USNPattern, USNDelimiter, CStr(fiscalRegisterNumber), CStr(m_OperatorCode), CStr(Format(CLng(receiptId) + 1 + m_AutoIncrement, "0000000")))
+                        Return String.Format(USNPattern, USNDelimiter, fiscalRegisterNumber, m_OperatorCode, Format(CLng(receiptId) + 1 + m_AutoIncrement, "0000000"))
                     End If
                 End If
             Catch
-                Return String.Format(USNPattern, USNDelimiter, CStr(fiscalRegisterNumber), CStr(m_OperatorCode), CStr(Format(CLng(DefaultSaleNumber) + m_AutoIncrement, "0000000")))
+                Return String.Format(USNPattern, USNDelimiter, fiscalRegisterNumber, m_OperatorCode, Format(CLng(DefaultSaleNumber) + m_AutoIncrement, "0000000"))
             End Try
 
-            Return String.Format(USNPattern, USNDelimiter, CStr(fiscalRegisterNumber), CStr(m_OperatorCode), CStr(Format(CLng(DefaultSaleNumber) + m_AutoIncrement, "0000000")))
+            Return String.Format(USNPattern, USNDelimiter, fiscalRegisterNumber, m_OperatorCode, Format(CLng(DefaultSaleNumber) + m_AutoIncrement, "0000000"))
         End Function
 
         Private Function GetDefaultUniqueSaleNumber() As String
