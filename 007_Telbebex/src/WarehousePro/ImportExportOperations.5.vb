@@ -357,7 +357,7 @@ Partial Public Class ImportExportOperations
 				& stringGoodsObjectsPartnersCurrenciesUsers
 			dsTemp = dbApplication.ExecuteDataset(sqlString, "Payments")
 			dsImportExport.Merge(dsTemp)
-			dsImportExport.Merge(GetDateSetPayments())
+			dsImportExport.Merge(GetPaymentTypesDataSet())
 			' dtDescription is shared by all instances of this form. Rows added to it stay until
 			' it is cleared.
 			dsImportExport.Merge(dtDescription)

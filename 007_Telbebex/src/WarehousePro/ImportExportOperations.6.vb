@@ -179,7 +179,7 @@ Partial Public Class ImportExportOperations
                                   MIMessageBoxButtons.OK, MIMessageBoxIcon.Error)
                 Return False
             End If
-            dsImportExport.Merge(GetDateSetPayments())
+            dsImportExport.Merge(GetPaymentTypesDataSet())
             dsImportExport.Merge(dtDescription)
             dsImportExport.WriteXml(Path.Combine(GetApplicationDataPath(), invoicesFile), XmlWriteMode.WriteSchema)
 

@@ -105,7 +105,7 @@ new_end:
         End If
     End Sub
 
-    Private Function GetDateSetPayments() As DataSet
+    Private Function GetPaymentTypesDataSet() As DataSet
         Dim sql As String
         sql = "SELECT paymentTypes.ID AS paymentTypes_ID, " & _
                     "paymentTypes.Name AS paymentTypes_Name, " & _
