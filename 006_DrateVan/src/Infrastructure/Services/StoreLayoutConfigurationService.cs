@@ -289,7 +289,7 @@ namespace DrateVan.Infrastructure.Services
                 if (name == activeName)
                 {
                     active = true;
-                    this.storeLayoutConfRepo.FindBy(e => e.Active == true).First().Active = false;
+                    activeConf.Active = false;
                 }
 
                 StoreLayoutConfiguration storeLayoutConfiguration = new StoreLayoutConfiguration() { Active = active, Configuration = configuration,
