@@ -53,8 +53,7 @@ Public Class ChooseDocumentForm
                     Dim sFilePath As String = CType(drDocument("FilePath"), String)
                     ' The details are looked up by FilePath. Names beginning with "str" are
                     ' resource keys and are translated.
-                    If m_cache.DocumentDetails(sFilePath).Name IsNot Nothing AndAlso m_cache.DocumentDetails(sFilePath).Name <> String.Empty _
-                        AndAlso m_cache.DocumentDetails(sFilePath).VisualStyle <> CType(100, TDocStyles) Then
+                    If m_cache.DocumentDetails(sFilePath).Name IsNot Nothing AndAlso m_cache.DocumentDetails(sFilePath).Name <> String.Empty Then
                         With m_cache.DocumentDetails(sFilePath)
                             Dim sName As String = .Name
                             vsDocumentStyle = .VisualStyle
