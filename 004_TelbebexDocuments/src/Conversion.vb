@@ -48,7 +48,7 @@ Public Class Conversion
     Protected Overridable Sub Dispose(ByVal disposing As Boolean)
         If Not Me.disposedValue Then
             If disposing Then
-                m_dsConfig.Dispose()
+                If m_dsConfig IsNot Nothing Then m_dsConfig.Dispose()
             End If
         End If
         Me.disposedValue = True
@@ -292,6 +292,7 @@ Public Class Conversion
         ("Telbebex.Documents.EntryPoints.xml")
         Dim dsEntry As DataSet = New DataSet
         dsEntry.ReadXml(entryStream)
+        entryStream.Close()
         Dim dvEntry As DataView = _
         New DataView(dsEntry.Tables("Entry"))
         dvEntry.RowFilter = "Key = '" & key & "'"
@@ -299,6 +300,8 @@ Public Class Conversion
         If (dvEntry.Count > 0) Then _
         entryID = CType(dvEntry(0).Row("ID"), Integer)
 
+        dvEntry.Dispose()
+        dsEntry.Dispose()
         Return entryID
     End Function
 
@@ -604,8 +607,11 @@ Public Class Conversion
         Dim position As Integer ' shows position in string with <> <>
 
         ds = New DataSet
-        ds.ReadXml(DefaultConfigStream)
+        Using defaultStream As Stream = DefaultConfigStream()
+            ds.ReadXml(defaultStream)
+        End Using
         m_dsConfig = ds.Copy
+        ds.Dispose()
         ' Documents come from the defaults. Printer rows are cleared and rebuilt below from
         ' the older PrintController settings.
         m_dsConfig.Tables("Printer").Clear()
@@ -676,10 +682,10 @@ Public Class Conversion
                                     AddPrinter(pair.Key, elements, copies)
                             End Select
 
-                            ' This jumps past the first closing tag of this name in the whole
-                            ' node. So two children with the same name both read the first
-                            ' one's value.
-                            position = entryNode.IndexOf("</" & elements1 & ">") + ("</" & elements1 & ">").Length
+                            ' This jumps past the closing tag of the current child. Values are
+                            ' read from the first tag of this name in the whole node, so two
+                            ' children with the same name both read the first one's value.
+                            position = entryNode.IndexOf("</" & elements1 & ">", position) + ("</" & elements1 & ">").Length
                         Loop
                     Else
                         ' This entry has no node, so each of its documents gets printer "0"

@@ -67,6 +67,29 @@ Public Class PrintCenterTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub FirstLoad_APrinterListedTwiceInTheOldSettings_EndsWithThatPrinterForTheSale()
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", NewFolder())
+        ' Entry 2 "Sale" takes node 2 of the old print settings, where the same printer is listed twice.
+        Dim config As New Configuration() With {.Country = TCountry.Bulgaria, .ActiveUserID = 7,
+                                                .PrintController = "<2><Receipts>2</Receipts><Receipts>2</Receipts></2>"}
+        Dim configFile As String = Nothing
+
+        Dim firstLoad As Threading.Tasks.Task = Threading.Tasks.Task.Run(Sub()
+                                                                               Using printCenter As New Telbebex.Documents.PrintCenter(New DataSet(), Nothing, config)
+                                                                                   configFile = printCenter.ConfigFileName
+                                                                               End Using
+                                                                           End Sub)
+
+        Assert.True(firstLoad.Wait(TimeSpan.FromSeconds(30)), "The first load did not end.")
+        Dim sale As XElement = XElement.Load(configFile).Elements("Document").First(Function(d) d.Element("EntryID").Value = "2")
+        Assert.NotEmpty(sale.Elements("Printer"))
+        Assert.All(sale.Elements("Printer"), Sub(printer)
+                                                 Assert.Equal("Receipts", printer.Element("Path").Value)
+                                                 Assert.Equal("2", printer.Element("Copies").Value)
+                                             End Sub)
+    End Sub
+
     Private Shared Function Document(ByVal entryID As Integer, ByVal filePath As String, ByVal action As Integer, ByVal userID As Integer,
                                      ByVal printer As String, ByVal copies As Integer) As XElement
         Return New XElement("Document",
