@@ -232,8 +232,11 @@ Public Class DocumentDetailsCache
                     row = m_cacheTable.Rows.Find(fileX.Name)
                     If row Is Nothing OrElse FileWasModified(fileX, row.Item("LastChange").ToString()) Then
                         Dim crystalDoc As New CrystalReportsDocument(fileX.FullName)
-                        docDetails = CrystalDocumentDetailsToDocumentDetails(crystalDoc.GetCrystalDocumentDetails)
-                        crystalDoc.Dispose()
+                        Try
+                            docDetails = CrystalDocumentDetailsToDocumentDetails(crystalDoc.GetCrystalDocumentDetails)
+                        Finally
+                            crystalDoc.Dispose()
+                        End Try
 
                         WriteDocumentDetails(docDetails, fileX.LastWriteTime)
                         m_saveFlag = True
@@ -292,9 +295,9 @@ Public Class DocumentDetailsCache
 
             ' Зарежда всички кеш файлове
             For Each fileX As FileInfo In dir.GetFiles
-                ' The comparison is case-sensitive, so a file ending in ".XML" or ".MUR" is
-                ' skipped and its row is dropped on save.
-                If fileX.Extension = ".xml" Or fileX.Extension = ".mur" Then
+                ' The comparison ignores case, so a file ending in ".XML" or ".MUR" is
+                ' loaded as well.
+                If String.Equals(fileX.Extension, ".xml", StringComparison.OrdinalIgnoreCase) Or String.Equals(fileX.Extension, ".mur", StringComparison.OrdinalIgnoreCase) Then
                     Telbebex.Common.CommonModule.Busy(True)
                     Try
                         row = m_cacheTable.Rows.Find(fileX.Name)
@@ -306,15 +309,21 @@ Public Class DocumentDetailsCache
                             If System.IO.File.Exists(fileX.FullName.Substring(0, fileX.FullName.Length - 3) & "rpt") Then
                                 'Ако е Users Report Document, насочва документа към имплементацията му
                                 Dim document As New UserReportsDocument(fileX.FullName, Nothing, Nothing)
-                                docDetails = UserDocumentDetailsToDocumentDetails(document.GetUserDocumentsDetails)
-                                docDetails.DocumentType = PrintCenter.TExternalElementType.UserReportsDocument
-                                document.Dispose()
+                                Try
+                                    docDetails = UserDocumentDetailsToDocumentDetails(document.GetUserDocumentsDetails)
+                                    docDetails.DocumentType = PrintCenter.TExternalElementType.UserReportsDocument
+                                Finally
+                                    document.Dispose()
+                                End Try
                             Else
                                 'В противен случай е обикновен потребителски отчет
                                 Dim report As New UserReport(fileX.FullName)
-                                docDetails = UserReportDetailsToDocumentDetails(report.GetUserReportDetails)
-                                docDetails.DocumentType = PrintCenter.TExternalElementType.UsersReport
-                                report.Dispose()
+                                Try
+                                    docDetails = UserReportDetailsToDocumentDetails(report.GetUserReportDetails)
+                                    docDetails.DocumentType = PrintCenter.TExternalElementType.UsersReport
+                                Finally
+                                    report.Dispose()
+                                End Try
                             End If
 
                             WriteDocumentDetails(docDetails, fileX.LastWriteTime)
@@ -353,18 +362,18 @@ Public Class DocumentDetailsCache
                 documentDetailsX.ID = 0
                 documentDetailsX.Path = key
                 documentDetailsX.Name = CType(row("Name"), String)
-                If String.IsNullOrEmpty(CType(row("Group"), String)) Then
+                If row.IsNull("Group") OrElse String.IsNullOrEmpty(CType(row("Group"), String)) Then
                     documentDetailsX.Group = String.Empty
                 Else
                     documentDetailsX.Group = CType(row("Group"), String)
                 End If
-                If String.IsNullOrEmpty(CType(row("Description"), String)) Then
+                If row.IsNull("Description") OrElse String.IsNullOrEmpty(CType(row("Description"), String)) Then
                     documentDetailsX.Description = String.Empty
                 Else
                     documentDetailsX.Description = CType(row("Description"), String)
                 End If
 
-                ' Any stored value other than 0 to 3 leaves DocumentType at its default.
+                ' Any stored value not listed below leaves DocumentType at its default.
                 Select Case CInt(row("DocumentType"))
                     Case 0
                         documentDetailsX.DocumentType = PrintCenter.TExternalElementType.CrystalDocument
@@ -374,6 +383,8 @@ Public Class DocumentDetailsCache
                         documentDetailsX.DocumentType = PrintCenter.TExternalElementType.ExternalApplication
                     Case 3
                         documentDetailsX.DocumentType = PrintCenter.TExternalElementType.UserReportsDocument
+                    Case CInt(PrintCenter.TExternalElementType.UsersReport)
+                        documentDetailsX.DocumentType = PrintCenter.TExternalElementType.UsersReport
                 End Select
 
 
@@ -443,7 +454,7 @@ Public Class DocumentDetailsCache
             row("DatabaseType") = CStr(CInt(details.DatabaseType))
             row("UserLevel") = CStr(details.UserLevel)
             ' The format must stay equal to the one FileWasModified parses.
-            row("LastChange") = lastChange.ToString(TimeStampDateTimeFormat)
+            row("LastChange") = lastChange.ToString(TimeStampDateTimeFormat, Globalization.CultureInfo.InvariantCulture)
             row("Author") = details.Author
 
             If isNew Then m_cacheTable.Rows.Add(row)
@@ -523,7 +534,7 @@ Public Class DocumentDetailsCache
                     ' Setting LastChange from disk keeps unchanged installed files from being read
                     ' again by the loaders. Rows whose file is missing keep the value from the
                     ' default resource.
-                    row("LastChange") = file.LastWriteTime.ToString(TimeStampDateTimeFormat)
+                    row("LastChange") = file.LastWriteTime.ToString(TimeStampDateTimeFormat, Globalization.CultureInfo.InvariantCulture)
                 End If
             Next
         End If
@@ -717,18 +728,21 @@ Public Class DocumentDetailsCache
                 ' Text of every element named Version is parsed, and the last one read wins. CType
                 ' uses the current culture, matching CStr in SaveCacheFile, which writes 3.0 as
                 ' "3".
-                While templateXMLValidatingSchema.Read
-                    Select Case templateXMLValidatingSchema.NodeType
-                        Case XmlNodeType.Element
-                            templateXMLLastNode = templateXMLValidatingSchema.Name
-                        Case XmlNodeType.Text
-                            If templateXMLLastNode = "Version" Then
-                                DocumentDetailsCacheFileXMLVersion = _
-                                        CType(templateXMLValidatingSchema.Value, Double)
-                            End If
-                    End Select
-                End While
-                templateXMLValidatingSchema.Close()
+                Try
+                    While templateXMLValidatingSchema.Read
+                        Select Case templateXMLValidatingSchema.NodeType
+                            Case XmlNodeType.Element
+                                templateXMLLastNode = templateXMLValidatingSchema.Name
+                            Case XmlNodeType.Text
+                                If templateXMLLastNode = "Version" Then
+                                    DocumentDetailsCacheFileXMLVersion = _
+                                            CType(templateXMLValidatingSchema.Value, Double)
+                                End If
+                        End Select
+                    End While
+                Finally
+                    templateXMLValidatingSchema.Close()
+                End Try
                 templateXMLValidatingSchema = Nothing
 
                 ' Only an older file version triggers a rebuild. A newer version is kept as long
