@@ -448,9 +448,10 @@ Public Class DocumentSelectionForm
                 dd = CType(tn.Tag, DocumentDetails)
                 If dd.Path = filePath Then
                     foundNode = tn
-                ElseIf tn.GetNodeCount(False) > 0 Then
-                    foundNode = Me.GetNode(filePath, tn.Nodes)
                 End If
+            End If
+            If foundNode Is Nothing AndAlso tn.GetNodeCount(False) > 0 Then
+                foundNode = Me.GetNode(filePath, tn.Nodes)
             End If
             If Not foundNode Is Nothing Then
                 Exit For
@@ -502,13 +503,13 @@ Public Class DocumentSelectionForm
 
         Me.ShowDocuments()
         Me.LoadExternalApps()
-        ' Runs after both trees are filled, because it looks nodes up in them.
-        Me.SetActiveDocument()
         Me.m_firstLoadFlag = False
 
         ' Restored after the trees are filled. Restoring the combos and the check box raises their
         ' change handlers, which rebuild the document tree.
         Serialization.Restore("DocumentSelectionForm.dat", Me, Me.cmbDocumentsType, Me.cmbVisualStyle, Me.chbTreeView)
+        ' Runs after both trees are filled, because it looks nodes up in them.
+        Me.SetActiveDocument()
         CommonModule.Busy(False)
     End Sub
 
