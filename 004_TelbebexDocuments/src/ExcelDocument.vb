@@ -23,6 +23,7 @@ Public Class ExcelDocument
     Private currentCulture As CultureInfo
     Private m_xlsApp As MsXcls.Application
     Private m_xlsWbk As MsXcls.Workbook
+    Private m_ownsApp As Boolean = False
 
     ''' <summary>
     ''' Filters templates by whether the file name starts with "templateowner".
@@ -63,6 +64,7 @@ Public Class ExcelDocument
                     ' Create excel.application object if not created already (Mono has no running
                     ' object table: GetActiveObject is not implemented there)
                     m_xlsApp = New MsXcls.Application()
+                    m_ownsApp = True
                 End Try
                 ' Set application visible
                 m_xlsApp.Visible = True
@@ -85,8 +87,9 @@ Public Class ExcelDocument
 
     ' IDisposable
     Protected Overridable Sub Dispose(ByVal disposing As Boolean)
-        ' Runs once. It quits the whole Excel application held in m_xlsApp, including an
-        ' instance that was already running and was picked up through GetActiveObject.
+        ' Runs once. It quits the Excel application held in m_xlsApp only when this object
+        ' started it; in an instance picked up through GetActiveObject only the opened workbook
+        ' is closed, unsaved.
         If Not Me.disposedValue Then
             If disposing Then
             End If
@@ -96,7 +99,11 @@ Public Class ExcelDocument
                 Thread.CurrentThread.CurrentCulture = currentCulture
             End If
             ' Close application objects
-            If m_xlsApp IsNot Nothing Then m_xlsApp.Quit()
+            If m_xlsApp IsNot Nothing AndAlso m_ownsApp Then
+                m_xlsApp.Quit()
+            ElseIf m_xlsWbk IsNot Nothing Then
+                m_xlsWbk.Close(False)
+            End If
         End If
         Me.disposedValue = True
     End Sub
@@ -133,7 +140,7 @@ Public Class ExcelDocument
             End Try
         End If
         ' Print the document
-        m_xlsApp.Workbooks(1).PrintOut(, , copies, , printerName)
+        m_xlsWbk.PrintOut(, , copies, , printerName)
         ' Only the culture is restored here; Excel stays open until Dispose.
         If Not currentCulture Is Nothing Then
             Thread.CurrentThread.CurrentCulture = currentCulture
@@ -236,7 +243,7 @@ Public Class ExcelDocument
         ' prefix check already decided.
         If fileName.Length > docType.Length + 3 Then
             ' Check if the file is for the selected language or if there is no file name for the selected language
-            If Not Path.GetFileName(fileName).StartsWith(docType) Or fileName.Substring(docType.Length + 3, 3) = "loc" Then
+            If Not Path.GetFileName(fileName).StartsWith(docType) Or (fileName.Length >= docType.Length + 6 AndAlso fileName.Substring(docType.Length + 3, 3) = "loc") Then
                 ' Files without the prefix, or with "loc" at that position, take their caption
                 ' from the sheet name; the rest take it from a cell label.
                 info = GetWorkSheetInfo(filePath, False)
