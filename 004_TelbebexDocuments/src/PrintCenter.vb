@@ -1013,6 +1013,10 @@ Public Class PrintCenter
         If entryPointsView.Count > 0 Then
             entryID = CType(entryPointsView.Item(0).Row.Item("ID"), Integer)
         End If
+        entryPointsView.Dispose()
+        entryPointsDataSet.Dispose()
+        entryPointsStream.Close()
+        entryPointsStream.Dispose()
         Return entryID
     End Function
 
