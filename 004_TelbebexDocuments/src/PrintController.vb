@@ -112,6 +112,8 @@ Public Class PrintController
             ' If loading fails, loadedFlag stays False, so grid edits never enable Apply.
             ErrorReport.ShowError(ex, "Telbebex Warehouse.Documents.PrintCenterForm.frmMain_Load()", "")
 
+        Finally
+            Busy(False)
         End Try
     End Sub
 
@@ -132,7 +134,7 @@ Public Class PrintController
                 btnSave_Click(sender, e)
 
             Case Keys.Escape
-                PrintCenterForm_Closing(sender, New System.ComponentModel.CancelEventArgs())
+                Me.Close()
         End Select
     End Sub
 
@@ -280,6 +282,8 @@ Public Class PrintController
         ' cell from being left blank.
         If (Me.dgPrinters.CurrentCell.ColumnIndex = Me.dgPrinters.Columns("clnCopies").Index) AndAlso (Not e.Control Is Nothing) Then
             Dim tb As TextBox = CType(e.Control, TextBox)
+            RemoveHandler tb.KeyPress, AddressOf TextBox_KeyPress
+            RemoveHandler tb.TextChanged, AddressOf TextBox_TextChanges
             AddHandler tb.KeyPress, AddressOf TextBox_KeyPress
             AddHandler tb.TextChanged, AddressOf TextBox_TextChanges
         End If
@@ -413,7 +417,7 @@ Public Class PrintController
     'Handles the Click event of the Preview button
     '**********************************************************
     Private Sub btnPreview_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnPreview.Click
-        If (Me.dgDocuments.SelectedRows.Count > 0) AndAlso (Me.dgDocuments.SelectedRows(0).Cells("clnType").Value IsNot Nothing) Then
+        If (Me.dgDocuments.SelectedRows.Count > 0) AndAlso (Me.dgDocuments.SelectedRows(0).Cells("clnType").Value IsNot Nothing) AndAlso (Not Me.dgDocuments.SelectedRows(0).Cells("clnType").Value Is DBNull.Value) Then
             ' The hidden FilePath and Type columns of the selected document row are passed to the
             ' preview.
             m_printCenter.Preview(dgDocuments.SelectedRows(0).Cells("clnFilePath").Value, dgDocuments.SelectedRows(0).Cells("clnTypeInv").Value)
@@ -502,7 +506,8 @@ Public Class PrintController
     '**********************************************************
     Private Sub ClearEmptyRow()
         ' Removes every row with a DBNull FilePath, but leaves the grid's new-row placeholder.
-        For Each row As DataGridViewRow In Me.dgDocuments.Rows
+        For i As Integer = Me.dgDocuments.Rows.Count - 1 To 0 Step -1
+            Dim row As DataGridViewRow = Me.dgDocuments.Rows(i)
             If (Not row.IsNewRow) AndAlso (row.Cells("clnFilePath").Value Is DBNull.Value) Then
                 Me.dgDocuments.Rows.Remove(row)
             End If
