@@ -32,7 +32,7 @@ Public Class AuthenticationService
         ' ContentLength is the UTF-8 byte count and must match exactly what is written below.
         request.ContentLength = byteArray.Length
 
-        ' On any failure the empty catch falls through and the function returns Nothing, so
+        ' On any failure the catch logs the exception and the function returns Nothing, so
         ' callers must check for a missing token.
         Try
             'Get Request Stream and write the POST data
@@ -54,7 +54,7 @@ Public Class AuthenticationService
                 End Using
             End Using
         Catch ex As Exception
-
+            WriteError(ex, "AuthenticationService.GetToken")
         End Try
 
     End Function
