@@ -318,8 +318,7 @@ Partial Public Class DeviceManagerForm
                 PrintXZReports(DeviceManagerSettings.CommonEnums.TReports.X_Report, String.Empty, String.Empty)
                 PrintReport(DeviceManagerSettings.CommonEnums.TReports.X_Report, DeviceManagerSettings.CommonEnums.ReceiptTypes.X_Report)
             ElseIf e.KeyCode = Keys.Z Then
-                PrintXZReports(DeviceManagerSettings.CommonEnums.TReports.Z_Report, String.Empty, String.Empty)
-                PrintReport(DeviceManagerSettings.CommonEnums.TReports.Z_Report, DeviceManagerSettings.CommonEnums.ReceiptTypes.Z_Report)
+                btnZReport_Click(btnZReport, System.EventArgs.Empty)
             End If
         ElseIf e.KeyCode = Keys.Enter Then
             PayIn()
@@ -658,11 +657,11 @@ Partial Public Class DeviceManagerForm
     ''' <summary>
     ''' The object matters only for the cash book row, so unchecking the box disables the choice.
     ''' Checking it enables the choice again only when no object is fixed by the configuration (Tag
-    ''' 0).
+    ''' 0 or less).
     ''' </summary>
     Private Sub cbSaveToCashBook_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbSaveToCashBook.CheckedChanged
         If cbSaveToCashBook.Checked Then
-            cmbObject.Enabled = (CInt(cmbObject.Tag) = 0)
+            cmbObject.Enabled = (CInt(cmbObject.Tag) <= 0)
         Else
             cmbObject.Enabled = False
         End If

@@ -60,6 +60,15 @@ Public Class DeviceManagerTests
     End Sub
 
     <Fact>
+    Public Sub ZReport_FromCtrlZInTheAmount_PrintedAndRecorded()
+        Dim amount As Control = m_Form.Controls.Find("tbSum", True)(0)
+        GetType(Control).GetMethod("OnKeyUp", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(amount, New Object() {New KeyEventArgs(Keys.Control Or Keys.Z)})
+
+        Assert.Contains("REPORT Z_Report No 1", Journal())
+        Assert.Equal("ST654321", CStr(Recorded(DeviceManagerSettings.CommonEnums.ReceiptTypes.Z_Report)("ECRID")))
+    End Sub
+
+    <Fact>
     Public Sub PayIn_PrintedAndRecordedInTheCashBook()
         m_Form.Controls.Find("tbSum", True)(0).Text = "12.50"
         Click("btnPayIn")
