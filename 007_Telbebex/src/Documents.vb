@@ -36,12 +36,13 @@ Public Class LoadingCircle
         For i As Integer = 0 To 11
             ' Opacity falls from 255 for the leading dot to 21 for the twelfth.
             Dim alpha As Integer = CInt(255 * (12 - i) / 12)
-            Dim brush As New SolidBrush(Color.FromArgb(alpha, Color.Black))
-            ' Twelve dots 30 degrees apart fill the whole circle.
-            Dim smallCircleAngle As Single = angle + (i * 30)
-            Dim smallX As Integer = center.X + CInt(radius * Math.Cos(smallCircleAngle * Math.PI / 180))
-            Dim smallY As Integer = center.Y + CInt(radius * Math.Sin(smallCircleAngle * Math.PI / 180))
-            g.FillEllipse(brush, smallX - 5, smallY - 5, 10, 10)
+            Using brush As New SolidBrush(Color.FromArgb(alpha, Color.Black))
+                ' Twelve dots 30 degrees apart fill the whole circle.
+                Dim smallCircleAngle As Single = angle + (i * 30)
+                Dim smallX As Integer = center.X + CInt(radius * Math.Cos(smallCircleAngle * Math.PI / 180))
+                Dim smallY As Integer = center.Y + CInt(radius * Math.Sin(smallCircleAngle * Math.PI / 180))
+                g.FillEllipse(brush, smallX - 5, smallY - 5, 10, 10)
+            End Using
         Next
     End Sub
 
