@@ -300,6 +300,7 @@ Public Class MelsatixService
             End If
             Return CInt(result)
         Catch ex As Exception
+            WriteError(ex, "MelsatixService.GetRemainingActionCountOfUser")
             Return Nothing
         End Try
     End Function
