@@ -453,7 +453,7 @@ Public Class AdvancedPurchase
                 Case DataRowState.Modified
                     originalGoodID = CInt(Me.OperationTable.Rows(rowIndex).Item("GoodID", DataRowVersion.Original))
                     originalGoodName = CStr(Me.OperationTable.Rows(rowIndex).Item("Name", DataRowVersion.Original))
-                    originalQtty = CDbl(Me.OperationTable.Rows(rowIndex).Item("Quantity", DataRowVersion.Original))
+                    originalQtty = CDbl(Me.OperationTable.Rows(rowIndex).Item("Quantity", DataRowVersion.Original)) * CDbl(Me.OperationTable.Rows(rowIndex).Item("Ratio", DataRowVersion.Original))
                     If m_operState = TOperationState.Edit Then
                         If (Not Me.originalObjectID = Me.ObjectID) OrElse (goodID <> originalGoodID) Then
                             storeRow.rowIndex = rowIndex
@@ -524,7 +524,7 @@ Public Class AdvancedPurchase
                 Case DataRowState.Modified
                     originalGoodID = CInt(OperationTable.Rows(rowIndex).Item("GoodID", DataRowVersion.Original))
                     originalGoodName = CStr(Me.OperationTable.Rows(rowIndex).Item("Name", DataRowVersion.Original))
-                    originalQtty = CDbl(OperationTable.Rows(rowIndex).Item("Quantity", DataRowVersion.Original))
+                    originalQtty = CDbl(OperationTable.Rows(rowIndex).Item("Quantity", DataRowVersion.Original)) * CDbl(OperationTable.Rows(rowIndex).Item("Ratio", DataRowVersion.Original))
                     originalLotName = CStr(OperationTable.Rows(rowIndex).Item("LotName", DataRowVersion.Original))
                     originalPriceIn = CDbl(OperationTable.Rows(rowIndex).Item("PriceIn", DataRowVersion.Original))
                     originalLotID = CInt(OperationTable.Rows(rowIndex).Item("LotID", DataRowVersion.Original))
