@@ -85,11 +85,11 @@ Namespace Operations
             Dim ISOCode As String = CStr(dbOperations.ExecuteScalar("SELECT Note2 FROM partners WHERE ID = ?", partnerID))
             ISOCode = IIf(ISOCode Is Nothing, String.Empty, ISOCode)
             Dim countryFromNote2 As String = ""
-            ' Note2 must be exactly "OSS=" followed by two word characters. Group 2 is the country
-            ' code, e.g. "OSS=DE" gives "DE". Any other value leaves the code empty.
-            If System.Text.RegularExpressions.Regex.IsMatch(ISOCode, "^(OSS=(\w\w))$") Then
+            ' One line of Note2 must be exactly "OSS=" followed by two word characters. Group 2 is the
+            ' country code, e.g. "OSS=DE" gives "DE". Without such a line the code stays empty.
+            If System.Text.RegularExpressions.Regex.IsMatch(ISOCode, "^(OSS=(\w\w))\r?$", Text.RegularExpressions.RegexOptions.Multiline) Then
                 countryFromNote2 = _
-                     Text.RegularExpressions.Regex.Matches(ISOCode, "^(OSS=(\w\w))$")(0).Result("$2")
+                     Text.RegularExpressions.Regex.Matches(ISOCode, "^(OSS=(\w\w))\r?$", Text.RegularExpressions.RegexOptions.Multiline)(0).Result("$2")
             End If
             Dim dv As DataView = VATGroupsByCountries.DefaultView
             dv.RowFilter = String.Empty

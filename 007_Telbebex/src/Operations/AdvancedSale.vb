@@ -95,10 +95,10 @@ Public Class AdvancedSale
         partnerNote = CStr(IIf(partnerNote Is Nothing, String.Empty, partnerNote))
         Dim OSSCountryCode As String = ""
 
-        ' The pattern is anchored, so the whole note must be exactly OSS= plus two word
-        ' characters, e.g. "OSS=FR" yields "FR". A note with any other text yields no code.
-        If System.Text.RegularExpressions.Regex.IsMatch(partnerNote, "^(OSS=(\w\w))$") Then
-            OSSCountryCode = System.Text.RegularExpressions.Regex.Matches(partnerNote, "^(OSS=(\w\w))$")(0).Result("$2")
+        ' The pattern is anchored per line, so one line of the note must be exactly OSS= plus two
+        ' word characters, e.g. "OSS=FR" yields "FR". Other lines of the note are ignored.
+        If System.Text.RegularExpressions.Regex.IsMatch(partnerNote, "^(OSS=(\w\w))\r?$", System.Text.RegularExpressions.RegexOptions.Multiline) Then
+            OSSCountryCode = System.Text.RegularExpressions.Regex.Matches(partnerNote, "^(OSS=(\w\w))\r?$", System.Text.RegularExpressions.RegexOptions.Multiline)(0).Result("$2")
         End If
 
         Dim filteredVATGroupsByCountries As DataView = VATGroupsByCountries.DefaultView
