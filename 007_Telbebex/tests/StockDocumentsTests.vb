@@ -265,6 +265,17 @@ Public Class StockDocumentsTests
     End Sub
 
     <Fact>
+    Public Sub AdvancedSale_Refund_AndCreditNote_TakeAPartnerWithoutNote2()
+        m_Database.ExecuteNonQuery("UPDATE partners SET Note2 = NULL WHERE ID = ?", m_PartnerID)
+        Dim sale As AdvancedSale = Fill(New AdvancedSale(m_Database, m_Database, m_Config), 2, 1)
+        Dim refund As New AdvancedRefund(m_Database, m_Database, m_Config) With {.PartnerID = m_PartnerID}
+        Dim creditNote As New AdvancedCreditNote(m_Database, m_Database, m_Config, False) With {.PartnerID = m_PartnerID}
+        Assert.Equal(m_PartnerID, sale.PartnerID)
+        Assert.Equal(m_PartnerID, refund.PartnerID)
+        Assert.Equal(m_PartnerID, creditNote.PartnerID)
+    End Sub
+
+    <Fact>
     Public Sub AdvancedPurchase_PutsTheStockIn()
         SavedAndLoaded(Function() New AdvancedPurchase(m_Database, m_Database, m_Config), "AD", 12, 6)
     End Sub

@@ -82,7 +82,7 @@ Namespace Operations
         End Sub
 
         Protected Overrides Sub OnPartnerChanged(ByVal partnerID As Integer)
-            Dim ISOCode As String = CStr(dbOperations.ExecuteScalar("SELECT Note2 FROM partners WHERE ID = ?", partnerID))
+            Dim ISOCode As String = Convert.ToString(dbOperations.ExecuteScalar("SELECT Note2 FROM partners WHERE ID = ?", partnerID))
             ISOCode = IIf(ISOCode Is Nothing, String.Empty, ISOCode)
             Dim countryFromNote2 As String = ""
             ' One line of Note2 must be exactly "OSS=" followed by two word characters. Group 2 is the

@@ -90,7 +90,7 @@ Public Class AdvancedSale
     ''' <param name="partnerID"></param>
     ''' <remarks></remarks>
     Protected Overrides Sub OnPartnerChanged(ByVal partnerID As Integer)
-        Dim partnerNote As String = CStr(dbOperations.ExecuteScalar("SELECT Note2 FROM partners WHERE ID = ?", partnerID))
+        Dim partnerNote As String = Convert.ToString(dbOperations.ExecuteScalar("SELECT Note2 FROM partners WHERE ID = ?", partnerID))
         ' Regex.IsMatch does not accept Nothing, so a missing note becomes an empty string.
         partnerNote = CStr(IIf(partnerNote Is Nothing, String.Empty, partnerNote))
         Dim OSSCountryCode As String = ""
