@@ -362,6 +362,7 @@ Namespace Operations
             f.tbDate.Text = CDate(Me.CashBookData.Date).ToString("d", Telbebex.Common.CommonModule.SystemDTFI)
             f.tbDate.Tag = Me.CashBookData.Date
 
+            Try
             f.ShowDialog()
             ' On cancel m_printData is cleared; PrintDocument checks for this and stops without
             ' printing.
@@ -453,7 +454,9 @@ Namespace Operations
 
 
             ' The form is disposed only after all its values have been read into the parameters.
-            f.Dispose()
+            Finally
+                f.Dispose()
+            End Try
         End Sub
         ''' <summary>
         ''' Method for return value of partner Name
