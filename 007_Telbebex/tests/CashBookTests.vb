@@ -80,6 +80,16 @@ Public Class CashBookTests
     End Sub
 
     <Fact>
+    Public Sub EntryOfTheFirstType_IsStoredAsThatType()
+        Using form As New CashBookForm(New CashBook(m_Database, m_Database, m_Config))
+            form.Show()
+            AddEntry(form, "Other cost", "10.00", 0)
+        End Using
+        ' The edit window shows the stored type's magnitude as the list index, so "Other" (index 0) must stay 0.
+        Assert.Equal(0, CInt(m_Database.ExecuteScalar("SELECT OperType FROM cashbook WHERE ObjectID = ?", m_ObjectID)))
+    End Sub
+
+    <Fact>
     Public Sub Tips_AreSummedByOperator_AndTakenOut()
         m_Database.ExecuteNonQuery("INSERT INTO users (Code, Name, UserLevel) VALUES (?, ?, ?)", "V" & m_Key, "Waiter " & m_Key, 0)
         Dim waiterID As Integer = CInt(m_Database.ExecuteScalar("SELECT ID FROM users WHERE Code = ?", "V" & m_Key))

@@ -238,6 +238,11 @@ Public Class CashBookEditForm
             ' An empty sum becomes zero so that CDbl below does not throw.
             tbSum.Text = "0"
         End If
+        If Not IsNumeric(tbSum.Text) Then
+            tbSum.Focus()
+            Busy(False)
+            Return
+        End If
 
         Dim bookData As TCashBook = m_CashBook.CashBookData
         With bookData
@@ -254,6 +259,8 @@ Public Class CashBookEditForm
                 ' Items 1 to 5 are stored as negative types and 6 to 9 as positive ones. On load,
                 ' Math.Abs turns the stored type back into the list index, so the magnitude must
                 ' stay equal to the index.
+                Case 0
+                    .OperType = 0
                 Case 1
                     .OperType = -1
                 Case 2
@@ -278,7 +285,7 @@ Public Class CashBookEditForm
 
             'Знака на операцията
             Select Case .OperType
-                Case TExpenceType.Order
+                Case TExpenceType.Order, TExpenceType.Undefined
                     .Sign = 0
                 Case TExpenceType.PaidIn, TExpenceType.WithdrawnFromBank, TExpenceType.Revenue
                     .Sign = 1
