@@ -106,11 +106,11 @@ Public Class CashOrdersForm
             End Select
 
             ' A numeric saved number is advanced by one; anything else, including an empty box,
-            ' starts the sequence at 2.
+            ' starts the sequence at 1.
             If IsNumeric(tbNumber.Text) Then
                 j = CInt(tbNumber.Text) + 1
             Else
-                j = 2
+                j = 1
             End If
 
             ' Numbers up to six digits are zero-padded to six: "000041" becomes 42, shown as
@@ -121,9 +121,11 @@ Public Class CashOrdersForm
                 tbNumber.Text = j.ToString
             End If
 
-            ' CDbl throws on empty or non-numeric text; the Catch then skips the copies below and
-            ' the final DoEvents. A stored 12.5 is shown as "12.50".
-            tbCreditSum.Text = Format(CDbl(tbCreditSum.Text), "0.00")
+            ' Only numeric text is formatted; empty or non-numeric text is left as it is.
+            ' A stored 12.5 is shown as "12.50".
+            If IsNumeric(tbCreditSum.Text) Then
+                tbCreditSum.Text = Format(CDbl(tbCreditSum.Text), "0.00")
+            End If
             ' Both voucher types keep reason and sum in the credit boxes (see btnOK_Click), so the
             ' expense boxes are filled from them here.
             tbExpenseReason.Text = tbCreditReason.Text
