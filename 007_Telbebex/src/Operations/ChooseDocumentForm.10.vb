@@ -282,12 +282,13 @@ Partial Public Class ChooseDocumentForm
                      "AND o.PartnerID = " & PartID & ")"
                     End If
             End Select
-            ' A failure of the cancel statement is only traced here. The number is still released
-            ' below and the outer handler is not reached.
+            ' A failure of the cancel statement is traced here and passed on to the outer handler,
+            ' so the number below is not released.
             Try
                 dbApplication.ExecuteNonQuery(sqlCmd, parameters.ToArray)
             Catch ex As Exception
                 Debug.WriteLine(ex.StackTrace)
+                Throw
             End Try
             Dim Prefix As String
             Prefix = "INV"
