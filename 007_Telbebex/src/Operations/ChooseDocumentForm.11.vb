@@ -116,11 +116,7 @@ Partial Public Class ChooseDocumentForm
         ' Търсене по документ/номер на документ
         If MI_IsNumber(searchString) = True Then
             strSortColumn = "Document"
-            If m_ChosenDocumentType = DocumentType.DeliveryForInputControl Then
-                viewData.Sort = "Document, DocumentDate, InvoiceNumber, InvoiceDate"
-            Else
-                viewData.Sort = "Document, Company, ObjectName, DocDate"
-            End If
+            viewData.Sort = GetSortString()
             rdbByDocument.Checked = True
 
 
