@@ -253,7 +253,7 @@ Partial Public Class ChooseDocumentForm
                 Case DocumentType.DeliveryInvoice, DocumentType.InvoicingReceiveDebitNote, DocumentType.InvoicingReceiveCreditNote
                     m_Accounts = New SelectedAccountDetails(dgView.SelectedRows.Count - 1) {}
                     For i As Integer = 0 To dgView.SelectedRows.Count - 1
-                        m_Accounts(i).Acct = CInt(dgView.SelectedRows(i).Cells("DocumentNo").Value)
+                        m_Accounts(i).Acct = CLng(dgView.SelectedRows(i).Cells("DocumentNo").Value)
                         m_Accounts(i).OperType = CType(CType(dgView.SelectedRows(i).DataBoundItem, DataRowView)("OperType"), TOperType)
                         m_Accounts(i).PartnerID = CInt(CType(dgView.SelectedRows(i).DataBoundItem, DataRowView)("PartID"))
                         ' Delivery documents must all share one PartID. Each row is compared with
