@@ -131,18 +131,24 @@ Partial Public Class ChooseDocumentForm
                     ' warning and stops before the log entry and row removal.
                     If Not CanDeleteProductionDocument(iAcct) Then
                         MIMessageBox.Show(String.Format(Resources.Dictionary.GetResource("strDocumentLockedWarning"), iAcct), Resources.Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Warning)
+                        RefreshFormButtons()
+                        Busy(False)
 
                         Exit Sub
                     End If
 
                     If Not ValidateProduction(0) Then
                         MIMessageBox.Show(Resources.Dictionary.GetResource("strCannotCancelProduction"), Resources.Dictionary.GetResource("strProductionToolbar"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Warning)
+                        RefreshFormButtons()
+                        Busy(False)
 
                         Exit Sub
                     End If
 
                     If Not DeleteProduction(0) Then
                         MIMessageBox.Show(Resources.Dictionary.GetResource("strProductionDeleteError"), Resources.Dictionary.GetResource("strProductionToolbar"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Warning)
+                        RefreshFormButtons()
+                        Busy(False)
 
                         Exit Sub
                     End If
@@ -157,6 +163,9 @@ Partial Public Class ChooseDocumentForm
                     ' still matches the data on every failure path.
                     dgView.Rows.Remove(dgView.CurrentRow)
                 End If
+
+                RefreshFormButtons()
+                Busy(False)
 
                 Exit Sub
 
@@ -180,6 +189,7 @@ Partial Public Class ChooseDocumentForm
                 And m_ChosenDocumentType = DocumentType.EditProform) Then
 
                 MIMessageBox.Show(operationObj.InvalidData.Message, Resources.Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Warning)
+                Busy(False)
 
                 Exit Sub
             End If
