@@ -22,7 +22,7 @@ Partial Public Class ChooseDocumentForm
                     ' The current document is remembered before the reload so the selection can be
                     ' restored afterwards. When there are no rows, nothing is remembered and no
                     ' Find is attempted.
-                    If viewData.Table.Rows.Count > 0 Then
+                    If viewData.Table.Rows.Count > 0 AndAlso dgView.CurrentRow IsNot Nothing Then
                         currentAcct = GetAcct(dgView.CurrentRow.Index)
                     End If
                     LoadData()

@@ -732,7 +732,7 @@ Partial Public Class DocumentTransformationForm
 
     ''' <summary>
     ''' Enter confirms only while OK is enabled. F5 reloads and returns to the same document number,
-    ''' or to 0 when the list was empty.
+    ''' or to 0 when the list was empty or had no current row.
     ''' </summary>
     Private Sub DocumentTransformation_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         Dim Acct As Long
@@ -741,7 +741,7 @@ Partial Public Class DocumentTransformationForm
             Case Keys.Enter
                 If btnOK.Enabled = True Then btnOK_Click(sender, e)
             Case Keys.F5
-                If viewData.Table.Rows.Count > 0 Then
+                If viewData.Table.Rows.Count > 0 AndAlso dgView.CurrentRow IsNot Nothing Then
                     Acct = GetAcct(dgView.CurrentRow.Index)
                 End If
                 LoadData()
