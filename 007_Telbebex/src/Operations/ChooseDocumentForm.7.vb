@@ -276,7 +276,7 @@ Partial Public Class ChooseDocumentForm
             ' Assigning the filter here also applies it to the view before it is read back and
             ' edited.
             viewData.RowFilter = oldFilter
-            strFilter = viewData.RowFilter.Replace("AND", "")
+            strFilter = viewData.RowFilter.Replace(" AND ConsigQtty > 0.0000001", "")
             ' The text removed here must stay identical to the condition appended below, or
             ' repeated calls will stack duplicate conditions. The small threshold counts tiny
             ' leftover quantities as zero.
@@ -298,6 +298,8 @@ Partial Public Class ChooseDocumentForm
                 ' quantity condition, or an empty string if chbOption is also unchecked.
                 If (chbOption.Checked = True) Then
                     strFilter = "ConsigQtty > 0.0000001"
+                Else
+                    strFilter = String.Empty
                 End If
             End If
         Else
