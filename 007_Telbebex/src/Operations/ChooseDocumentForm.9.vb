@@ -249,7 +249,7 @@ Namespace Operations
                             parameters = New Object() {-(CDbl(row("Qtty")) * CInt(row("Sign"))), CInt(storeID)}
                         Else    'Чтоб для идентичной накладной упали.
                             query = "INSERT INTO store (ObjectID, GoodID, Price, Qtty, Lot, LotID) VALUES (?,?,?,?,?,?)"
-                            parameters = New Object() {CInt(row("ObjectID")), CInt(row("GoodID")), CDbl(row("PriceIn")), CDbl(row("Qtty")), CStr(row("Lot")), CInt(row("LotID"))}
+                            parameters = New Object() {CInt(row("ObjectID")), CInt(row("GoodID")), CDbl(row("PriceIn")), -(CDbl(row("Qtty")) * CInt(row("Sign"))), CStr(row("Lot")), CInt(row("LotID"))}
                         End If
                         dbApplication.ExecuteNonQuery(query, parameters)
 
