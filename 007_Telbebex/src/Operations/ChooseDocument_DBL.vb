@@ -551,8 +551,8 @@ Public Class ChooseDocument_DBL
 
         objectsSQL = GetDynamicFilter()
 
-        If intObjectId > 0 Then
-            objectsSQL = " AND o.ObjectID = " & intObjectId
+        If intObjectId > 0 AndAlso Not objectsSQL.Contains(" AND o.ObjectID = " & intObjectId) Then
+            objectsSQL &= " AND o.ObjectID = " & intObjectId
         End If
 
         ' Lists only consignment chains that are still open. The inner query groups the three
