@@ -310,6 +310,23 @@ Public Class StockDocumentsTests
     End Sub
 
     <Fact>
+    Public Sub Consign_EditedToAnotherLocation_GivesTheStockBackToTheFirst()
+        Dim consign As Consign = Fill(New Consign(m_Database, m_Database, m_Config, False), 3, 2)
+        Save(consign, "CG")
+        m_Database.ExecuteNonQuery("UPDATE store SET Qtty = 5 WHERE ObjectID = ?", m_SecondLocationID)
+
+        ' Opened again for editing, only the location is changed: its rows stay as they were.
+        Dim edited As Consign = Load(New Consign(m_Database, m_Database, m_Config, False), consign.DocNumber)
+        edited.ObjectID = m_SecondLocationID
+        Save(edited, "CG")
+
+        Assert.Equal(10.0, StoreQtty(m_LocationID, m_BreadID), 6)
+        Assert.Equal(5.0, StoreQtty(m_LocationID, m_CheeseID), 6)
+        Assert.Equal(2.0, StoreQtty(m_SecondLocationID, m_BreadID), 6)
+        Assert.Equal(3.0, StoreQtty(m_SecondLocationID, m_CheeseID), 6)
+    End Sub
+
+    <Fact>
     Public Sub ImportProcessing_SpreadsTheCostsOverThePurchasePrices()
         Dim transfer As Transfer = Fill(New Transfer(m_Database, m_Database, m_Config), 2, 1)
         transfer.ObjectToID = m_SecondLocationID

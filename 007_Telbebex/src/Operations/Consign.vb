@@ -268,7 +268,7 @@ Namespace Operations
                             ' price expression is always used.
                             Return "((" + priceExpression + ") - ((" + priceExpression + ") / (1 + VATValue))) * VATFlag"
                         Else
-                            Return "IIF(IsFixedPrice = TRUE, ((FixedPrice) - ((FixedPrice) / (1 + VATValue)) * VATFlag)," +
+                            Return "IIF(IsFixedPrice = TRUE, ((FixedPrice) - ((FixedPrice) / (1 + VATValue))) * VATFlag," +
                                "((" + priceExpression + ") - ((" + priceExpression + ") / (1 + VATValue))) * VATFlag)"
                         End If
                     Else
@@ -633,6 +633,7 @@ Namespace Operations
                     ' Company data is read from the replication database, not the operations
                     ' database.
                     dr = dbReplication.ExecuteReader(strTest)
+                    Try
 
                     While dr.Read()
                         print = dsChangePrices.MyCompany.NewMyCompanyRow
@@ -653,7 +654,9 @@ Namespace Operations
                         print.UserName = dr("UserName")
                         dsChangePrices.MyCompany.Rows.Add(print)
                     End While
-                    dr.Close()
+                    Finally
+                        dr.Close()
+                    End Try
                     myCompanyFlag = True
                 End If
 
@@ -709,7 +712,7 @@ Namespace Operations
                     Case DataRowState.Modified
                         originalGoodID = OperationTable.Rows(rowIndex).Item("GoodID", DataRowVersion.Original)
                         originalGoodName = OperationTable.Rows(rowIndex).Item("Name", DataRowVersion.Original)
-                        originalQtty = OperationTable.Rows(rowIndex).Item("Quantity", DataRowVersion.Original)
+                        originalQtty = OperationTable.Rows(rowIndex).Item("Quantity", DataRowVersion.Original) * OperationTable.Rows(rowIndex).Item("Ratio", DataRowVersion.Original)
 
                         If m_operState = TOperationState.Edit Then
                             ' If the object or the good changed, the whole original quantity goes
@@ -748,7 +751,7 @@ Namespace Operations
                                 tempStoreRow.objectID = originalObjectID
                                 tempStoreRow.goodID = goodID
                                 tempStoreRow.goodName = goodName
-                                tempStoreRow.qttyToUpdate = originalQtty * operSign
+                                tempStoreRow.qttyToUpdate = qttyInMainMeasure * operSign
                                 tempStoreRow.storeQtty = currentQtty
                                 tempStoreRow.GoodType = OperationTable.Rows(rowIndex).Item("GoodType")
                                 FillUpdateTable(tempStoreRow)
@@ -805,9 +808,12 @@ Namespace Operations
                 Case DataRowState.Modified
                     originalGoodID = OperationTable.Rows(rowIndex).Item("GoodID", DataRowVersion.Original)
                     originalGoodName = OperationTable.Rows(rowIndex).Item("Name", DataRowVersion.Original)
-                    originalQtty = OperationTable.Rows(rowIndex).Item("Quantity", DataRowVersion.Original)
+                    originalQtty = OperationTable.Rows(rowIndex).Item("Quantity", DataRowVersion.Original) * OperationTable.Rows(rowIndex).Item("Ratio", DataRowVersion.Original)
                     originalLotName = OperationTable.Rows(rowIndex).Item("LotName", DataRowVersion.Original)
                     originalLotPrice = OperationTable.Rows(rowIndex).Item("PriceIn", DataRowVersion.Original)
+                    If CDbl(OperationTable.Rows(rowIndex).Item("Ratio", DataRowVersion.Original)) <> 0 Then
+                        originalLotPrice = originalLotPrice / CDbl(OperationTable.Rows(rowIndex).Item("Ratio", DataRowVersion.Original))
+                    End If
                     Dim originalLotID As Integer = OperationTable.Rows(rowIndex).Item("LotID", DataRowVersion.Original)
 
                     'the original lot price of a consignation by supplier includes the original discount
@@ -854,7 +860,7 @@ Namespace Operations
                             tempStoreRow.objectID = originalObjectID
                             tempStoreRow.goodID = goodID
                             tempStoreRow.goodName = goodName
-                            tempStoreRow.qttyToUpdate = originalQtty * operSign
+                            tempStoreRow.qttyToUpdate = qttyInMainMeasure * operSign
                             tempStoreRow.lotName = lotName
                             tempStoreRow.lotPrice = priceIn
                             tempStoreRow.lotID = lotID
@@ -1156,7 +1162,7 @@ Namespace Operations
             End If
 
             ' The before-tax and after-tax branches give a discounted unit price. The fallback
-            ' gives Quantity times price.
+            ' gives the undiscounted unit price.
             Select Case discountMode
                 Case Configuration.TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                     strReturn = String.Format("({0} - ({0} * (Discount / 100)))", price)
@@ -1165,7 +1171,7 @@ Namespace Operations
                     strReturn = String.Format("({0} - ({0} * (Discount / (100 + Discount))))", price)
 
                 Case Else
-                    strReturn = String.Format("Quantity * {0}", price)
+                    strReturn = String.Format("{0}", price)
             End Select
 
             Return strReturn
