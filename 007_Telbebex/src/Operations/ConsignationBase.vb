@@ -527,7 +527,7 @@ Public Class ConsignationBase
             Case DataRowState.Added
                 currentReserve = reserveQtty
             Case DataRowState.Modified
-                lastReserve = CType(OperationTable.Rows(rowIndex)("Quantity", DataRowVersion.Original), Double)
+                lastReserve = CType(OperationTable.Rows(rowIndex)("Quantity", DataRowVersion.Original), Double) * CType(OperationTable.Rows(rowIndex)("Ratio", DataRowVersion.Original), Double)
                 currentReserve = reserveQtty - lastReserve
             Case Else
                 currentReserve = 0
@@ -820,6 +820,7 @@ Public Class ConsignationBase
                        " AND cur.ID = 1 AND v.ID = g.TaxGroup" +
                        " GROUP BY o.GoodID, g.Name, g.Measure1, g.Ratio, g.Code, g.Barcode1, g.Catalog1, g.Type, p.ID, p.Company, obj.ID, obj.Name, o.PriceIn, o.PriceOut, o.Discount, (v.VATValue / 100), o.Lot, o.LotID, lots.SerialNo, lots.EndDate, lots.ProductionDate, lots.Location," +
                        " cur.ID, cur.Currency, o.SrcDocID" +
+                       " HAVING ABS(SUM(CASE o.OperType - " & CInt(iOperType - 1) & " WHEN 1 THEN 1 WHEN 2 THEN - 1 WHEN 3 THEN - 1 END * Qtty)) > 0.0000001" +
                        " ORDER BY 29"
         Else
             sqlQuery = " SELECT o.GoodID AS GoodID, g.Name AS GoodName, g.Measure1 AS GoodMeasure, g.Ratio AS ItemRatio," +
