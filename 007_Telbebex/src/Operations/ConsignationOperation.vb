@@ -90,8 +90,8 @@ Namespace Operations
 		End Function
 
 		Protected Overrides Function GetExpressionRowSum() As String
-			' The row amount always uses PriceOut; for example, 2 × 1.5 × 10 gives 30.
-			Return "Quantity * CurrencyRate * PriceOut"
+			' The row amount uses the price column chosen for this direction; for example, 2 × 1.5 × 10 gives 30.
+			Return "Quantity * CurrencyRate * " & calculationPrice
 		End Function
 
 		Public Overrides Function GetHelpKeyword() As String
