@@ -135,6 +135,7 @@ Namespace Operations
             Dim args() As Object = {CType(operType, Integer), acct}
             Dim dr As IDataReader = dbOperations.ExecuteReader(cmd, args)
             Dim vatInTotal, vatOutTotal As Double
+            Try
             While dr.Read
                 ' Header fields come from the first row only. Every row is assumed to belong to
                 ' the same document.
@@ -202,7 +203,9 @@ Namespace Operations
                 vatOutTotal += operData.VATOut
             End While
 
+            Finally
             dr.Close()
+            End Try
             ' VATFlag is only cleared when every line has zero VAT, and it is never set here. If
             ' no rows come back, the list is empty, the flag is cleared and m_consignDocNumber
             ' keeps its previous value.
