@@ -533,6 +533,26 @@ Public Class DeletePeriodTests
         Assert.Equal(5.0, CDbl(m_Database.ExecuteScalar("SELECT Qtty FROM store WHERE ObjectID = ? AND GoodID = ?", m_ObjectID, m_GoodID)))
     End Sub
 
+    <Fact>
+    Public Sub DeletedPeriod_WithLots_KeepsTheStockOfRowsThatMeetInOneLot()
+        ' With lots, a delivery of 10 without a purchase price and one of 4 at price 0 fall on the same lot (price 0).
+        m_Database.ExecuteNonQuery("INSERT INTO objects (Code, Name) VALUES (?, ?)", "O-" & m_Key, "Depot " & m_Key)
+        m_ObjectID = CInt(m_Database.ExecuteScalar("SELECT ID FROM objects WHERE Code = ?", "O-" & m_Key))
+        m_Database.ExecuteNonQuery("INSERT INTO goods (Code, Name, PriceIn, PriceOut2, TaxGroup) VALUES (?, ?, ?, ?, ?)", "T-" & m_Key, "Tiles", 5, 8, 1)
+        m_GoodID = CInt(m_Database.ExecuteScalar("SELECT ID FROM goods WHERE Code = ?", "T-" & m_Key))
+        For Each delivery As Object() In {New Object() {10, DBNull.Value}, New Object() {4, 0}}
+            m_Database.ExecuteNonQuery("INSERT INTO operations (OperType, Acct, GoodID, PartnerID, ObjectID, OperatorID, Qtty, Sign, PriceIn, PriceOut, CurrencyID, Lot, LotID, [Date], UserID, UserRealTime) " &
+                                       "VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?)",
+                                       CInt(TOperType.Delivery), m_Key + CInt(delivery(0)), m_GoodID, 1, m_ObjectID, 1, delivery(0), 1, delivery(1), 8, 1, " ", 1, m_Day.AddDays(-5), 1, m_Day.AddDays(-5))
+        Next
+        Dim config As New Configuration() With {.ActiveUserID = 1, .Country = TCountry.Bulgaria, .Lot = True}
+
+        Operations.DBLayer.Operations_DBL.DeletePeriod(New System.ComponentModel.BackgroundWorker() With {.WorkerReportsProgress = True}, m_Database, config, m_Day, True, False)
+
+        ' The 14 of the location stand as a revision of the day.
+        Assert.Equal(14.0, CDbl(m_Database.ExecuteScalar("SELECT SUM(Qtty * Sign) FROM operations WHERE ObjectID = ?", m_ObjectID)))
+    End Sub
+
 End Class
 
 ''' <summary>The exchange windows as the program starts them.</summary>

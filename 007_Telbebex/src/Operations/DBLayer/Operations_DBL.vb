@@ -183,7 +183,10 @@ Namespace Operations.DBLayer
                         ' With averaging, PriceIn is the weighted average of the good up to
                         ' toDate. It is the same for every lot of that good, so it replaces the
                         ' per-row price read from operations.
-                        row("PriceIn") = recalculate.GetRecalculatedWeightedAveragePriceToDate(CInt(dr("GoodID")), toDate, False)
+                        If Not averagePrices.ContainsKey(CInt(dr("GoodID"))) Then
+                            averagePrices.Add(CInt(dr("GoodID")), recalculate.GetRecalculatedWeightedAveragePriceToDate(CInt(dr("GoodID")), toDate, False))
+                        End If
+                        row("PriceIn") = averagePrices(CInt(dr("GoodID")))
                     Else
                         row("PriceIn") = dr("PriceIn")
                     End If
@@ -196,10 +199,19 @@ Namespace Operations.DBLayer
                     End If
 
                     Try
-                        ' A row whose key is already in the table fails here and is dropped. Its
-                        ' quantity is not added to the existing row.
+                        ' A row whose key is already in the table fails here, and its quantity is
+                        ' added to the existing row.
                         itemsInStockToDate.Rows.Add(row)
                     Catch ex As Exception
+                        Dim existingRow As DataRow
+                        If cfg.Lot = True Then
+                            existingRow = itemsInStockToDate.Rows.Find(New Object() {objectID, row("GoodID"), row("PriceIn"), row("Lot"), row("LotID")})
+                        Else
+                            existingRow = itemsInStockToDate.Rows.Find(New Object() {objectID, row("GoodID")})
+                        End If
+                        If existingRow IsNot Nothing Then
+                            existingRow("QttyToDate") = CType(existingRow("QttyToDate"), Double) + CType(row("QttyToDate"), Double)
+                        End If
                     End Try
                 Next
 
@@ -519,7 +531,10 @@ Namespace Operations.DBLayer
                     For Each stockRow As DataRow In stockTable.Rows
                         Dim rowToUpdate As DataRow
                         If cfg.Lot = True Then
-                            rowToUpdate = itemsInStockToDate.Rows.Find(New Object() {objectID, stockRow("GoodID"), stockRow("PriceIn"), stockRow("Lot"), stockRow("LotID")})
+                            Dim lookupPrice As Object = stockRow("PriceIn")
+                            Dim averagePrice As Double
+                            If recalculateAveragePrice AndAlso averagePrices.TryGetValue(CInt(stockRow("GoodID")), averagePrice) Then lookupPrice = averagePrice
+                            rowToUpdate = itemsInStockToDate.Rows.Find(New Object() {objectID, stockRow("GoodID"), lookupPrice, stockRow("Lot"), stockRow("LotID")})
                         Else
                             rowToUpdate = itemsInStockToDate.Rows.Find(New Object() {objectID, stockRow("GoodID")})
                         End If
@@ -695,9 +710,9 @@ Namespace Operations.DBLayer
                     item.VATIn = CType(dr("VATIn"), Double)
                     item.VATOut = CType(dr("VATOut"), Double)
                     item.Discount = CType(dr("Discount"), Double)
-                    item.LotName = CType(dr("Lot"), String)
-                    item.LotID = CType(dr("LotID"), Integer)
-                    item.Note = CType(dr("Note"), String)
+                    item.LotName = If(IsDBNull(dr("Lot")), " ", CType(dr("Lot"), String))
+                    item.LotID = If(IsDBNull(dr("LotID")), 1, CType(dr("LotID"), Integer))
+                    item.Note = If(IsDBNull(dr("Note")), String.Empty, CType(dr("Note"), String))
 
                     Dim strListOperationProprieties As String
 
@@ -777,7 +792,7 @@ Namespace Operations.DBLayer
 
                 For Each entry As DictionaryEntry In mergeSales
                     Dim hashItem As MergeSalesHelper = CType(entry.Value, MergeSalesHelper)
-                    hashItem.Note = String.Empty
+                    If hashItem.Note Is Nothing Then hashItem.Note = String.Empty
                     Dim arrayOfTransactionNumbers As String() = Array.ConvertAll(hashItem.IDsToDelete.ToArray(), AddressOf ConvertIntToString)
                     Dim arrayOfDocNumbers As String() = Array.ConvertAll(hashItem.DocNumbersToDelete.ToArray(), AddressOf ConvertIntToString)
 
@@ -1020,10 +1035,10 @@ Namespace Operations.DBLayer
                 End If
 
             Catch ex As Exception
-                ' Errors are logged and not rethrown, so the caller gets no signal that the
-                ' rebuild failed.
+                ' Errors are logged and rethrown, so the caller learns that the rebuild failed.
                 db.RollBackTransaction()
                 WriteError(ex, "Operations_DBL.OptimizedRebuildStore")
+                Throw
             End Try
 
         End Sub
@@ -1110,7 +1125,7 @@ Namespace Operations.DBLayer
                 db.BeginTransaction()
 
                 ' Delete all the goods from the store table that will not find a corespondent in the goods table
-                db.ExecuteNonQuery("DELETE * FROM store sss WHERE sss.ID = (SELECT storeIDToDelete FROM (SELECT s.ID AS storeIDToDelete FROM store s LEFT JOIN (SELECT s1.GoodID AS ItemID, s1.objectid AS ObjectID, ISNULL((SELECT g.ID FROM goods g WHERE s1.GoodID = g.ID ), 0) AS GoodsTableID FROM store s1 GROUP BY s1.GoodID, s1.ObjectID) ms ON s.GoodID = ms.ItemID WHERE ms.GoodsTableID = 0))")
+                db.ExecuteNonQuery("DELETE * FROM store sss WHERE sss.ID IN (SELECT storeIDToDelete FROM (SELECT s.ID AS storeIDToDelete FROM store s LEFT JOIN (SELECT s1.GoodID AS ItemID, s1.objectid AS ObjectID, ISNULL((SELECT g.ID FROM goods g WHERE s1.GoodID = g.ID ), 0) AS GoodsTableID FROM store s1 GROUP BY s1.GoodID, s1.ObjectID) ms ON s.GoodID = ms.ItemID WHERE ms.GoodsTableID = 0))")
                 ' Merge doubled records
                 db.ExecuteNonQuery("DELETE * FROM store sss WHERE sss.ID IN (SELECT storeIDToDelete FROM (SELECT ss.ID AS storeIDToDelete FROM store ss LEFT JOIN (SELECT s1.GoodID AS ItemID, s1.objectid AS ObjectID, Count(s1.GoodID) AS NumberFound, (SELECT MIN(ID) FROM store s WHERE s.GoodID = s1.GoodID AND s.ObjectID = s1.ObjectID) AS MainStoreID FROM store AS s1 GROUP BY s1.GoodID, s1.objectid HAVING (((Count(s1.GoodID))>1))) m ON ss.GoodID = m.ItemID AND ss.ObjectID = m.ObjectID WHERE ss.ID <> m.MainStoreID))")
 
@@ -1170,6 +1185,7 @@ Namespace Operations.DBLayer
             Catch ex As Exception
                 db.RollBackTransaction()
                 WriteError(ex, "Operations_DBL.RebuildStoreQttyNoLotsAccess")
+                Throw
             End Try
         End Sub
 
@@ -1320,6 +1336,7 @@ Namespace Operations.DBLayer
             Catch ex As Exception
                 db.RollBackTransaction()
                 WriteError(ex, "Operations_DBL.RebuildStoreQttyLotsAccess")
+                Throw
             End Try
         End Sub
 #End Region
