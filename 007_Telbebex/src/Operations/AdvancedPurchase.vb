@@ -527,6 +527,9 @@ Public Class AdvancedPurchase
                     originalQtty = CDbl(OperationTable.Rows(rowIndex).Item("Quantity", DataRowVersion.Original)) * CDbl(OperationTable.Rows(rowIndex).Item("Ratio", DataRowVersion.Original))
                     originalLotName = CStr(OperationTable.Rows(rowIndex).Item("LotName", DataRowVersion.Original))
                     originalPriceIn = CDbl(OperationTable.Rows(rowIndex).Item("PriceIn", DataRowVersion.Original))
+                    If CDbl(OperationTable.Rows(rowIndex).Item("Ratio", DataRowVersion.Original)) <> 0 Then
+                        originalPriceIn = originalPriceIn / CDbl(OperationTable.Rows(rowIndex).Item("Ratio", DataRowVersion.Original))
+                    End If
                     originalLotID = CInt(OperationTable.Rows(rowIndex).Item("LotID", DataRowVersion.Original))
                     originalDiscount = CDbl(OperationTable.Rows(rowIndex).Item("Discount", DataRowVersion.Original))
                     ' Recalculation of price in when a currency rate is applied

@@ -261,7 +261,7 @@ Namespace Operations
                     Case DataRowState.Modified
                         oldGoodId = OperationTable.Rows(rowIndex)("GoodID", DataRowVersion.Original)
                         oldGoodName = OperationTable.Rows(rowIndex)("Name", DataRowVersion.Original)
-                        oldQuantity = OperationTable.Rows(rowIndex)("Quantity", DataRowVersion.Original)
+                        oldQuantity = CDbl(OperationTable.Rows(rowIndex)("Quantity", DataRowVersion.Original)) * CDbl(OperationTable.Rows(rowIndex)("Ratio", DataRowVersion.Original))
                         ' Outside edit mode a modified row leaves newStoreQtty at 0, so the queued
                         ' entry moves nothing.
                         If m_operState = TOperationState.Edit Then
@@ -340,9 +340,12 @@ Namespace Operations
                     Case DataRowState.Modified
                         oldGoodId = OperationTable.Rows(rowIndex)("GoodID", DataRowVersion.Original)
                         oldGoodName = OperationTable.Rows(rowIndex)("Name", DataRowVersion.Original)
-                        oldQuantity = OperationTable.Rows(rowIndex)("Quantity", DataRowVersion.Original)
+                        oldQuantity = CDbl(OperationTable.Rows(rowIndex)("Quantity", DataRowVersion.Original)) * CDbl(OperationTable.Rows(rowIndex)("Ratio", DataRowVersion.Original))
                         oldLotName = OperationTable.Rows(rowIndex)("LotName", DataRowVersion.Original)
                         oldPriceIn = OperationTable.Rows(rowIndex)("PriceIn", DataRowVersion.Original)
+                        If CDbl(OperationTable.Rows(rowIndex)("Ratio", DataRowVersion.Original)) <> 0 Then
+                            oldPriceIn = oldPriceIn / CDbl(OperationTable.Rows(rowIndex)("Ratio", DataRowVersion.Original))
+                        End If
                         oldLotID = OperationTable.Rows(rowIndex)("LotID", DataRowVersion.Original)
                         If m_operState = TOperationState.Edit Then
                             ' With lots, a different lot name, lot price or lot ID counts as a

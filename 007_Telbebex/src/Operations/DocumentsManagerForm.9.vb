@@ -268,7 +268,7 @@ Public Class ReceiveCreditNote
                     'Определяем шифр и наименование старого товара строки
                     oldGoodID = CInt(OperationTable.Rows(rowIndex)("GoodID", DataRowVersion.Original))
                     oldName = CStr(OperationTable.Rows(rowIndex)("Name", DataRowVersion.Original))
-                    oldQty = CDbl(OperationTable.Rows(rowIndex)("Quantity", DataRowVersion.Original))
+                    oldQty = CDbl(OperationTable.Rows(rowIndex)("Quantity", DataRowVersion.Original)) * CDbl(OperationTable.Rows(rowIndex)("Ratio", DataRowVersion.Original))
 
                     If m_operState = TOperationState.Edit Then
 
@@ -362,9 +362,12 @@ Public Class ReceiveCreditNote
                     'Определяем шифр и наименование старого товара строки
                     oldGoodID = CInt(OperationTable.Rows(rowIndex)("GoodID", DataRowVersion.Original))
                     oldName = CStr(OperationTable.Rows(rowIndex)("Name", DataRowVersion.Original))
-                    oldQty = CDbl(OperationTable.Rows(rowIndex)("Quantity", DataRowVersion.Original))
+                    oldQty = CDbl(OperationTable.Rows(rowIndex)("Quantity", DataRowVersion.Original)) * CDbl(OperationTable.Rows(rowIndex)("Ratio", DataRowVersion.Original))
                     oldLot = CStr(OperationTable.Rows(rowIndex)("LotName", DataRowVersion.Original))
                     oldLotPrice = CDbl(OperationTable.Rows(rowIndex)("PriceIn", DataRowVersion.Original))
+                    If CDbl(OperationTable.Rows(rowIndex)("Ratio", DataRowVersion.Original)) <> 0 Then
+                        oldLotPrice = oldLotPrice / CDbl(OperationTable.Rows(rowIndex)("Ratio", DataRowVersion.Original))
+                    End If
                     oldLotID = CInt(OperationTable.Rows(rowIndex)("LotID", DataRowVersion.Original))
 
                     If m_operState = TOperationState.Edit Then

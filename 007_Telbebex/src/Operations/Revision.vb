@@ -425,7 +425,7 @@ Namespace Operations
                     ' newQuantityToInsert stays 0, and a zero record is still queued below.
                     Case DataRowState.Modified
                         'update row in operation, set qtty (del)
-                        oldQuantity = CDbl(OperationTable.Rows(rowIndex)("Quantity", DataRowVersion.Original))
+                        oldQuantity = CDbl(OperationTable.Rows(rowIndex)("Quantity", DataRowVersion.Original)) * CDbl(OperationTable.Rows(rowIndex)("Ratio", DataRowVersion.Original))
                         ' When the document's object was changed, the original quantity is taken
                         ' back from the original object and the full quantity is booked to the
                         ' current one. Otherwise only the change against the original Quantity is
@@ -499,7 +499,7 @@ Namespace Operations
                         newQuantityToInsert = newQuantity - storeQuantity
                     Case DataRowState.Modified
                         'update row in operation, set qtty (del)
-                        oldQuantity = CDbl(OperationTable.Rows(rowIndex)("Quantity", DataRowVersion.Original))
+                        oldQuantity = CDbl(OperationTable.Rows(rowIndex)("Quantity", DataRowVersion.Original)) * CDbl(OperationTable.Rows(rowIndex)("Ratio", DataRowVersion.Original))
 
                         Dim oldLotName As String = CStr(OperationTable.Rows(rowIndex)("LotName", DataRowVersion.Original))
                         lotPrice = CDbl(OperationTable.Rows(rowIndex)("PriceIn", DataRowVersion.Original))

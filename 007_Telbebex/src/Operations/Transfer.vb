@@ -506,7 +506,7 @@ Namespace Operations
 					Case DataRowState.Modified
 						GoodOldID = CInt(Me.OperationTable.Rows(rowIndex)("GoodID", DataRowVersion.Original))			' Взимане на старото id гоод
 						GoodOldName = CStr(Me.OperationTable.Rows(rowIndex)("Name", DataRowVersion.Original))			' Взимане на старото име на гоод
-						OperationOrigQtty = CDbl(Me.OperationTable.Rows(rowIndex)("Quantity", DataRowVersion.Original))		' Взимане на старото количество в реда
+						OperationOrigQtty = CDbl(Me.OperationTable.Rows(rowIndex)("Quantity", DataRowVersion.Original)) * CDbl(Me.OperationTable.Rows(rowIndex)("Ratio", DataRowVersion.Original))		' Взимане на старото количество в реда
 						If m_operState = TOperationState.Edit Then
 							' If the source warehouse or the good changed, the old quantity goes
 							' back to the original source first, and the full new quantity is then
@@ -563,7 +563,7 @@ Namespace Operations
 					Case DataRowState.Modified
 						GoodOldID = CInt(Me.OperationTable.Rows(rowIndex)("GoodID", DataRowVersion.Original))			' Взимане на старото id гоод
 						GoodOldName = CStr(Me.OperationTable.Rows(rowIndex)("Name", DataRowVersion.Original))			' Взимане на старото име на гоод
-						OperationOrigQtty = CDbl(Me.OperationTable.Rows(rowIndex)("Quantity", DataRowVersion.Original))		' Взимане на старото количество в реда
+						OperationOrigQtty = CDbl(Me.OperationTable.Rows(rowIndex)("Quantity", DataRowVersion.Original)) * CDbl(Me.OperationTable.Rows(rowIndex)("Ratio", DataRowVersion.Original))		' Взимане на старото количество в реда
 						If m_operState = TOperationState.Edit Then
 							If (originalObjectToID <> ObjectToID OrElse goodId <> GoodOldID) Then
 								storeEntry.rowIndex = rowIndex
@@ -628,9 +628,12 @@ Namespace Operations
 				Case DataRowState.Modified
 					GoodOldID = CInt(Me.OperationTable.Rows(rowIndex)("GoodID", DataRowVersion.Original))		' Взимане на старото id гоод
 					GoodOldName = CStr(Me.OperationTable.Rows(rowIndex)("Name", DataRowVersion.Original))		' Взимане на старото име на гоод
-					OperationOrigQtty = CDbl(Me.OperationTable.Rows(rowIndex)("Quantity", DataRowVersion.Original))		' Взимане на старото количество в реда
+					OperationOrigQtty = CDbl(Me.OperationTable.Rows(rowIndex)("Quantity", DataRowVersion.Original)) * CDbl(Me.OperationTable.Rows(rowIndex)("Ratio", DataRowVersion.Original))		' Взимане на старото количество в реда
 					Lot = CStr(Me.OperationTable.Rows(rowIndex)("LotName", DataRowVersion.Original))				' Взимане на старата Партида
 					LotPrice = CDbl(Me.OperationTable.Rows(rowIndex)("PriceIn", DataRowVersion.Original))
+					If CDbl(Me.OperationTable.Rows(rowIndex)("Ratio", DataRowVersion.Original)) <> 0 Then
+						LotPrice = LotPrice / CDbl(Me.OperationTable.Rows(rowIndex)("Ratio", DataRowVersion.Original))
+					End If
 					LotID = CInt(Me.OperationTable.Rows(rowIndex)("LotID", DataRowVersion.Original))		' Взимане на старото id за Партидата
 					If m_operState = TOperationState.Edit Then
 						' With lots, a change of lot name, lot ID or price also counts as a
@@ -694,9 +697,12 @@ Namespace Operations
 				Case DataRowState.Modified
 					GoodOldID = CInt(Me.OperationTable.Rows(rowIndex)("GoodID", DataRowVersion.Original))		' Взимане на старото id гоод
 					GoodOldName = CStr(Me.OperationTable.Rows(rowIndex)("Name", DataRowVersion.Original))		' Взимане на старото име на гоод
-					OperationOrigQtty = CDbl(Me.OperationTable.Rows(rowIndex)("Quantity", DataRowVersion.Original))		' Взимане на старото количество в реда
+					OperationOrigQtty = CDbl(Me.OperationTable.Rows(rowIndex)("Quantity", DataRowVersion.Original)) * CDbl(Me.OperationTable.Rows(rowIndex)("Ratio", DataRowVersion.Original))		' Взимане на старото количество в реда
 					Lot = CStr(Me.OperationTable.Rows(rowIndex)("LotName", DataRowVersion.Original))				' Взимане на старата Партида
 					LotPrice = CDbl(Me.OperationTable.Rows(rowIndex)("PriceIn", DataRowVersion.Original))
+					If CDbl(Me.OperationTable.Rows(rowIndex)("Ratio", DataRowVersion.Original)) <> 0 Then
+						LotPrice = LotPrice / CDbl(Me.OperationTable.Rows(rowIndex)("Ratio", DataRowVersion.Original))
+					End If
 					LotID = CInt(Me.OperationTable.Rows(rowIndex)("LotID", DataRowVersion.Original))		' Взимане на старото id за Партидата
 					If m_operState = TOperationState.Edit Then
 						If Me.originalObjectToID <> Me.ObjectToID OrElse goodId <> GoodOldID OrElse _
