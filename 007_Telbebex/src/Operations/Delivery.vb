@@ -137,7 +137,7 @@ Namespace Operations
                         ret = "((" + priceExpression + ") - ((" + priceExpression + ") / (1 + VATValue))) * VATFlag"
                     Else
                         ret = "IIF(IsFixedPrice = TRUE, " _
-                            & "((FixedPrice) - ((FixedPrice) / (1 + VATValue)) * VATFlag)," _
+                            & "((FixedPrice) - ((FixedPrice) / (1 + VATValue))) * VATFlag," _
                             & "((" + priceExpression + ") - ((" + priceExpression + ") / (1 + VATValue))) * VATFlag)"
                     End If
                 Else
@@ -325,6 +325,7 @@ Namespace Operations
                         & " FROM registration WHERE " & whereClause
                     Dim dbreader As IDataReader = dbReplication.ExecuteReader(sCmd)
                     Dim row As ChangePricesDataSet.MyCompanyRow
+                    Try
                     While dbreader.Read
                         row = dsChangePrices.MyCompany.NewMyCompanyRow
                         row.CompanyName = dbreader("Company")
@@ -344,7 +345,9 @@ Namespace Operations
                         row.UserName = dbreader("UserName")
                         dsChangePrices.MyCompany.Rows.Add(row)
                     End While
-                    dbreader.Close()
+                    Finally
+                        dbreader.Close()
+                    End Try
 
                     myCompanyFlag = True
                 End If
@@ -370,6 +373,7 @@ Namespace Operations
             Dim goodName As String = CStr(OperationTable.Rows(rowIndex).Item("Name"))
             Dim ratio As Double = CDbl(OperationTable.Rows(rowIndex).Item("Ratio"))
             ratio = IIf(ratio = 0, 1, ratio)
+            Dim oldRatio As Double = 1
 
             Dim oldQtty As Double = 0
             Dim qttyToUpdate As Double
@@ -389,7 +393,9 @@ Namespace Operations
                     Case DataRowState.Modified
                         Dim oldGoodID As Integer = CInt(OperationTable.Rows(rowIndex).Item("GoodID", DataRowVersion.Original))
                         Dim oldGoodName As String = CStr(OperationTable.Rows(rowIndex).Item("Name", DataRowVersion.Original))
-                        oldQtty = CDbl(OperationTable.Rows(rowIndex).Item("Quantity", DataRowVersion.Original))
+                        oldRatio = CDbl(OperationTable.Rows(rowIndex).Item("Ratio", DataRowVersion.Original))
+                        oldRatio = IIf(oldRatio = 0, 1, oldRatio)
+                        oldQtty = CDbl(OperationTable.Rows(rowIndex).Item("Quantity", DataRowVersion.Original)) * oldRatio
 
                         ' Outside edit state a modified row leaves qttyToUpdate at 0.
                         If m_operState = TOperationState.Edit Then
@@ -455,8 +461,10 @@ Namespace Operations
                         Dim oldGoodName As String = CStr(OperationTable.Rows(rowIndex).Item("Name", DataRowVersion.Original))
                         Dim oldLotName As String = CStr(OperationTable.Rows(rowIndex).Item("LotName", DataRowVersion.Original))
                         Dim oldLotID As Integer = CInt(OperationTable.Rows(rowIndex).Item("LotID", DataRowVersion.Original))
-                        oldQtty = CDbl(OperationTable.Rows(rowIndex).Item("Quantity", DataRowVersion.Original))
-                        oldPrice = CDbl(OperationTable.Rows(rowIndex).Item("PriceIn", DataRowVersion.Original))
+                        oldRatio = CDbl(OperationTable.Rows(rowIndex).Item("Ratio", DataRowVersion.Original))
+                        oldRatio = IIf(oldRatio = 0, 1, oldRatio)
+                        oldQtty = CDbl(OperationTable.Rows(rowIndex).Item("Quantity", DataRowVersion.Original)) * oldRatio
+                        oldPrice = CDbl(OperationTable.Rows(rowIndex).Item("PriceIn", DataRowVersion.Original)) / oldRatio
                         Dim oldDiscount As Double = CDbl(OperationTable.Rows(rowIndex).Item("Discount", DataRowVersion.Original))
                         ' The original price is recalculated with the row's current currency rate,
                         ' not its original one.
