@@ -56,7 +56,7 @@ Partial Public Class DocumentsManagerForm
 			' Null columns become 0 or an empty string, so a missing value never stops the item
 			' from being listed.
 			item.GoodID = CType(IIf(IsDBNull(dr("GoodID")), 0, dr("GoodID")), Integer)
-			item.GoodName = CType(IIf(IsDBNull(dr("Name").ToString()), String.Empty, dr("Name")), String)
+			item.GoodName = CType(IIf(IsDBNull(dr("Name")), String.Empty, dr("Name")), String)
 			item.Measure = CType(IIf(IsDBNull(dr("Measure1")), String.Empty, dr("Measure1")), String)
 			item.Quantity = CType(IIf(IsDBNull(dr("Qtty")), 0, dr("Qtty")), Double)
 			item.Price = CType(IIf(IsDBNull(dr("Price")), 0, dr("Price")), Double)
@@ -112,7 +112,7 @@ Partial Public Class DocumentsManagerForm
 			ShowSelectedOperationDetails(accts, operationInfo.OperType)
 
 		Catch ex As Exception
-
+			ErrorReport.ShowError(ex, "DocumentManager.dgvOperations_SelectionChanged", String.Empty)
 		End Try
 
 	End Sub
@@ -262,6 +262,10 @@ Partial Public Class DocumentsManagerForm
 
 		Dim data As List(Of OperationItemInfo) = TryCast(bsItems.DataSource, List(Of OperationItemInfo))
 
+		If data Is Nothing Then
+			Exit Sub
+		End If
+
 		' Items sort by the clicked column only, with no second key.
 		If newColumn.Name = "GoodName" Then
 			Invoke(New MethodInvoker(Sub()
@@ -348,12 +352,12 @@ Partial Public Class DocumentsManagerForm
 			End If
 		Next
 
-		Dim op As operations
+		Dim op As operations = Nothing
 		Dim op_acct As Integer
 		Dim op_type As Common.CommonModule.TOperType
 		Dim report_string As String = String.Empty
 		Dim ds_print As DataSet
-		Dim printer As PrintCenter
+		Dim printer As PrintCenter = Nothing
 
 		Try
 
@@ -437,6 +441,9 @@ Partial Public Class DocumentsManagerForm
 				End If
 				' A new PrintCenter is created and disposed for each document.
 				printer.Dispose()
+				printer = Nothing
+				If TypeOf op Is IDisposable Then DirectCast(op, IDisposable).Dispose()
+				op = Nothing
 			Next
 
 		Catch e1 As DatabaseConnectionException
@@ -450,6 +457,10 @@ Partial Public Class DocumentsManagerForm
 			ErrorReport.ShowError(e3, "DocumentManager.btnPrint_Click", String.Empty)
 		Catch ex As Exception
 			ErrorReport.ShowError(ex, "DocumentManager.btnPrint_Click", String.Empty)
+		Finally
+			If printer IsNot Nothing Then printer.Dispose()
+			If TypeOf op Is IDisposable Then DirectCast(op, IDisposable).Dispose()
+			Busy(False)
 		End Try
 	End Sub
 End Class
