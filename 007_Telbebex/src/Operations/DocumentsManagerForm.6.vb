@@ -303,10 +303,12 @@ Partial Public Class DocumentsManagerForm
                     Else
                         MIMessageBox.Show(Dictionary.GetResource("strPrintError"), Dictionary.GetResource("strWarning"), MIMessageBoxButtons.OK, MIMessageBoxIcon.Warning)
                         payments.Dispose()
+                        Busy(False)
                         Exit Sub
                     End If
                 Else
                     payments.Dispose()
+                    Busy(False)
                     Exit Sub
                 End If
             Else
@@ -329,6 +331,7 @@ Partial Public Class DocumentsManagerForm
             If doPrint Then
                 payments.PrintDocument("Payment")
             End If
+            Busy(False)
         End If
         ' This runs for a cancelled dialog as well as after a commit.
         payments.Dispose()
@@ -459,6 +462,8 @@ Partial Public Class DocumentsManagerForm
                 aOperation = New Revision(dbApplication, dbReplication, m_config)
             Case Else
                 aOperation = Nothing
+                Busy(False)
+                Exit Sub
         End Select
         ' For proformas in Ukraine, Belarus or China, a refusal from IsDocumentEditAllowed is
         ' ignored, and cancelling goes on.
@@ -470,6 +475,7 @@ Partial Public Class DocumentsManagerForm
              OperType = TOperType.ProformaInvoice) Then
 
             MIMessageBox.Show(aOperation.InvalidData.Message, Dictionary.GetResource("strWarning"), MIMessageBoxButtons.OK, MIMessageBoxIcon.Warning)
+            Busy(False)
             Exit Sub
         End If
 
@@ -500,7 +506,7 @@ Partial Public Class DocumentsManagerForm
                 ' database. UpdateOperationsDataSource then clears the selection and selects the
                 ' first remaining row.
                 Invoke(Sub()
-                           Dim newDataSource = CType(bsOperations.DataSource, List(Of OperationResultInfo)).Where(Function(oi) Not m_SelectedOperations.Contains(oi)).ToList()
+                           Dim newDataSource = CType(bsOperations.DataSource, List(Of OperationResultInfo)).Where(Function(oi) Not m_SelectedOperations.Take(1).Contains(oi)).ToList()
                            UpdateOperationsDataSource(newDataSource)
                        End Sub)
 
