@@ -225,6 +225,7 @@ Partial Class DocumentsManagerForm
 
                     ' The new-invoice path replaces the form made above so it is built from the
                     ' filled details. The reprint path keeps the earlier form.
+                    invoiceForm.Dispose()
                     invoiceForm = New TaxDocumentForm(docs) With {.PrintAgain = False}
                 Else
                     ' Invoice reprint
