@@ -254,9 +254,6 @@ Partial Public Class DocumentsManagerForm
                         ShowRefundForm(opNewRefund)
                 End Select
             End If
-            ' Disposes the dialog once its properties have been read and the new form has been
-            ' opened.
-            frmDocTransform.Dispose()
         Catch ex As DatabaseConnectionException
             WriteError(ex, "DocumentsManagerForm.TransformDocument")
             MIMessageBox.Show(Dictionary.GetResource("strNoConnection"),
@@ -287,6 +284,8 @@ Partial Public Class DocumentsManagerForm
             ErrorReport.ShowError(ex, "DocumentsManagerForm.TransformDocument", Dictionary.GetResource("strDocTransformError"))
         Finally
             Busy(False)
+            ' Disposes the dialog on every exit, after its properties have been read.
+            frmDocTransform.Dispose()
         End Try
     End Sub
 
@@ -337,7 +336,7 @@ Partial Public Class DocumentsManagerForm
             chooseDocForm.Dispose()
         Else
             Dim frmRefund As New RefundForm(opRefund,
-                                            CType(IIf(opRefund.DocSourceNumber.Length > 0, opRefund.DocSourceNumber(0),
+                                            CType(If(opRefund.DocSourceNumber.Length > 0, opRefund.DocSourceNumber(0),
                                                       0), Integer))
             frmRefund.MdiParent = Me.MdiParent
             frmRefund.Show()
