@@ -139,13 +139,13 @@ Public Class DraftCreator
     Sub SaveFile()
         ' Saving happens only when the first row holds an item, so an empty document writes
         ' nothing and any earlier draft file is left unchanged.
-        If CType(operation.OperationTable.Rows(0)("GoodID"), Integer) Then
+        If Not IsDBNull(operation.OperationTable.Rows(0)("GoodID")) AndAlso CType(operation.OperationTable.Rows(0)("GoodID"), Integer) <> 0 Then
             ' The snapshot is taken here on the UI thread because it reads the grid's DataTable.
             ' The worker only writes the finished DraftModel to disk.
-            FillDraft()
-            ' If the previous save is still running, this snapshot is not written. The next tick,
+            ' If the previous save is still running, no snapshot is taken. The next tick,
             ' 30 s later, writes a newer one.
             If Not backgroundWorkerForSave.IsBusy Then
+                FillDraft()
                 backgroundWorkerForSave.RunWorkerAsync()
             End If
         End If
@@ -373,6 +373,7 @@ Public Class DraftCreator
 
             Dim labeledItem As New SerializationDetailsLabeledItemType()
             If Not IsDBNull(operation.OperationTable.Rows(n)("LabeledItem")) Then
+                labeledItem.BarcodeType = CType(operation.OperationTable.Rows(n)("LabeledItem"), Common.CommonModule.TLabeledItemType).BarcodeType
                 labeledItem.Excise = CType(operation.OperationTable.Rows(n)("LabeledItem"), Common.CommonModule.TLabeledItemType).Excise
                 labeledItem.GTIN = CType(operation.OperationTable.Rows(n)("LabeledItem"), Common.CommonModule.TLabeledItemType).GTIN
                 labeledItem.LabelType = CType(operation.OperationTable.Rows(n)("LabeledItem"), Common.CommonModule.TLabeledItemType).LabelType
