@@ -172,7 +172,7 @@ Namespace Operations
                                         newAverangeCost /= currentQuantity + operationQuantity
 
                                     Else
-                                        newAverangeCost = newPriceIn
+                                        newAverangeCost = newPriceIn + newPriceIn2
                                     End If
 
                                     ' The extra PriceIn condition only writes the price when it
