@@ -49,9 +49,9 @@ Public Class ImportProcessingForm
 
         Select Case e.KeyCode
             Case Keys.Enter, Keys.Return
-                ' The TryParse result is ignored, so text that cannot be parsed spreads 0. The
-                ' invariant culture means "." is always the decimal separator.
-                Double.TryParse(Me.tbCalculationByQtty.Text, System.Globalization.NumberStyles.Any, System.Globalization.CultureInfo.InvariantCulture, dExpensesByQtty)
+                ' The parse result is ignored, so text that cannot be parsed spreads 0. The
+                ' decimal separator may be "." or ",".
+                MINumericParse(Me.tbCalculationByQtty.Text, dExpensesByQtty)
                 m_importProcessing.CalculateExpensesByQtty(dExpensesByQtty)
                 ' The other box is reset to 0.00 so only the method applied last shows a value.
                 Me.tbCalculationByAmount.Text = Format(0, "0.00")
@@ -63,7 +63,7 @@ Public Class ImportProcessingForm
 
         Select Case e.KeyCode
             Case Keys.Enter, Keys.Return
-                Double.TryParse(Me.tbCalculationByAmount.Text, System.Globalization.NumberStyles.Any, System.Globalization.CultureInfo.InvariantCulture, dExpensesByAmount)
+                MINumericParse(Me.tbCalculationByAmount.Text, dExpensesByAmount)
                 m_importProcessing.CalculateExpensesByAmount(dExpensesByAmount)
                 Me.tbCalculationByQtty.Text = Format(0, "0.00")
         End Select
