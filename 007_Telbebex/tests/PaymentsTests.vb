@@ -155,6 +155,14 @@ Public Class PaymentsTests
     End Sub
 
     <Fact>
+    Public Sub MixedPayment_OfAmountsThatMakeUpTheDebt_EnablesOK()
+        ' 0.70 + 0.10 comes out a hair below 0.80 in floating point.
+        Dim form As MixedPaymentForm = MixedPayment(0.8, 1, 0.7, 3, 0.1)
+        Assert.True(Find(Of Button)(form, "btnOK").Enabled)
+        form.Dispose()
+    End Sub
+
+    <Fact>
     Public Sub AdvancePayment_IsUsedByALaterSale()
         ' The advance payment window for the partner: 5.00 in cash.
         Using form As New AdvancePaymentForm(m_Database, m_Database, m_Config, m_PartnerID)

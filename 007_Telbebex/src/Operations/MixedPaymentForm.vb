@@ -195,6 +195,7 @@ Public Class MixedPaymentForm
                         ' The trailing "." is kept so the user can go on typing decimals after the
                         ' value is capped. Example: advance 50 and typed "70." becomes "50.".
                         tb.Text = amount.ToString() & CStr(IIf(tb.Text.Substring(tb.Text.Length - 1, 1) = ".", ".", ""))
+                        tb.SelectionStart = tb.TextLength
                     End If
                     CType(dgView.CurrentRow.DataBoundItem, DataRowView)("PaidAmount") = amount
                 Else
@@ -414,7 +415,7 @@ Public Class MixedPaymentForm
         Dim nRemaining As Double = 0
 
         paidAmount = CalculatePaidAmount()
-        nRemaining = debtAmount - paidAmount
+        nRemaining = CommonModule.MIRound(debtAmount - paidAmount, config.DecimalPlacesPrice)
 
         ' OK is enabled only when the payments cover the debt. A negative remainder is shown as
         ' change using its absolute value. Example: debt 100 and paid 120 shows change 20.00.
