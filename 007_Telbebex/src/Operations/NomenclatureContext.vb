@@ -40,7 +40,7 @@ Namespace Operations
                 ' Dv must be set before Index is assigned, and PerPage should be set first. For 10
                 ' rows and 4 per page the bound is 10 - 4 + 2 = 8.
                 m_MaxIndex = Dv.Count - m_PerPage + 2
-                If m_MaxIndex < 0 Then
+                If m_MaxIndex < 1 Then
                     m_MaxIndex = 1
                 End If
 
