@@ -105,8 +105,7 @@ Namespace Operations
 
         ''' <summary>
         ''' Same rules as GetExpressionRowSum but without CurrencyRate. In PriceAdjust mode any
-        ''' other discount method still goes through GetAmountExpression here, whereas the row sum
-        ''' uses the plain product.
+        ''' other discount method uses the plain product, as the row sum does.
         ''' </summary>
         Protected Overrides Function GetExpressionDisplaySum() As String
             Dim pricePart As String = "PriceOut"
@@ -119,7 +118,7 @@ Namespace Operations
                         Case Configuration.TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                             Return GetAmountExpression(pricePart, True)
                         Case Else
-                            Return GetAmountExpression(pricePart)
+                            Return String.Format("Quantity * {0}", pricePart)
                     End Select
                 Case CalculationMode.FiscalDevices
                     Return String.Format("Quantity * {0} * (1 - (Discount / 100))", pricePart)
