@@ -214,7 +214,8 @@ Partial Public MustInherit Class operations
 
                 Me.m_partnerName = CommonModule.Truncate(IIf(IsDBNull(dataRow("PartnerCompany")), String.Empty, dataRow("PartnerCompany")), 255)
                 Me.m_objectName = CommonModule.Truncate(IIf(IsDBNull(dataRow("ObjectName")), String.Empty, dataRow("ObjectName")), 255)
-                Me.m_operatorName = CommonModule.Truncate(IIf(IsDBNull(dataRow("UserName")), String.Empty, dataRow("UserName")), 255)
+                Dim operatorName As Object = dbReplication.ExecuteScalar("SELECT Name FROM users WHERE ID = ?", New Object() {Me.loggedUserID})
+                Me.m_operatorName = CommonModule.Truncate(IIf(operatorName Is Nothing OrElse IsDBNull(operatorName), String.Empty, operatorName), 255)
 
                 flag = True
             End If

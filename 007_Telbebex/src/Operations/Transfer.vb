@@ -286,7 +286,8 @@ Namespace Operations
 					originalObjectID = ObjectID
 					m_objectName = Truncate(CStr(IIf(IsDBNull(dr.Item("PartnerCompany")), String.Empty, dr.Item("PartnerCompany"))), 255)
 					m_objectToName = Truncate(CStr(IIf(IsDBNull(dr.Item("ObjectName")), String.Empty, dr.Item("ObjectName"))), 255)
-					m_operatorName = Truncate(CStr(IIf(IsDBNull(dr.Item("UserName")), String.Empty, dr.Item("UserName"))), 255)
+					Dim operatorName As Object = dbReplication.ExecuteScalar("SELECT Name FROM users WHERE ID = ?", New Object() {Me.loggedUserID})
+					m_operatorName = Truncate(CStr(IIf(operatorName Is Nothing OrElse IsDBNull(operatorName), String.Empty, operatorName)), 255)
 					objectDataField = True
 				End If
 
