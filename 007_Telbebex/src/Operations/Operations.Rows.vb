@@ -76,7 +76,7 @@ Partial Public MustInherit Class operations
                                                            IIf(IsDBNull(rowToGet("PriceOut")), 0, rowToGet("PriceOut")), _
                                                            IIf(IsDBNull(rowToGet("VATValue")), 1, rowToGet("VATValue")), _
                                                            opData.CurrencyRate, _
-                                                           opData.Discount)
+                                                           opData.Discount) / opData.Ratio
                     Case CalculationMode.FiscalDevices
                         ' Only the quantity passed for pricing is rounded to
                         ' Config.DecimalPlacesQuantity; opData.Quantity keeps its unrounded value.
@@ -367,7 +367,7 @@ Partial Public MustInherit Class operations
 
         ' The auto-increment restarts after the last remaining RowNumber, so new rows do not reuse
         ' numbers.
-        ReseedAutoIncrementColumn(CInt(OperationTable.Rows(OperationTable.Rows.Count - 1).Item("RowNumber")) + 1)
+        If OperationTable.Rows.Count > 0 Then ReseedAutoIncrementColumn(CInt(OperationTable.Rows(OperationTable.Rows.Count - 1).Item("RowNumber")) + 1)
     End Sub
 
     'procedure that changes the price with VAT/ VAT to price
