@@ -118,8 +118,10 @@ Partial Public Class OperationsForm
                             RefundParams = frmRefundParams.RefundParameters
                             m_UniqueSaleNumber = RefundParams.UniqueSaleNumber
                             m_ECRData = m_operation.GetECRReceiptDataFromOperation(RefundParams)
+                            frmRefundParams.Dispose()
 
                         Else
+                            frmRefundParams.Dispose()
                             Return
                         End If
                     End If
@@ -352,6 +354,7 @@ Partial Public Class OperationsForm
 
         ' The commit happens only in this second block. Any Return in the block above skips it, so
         ' the save stays uncommitted or rolled back.
+        Dim currentCalculationMode As TFiscalReceiptCalculationMode = m_operation.Config.FiscalReceiptCalculationMode
         Try
             CommonModule.Busy(True)
             PostUpdatePrices()
@@ -370,8 +373,6 @@ Partial Public Class OperationsForm
                     Delegates.CreateOperationFromReportResult(result)
                 End If
             End If
-
-            Dim currentCalculationMode As TFiscalReceiptCalculationMode = m_operation.Config.FiscalReceiptCalculationMode
 
             ' set fiscal receipt calculation mode to PaymentTax if exist return amounts in document
             If Len(m_operation.OperationTable.Compute("SUM(PriceOut)", "PriceOut < 0").ToString) > 0 AndAlso
@@ -470,6 +471,8 @@ Partial Public Class OperationsForm
             Telbebex.Controls.ErrorReport.ShowError(ex, "PrintDocuments", m_operation.GetResourceString("strErrorPrintingDocument"))
             Return
         Finally
+            ' A saved edit closes the form, which clears m_operation; the mode was restored before.
+            If m_operation IsNot Nothing Then m_operation.Config.FiscalReceiptCalculationMode = currentCalculationMode
             CommonModule.Busy(False)
             Delegates.SetMDIStatus(String.Empty)
         End Try
