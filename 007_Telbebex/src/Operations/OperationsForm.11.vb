@@ -91,6 +91,7 @@ Namespace Operations
                         Case PRInterpretator.Result.StopOperation
                             MIMessageBox.Show(prResult.Message, m_operation.GetResourceString("strWarning"), MIMessageBox.MIMessageBoxButtons.OK,
                                                 MIMessageBox.MIMessageBoxIcon.None)
+                            frmRules.Dispose()
                             Return False
                         ' Unlike StopOperation, ExitRules only shows its message, and the loop
                         ' continues with the remaining results.
@@ -176,7 +177,7 @@ Namespace Operations
                 ErrorReport.ShowError(ex, "OperationsForm.GetRegistrationMail()", "")
             End Try
             ' An empty address from the Registration table falls back to a fixed sender address.
-            If String.IsNullOrEmpty(uMail.Trim()) Then
+            If uMail Is Nothing OrElse String.IsNullOrEmpty(uMail.Trim()) Then
                 uMail = "mail@shop.example"
             End If
 
@@ -296,9 +297,10 @@ Namespace Operations
                 ' and calls Find only for other IDs. Rows with GoodID 0 and goods that are not
                 ' fully matched are skipped.
                 If CLng(row("GoodID")) <> 0 AndAlso (m_goods.Good.ID = CLng(row("GoodID")) OrElse m_goods.Find(CLng(row("GoodID"))) = Nomenclatures.INomenclature.SearchResultsType.srtFullMatch) Then
-                    ' opData is created once and reused for every row, so any field this loop does
-                    ' not assign (Note, LastPriceIn, and Lot when lots are off) keeps the previous
+                    ' A fresh opData is created for every row, so no field keeps the previous
                     ' row's value.
+                    opData = New OperationData
+                    SetOperationData(opData)
                     opData.GoodID = m_goods.Good.ID
                     opData.Code = m_goods.Good.Code
                     opData.Barcode1 = m_goods.Good.BarCode1
@@ -413,6 +415,8 @@ Namespace Operations
 
             For Each newGood In goodsRows
                 If newGood.ID <> 0 Then
+                    opData = New OperationData
+                    SetOperationData(opData)
                     opData.GoodID = newGood.ID
                     opData.Code = newGood.Code
                     opData.Barcode1 = newGood.BarCode1
