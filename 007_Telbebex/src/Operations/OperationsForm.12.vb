@@ -459,7 +459,7 @@ Partial Public Class OperationsForm
                                 Exit For
                         End Select
                     Next
-                    If bHikCapped Then
+                    If bHikCapped AndAlso dec6 <> 0 Then
                         ratio = CDbl(dec6)
                     End If
                 End If
@@ -581,6 +581,7 @@ Partial Public Class OperationsForm
             End Using
         Catch ex As Exception
             WriteError(ex, "OperationsForm.ShowNomenclature")
+            Busy(False)
         End Try
         ' Any error in the picker is logged and reported as Cancel.
         Return DialogResult.Cancel
