@@ -399,6 +399,7 @@ Partial Public Class OperationsForm
                 ' Otherwise the quantity is rounded up to whole packs expressed in the first
                 ' measure, and Ratio is 1. For example, ratio 1.44 and quantity 10 give
                 ' Ceiling(6.94) = 7, so the quantity becomes 10.08.
+                If good_ratio = 0 Then Exit Sub
                 QttyROUNDED = Math.Ceiling(QttyAll / good_ratio) * good_ratio
                 m_operation.OperationTable.Rows(previousRow)("Ratio") = 1
             End If
@@ -463,9 +464,12 @@ Partial Public Class OperationsForm
             ' The shared semaphore serializes log writes across every open operation form. Each
             ' line is prefixed with host name and IP.
             m_Semaphore.WaitOne()
-            message = String.Format("{0} ({1}) - {2}", System.Net.Dns.GetHostName, GetComputerIP, message)
-            m_operation.Config.LogAdvancedData(m_operation.DatabaseApplication, message)
-            m_Semaphore.Release()
+            Try
+                message = String.Format("{0} ({1}) - {2}", System.Net.Dns.GetHostName, GetComputerIP, message)
+                m_operation.Config.LogAdvancedData(m_operation.DatabaseApplication, message)
+            Finally
+                m_Semaphore.Release()
+            End Try
         End If
     End Sub
 
