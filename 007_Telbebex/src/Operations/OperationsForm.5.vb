@@ -180,7 +180,7 @@ Partial Public Class OperationsForm
             ' disable "Group" commands if this is a group row
             Dim lastRow As Integer = dgView.Rows.Count - 1
 
-            If dgView.Rows(lastRow).Cells("Name").Value.ToString.Trim = String.Empty Then
+            If lastRow >= 0 AndAlso Convert.ToString(dgView.Rows(lastRow).Cells("Name").Value).Trim = String.Empty Then
                 DisableInvalidRow()
             End If
         End If
@@ -627,17 +627,18 @@ Partial Public Class OperationsForm
             Dim sqlObjects As String = "SELECT ID, Code, Name, PriceGroup, GroupID, IsVeryUsed FROM objects WHERE ID = ?"
             objectData = m_operation.DatabaseApplication.ExecuteDataset(sqlObjects, lockedObjectID)
 
-            If objectData.Tables.Count > 0 Then
+            If objectData.Tables.Count > 0 AndAlso objectData.Tables(0).Rows.Count > 0 Then
                 selectedObject.ID = CInt(objectData.Tables(0).Rows(0)("ID"))
-                selectedObject.Code = CStr(objectData.Tables(0).Rows(0)("Code"))
-                selectedObject.Name = CStr(objectData.Tables(0).Rows(0)("Name"))
-                selectedObject.PriceGroup = CType(CInt(objectData.Tables(0).Rows(0)("PriceGroup")), CommonModule.GoodPriceGroup)
-                selectedObject.GroupID = CInt(objectData.Tables(0).Rows(0)("GroupID"))
-                selectedObject.IsVeryUsed = CBool(objectData.Tables(0).Rows(0)("IsVeryUsed"))
+                selectedObject.Code = CStr(IIf(IsDBNull(objectData.Tables(0).Rows(0)("Code")), String.Empty, objectData.Tables(0).Rows(0)("Code")))
+                selectedObject.Name = CStr(IIf(IsDBNull(objectData.Tables(0).Rows(0)("Name")), String.Empty, objectData.Tables(0).Rows(0)("Name")))
+                selectedObject.PriceGroup = CType(CInt(IIf(IsDBNull(objectData.Tables(0).Rows(0)("PriceGroup")), 0, objectData.Tables(0).Rows(0)("PriceGroup"))), CommonModule.GoodPriceGroup)
+                selectedObject.GroupID = CInt(IIf(IsDBNull(objectData.Tables(0).Rows(0)("GroupID")), -1, objectData.Tables(0).Rows(0)("GroupID")))
+                selectedObject.IsVeryUsed = CBool(IIf(IsDBNull(objectData.Tables(0).Rows(0)("IsVeryUsed")), False, objectData.Tables(0).Rows(0)("IsVeryUsed")))
             End If
 
             m_objects.Object = selectedObject
         Catch ex As Exception
+            m_objects.Object = Nomenclatures.Objects.DefaultObject
         End Try
     End Sub
 
