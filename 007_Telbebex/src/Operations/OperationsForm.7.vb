@@ -437,7 +437,6 @@ Partial Public Class OperationsForm
                     arrColumns.Add(col)
             End Select
         Next
-        col.Dispose()
         ' Converts the untyped list into a DataGridViewColumn array, keeping the order in which
         ' the columns were added.
         Return CType(arrColumns.ToArray(GetType(DataGridViewColumn)), DataGridViewColumn())
