@@ -310,7 +310,7 @@ Partial Public Class OperationsForm
                               Optional isCheckOnClick As Boolean = False, Optional isChecked As Boolean = False)
         Dim mnu As New MIToolStripMenuItem
         mnu.Name = name
-        mnu.CheckOnClick = True
+        mnu.CheckOnClick = isCheckOnClick
         ' The name must be a numeric string because it is compared as a TAdditionalColumns value;
         ' a non-numeric name makes CInt throw. The quantity item is disabled when quantity is
         ' hidden in goods.
