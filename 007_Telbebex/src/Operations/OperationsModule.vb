@@ -84,6 +84,7 @@ Module OperationsModule
         Else
             Select Case keyCode
                 Case Keys.A To Keys.Z : mappedKeyCode = keyCode
+                Case Keys.Oemtilde : mappedKeyCode = 96 ' "`"
                 Case Keys.OemMinus : mappedKeyCode = 45 ' "-"
                 Case Keys.Oemplus : mappedKeyCode = 61 ' "="
                 Case Keys.OemOpenBrackets : mappedKeyCode = 91 ' "["
