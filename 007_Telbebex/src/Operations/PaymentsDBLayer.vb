@@ -28,8 +28,8 @@ Namespace Operations
                     MINumericParse(totalCount.ToString(), totalQty)
                 End If
             Catch ex As Exception
-                ' A failed lookup reads the same as no advance paid.
-                Return 0
+                ' A failed lookup is passed on to the caller.
+                Throw
             End Try
 
             Return totalQty
