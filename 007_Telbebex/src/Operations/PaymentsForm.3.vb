@@ -91,6 +91,7 @@ Partial Public Class PaymentsForm
                 ' of the current row. The document list can still span several partners.
                 Dim payment As New Payments(dbApplication, dbReplication, config, lOperType, _
                                             intPartnerID, lstDoc, True, 0)
+                Try
                 ' An empty payment table means none of the chosen documents had anything left to
                 ' pay.
                 If payment.PaymentTable.Rows.Count > 0 Then
@@ -142,6 +143,10 @@ Partial Public Class PaymentsForm
                 Else
                     MIMessageBox.Show(Dictionary.GetResource("strNoUnpaidDocs"), Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Information)
                 End If
+                Catch
+                    payment.Dispose()
+                    Throw
+                End Try
                 payment.Dispose()
             Else
 
