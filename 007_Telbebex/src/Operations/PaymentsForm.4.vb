@@ -131,7 +131,7 @@ Partial Public Class PaymentsForm
                 '#3735 -->
                 Dim acct As Long
                 Dim operType As Common.CommonModule.TOperType
-                If m_Dataview.Table.Rows.Count > 0 Then
+                If m_Dataview.Table.Rows.Count > 0 AndAlso dgView.CurrentRow IsNot Nothing Then
                     acct = GetAcct(dgView.CurrentRow.Index)
                     operType = CType(CType(dgView.Rows(dgView.CurrentRow.Index).DataBoundItem, DataRowView)("OperationType"), Integer)
                 End If
