@@ -21,6 +21,7 @@ Partial Public Class PaymentsForm
 
         Try
             Me.ExecuteDatFileInExcel(fileNameDat)
+            If Not excelFileStarted Then Exit Sub
             Dim excelApp As Microsoft.Office.Interop.Excel.Application
             ' GetActiveObject attaches to an already running Excel, so this relies on the workbook
             ' opened above being that instance's ActiveWorkbook when Run is called.
@@ -33,7 +34,10 @@ Partial Public Class PaymentsForm
         End Try
     End Sub
 
+    Private excelFileStarted As Boolean
+
     Private Sub ExecuteDatFileInExcel(ByVal fileNameDat As String)
+        excelFileStarted = False
         Dim newInvoiceTemplaeFileName As String
         Dim finvoiceTemplatePath As String
         ' Swaps the last three characters for "xls", so "PaymentStatement.dat" becomes
@@ -58,6 +62,7 @@ Partial Public Class PaymentsForm
                 ' Opens the file with its associated program. A missing association raises
                 ' Win32Exception.
                 System.Diagnostics.Process.Start(newInvoiceTemplaeFileName)
+                excelFileStarted = True
             Catch w32Ex As System.ComponentModel.Win32Exception
                 MIMessageBox.Show(Dictionary.GetResource("strExcelError"), Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Error)
             Catch ex As Exception
@@ -85,6 +90,7 @@ Partial Public Class PaymentsForm
     Private Function GroupPaymentByPartner(ByVal partnerID As Integer, ByRef Acct As Long, ByRef operType As TOperType) As Boolean
         Dim selectedDocs As List(Of DocumentData) = Nothing
         Dim docData As DocumentData
+        Dim paym As Payments = Nothing
 
         Try
             selectedDocs = New List(Of DocumentData)
@@ -114,7 +120,7 @@ Partial Public Class PaymentsForm
             ' Nothing usable was selected, so return False without a message.
             If selectedDocs.Count = 0 Then Exit Function
 
-            Dim paym As Payments = New Payments(Me.dbApplication, Me.dbReplication, Me.config, _
+            paym = New Payments(Me.dbApplication, Me.dbReplication, Me.config, _
                                                 operType, _
                                                 partnerID, _
                                                 selectedDocs, _
@@ -153,6 +159,8 @@ Partial Public Class PaymentsForm
                     End If
                     paym.Dispose()
                     Return True
+                Else
+                    paym.Dispose()
                 End If
             Else
                 paym.Dispose()
@@ -161,6 +169,7 @@ Partial Public Class PaymentsForm
 
         Catch ex As Exception
             Busy(False)
+            If paym IsNot Nothing Then paym.Dispose()
             ErrorReport.ShowError(ex, "PaymentsForm.GroupPayment", "")
         End Try
         Return False
