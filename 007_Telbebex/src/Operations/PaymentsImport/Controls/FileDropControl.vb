@@ -12,7 +12,7 @@ Public Class FileDropControl
     Private Sub FileDropControl_DragEnter(sender As Object, e As DragEventArgs) Handles Me.DragEnter, pictureBox.DragEnter
         ' Copy is offered only while the kept path fails CanBeParsed; once it passes, further
         ' drops are refused.
-        If CanBeParsed(_fileName) Then
+        If CanBeParsed(_fileName) OrElse Not e.Data.GetDataPresent(DataFormats.FileDrop) Then
             e.Effect = DragDropEffects.None
         Else
             e.Effect = DragDropEffects.Copy
