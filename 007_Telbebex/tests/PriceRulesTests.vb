@@ -142,6 +142,17 @@ Public Class PriceRulesTests
     End Sub
 
     <Fact>
+    Public Sub Interpreter_PriceFormula_AddingABracketOfNegativeResult()
+        Dim parameter As New PriceRuleParameter()
+        parameter.Goods.Add(Row(0, 1, 1, 5.0))
+        Dim interpreter As New PRInterpretator(parameter, New ArrayList From {Rule("Minus two", "IF (good>=1) THEN price = price + (1 - 3)")})
+
+        interpreter.GetResult()
+
+        Assert.Equal(3.0, CType(interpreter.Parameter.Goods(0), TRowData).Price, 6)
+    End Sub
+
+    <Fact>
     Public Sub EvaluateScript_AcceptsARunnableRule_AndRefusesAMalformedOne()
         Dim rule As New PriceRule()
 

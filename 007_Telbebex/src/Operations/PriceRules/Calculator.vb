@@ -103,7 +103,6 @@ Public Class Calculator
               Or InStr(expr, "+") Or InStr(expr, "-") Or InStr(expr, "\") Or InStr(expr, "%")
             Cycles += 1
             ' Each cycle resolves exactly one operator. The fixed order is !, ^, /, *, +, -, \, %.
-            If Cycles > MAXOPERATIONS Then Throw New Exception("Incorect formula or too many operations.")
             If InStr(expr, "!") Then
                 temp = solveFor("!", expr)
             ElseIf InStr(expr, "^") Then
@@ -124,6 +123,7 @@ Public Class Calculator
             ' solveFor returns empty when only a signed number such as "-5" is left. Without this
             ' exit, the "-" would keep the loop running until the operation limit throws.
             If temp = String.Empty Then Exit While
+            If Cycles > MAXOPERATIONS Then Throw New Exception("Incorect formula or too many operations.")
             expr = temp
         End While
         Return expr
@@ -160,7 +160,7 @@ Public Class Calculator
             End Select
             'minor offset
             Pf = InStr(Len(delim), expr, sign)
-            Dim sofr As Integer = Len(delim) + Len(temp)
+            Dim sofr As Integer = Pf + Len(GetNumFrom(Pf + 1, expr))
             temp = Eval(GetNumFrom(Pf + 1, expr), sign, delim)
             expr = Left(expr, Ps - 1) & temp & Right(expr, Len(expr) - sofr)
             Return expr
@@ -176,7 +176,7 @@ Public Class Calculator
                     temp = delim & temp
                 Else
                     If (delim = "-" Or delim = "+") And n - 1 > 0 Then
-                        If Mid(expr, n - 1, 1) = "e" Then   'check for E like 3.1E-3
+                        If LCase(Mid(expr, n - 1, 1)) = "e" Then   'check for E like 3.1E-3
                             temp = delim & temp
                         Else
                             Ps = n + 1
