@@ -153,6 +153,39 @@ Public Class PriceRulesTests
     End Sub
 
     <Fact>
+    Public Sub Interpreter_PriceFormula_OfTheGlobalSum()
+        Dim parameter As New PriceRuleParameter()
+        parameter.Goods.Add(Row(0, 1, 2, 5.0))
+        parameter.Goods.Add(Row(1, 2, 3, 10.0))
+        Dim interpreter As New PRInterpretator(parameter, New ArrayList From {Rule("Tenth of all", "IF (good=1) THEN price = varglobalsum / 10")})
+
+        interpreter.GetResult()
+
+        Assert.Equal(4.0, CType(interpreter.Parameter.Goods(0), TRowData).Price, 6)
+    End Sub
+
+    <Fact>
+    Public Sub Interpreter_ContainsGroupTerm_WithARowOfAGoodWithoutGroup()
+        Dim parameter As New PriceRuleParameter()
+        Dim noGroup As TRowData = Row(0, 1, 1, 5.0)
+        noGroup.GroupCode = Nothing
+        parameter.Goods.Add(noGroup)
+        Dim grouped As TRowData = Row(1, 2, 1, 5.0)
+        grouped.GroupCode = "12"
+        parameter.Goods.Add(grouped)
+        Dim interpreter As New PRInterpretator(parameter, New ArrayList From {Rule("Group 12", "IF (containsggroup=12) THEN discount = 5")})
+        Dim messages As New List(Of String)
+
+        Using DocumentsTestData.CloseMessages(messages)
+            interpreter.GetResult()
+        End Using
+
+        Assert.Empty(messages)
+        Assert.Equal(5.0, CType(interpreter.Parameter.Goods(0), TRowData).Discount)
+        Assert.Equal(5.0, CType(interpreter.Parameter.Goods(1), TRowData).Discount)
+    End Sub
+
+    <Fact>
     Public Sub EvaluateScript_AcceptsARunnableRule_AndRefusesAMalformedOne()
         Dim rule As New PriceRule()
 

@@ -325,15 +325,15 @@ Namespace Operations.PriceRules
                         End If
                         If rwData.Qtty >= qttyRemaining Then
                             rowsToAdd.Add(ItemToAdd(rwData.GoodID, qttyRemaining, newPrice, , newDiscount))
-                            ' The row in Goods is found again by RowNumber and reduced there.
-                            RemoveItemQttyFromRow(rwData.RowNumber, qttyRemaining)
+                            ' The row in Goods is found again by value and reduced there.
+                            RemoveItemQttyAt(m_parameter.Goods.IndexOf(rwData), qttyRemaining)
                             rwData.Qtty -= qttyRemaining
                             rwData.State = RowState.Changed
                             qttyRemaining = 0
                             Exit For
                         Else
                             rowsToAdd.Add(ItemToAdd(rwData.GoodID, rwData.Qtty, newPrice, , newDiscount))
-                            RemoveItemQttyFromRow(rwData.RowNumber, rwData.Qtty)
+                            RemoveItemQttyAt(m_parameter.Goods.IndexOf(rwData), rwData.Qtty)
                             qttyRemaining -= rwData.Qtty
                             rwData.Qtty = 0
                             rwData.State = RowState.Changed
@@ -346,15 +346,8 @@ Namespace Operations.PriceRules
             End If
         End Sub
 
-        Private Sub RemoveItemQttyFromRow(ByVal rowID As IntVar, ByVal qtty As DblVar)
-            Dim gi As New TRowData
-            Dim itmRow As IntVar
-            For itmRow = 0 To m_parameter.Goods.Count - 1
-                If DirectCast(m_parameter.Goods(itmRow), TRowData).RowNumber = rowID Then
-                    gi = m_parameter.Goods(itmRow)
-                    Exit For
-                End If
-            Next itmRow
+        Private Sub RemoveItemQttyAt(ByVal itmRow As IntVar, ByVal qtty As DblVar)
+            Dim gi As TRowData = m_parameter.Goods(itmRow)
             ' Subtracts only when the row holds at least qtty. Otherwise the row is written back
             ' unchanged.
             If gi.Qtty >= qtty Then
@@ -426,7 +419,7 @@ Namespace Operations.PriceRules
                 groupCode = trm.Term.Substring(trm.Term.IndexOf("=") + 1).Trim
                 Dim foundResult As Boolean = False
                 For Each rwData As TRowData In m_parameter.Goods
-                    If rwData.GroupCode.ToLower.StartsWith(groupCode) Then
+                    If Not String.IsNullOrEmpty(rwData.GroupCode) AndAlso rwData.GroupCode.ToLower.StartsWith(groupCode) Then
                         foundResult = True
                         Exit For
                     End If
@@ -899,8 +892,6 @@ Namespace Operations.PriceRules
             Dim localTermsState As TermsState
             With m_dictDescriptionVariables
                 .Item("varGlobalRows") = m_parameter.Goods.Count
-                .Item("varGlobalSum") = 0
-                .Item("varGlobalPriceSum") = 0
                 .Item("varAffectedRows") = 0
                 .Item("varAffectedQuantity") = 0
                 .Item("varAffectedSum") = 0
@@ -933,7 +924,8 @@ Namespace Operations.PriceRules
             Dim strAction As StrVar = prX.ActionString.ToLower
             Return strAction.Contains("varaffectedrows") Or
                    strAction.Contains("varaffectedquantity") Or
-                   strAction.Contains("varaffectedsum")
+                   strAction.Contains("varaffectedsum") Or
+                   strAction.Contains("varaffectedpricesum")
         End Function
 
         Private Sub CalculateLocalVariables(ByVal rowX As TRowData)
@@ -1300,9 +1292,9 @@ Namespace Operations.PriceRules
                 ' then turns that share into a cut per unit. Example: DocumentSum 200, Price 50,
                 ' Discount 0 and Qtty 2 give a net line of 100, which is a share of 0.5. An
                 ' absolute discount of 20 then takes 10 from the line, which is 5 per unit, so the
-                ' price becomes 45. With DocumentSum 0 or Qtty 0 this gives a non-finite double,
+                ' price becomes 45. With DocumentSum 0 this gives a non-finite double,
                 ' not an exception.
-                change = ((rwData.Price - (rwData.Price * rwData.Discount / 100)) * rwData.Qtty) / m_parameter.DocumentSum * absoluteDiscount / rwData.Qtty
+                change = (rwData.Price - (rwData.Price * rwData.Discount / 100)) / m_parameter.DocumentSum * absoluteDiscount
                 rwData.Price = rwData.Price - change
                 m_parameter.Goods.Item(itmRow) = rwData
             Next
