@@ -45,11 +45,10 @@ Public Class PriceRulesAdvancedEdit
 #Region "Other methods"
 
     Private Sub LoadTemplates()
-        Dim stream As System.IO.Stream = Me.GetType().Assembly.GetManifestResourceStream("PriceRulesTemplates.xml")
-
-
         Dim ds As DataSet = New DataSet
-        ds.ReadXml(stream)
+        Using stream As System.IO.Stream = Me.GetType().Assembly.GetManifestResourceStream("PriceRulesTemplates.xml")
+            ds.ReadXml(stream)
+        End Using
 
         Dim ddb As ToolStripDropDownButton = New ToolStripDropDownButton
         Dim ddDown As ToolStripDropDown = New ToolStripDropDown
