@@ -410,7 +410,7 @@ Public Class PriceRulesForm
 
                 Dim row As DataRow = tableLocator.NewRow()
                 row("ID") = reader("ID")
-                row("Name") = CStr(reader("Name")).Trim()
+                row("Name") = dbRule.Rule.Name
                 tableLocator.Rows.Add(row)
             End While
 
@@ -529,7 +529,9 @@ Public Class PriceRulesForm
         Dim dbRule As TDBRule
         Dim row As DataRow
 
-        ' Records the selection as an arrRules index before the list is cleared and re-sorted.
+        ' Sorts first, so the recorded arrRules index still names the same rule after the rebuild.
+        arrRules.Sort(New DBRulePriorityComparer())
+        ' Records the selection as an arrRules index before the list is cleared.
         Me.GetSelectedIndex()
         ' Stops per-row list notifications while the table is refilled. ResetBindings below
         ' refreshes the list once.
@@ -537,7 +539,6 @@ Public Class PriceRulesForm
         dtPriceRules.Clear()
 
         If arrRules.Count > 0 Then
-            arrRules.Sort(New DBRulePriorityComparer())
             For i = 0 To arrRules.Count - 1
                 dbRule = DirectCast(arrRules(i), TDBRule)
                 row = dtPriceRules.NewRow()
@@ -922,12 +923,12 @@ Public Class PriceRulesForm
     End Sub
 
     ''' <summary>
-    ''' SaveRules does not rethrow, so the form closes even when saving failed. bOk makes
-    ''' FormClosing skip the confirmation.
+    ''' SaveRules does not rethrow. When saving failed, the changes stay pending, so bOk stays
+    ''' False and FormClosing asks for confirmation; otherwise bOk makes it skip the confirmation.
     ''' </summary>
     Private Sub btnOK_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnOK.Click
         SaveRules()
-        bOk = True
+        bOk = Not arrRules.ChangedRule()
         Me.Close()
     End Sub
 
@@ -1004,6 +1005,8 @@ Public Class PriceRulesForm
             Dim rptDisplayForm As New CrystalReportsForm(reportDocument, Dictionary.GetResource("PriceRulesForm.Text"))
 
             rptDisplayForm.ShowDialog()
+            rptDisplayForm.Dispose()
+            reportDocument.Dispose()
         Catch ex As Exception
             WriteError(ex, NameOf(PriceRulesForm) & "." & NameOf(btnPrint_Click) & "()")
             MIMessageBox.Show(Dictionary.GetResource("strErrorGenerateingReport"), Dictionary.GetResource("strErrorCaption"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Error)
