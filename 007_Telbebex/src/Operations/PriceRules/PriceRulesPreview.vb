@@ -204,9 +204,9 @@ Public Class PriceRulesPreview
 
             'определяне на единичета цена, в зависимост от типа на операцията
             If m_OperType = CommonModule.TOperType.Delivery Then
-                goodPrice = RowData.PriceIn
+                goodPrice = r.PriceIn
             Else
-                goodPrice = RowData.Price
+                goodPrice = r.PriceOut
             End If
 
             If m_Config.DiscountCalculation = Configuration.TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount Then
