@@ -87,7 +87,7 @@ Partial Public Class PriceRulesValueForm
             Case PriceRulesEditForm.ValueType.Message
                 lblMessage.Text = Resources.Dictionary.GetResource("strEnterMessage")
             Case PriceRulesEditForm.ValueType.Price
-                lblValue.Text = Resources.Dictionary.GetResource("strEnterPrice")
+                lblPrice.Text = Resources.Dictionary.GetResource("strEnterPrice")
                 Me.Size = New Size(387 * DpiXRatio, 148 * DpiYRatio)
             Case PriceRulesEditForm.ValueType.Discount
                 lblValue.Text = Resources.Dictionary.GetResource("strEnterDiscount")
@@ -175,6 +175,8 @@ Partial Public Class PriceRulesValueForm
         Select Case formType
             Case PriceRulesEditForm.ValueType.Hour
                 pnValueType1.Visible = True
+                tbValueFrom.Mask = "00:00"
+                tbValueTo.Mask = "00:00"
                 lblCaption.Text = Resources.Dictionary.GetResource("strEnterHour")
                 Me.Size = New Size(387 * DpiXRatio, 100 * DpiYRatio)
             Case PriceRulesEditForm.ValueType.Date
@@ -206,7 +208,7 @@ Partial Public Class PriceRulesValueForm
                 Me.Size = New Size(387 * DpiXRatio, 100 * DpiYRatio)
             Case PriceRulesEditForm.ValueType.Discount
                 pnValueType3.Visible = True
-                lblValue.Text = Resources.Dictionary.GetResource("strEnterPrice")
+                lblValue.Text = Resources.Dictionary.GetResource("strEnterDiscount")
                 Me.Size = New Size(387 * DpiXRatio, 100 * DpiYRatio)
             Case PriceRulesEditForm.ValueType.Email
                 pnValueType4.Visible = True
@@ -367,15 +369,15 @@ Partial Public Class PriceRulesValueForm
                 m_valueFrom = tbMessage.Text.Trim()
             Case PriceRulesEditForm.ValueType.OperationSum, PriceRulesEditForm.ValueType.Turnover, PriceRulesEditForm.ValueType.Quantity, PriceRulesEditForm.ValueType.Duty, PriceRulesEditForm.ValueType.UnpaidDocumentsSum _
              , PriceRulesEditForm.ValueType.PurchasePriceIn, PriceRulesEditForm.ValueType.PriceOut
-                ' Val reads only a leading number with "." as the decimal separator, so "12.5"
-                ' gives 12.5 and "12,5" gives 12. The Double result is stored as text.
-                If tbValueFrom.Text.Trim() <> String.Empty Then m_valueFrom = Val(tbValueFrom.Text.Trim())
-                If tbValueTo.Text.Trim <> String.Empty Then m_valueTo = Val(tbValueTo.Text.Trim())
+                ' The number is parsed with the current culture, as ValidateData checked it.
+                ' The Double result is stored as text with a "." decimal, as the rule's calculator reads it.
+                If tbValueFrom.Text.Trim() <> String.Empty Then m_valueFrom = Double.Parse(tbValueFrom.Text.Trim()).ToString(Globalization.CultureInfo.InvariantCulture)
+                If tbValueTo.Text.Trim <> String.Empty Then m_valueTo = Double.Parse(tbValueTo.Text.Trim()).ToString(Globalization.CultureInfo.InvariantCulture)
             Case PriceRulesEditForm.ValueType.Discount
-                If tbValue.Text.Trim() <> String.Empty Then m_valueFrom = Val(tbValue.Text.Trim())
+                If tbValue.Text.Trim() <> String.Empty Then m_valueFrom = Double.Parse(tbValue.Text.Trim()).ToString(Globalization.CultureInfo.InvariantCulture)
             Case PriceRulesEditForm.ValueType.Price
                 If rdbByValue.Checked Then
-                    If tbPrice.Text.Trim() <> String.Empty Then m_valueFrom = Val(tbPrice.Text.Trim())
+                    If tbPrice.Text.Trim() <> String.Empty Then m_valueFrom = Double.Parse(tbPrice.Text.Trim()).ToString(Globalization.CultureInfo.InvariantCulture)
                 Else
                     ' Index order must match the item order in FillPriceGroupCombo. Adding,
                     ' removing or reordering combo items without changing this mapping stores the
@@ -428,7 +430,7 @@ Partial Public Class PriceRulesValueForm
                             Case Else
                                 m_valueFrom &= " / "
                         End Select
-                        m_valueFrom &= operand
+                        m_valueFrom &= operand.ToString(Globalization.CultureInfo.InvariantCulture)
                     End If
 
                     Exit Sub
@@ -444,7 +446,7 @@ Partial Public Class PriceRulesValueForm
 
                 For Each currRow As DataRow In goodsPromotion.Rows
                     If CInt(currRow("ID")) <> 0 Then
-                        m_goodsInPromotion &= CStr(currRow("ID")) & ";" & CStr(currRow("Quantity")) & ";" & CStr(currRow("PriceOut")) & "|"
+                        m_goodsInPromotion &= CStr(currRow("ID")) & ";" & CDbl(currRow("Quantity")).ToString(Globalization.CultureInfo.InvariantCulture) & ";" & CDbl(currRow("PriceOut")).ToString(Globalization.CultureInfo.InvariantCulture) & "|"
                     End If
                 Next
                 ' Validation refuses the table when its first row has ID 0, so at least one entry
@@ -757,7 +759,7 @@ Partial Public Class PriceRulesValueForm
 #Region "User Input Validation And Processing"
 
     ''' <summary>
-    ''' Expects a ":" in any non-empty input, which the "00:00" mask set in the type-only
+    ''' Expects a ":" in any non-empty input, which the "00:00" mask set in each
     ''' constructor provides. Through Val, hours are clamped to 0-23 and minutes to 0-59, so "25:75"
     ''' becomes "23:59". A blank side becomes "00" when the other side has digits. If both sides are
     ''' blank, the result is only the colon and blanks, which FillData treats as no value.
@@ -924,6 +926,7 @@ Partial Public Class PriceRulesValueForm
     Private Sub dgView_CurrentCellChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgView.CurrentCellChanged
         If dgView.CurrentCell IsNot Nothing AndAlso dgView.Columns("Name").Index = dgView.CurrentCell.ColumnIndex Then
             ' Keys pressed in the Name cell's editor reach dgView_OwnKeyDown through this handler.
+            RemoveHandler DirectCast(dgView.CurrentCell, TextBoxCell).OwnKeyDown, AddressOf dgView_OwnKeyDown
             AddHandler DirectCast(dgView.CurrentCell, TextBoxCell).OwnKeyDown, AddressOf dgView_OwnKeyDown
         End If
     End Sub
@@ -975,6 +978,7 @@ Partial Public Class PriceRulesValueForm
                             If goodsFormBC.ShowDialog = Windows.Forms.DialogResult.OK Then
                                 AddSelectedGoods(goodsFormBC.SelectedNomenclatures)
                             End If
+                            goodsFormBC.Dispose()
                         End If
                     Else
                         ' An exact name match adds the good with quantity 0; any other result
@@ -986,6 +990,7 @@ Partial Public Class PriceRulesValueForm
                             If goodsFormBC.ShowDialog = Windows.Forms.DialogResult.OK Then
                                 AddSelectedGoods(goodsFormBC.SelectedNomenclatures)
                             End If
+                            goodsFormBC.Dispose()
                         End If
                     End If
 
@@ -999,6 +1004,7 @@ Partial Public Class PriceRulesValueForm
                     If goodsForm.ShowDialog() = Windows.Forms.DialogResult.OK Then
                         AddSelectedGoods(goodsForm.SelectedNomenclatures)
                     End If
+                    goodsForm.Dispose()
 
                     CommonModule.Busy(False)
                     e.Handled = True
