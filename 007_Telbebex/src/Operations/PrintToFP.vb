@@ -171,11 +171,12 @@ Public Class PrintToFP
         strSQL += " AND operations.Acct IN (" + sbTemp.ToString + ")"
 
         Dim CommandStructure As TCommandLine
+        Dim swTextOut As StreamWriter = Nothing
         Try
             ' The name is "F" plus the first number padded to 8 digits, e.g. 42 gives
             ' F00000042.BON; longer numbers keep only their last 8 digits. An existing file is
             ' overwritten, using the system ANSI code page.
-            Dim swTextOut As New StreamWriter(System.IO.Path.Combine(Me.applicationPath, "F" + Right("0000000" & m_DocNum(0).ToString, 8) + ".BON"), False, System.Text.Encoding.Default)
+            swTextOut = New StreamWriter(System.IO.Path.Combine(Me.applicationPath, "F" + Right("0000000" & m_DocNum(0).ToString, 8) + ".BON"), False, System.Text.Encoding.Default)
             ' The payment command goes before Init and only for a nonzero payment type.
             If PaymentType <> 0 Then
                 CommandStructure.Command = FPCommands.POSPayment
@@ -220,6 +221,9 @@ Public Class PrintToFP
             WriteError(ex, "PrintToFP.CreateBONFile")
             Return False
         Finally
+            If Not swTextOut Is Nothing Then
+                swTextOut.Close()
+            End If
             If Not drBON Is Nothing Then
                 drBON.Close()
                 drBON.Dispose()
@@ -230,11 +234,12 @@ Public Class PrintToFP
     End Function
     Private Function CreateBONFile(ByVal PaymentType As TPaymentType, _
                                    ByVal DataArray As ArrayList) As Boolean
+        Dim swTextOut As StreamWriter = Nothing
         Try
             Dim CommandStructure As TCommandLine
             ' Same file name rule as the database variant: "F" plus the first document number
             ' padded to 8 digits.
-            Dim swTextOut As New StreamWriter(System.IO.Path.Combine(Me.applicationPath, "F" + Right("0000000" & m_DocNum(0).ToString, 8) + ".BON"), False, System.Text.Encoding.Default)
+            swTextOut = New StreamWriter(System.IO.Path.Combine(Me.applicationPath, "F" + Right("0000000" & m_DocNum(0).ToString, 8) + ".BON"), False, System.Text.Encoding.Default)
             If PaymentType <> 0 Then
                 CommandStructure.Command = FPCommands.POSPayment
                 CommandStructure.CaseNumber = m_CaseNumber
@@ -273,6 +278,10 @@ Public Class PrintToFP
         Catch ex As Exception
             WriteError(ex, "PrintToFP.CreateBONFile(DataArray)")
             Return False
+        Finally
+            If Not swTextOut Is Nothing Then
+                swTextOut.Close()
+            End If
         End Try
         Return True
     End Function
