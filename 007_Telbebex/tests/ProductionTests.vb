@@ -118,6 +118,34 @@ Public Class ProductionTests
     End Sub
 
     <Fact>
+    Public Sub ComplexRecipe_ProducedForHalfItsQuantity_UnderACommaDecimalCulture_IsAccepted()
+        ' A complex recipe as the complex recipe form stores it: 1 flour gives 2 cakes.
+        For Each line As Object() In {New Object() {TOperType.ComplexRecipeIn, m_FlourID, 1.0}, New Object() {TOperType.ComplexRecipeOut, m_CakeID, 2.0}}
+            m_Database.ExecuteNonQuery("INSERT INTO operations (OperType, Acct, GoodID, PartnerID, ObjectID, OperatorID, Qtty, Sign, PriceIn, PriceOut, Note, UserID) VALUES (?, ?, ?, 1, 1, ?, ?, 0, 0, 0, ?, ?)",
+                                       CInt(line(0)), m_Key, line(1), m_UserID, line(2), "Cakes " & m_Key, m_UserID)
+        Next
+        Dim production As New ProductionComplex(m_Database, m_Database, m_Config)
+        production.ObjectID = m_LocationID
+        production.OperatorID = m_UserID
+        production.DocDate = Date.Today
+        production.AddOperationRow(New ProductionComplexOperationData With {.GoodID = m_CakeID, .Name = "Cake", .Quantity = 1, .PriceOut = 20.0,
+                                                                            .IsRecipe = True, .RecipeNumber = m_Key, .ProductQuantity = 2, .RecipeID = 1})
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Dim messages As New List(Of String)
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("bg-BG")
+        Try
+            Using DocumentsTestData.CloseMessages(messages)
+                Assert.True(production.Validate(), String.Join(" | ", messages))
+            End Using
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+        Assert.True(production.Save())
+        Assert.Equal(9.5, StoreQtty(m_FlourID), 6)
+        Assert.Equal(1.0, StoreQtty(m_CakeID), 6)
+    End Sub
+
+    <Fact>
     Public Sub Production_WithTooFewMaterials_IsRefusedAndMovesNothing()
         SaveCakeRecipe()
         Dim production As ProductionStandard = ProduceCakes(30)

@@ -83,7 +83,7 @@ ByVal productQtty As Double, ByVal goodType As GoodType, ByVal priceIn As Double
             ' The recipe quantity is scaled by operationQtty / productQtty. A recipe line of 2 for
             ' a product quantity of 10, run for 5, consumes 1. The inner join with store drops
             ' materials that have no store row for this object.
-            strSql = " SELECT o.GoodID AS GoodID, (o.Qtty * " & CStr(operationQtty / productQtty) & ") AS Quantity," & vbCrLf & _
+            strSql = " SELECT o.GoodID AS GoodID, (o.Qtty * " & (operationQtty / productQtty).ToString(Globalization.CultureInfo.InvariantCulture) & ") AS Quantity," & vbCrLf & _
             " g.PriceIn AS PriceIn, g.Name AS GoodName, g.IsRecipe AS IsRecipe, s.Qtty AS StoreQtty, g.Type AS GoodType" & _
             vbCrLf & " FROM operations o, goods g, store s" & vbCrLf & " WHERE o.GoodID = g.ID AND " & _
                     "o.OperType= " & CStr(TOperType.ComplexRecipeIn) & " AND" & vbCrLf & " o.Acct = ? AND " & _
@@ -174,7 +174,7 @@ ByVal productQtty As Double, ByVal goodType As GoodType, ByVal priceIn As Double
             strSql = _
         " SELECT RawMaterialsByObjects.GoodID AS GoodID, RawMaterialsByObjects.GoodName AS GoodName," & vbCrLf & _
         " RawMaterialsByObjects.IsRecipe AS IsRecipe," & vbCrLf & _
-        " RawMaterialsByObjects.Qtty * (" & operationQtty / productQtty & ") AS OperationQtty," & vbCrLf & _
+        " RawMaterialsByObjects.Qtty * (" & (operationQtty / productQtty).ToString(Globalization.CultureInfo.InvariantCulture) & ") AS OperationQtty," & vbCrLf & _
         " ISNULL(store.Qtty, 0) AS StoreQtty, RawMaterialsByObjects.Type AS GoodType, ISNULL(store.Price, 0) AS PriceIn," & vbCrLf & _
         " ISNULL(store.ID,0) AS StoreID, ISNULL(store.Lot,' ') AS LotName, ISNULL(store.LotID,1) AS LotID" & vbCrLf & _
         " FROM ((SELECT operations.ID AS OperationID, objects.ID AS ObjectID, operations.GoodID AS GoodID," & vbCrLf & _
@@ -254,7 +254,7 @@ ByVal productQtty As Double, ByVal goodType As GoodType, ByVal priceIn As Double
                     row("InternalNo") = recipeID
 
                     RawMaterialsNotesData.RowFilter = "GoodID = " & goodToDecrease & " AND RecipeID = " & recipeID & " AND LotID = " & _
-                    lotIDRawMaterials & " AND LotName = '" & materialLot & "'"
+                    lotIDRawMaterials & " AND LotName = '" & materialLot.Replace("'", "''") & "'"
                     If RawMaterialsNotesData.Count > 0 Then
                         row("Note") = RawMaterialsNotesData(0)("Note")
                     End If
@@ -304,6 +304,9 @@ ByVal productQtty As Double, ByVal goodType As GoodType, ByVal priceIn As Double
                     row("GoodType") = updateData.GoodType
                     row("Sign") = -1
                     row("Name") = updateData.MaterialName
+                    row("LotID") = 0
+                    row("ProductRowIndex") = rowIndex
+                    row("InternalNo") = recipeID
                     RawMaterialsNotesData.RowFilter = "GoodID = " & item.Key.ToString & " AND RecipeID = " & recipeID & " AND LotID = 0 AND LotName = ' '"
                     If RawMaterialsNotesData.Count > 0 Then
                         row("Note") = RawMaterialsNotesData(0)("Note")
@@ -356,9 +359,10 @@ ByVal productQtty As Double, ByVal goodType As GoodType, ByVal priceIn As Double
         ' the same lot quantity.
         For Each material As DataRow In Me.productionTable.Rows
 
-            filter = "GoodID=" & CStr(material("GoodID")) & " AND LotName='" & CStr(material("LotName")) & "' AND PriceIn=" & _
+            filter = "GoodID=" & CStr(material("GoodID")) & " AND LotName='" & CStr(material("LotName")).Replace("'", "''") & "' AND PriceIn=" & _
             CStr(material("PriceIn")) & " AND LotID=" & CStr(material("LotID")) & " AND IsRecipe=False"
             goodNumber = 0
+            materialQty = 0
 
             ' The filter uses none of the columns this loop edits (StoreQtty, IsProcessed), so
             ' edited rows stay in the view and goodNumber keeps pointing at the same rows.
@@ -740,7 +744,7 @@ ByVal productQtty As Double, ByVal goodType As GoodType, ByVal priceIn As Double
             End Select
 
             strSql =
-                "SELECT matbyobj.GoodID, matbyobj.GoodName, matbyobj.Qtty * (" & ratio & ") AS OperationQtty, " & _
+                "SELECT matbyobj.GoodID, matbyobj.GoodName, matbyobj.Qtty * (" & ratio.ToString(Globalization.CultureInfo.InvariantCulture) & ") AS OperationQtty, " & _
                 "matbyobj.ObjectID, ISNULL(s.Qtty, 0) AS StoreQtty, ISNULL(s.Price, 0) AS PriceIn, ISNULL(s.Lot, ' ') AS LotName, " & _
                 "ISNULL(s.ID,0) AS StoreID, l.EndDate AS LotEndDate, ISNULL(l.ID, 0) as LotID " & _
                 "FROM (((SELECT o.ID AS OperationID, o.OperType AS OperType, o.Acct AS Acct, o.GoodID AS GoodID, " & _
@@ -832,7 +836,7 @@ ByVal productQtty As Double, ByVal goodType As GoodType, ByVal priceIn As Double
                     rowRaw("GoodID") = rowMat("GoodID")
 
                     Me.RawMaterialsNotesData.RowFilter = "GoodID = " & rowMat("GoodID").ToString & " AND RecipeID = " & RecipeID & _
-                    " AND LotID = " & rowMat("LotID").ToString & " AND LotName = '" & rowMat("LotName").ToString & "'"
+                    " AND LotID = " & rowMat("LotID").ToString & " AND LotName = '" & rowMat("LotName").ToString.Replace("'", "''") & "'"
                     If Me.RawMaterialsNotesData.Count > 0 Then
                         rowRaw("Note") = Me.RawMaterialsNotesData(0)("Note")
                     Else

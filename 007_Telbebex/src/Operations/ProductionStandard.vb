@@ -97,7 +97,7 @@ Namespace Operations
             ' The recipe is the set of RecipeIn (material) rows under the newest RecipeOut (product)
             ' Acct for the good, as Recipe.Save writes them. Quantity is already scaled, e.g. 0.25 per unit × 8 = 2. StoreQtty is NULL
             ' when the object has no store row and is read as 0.
-            sqlCommand = " SELECT o.GoodID AS GoodID, (o.Qtty * " & operationQtty & ") AS Quantity, g.Name AS GoodName," & vbNewLine & _
+            sqlCommand = " SELECT o.GoodID AS GoodID, (o.Qtty * " & operationQtty.ToString(Globalization.CultureInfo.InvariantCulture) & ") AS Quantity, g.Name AS GoodName," & vbNewLine & _
                 " g.PriceIn AS PriceIn, g.PriceOut2 AS PriceOut, g.IsRecipe AS IsRecipe, " & _
                 "(SELECT Qtty FROM store WHERE GoodID = o.GoodID AND ObjectID = " & ObjectID & ") AS StoreQtty, g.Type AS GoodType" & vbNewLine & _
                 " FROM operations o, goods g" & vbNewLine & _
@@ -275,7 +275,7 @@ Namespace Operations
             ' One row per material per store lot at the object. A material with no stock still
             ' yields one row with StoreQtty 0, PriceIn 0, LotName 'NA' and LotID 1.
             sqlCommand = " SELECT RawMaterialsByObjects.GoodID AS GoodID, RawMaterialsByObjects.GoodName," & vbNewLine & _
-                " RawMaterialsByObjects.IsRecipe AS IsRecipe, RawMaterialsByObjects.Qtty * (" & operationQtty & ") AS OperationQtty," & vbNewLine & _
+                " RawMaterialsByObjects.IsRecipe AS IsRecipe, RawMaterialsByObjects.Qtty * (" & operationQtty.ToString(Globalization.CultureInfo.InvariantCulture) & ") AS OperationQtty," & vbNewLine & _
                 " ISNULL(store.Qtty, 0) AS StoreQtty, RawMaterialsByObjects.Type AS GoodType, ISNULL(store.Price, 0) AS PriceIn," & vbNewLine & _
                 " ISNULL(store.ID,0) AS StoreID, ISNULL(store.Lot,'NA') AS LotName, ISNULL(store.LotID,1) AS LotID," & vbNewLine & _
                 " RawMaterialsByObjects.PriceOut" & vbNewLine & _
@@ -363,7 +363,7 @@ Namespace Operations
                     newRow("PriceIn") = currentPriceIn
 
                     RawMaterialsNotesData.RowFilter = "GoodID = " & currentMaterialID & " AND ProductRowNumber = " & OperationTable.Rows(rowIndex)("RowNumber").ToString _
-                                                      & " AND LotID = " & currentLotID & " AND LotName = '" & currentLotName & "'"
+                                                      & " AND LotID = " & currentLotID & " AND LotName = '" & currentLotName.Replace("'", "''") & "'"
                     If RawMaterialsNotesData.Count > 0 Then
                         newRow("Note") = RawMaterialsNotesData(0)("Note")
                     End If
@@ -431,7 +431,7 @@ Namespace Operations
             ' and lot. When a lot cannot cover it, the lot is zeroed and the rest carries to the
             ' next matching row through materialToProduce.
             For Each drMain As DataRow In productionTable.Rows
-                filter = "GoodID=" & CStr(drMain("GoodID")) & " AND LotName='" & CStr(drMain("LotName")) & _
+                filter = "GoodID=" & CStr(drMain("GoodID")) & " AND LotName='" & CStr(drMain("LotName")).Replace("'", "''") & _
                          "' AND PriceIn=" & CStr(drMain("PriceIn")) & " AND LotID=" & CStr(drMain("LotID")) & " AND IsRecipe=False"
                 i = 0
                 dtMaterials.DefaultView.RowFilter = filter
@@ -633,7 +633,7 @@ Namespace Operations
                 End Select
 
                 sqlCommand = " SELECT RawMaterialsByObjects.GoodID AS GoodID, RawMaterialsByObjects.GoodName," & vbNewLine & _
-                    " RawMaterialsByObjects.Qtty * (" & quantity & ") AS OperationQtty," & vbNewLine & _
+                    " RawMaterialsByObjects.Qtty * (" & quantity.ToString(Globalization.CultureInfo.InvariantCulture) & ") AS OperationQtty," & vbNewLine & _
                     " ISNULL(store.Qtty, 0) AS StoreQtty, RawMaterialsByObjects.Type AS GoodType, ISNULL(store.Price, 0) AS PriceIn," & vbNewLine & _
                     " ISNULL(store.Lot,'NA') AS LotName, ISNULL(store.ID,0) AS StoreID," & vbNewLine & _
                     " lots.EndDate AS LotEndDate, ISNULL(lots.ID, 0) as LotID" & vbNewLine & _
@@ -718,7 +718,7 @@ Namespace Operations
                         newRow("GoodID") = dr("GoodID")
 
                         RawMaterialsNotesData.RowFilter = "GoodID = " & dr("GoodID").ToString & " AND ProductRowNumber = " & ProductRowNumber & _
-                                                           " AND LotID = " & dr("LotID").ToString & " AND LotName = '" & dr("LotName").ToString & "'"
+                                                           " AND LotID = " & dr("LotID").ToString & " AND LotName = '" & dr("LotName").ToString.Replace("'", "''") & "'"
 
                         If RawMaterialsNotesData.Count > 0 Then
                             newRow("Note") = RawMaterialsNotesData(0)("Note")
