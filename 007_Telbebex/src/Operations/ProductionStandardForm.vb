@@ -104,7 +104,7 @@ Public Class ProductionStandardForm
                 m_production.RawMaterialsNotesData.RowFilter = filter
                 If m_production.RawMaterialsNotesData.Count > 0 Then
                     For j As Integer = 0 To m_production.RawMaterialsNotesData.Count - 1
-                        m_production.RawMaterialsNotesData(0)("Note") = dgViewRaw.CurrentCell.Value
+                        m_production.RawMaterialsNotesData(j)("Note") = dgViewRaw.CurrentCell.Value
                     Next
                 End If
             End If
