@@ -180,6 +180,31 @@ Public Class DocumentsManagerTests
     End Sub
 
     <Fact>
+    Public Sub QuickSearch_TextMatchingNoReceipt_AfterAFoundSale_FindsNothing()
+        Using main As MainForm = TestData.OpenMainWindow(m_Key)
+            main.MainMenuStrip.Items.OfType(Of ToolStripMenuItem)().First(Function(menu) menu.Text = "&Documents").
+                DropDownItems.Find("mnuOpenDocQuickSearch", False).Single().PerformClick()
+            Dim search As QuickSearchForm = Assert.Single(main.MdiChildren.OfType(Of QuickSearchForm)())
+            Dim number As TextBox = DocumentsTestData.Find(Of TextBox)(search, "tbNumber")
+            Dim types As ComboBox = DocumentsTestData.Find(Of ComboBox)(search, "cmbOperType")
+            Dim edit As Button = DocumentsTestData.Find(Of Button)(search, "btnEdit")
+            ' Today's sale is found by its number.
+            number.Text = CStr(m_Key + 1)
+            Choose(types, TOperType.Sale)
+            Assert.True(edit.Enabled)
+            ' Then a receipt text that no receipt has, searched among the sales: nothing is found.
+            number.Text = String.Empty
+            Choose(types, TOperType.Delivery)
+            number.Text = "No receipt " & m_Key
+            Using DocumentsTestData.CloseMessages(m_Messages)
+                Choose(types, TOperType.Sale)
+            End Using
+            Assert.False(edit.Enabled)
+            Assert.Single(m_Messages)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub PrintSettings_SaleSetToChoose_PrintingTheSaleAsksWhichDocuments()
         Using main As MainForm = TestData.OpenMainWindow(m_Key)
             Dim configFile As String = New Documents.PrintCenter(main.DatabaseApplication, main.Config).ConfigFileName

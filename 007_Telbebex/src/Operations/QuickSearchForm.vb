@@ -260,6 +260,11 @@ Public Partial Class QuickSearchForm : Inherits MIForm
                         Me.m_docNumber = CType(result.Tables(0).Rows(0)("Acct"), Integer)
                         operTypeClause = GetOperTypeFilter(result.Tables(0).Rows(0)("OperType"))
                     End If
+                Else
+                    MIMessageBox.Show(Resources.Dictionary.GetResource("strNoResult"), Resources.Dictionary.GetResource("strWarning"), _
+                                MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Warning)
+                    TurnOffControls()
+                    Return True
                 End If
             End If
 
@@ -290,11 +295,14 @@ Public Partial Class QuickSearchForm : Inherits MIForm
             If result IsNot Nothing AndAlso result.Tables.Count > 0 AndAlso result.Tables(0).Rows.Count > 0 Then
 
                 ' Several rows mean the same number exists under several types or on several
-                ' dates. The combo is narrowed to those types so the user can pick one.
+                ' dates. When the types differ, the combo is narrowed to those types so the user
+                ' can pick one.
                 If result.Tables(0).Rows.Count > 1 Then
                     Dim list As List(Of Integer) = GetOperTypeList(result.Tables(0), "OperType")
-                    ShowInfoMessage(list)
-                    Return True
+                    If list.Exists(Function(t) t <> list(0)) Then
+                        ShowInfoMessage(list)
+                        Return True
+                    End If
                 End If
 
                 ' Revision, production and complex production documents can be printed or
