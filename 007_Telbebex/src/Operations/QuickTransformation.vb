@@ -296,7 +296,7 @@ Partial Public Class QuickTransformation
                 Case Dictionary.GetResource("strCreditNote")
                     m_ToOperType = TOperType.optCreditNote
                     listOperations = New String() {"mnuOperations", "mnuOperNotes", "mnuOperCreditNote"}
-                Case Dictionary.GetResource("strRevision")
+                Case Dictionary.GetResource("strRevisionOp")
                     m_ToOperType = TOperType.optRevision
                     listOperations = New String() {"mnuEdit", "mnuEditAdministrate", "mnuEditAdminRevision"}
                 Case Else

@@ -384,7 +384,7 @@ Public Class QuickTransformationForm
                 Case Dictionary.GetResource("strCreditNote")
                     m_ToOperType = TOperType.CreditNote
                     path = New String() {"mnuOperations", "mnuOperNotes", "mnuOperCreditNote"}
-                Case Dictionary.GetResource("strRevision")
+                Case Dictionary.GetResource("strRevisionOp")
                     m_ToOperType = TOperType.Revision
                     path = New String() {"mnuEdit", "mnuEditAdministrate", "mnuEditAdminRevision"}
                 Case Else
