@@ -151,7 +151,8 @@ Public Class ReceiveDebitNote : Inherits Operations
                     originalGoodID = CInt(OperationTable.Rows(rowIndex).Item("GoodID", DataRowVersion.Original))
                     originalGoodName = CStr(OperationTable.Rows(rowIndex).Item("Name", DataRowVersion.Original))
                     originalQuantity = CDbl(OperationTable.Rows(rowIndex).Item( _
-                                        "Quantity", DataRowVersion.Original))
+                                        "Quantity", DataRowVersion.Original)) * _
+                                        CDbl(OperationTable.Rows(rowIndex).Item("Ratio", DataRowVersion.Original))
                     ' Modified rows outside Edit leave usedNewQuantity at 0.
                     Select Case m_operState
                         Case TOperationState.Edit
@@ -232,11 +233,13 @@ Public Class ReceiveDebitNote : Inherits Operations
                     originalGoodID = CInt(OperationTable.Rows(rowIndex).Item("GoodID", DataRowVersion.Original))
                     originalGoodName = CStr(OperationTable.Rows(rowIndex).Item("Name", DataRowVersion.Original))
                     originalQuantity = CDbl(OperationTable.Rows(rowIndex).Item( _
-                                                      "Quantity", DataRowVersion.Original))
+                                                      "Quantity", DataRowVersion.Original)) * _
+                                                      CDbl(OperationTable.Rows(rowIndex).Item("Ratio", DataRowVersion.Original))
                     originalLotname = CStr(OperationTable.Rows(rowIndex).Item( _
                                                      "LotName", DataRowVersion.Original))
                     originalPriceIn = CDbl(OperationTable.Rows(rowIndex).Item( _
-                                                     "PriceIn", DataRowVersion.Original))
+                                                     "PriceIn", DataRowVersion.Original)) / _
+                                                     CDbl(OperationTable.Rows(rowIndex).Item("Ratio", DataRowVersion.Original))
                     originalLotID = CInt(OperationTable.Rows(rowIndex).Item( _
                                                     "LotID", DataRowVersion.Original))
                     Dim originalDiscount As Double = CDbl(OperationTable.Rows(rowIndex).Item( _
