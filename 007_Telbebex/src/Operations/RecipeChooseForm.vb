@@ -193,7 +193,8 @@ Public Class RecipeChooseForm
         ' Numeric text switches to number order and an exact match. Any other text switches to
         ' name order and a prefix LIKE match. With the filter checked the list is narrowed;
         ' otherwise the filter is cleared and only the cursor jumps to the first match.
-        If IsNumeric(searchString) Then
+        Dim acctValue As Long
+        If Long.TryParse(searchString, Globalization.NumberStyles.Integer, Globalization.CultureInfo.InvariantCulture, acctValue) Then
             strSortColumn = "Document"
             m_dataView.Sort = "Document, RecipeName"
             rdbByAcct.Checked = True
@@ -295,7 +296,7 @@ Public Class RecipeChooseForm
             'for update vista
 
             If Common.CommonModule.GetOSVersion = Common.CommonModule.OSVersion.Vista Or Common.CommonModule.GetOSVersion = Common.CommonModule.OSVersion.Windows7 Then
-                m_Char = Chr(m.WParam.ToInt32())
+                m_Char = ChrW(m.WParam.ToInt32())
             Else
                 m_Char = ChrW(m.WParam.ToInt32())
             End If
