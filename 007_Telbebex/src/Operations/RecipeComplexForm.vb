@@ -1,3 +1,4 @@
+Imports System.Globalization
 Imports Telbebex.Common
 Imports Telbebex.Controls
 Imports Telbebex.Data
@@ -549,6 +550,7 @@ Public Class RecipeComplexForm
     ''' </summary>
     Private Function ValidateName() As Boolean
         If IsValidRecipeName(tbRecipe.Text) Then
+            recipeName = tbRecipe.Text
             LoadRecipe(tbRecipe.Text)
             Return True
         Else
@@ -691,7 +693,7 @@ Public Class RecipeComplexForm
                 Return dataTable.DefaultView
             End If
 
-            If recipeGoods.Good.Measure2.Trim = "" Then
+            If recipeGoods.Good.Measure2 Is Nothing OrElse recipeGoods.Good.Measure2.Trim = "" Then
                 Return dataTable.DefaultView
             End If
 
@@ -1007,8 +1009,8 @@ Public Class RecipeComplexForm
                                             & nAcct & ", " _
                                             & rawMaterialsTable.Rows(i).Item("ID") & ", 1, 1, " _
                                             & config.ActiveUserID & ", " _
-                                            & (rawMaterialsTable.Rows(i).Item("Quantity") * rawMaterialsTable.Rows(i).Item("Ratio")) & ", 0, " _
-                                            & PriceIn & ", " & PriceOut & ", " _
+                                            & CDbl(rawMaterialsTable.Rows(i).Item("Quantity") * rawMaterialsTable.Rows(i).Item("Ratio")).ToString(CultureInfo.InvariantCulture) & ", 0, " _
+                                            & PriceIn.ToString(CultureInfo.InvariantCulture) & ", " & PriceOut.ToString(CultureInfo.InvariantCulture) & ", " _
                                             & "0, 0, 0, 1, 1, '" & Now.ToString("yyyy-MM-dd") & "', ' ', 1, " _
                                             & "?, 0, " & config.ActiveUserID & ", '" _
                                             & Now.ToString("yyyy-MM-dd HH:mm") & "')"
@@ -1028,8 +1030,8 @@ Public Class RecipeComplexForm
                                             & nAcct & ", " _
                                             & CInt(productionTable.Rows(i).Item("ID")) & ", 1, 1, " _
                                             & config.ActiveUserID & ", " _
-                                            & (productionTable.Rows(i).Item("Quantity") * productionTable.Rows(i).Item("Ratio")) & ", 0, " _
-                                            & PriceIn & ", " & PriceOut & ", " _
+                                            & CDbl(productionTable.Rows(i).Item("Quantity") * productionTable.Rows(i).Item("Ratio")).ToString(CultureInfo.InvariantCulture) & ", 0, " _
+                                            & PriceIn.ToString(CultureInfo.InvariantCulture) & ", " & PriceOut.ToString(CultureInfo.InvariantCulture) & ", " _
                                             & "0, 0, 0, 1, 1, '" & Now.ToString("yyyy-MM-dd") & "', ' ', 1, " _
                                             & "?, 0, " & config.ActiveUserID & ", '" _
                                             & Now.ToString("yyyy-MM-dd HH:mm") & "')"
