@@ -533,7 +533,7 @@ Public Class AdvancedPurchase
                     originalLotID = CInt(OperationTable.Rows(rowIndex).Item("LotID", DataRowVersion.Original))
                     originalDiscount = CDbl(OperationTable.Rows(rowIndex).Item("Discount", DataRowVersion.Original))
                     ' Recalculation of price in when a currency rate is applied
-                    originalPriceIn = RecalculatePrice(originalPriceIn, currencyRate, originalDiscount)
+                    originalPriceIn = RecalculatePrice(originalPriceIn, CDbl(OperationTable.Rows(rowIndex).Item("CurrencyRate", DataRowVersion.Original)), originalDiscount)
 
                     If m_operState = TOperationState.Edit Then
                         ' A change in lot name, lot ID or lot price is handled like a move. The

@@ -819,7 +819,7 @@ Namespace Operations
                     'the original lot price of a consignation by supplier includes the original discount
                     If m_operType = TOperType.ReceiveConsignationGiving Then
                         Dim originalDiscount As Double = OperationTable.Rows(rowIndex).Item("Discount", DataRowVersion.Original)
-                        originalLotPrice = RecalculatePrice(originalLotPrice, currencyRate, originalDiscount)
+                        originalLotPrice = RecalculatePrice(originalLotPrice, OperationTable.Rows(rowIndex).Item("CurrencyRate", DataRowVersion.Original), originalDiscount)
                     End If
 
                     If m_operState = TOperationState.Edit Then

@@ -466,9 +466,8 @@ Namespace Operations
                         oldQtty = CDbl(OperationTable.Rows(rowIndex).Item("Quantity", DataRowVersion.Original)) * oldRatio
                         oldPrice = CDbl(OperationTable.Rows(rowIndex).Item("PriceIn", DataRowVersion.Original)) / oldRatio
                         Dim oldDiscount As Double = CDbl(OperationTable.Rows(rowIndex).Item("Discount", DataRowVersion.Original))
-                        ' The original price is recalculated with the row's current currency rate,
-                        ' not its original one.
-                        oldPrice = RecalculatePrice(oldPrice, currentCurrencyRate, oldDiscount)
+                        ' The original price is recalculated with the row's original currency rate.
+                        oldPrice = RecalculatePrice(oldPrice, CDbl(OperationTable.Rows(rowIndex).Item("CurrencyRate", DataRowVersion.Original)), oldDiscount)
                         If m_operState = TOperationState.Edit Then
                             ' A lot is identified by object, good, lot name, lot ID and price. A
                             ' change in any of them moves the whole old quantity out and the whole

@@ -244,9 +244,8 @@ Public Class ReceiveDebitNote : Inherits Operations
                                                     "LotID", DataRowVersion.Original))
                     Dim originalDiscount As Double = CDbl(OperationTable.Rows(rowIndex).Item( _
                                                       "Discount", DataRowVersion.Original))
-                    ' The original price is recalculated with the current currency rate, so a rate
-                    ' edit alone does not count as a price change here.
-                    originalPriceIn = RecalculatePrice(originalPriceIn, currenciRate, originalDiscount)
+                    ' The original price is recalculated with the row's original currency rate.
+                    originalPriceIn = RecalculatePrice(originalPriceIn, CDbl(OperationTable.Rows(rowIndex).Item("CurrencyRate", DataRowVersion.Original)), originalDiscount)
                     Select Case m_operState
                         Case TOperationState.Edit
                             ' Any change of store, good, lot name, lot ID or recalculated price

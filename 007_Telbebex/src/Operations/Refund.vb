@@ -51,7 +51,7 @@ Public Class Refund
         Dim currentGoodName As String = OperationTable.Rows(rowIndex)("Name")
         Dim ratio As Double = OperationTable.Rows(rowIndex)("Ratio")
         prevQtty = 0
-        ' Current quantity is multiplied by Ratio. The Original quantity read later is not.
+        ' Current quantity is multiplied by Ratio. The Original quantity read later is multiplied by the original Ratio.
         Dim currentQtty As Double = CDbl(OperationTable.Rows(rowIndex)("Quantity")) * ratio
         Dim storeQtty As Double = OperationTable.Rows(rowIndex)("StoreQuantity")
         Dim qttyToUpdate As Double
@@ -66,7 +66,7 @@ Public Class Refund
                 Case DataRowState.Modified
                     prevGoodID = OperationTable.Rows(rowIndex)("GoodID", DataRowVersion.Original)
                     prevGoodName = OperationTable.Rows(rowIndex)("Name", DataRowVersion.Original)
-                    prevQtty = OperationTable.Rows(rowIndex)("Quantity", DataRowVersion.Original)
+                    prevQtty = CDbl(OperationTable.Rows(rowIndex)("Quantity", DataRowVersion.Original)) * CDbl(OperationTable.Rows(rowIndex)("Ratio", DataRowVersion.Original))
                     ' Outside edit mode a Modified row leaves qttyToUpdate at 0, so only a zero
                     ' change is posted for it.
                     If m_operState = Common.CommonModule.TOperationState.Edit Then
@@ -143,15 +143,15 @@ Public Class Refund
                 'Gets the previous values of the row and updates the corresponding row
                 prevGoodID = OperationTable.Rows(rowIndex)("GoodID", DataRowVersion.Original)
                 prevGoodName = OperationTable.Rows(rowIndex)("Name", DataRowVersion.Original)
-                prevQtty = OperationTable.Rows(rowIndex)("Quantity", DataRowVersion.Original)
+                prevQtty = CDbl(OperationTable.Rows(rowIndex)("Quantity", DataRowVersion.Original)) * CDbl(OperationTable.Rows(rowIndex)("Ratio", DataRowVersion.Original))
                 prevLotName = OperationTable.Rows(rowIndex)("LotName", DataRowVersion.Original)
 
-                ' The Original PriceIn is recalculated with the current row's CurrencyRate, not
-                ' its original rate.
-                prevLotPrice = OperationTable.Rows(rowIndex)("PriceIn", DataRowVersion.Original)
+                ' The Original PriceIn is divided by the original Ratio and recalculated with the
+                ' row's original CurrencyRate.
+                prevLotPrice = CDbl(OperationTable.Rows(rowIndex)("PriceIn", DataRowVersion.Original)) / CDbl(OperationTable.Rows(rowIndex)("Ratio", DataRowVersion.Original))
                 prevLotID = OperationTable.Rows(rowIndex)("LotID", DataRowVersion.Original)
                 'Recalculates prices
-                prevLotPrice = RecalculatePrice(prevLotPrice, currencyRate, 0)
+                prevLotPrice = RecalculatePrice(prevLotPrice, CDbl(OperationTable.Rows(rowIndex)("CurrencyRate", DataRowVersion.Original)), 0)
 
                 ' Previous values are reversed only in edit mode. Otherwise a Modified row posts
                 ' 0.
@@ -175,7 +175,7 @@ Public Class Refund
                         storeItem.lotPrice = prevLotPrice
                         storeItem.lotID = prevLotID
                         storeItem.storeQtty = storeQtty
-                        storeItem.GoodType = CType(OperationTable.Rows(rowIndex)("GoodType"), CommonModule.GoodType)
+                        storeItem.GoodType = CType(OperationTable.Rows(rowIndex)("GoodType", DataRowVersion.Original), CommonModule.GoodType)
                         FillUpdateTable(storeItem)
                         'Inserts the new lot for that row
                         qttyToUpdate = currentQtty
