@@ -101,7 +101,7 @@ Public Class RefundForm
             Dim printSource As Configuration.TPrintReceiptSource = m_operation.Config.FPPrintSource
             If (printSource = Configuration.TPrintReceiptSource.PrintToDeviceManager) _
                        OrElse (printSource = Configuration.TPrintReceiptSource.PrintToSmartPrinter) Then
-                Dim refundParamsForm As New RefundParametersForm(m_operation.DatabaseApplication, m_operation.Config) With {.WrongValueReceiptNumber = m_operation.GetResourceString("strWrongValueReceiptNumber"), .Title = m_operation.GetResourceString("strRefundParametersTitle")}
+                Using refundParamsForm As New RefundParametersForm(m_operation.DatabaseApplication, m_operation.Config) With {.WrongValueReceiptNumber = m_operation.GetResourceString("strWrongValueReceiptNumber"), .Title = m_operation.GetResourceString("strRefundParametersTitle")}
 
                 refundParamsForm.ShowDialog()
                 ' Cancelling the parameters returns before the base payment dialog, so no payment
@@ -112,6 +112,7 @@ Public Class RefundForm
                 Else
                     Return Windows.Forms.DialogResult.Cancel
                 End If
+                End Using
             End If
         End If
 #End If
