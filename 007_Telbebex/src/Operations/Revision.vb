@@ -1188,6 +1188,7 @@ Namespace Operations
                     dbOperations.ApplicationLog(GetResourceString("strAnnulment") & _
                                                 " - " & GetCaptionText(), Config.ActiveUserID)
                 Catch exc As Exception
+                    Throw
 
                 End Try
                 isLogicalDeleting = True
@@ -1482,8 +1483,8 @@ Namespace Operations
 
                     dbOperations.ExecuteNonQuery("INSERT INTO store (ObjectID, GoodID, Qtty, Price, Lot, LotID, LotOrder) VALUES (?, ?, ?, ?, ?, ?, ?)", _
                         ObjectID, goodID, qtty, price, lot, lotID, iLotOrder)
-                    rowIndex += 1
                 End If
+                rowIndex += 1
             Next
         End Sub
 
