@@ -190,9 +190,9 @@ Namespace Operations
                             op = m_revision.GetOperationRow(row)
                             ' A lot matches a line only if GoodID, lot name cut to 255 characters,
                             ' lot price and LotID are all equal. DBNull lot values are replaced
-                            ' first (ID 1, name empty, price 0).
+                            ' first (ID 1, name "NA", price 0).
                             If CInt(IIf(IsDBNull(lot("GoodID")), 1, lot("GoodID"))) = op.GoodID AndAlso
-                               Truncate(IIf(IsDBNull(lot("LotName")), String.Empty, lot("LotName")), 255) = op.Lot AndAlso
+                               Truncate(IIf(IsDBNull(lot("LotName")), "NA", lot("LotName")), 255) = op.Lot AndAlso
                                CDbl(IIf(IsDBNull(lot("LotPrice")), 0, lot("LotPrice"))) = op.PriceIn AndAlso
                                CInt(IIf(IsDBNull(lot("LotID")), 1, lot("LotID"))) = op.LotID Then
                                 ' IsSplitted is set only when the lot's stock differs from the
@@ -439,6 +439,7 @@ Namespace Operations
             For Each row As Object In goodsRows
                 Dim goodRow As TGood = CType(row, TGood)
                 isSplitted = False
+                index = 0
                 ' isSplitted here means the good is already in the document, not that this line is
                 ' split.
                 Dim dv As New DataView(m_operation.OperationTable) With {.RowFilter = "GoodID = " & goodRow.ID}
@@ -537,8 +538,8 @@ Namespace Operations
                 Else
                     m_operation.AddOperationRow(operRow)
                 End If
-                ' index is assigned only by SplitByLots. In the other branches it keeps its last
-                ' value (0 before any split), so currentRow still advances by at least one.
+                ' index is assigned only by SplitByLots. In the other branches it stays 0 for
+                ' this good, so currentRow advances by one.
                 currentRow += index + 1
             Next row
 
