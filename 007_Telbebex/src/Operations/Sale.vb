@@ -160,7 +160,7 @@ Public Class Sale : Inherits operations
                 If Me.m_config.Country = Common.CommonModule.TCountry.Bulgaria Or Me.m_config.Country = Common.CommonModule.TCountry.Kazakhstan Or Me.m_config.Country = Common.CommonModule.TCountry.Albania Then
                     Return "((" & priceExpression & ") - ((" & priceExpression & ") / (1 + VATValue))) * VATFlag"
                 Else
-                    Return "IIF(IsFixedPrice = TRUE, ((FixedPrice) - ((FixedPrice) / (1 + VATValue)) * VATFlag),((" & priceExpression & ") - ((" & priceExpression & ") / (1 + VATValue))) * VATFlag)"
+                    Return "IIF(IsFixedPrice = TRUE, ((FixedPrice) - ((FixedPrice) / (1 + VATValue))) * VATFlag,((" & priceExpression & ") - ((" & priceExpression & ") / (1 + VATValue))) * VATFlag)"
                 End If
             Else
                 Return MyBase.GetFinalVATExpression(targetPrice, priceExpression)
@@ -349,8 +349,8 @@ Public Class Sale : Inherits operations
                     'revert the initial changes.
                     Dim oldGoodID As Integer = CInt(OperationTable.Rows(rowIndex)("GoodID", DataRowVersion.Original))
                     Dim oldGoodName As String = CStr(OperationTable.Rows(rowIndex)("Name", DataRowVersion.Original))
-                    ' The original quantity is read without Ratio.
-                    delta = CDbl(OperationTable.Rows(rowIndex)("Quantity", DataRowVersion.Original))
+                    ' The original quantity is converted to base units with the original Ratio.
+                    delta = CDbl(OperationTable.Rows(rowIndex)("Quantity", DataRowVersion.Original)) * CDbl(OperationTable.Rows(rowIndex)("Ratio", DataRowVersion.Original))
 
                     If m_operState = Common.CommonModule.TOperationState.Edit Then
                         ' If the store or the good changed, the whole original quantity goes back
@@ -431,10 +431,14 @@ Public Class Sale : Inherits operations
                     'revert the initial changes.
                     Dim oldGoodID As Integer = CInt(OperationTable.Rows(rowIndex).Item("GoodID", DataRowVersion.Original))
                     Dim oldGoodName As String = CStr(OperationTable.Rows(rowIndex).Item("Name", DataRowVersion.Original))
-                    delta = CDbl(OperationTable.Rows(rowIndex).Item("Quantity", DataRowVersion.Original))
+                    Dim oldRatio As Double = CDbl(OperationTable.Rows(rowIndex).Item("Ratio", DataRowVersion.Original))
+                    delta = CDbl(OperationTable.Rows(rowIndex).Item("Quantity", DataRowVersion.Original)) * oldRatio
                     Dim oldLotName As String = CStr(Me.OperationTable.Rows(rowIndex).Item("LotName", DataRowVersion.Original))
-                    ' Taken from the original PriceIn as stored, not divided by Ratio.
+                    ' Taken from the original PriceIn, per base unit with the original Ratio.
                     lotPrice = CDbl(OperationTable.Rows(rowIndex).Item("PriceIn", DataRowVersion.Original))
+                    If oldRatio <> 0 Then
+                        lotPrice = lotPrice / oldRatio
+                    End If
                     Dim oldLotID As Integer = CInt(OperationTable.Rows(rowIndex).Item("LotID", DataRowVersion.Original))
                     If m_operState = Common.CommonModule.TOperationState.Edit Then
                         ' A change in store, good, lot name, lot price or lot ID reverses the old
