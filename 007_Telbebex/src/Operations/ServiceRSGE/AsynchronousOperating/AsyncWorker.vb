@@ -26,7 +26,9 @@ Namespace Operations.ServiceRSGE.AsynchronousOperating
             ' Reading e.Result rethrows any exception raised in WaybillUploadAsync.
             Dim receivedResponse As Xml.XmlNode = DirectCast(e.Result, XmlNode)
 
-            If ErrorHelper.ContainsError(receivedResponse.OuterXml, True) Then
+            ' A saved waybill's reply also passes ContainsError, as its STATUS is followed by its ID;
+            ' an error reply has no ID.
+            If ErrorHelper.ContainsError(receivedResponse.OuterXml, True) AndAlso receivedResponse.Item("ID") IsNot Nothing Then
                 StatusBarHelper.DisplaySuccessMessage(Dictionary.GetResource("strSuccessfullyUploaded") + receivedResponse.Item("ID").InnerText)
             End If
         End Sub
