@@ -23,7 +23,7 @@ Namespace Operations.ServiceRSGE.Controls
         Private ReadOnly Property SelectedGood() As GoodDTO
             Get
                 ' No error checking here to ensure a good is selected
-                ' because it can not happen in our code,
+                ' because the caller checks that a row is selected first,
                 ' therefore the additional checks would slow down performance
                 Dim selectedGoodDTO As GoodDTO = DirectCast(dataGridView.SelectedRows(0).DataBoundItem, GoodDTO)
 
@@ -97,6 +97,11 @@ Namespace Operations.ServiceRSGE.Controls
 
         ' Add a new good to the database.
         Private Sub AddNewGoodToDatabse()
+            ' Nothing to add when the grid has no selected row, for example when it is empty.
+            If dataGridView.SelectedRows.Count = 0 Then
+                Return
+            End If
+
             ' SelectedGood is read twice here. Both reads take the first selected row, so the same
             ' good is checked and then saved.
             If Not SelectedGood.ExistingLocally Then
