@@ -40,6 +40,7 @@ Namespace Operations.ServiceRSGE
             For Each control As Windows.Forms.Control In Me.Controls
                 If Not ReferenceEquals(control, pnlStatus) Then
                     Me.Controls.Remove(control)
+                    control.Dispose()
                 End If
             Next
 
@@ -67,7 +68,9 @@ Namespace Operations.ServiceRSGE
         Private Sub BtnSettings_Click(sender As Object, e As EventArgs) Handles btnSettings.Click
             ' The settings button toggles, and the open settings view is found by its Name.
             If Me.Controls.Item("settingsPage") IsNot Nothing Then
-                Me.Controls.Remove(Me.Controls.Item("settingsPage"))
+                Dim openSettingsPage As Windows.Forms.Control = Me.Controls.Item("settingsPage")
+                Me.Controls.Remove(openSettingsPage)
+                openSettingsPage.Dispose()
 
                 ' The flag is flipped first so that BtnSwitch_Click rebuilds the page shown before
                 ' settings opened, rather than the other one.
@@ -81,6 +84,7 @@ Namespace Operations.ServiceRSGE
             For Each control As Windows.Forms.Control In Me.Controls
                 If Not ReferenceEquals(control, pnlStatus) Then
                     Me.Controls.Remove(control)
+                    control.Dispose()
                 End If
             Next
 
