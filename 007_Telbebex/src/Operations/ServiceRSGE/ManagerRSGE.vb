@@ -16,9 +16,10 @@ Namespace Operations.ServiceRSGE
 			' ContainsKey covers other countries, where no "RSGE" item exists. The key must match
 			' the Name set in AddContextMenuItem.
 			If mnuOptionsContext.MenuItems.ContainsKey("RSGE") AndAlso mnuOptionsContext.MenuItems("RSGE").Checked Then
-				Dim ExchangeForm As DataExchangeRSGEForm = New DataExchangeRSGEForm(databaseApplication)
-				' Modal, so PostProcess returns only after the dialog closes.
-				ExchangeForm.ShowDialog()
+				Using ExchangeForm As DataExchangeRSGEForm = New DataExchangeRSGEForm(databaseApplication)
+					' Modal, so PostProcess returns only after the dialog closes.
+					ExchangeForm.ShowDialog()
+				End Using
 			End If
 		End Sub
 	End Class
