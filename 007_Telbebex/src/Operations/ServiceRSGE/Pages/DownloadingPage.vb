@@ -92,7 +92,7 @@ Namespace Operations.ServiceRSGE.Pages
 		''' </summary>
 		Private Sub CreateReportFromWaybill()
 			' selection check
-			If dgvWaybills.RowCount < 1 Then
+			If dgvWaybills.SelectedRows.Count < 1 Then
 				Helpers.StatusBarHelper.DisplayErrorMessage(GetResource("strNoSelectedWaybill"))
 				Exit Sub
 			End If
