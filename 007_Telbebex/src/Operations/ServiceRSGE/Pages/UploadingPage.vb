@@ -281,10 +281,18 @@ Public Class UploadingPage
     Private Sub DataGridView_CellClick(sender As System.Object, e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dataGridView.CellClick
         ' Clicks on header cells report an index of -1.
         If e.RowIndex < 0 Or e.ColumnIndex < 0 Then Exit Sub
+        ' Rows of the details view are goods, not waybills.
+        If dataGridView.DataSource Is _detailsSource Then Exit Sub
 
         ' The first cell of the clicked row becomes the selected key. A value above 0 counts as a
         ' selected waybill.
-        _acct = Me.dataGridView.Rows(e.RowIndex).Cells(0).Value
+        Dim clickedAcct As Integer = Me.dataGridView.Rows(e.RowIndex).Cells(0).Value
+        If clickedAcct <> _acct Then
+            _acct = clickedAcct
+            Me._detailsSource.Clear()
+            DatabaseHelper.LoadWaybillDetails(Me._detailsSource, _acct)
+            ApplyServiceMeasurements(Me._detailsSource)
+        End If
         LoadOperationParticipants()
     End Sub
 
