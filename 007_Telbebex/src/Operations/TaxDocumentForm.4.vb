@@ -111,6 +111,8 @@ Namespace Operations
                 ' generic catch.
                 If Not m_PrintAgain AndAlso m_Document.Config.OperationsLockMode <> Setup.Configuration.EnumLockModes.None AndAlso CDate(tbDate.Text) < m_Document.Config.GetOperationsLockDate() Then
                     MIMessageBox.Show(Dictionary.GetResource("strNewOperationPeriodWarning"), MyBase.Text, MIMessageBoxButtons.OK, MIMessageBoxIcon.Warning)
+                    CommonModule.Busy(False)
+                    SetMDIStatus.Invoke(String.Empty)
                     Exit Sub
                 End If
 
@@ -260,6 +262,7 @@ Namespace Operations
                             End If
                             ErrorReport.ShowError(ex, "TaxDocumentForm.btnOK", "")
                             MIMessageBox.Show(Dictionary.GetResource("strNoConnection"), Dictionary.GetResource("strWarning"), MIMessageBoxButtons.OK, MIMessageBoxIcon.Error)
+                            CommonModule.Busy(False)
                             SetMDIStatus.Invoke(String.Empty)
                             Exit Sub
                         Catch ex As DatabaseNoSpaceException
@@ -268,6 +271,7 @@ Namespace Operations
                             End If
                             ErrorReport.ShowError(ex, "TaxDocumentForm.btnOK", "")
                             MIMessageBox.Show(Dictionary.GetResource("strDatabaseSpaceIsFull"), Dictionary.GetResource("strWarning"), MIMessageBoxButtons.OK, MIMessageBoxIcon.Error)
+                            CommonModule.Busy(False)
                             SetMDIStatus.Invoke(String.Empty)
                             Exit Sub
                         Catch ex As DatabaseCorruptedException
@@ -276,6 +280,7 @@ Namespace Operations
                             End If
                             ErrorReport.ShowError(ex, "TaxDocumentForm.btnOK", "")
                             MIMessageBox.Show(Dictionary.GetResource("strDatabaseIsCorrupted"), Dictionary.GetResource("strWarning"), MIMessageBoxButtons.OK, MIMessageBoxIcon.Error)
+                            CommonModule.Busy(False)
                             SetMDIStatus.Invoke(String.Empty)
                             Exit Sub
                         Catch ex As ReplicationIdentityRangeException
@@ -284,6 +289,7 @@ Namespace Operations
                             End If
                             ErrorReport.ShowError(ex, "TaxDocumentForm.btnOK", "")
                             MIMessageBox.Show(Dictionary.GetResource("strReplicationIdentityRangeException"), Dictionary.GetResource("strWarning"), MIMessageBoxButtons.OK, MIMessageBoxIcon.Error)
+                            CommonModule.Busy(False)
                             SetMDIStatus.Invoke(String.Empty)
                             Exit Sub
                         Catch ex As DatabaseTriggerMessageException
@@ -292,6 +298,7 @@ Namespace Operations
                             End If
                             ErrorReport.ShowError(ex, "TaxDocumentForm.btnOK", "")
                             MIMessageBox.Show(ex.Message, Dictionary.GetResource("strWarning"), MIMessageBoxButtons.OK, MIMessageBoxIcon.Error)
+                            CommonModule.Busy(False)
                             SetMDIStatus.Invoke(String.Empty)
                             Exit Sub
                         Catch ex As Exception
@@ -300,6 +307,7 @@ Namespace Operations
                             End If
                             MIMessageBox.Show(GetResStringWithParams(Dictionary.GetResource("strCannotIssueInvoice"), {document.Number}), Dictionary.GetResource("strWarning"), MIMessageBoxButtons.OK, MIMessageBoxIcon.Warning)
                             tbNumber.Focus()
+                            CommonModule.Busy(False)
                             SetMDIStatus.Invoke(String.Empty)
                             Exit Sub
                         End Try
@@ -317,6 +325,8 @@ Namespace Operations
                             m_Document.DatabaseApplication.RollBackTransaction()
                         End If
                         MIMessageBox.Show(Dictionary.GetResource("strNonNumericInvoice"), Dictionary.GetResource("strWarning"), MIMessageBoxButtons.OK, MIMessageBoxIcon.Warning)
+                        CommonModule.Busy(False)
+                        SetMDIStatus.Invoke(String.Empty)
                         Exit Sub
                     End If
                 Else
