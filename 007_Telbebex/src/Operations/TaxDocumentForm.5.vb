@@ -57,7 +57,7 @@ Partial Public Class TaxDocumentForm
             Exit Sub
         End If
 
-        If Not ECR.IsConnected() Then
+        If ECR Is Nothing OrElse Not ECR.IsConnected() Then
             MIMessageBox.Show(Dictionary.GetResource("strNoECRConnection"),
                               Dictionary.GetResource("strWarning"),
                               MIMessageBox.MIMessageBoxButtons.OK,
@@ -84,6 +84,7 @@ Partial Public Class TaxDocumentForm
         ' field for the document's payment method or stop without printing. That early exit leaves
         ' PrintBonFile True.
         If Not (CRD.PaidCash > 0.0) _
+          AndAlso Not (CRD.PaidBank > 0.0) _
           AndAlso Not (CRD.PaidCard > 0.0) _
           AndAlso Not (CRD.PaidAdvanced > 0.0) _
           AndAlso Not (CRD.PaidVoucher > 0.0) _
