@@ -102,9 +102,9 @@ Partial Public Class DocumentsManagerForm
                                 "SELECT TOP 1 Note2 FROM partners, operations WHERE partners.ID = operations.PartnerID AND operations.Opertype = ? AND operations.Acct = ?",
                                 CInt(SourceDocumentType), SourceDocumentNumbers(0))
 
-                ' A missing partner row becomes empty text and does not block. A Note2 starting
-                ' with "OSS=" blocks the transformation for every selected document.
-                If Regex.Match(CStr(IIf(clientsOSSInfo Is Nothing, String.Empty, clientsOSSInfo)),
+                ' A missing partner row or Note2 becomes empty text and does not block. A Note2
+                ' starting with "OSS=" blocks the transformation for every selected document.
+                If Regex.Match(CStr(IIf(clientsOSSInfo Is Nothing OrElse IsDBNull(clientsOSSInfo), String.Empty, clientsOSSInfo)),
                                "^OSS\=(.*)").Success _
                     Then
                     MIMessageBox.Show(Dictionary.GetResource("strCannotMakeNewOperationPartnerOSS"),

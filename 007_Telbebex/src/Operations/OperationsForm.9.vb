@@ -608,7 +608,7 @@ Partial Public Class OperationsForm
             Dim ot As System.Type = m_operation.[GetType]()
 
             If (Not ot Is GetType(AdvancedSale) AndAlso Not ot Is GetType(AdvancedRefund) AndAlso Not ot Is GetType(AdvancedCreditNote)) _
-                AndAlso System.Text.RegularExpressions.Regex.Match(IIf(note2 Is Nothing, String.Empty, note2), "^OSS\=(.*)").Success Then
+                AndAlso System.Text.RegularExpressions.Regex.Match(IIf(note2 Is Nothing OrElse IsDBNull(note2), String.Empty, note2), "^OSS\=(.*)").Success Then
                 MIMessageBox.Show(m_operation.GetResourceString("strCannotChangePartnerOSS"),
                                   m_operation.GetResourceString("strWarning"),
                                   MIMessageBoxButtons.OK,

@@ -251,9 +251,9 @@ Partial Public Class PaymentsEditForm
             If CountryIsInEU(editPayment.Config.Country) Then
                 Dim sql As String = "SELECT Note2 FROM Partners WHERE ID = ?"
                 Dim note As Object = editPayment.DbApplication.ExecuteScalar(sql, editPayment.PaymentTable.Rows(0)("PartnerID"))
-                ' IIf evaluates both arguments. A Nothing result from ExecuteScalar is matched as
+                ' IIf evaluates both arguments. A Nothing or null result from ExecuteScalar is matched as
                 ' an empty string.
-                If Regex.Match(CStr(IIf(note Is Nothing, String.Empty, note)), "^OSS\=(.*)").Success Then
+                If Regex.Match(CStr(IIf(note Is Nothing OrElse IsDBNull(note), String.Empty, note)), "^OSS\=(.*)").Success Then
                     chbPrintReceipt.Checked = False
                     chbPrintReceipt.Enabled = False
                 End If

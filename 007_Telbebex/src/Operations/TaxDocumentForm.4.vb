@@ -152,7 +152,7 @@ Namespace Operations
                         ' A partner counts as OSS when Note2 starts with "OSS=". A null Note2 is
                         ' treated as empty and is not OSS. Credit-note operations never run this
                         ' check.
-                        If Regex.Match(CStr(IIf(C Is Nothing, String.Empty, C)), "^OSS\=(.*)").Success Then
+                        If Regex.Match(CStr(IIf(C Is Nothing OrElse IsDBNull(C), String.Empty, C)), "^OSS\=(.*)").Success Then
                             isOSS = True
                             document.Type = CommonModule.TDocumentType.OSS
                         End If
@@ -160,7 +160,7 @@ Namespace Operations
                         document.Type = CommonModule.TDocumentType.CreditNote
                         sql = "SELECT Note2 FROM Partners WHERE ID = ?"
                         C = m_Document.DatabaseApplication.ExecuteScalar(sql, m_Document.Details.PartnerID)
-                        If Regex.Match(CStr(IIf(C Is Nothing, String.Empty, C)), "^OSS\=(.*)").Success Then
+                        If Regex.Match(CStr(IIf(C Is Nothing OrElse IsDBNull(C), String.Empty, C)), "^OSS\=(.*)").Success Then
                             isOSS = True
                             document.Type = CommonModule.TDocumentType.OSSCreditNote
                         End If
@@ -172,7 +172,7 @@ Namespace Operations
                         ' This branch sets the OSS document type but leaves isOSS False. The
                         ' OSS-dependent steps below therefore treat these operation types as
                         ' non-OSS.
-                        document.Type = CByte(IIf(Regex.Match(CStr(IIf(C Is Nothing, String.Empty, C)), "^OSS\=(.*)").Success,
+                        document.Type = CByte(IIf(Regex.Match(CStr(IIf(C Is Nothing OrElse IsDBNull(C), String.Empty, C)), "^OSS\=(.*)").Success,
                                 CommonModule.TDocumentType.OSS, CommonModule.TDocumentType.Invoice))
                 End Select
 

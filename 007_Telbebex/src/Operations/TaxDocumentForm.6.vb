@@ -105,8 +105,9 @@ Namespace Operations
 
                 ' A failure in the partner and total panel is reported, but the rest of the form
                 ' still loads.
+                Dim currencies As Nomenclatures.Currency = Nothing
                 Try
-                    Dim currencies As New Nomenclatures.Currency(m_Document.DatabaseApplication, m_Document.DatabaseReplication, m_Document.Config)
+                    currencies = New Nomenclatures.Currency(m_Document.DatabaseApplication, m_Document.DatabaseReplication, m_Document.Config)
                     Dim dblSum As Double
                     Dim aAccts As New List(Of String)
 
@@ -168,6 +169,7 @@ Namespace Operations
 
                 Catch ex As Exception
                     ErrorReport.ShowError(ex, "TaxDocumentForm.LoadInformationPanel", "")
+                    If currencies IsNot Nothing Then currencies.Dispose()
                     lblPartnerPreview.Text = "NA"
                     lblTotalSum.Text = Format(0, "0.00")
                 End Try
@@ -401,7 +403,7 @@ Namespace Operations
                         date_ = m_Document.DatabaseApplication.ExecuteScalar(sql, m_Document.Details.PartnerID)
                         ' Only a Note2 value that begins with "OSS=" disables the cash device. A
                         ' missing value is treated as an empty string, so it never matches.
-                        If Regex.Match(CStr(IIf(date_ Is Nothing, String.Empty, date_)), "^OSS\=(.*)").Success Then
+                        If Regex.Match(CStr(IIf(date_ Is Nothing OrElse IsDBNull(date_), String.Empty, date_)), "^OSS\=(.*)").Success Then
                             chbToCashDevice.Checked = False
                             chbToCashDevice.Enabled = False
                         End If
