@@ -61,7 +61,7 @@ Partial Public Class TaxDocumentForm
         If e.KeyCode = Keys.F4 Then
             Select Case m_Document.Details.OperType
                 Case TOperType.CreditNote, TOperType.DebitNote
-                    Dim formDocuments As New ChooseDocumentForm(m_Document.DatabaseApplication, m_Document.DatabaseReplication, m_Document.Config)
+                    Using formDocuments As New ChooseDocumentForm(m_Document.DatabaseApplication, m_Document.DatabaseReplication, m_Document.Config)
                     formDocuments.ChosenDocumentType = DocumentType.EditInvoice
                     If formDocuments.ShowDialog() = DialogResult.OK Then
                         ' Pads the chosen number to ten digits, e.g. 123 becomes "0000000123".
@@ -70,6 +70,7 @@ Partial Public Class TaxDocumentForm
                         tbExternalInvoiceDate.Tag = formDocuments.SelectedDocDate.ToShortDateString
                         tbExternalInvoiceDate.Text = formDocuments.SelectedDocDate
                     End If
+                    End Using
             End Select
         End If
     End Sub
@@ -167,6 +168,7 @@ Partial Public Class TaxDocumentForm
         ' The number is checked only when documents are kept per object.
         If m_Document.Config.DocsByObjects AndAlso Not IsNumeric(tbNumber.Text) Then
             InvoiceErrorProvider.SetError(tbNumber, Dictionary.GetResource("strNonNumericInvoice"))
+            btnOK.Enabled = False
         ElseIf m_Document.Config.DocsByObjects AndAlso CLng(tbNumber.Text) > Integer.MaxValue Then
             InvoiceErrorProvider.SetError(tbNumber, Dictionary.GetResource("strNumberTooHigh"))
             btnOK.Enabled = False
