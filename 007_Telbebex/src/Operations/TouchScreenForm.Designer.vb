@@ -5,8 +5,10 @@ Partial Class TouchScreenForm
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
-        If disposing AndAlso components IsNot Nothing Then
-            components.Dispose()
+        If disposing Then
+            If components IsNot Nothing Then
+                components.Dispose()
+            End If
             If m_sale IsNot Nothing Then
                 m_sale.Dispose()
             End If
