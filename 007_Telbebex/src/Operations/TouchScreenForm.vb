@@ -261,14 +261,14 @@ Public Class TouchScreenForm
                     btnLanguage.Text = "EN"
                 ElseIf touchLanguage = "EN" Then
                     touchLanguage = "BG"
-                    btnLanguage.Text = touchLanguage
+                    btnLanguage.Text = "EN"
                 End If
             Case CommonModule.TCountry.cntRussia
                 If touchLanguage = "RU" Then
                     btnLanguage.Text = "EN"
                 ElseIf touchLanguage = "EN" Then
                     touchLanguage = "RU"
-                    btnLanguage.Text = "RU"
+                    btnLanguage.Text = "EN"
                 End If
             Case CommonModule.TCountry.cntBelarus, CommonModule.TCountry.cntKyrgyzstan, _
              CommonModule.TCountry.cntUkraine, _
