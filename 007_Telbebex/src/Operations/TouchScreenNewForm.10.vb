@@ -170,12 +170,12 @@ Partial Public Class TouchScreenNewForm
 #Region "Group List"
 
     ''' <summary>
-    ''' The filter runs on a pool thread through BeginInvoke. NomenclatureFilter hands the button
-    ''' refresh back to the UI thread.
+    ''' The filter runs on the UI thread, because it reads the text box and changes the shared
+    ''' view and selection.
     ''' </summary>
     Private Sub timerFilter_Tick() Handles timerFilter.Tick
         timerFilter.Stop()
-        NomenclatureFilterDelegate.BeginInvoke(Nothing, Nothing)
+        NomenclatureFilter()
     End Sub
 
     ''' <summary>
@@ -209,7 +209,7 @@ Partial Public Class TouchScreenNewForm
             "MOL2 LIKE '{0}%' OR CardNumber LIKE '{0}%' OR " &
             "Bulstat LIKE '{0}%' OR TaxNo LIKE '{0}%' OR " &
             "Phone LIKE '{0}%' OR Phone2 LIKE '{0}%' OR EMail LIKE '{0}%' OR " &
-            "BankAcct LIKE '{0}%'){2}", tbNomenclaturesFilter.Text.Replace("'", "''"), nameField, filter)
+            "BankAcct LIKE '{0}%'){2}", EscapeLikeValue(tbNomenclaturesFilter.Text).Replace("'", "''"), nameField, filter)
         ' The selected group is dropped so the search covers every group.
         context.Groups.Selected = Nothing
 
@@ -225,6 +225,25 @@ Partial Public Class TouchScreenNewForm
         RefreshGoodsGroupsButtons(0)
         tbNomenclaturesFilter.Focus()
     End Sub
+
+    ''' <summary>
+    ''' Wraps the LIKE wildcard and bracket characters in brackets so they match literally.
+    ''' Wildcards at the start or the end stay wildcards, so "*text" still finds text anywhere.
+    ''' </summary>
+    Private Shared Function EscapeLikeValue(value As String) As String
+        Dim start As Integer = value.Length - value.TrimStart("*"c, "%"c).Length
+        Dim body As String = value.Substring(start).TrimEnd("*"c, "%"c)
+        Dim sb As New System.Text.StringBuilder(value.Substring(0, start))
+        For Each c As Char In body
+            Select Case c
+                Case "["c, "]"c, "*"c, "%"c
+                    sb.Append("["c).Append(c).Append("]"c)
+                Case Else
+                    sb.Append(c)
+            End Select
+        Next
+        Return sb.Append(value.Substring(start + body.Length)).ToString
+    End Function
 
 #End Region
 
