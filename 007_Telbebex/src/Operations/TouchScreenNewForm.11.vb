@@ -163,6 +163,7 @@ Partial Public Class TouchScreenNewForm
         End Try
 
         ' print documents
+        Dim isCommitted As Boolean = False
         Try
             Busy(True)
             PostUpdatePrices()
@@ -201,6 +202,7 @@ Partial Public Class TouchScreenNewForm
             End If
 
             m_operation.DatabaseApplication.CommitTransaction()
+            isCommitted = True
 
             IssueInvoice()
 
@@ -215,6 +217,7 @@ Partial Public Class TouchScreenNewForm
             End If
 
         Catch ex As Exception
+            If Not isCommitted Then m_operation.DatabaseApplication.RollBackTransaction()
             ErrorReport.ShowError(ex, "PrintDocuments", m_operation.GetResourceString("strErrorPrintingDocument"))
             Exit Sub
 
@@ -329,7 +332,9 @@ Partial Public Class TouchScreenNewForm
             Dim isVisible As Boolean
             isVisible = IsControlVisible(pnlGoodsGroups, pnlGoodsGroups.Controls(pnlGoodsGroups.Controls.Count - 1))
 
-            pnlGoodsGroups.Controls.RemoveAt(pnlGoodsGroups.Controls.Count - 1)
+            Dim probe As Control = pnlGoodsGroups.Controls(pnlGoodsGroups.Controls.Count - 1)
+            pnlGoodsGroups.Controls.Remove(probe)
+            probe.Dispose()
             addHeight = Not (isVisible)
 
             ' The height shrinks only when another group would not fit.
@@ -389,7 +394,9 @@ Partial Public Class TouchScreenNewForm
                 If IsControlVisible(pnlGoodsGroups, pnlGoodsGroups.Controls(pnlGoodsGroups.Controls.Count - 1)) Then
                     AddAndRefreshNomenclatures(True)
                 Else
-                    pnlGoodsGroups.Controls.RemoveAt(pnlGoodsGroups.Controls.Count - 1)
+                    Dim probeButton As Control = pnlGoodsGroups.Controls(pnlGoodsGroups.Controls.Count - 1)
+                    pnlGoodsGroups.Controls.Remove(probeButton)
+                    probeButton.Dispose()
                 End If
             Else
                 AddAndRefreshNomenclatures(True)
