@@ -45,7 +45,7 @@ Partial Public Class TouchScreenNewForm
             ' with a 15 px border gets a 45x45 image.
             btnExit.Image = New Bitmap(SkinManager.GetLargeIcon("Exit"), btnExit.Size - borderSize)
             btnUser.Image = New Bitmap(SkinManager.GetLargeIcon("LogIn"), btnUser.Size - borderSize)
-            btnSettings.Image = New Bitmap(SkinManager.GetLargeIcon("Settings"), btnUser.Size - borderSize)
+            btnSettings.Image = New Bitmap(SkinManager.GetLargeIcon("Settings"), btnSettings.Size - borderSize)
         Else
             ' Without a skin, each button's own designer image is rescaled, so these buttons need
             ' an image set in the designer. Otherwise there is nothing to scale.
