@@ -416,7 +416,7 @@ Namespace Operations
                 If operationTable IsNot Nothing AndAlso operationTable.Rows.Count > 0 Then
                     AddSelectedGoods(operationTable)
                     For Each row As DataGridViewRow In dgView.Rows
-                        If Not IsDBNull(row.Cells("Name").Value) AndAlso row.Cells("Name").Value IsNot String.Empty Then
+                        If Not IsDBNull(row.Cells("Name").Value) AndAlso Not String.IsNullOrEmpty(CStr(row.Cells("Name").Value)) Then
                             row.Cells("DeleteRow").ReadOnly = False
                         End If
                     Next
@@ -498,9 +498,9 @@ Namespace Operations
                 buttonHeight = MillimetresToPixels(GoodsButtonSize.Height)
             End If
             ' True when a button at least one button height below the last one's top still ends 2
-            ' pixels above the bound. The bound is pnlGoodsGroups.Height whichever panel is
+            ' pixels above the bound. The bound is the Height of the panel that is
             ' passed. With last Y 200, height 60 and top margin 3, it needs 326 < Height - 2.
-            Return pnl.Controls(pnl.Controls.Count - 1).Location.Y + 2 * (buttonHeight + pnl.Controls(pnl.Controls.Count - 1).Margin.Top) < pnlGoodsGroups.Height - 2
+            Return pnl.Controls(pnl.Controls.Count - 1).Location.Y + 2 * (buttonHeight + pnl.Controls(pnl.Controls.Count - 1).Margin.Top) < pnl.Height - 2
         End Function
 
 
