@@ -69,7 +69,11 @@ Partial Public Class TouchScreenNewForm
                     ' is scaled to the button less 6 pixels, matching the 3-pixel padding.
                     imageFileName.Append(IO.Path.Combine(pathImages, String.Format("{0}{1}.jpg", If(context Is contextGoods, "", "P"), context.Groups.Dv(i)("code").ToString())))
                     If tempSettings.IsImage AndAlso IO.File.Exists(imageFileName.ToString()) Then
-                        c.Image = New Bitmap(New Bitmap(imageFileName.ToString()), c.Width - 6, c.Height - 6)
+                        Dim oldImage As Image = c.Image
+                        Using source As New Bitmap(imageFileName.ToString())
+                            c.Image = New Bitmap(source, c.Width - 6, c.Height - 6)
+                        End Using
+                        If oldImage IsNot Nothing Then oldImage.Dispose()
                         c.Text = String.Empty
                     Else
                         c.Image = Nothing
@@ -200,7 +204,11 @@ Partial Public Class TouchScreenNewForm
             imageFileName.Append(IO.Path.Combine(pathImages, String.Format("{0}{1}.jpg", If(context Is contextGoods, "", "P"), code)))
             ' With a picture, the code and price fields are hidden and only the image is shown.
             If tempSettings.IsImage AndAlso IsNullOrWhiteSpace(context.Dv(index)("code").ToString()) = False AndAlso IO.File.Exists(imageFileName.ToString()) Then
-                btn.Image = New Bitmap(New Bitmap(imageFileName.ToString()), btn.Width - 6, btn.Height - 6)
+                Dim oldImage As Image = btn.Image
+                Using source As New Bitmap(imageFileName.ToString())
+                    btn.Image = New Bitmap(source, btn.Width - 6, btn.Height - 6)
+                End Using
+                If oldImage IsNot Nothing Then oldImage.Dispose()
                 codeField.Visible = False
                 priceField.Visible = False
                 btn.Text = String.Empty
