@@ -198,7 +198,7 @@ Partial Public Class TouchScreenNewForm
 			End If
 			text = b.Text
 
-			If pnlLeft.Controls.Contains(dgView) Then
+			If pnlLeft.Controls.Contains(dgView) AndAlso dgView.CurrentRow IsNot Nothing Then
 				'focus on currentcellvalue
 				Dim currentCellText As String = If(dgView.CurrentCell Is Nothing OrElse IsDBNull(dgView.CurrentCell.Value), String.Empty, dgView.CurrentCell.Value)
 				Dim dv As DataRowView = dgView.CurrentRow.DataBoundItem
@@ -317,10 +317,11 @@ Partial Public Class TouchScreenNewForm
 			' result stays at its default when the context is neither partners nor goods, so no
 			' refresh runs.
 			If result = Windows.Forms.DialogResult.OK Then RefreshGoodsButtonsTouchScreen()
-			If dgView.CurrentCell.RowIndex > -1 Then FocusOnCell(dgView.CurrentCell.RowIndex, dgView.Columns(dgView.CurrentCell.ColumnIndex).Name)
-			Busy(False)
+			If dgView.CurrentCell IsNot Nothing AndAlso dgView.CurrentCell.RowIndex > -1 Then FocusOnCell(dgView.CurrentCell.RowIndex, dgView.Columns(dgView.CurrentCell.ColumnIndex).Name)
 		Catch ex As Exception
 			CommonModule.WriteError(ex, "TouchScreenNewForm.btnNomenclatureContextMenuEdit_Click")
+		Finally
+			Busy(False)
 		End Try
 	End Sub
 
@@ -336,10 +337,11 @@ Partial Public Class TouchScreenNewForm
 			End If
 			If result = Windows.Forms.DialogResult.OK Then RefreshGoodsGroupsButtons(0)
 			' Focus goes back to the Quantity column of the current row.
-			If dgView.CurrentCell.RowIndex > -1 Then FocusOnCell(dgView.CurrentCell.RowIndex, "Quantity")
-			Busy(False)
+			If dgView.CurrentCell IsNot Nothing AndAlso dgView.CurrentCell.RowIndex > -1 Then FocusOnCell(dgView.CurrentCell.RowIndex, "Quantity")
 		Catch ex As Exception
 			CommonModule.WriteError(ex, "TouchScreenNewForm.btnNomenclatureGroupContextMenuEdit_Click")
+		Finally
+			Busy(False)
 		End Try
 	End Sub
 
