@@ -13,11 +13,11 @@ Partial Public Class TouchScreenNewForm
 #Region "Methods"
 
     ''' <summary>
-    ''' In user-switch mode Exit only backs out of the password panel through the cancel handler;
-    ''' the screen stays open.
+    ''' In user-switch mode outside the settings panel Exit only backs out of the password panel
+    ''' through the cancel handler; the screen stays open.
     ''' </summary>
     Private Sub btnExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnExit.Click
-        If state = TMode.User Then
+        If (state And TMode.User) <> 0 AndAlso (state And TMode.Settings) = 0 Then
             'The cancel button click event exit and close the user panel
             ClosingFlag = True
             btnCancelOperation_Click(sender, e)
@@ -25,7 +25,7 @@ Partial Public Class TouchScreenNewForm
             ClosingFlag = True
             ' Whether the first grid row holds a name decides if closing asks to save;
             ' OnFormClosing puts the original flag back afterwards.
-            If DirectCast(dgView, System.Windows.Forms.DataGridView).Rows(0).Cells(2).Value IsNot "" Then
+            If Not String.IsNullOrEmpty(Convert.ToString(DirectCast(dgView, System.Windows.Forms.DataGridView).Rows(0).Cells(2).Value)) Then
                 m_operation.Config.WarningSaveChages = True
             Else
                 m_operation.Config.WarningSaveChages = False
@@ -109,6 +109,17 @@ Partial Public Class TouchScreenNewForm
                 btnNoteOperation.Enabled = True
                 pnlNumPad.Enabled = True
             Catch ex As Exception
+                If frmMixedPayment IsNot Nothing Then
+                    frmMixedPayment.Enabled = True
+                    frmMixedPayment.dgView.Enabled = True
+                End If
+                btnOKOperation.Enabled = True
+                btnCancelOperation.Enabled = True
+                btnNoteOperation.Enabled = True
+                pnlNumPad.Enabled = True
+                ' Still on the payment panel: its state comes back, as its Cancel expects.
+                If pnlOKCancel.Visible Then state = state Xor TMode.Payment Xor TMode.Operation
+                ErrorReport.ShowError(ex, "PerformPaymentOperation", "")
             Finally
                 isSave = False
             End Try
@@ -137,9 +148,9 @@ Partial Public Class TouchScreenNewForm
                             Dim statusCell As TextBoxCell = DirectCast(DirectCast(dgViewSettings, MIDataGridView).Rows(0).Cells("Status"), TextBoxCell)
                             statusCell.InitializeEditingControl(0, m_objects.Object.Name, statusCell.Style)
 
-                            objectsForm.Dispose()
-                            CommonModule.Busy(False)
                         End If
+                        objectsForm.Dispose()
+                        CommonModule.Busy(False)
                     Else
                         CommonModule.Busy(True)
                         m_partners.Nomenclature_Groups.SkipDefaultGroup = True
@@ -152,9 +163,9 @@ Partial Public Class TouchScreenNewForm
                             Dim statusCell As TextBoxCell = DirectCast(DirectCast(dgViewSettings, MIDataGridView).Rows(1).Cells("Status"), TextBoxCell)
                             statusCell.InitializeEditingControl(0, m_partners.Partner.Company, statusCell.Style)
 
-                            partnersForm.Dispose()
-                            CommonModule.Busy(False)
                         End If
+                        partnersForm.Dispose()
+                        CommonModule.Busy(False)
                     End If
                 End If
                 Return True
@@ -180,16 +191,18 @@ Partial Public Class TouchScreenNewForm
                             Return DirectCast(dgView, MIDataGridView).ProcessDgvDialogKey(keyData)
                         Case TMode.Partner, TMode.Partner Or TMode.Operation
                             Dim btnCount As Integer = 0
+                            Dim visibleButton As MITouchButton = Nothing
                             NomenclatureFilter()
                             ' pnlGoods contains exactly one GoodButton visible after search
                             For Each button As MITouchButton In pnlGoods.Controls
                                 If button.Visible Then
                                     btnCount += 1
+                                    If btnCount = 1 Then visibleButton = button
                                     If btnCount > 1 Then Exit For
                                 End If
                             Next
                             If btnCount = 1 Then
-                                Goods_Click(pnlGoods.Controls(0), New EventArgs())
+                                Goods_Click(visibleButton, New EventArgs())
                                 tbNomenclaturesFilter.Clear()
 
                             ElseIf btnCount = 0 Then
