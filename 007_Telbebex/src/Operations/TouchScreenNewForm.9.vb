@@ -310,6 +310,7 @@ ORDER BY [AcctCount] DESC, PartnersType DESC, PartnersIsVeryUsed, Partners.ID"
 
     ' The mutex stops overlapping background saves from writing the state files at the same time.
     saveOperationMutex.WaitOne()
+    Try
 
     ' The order must match LoadControlsState: partner, stores, exit, groups, collapse, then the
     ' company and note carriers in the sixth and seventh places.
@@ -334,7 +335,9 @@ ORDER BY [AcctCount] DESC, PartnersType DESC, PartnersIsVeryUsed, Partners.ID"
          .Tag = If(contextPartners.Groups.GetIndex, partnersGroups)
          })
 
-    saveOperationMutex.ReleaseMutex()
+    Finally
+      saveOperationMutex.ReleaseMutex()
+    End Try
   End Sub
 
   Private Sub RestoreSettings()
@@ -368,16 +371,16 @@ ORDER BY [AcctCount] DESC, PartnersType DESC, PartnersIsVeryUsed, Partners.ID"
 
   Private Sub CreateNomenclatureContextMenu(ByRef menu As ContextMenuStrip)
     ' The label of the edit item depends on whether the active context is goods or partners.
-    Using mnuFont = New Font(mnuNomenclatureContext.Font.FontFamily, MillimetresToPoints(4.5), FontStyle.Bold)
+    Dim mnuFont = New Font(mnuNomenclatureContext.Font.FontFamily, MillimetresToPoints(4.5), FontStyle.Bold)
       AddMenuItem(menu, "mnuEdit", mnuFont,
                   Resources.Dictionary.GetResource(If(context Is contextGoods, "strHelpEditGood", "PartnersEditForm.Text")),
                   AddressOf btnNomenclatureContextMenuEdit_Click)
       AddMenuItem(menu, "mnuPicture", mnuFont, Resources.Dictionary.GetResource("strPictures"), AddressOf btnNomenclatureContextMenuPicture_Click)
-    End Using
+    AddHandler menu.Disposed, Sub(s, ev) mnuFont.Dispose()
   End Sub
 
   Private Sub CreateNomenclatureGroupContextMenu(ByRef menu As ContextMenuStrip)
-    Using mnuFont = New Font(mnuNomenclatureContext.Font.FontFamily, MillimetresToPoints(4.5), FontStyle.Bold)
+    Dim mnuFont = New Font(mnuNomenclatureContext.Font.FontFamily, MillimetresToPoints(4.5), FontStyle.Bold)
       AddMenuItem(menu, "mnuEdit", mnuFont,
                   Resources.Dictionary.GetResource(If(context Is contextGoods, "strHelpEditGood", "PartnersEditForm.Text")),
                   AddressOf btnNomenclatureGroupContextMenuEdit_Click)
@@ -386,7 +389,7 @@ ORDER BY [AcctCount] DESC, PartnersType DESC, PartnersIsVeryUsed, Partners.ID"
       menu.Items.Add(New MIToolStripMenuItem)
       AddMenuItem(menu, "mnuUp", mnuFont, Resources.Dictionary.GetResource("strUp"), AddressOf btnGroupUp_Click)
       AddMenuItem(menu, "mnuDown", mnuFont, Resources.Dictionary.GetResource("strDown"), AddressOf btnGroupDown_Click)
-    End Using
+    AddHandler menu.Disposed, Sub(s, ev) mnuFont.Dispose()
   End Sub
 
   Private Sub btnGroupUp_Click(sender As Object, e As EventArgs)
@@ -400,7 +403,7 @@ ORDER BY [AcctCount] DESC, PartnersType DESC, PartnersIsVeryUsed, Partners.ID"
       row("Index") = index
       RefreshGoodsGroupsButtons(0)
     Catch ex As Exception
-
+      WriteError(ex, "TouchScreennewForm.btnGroupUp_Click")
     End Try
   End Sub
 
@@ -411,7 +414,7 @@ ORDER BY [AcctCount] DESC, PartnersType DESC, PartnersIsVeryUsed, Partners.ID"
       row("Index") = CInt(row("Index")) + 1
       RefreshGoodsGroupsButtons(0)
     Catch ex As Exception
-
+      WriteError(ex, "TouchScreennewForm.btnGroupDown_Click")
     End Try
   End Sub
 
