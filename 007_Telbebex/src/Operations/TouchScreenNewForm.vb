@@ -230,7 +230,7 @@ Partial Public Class TouchScreenNewForm
 
         ' When the current row already holds a good, an empty row is appended so there is always a
         ' row for the next entry; AllowNewRow is turned off so the grid does not add its own.
-        If CInt(m_operation.OperationTable.Rows(dgView.CurrentCell.RowIndex)("GoodId")) <> 0 Then
+        If dgView.CurrentCell IsNot Nothing AndAlso CInt(m_operation.OperationTable.Rows(dgView.CurrentCell.RowIndex)("GoodId")) <> 0 Then
             m_operation.AddEmptyRow()
             dgView.AllowNewRow = False
             DisableInvalidRow()
@@ -327,7 +327,7 @@ Partial Public Class TouchScreenNewForm
         res = res OrElse m_operation.TotalSum > 0.0
         ' Reading a field of a deleted DataRow throws, so for a deleted first row only the row
         ' count is checked.
-        If m_operation.OperationTable.Rows(0).RowState = DataRowState.Deleted Then
+        If m_operation.OperationTable.Rows.Count > 0 AndAlso m_operation.OperationTable.Rows(0).RowState = DataRowState.Deleted Then
             res = res OrElse _
                    (m_operation.Config.AllowSaleWithNoPrice AndAlso m_operation.OperationTable.Rows.Count > 0)
         Else
