@@ -152,7 +152,7 @@ Namespace Operations
                 Case Keys.F4
                     Busy(True)
                     'запазване на old object
-                    oldObjectId = m_objects.Object.ID
+                    oldObjectId = m_transfer.ObjectID
                     ' This preselects entries matching the typed text for the dialog. The result
                     ' is not checked because the dialog is always shown on F4.
                     m_objects.Find(tbObjectFrom.Text.Trim, False)
@@ -189,6 +189,7 @@ Namespace Operations
                             tbObjectTo.Focus() 'обаботка на клавиша Down, минава на следващото поле
                         End If
                     End If
+                    dlg.Dispose()
                     Busy(False)
 
                 Case Keys.Enter
@@ -250,6 +251,7 @@ Namespace Operations
                                 tbObjectTo.Focus() 'обаботка на клавиша Down, минава на следващото поле
                             End If
                         End If
+                        dlg.Dispose()
                     End If
                     Busy(False)
             End Select
@@ -309,6 +311,7 @@ Namespace Operations
                             tbOperator.Focus() 'обаботка на клавиша Down, минава на следващото поле
                         End If
                     End If
+                    dlg.Dispose()
                     Busy(False)
 
                 Case Keys.Enter
@@ -361,6 +364,7 @@ Namespace Operations
                                 tbOperator.Focus() 'обаботка на клавиша Down, минава на следващото поле
                             End If
                         End If
+                        dlg.Dispose()
                     End If
                     Busy(False)
             End Select
@@ -654,6 +658,7 @@ Namespace Operations
                     m_users.Find(tbOperator.Text.Trim, False) = Nomenclatures.INomenclature.SearchResultsType.srtNone AndAlso
                         (Not IsNumeric(tbOperator.Text.Trim) OrElse
                         m_users.Search(tbOperator.Text.Trim) = Nomenclatures.INomenclature.SearchResultsType.srtNone) Then
+                dgView.ReadOnly = True
                 btnOptions.Enabled = False
                 tbOperator.Focus()
                 ClosingFlag = False
