@@ -314,7 +314,7 @@ Partial Public Class Warranty
 		SqlCommand = "SELECT operations.PartnerID AS PartnerID, operations.ObjectID AS ObjectID, operations.OperatorID AS OperatorID," & vbCrLf & _
 				" partners.Company AS PartnerCompany, objects.Name AS ObjectName, users.Name AS OperatorName,operations.Qtty AS Quantity," & vbCrLf & _
 				 " operations.GoodID AS GoodID, goods.Code AS GoodCode, goods.Barcode1 AS [Barcode], goods.Catalog1 AS [Catalog]," & vbCrLf & _
-				 " goods.Name AS GoodName, goods.Measure1 AS GoodMeasure, operations.Lot AS SerialNo, operations.Note AS Period," & vbCrLf & _
+				 " goods.Name AS GoodName, goods.Measure1 AS GoodMeasure, operations.Lot AS SerialNo, operations.Note AS Period, operations.LotID AS LotID," & vbCrLf & _
 				 " operations.PriceIn AS PriceIn, operations.PriceOut AS PriceOut, operations.Discount AS Discount, (vatgroups.VATValue / 100) AS VATVAlue," & vbCrLf & _
 				 " operations.VATIn AS VATIn, operations.VATOut AS VATOut, operations.Date AS [Date], operations.Note AS DocNote, operations.CurrencyID, currencies.Currency AS [Currency]" & vbCrLf & _
 				 " FROM operations, partners, objects, users, goods, currencies, vatgroups" & vbCrLf & _
@@ -364,6 +364,7 @@ Partial Public Class Warranty
 			' A NULL period becomes a single space, matching what InsertOperationData stores for a
 			' blank one.
 			rowData.Period = IIf(IsDBNull(drResult("Period")), " ", drResult("Period"))
+			rowData.LotID = IIf(IsDBNull(drResult("LotID")), 1, drResult("LotID"))
 
 			arrData.Add(rowData)
 		End While
