@@ -54,7 +54,7 @@ Public Class Waste : Inherits Telbebex.Operations.operations
         Dim goodID, oldGoodID As Integer
         Dim goodN, oldGoodN As String
         Dim dbRowState As DataRowState
-        Dim lotPrice, oldLotPrice, ratio As Double
+        Dim lotPrice, oldLotPrice, ratio, oldRatio As Double
         Dim currentLotID, oldLotID As Integer
 
         goodID = CInt(OperationTable.Rows(rowIndex)("GoodID"))
@@ -77,7 +77,8 @@ Public Class Waste : Inherits Telbebex.Operations.operations
                 Case DataRowState.Modified
                     oldGoodID = CInt(OperationTable.Rows(rowIndex)("GoodID", DataRowVersion.Original))
                     oldGoodN = CStr(OperationTable.Rows(rowIndex)("Name", DataRowVersion.Original))
-                    oldQtty = CDbl(OperationTable.Rows(rowIndex)("Quantity", DataRowVersion.Original))
+                    oldRatio = CDbl(OperationTable.Rows(rowIndex)("Ratio", DataRowVersion.Original))
+                    oldQtty = CDbl(OperationTable.Rows(rowIndex)("Quantity", DataRowVersion.Original)) * oldRatio
 
                     ' Outside edit mode quanRest stays 0, so the final entry below carries no
                     ' change.
@@ -157,10 +158,14 @@ Public Class Waste : Inherits Telbebex.Operations.operations
             Case DataRowState.Modified
                 oldGoodID = CInt(OperationTable.Rows(rowIndex)("GoodID", DataRowVersion.Original))
                 oldGoodN = CStr(OperationTable.Rows(rowIndex)("Name", DataRowVersion.Original))
-                oldQtty = CDbl(OperationTable.Rows(rowIndex)("Quantity", DataRowVersion.Original))
+                oldRatio = CDbl(OperationTable.Rows(rowIndex)("Ratio", DataRowVersion.Original))
+                oldQtty = CDbl(OperationTable.Rows(rowIndex)("Quantity", DataRowVersion.Original)) * oldRatio
 
                 Dim tmpLot As String = CStr(OperationTable.Rows(rowIndex)("LotName", DataRowVersion.Original))
                 oldLotPrice = CDbl(OperationTable.Rows(rowIndex)("PriceIn", DataRowVersion.Original))
+                If oldRatio <> 0.0 Then
+                    oldLotPrice = oldLotPrice / oldRatio
+                End If
                 oldLotID = CInt(OperationTable.Rows(rowIndex)("LotID", DataRowVersion.Original))
                 If m_operState = Common.CommonModule.TOperationState.Edit Then
                     ' A change of store, good, lot name, lot price or lot ID returns the whole
