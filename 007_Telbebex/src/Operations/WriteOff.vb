@@ -102,7 +102,7 @@ Namespace Operations
           Case DataRowState.Modified
             goodOldID = OperationTable.Rows(rowIndex)("GoodID", DataRowVersion.Original)
             goodOldName = OperationTable.Rows(rowIndex)("Name", DataRowVersion.Original)
-            qttyOldToUpdate = OperationTable.Rows(rowIndex)("Quantity", DataRowVersion.Original)
+            qttyOldToUpdate = OperationTable.Rows(rowIndex)("Quantity", DataRowVersion.Original) * OperationTable.Rows(rowIndex)("Ratio", DataRowVersion.Original)
             '---------------------
             'Пълен устаарел ред
             '---------------------
@@ -188,9 +188,12 @@ Namespace Operations
           Case DataRowState.Modified
             goodOldID = OperationTable.Rows(rowIndex)("GoodID", DataRowVersion.Original)
             goodOldName = OperationTable.Rows(rowIndex)("Name", DataRowVersion.Original)
-            qttyOldToUpdate = OperationTable.Rows(rowIndex)("Quantity", DataRowVersion.Original)
+            qttyOldToUpdate = OperationTable.Rows(rowIndex)("Quantity", DataRowVersion.Original) * OperationTable.Rows(rowIndex)("Ratio", DataRowVersion.Original)
             lotOldName = OperationTable.Rows(rowIndex)("LotName", DataRowVersion.Original)
             lotOldPrice = OperationTable.Rows(rowIndex)("PriceIn", DataRowVersion.Original)
+            If CDbl(OperationTable.Rows(rowIndex)("Ratio", DataRowVersion.Original)) <> 0 Then
+              lotOldPrice = lotOldPrice / CDbl(OperationTable.Rows(rowIndex)("Ratio", DataRowVersion.Original))
+            End If
             lotOldID = OperationTable.Rows(rowIndex)("LotID", DataRowVersion.Original)
 
             '---------------------
@@ -233,7 +236,7 @@ Namespace Operations
               updateRow.objectID = originalObjectID
               updateRow.goodID = goodID
               updateRow.goodName = goodName
-              updateRow.qttyToUpdate = qttyOldToUpdate
+              updateRow.qttyToUpdate = actualQtty
               updateRow.lotName = lotName
               updateRow.lotPrice = lotPrice
               updateRow.lotID = lotID
