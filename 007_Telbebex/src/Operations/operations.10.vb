@@ -151,8 +151,8 @@ Namespace Operations
                                                            "LotPrice = {2} AND " & _
                                                            "LotID = {3}", _
                                                            CInt(lotRow("GoodID")), _
-                                                           CStr(lotRow("LotName")), _
-                                                           CDbl(lotRow("PriceIn")), _
+                                                           CStr(lotRow("LotName")).Replace("'", "''"), _
+                                                           CDbl(lotRow("PriceIn")).ToString(System.Globalization.CultureInfo.InvariantCulture), _
                                                            CInt(lotRow("LotID")))
                             If view.Count > 0 Then
                                 view(0)("RemainingQtty") = CDbl(view(0)("RemainingQtty")) - CDbl(lotRow("Quantity"))
@@ -173,10 +173,10 @@ Namespace Operations
                 If m_operState = 2 Then
                     ' reorganize usedLots so that the current lot is at the beginning
                     Dim reorganized As DataTable = m_usedLotsInOperation.Clone
-                    For Each usedLot As DataRow In m_usedLotsInOperation.Select(String.Format("LotName = '{0}'", currentRow("LotName")))
+                    For Each usedLot As DataRow In m_usedLotsInOperation.Select(String.Format("LotName = '{0}'", currentRow("LotName").ToString().Replace("'", "''")))
                         reorganized.ImportRow(usedLot)
                     Next
-                    For Each usedLot As DataRow In m_usedLotsInOperation.Select(String.Format("LotName <> '{0}'", currentRow("LotName")))
+                    For Each usedLot As DataRow In m_usedLotsInOperation.Select(String.Format("LotName <> '{0}'", currentRow("LotName").ToString().Replace("'", "''")))
                         reorganized.ImportRow(usedLot)
                     Next
                     m_usedLotsInOperation.Clear()
@@ -210,10 +210,10 @@ Namespace Operations
                 'ако има издадени повече бройки от наличните костумерно количество
                 ' се разпределя в 1-вата партида
                 If lotQtty > 0 AndAlso m_usedLotsInOperation.Rows.Count() > 0 Then
-                    ' This takes the last row of the table, not the first. Whatever the lots could
+                    ' This takes the first row of the table. Whatever the lots could
                     ' not cover is added to that row on top of its share.
-                    Dim firstRow As DataRow = m_usedLotsInOperation.Rows(m_usedLotsInOperation.Rows.Count - 1)
-                    firstRow("LotQtty") = CDbl(firstRow("LotQtty")) + lotQtty
+                    Dim firstRow As DataRow = m_usedLotsInOperation.Rows(0)
+                    firstRow("LotQtty") = CDbl(firstRow("LotQtty")) + lotQtty / goodRatio
                 End If
 
             Finally
@@ -330,7 +330,7 @@ Namespace Operations
             If (isFromTransformation) Then
 
                 usedLotsView1 = New DataView(usedLotsView.ToTable)
-                usedLotsView1.RowFilter = String.Format("((LotPrice - {0} < {1}) OR (LotPrice - {0} > -{1})) AND LotName = '{2}' AND LotID = {3}", CDbl(rowToModify("PriceIn")), floatDecimalPrice, CStr(rowToModify("LotName")), CInt(rowToModify("LotID")))
+                usedLotsView1.RowFilter = String.Format("((LotPrice - {0} < {1}) OR (LotPrice - {0} > -{1})) AND LotName = '{2}' AND LotID = {3}", CDbl(rowToModify("PriceIn")).ToString(System.Globalization.CultureInfo.InvariantCulture), floatDecimalPrice, CStr(rowToModify("LotName")).Replace("'", "''"), CInt(rowToModify("LotID")))
 
                 Dim countResult As Integer = usedLotsView1.Count
 
@@ -469,11 +469,11 @@ Namespace Operations
             Dim usedLotsView As New DataView(m_usedLotsInOperation)
             ' lotCriteria matches either the lot name or the serial number. Dates are filtered
             ' only when not Nothing, and location only when not empty.
-            usedLotsView.RowFilter = String.Format("GoodID = {0} AND (LotName = '{1}' OR SerialNo = '{1}')", goodData.GoodID, lotCriteria)
+            usedLotsView.RowFilter = String.Format("GoodID = {0} AND (LotName = '{1}' OR SerialNo = '{1}')", goodData.GoodID, lotCriteria.Replace("'", "''"))
 
             If endDate <> Nothing Then usedLotsView.RowFilter &= String.Format(" AND EndDate = '{0}'", endDate)
             If productionDate <> Nothing Then usedLotsView.RowFilter &= String.Format(" AND ProductionDate = '{0}'", productionDate)
-            If Not String.IsNullOrEmpty(lotLocation) Then usedLotsView.RowFilter &= String.Format(" AND Location = '{0}'", lotLocation)
+            If Not String.IsNullOrEmpty(lotLocation) Then usedLotsView.RowFilter &= String.Format(" AND Location = '{0}'", lotLocation.Replace("'", "''"))
 
             If usedLotsView.Count > 0 Then
                 ' Only the first matching lot is used, in the view's current row order.
