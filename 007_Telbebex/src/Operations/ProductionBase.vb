@@ -404,9 +404,9 @@ Namespace Operations
                     'RowFilter statement in dataview
                     dvNewLotForProduct.RowFilter = "RowIndex = " & CStr(productRowIndex) & _
                                                    " AND GoodID = " & CStr(rowProduct("GoodID")) & _
-                                                   " AND ((LotPrice - " & CStr(rowProduct("PriceIn")) & " < " & floatDecimalPrice & _
-                                                   ") OR (LotPrice - " & CStr(rowProduct("PriceIn")) & " > -" & floatDecimalPrice & _
-                                                   ")) AND LotName = '" & CStr(rowProduct("LotName")) & _
+                                                   " AND ((LotPrice - " & CDbl(rowProduct("PriceIn")).ToString(System.Globalization.CultureInfo.InvariantCulture) & " < " & floatDecimalPrice & _
+                                                   ") OR (LotPrice - " & CDbl(rowProduct("PriceIn")).ToString(System.Globalization.CultureInfo.InvariantCulture) & " > -" & floatDecimalPrice & _
+                                                   ")) AND LotName = '" & CStr(rowProduct("LotName")).Replace("'", "''") & _
                                                    "' AND LotID = " & CInt(rowProduct("LotID"))
                     'there is one row
                     If dvNewLotForProduct.Count > 0 Then

@@ -143,7 +143,8 @@ Partial Public MustInherit Class operations
             ' The update row is matched on its current LotID, so this filter must run before the
             ' row's LotID is changed below. Quotes in the lot name are doubled so they do not end
             ' the filter's string literal.
-            updateTableView.RowFilter = "RowIndex = " & rowIndex & " AND GoodID = " & CStr(oprRow.Item("GoodID")) & " AND ((LotPrice - " & lotPrice & ") <= 0.000001 OR (" & lotPrice & " - LotPrice) <= 0.000001)" & " AND LotName = '" & CStr(oprRow.Item("LotName")).Replace("'", "''") & "' AND LotID = " & CInt(oprRow.Item("LotID"))
+            Dim lotPriceText As String = lotPrice.ToString(System.Globalization.CultureInfo.InvariantCulture)
+            updateTableView.RowFilter = "RowIndex = " & rowIndex & " AND GoodID = " & CStr(oprRow.Item("GoodID")) & " AND ((LotPrice - " & lotPriceText & ") <= 0.000001 OR (" & lotPriceText & " - LotPrice) <= 0.000001)" & " AND LotName = '" & CStr(oprRow.Item("LotName")).Replace("'", "''") & "' AND LotID = " & CInt(oprRow.Item("LotID"))
 
             If updateTableView.Count > 0 Then
                 ' Only the first matching update row receives the new lot ID.
@@ -326,7 +327,7 @@ Partial Public MustInherit Class operations
                         ' of 24 becomes Quantity 2, and a rule Price of 1.5 becomes PriceOut 18.
                         newRowsData.Quantity = rowX.Qtty / newRowsData.Ratio
                         newRowsData.PriceOut = rowX.Price * newRowsData.Ratio
-                        newRowsData.PriceIn = rowX.PriceIn * newRowsData.Ratio
+                        newRowsData.PriceIn = rowX.PriceIn
                         newRowsData.Discount = rowX.Discount
                         ModifyOperationRow(newRowsData, OperationTable.Rows(rowIndex))
                     End If
@@ -362,12 +363,12 @@ Partial Public MustInherit Class operations
             ' When lots are split, only positive quantities without a lot go through FillGoodLots
             ' and SplitByLots, and only if the table already has rows.
             If IsLotsActive And operOptions.SplitLots Then
-                If opData.Quantity > 0 AndAlso opData.Lot.Trim = String.Empty Then
+                If opData.Quantity > 0 AndAlso opData.Lot.Trim = String.Empty AndAlso OperationTable.Rows.Count > 0 Then
                     Dim splitRow As Boolean = True
-                    If OperationTable.Rows.Count > 0 Then
-                        FillGoodLots(opData.GoodID, String.Empty, 1, opData.Quantity, String.Empty, OperationTable.Rows(0), splitRow)
-                        SplitByLots(opData)
-                    End If
+                    FillGoodLots(opData.GoodID, String.Empty, 1, opData.Quantity, String.Empty, OperationTable.Rows(0), splitRow)
+                    SplitByLots(opData)
+                Else
+                    AddOperationRow(opData)
                 End If
             Else
                 AddOperationRow(opData)
@@ -439,6 +440,7 @@ Partial Public MustInherit Class operations
         ' If the goods row is missing, the loop does not run and only the currency and note get
         ' filled in.
         dr = dbReplication.ExecuteReader(strSQL, Parameters)
+        Try
         While dr.Read
             result.GoodID = priceRulesItem.GoodID
             result.Quantity = priceRulesItem.Qtty
@@ -461,8 +463,10 @@ Partial Public MustInherit Class operations
             result.PriceIn = dr("PriceIn")
             result.GoodType = dr("Type")
         End While
-        dr.Close()
-        dr.Dispose()
+        Finally
+            dr.Close()
+            dr.Dispose()
+        End Try
 
         ' Currency 1 is always used for promotion rows.
         strSQL = "SELECT ID, Currency, ExchangeRate FROM currencies WHERE ID = 1"
@@ -573,9 +577,13 @@ Partial Public MustInherit Class operations
                         End If
                         If IsDate(dc.Item("EndDate")) Then
                             .LotEndDate = CDate(dc.Item("EndDate"))
+                        Else
+                            .LotEndDate = Nothing
                         End If
                         If IsDate(dc.Item("ProductionDate")) Then
                             .LotProductionDate = CDate(dc.Item("ProductionDate"))
+                        Else
+                            .LotProductionDate = Nothing
                         End If
                         If TypeOf dc.Item("Location") Is DBNull Then
                             dc.Item("Location") = String.Empty
