@@ -269,7 +269,7 @@ Namespace Operations
                 If Not String.IsNullOrEmpty(infoText) Then
                     Dim textDates As String() = infoText.Split(";"c)
                     If textDates.Length > 0 Then
-                        ReDim datesInfo(textDates.Length)
+                        ReDim datesInfo(textDates.Length - 1)
                         For i As Integer = 0 To textDates.Length - 1
                             If Trim(textDates(i)) <> String.Empty Then
                                 datesInfo(i) = Date.Parse(textDates(i))
@@ -328,6 +328,9 @@ Namespace Operations
                 For Each row As DataRow In balanceInfo.Tables(0).Rows
                     ' Each EndDate group counts only if its balance, rounded to 2 decimals, is
                     ' non-zero. A remainder of 0.004 rounds to 0 and is not overdue.
+                    If IsDBNull(row("Debt")) OrElse IsDBNull(row("EndDate")) Then
+                        Continue For
+                    End If
                     If MIRound(CDbl(row("Debt")), 2) <> 0 Then
                         If CDate(row("EndDate")) < statusBarTag Then
                             Return True
@@ -645,7 +648,7 @@ Namespace Operations
             If Not IsLotsActive Then
                 dv.RowFilter = "(RowNumber <> " & exceptRowNumber & ") And (GoodID = " & goodID & ")"
             Else
-                dv.RowFilter = "(RowNumber <> " & exceptRowNumber & ")" & " And GoodID = " & goodID & " And PriceIn = " & priceIn & " And LotName = '" & lotName & "'"
+                dv.RowFilter = "(RowNumber <> " & exceptRowNumber & ")" & " And GoodID = " & goodID & " And PriceIn = " & priceIn.ToString(System.Globalization.CultureInfo.InvariantCulture) & " And LotName = '" & If(lotName, String.Empty).Replace("'", "''") & "'"
             End If
             For Each row As DataRowView In dv
                 row("PaintDuplicate") = True
