@@ -360,7 +360,7 @@ ByVal productQtty As Double, ByVal goodType As GoodType, ByVal priceIn As Double
         For Each material As DataRow In Me.productionTable.Rows
 
             filter = "GoodID=" & CStr(material("GoodID")) & " AND LotName='" & CStr(material("LotName")).Replace("'", "''") & "' AND PriceIn=" & _
-            CStr(material("PriceIn")) & " AND LotID=" & CStr(material("LotID")) & " AND IsRecipe=False"
+            CDbl(material("PriceIn")).ToString(System.Globalization.CultureInfo.InvariantCulture) & " AND LotID=" & CStr(material("LotID")) & " AND IsRecipe=False"
             goodNumber = 0
             materialQty = 0
 

@@ -495,9 +495,9 @@ Public Class ProductionCustom
         Dim sqlText As String
         Dim sqlParams() As Object
 
-        ' Without lots, one store row per item and location is expected. The first Qtty returned
-        ' is compared.
-        sqlText = "SELECT Qtty FROM store WHERE "
+        ' Without lots, Qtty is summed over all store rows of the item and location and compared
+        ' with MIRound.
+        sqlText = "SELECT SUM(Qtty) FROM store WHERE "
         sqlText &= "ObjectID = ? AND "
         sqlText &= "GoodID = ?"
         sqlParams = New Object() {locationID, itemID}
@@ -508,10 +508,10 @@ Public Class ProductionCustom
         If IsDBNull(resultScalar) Then
             resultQtty = 0
         Else
-            resultQtty = CDbl(resultScalar)
+            resultQtty = MIRound(CDbl(resultScalar), m_config.DecimalPlacesQuantity)
         End If
 
-        Return resultQtty >= qttyToValidate
+        Return resultQtty >= MIRound(qttyToValidate, m_config.DecimalPlacesQuantity)
     End Function
 
     Private Function ValidateQttyFromStore( _

@@ -432,7 +432,7 @@ Namespace Operations
             ' next matching row through materialToProduce.
             For Each drMain As DataRow In productionTable.Rows
                 filter = "GoodID=" & CStr(drMain("GoodID")) & " AND LotName='" & CStr(drMain("LotName")).Replace("'", "''") & _
-                         "' AND PriceIn=" & CStr(drMain("PriceIn")) & " AND LotID=" & CStr(drMain("LotID")) & " AND IsRecipe=False"
+                         "' AND PriceIn=" & CDbl(drMain("PriceIn")).ToString(System.Globalization.CultureInfo.InvariantCulture) & " AND LotID=" & CStr(drMain("LotID")) & " AND IsRecipe=False"
                 i = 0
                 dtMaterials.DefaultView.RowFilter = filter
 

@@ -187,9 +187,9 @@ Namespace Operations
         ''' <param name="qttyToValidate">The validate quantity.</param>
         ''' <returns>True if there is no negative balance, otherwise - False.</returns>
         Protected Function ValidateQttyFromStore(ByVal objectID As Integer, ByVal goodID As Integer, ByVal qttyToValidate As Double) As Boolean
-            ' This reads a single Qtty value with no lot criteria and compares it without MIRound.
-            ' An equal quantity passes.
-            Dim sql As String = "SELECT Qtty FROM store WHERE ObjectID = ? AND GoodID = ?"
+            ' This sums Qtty over all store rows with no lot criteria and compares it with
+            ' MIRound. An equal quantity passes.
+            Dim sql As String = "SELECT SUM(Qtty) FROM store WHERE ObjectID = ? AND GoodID = ?"
             Dim sqlParam As Object() = New Object() {objectID, goodID}
             Dim qtty As Object = dbOperations.ExecuteScalar(sql, sqlParam)
 
@@ -197,10 +197,10 @@ Namespace Operations
             If IsDBNull(qtty) Then
                 doubleQtty = 0.0
             Else
-                doubleQtty = CDbl(qtty)
+                doubleQtty = MIRound(CDbl(qtty), qttyDecimalPlaces)
             End If
 
-            Return doubleQtty >= qttyToValidate
+            Return doubleQtty >= MIRound(qttyToValidate, qttyDecimalPlaces)
         End Function
 
         ''' <summary>
@@ -224,7 +224,7 @@ Namespace Operations
             Else
                 ' SUM over no rows is NULL, which counts as zero here. The stored sum and the
                 ' requested quantity both go through MIRound with qttyDecimalPlaces before
-                ' comparing, unlike the overload without lots.
+                ' comparing, as the overload without lots does.
                 doubleQtty = MIRound(CDbl(qtty), qttyDecimalPlaces)
             End If
 
@@ -298,7 +298,7 @@ Namespace Operations
                 ' Apostrophes in the lot name are doubled, so the name stays a single literal in
                 ' the filter expression.
                 view.RowFilter = "ObjectID = " & sr.objectID & " AND GoodID = " & sr.goodID &
-                             " AND LotPrice = " & sr.lotPrice & " AND LotName = '" & Replace(sr.lotName, "'", "''") & "' AND LotID = " & sr.lotID
+                             " AND LotPrice = " & CDbl(sr.lotPrice).ToString("R", System.Globalization.CultureInfo.InvariantCulture) & " AND LotName = '" & Replace(sr.lotName, "'", "''") & "' AND LotID = " & sr.lotID
             End If
 
             If view.Count > 0 Then
@@ -371,7 +371,6 @@ Namespace Operations
                         ' A zero number aborts the save. The ConcurrencyException thrown here also
                         ' passes through the general catch below.
                         If m_docNumber = 0 Then
-                            dbOperations.RollBackTransaction()
                             m_invalidData.RowIndex = 0
                             m_invalidData.ColumnName = "Quantity"
                             m_invalidData.Message = GetResource("strOperSaveError")
