@@ -69,7 +69,7 @@ Partial Public MustInherit Class operations : Implements IDisposable
         ' An unset LabelType compares equal to 0, so only lines with a real label type (not 0, not
         ' -1) save an excise mark.
         If Not (rowData.LabeledItemData.LabelType = Nothing Or rowData.LabeledItemData.LabelType = -1) Then
-            Call SaveScannedDatamatrix(rowData, m_operType)
+            Call SaveScannedDatamatrix(rowData, m_operType, m_objectID)
         End If
 
     End Sub
@@ -158,7 +158,7 @@ Partial Public MustInherit Class operations : Implements IDisposable
                     ' source documents untouched.
                     Case Else
                         oldOperations = Nothing
-                        Exit For
+                        Exit Sub
                 End Select
                 oldOperations.LoadOperationFromDatabase(source)
                 If OriginalOperations Is Nothing Then
@@ -586,6 +586,7 @@ Partial Public MustInherit Class operations : Implements IDisposable
         measure = CStr(importRow("Measure"))
         reader = dbReplication.ExecuteReader("SELECT Measure1, Measure2, [Ratio] FROM goods WHERE ID = ?",
                                     New Object() {CInt(importRow("ID"))})
+        Try
         If reader.Read Then
             itemMeasure = CStr(reader("Measure1"))
             ' The second measure is used only when both it and the imported measure are non-blank
@@ -621,7 +622,9 @@ Partial Public MustInherit Class operations : Implements IDisposable
                 .VATValue = CDbl(importRow("VATValue"))
             End With
         End If
+        Finally
         reader.Close()
+        End Try
     End Sub
 
     ''' <summary>
@@ -665,7 +668,6 @@ Partial Public MustInherit Class operations : Implements IDisposable
             .FillWeight = 15
         End With
         columns.Add(newColumn)
-        newColumn.Dispose()
 
         Return CType(columns.ToArray(GetType(DataGridViewColumn)), DataGridViewColumn())
     End Function
