@@ -372,7 +372,7 @@ Namespace Operations
 
                 ' A second choice is added only when Measure2 is non-empty and differs from
                 ' Measure1. "kg"/"kg" gives one row; "kg"/"box" gives two.
-                If (m_goods.Good.Measure1 IsNot Nothing OrElse m_goods.Good.Measure2 IsNot Nothing) _
+                If (m_goods.Good.Measure2 IsNot Nothing) _
                     AndAlso (m_goods.Good.Measure2.Trim() <> String.Empty AndAlso _
                              m_goods.Good.Measure1 <> m_goods.Good.Measure2) Then
 
