@@ -55,11 +55,11 @@ Friend Class SerializableUser
             Return Nothing
         End If
 
-        Dim outputStream As FileStream = File.Open(SerializationFileName, FileMode.Open)
-        Dim deserializer As New SoapFormatter()
-        Dim user As SerializableUser = DirectCast(deserializer.Deserialize(outputStream), SerializableUser)
-        outputStream.Close()
-        outputStream.Dispose()
+        Dim user As SerializableUser
+        Using outputStream As FileStream = File.Open(SerializationFileName, FileMode.Open)
+            Dim deserializer As New SoapFormatter()
+            user = DirectCast(deserializer.Deserialize(outputStream), SerializableUser)
+        End Using
 
         Return user
     End Function
