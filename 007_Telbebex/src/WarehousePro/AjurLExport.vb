@@ -21,21 +21,24 @@ Public Class AjurLExport
         Dim windows1251 As Text.Encoding = System.Text.Encoding.GetEncoding(1251)
         Dim fileWriter As New IO.StreamWriter(System.IO.Path.Combine(Telbebex.Common.CommonModule.GetApplicationDataPath, _
                                 ExportFileName), False, windows1251)
+        Try
 
         Dim exportTable As DataTable = dsExport.Tables(0)
 
         For Each rowData As DataRow In dsExport.Tables(0).Rows
             For i As Integer = 0 To exportTable.Columns.Count - 1
                 If i = exportTable.Columns.Count - 1 Then
-                    fileWriter.Write(CStr(rowData(i)))
+                    fileWriter.Write(CStr(If(rowData.IsNull(i), "", rowData(i))))
                 Else
-                    fileWriter.Write(CStr(rowData(i)) & vbTab)
+                    fileWriter.Write(CStr(If(rowData.IsNull(i), "", rowData(i))) & vbTab)
                 End If
             Next
             fileWriter.WriteLine()
         Next
 
+        Finally
         fileWriter.Close()
+        End Try
 
     End Sub
 
