@@ -262,6 +262,38 @@ Public Class AccountingExportTests
         Assert.Equal({"Cheese", "pcs", "1"}, line.Skip(9).Take(3))
     End Sub
 
+    <Fact>
+    Public Sub AjurLSkladWritesTheVATOfACreditNoteAsMinusTheVAT()
+        Telbebex.Security.UserSecurity.Security.Database = m_Database
+        ' A credit note of its own number for the bread: 2 x 1.50 (VAT 0.30 each) = 3.00 + 0.60 = 3.60.
+        Dim acct As Integer = Number(2)
+        Dim partner As Integer = CInt(m_Database.ExecuteScalar("SELECT ID FROM partners WHERE Code = ?", "P" & Number(0)))
+        Dim location As Integer = CInt(m_Database.ExecuteScalar("SELECT ID FROM objects WHERE Code = ?", "O" & m_Key))
+        Dim user As Integer = CInt(m_Database.ExecuteScalar("SELECT ID FROM users WHERE Code = ?", "U" & m_Key))
+        m_Database.ExecuteNonQuery("INSERT INTO operations (OperType, Acct, GoodID, PartnerID, ObjectID, OperatorID, Qtty, Sign, PriceIn, PriceOut, " &
+                                   "VATIn, VATOut, Discount, CurrencyID, CurrencyRate, [Date], Lot, LotID, [Note], SrcDocID, UserID, UserRealTime) " &
+                                   "VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?)",
+                                   CInt(TOperType.CreditNote), acct, m_Goods(0), partner, location, user, 2, 1, 1.0, 1.5,
+                                   0, 0.3, 0, 1, 1, m_Day, " ", 1, String.Empty, 0, user, m_Day.AddHours(10))
+        m_Database.ExecuteNonQuery("INSERT INTO documents (Acct, OperType, InvoiceNumber, InvoiceDate, DocumentType, PaymentType, TaxDate, Place) VALUES (?, ?, ?, ?, ?, ?, ?, ?)",
+                                   acct, CInt(TOperType.CreditNote), InvoiceNumber(2), m_Day, 0, 1, m_Day, "Sofia")
+        Try
+            Dim export As New AjurLSkladExport(m_Database, False)
+            export.FillCreditNoteData(m_Day, m_Day)
+            export.ExportData()
+
+            ' ...|CurrencyVATTotal (39th field)|...|SubTotal|VATTotal (45th)|...|SubTotal20VAT|VatAmount20VAT (53rd)|...
+            Dim creditNote As String() = RecordOf(ReadInvoiceRecords(AjurLSkladExport.RTOTALFILENAME), 0, InvoiceNumber(2))
+            AssertAmount(-3.0, creditNote(43))
+            AssertAmount(-0.6, creditNote(44))
+            AssertAmount(-0.6, creditNote(38))
+            AssertAmount(-0.6, creditNote(52))
+        Finally
+            m_Database.ExecuteNonQuery("DELETE FROM operations WHERE OperType = ? AND Acct = ?", CInt(TOperType.CreditNote), acct)
+            m_Database.ExecuteNonQuery("DELETE FROM documents WHERE OperType = ? AND Acct = ?", CInt(TOperType.CreditNote), acct)
+        End Try
+    End Sub
+
     Private Shared Function ReadInvoiceRecords(ByVal name As String) As List(Of String())
         Return File.ReadAllText(Path.Combine(GetApplicationDataPath(), name), Encoding.GetEncoding(1251)).
             Split({";" & vbCrLf, ";" & vbLf}, StringSplitOptions.RemoveEmptyEntries).Select(Function(record) record.Split("|"c)).ToList()

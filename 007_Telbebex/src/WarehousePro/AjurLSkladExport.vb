@@ -904,9 +904,9 @@ Public Class AjurLSkladExport
             ' Invoice numbers are compared trimmed, so "12" and "12 " count as the same invoice.
             ' The counter restarts at 1 for each new invoice. Example: lines of invoices 12, 12,
             ' 13 get rows 1, 2, 1.
-            If stockReceiptNo.Trim <> CStr(rData("InvoiceNo")).Trim Then
+            If stockReceiptNo.Trim <> rData("InvoiceNo").ToString.Trim Then
                 linesCounter = 1
-                stockReceiptNo = CStr(rData("InvoiceNo"))
+                stockReceiptNo = rData("InvoiceNo").ToString
             End If
             newTotalRow("InvoiceNo") = rData("InvoiceNo")
             newTotalRow("DocumentType") = rData("DocumentType")
@@ -1078,12 +1078,12 @@ Public Class AjurLSkladExport
                              "0 AS IsForSupermarketChain, '' AS ChainSupplierCode, '' AS ChainOrderNo, " &
                              "'' AS ChainStockNumber, d.Provider AS InvoiceCreatedBy, " &
                              "SUM(o.Total) AS CurrencyTotalNoVAT, SUM(o.Total) AS CurrencySubTotal, " &
-                             "{1}SUM(o.TotalVAT) - SUM(o.Total) AS CurrencyVATTotal, SUM(o.Total) AS CurrencyPaymentTotal, " &
+                             "{1}SUM(o.TotalVAT) - {1}SUM(o.Total) AS CurrencyVATTotal, SUM(o.Total) AS CurrencyPaymentTotal, " &
                              "0 AS CurrencyExciseTotal, 0 AS CurrencyEcoTaxTotal, SUM(o.Total) AS TotalNoVAT, " &
                              "{1}SUM(o.Total) AS SubTotal, {1}SUM(o.TotalVAT) - {1}SUM(o.Total) AS VATTotal, " &
                              "{1}SUM(o.TotalVAT) AS PaymentTotal, 0 AS ExciseTotal, 0 AS EcoTaxTotal, " &
                              "1 AS StoreReference, 0 AS IncludeInVATBook, '' AS VATDepartment, " &
-                             "SUM(o.Total) AS SubTotal20VAT, {1}SUM(o.TotalVAT) - SUM(o.Total) AS VatAmount20VAT, " &
+                             "SUM(o.Total) AS SubTotal20VAT, {1}SUM(o.TotalVAT) - {1}SUM(o.Total) AS VatAmount20VAT, " &
                              "0 AS SubTotal7VAT, 0 AS VatAmount7VAT, 0 AS SubTotal0VAT, 0 AS SubTotalVOD, " &
                              "0 AS SubTotalOther1, 0 AS SubTotalOther2, 0 AS SubTotalOther3, " &
                              "0 AS SubTotalOther4, 0 AS SubTotalOther5, 0 AS SubTotalOther6, " &
