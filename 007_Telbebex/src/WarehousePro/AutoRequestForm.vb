@@ -183,20 +183,11 @@ Public Class AutoRequestForm
 
                     Dim currentPartner As TPartner = m_partners.Partner
 
-                    ' A single match is taken directly. Anything else opens the partner browser.
-                    If m_partners.Find(tbPartners.Text.Trim, False) = INomenclature.SearchResultsType.SingleSelection Then
+                    ' A club card or a single match is taken directly. Anything else opens the partner browser.
+                    If m_partners.ClubCardDetected(tbPartners.Text.Trim) Then
                         tbPartners.Text = m_partners.Partner.Company
                         m_partnerID = m_partners.Partner.ID
-                    Else
-                        Dim form As New PartnersForm(m_partners, False, True)
-                        If form.ShowDialog() = Windows.Forms.DialogResult.OK Then
-                            tbPartners.Text = m_partners.Partner.Company
-                            m_partnerID = m_partners.Partner.ID
-                        End If
-                        form.Dispose()
-                    End If
-
-                    If m_partners.ClubCardDetected(tbPartners.Text.Trim) Then
+                    ElseIf m_partners.Find(tbPartners.Text.Trim, False) = INomenclature.SearchResultsType.SingleSelection Then
                         tbPartners.Text = m_partners.Partner.Company
                         m_partnerID = m_partners.Partner.ID
                     Else
@@ -474,6 +465,7 @@ Public Class AutoRequestForm
         Else
             sourcePriceGroup = CType(dbApplication.ExecuteScalar("SELECT PriceGroup FROM partners WHERE ID = ?", m_partners.Partner.ID), GoodPriceGroup)
         End If
+        m_partnerPriceGroup = sourcePriceGroup
 
         targetPriceGroup = CType(DirectCast(cmbObject.SelectedItem, DataRowView)("PriceGroup"), GoodPriceGroup)
 
