@@ -136,8 +136,7 @@ Namespace WarehousePro
                 End If
                 docNewRow("Qtty") = MIRound(CDbl(qtty), qttyRounding)
                 docNewRow("Price") = MIRound(CDbl(invoicePrice), priceRounding)
-                ' A missing payment method becomes 0. WriteTable converts every field with CStr,
-                ' which cannot turn DBNull into text.
+                ' A missing payment method becomes 0.
                 If Not readerInvoices("PaymentMethod") Is Nothing AndAlso Convert.DBNull IsNot readerInvoices("PaymentMethod") Then
                     docNewRow("PaymentMethod") = readerInvoices("PaymentMethod")
                 Else
@@ -993,6 +992,7 @@ Namespace WarehousePro
             Dim encode As Text.Encoding = Text.Encoding.GetEncoding(1251)
             Dim tableContent As System.IO.StreamWriter = New System.IO.StreamWriter(fileName, False, encode)
             Dim dtExportOldDoc As DataTable = dsExport.Tables(0)
+            Try
 
             For Each dataRowOldDoc As DataRow In dtExportOldDoc.Rows
                 For i As Integer = 0 To dtExportOldDoc.Columns.Count - 1
@@ -1001,15 +1001,17 @@ Namespace WarehousePro
                     ' would leave a trailing one on the column before it.
                     If dtExportOldDoc.Columns(i).ColumnName <> exceptColumn Then
                         If i = dtExportOldDoc.Columns.Count - 1 Then
-                            tableContent.Write(CStr(dataRowOldDoc(i)))
+                            tableContent.Write(If(dataRowOldDoc.IsNull(i), String.Empty, CStr(dataRowOldDoc(i))))
                         Else
-                            tableContent.Write(CStr(dataRowOldDoc(i)) + fieldSplitter)
+                            tableContent.Write(If(dataRowOldDoc.IsNull(i), String.Empty, CStr(dataRowOldDoc(i))) + fieldSplitter)
                         End If
                     End If
                 Next
                 tableContent.WriteLine()
             Next
-            tableContent.Close()
+            Finally
+                tableContent.Close()
+            End Try
         End Sub
 
         ''' <summary>
