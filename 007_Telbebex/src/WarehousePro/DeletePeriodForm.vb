@@ -234,6 +234,8 @@ Public Class DeletePeriodForm
 
             DialogResult = DialogResult.OK
             Close()
+        Else
+            MIMessageBox.Show(e.Error.Message, Dictionary.GetResource("mnuEditAdminServiceMenuDeletePeriod.Text"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Error)
         End If
     End Sub
 
