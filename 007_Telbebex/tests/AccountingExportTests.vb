@@ -225,6 +225,16 @@ Public Class AccountingExportTests
     End Sub
 
     <Fact>
+    Public Sub EDKWritesTheNetAmountOfInvoicesChosenByNumberWithVATIncluded()
+        Dim export As New EDKSoftwareExport(m_Database, True) With {.ExportFileName = OutputFile("EDK.txt")}
+        export.FillSaleInvoiceData(Number(0), Number(0))
+        export.ExportData()
+
+        ' With VAT in the price, the amount is 2 x (1.50 - 0.30) = 2.40, as the export by date gives.
+        AssertAmount(2.4, RecordOf(ReadRecords(export.ExportFileName, ";"c), 1, CStr(Number(0)))(10))
+    End Sub
+
+    <Fact>
     Public Sub AjurLWritesEachInvoiceAsATabSeparatedLine()
         Dim export As New AjurLExport(m_Database, False) With {.ExportFileName = OutputFile("Ajur-L.txt")}
         export.FillSaleInvoiceData(m_Day, m_Day)

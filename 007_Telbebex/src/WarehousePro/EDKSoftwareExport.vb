@@ -207,7 +207,7 @@ Public Class EDKSoftwareExport
                        & "p.TaxNo AS PartnerVATNumber, " _
                        & "p.Company AS PartnerName, " _
                        & "d.PaymentType AS PaymentType, " _
-                       & "SUM(o.Qtty * (o.PriceOut / (1 + o.VATOut))) AS DocumentAmount " _
+                       & "SUM(o.Qtty * (o.PriceOut - o.VATOut)) AS DocumentAmount " _
                        & "FROM operations o, documents d, partners p " _
                        & "WHERE o.OperType = d.OperType AND o.Acct = d.Acct AND o.PartnerID = p.ID " _
                        & "AND (o.OperType = ? OR o.OperType = ?) " & sqlFlter & " " _
@@ -317,14 +317,15 @@ Public Class EDKSoftwareExport
         ' application data folder. Code page 1251 keeps Cyrillic partner names as single bytes.
         Dim exportWriter As New IO.StreamWriter(IO.Path.Combine(CommonModule.GetApplicationDataPath, ExportFileName), False, exportEncoding)
 
+        Try
         For Each row As DataRow In tableExportData.Rows
             For colIndex As Integer = 0 To tableExportData.Columns.Count - 1
                 ' No separator follows the last column, so each line has one fewer ";" than
                 ' columns. Values are written as they are, without quoting.
                 If colIndex = tableExportData.Columns.Count - 1 Then
-                    exportWriter.Write(CStr(row(colIndex)))
+                    exportWriter.Write(If(IsDBNull(row(colIndex)), String.Empty, CStr(row(colIndex))))
                 Else
-                    exportWriter.Write(CStr(row(colIndex)) & fieldSplitter)
+                    exportWriter.Write(If(IsDBNull(row(colIndex)), String.Empty, CStr(row(colIndex))) & fieldSplitter)
                 End If
             Next
 
@@ -332,8 +333,10 @@ Public Class EDKSoftwareExport
             exportWriter.WriteLine()
         Next
 
+        Finally
         ' Closing the writer flushes the buffered text. Until then the file may be incomplete.
         exportWriter.Close()
+        End Try
 
     End Sub
 
