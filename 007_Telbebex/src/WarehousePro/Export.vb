@@ -95,6 +95,7 @@ Public Class Export : Implements IDisposable
         myFile = New System.IO.FileInfo(FullPath)
 
         Common.CommonModule.Busy(True)
+        Try
         Select Case myFile.Extension
             Case ".xls"
                 ExportToExcel_New(FullPath)
@@ -105,7 +106,11 @@ Public Class Export : Implements IDisposable
             Case ".csv" : ExportToTextFile(FullPath)
             Case ".html" : ExportToHTML(FullPath)
         End Select
+        Catch ex As Exception
+            ErrorReport.ShowError(ex, "Export.be", "")
+        Finally
         Common.CommonModule.Busy(False)
+        End Try
     End Sub
 
     Public Shared Sub ExportToExcel_New(ByVal fullPath As String)
@@ -152,7 +157,7 @@ Public Class Export : Implements IDisposable
             End If
 
             Dim Index As Integer = 0
-            For column As Integer = offset To table_end
+            For column As Integer = offset To offset + m_DataView.Table.Columns.Count - 1
                 ' Only table columns whose name matches a grid column are written. Index advances
                 ' only on a match, so the sheet columns are packed from B without gaps.
                 If m_ExportDataGridView.Columns.Contains(m_DataView.Table.Columns(column - offset).ColumnName) Then
@@ -162,12 +167,13 @@ Public Class Export : Implements IDisposable
                     ' Header row 3 plus one row per record. With 5 rows, the second exported
                     ' column gets "C3:C8".
                     r = ws.NewRange(GetEXCELColumn(offset + Index) + "3" + ":" + GetEXCELColumn(offset + Index) + CStr(3 + m_DataView.Count))
-                    ' Format and header come from the grid column at position Index. DirectCast
+                    ' Format and header come from the grid column whose name matches the table
+                    ' column. DirectCast
                     ' throws if that column is not an MIDataGridViewTextBoxColumn.
-                    r.Style.Format = (DirectCast(m_ExportDataGridView.Columns(Index), MIDataGridViewTextBoxColumn)).DefaultCellStyle.Format
+                    r.Style.Format = (DirectCast(m_ExportDataGridView.Columns(m_DataView.Table.Columns(column - offset).ColumnName), MIDataGridViewTextBoxColumn)).DefaultCellStyle.Format
                     r.Style.Apply()
 
-                    ws.Label(3, Index + 2) = m_ExportDataGridView.Columns(Index).HeaderText
+                    ws.Label(3, Index + 2) = m_ExportDataGridView.Columns(m_DataView.Table.Columns(column - offset).ColumnName).HeaderText
 
                     For row As Integer = 0 To m_DataView.Count - 1
 
@@ -603,6 +609,7 @@ Public Class Export : Implements IDisposable
 
             ' The HTML built above is the message body. The subject is fixed.
             Dim mail As New System.Net.Mail.MailMessage(From, ToMail, "Telbebex Warehouse Report", str)
+            mail.IsBodyHtml = True
             Dim smtp As New System.Net.Mail.SmtpClient(smtpServer)
             smtp.Send(mail)
         Catch ex As Exception
