@@ -350,4 +350,30 @@ Public Class AccountingExportTests
         Assert.Equal({"Sale", "5.04", "Cash"}, {payment.Element("OperType").Value, payment.Element("Qtty").Value, payment.Element("Type").Value})
     End Sub
 
+    <Fact>
+    Public Sub OneC2WithVATIncludedSkipsAConsignationAccountingOfTheDay()
+        ' A consignation accounting (OperType 42) of the bread on the same day, which the export with VAT included loads.
+        Dim acct As Integer = Number(2)
+        Dim partner As Integer = CInt(m_Database.ExecuteScalar("SELECT ID FROM partners WHERE Code = ?", "P" & Number(0)))
+        Dim location As Integer = CInt(m_Database.ExecuteScalar("SELECT ID FROM objects WHERE Code = ?", "O" & m_Key))
+        Dim user As Integer = CInt(m_Database.ExecuteScalar("SELECT ID FROM users WHERE Code = ?", "U" & m_Key))
+        m_Database.ExecuteNonQuery("INSERT INTO operations (OperType, Acct, GoodID, PartnerID, ObjectID, OperatorID, Qtty, Sign, PriceIn, PriceOut, " &
+                                   "VATIn, VATOut, Discount, CurrencyID, CurrencyRate, [Date], Lot, LotID, [Note], SrcDocID, UserID, UserRealTime) " &
+                                   "VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?)",
+                                   CInt(TOperType.ReceiveConsignationAccounting), acct, m_Goods(0), partner, location, user, 1, 0, 1.0, 1.5,
+                                   0.2, 0.3, 0, 1, 1, m_Day, " ", 1, String.Empty, 0, user, m_Day.AddHours(11))
+        Try
+            Dim export As New ExportTo1C_v2(m_Database, True, True, 1) With {.ExportFileName = OutputFile("whpro.xml")}
+            export.FillPurchaseInvoiceData(m_Day, m_Day)
+            export.ExportData()
+
+            ' Operations holds only whole documents, the two sales, and the payments, which follow them inside it.
+            Dim operations As XElement = XDocument.Load(export.ExportFileName).Root.Element("Operations")
+            Assert.Equal({"Sale", "Sale", "Payments"}, operations.Elements().Select(Function(e) e.Name.LocalName))
+            Assert.Equal({CStr(Number(0)), CStr(Number(1))}, operations.Elements("Sale").Select(Function(e) e.Element("Number").Value))
+        Finally
+            m_Database.ExecuteNonQuery("DELETE FROM operations WHERE OperType = ? AND Acct = ?", CInt(TOperType.ReceiveConsignationAccounting), acct)
+        End Try
+    End Sub
+
 End Class

@@ -1,6 +1,7 @@
 Imports System.Xml
 Imports Telbebex.Common
 Imports System.Text
+Imports System.Globalization
 
 Namespace WarehousePro
 ''' <summary>
@@ -46,6 +47,7 @@ Public Class ExportTo1C_v2
         ' Encoding.Default is the machine's ANSI code page, so the file's encoding follows the
         ' system settings. An existing file with this name is overwritten.
         Dim xmlWriter As New XmlTextWriter(ExportFileName, Encoding.Default)
+        Try
 
         xmlWriter.WriteStartDocument()
 
@@ -77,7 +79,9 @@ Public Class ExportTo1C_v2
 
         xmlWriter.WriteEndDocument()
 
+        Finally
         xmlWriter.Close()
+        End Try
 
     End Sub
 
@@ -359,10 +363,11 @@ Public Class ExportTo1C_v2
                 ' A document whose rows are not adjacent is written as several elements with the
                 ' same Number.
                 If prevAcct <> CInt(operRow("Acct")) OrElse prevOperType <> CInt(operRow("OperType")) Then
-                    ' Type 8 rows never open a document, and since prevAcct and prevOperType are
-                    ' not updated, every type 8 row reaches this branch and is skipped. Their only
-                    ' use is the transfer source lookup below.
-                    If CInt(operRow("OperType")) = 8 Then
+                    ' Type 8 and 42 rows never open a document, and since prevAcct and prevOperType
+                    ' are not updated, every such row reaches this branch and is skipped. Type 8
+                    ' rows serve only the transfer source lookup below; type 42 has no document
+                    ' element to be written in.
+                    If CInt(operRow("OperType")) = 8 OrElse CInt(operRow("OperType")) = 42 Then
                         Continue For
                     End If
                     ' The first document has nothing to close. Each later one first closes the
@@ -419,21 +424,23 @@ Public Class ExportTo1C_v2
 
                 xmlWriter.WriteStartElement("Row") 'Operation row node
                 xmlWriter.WriteElementString("GoodID", operRow("GoodID").ToString) 'Operation row good
-                ' ToString uses the current culture. Decimal separators in the operation rows can
-                ' therefore differ between machines, unlike the values that WriteXml writes.
-                xmlWriter.WriteElementString("Qtty", operRow("Qtty").ToString) 'Operation row quantity
-                xmlWriter.WriteElementString("PriceIn", operRow("PriceIn").ToString) 'Operation row Price In
-                xmlWriter.WriteElementString("PriceOut", operRow("PriceOut").ToString) 'Operation row Price Out
-                xmlWriter.WriteElementString("VATIn", operRow("VATIn").ToString) 'VAT of PriceIn
-                xmlWriter.WriteElementString("VATOut", operRow("VATOut").ToString) 'VAT of PriceOut
-                xmlWriter.WriteElementString("Discount", operRow("Discount").ToString) 'Operation row Discount
+                ' Numbers are written with the invariant culture, so decimal separators in the
+                ' operation rows match the values that WriteXml writes.
+                xmlWriter.WriteElementString("Qtty", Convert.ToString(operRow("Qtty"), CultureInfo.InvariantCulture)) 'Operation row quantity
+                xmlWriter.WriteElementString("PriceIn", Convert.ToString(operRow("PriceIn"), CultureInfo.InvariantCulture)) 'Operation row Price In
+                xmlWriter.WriteElementString("PriceOut", Convert.ToString(operRow("PriceOut"), CultureInfo.InvariantCulture)) 'Operation row Price Out
+                xmlWriter.WriteElementString("VATIn", Convert.ToString(operRow("VATIn"), CultureInfo.InvariantCulture)) 'VAT of PriceIn
+                xmlWriter.WriteElementString("VATOut", Convert.ToString(operRow("VATOut"), CultureInfo.InvariantCulture)) 'VAT of PriceOut
+                xmlWriter.WriteElementString("Discount", Convert.ToString(operRow("Discount"), CultureInfo.InvariantCulture)) 'Operation row Discount
                 xmlWriter.WriteEndElement() 'Operation row node end
             Next
 
-            ' Closes the Items and document elements of the last document. The Operations element
-            ' stays open until Export closes it.
-            xmlWriter.WriteEndElement() 'Operation goods root node end
-            xmlWriter.WriteEndElement() 'Operation node end
+            ' Closes the Items and document elements of the last document, where one was opened.
+            ' The Operations element stays open until Export closes it.
+            If Not isFirst Then
+                xmlWriter.WriteEndElement() 'Operation goods root node end
+                xmlWriter.WriteEndElement() 'Operation node end
+            End If
         End If
     End Sub
 
