@@ -267,6 +267,7 @@ tbCashStatementFrom.KeyDown, tbCashStatementTo.KeyDown
                         tb.Text = c.MyCalendar.Date.ToString("d", SystemDTFI)
                         tb.Tag = c.MyCalendar.Date.ToShortDateString
                     End If
+                    c.Dispose()
                 End If
                 Exit Sub
         End Select
@@ -298,6 +299,7 @@ tbCashStatementFrom.KeyDown, tbCashStatementTo.KeyDown
             sender.Text = picker.MyCalendar.SystemDate
             sender.Tag = picker.MyCalendar.Date.ToShortDateString
         End If
+        picker.Dispose()
     End Sub
 
     Private Sub tbDateAll_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles _
@@ -306,7 +308,9 @@ tbDebitNotesDateFrom.KeyPress, tbDebitNotesDateTo.KeyPress, _
 tbSaleDateFrom.KeyPress, tbSaleDateTo.KeyPress, _
 tbInvINDateFrom.KeyPress, tbInvINDateTo.KeyPress, _
 tbInvOUTDateFrom.KeyPress, tbInvOUTDateTo.KeyPress, tbDeliveryDateFrom.KeyPress, tbDeliveryDateTo.KeyPress, _
-tbCashStatementFrom.KeyPress
+tbCashStatementFrom.KeyPress, tbCashStatementTo.KeyPress, _
+tbReceiveCreditNotesDateFrom.KeyPress, tbReceiveCreditNotesDateTo.KeyPress, _
+tbReceiveDebitNotesDateFrom.KeyPress, tbReceiveDebitNotesDateTo.KeyPress
         ' Browse boxes reject every typed character, Backspace included. Other boxes accept typing
         ' normally.
         If DirectCast(sender, Telbebex.Controls.MITextBox).BrowseButton Then e.Handled = True Else e.Handled = False
