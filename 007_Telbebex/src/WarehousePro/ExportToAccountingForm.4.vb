@@ -15,8 +15,8 @@ Partial Public Class ExportToAccountingForm
     ''' </summary>
     Private Sub btnOK_Click(sender As Object, e As System.EventArgs) Handles btnOK.Click
         If Not ValidateForm() Then Exit Sub
-        CommonModule.Busy(True)
         If DirectCast(cmbProduct.SelectedItem, ComboItem).Value = -1 Then Exit Sub
+        CommonModule.Busy(True)
         Dim AccountingProduct As IAccountingExport
         ' FilterObject is passed to every partner-aware Fill call, even when it is 0 or less. Only
         ' the Delta constructor switches on it.
