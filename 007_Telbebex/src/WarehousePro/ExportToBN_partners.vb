@@ -70,6 +70,7 @@ Public Class ExportToBN_partners
 
             Try
                 name = CStr(dbApplication.ExecuteScalar(queryGroupName, groupCode))
+                If name Is Nothing Then name = String.Empty
                 partnersCodesCache.Add(groupCode, name)
             Catch ex As Exception
                 Return "ПАРТНЬОРИ"
@@ -131,7 +132,7 @@ Public Class ExportToBN_partners
         Dim windows1251 As Text.Encoding = System.Text.Encoding.GetEncoding(1251)
         ' The name is relative, so the file lands in the current working directory and replaces
         ' any existing file.
-        Dim fileWriter As New IO.StreamWriter(ExportFileName, False, windows1251)
+        Using fileWriter As New IO.StreamWriter(ExportFileName, False, windows1251)
 
         Dim fieldValue As String
 
@@ -141,7 +142,7 @@ Public Class ExportToBN_partners
             fileWriter.Write(i.ToString & fieldSplitter)
 
             For j As Integer = 0 To tablePartners.Columns.Count - 1
-                fieldValue = CStr(rowData(j))
+                fieldValue = Convert.ToString(rowData(j))
 
                 ' Модифициране на полетата
                 ' Kod Firma - Office
@@ -206,6 +207,7 @@ Public Class ExportToBN_partners
         Next
 
         fileWriter.Close()
+        End Using
     End Sub
 
     ''' <Summary>
