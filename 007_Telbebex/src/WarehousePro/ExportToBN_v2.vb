@@ -772,6 +772,7 @@ Public Class ExportToBN_v2
         Dim isDebit As StreamWriter = Nothing
         Dim isCredit As StreamWriter = Nothing
 
+        Try
         With tableExport
             For Each row As DataRow In .Rows
                 ' These codes must match the DocType literals in the Fill queries. Codes 01 and 11
@@ -802,19 +803,20 @@ Public Class ExportToBN_v2
                 ' settings.
                 For count As Integer = 0 To .Columns.Count - 1
                     If count = .Columns.Count - 1 Then
-                        isDebit.Write(CStr(row(count)))
+                        isDebit.Write(If(row.IsNull(count), String.Empty, CStr(row(count))))
                     Else
-                        isDebit.Write(CStr(row(count)) & fieldSplitter)
+                        isDebit.Write(If(row.IsNull(count), String.Empty, CStr(row(count))) & fieldSplitter)
                     End If
                 Next
                 isDebit.WriteLine()
             Next
         End With
-
+        Finally
         ' Close flushes the buffered output. Without it, the end of each file could be missing.
         If isSalesFileOpen IsNot Nothing Then isSalesFileOpen.Close()
         If isNotesFileOpen IsNot Nothing Then isNotesFileOpen.Close()
         If isCredit IsNot Nothing Then isCredit.Close()
+        End Try
     End Sub
 #End Region
 
