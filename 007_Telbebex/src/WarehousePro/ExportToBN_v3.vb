@@ -274,6 +274,7 @@ Namespace WarehousePro
             Dim swDebitNote As StreamWriter = Nothing
             Dim fileStream As StreamWriter = Nothing
 
+            Try
             For Each row As DataRow In tableHeaderData.Rows
                 Dim docType As Integer = CInt(row("DocumentType"))
 
@@ -308,9 +309,11 @@ Namespace WarehousePro
                 Next
             Next
 
+            Finally
             If swSalesInvoice IsNot Nothing Then swSalesInvoice.Close()
             If swCreditNote IsNot Nothing Then swCreditNote.Close()
             If swDebitNote IsNot Nothing Then swDebitNote.Close()
+            End Try
 
             detailsView.Dispose()
 
@@ -324,11 +327,12 @@ Namespace WarehousePro
             Dim fieldValue As String
             Dim swPayments As New StreamWriter(PaymentsFileName, False, encoding)
 
+            Try
             With tablePayments
                 For Each row As DataRow In .Rows
                     ' Fields go out in the order InitPaymentsTable adds the columns.
                     For i As Integer = 0 To .Columns.Count - 1
-                        fieldValue = CStr(row(i))
+                        fieldValue = If(row.IsNull(i), String.Empty, CStr(row(i)))
 
                         Select Case row.Table.Columns(i).ColumnName
                             ' DocDate holds the payment date as text in a String column, so it is
@@ -348,7 +352,9 @@ Namespace WarehousePro
                 Next
             End With
 
+            Finally
             swPayments.Close()
+            End Try
         End Sub
 
 #Region "Purchase"
@@ -665,7 +671,7 @@ Namespace WarehousePro
 
             With row
                 For i As Integer = 0 To .Table.Columns.Count - 1
-                    fieldValue = CStr(row(i))
+                    fieldValue = If(row.IsNull(i), String.Empty, CStr(row(i)))
 
                     Select Case .Table.Columns(i).ColumnName
                         Case "InvoiceDate" : fieldValue = CDate(row(i)).ToString(DATEFORMAT)
