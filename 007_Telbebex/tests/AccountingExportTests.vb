@@ -195,6 +195,18 @@ Public Class AccountingExportTests
     End Sub
 
     <Fact>
+    Public Sub BusinessNavigator4WritesAPartnerWithoutTaxNumberAndBulstatWithEmptyFields()
+        m_Database.ExecuteNonQuery("UPDATE partners SET TaxNo = NULL, Bulstat = NULL WHERE Code = ?", "P" & Number(1))
+        Dim export As New ExportToBN_v4(m_Database, False) With {.SalesFileName = OutputFile("PRODAJBI.TXT")}
+        export.FillSaleInvoiceData(m_Day, m_Day)
+        export.ExportData()
+
+        Dim cheese As String() = RecordOf(ReadRecords(export.SalesFileName, "|"c), 0, InvoiceNumber(1))
+        Assert.Equal({InvoiceNumber(1), m_Day.ToString("yyyyMMdd"), "Client " & Number(1), "", ""}, cheese.Take(5))
+        AssertAmount(5.04, cheese(7))
+    End Sub
+
+    <Fact>
     Public Sub BusinessNavigatorPartnersWritesEachPartner()
         Dim export As New ExportToBN_partners(m_Database) With {.ExportFileName = OutputFile("KONTRAG.TXT")}
         export.ExportData()

@@ -755,6 +755,7 @@ Public Class ExportToBN_v4 : Implements IAccountingExport
         Dim swCreditNotes As StreamWriter = Nothing
         Dim swCurrent As StreamWriter = Nothing
 
+        Try
         With tableExport 'tableExport contains different document types and should be split into streams
             For Each dRow As DataRow In .Rows
                 ' Purchases ('11') and sales ('01') share SalesFileName. Every row the Fill
@@ -806,9 +807,9 @@ Public Class ExportToBN_v4 : Implements IAccountingExport
                             swCurrent.Write(fieldSplitter)
                         End If
                     ElseIf col = .Columns.Count - 1 Then
-                        swCurrent.Write(CStr(dRow(col)))
+                        swCurrent.Write(If(dRow.IsNull(col), String.Empty, CStr(dRow(col))))
                     Else
-                        swCurrent.Write(CStr(dRow(col)) & fieldSplitter)
+                        swCurrent.Write(If(dRow.IsNull(col), String.Empty, CStr(dRow(col))) & fieldSplitter)
                     End If
                 Next
                 ' One line per table row, so each document group becomes exactly one line in its
@@ -816,9 +817,10 @@ Public Class ExportToBN_v4 : Implements IAccountingExport
                 swCurrent.WriteLine()
             Next
         End With
+        Finally
 
-        ' Writers are closed only here, after every row is written. Closing flushes their buffered
-        ' text to the files.
+        ' Writers are closed here, after every row is written or when writing stops early. Closing
+        ' flushes their buffered text to the files.
         If (Not swSales Is Nothing) Then
             swSales.Close()
         End If
@@ -828,6 +830,7 @@ Public Class ExportToBN_v4 : Implements IAccountingExport
         If (Not swDebitNotes Is Nothing) Then
             swDebitNotes.Close()
         End If
+        End Try
     End Sub
 
 #End Region
