@@ -69,6 +69,19 @@ Public Class DeviceManagerTests
     End Sub
 
     <Fact>
+    Public Sub PaymentReceipt_PaidPartInCashPartByCard_PrintsBothAmounts()
+        ' 0.70 + 0.10 comes out a hair below the 0.80 paid in floating point.
+        Dim receipt As New WarehousePro.CashReceipt With {.PaidCash = 0.7, .PaidCard = 0.1}
+        Dim config As New Configuration() With {.ActiveUserID = m_UserID, .FPPrintSource = Configuration.TPrintReceiptSource.PrintToDeviceManager}
+        Assert.True(New WarehousePro.FiscalPrinterController(m_Database, config).PrintSingleLineReceipt(
+            "Paid", False, 0.8, Common.CommonModule.TPaymentType.Cash, Common.CommonModule.TOperType.Sale, m_Key, "B", 0.2, receipt))
+
+        Assert.Contains("TOTAL 0.80", Journal())
+        Assert.Contains("PAID Cash 0.70", Journal())
+        Assert.Contains("PAID Card 0.10", Journal())
+    End Sub
+
+    <Fact>
     Public Sub PayIn_PrintedAndRecordedInTheCashBook()
         m_Form.Controls.Find("tbSum", True)(0).Text = "12.50"
         Click("btnPayIn")

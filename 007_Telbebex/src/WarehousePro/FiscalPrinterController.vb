@@ -98,7 +98,10 @@ Public Class FiscalPrinterController
         End If
 
         ' Send request to printer.
-        Return PrintReceiptObject.PrintPartialReceipt(receipt, printReceiptRequestInfo, isLastPayment)
+        Dim returnValue As Boolean = PrintReceiptObject.PrintPartialReceipt(receipt, printReceiptRequestInfo, isLastPayment)
+        PrintReceiptObject.Dispose()
+
+        Return returnValue
     End Function
 
     ''' <summary>
@@ -310,10 +313,10 @@ Public Class FiscalPrinterController
             receipt.Total = paidamount
 
 
-            ' Paid amounts that already add up exactly to the total are kept. Otherwise only the
+            ' Paid amounts that add up to the total, both rounded to 2 places, are kept. Otherwise only the
             ' payType field is overwritten with the total, and amounts already set on other types
             ' stay. PaidAdvanced is not part of this sum.
-            If (receipt.PaidCash + receipt.PaidCard + receipt.PaidBank + receipt.PaidVoucher + receipt.PaidElectronicPoints + receipt.PaidOther1 + receipt.PaidOther2 + receipt.PaidOther3 + receipt.PaidOther4) <> receipt.Total Then
+            If Common.CommonModule.MIRound(receipt.PaidCash + receipt.PaidCard + receipt.PaidBank + receipt.PaidVoucher + receipt.PaidElectronicPoints + receipt.PaidOther1 + receipt.PaidOther2 + receipt.PaidOther3 + receipt.PaidOther4, 2) <> Common.CommonModule.MIRound(receipt.Total, 2) Then
                 Select Case payType
                     Case Common.CommonModule.TPaymentType.Cash
                         receipt.PaidCash = paidamount
@@ -444,6 +447,7 @@ Public Class FiscalPrinterController
             rdOps = dbApplication.ExecuteReader(cmd, CInt(Common.CommonModule.TOperType.Sale), CInt(Common.CommonModule.TOperType.ConsignationAccounting))
         End If
 
+        Try
         Do While rdOps.Read
             line = New ReceiptLine
 
@@ -463,7 +467,9 @@ Public Class FiscalPrinterController
 
             receipt.ReceiptLines.Add(line)
         Loop
-        rdOps.Close()
+        Finally
+            rdOps.Close()
+        End Try
 
         ' For several documents Total is left at its default. The sum uses the same price choice
         ' as the lines, e.g. 2 x 5.00 + 1 x 3.00 gives 13.00.
@@ -604,8 +610,10 @@ Public Class FiscalPrinterController
                 PrintReceiptObject = Nothing
         End Select
 
-        returnValue = PrintReceiptObject.IsConnected
-        PrintReceiptObject.Dispose()
+        If Not PrintReceiptObject Is Nothing Then
+            returnValue = PrintReceiptObject.IsConnected
+            PrintReceiptObject.Dispose()
+        End If
 
         Return returnValue
     End Function
