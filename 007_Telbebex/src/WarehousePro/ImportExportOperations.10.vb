@@ -226,11 +226,11 @@ Partial Public Class ImportExportOperations
                         ' This rebuilds the pre-discount unit price from the discounted priceout
                         ' and keeps the difference. For example, priceout 90 with discount 10
                         ' gives 90 / 0.9 - 90 = 10.00. A 100% discount is special-cased because
-                        ' the divisor would be zero. The amount is added once per row and is not
-                        ' scaled by qtty.
+                        ' the divisor would be zero. The per-unit amount is multiplied by qtty
+                        ' when it is added.
                         DiscountPercent = CDec(CommonModule.MIRound((((PriceOutValue) / (1 - (DiscountValue / 100))) - (PriceOutValue)), 2))  ''discount with vat dds
                     End If
-                    orderField.OrderDiscount = (CDec(orderField.OrderDiscount) + DiscountPercent).ToString("F2")
+                    orderField.OrderDiscount = (CDec(orderField.OrderDiscount) + CDec(CommonModule.MIRound(CDbl(row.Item("qtty")), 2)) * DiscountPercent).ToString("F2")
                     ' This accumulates only when VATPrice is set. Otherwise the added term is
                     ' zero.
                     orderField.OrderVat = CDec(CDec(orderField.OrderVat) + CommonModule.MIRound(CDbl(row.Item("qtty")), 2) * CommonModule.MIRound(CDbl(IIf(config.VATPrice, row.Item("vatout"), 0)), 2)).ToString("F2")
