@@ -145,6 +145,35 @@ Public Class ImportExportTests
         Assert.Equal("P-" & m_Key, payment("Code"))
     End Sub
 
+    <Fact>
+    Public Sub PriceBoxesSavedCheckedByAnotherUser_StayClearedForAUserOfLevel0()
+        ' A user of level 1 checks both price boxes of the import and closes the window, which keeps them; then the
+        ' same user is set to level 0 and opens it again.
+        Dim ids As Integer() = AddNomenclatures(m_Database)
+        Dim config As New Configuration() With {.ActiveUserID = ids(2), .Country = TCountry.Bulgaria}
+        Try
+            For Each level As Integer In {1, 0}
+                m_Database.ExecuteNonQuery("UPDATE users SET UserLevel = ? WHERE ID = ?", level, ids(2))
+                Using messages As Timer = DocumentsTestData.CloseMessages(m_Messages)
+                    Using form As New ImportExportOperations(m_Database, config, "Tester")
+                        form.Show()
+                        If level = 1 Then
+                            Part(Of CheckBox)(form, "chbCopyPriceIn").Checked = True
+                            Part(Of CheckBox)(form, "chbCopyPriceOut").Checked = True
+                            form.Close()
+                        Else
+                            Assert.False(Part(Of CheckBox)(form, "chbCopyPriceIn").Checked)
+                            Assert.False(Part(Of CheckBox)(form, "chbCopyPriceOut").Checked)
+                        End If
+                    End Using
+                End Using
+            Next
+        Finally
+            ' The kept boxes would else be checked in the next window of another test.
+            Telbebex.Common.Serialization.Delete("tbpImport.dat")
+        End Try
+    End Sub
+
     ''' <summary>Types the file's name in the next file window (Mono's open or save window) and confirms it, as the user does.</summary>
     Private Shared Function ChooseFile(ByVal fileName As String) As Timer
         Dim timer As New Timer() With {.Interval = 100}

@@ -178,9 +178,11 @@ Partial Public Class ImportExportOperations
         ' saved value overrides the " 0" and index 0 defaults.
         Telbebex.Common.Serialization.Restore("tbpCurrent.dat", Me, tabImportExport)
 
-        ' The price boxes are restored after being locked above, so their checked state can come
-        ' from the saved file rather than the lock.
+        ' The price boxes are restored after being locked above, so a locked box is cleared again
+        ' after the restore.
         Telbebex.Common.Serialization.Restore("tbpImport.dat", Me, chbCopyFromRemovable, chbCopyPriceIn, chbCopyPriceOut)
+        If Not chbCopyPriceIn.Enabled Then chbCopyPriceIn.Checked = False
+        If Not chbCopyPriceOut.Enabled Then chbCopyPriceOut.Checked = False
 
         Telbebex.Common.Serialization.Restore("tbpExport.dat", Me, cmbSaleDocorDate, cmbDeliveryDocorDate, cmbTransferDocorDate, cmbWasteDocorDate, cmbWriteOutDocorDate, _
                                               cmbOfferDocorDate, cmbRequestDocorDate, cmbProformDocorDate, cmbRefundDocOrDate, cmbCashBookDate, tbSaleFrom, tbSaleTo, tbDeliveryFrom, tbDeliveryTo, tbTransferFrom, tbTransferTo, _
