@@ -295,7 +295,7 @@ Partial Public Class ImportExportOperations
 					' unchanged. For example, with a highest type 1/42 account of 120 and
 					' documents (2,5), (1,7), (2,9), the numbers are 121, then 122 which goes
 					' unused, then 123.
-					Dim keyDocs As String = Rw("operations_OperType").ToString & Rw("operations_Acct").ToString
+					Dim keyDocs As String = Rw("operations_OperType").ToString & "|" & Rw("operations_Acct").ToString
 					If Not Ht.Contains(keyDocs) Then
 						Ht.Add(keyDocs, keyDocs)
 						accountNumber += 1
