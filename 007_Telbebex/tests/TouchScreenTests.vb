@@ -220,6 +220,27 @@ Public Class TouchScreenTests
     End Sub
 
     <Fact>
+    Public Sub UserButton_WithAnotherCashiersPassword_SwitchesTheCashier()
+        Dim otherUserID As Integer = TestData.AddUser(m_Database, m_Key + 1)
+        Try
+            m_Database.ExecuteNonQuery("UPDATE users SET Password = ? WHERE ID = ?", Nomenclatures.Users.EncryptText("p" & m_Key), otherUserID)
+            Using main As MainForm = TestData.OpenMainWindow(m_UserID)
+                Dim documents As ToolStripMenuItem = main.MainMenuStrip.Items.OfType(Of ToolStripMenuItem)().First(Function(menu) menu.Text = "&Documents")
+                documents.DropDownItems.OfType(Of ToolStripMenuItem)().First(Function(item) item.Text = "Touch-screen &POS").PerformClick()
+                Dim form As TouchScreenNewForm = Assert.Single(main.MdiChildren.OfType(Of TouchScreenNewForm)())
+                ' User focuses the password box (its Enter ended the POS), the password, OK.
+                Tap(Find(Of Control)(form, "btnUser"))
+                Find(Of TextBox)(form, "tbPassword").Text = "p" & m_Key
+                Tap(Find(Of Control)(form, "btnOKOperation"))
+
+                Assert.Equal(otherUserID, main.Config.ActiveUserID)
+            End Using
+        Finally
+            TestData.Remove(m_Database, m_Key + 1)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Refund_OfASale_GoesToTheSmartPrinterWithTheReceiptItReverses()
         Dim key As Integer = TestData.UniqueNumber()
         Dim refund As Refund = Nothing

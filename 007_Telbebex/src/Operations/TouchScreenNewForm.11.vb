@@ -440,21 +440,21 @@ Partial Public Class TouchScreenNewForm
     End Sub
 
     Private Sub tbNomenclaturesFilter_Enter(sender As Object, e As System.EventArgs) Handles tbPassword.Enter, tbNomenclaturesFilter.Enter
-        If ControlOnFocus.Count > 0 Then
+        If CommonModule.ControlOnFocus.Count > 0 Then
             ' The control is pushed only if it is not already on top, so re-entering the same box
             ' adds no duplicate. Leave pops one entry.
-            If ControlOnFocus.Peek.GetHashCode <> sender.GetHashCode Then
-                ControlOnFocus.Push(sender)
+            If CommonModule.ControlOnFocus.Peek.GetHashCode <> sender.GetHashCode Then
+                CommonModule.ControlOnFocus.Push(sender)
             End If
         Else
-            ControlOnFocus.Push(sender)
+            CommonModule.ControlOnFocus.Push(sender)
         End If
     End Sub
 
     Private Sub tbNomenclaturesFilter_Leave(sender As Object, e As EventArgs) Handles tbPassword.Leave, tbNomenclaturesFilter.Leave
         ' Pop on an empty stack would throw.
-        If ControlOnFocus.Count > 0 Then
-            ControlOnFocus.Pop()
+        If CommonModule.ControlOnFocus.Count > 0 Then
+            CommonModule.ControlOnFocus.Pop()
         End If
     End Sub
 

@@ -359,6 +359,11 @@ Namespace Common
                 Return item
             End Function
 
+            ''' <summary>The last pushed control (or cell), left on the stack.</summary>
+            Public Function Peek() As Object
+                Return m_items.Peek()
+            End Function
+
             Public ReadOnly Property Count As Integer
                 Get
                     Return m_items.Count
