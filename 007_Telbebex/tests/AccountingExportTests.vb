@@ -66,6 +66,18 @@ Public Class AccountingExportTests
                                    acct, CInt(TOperType.Sale), partner, qtty * (priceOut + vatOut), 1, 1, m_Day, user, location, 1, m_Day, m_Day.AddHours(10))
     End Sub
 
+    ''' <summary>A row of the bread (1.00 in, 1.50 out, VAT 0.30 out) for the first client, at the given hour of the day.</summary>
+    Private Sub AddBreadRow(ByVal operType As TOperType, ByVal acct As Integer, ByVal qtty As Double, ByVal sign As Integer, ByVal vatIn As Double, ByVal hour As Integer)
+        Dim partner As Integer = CInt(m_Database.ExecuteScalar("SELECT ID FROM partners WHERE Code = ?", "P" & Number(0)))
+        Dim location As Integer = CInt(m_Database.ExecuteScalar("SELECT ID FROM objects WHERE Code = ?", "O" & m_Key))
+        Dim user As Integer = CInt(m_Database.ExecuteScalar("SELECT ID FROM users WHERE Code = ?", "U" & m_Key))
+        m_Database.ExecuteNonQuery("INSERT INTO operations (OperType, Acct, GoodID, PartnerID, ObjectID, OperatorID, Qtty, Sign, PriceIn, PriceOut, " &
+                                   "VATIn, VATOut, Discount, CurrencyID, CurrencyRate, [Date], Lot, LotID, [Note], SrcDocID, UserID, UserRealTime) " &
+                                   "VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?)",
+                                   CInt(operType), acct, m_Goods(0), partner, location, user, qtty, sign, 1.0, 1.5,
+                                   vatIn, 0.3, 0, 1, 1, m_Day, " ", 1, String.Empty, 0, user, m_Day.AddHours(hour))
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Threading.Thread.CurrentThread.CurrentCulture = m_Culture
         For offset As Integer = 0 To 1
@@ -289,14 +301,7 @@ Public Class AccountingExportTests
         Telbebex.Security.UserSecurity.Security.Database = m_Database
         ' A credit note of its own number for the bread: 2 x 1.50 (VAT 0.30 each) = 3.00 + 0.60 = 3.60.
         Dim acct As Integer = Number(2)
-        Dim partner As Integer = CInt(m_Database.ExecuteScalar("SELECT ID FROM partners WHERE Code = ?", "P" & Number(0)))
-        Dim location As Integer = CInt(m_Database.ExecuteScalar("SELECT ID FROM objects WHERE Code = ?", "O" & m_Key))
-        Dim user As Integer = CInt(m_Database.ExecuteScalar("SELECT ID FROM users WHERE Code = ?", "U" & m_Key))
-        m_Database.ExecuteNonQuery("INSERT INTO operations (OperType, Acct, GoodID, PartnerID, ObjectID, OperatorID, Qtty, Sign, PriceIn, PriceOut, " &
-                                   "VATIn, VATOut, Discount, CurrencyID, CurrencyRate, [Date], Lot, LotID, [Note], SrcDocID, UserID, UserRealTime) " &
-                                   "VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?)",
-                                   CInt(TOperType.CreditNote), acct, m_Goods(0), partner, location, user, 2, 1, 1.0, 1.5,
-                                   0, 0.3, 0, 1, 1, m_Day, " ", 1, String.Empty, 0, user, m_Day.AddHours(10))
+        AddBreadRow(TOperType.CreditNote, acct, 2, 1, 0, 10)
         m_Database.ExecuteNonQuery("INSERT INTO documents (Acct, OperType, InvoiceNumber, InvoiceDate, DocumentType, PaymentType, TaxDate, Place) VALUES (?, ?, ?, ?, ?, ?, ?, ?)",
                                    acct, CInt(TOperType.CreditNote), InvoiceNumber(2), m_Day, 0, 1, m_Day, "Sofia")
         Try
@@ -366,14 +371,7 @@ Public Class AccountingExportTests
     Public Sub OneC2WithVATIncludedSkipsAConsignationAccountingOfTheDay()
         ' A consignation accounting (OperType 42) of the bread on the same day, which the export with VAT included loads.
         Dim acct As Integer = Number(2)
-        Dim partner As Integer = CInt(m_Database.ExecuteScalar("SELECT ID FROM partners WHERE Code = ?", "P" & Number(0)))
-        Dim location As Integer = CInt(m_Database.ExecuteScalar("SELECT ID FROM objects WHERE Code = ?", "O" & m_Key))
-        Dim user As Integer = CInt(m_Database.ExecuteScalar("SELECT ID FROM users WHERE Code = ?", "U" & m_Key))
-        m_Database.ExecuteNonQuery("INSERT INTO operations (OperType, Acct, GoodID, PartnerID, ObjectID, OperatorID, Qtty, Sign, PriceIn, PriceOut, " &
-                                   "VATIn, VATOut, Discount, CurrencyID, CurrencyRate, [Date], Lot, LotID, [Note], SrcDocID, UserID, UserRealTime) " &
-                                   "VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?)",
-                                   CInt(TOperType.ReceiveConsignationAccounting), acct, m_Goods(0), partner, location, user, 1, 0, 1.0, 1.5,
-                                   0.2, 0.3, 0, 1, 1, m_Day, " ", 1, String.Empty, 0, user, m_Day.AddHours(11))
+        AddBreadRow(TOperType.ReceiveConsignationAccounting, acct, 1, 0, 0.2, 11)
         Try
             Dim export As New ExportTo1C_v2(m_Database, True, True, 1) With {.ExportFileName = OutputFile("whpro.xml")}
             export.FillPurchaseInvoiceData(m_Day, m_Day)

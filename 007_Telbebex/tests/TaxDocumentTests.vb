@@ -44,6 +44,8 @@ Public Class TaxDocumentTests
     <Fact>
     Public Sub Invoice_OfASavedSale_IsSavedAndPrintedWithItsTotalAndVAT()
         Dim invoiceNumber As String = m_Key.ToString("0000000000")
+        ' Note2 of the buyer is empty (NULL), as a partner saved without it.
+        m_Database.ExecuteNonQuery("UPDATE partners SET Note2 = NULL WHERE ID = ?", m_Key)
         Dim config As Configuration = DocumentsTestData.NewConfig(m_Database, m_Key, Configuration.TStandartPrint.Ever)
         Dim document As New TaxDocument(m_Database, m_Database, config, TOperType.Sale)
         document.Details = New TaxDocument.DocumentDetails With {.Acct = m_Key, .OperType = TOperType.Sale, .PartnerID = m_Key,
@@ -73,25 +75,6 @@ Public Class TaxDocumentTests
         Assert.Equal(invoiceNumber, header.Element("InvoiceNo").Value.Trim())
         Assert.Equal(30.0, Number(header.Element("Total")), 2)
         Assert.Equal(5.0, Number(data.Descendants("VatGroups").Single().Element("VATSubTotal")), 2)
-    End Sub
-
-    <Fact>
-    Public Sub Invoice_ForABuyerWithoutNote2_IsSaved()
-        ' Note2 of the buyer is empty (NULL), as a partner saved without it.
-        m_Database.ExecuteNonQuery("UPDATE partners SET Note2 = NULL WHERE ID = ?", m_Key)
-        Dim config As Configuration = DocumentsTestData.NewConfig(m_Database, m_Key, Configuration.TStandartPrint.Never)
-        Dim document As New TaxDocument(m_Database, m_Database, config, TOperType.Sale)
-        document.Details = New TaxDocument.DocumentDetails With {.Acct = m_Key, .OperType = TOperType.Sale, .PartnerID = m_Key,
-                                                                  .PaymentTypeID = m_Key, .Type = TDocumentType.Invoice}
-
-        Using DocumentsTestData.CloseMessages(m_Messages)
-            Dim form As New TaxDocumentForm(document)
-            form.Show()
-            DocumentsTestData.IssueTaxDocument(form, m_Key.ToString("0000000000"))
-            Assert.Equal(DialogResult.OK, form.DialogResult)
-        End Using
-        Assert.Empty(m_Messages)
-        Assert.Equal(1L, CLng(m_Database.ExecuteScalar("SELECT COUNT(*) FROM documents WHERE OperType = ? AND Acct = ?", CInt(TOperType.Sale), m_Key)))
     End Sub
 
 End Class

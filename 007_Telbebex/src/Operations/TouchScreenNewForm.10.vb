@@ -209,7 +209,7 @@ Partial Public Class TouchScreenNewForm
             "MOL2 LIKE '{0}%' OR CardNumber LIKE '{0}%' OR " &
             "Bulstat LIKE '{0}%' OR TaxNo LIKE '{0}%' OR " &
             "Phone LIKE '{0}%' OR Phone2 LIKE '{0}%' OR EMail LIKE '{0}%' OR " &
-            "BankAcct LIKE '{0}%'){2}", EscapeLikeValue(tbNomenclaturesFilter.Text).Replace("'", "''"), nameField, filter)
+            "BankAcct LIKE '{0}%'){2}", EscapeLikeValue(tbNomenclaturesFilter.Text), nameField, filter)
         ' The selected group is dropped so the search covers every group.
         context.Groups.Selected = Nothing
 
@@ -227,22 +227,13 @@ Partial Public Class TouchScreenNewForm
     End Sub
 
     ''' <summary>
-    ''' Wraps the LIKE wildcard and bracket characters in brackets so they match literally.
-    ''' Wildcards at the start or the end stay wildcards, so "*text" still finds text anywhere.
+    ''' QualifyRowFilter makes the text match literally, quotes included. Wildcards at the start or
+    ''' the end stay wildcards, so "*text" still finds text anywhere.
     ''' </summary>
     Private Shared Function EscapeLikeValue(value As String) As String
         Dim start As Integer = value.Length - value.TrimStart("*"c, "%"c).Length
         Dim body As String = value.Substring(start).TrimEnd("*"c, "%"c)
-        Dim sb As New System.Text.StringBuilder(value.Substring(0, start))
-        For Each c As Char In body
-            Select Case c
-                Case "["c, "]"c, "*"c, "%"c
-                    sb.Append("["c).Append(c).Append("]"c)
-                Case Else
-                    sb.Append(c)
-            End Select
-        Next
-        Return sb.Append(value.Substring(start + body.Length)).ToString
+        Return value.Substring(0, start) & QualifyRowFilter(body) & value.Substring(start + body.Length)
     End Function
 
 #End Region
