@@ -241,7 +241,7 @@ Partial Public Class ImportExportOperations
 			& "users.Name2 AS users_Name2, " _
 			& "users.IsVeryUsed AS users_IsVeryUsed, " _
 			& "users.GroupID AS users_GroupID, " _
-			& "users.Password AS users_Password, " _
+			& "'' AS users_Password, " _
 			& "users.UserLevel AS users_UserLevel, " _
 			& "users.Deleted AS users_Deleted, " _
 			& ""
@@ -373,8 +373,6 @@ Partial Public Class ImportExportOperations
 					removableDisks.Sort()
 					removableDisks.Reverse()
 					Try
-						' With no removable drive, nothing is copied and the export still returns
-						' True, leaving the file locally.
 						If (removableDisks.Count > 0) Then
 							If (IO.Directory.Exists(removableDisks(0).ToString())) Then
 								Dim fileToCopy As String = IO.Path.Combine(removableDisks(0).ToString(), operationsFile)
@@ -391,6 +389,11 @@ Partial Public Class ImportExportOperations
 								MIMessageBox.Show(Resources.Dictionary.GetResource("strDriveNotReady"), Resources.Dictionary.GetResource("strErrorCaption"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Error)
 								Return False
 							End If
+						Else
+							dsImportExport.Tables.Clear()
+							dtDescription.Clear()
+							MIMessageBox.Show(Resources.Dictionary.GetResource("strDriveNotReady"), Resources.Dictionary.GetResource("strErrorCaption"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Error)
+							Return False
 						End If
 					Catch ex As Exception
 						dsImportExport.Tables.Clear()

@@ -143,7 +143,7 @@ Partial Public Class ImportExportOperations
                              "users.Name2 AS users_Name2, " & _
                              "users.IsVeryUsed AS users_IsVeryUsed, " & _
                              "users.GroupID AS users_GroupID, " & _
-                             "users.Password AS users_Password, " & _
+                             "'' AS users_Password, " & _
                              "users.UserLevel AS users_UserLevel, " & _
                              "users.Deleted AS users_Deleted, "
         select_operations &= "currencies.ID AS currencies_ID, " & _
@@ -183,7 +183,7 @@ Partial Public Class ImportExportOperations
             dsImportExport.Merge(dtDescription)
             dsImportExport.WriteXml(Path.Combine(GetApplicationDataPath(), invoicesFile), XmlWriteMode.WriteSchema)
 
-            If chbCopyToRemovable.Checked Then
+            If chbCopyToRemovableInvoice.Checked Then
                 If MIMessageBox.Show(Dictionary.GetResource("strCopyToConfirmation"), Dictionary.GetResource("strImportCaption"), MIMessageBoxButtons.YesNo, MIMessageBoxIcon.Asterisk) = MIMessageBox.DialogResult.Yes Then
                     DoEvents()
                     Dim removableDrivesList As ArrayList = GetRemovableDrives()
@@ -205,6 +205,13 @@ Partial Public Class ImportExportOperations
                                      MIMessageBoxButtons.OK, MIMessageBoxIcon.Error)
                                 Return False
                             End If
+                        Else
+                            dsImportExport.Tables.Clear()
+                            dtDescription.Clear()
+                            MIMessageBox.Show(Dictionary.GetResource("strDriveNotReady"), _
+                                 Dictionary.GetResource("strErrorCaption"), _
+                                 MIMessageBoxButtons.OK, MIMessageBoxIcon.Error)
+                            Return False
                         End If
                     Catch ex As Exception
                         dsImportExport.Tables.Clear()
