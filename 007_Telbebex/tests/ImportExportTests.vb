@@ -28,7 +28,7 @@ Public Class ImportExportTests
             If db Is Nothing Then Continue For
             For Each document As DataRow In db.ExecuteDataset("SELECT DISTINCT o.OperType, o.Acct FROM operations o, goods g WHERE o.GoodID = g.ID AND g.Code LIKE ?", "%-" & m_Key).Tables(0).Rows
                 db.ExecuteNonQuery("DELETE FROM payments WHERE OperType = ? AND Acct = ?", document("OperType"), document("Acct"))
-                db.ExecuteNonQuery("DELETE FROM nextacct WHERE NextAcct IN (?, ?)", "D" & CStr(document("Acct")), "R" & CStr(document("Acct")))
+                db.ExecuteNonQuery("DELETE FROM nextacct WHERE NextAcct IN (?, ?, ?)", "D" & CStr(document("Acct")), "R" & CStr(document("Acct")), "T" & CStr(document("Acct")))
                 db.ExecuteNonQuery("DELETE FROM operations WHERE OperType = ? AND Acct = ?", document("OperType"), document("Acct"))
             Next
             db.ExecuteNonQuery("DELETE FROM store WHERE GoodID IN (SELECT ID FROM goods WHERE Code LIKE ?)", "%-" & m_Key)
@@ -143,6 +143,55 @@ Public Class ImportExportTests
                                                          CInt(TOperType.Delivery), nailsRow("Acct")).Tables(0).Rows(0)
         Assert.Equal(32.0, CDbl(payment("Qtty")))
         Assert.Equal("P-" & m_Key, payment("Code"))
+    End Sub
+
+    ''' <summary>
+    ''' Exports from the first warehouse on the page (its boxes filled by fill, then the button) and imports the file into
+    ''' the second, both in a data folder of the test's own; the text of the exported file.
+    ''' </summary>
+    Private Function ExportAndImport(ByVal page As Integer, ByVal button As String, ByVal fileName As String, ByVal fill As Action(Of Form)) As String
+        Dim configHome As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", m_Folder)
+        Try
+            Dim text As String = Nothing
+            For Each db As Database In {m_Database, m_Second}
+                Using messages As Timer = DocumentsTestData.CloseMessages(m_Messages)
+                    Using form As New ImportExportOperations(db, New Configuration() With {.ActiveUserID = 1, .Country = TCountry.Bulgaria}, "Tester")
+                        form.Show()
+                        ShowPage(form, If(db Is m_Database, page, 0))
+                        If db Is m_Database Then fill(form)
+                        Part(Of Button)(form, If(db Is m_Database, button, "btnOKtbpImport1")).PerformClick()
+                        WaitClosed(form)
+                    End Using
+                End Using
+                If db Is m_Database Then text = File.ReadAllText(Path.Combine(GetApplicationDataPath(), fileName))
+            Next
+            Return text
+        Finally
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", configHome)
+        End Try
+    End Function
+
+    <Fact>
+    Public Sub TransferReceivedWithoutItsSendingSide_IsImportedIntoAnotherOnce()
+        ' The first warehouse: the receiving side (type 8) of transfer number key, 6 x nails, without its sending side.
+        Dim ids As Integer() = AddNomenclatures(m_Database)
+        Dim nails As Integer = AddGood(m_Database, "N", "Nails", 2)
+        m_Database.ExecuteNonQuery("INSERT INTO operations (OperType, Acct, GoodID, PartnerID, ObjectID, OperatorID, Qtty, Sign, PriceIn, PriceOut, " &
+                                   "CurrencyID, LotID, [Date], UserID, UserRealTime) VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?)",
+                                   CInt(TOperType.TransferOut), m_Key, nails, ids(1), ids(0), ids(2), 6, 1, 2, 4, 1, 1, Today, ids(2), Now)
+        m_Second = SecondDatabase.Open()
+
+        ' The transfers of number key to key, OK; then Import in the second.
+        ExportAndImport(1, "btnOKtbpExport1", "transfer.log",
+            Sub(form)
+                Part(Of ComboBox)(form, "cmbTransferDocorDate").SelectedIndex = 0
+                Part(Of TextBox)(form, "tbTransferFrom").Text = CStr(m_Key)
+                Part(Of TextBox)(form, "tbTransferTo").Text = CStr(m_Key)
+            End Sub)
+
+        ' The row came over once.
+        Assert.Equal(1L, CLng(m_Second.ExecuteScalar("SELECT COUNT(*) FROM operations o, goods g WHERE o.GoodID = g.ID AND g.Code = ?", "N-" & m_Key)))
     End Sub
 
     <Fact>

@@ -58,6 +58,7 @@ Partial Public Class ImportExportOperations
         If IsNothing(dsImportExport.Tables("OperationsRelated")) Then
             MIMessageBox.Show(Dictionary.GetResource("strImportImpossible1"), Dictionary.GetResource("strImportCaption"),
                             MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Information)
+            Busy(False)
             Return False
         End If
 
@@ -357,12 +358,11 @@ Partial Public Class ImportExportOperations
                                 drRelation.Item("operations_UserID").ToString() & ", " & _
                                 "'" & Format(CDate(drRelation.Item("operations_UserRealTime")), _
                                             "yyyy-MM-dd HH:mm:ss") & "')"
+                            dbApplication.ExecuteNonQuery(strSQL)
 
                             Exit For
                         End If
                     Next
-
-                    dbApplication.ExecuteNonQuery(strSQL)
                 End If
 
                 If dsImportExport.Tables("OperationsRelated").Columns.Contains("documents_InvoiceNumber") AndAlso _
