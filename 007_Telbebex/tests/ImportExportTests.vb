@@ -28,7 +28,9 @@ Public Class ImportExportTests
             If db Is Nothing Then Continue For
             For Each document As DataRow In db.ExecuteDataset("SELECT DISTINCT o.OperType, o.Acct FROM operations o, goods g WHERE o.GoodID = g.ID AND g.Code LIKE ?", "%-" & m_Key).Tables(0).Rows
                 db.ExecuteNonQuery("DELETE FROM payments WHERE OperType = ? AND Acct = ?", document("OperType"), document("Acct"))
-                db.ExecuteNonQuery("DELETE FROM nextacct WHERE NextAcct IN (?, ?, ?)", "D" & CStr(document("Acct")), "R" & CStr(document("Acct")), "T" & CStr(document("Acct")))
+                db.ExecuteNonQuery("DELETE FROM nextacct WHERE NextAcct IN (?, ?, ?, ?)", "D" & CStr(document("Acct")), "R" & CStr(document("Acct")),
+                                   "S" & CStr(document("Acct")), "T" & CStr(document("Acct")))
+                db.ExecuteNonQuery("DELETE FROM documents WHERE OperType = ? AND Acct = ?", document("OperType"), document("Acct"))
                 db.ExecuteNonQuery("DELETE FROM operations WHERE OperType = ? AND Acct = ?", document("OperType"), document("Acct"))
             Next
             db.ExecuteNonQuery("DELETE FROM store WHERE GoodID IN (SELECT ID FROM goods WHERE Code LIKE ?)", "%-" & m_Key)
@@ -171,6 +173,37 @@ Public Class ImportExportTests
             Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", configHome)
         End Try
     End Function
+
+    <Fact>
+    Public Sub SaleInvoiceNotMovingTheStock_ExportedAndImportedIntoAnother_TakesTheGoodsFromItsStore()
+        ' The first warehouse: invoice number key of a sale of 3 x nails whose row does not move the stock (sign 0), by
+        ' an operator who has a password. The second has 5 nails in its store.
+        Dim ids As Integer() = AddNomenclatures(m_Database)
+        Dim nails As Integer = AddGood(m_Database, "N", "Nails", 2)
+        m_Database.ExecuteNonQuery("UPDATE users SET Password = ? WHERE ID = ?", "pw-" & m_Key, ids(2))
+        m_Database.ExecuteNonQuery("INSERT INTO operations (OperType, Acct, GoodID, PartnerID, ObjectID, OperatorID, Qtty, Sign, PriceIn, PriceOut, VATIn, VATOut, " &
+                                   "CurrencyID, LotID, [Date], UserID, UserRealTime) VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?)",
+                                   CInt(TOperType.Sale), m_Key, nails, ids(1), ids(0), ids(2), 3, 0, 2, 4, 0.4, 0.8, 1, 1, Today, ids(2), Now)
+        m_Database.ExecuteNonQuery("INSERT INTO documents (Acct, OperType, InvoiceNumber, InvoiceDate, DocumentType, PaymentType, TaxDate, Place) VALUES (?, ?, ?, ?, ?, ?, ?, ?)",
+                                   m_Key, CInt(TOperType.Sale), CStr(m_Key), Today, 1, 1, Today, "Sofia")
+        m_Second = SecondDatabase.Open()
+        Dim second As Integer() = AddNomenclatures(m_Second)
+        Dim secondNails As Integer = AddGood(m_Second, "N", "Nails", 2)
+        m_Second.ExecuteNonQuery("INSERT INTO store (ObjectID, GoodID, Qtty, Price) VALUES (?, ?, ?, ?)", second(0), secondNails, 5, 2)
+
+        ' The invoices page: sale invoices from number key to key, OK; then Import in the second.
+        Dim exported As String = ExportAndImport(3, "btnOKtbpExportInvoices1", "transferInvoices.log",
+            Sub(form)
+                Part(Of ComboBox)(form, "cmbSaleInvoiceDocOrDate").SelectedIndex = 0
+                Part(Of TextBox)(form, "tbSaleInvoiceFrom").Text = CStr(m_Key)
+                Part(Of TextBox)(form, "tbSaleInvoiceTo").Text = CStr(m_Key)
+            End Sub)
+
+        ' The file does not carry the operator's password; the sale took the 3 nails from the second's store.
+        Assert.Contains("Storekeeper " & m_Key, exported)
+        Assert.DoesNotContain("pw-" & m_Key, exported)
+        Assert.Equal(2.0, CDbl(m_Second.ExecuteScalar("SELECT SUM(Qtty) FROM store WHERE ObjectID = ? AND GoodID = ?", second(0), secondNails)))
+    End Sub
 
     <Fact>
     Public Sub TransferReceivedWithoutItsSendingSide_IsImportedIntoAnotherOnce()

@@ -388,7 +388,7 @@ Partial Public Class ImportExportOperations
                                                                 drRelatedOps.Item("documents_DocumentType").ToString & "," & _
                                                                 strPaymentType & "," & _
                                                                 "'" & AvoidNullText(drRelatedOps.Item("documents_Recipient").ToString) & "'," & _
-                                                                "'" & AvoidNullText(drRelatedOps.Item("documents_EGN").ToString) & "'," & _
+                                                                "'" & AvoidNullText(dbApplication.ParseInputParameter(drRelatedOps.Item("documents_EGN").ToString, False)) & "'," & _
                                                                 "'" & AvoidNullText(drRelatedOps.Item("documents_Provider").ToString) & "'," & _
                                                                 "'" & Format(CDate(drRelatedOps.Item("documents_TaxDate")), "yyyy-MM-dd") & "'," & _
                                                                 "'" & AvoidNullText(drRelatedOps.Item("documents_Reason").ToString) & "'," & _
@@ -405,7 +405,7 @@ Partial Public Class ImportExportOperations
                                                                 drRelatedOps.Item("documents_DocumentType").ToString & "," & _
                                                                 strPaymentType & "," & _
                                                                 "'" & AvoidNullText(drRelatedOps.Item("documents_Recipient").ToString) & "'," & _
-                                                                "'" & AvoidNullText(drRelatedOps.Item("documents_EGN").ToString) & "'," & _
+                                                                "'" & AvoidNullText(dbApplication.ParseInputParameter(drRelatedOps.Item("documents_EGN").ToString, False)) & "'," & _
                                                                 "'" & AvoidNullText(drRelatedOps.Item("documents_Provider").ToString) & "'," & _
                                                                 "'" & Format(CDate(drRelatedOps.Item("documents_TaxDate")), "yyyy-MM-dd") & "'," & _
                                                                 "'" & AvoidNullText(drRelatedOps.Item("documents_Reason").ToString) & "'," & _
@@ -422,7 +422,7 @@ Partial Public Class ImportExportOperations
                                                                 drRelatedOps.Item("documents_DocumentType").ToString & "," & _
                                                                 strPaymentType & "," & _
                                                                 "'" & AvoidNullText(drRelatedOps.Item("documents_Recipient").ToString) & "'," & _
-                                                                "'" & AvoidNullText(drRelatedOps.Item("documents_EGN").ToString) & "'," & _
+                                                                "'" & AvoidNullText(dbApplication.ParseInputParameter(drRelatedOps.Item("documents_EGN").ToString, False)) & "'," & _
                                                                 "'" & AvoidNullText(drRelatedOps.Item("documents_Provider").ToString) & "'," & _
                                                                 "'" & Format(CDate(drRelatedOps.Item("documents_TaxDate")), "yyyy-MM-dd") & "'," & _
                                                                 "'" & AvoidNullText(drRelatedOps.Item("documents_Reason").ToString) & "'," & _

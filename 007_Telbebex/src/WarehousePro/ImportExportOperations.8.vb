@@ -99,7 +99,7 @@ new_end:
                     exists = False
                 End If
 
-                sql = "SELECT ID FROM paymentTypes WHERE Name LIKE ?"
+                sql = "SELECT ID FROM paymentTypes WHERE Name = ?"
                 arrPaymentTypesNewIDs.Add(CInt(dbApplication.ExecuteScalar(sql, paymentTypeName)))
             Next
         End If
@@ -238,9 +238,11 @@ new_end:
                     End If
 
                     If (currentOperation("operations_OperType").ToString = "2") AndAlso (currentOperation("operations_Sign").ToString = "0") Then
+                        sign = -1
                         sql = "INSERT INTO operations (OperType, Acct, GoodID, PartnerID, ObjectID, OperatorID, Qtty, Sign, PriceIn, PriceOut, VATIn, VATOut, Discount, CurrencyID, CurrencyRate, [Date], Lot, LotID, [Note], SrcDocID, UserID, UserRealTime)  " & _
                                                         "VALUES (" & currentOperation("operations_OperType").ToString() & ", " & currentAcct.ToString() & ", " & currentOperation("operations_GoodID").ToString() & ", " & currentOperation("operations_PartnerID").ToString() & ", " & currentOperation("operations_ObjectID").ToString() & ", " & currentOperation("operations_OperatorID").ToString() & ", " & currentOperation("operations_Qtty").ToString() & ", " & "-1" & ", " & currentOperation("operations_PriceIn").ToString() & ", " & currentOperation("operations_PriceOut").ToString() & ", " & currentOperation("operations_VATIn").ToString() & ", " & currentOperation("operations_VATOut").ToString() & ", " & currentOperation("operations_Discount").ToString() & ", " & currentOperation("operations_CurrencyID").ToString() & ", " & currentOperation("currencies_ExchangeRate").ToString() & ", " & "'" & Format(CDate(currentOperation("operations_Date")), "yyyy-MM-dd") & "',"
                     ElseIf (currentOperation("operations_OperType").ToString = "1") AndAlso (currentOperation("operations_Sign").ToString = "0") Then
+                        sign = 1
                         sql = "INSERT INTO operations (OperType, Acct, GoodID, PartnerID, ObjectID, OperatorID, Qtty, Sign, PriceIn, PriceOut, VATIn, VATOut, Discount, CurrencyID, CurrencyRate, [Date], Lot, LotID, [Note], SrcDocID, UserID, UserRealTime)  " & _
                                                        "VALUES (" & currentOperation("operations_OperType").ToString() & ", " & currentAcct.ToString() & ", " & currentOperation("operations_GoodID").ToString() & ", " & currentOperation("operations_PartnerID").ToString() & ", " & currentOperation("operations_ObjectID").ToString() & ", " & currentOperation("operations_OperatorID").ToString() & ", " & currentOperation("operations_Qtty").ToString() & ", " & "1" & ", " & currentOperation("operations_PriceIn").ToString() & ", " & currentOperation("operations_PriceOut").ToString() & ", " & currentOperation("operations_VATIn").ToString() & ", " & currentOperation("operations_VATOut").ToString() & ", " & currentOperation("operations_Discount").ToString() & ", " & currentOperation("operations_CurrencyID").ToString() & ", " & currentOperation("currencies_ExchangeRate").ToString() & ", " & "'" & Format(CDate(currentOperation("operations_Date")), "yyyy-MM-dd") & "',"
                     Else
@@ -286,13 +288,13 @@ new_end:
                             sql = "INSERT INTO documents (Acct, InvoiceNumber, OperType, InvoiceDate, DocumentType, PaymentType, Recipient, EGN, Provider, TaxDate, Reason, Description, Place) " & _
                                     "VALUES (" & _
                                         currentAcct.ToString() & ", " & _
-                                        "'" & currentOperation("documents_InvoiceNumber").ToString() & "'," & _
+                                        "'" & dbApplication.ParseInputParameter(currentOperation("documents_InvoiceNumber").ToString(), False) & "'," & _
                                         currentOperation("operations_OperType").ToString() & "," & _
                                         "'" & Format(CDate(currentOperation("documents_InvoiceDate")), "yyyy-MM-dd") & "'," & _
                                         currentOperation("documents_DocumentType").ToString() & "," & _
                                         newPaymentType & "," & _
                                         "'" & AvoidNullText(dbApplication.ParseInputParameter(currentOperation("documents_Recipient").ToString(), False)) & "'," & _
-                                        "'" & AvoidNullText(currentOperation("documents_EGN").ToString()) & "'," & _
+                                        "'" & AvoidNullText(dbApplication.ParseInputParameter(currentOperation("documents_EGN").ToString(), False)) & "'," & _
                                         "'" & AvoidNullText(dbApplication.ParseInputParameter(currentOperation("documents_Provider").ToString(), False)) & "'," & _
                                         "'" & Format(CDate(currentOperation("documents_TaxDate")), "yyyy-MM-dd") & "'," & _
                                          "'" & AvoidNullText(dbApplication.ParseInputParameter(currentOperation("documents_Reason").ToString(), False)) & "'," & _
@@ -304,13 +306,13 @@ new_end:
                                 sql = "INSERT INTO documents (Acct, InvoiceNumber, OperType, InvoiceDate, DocumentType, PaymentType, Recipient, EGN, Provider, TaxDate, Reason, Description, Place) " & _
                                         "VALUES (" & _
                                             currentAcct.ToString() & ", " & _
-                                            "'" & currentOperation("documents_InvoiceNumber").ToString() & "'," & _
+                                            "'" & dbApplication.ParseInputParameter(currentOperation("documents_InvoiceNumber").ToString(), False) & "'," & _
                                             currentOperation("operations_OperType").ToString() & "," & _
                                             "'" & Format(CDate(currentOperation("documents_InvoiceDate")), "yyyy-MM-dd") & "'," & _
                                             currentOperation("documents_DocumentType").ToString() & "," & _
                                             newPaymentType & "," & _
                                             "'" & AvoidNullText(dbApplication.ParseInputParameter(currentOperation("documents_Recipient").ToString(), False)) & "'," & _
-                                            "'" & AvoidNullText(currentOperation("documents_EGN").ToString()) & "'," & _
+                                            "'" & AvoidNullText(dbApplication.ParseInputParameter(currentOperation("documents_EGN").ToString(), False)) & "'," & _
                                             "'" & AvoidNullText(dbApplication.ParseInputParameter(currentOperation("documents_Provider").ToString(), False)) & "'," & _
                                             "'" & Format(CDate(currentOperation("documents_TaxDate")), "yyyy-MM-dd") & "'," & _
                                             "'" & AvoidNullText(dbApplication.ParseInputParameter(currentOperation("documents_Reason").ToString(), False)) & "'," & _
@@ -345,7 +347,7 @@ new_end:
                     ' update StoreTable
                     Dim objectID As Integer = CInt(currentOperation("operations_ObjectID"))
                     Dim goodID As Integer = CInt(currentOperation("operations_GoodID"))
-                    Dim qttySigned As Double = CDbl(currentOperation("operations_Qtty")) * CInt(currentOperation("operations_Sign"))
+                    Dim qttySigned As Double = CDbl(currentOperation("operations_Qtty")) * sign
 
                     If config.Lot Then
                         Dim goodLot As String = String.Empty
