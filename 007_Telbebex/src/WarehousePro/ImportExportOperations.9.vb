@@ -203,7 +203,7 @@ Partial Public Class ImportExportOperations
                 For j = 0 To dsObjectsInStore.Tables(0).Rows.Count - 1
                     ' Rows are rebuilt with price 0 and lot ' ' first, then priced per good in the
                     ' next loop.
-                    mes = "INSERT INTO store (ObjectID, GoodID, Qtty, Price, Lot) VALUES (" & dsObjectsInStore.Tables(0).Rows(j)("ObjectID").ToString & "," & dsObjectsInStore.Tables(0).Rows(j)("GoodID").ToString & "," & dsObjectsInStore.Tables(0).Rows(j)("ObjectQtty").ToString & ",0,' ')"
+                    mes = "INSERT INTO store (ObjectID, GoodID, Qtty, Price, Lot) VALUES (" & dsObjectsInStore.Tables(0).Rows(j)("ObjectID").ToString & "," & dsObjectsInStore.Tables(0).Rows(j)("GoodID").ToString & "," & Convert.ToString(dsObjectsInStore.Tables(0).Rows(j)("ObjectQtty"), System.Globalization.CultureInfo.InvariantCulture) & ",0,' ')"
                     dbApplication.ExecuteNonQuery(mes)
                     ' Progress runs 0-20 while reading and deleting, 20-40 here, 40-60 for prices,
                     ' 60-80 for empty objects, and 80 upward for empty goods. For example, 4 rows
@@ -211,7 +211,7 @@ Partial Public Class ImportExportOperations
                     SetMDIPercent(20 + (20 / dsObjectsInStore.Tables(0).Rows.Count * j))
                 Next ' j
                 For j = 0 To dsGoodsInStore.Tables(0).Rows.Count - 1
-                    mes = "UPDATE store SET Price=" & dsGoodsInStore.Tables(0).Rows(j)("AveragePrice").ToString & " WHERE GoodID=" & dsGoodsInStore.Tables(0).Rows(j)("GoodID").ToString
+                    mes = "UPDATE store SET Price=" & Convert.ToString(dsGoodsInStore.Tables(0).Rows(j)("AveragePrice"), System.Globalization.CultureInfo.InvariantCulture) & " WHERE GoodID=" & dsGoodsInStore.Tables(0).Rows(j)("GoodID").ToString
                     dbApplication.ExecuteNonQuery(mes)
                     SetMDIPercent(40 + (20 / dsGoodsInStore.Tables(0).Rows.Count * j))
                 Next ' j
@@ -319,12 +319,13 @@ Partial Public Class ImportExportOperations
                 ' GetLogicalDrives gives "E:\". WMI keys Win32_LogicalDisk by "E:", so the
                 ' trailing backslash is cut.
                 drive = drive.Substring(0, drive.Length - 1)
-                Dim disk As New ManagementObject("Win32_logicaldisk='" & drive & "'")
-                disk.Get()
-                ' DriveType 2 is the Win32_LogicalDisk value for a removable disk.
-                If Convert.ToInt32(disk.Properties("DriveType").Value) = 2 Then
-                    drives.Add(drive)
-                End If
+                Using disk As New ManagementObject("Win32_logicaldisk='" & drive & "'")
+                    disk.Get()
+                    ' DriveType 2 is the Win32_LogicalDisk value for a removable disk.
+                    If Convert.ToInt32(disk.Properties("DriveType").Value) = 2 Then
+                        drives.Add(drive)
+                    End If
+                End Using
             End While
         Catch ex As Exception
             ' The first failing drive ends the scan, and the drives found so far are still
