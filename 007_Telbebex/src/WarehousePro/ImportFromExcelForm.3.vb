@@ -29,6 +29,7 @@ Namespace WarehousePro
                 ' One TGood instance serves every row. Every field is assigned again on each pass,
                 ' so a field added here must be set for each row.
                 newGood = New TGood
+                Try
 
                 For Each row As DataRow In dtPreview.Rows
                     ' only rows without an existing good
@@ -91,8 +92,9 @@ Namespace WarehousePro
                         row("ID") = goodID
                     End If
                 Next
-
-                goodsInstance.Dispose()
+                Finally
+                    goodsInstance.Dispose()
+                End Try
             End If
 
             Me.DialogResult = DialogResult.OK
@@ -126,6 +128,7 @@ Namespace WarehousePro
             If openDialog.DialogResult() = System.Windows.Forms.DialogResult.OK Then
                 tbImportFile.Text = openDialog.FileName
             End If
+            Busy(False)
         End Sub
 
         ''' <summary>
