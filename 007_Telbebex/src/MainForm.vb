@@ -177,6 +177,7 @@ Public Class MainForm
         Using dlg As Object = dialog
             If dlg.ShowDialog(Me) <> DialogResult.OK Then Return Nothing
             Dim frm As Operations.OperationsForm = Operations.StockDocumentJobs.NewDocumentForm(dlg.OperType)
+            If TypeOf dialog Is WarehousePro.ImportFromExcelForm AndAlso dlg.IsCreditNoteBySum Then CType(frm.Operation, Operations.ReceiveCreditNote).BySum = True
             frm.Operation.ImportOperation(CType(dlg.ImportTable, DataTable))
             Return frm
         End Using

@@ -28,8 +28,8 @@ Public Class ImportExportTests
             If db Is Nothing Then Continue For
             For Each document As DataRow In db.ExecuteDataset("SELECT DISTINCT o.OperType, o.Acct FROM operations o, goods g WHERE o.GoodID = g.ID AND g.Code LIKE ?", "%-" & m_Key).Tables(0).Rows
                 db.ExecuteNonQuery("DELETE FROM payments WHERE OperType = ? AND Acct = ?", document("OperType"), document("Acct"))
-                db.ExecuteNonQuery("DELETE FROM nextacct WHERE NextAcct IN (?, ?, ?, ?)", "D" & CStr(document("Acct")), "R" & CStr(document("Acct")),
-                                   "S" & CStr(document("Acct")), "T" & CStr(document("Acct")))
+                db.ExecuteNonQuery("DELETE FROM nextacct WHERE NextAcct IN (?, ?, ?, ?, ?)", "D" & CStr(document("Acct")), "R" & CStr(document("Acct")),
+                                   "S" & CStr(document("Acct")), "T" & CStr(document("Acct")), "SCN" & CStr(document("Acct")))
                 db.ExecuteNonQuery("DELETE FROM documents WHERE OperType = ? AND Acct = ?", document("OperType"), document("Acct"))
                 db.ExecuteNonQuery("DELETE FROM operations WHERE OperType = ? AND Acct = ?", document("OperType"), document("Acct"))
             Next
@@ -502,6 +502,73 @@ Public Class ImportExportTests
                 document.Close()
             End Using
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub ExcelImportInRomania_OffersTheReceivedCreditNoteBySum_ToAnOperatorAllowedIt()
+        ' No right of the operator is denied, so the received credit note by sum is among the documents to import.
+        Dim config As Configuration = TestData.MainWindowConfig(1)
+        config.Country = TCountry.Romania
+        Using messages As Timer = DocumentsTestData.CloseMessages(m_Messages)
+            Using form As New ImportFromExcelForm(m_Database, config)
+                form.Show()
+                Dim operations As DataTable = CType(Part(Of ComboBox)(form, "cmbOperation").DataSource, DataTable)
+                Assert.Single(operations.Select("OperType = " & CInt(TOperType.ReceivedCreditNote) & " AND IsAdvanced = True"))
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ExcelImportInRomania_OfAReceivedCreditNoteBySum_LeavesTheStock()
+        ' 10 nails in the location; a workbook of the nails' code and 3 (row 2, columns A and B).
+        Dim ids As Integer() = AddNomenclatures(m_Database)
+        Dim nails As Integer = AddGood(m_Database, "N", "Nails " & m_Key, 2)
+        m_Database.ExecuteNonQuery("INSERT INTO store (ObjectID, GoodID, Qtty, Price) VALUES (?, ?, ?, ?)", ids(0), nails, 10, 2)
+        Dim workbook As String = Path.Combine(m_Folder, "note.xls")
+        Dim book As xlsgen.IXlsWorkbook = New xlsgen.CoXlsEngine().[New](workbook)
+        Dim sheet As xlsgen.IXlsWorksheet = book.AddWorksheet("Note")
+        sheet.Label(2, 1) = "N-" & m_Key
+        sheet.Float(2, 2) = 3
+        book.Close()
+
+        Using main As New MainForm(TestData.MainWindowConfig(1))
+            Assert.True(main.OpenDatabases())
+            main.Config.Country = TCountry.Romania
+            ' The user picks the workbook, the received credit note by sum, the location and the partner, and maps the
+            ' row and the columns; the note opens with the row and is saved.
+            Using dialog As Timer = DocumentsTestData.WhenShown(Of ImportFromExcelForm)(
+                Sub(form)
+                    Part(Of TextBox)(form, "tbImportFile").Text = workbook
+                    Dim operation As ComboBox = Part(Of ComboBox)(form, "cmbOperation")
+                    Dim operations As DataTable = CType(operation.DataSource, DataTable)
+                    operation.SelectedIndex = operations.Rows.IndexOf(operations.Select("OperType = " & CInt(TOperType.ReceivedCreditNote) & " AND IsAdvanced = True")(0))
+                    Part(Of ComboBox)(form, "cmbObject").SelectedValue = ids(0)
+                    Dim partner As TextBox = Part(Of TextBox)(form, "tbPartners")
+                    partner.Text = "Supplier " & m_Key
+                    GetType(Control).GetMethod("OnPreviewKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(partner, {New PreviewKeyDownEventArgs(Keys.Enter)})
+                    Part(Of Button)(form, "btnNext").PerformClick()
+                    Dim parameters As DataTable = CType(Part(Of DataGridView)(form, "dgParams").DataSource, DataTable)
+                    For Each value As KeyValuePair(Of String, String) In New Dictionary(Of String, String) From {{"strFirstRow", "2"}, {"strLastRow", "2"}, {"strColumnNameItemCode", "A"}, {"strHeaderQtty", "B"}}
+                        parameters.Select("Param = '" & Resources.Dictionary.GetResource(value.Key) & "'")(0)("Value") = value.Value
+                    Next
+                    Part(Of Button)(form, "btnNext").PerformClick()
+                    Part(Of Button)(form, "btnFinish").PerformClick()
+                End Sub, m_Messages)
+                Dim exchange As ToolStripMenuItem = main.MainMenuStrip.Items.OfType(Of ToolStripMenuItem)().First(Function(menu) menu.Text = "E&xchange")
+                exchange.DropDownItems.OfType(Of ToolStripMenuItem)().First(Function(item) item.Text = "Import from &Excel").PerformClick()
+            End Using
+            Dim document As Operations.OperationsForm = Assert.Single(main.MdiChildren.OfType(Of Operations.OperationsForm)())
+            Assert.True(document.Operation.Validate(), document.Operation.InvalidData.Message)
+            document.Operation.InitPayment(True, document.Operation.GetSupposedNextAcct())
+            Assert.True(document.Operation.Save())
+            Using messages As Timer = DocumentsTestData.CloseMessages(m_Messages)
+                document.Close()
+            End Using
+        End Using
+
+        ' A note by sum credits the sum only: its row moves no stock, and the 10 nails stay.
+        Assert.Equal(0, CInt(m_Database.ExecuteScalar("SELECT Sign FROM operations WHERE OperType = ? AND GoodID = ?", CInt(TOperType.ReceivedCreditNote), nails)))
+        Assert.Equal(10.0, CDbl(m_Database.ExecuteScalar("SELECT SUM(Qtty) FROM store WHERE GoodID = ?", nails)))
     End Sub
 
     <Fact>

@@ -364,7 +364,7 @@ Partial Public Class ImportFromExcelForm
                             End If
 
                             Dim as_adv_pay As Boolean = (m_Config.Country = TCountry.Romania)
-                            as_edit = UserSecurity.Security.GetControlSetting("mnuOperReceiveCreditNoteBySum") = PermisionType.Disabled
+                            as_edit = UserSecurity.Security.GetControlSetting("mnuOperReceiveCreditNoteBySum") = PermisionType.Available
 
                             If (as_adv_pay AndAlso as_edit) Then
                                 dtOperations.Rows.Add(New Object() {TOper, Dictionary.GetResource("strReceivedCreditNote") + Dictionary.GetResource("strNotesBySum"), True})

@@ -413,12 +413,12 @@ Partial Public Class ImportFromExcelForm
     Private Sub InitOperation()
         m_OperType = CType(CInt(cmbOperation.SelectedValue), TOperType)
         Dim operationRow As DataRowView = DirectCast(cmbOperation.SelectedItem, DataRowView)
-        ' The flags are assigned only for advanced operations. Otherwise they keep their previous
-        ' values.
+        ' The purchase flag is assigned only for advanced operations. Otherwise it keeps its previous
+        ' value.
         If CBool(operationRow("IsAdvanced")) Then
             m_isAdvancedPurchase = (m_OperType = TOperType.otPurchase)
-            m_isCreditNoteBySum = (m_OperType = TOperType.CreditNote)
         End If
+        m_isCreditNoteBySum = CBool(operationRow("IsAdvanced")) AndAlso (m_OperType = TOperType.ReceivedCreditNote)
 
         m_objectID = CInt(cmbObject.SelectedValue)
         m_userID = CInt(cmbUser.SelectedValue)
