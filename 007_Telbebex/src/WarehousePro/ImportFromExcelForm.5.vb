@@ -358,6 +358,11 @@ Partial Class ImportFromExcelForm
                 rowIndex += 1
             Case TOperType.otMovingDetailed
                 'Incoming price
+                row = Me.dtOperationDetails.NewRow()
+                row("Param") = Dictionary.GetResource("strDeliveryPrice")
+                row("Value") = Me.GetSetupValue(Dictionary.GetResource("strDeliveryPrice"))
+                Me.dtOperationDetails.Rows.Add(row)
+
                 column = New Controls.MIDataGridViewTextBoxColumn() With {
                     .DataPropertyName = "PriceIn",
                     .HeaderText = Dictionary.GetResource("strDeliveryPrice"),
@@ -374,6 +379,11 @@ Partial Class ImportFromExcelForm
                 rowIndex += 1
 
                 'Outgoing price
+                row = Me.dtOperationDetails.NewRow()
+                row("Param") = Dictionary.GetResource("strColumnPriceOut")
+                row("Value") = Me.GetSetupValue(Dictionary.GetResource("strColumnPriceOut"))
+                Me.dtOperationDetails.Rows.Add(row)
+
                 column = New Controls.MIDataGridViewTextBoxColumn() With {
                     .DataPropertyName = "PriceOut",
                     .HeaderText = Dictionary.GetResource("strColumnPriceOut"),
