@@ -443,6 +443,46 @@ Public Class ImportExportTests
         Assert.Equal({7.25, 11.0}, {CDbl(items.Rows(1)("PriceIn")), CDbl(items.Rows(1)("PriceOut2"))})
     End Sub
 
+    ''' <summary>Imports the rows (code, name, measure, purchase and retail price) from a workbook in the mode Add, as the test above.</summary>
+    Private Sub ImportItems(ByVal rows As Object()(), ByVal config As Configuration)
+        Dim workbook As String = Path.Combine(m_Folder, "items.xls")
+        Dim book As xlsgen.IXlsWorkbook = New xlsgen.CoXlsEngine().[New](workbook)
+        Dim sheet As xlsgen.IXlsWorksheet = book.AddWorksheet("Items")
+        For r As Integer = 0 To rows.Length - 1
+            For c As Integer = 0 To 4
+                If TypeOf rows(r)(c) Is Double Then sheet.Float(r + 2, c + 1) = CDbl(rows(r)(c)) Else sheet.Label(r + 2, c + 1) = CStr(rows(r)(c))
+            Next
+        Next
+        book.Close()
+        Using messages As Timer = DocumentsTestData.CloseMessages(m_Messages)
+            Using form As New ImportListsForm(m_Database, config)
+                form.Show()
+                Part(Of TextBox)(form, "tbImportFile").Text = workbook
+                Part(Of RadioButton)(form, "rdbItems").Checked = True
+                Part(Of ComboBox)(form, "cmbImportMode").SelectedIndex = 0
+                Part(Of Button)(form, "btnNext").PerformClick()
+                Dim parameters As DataGridView = Part(Of DataGridView)(form, "dgParams")
+                For Each value As String() In {({"1", "2"}), ({"2", CStr(rows.Length + 1)}), ({"4", "A"}), ({"5", "B"}), ({"13", "C"}), ({"16", "D"}), ({"18", "E"})}
+                    parameters.Rows(CInt(value(0))).Cells("Value").Value = value(1)
+                Next
+                Part(Of Button)(form, "btnNext").PerformClick()
+                Part(Of Button)(form, "btnFinish").PerformClick()
+                WaitClosed(form)
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ItemsList_WithAdvancedLogging_UpdatesAGoodThatHasNoBarcode()
+        ' A good stored with no barcode (NULL, and a description as the goods editor writes one) is matched by code and
+        ' name; its purchase price becomes 0.8.
+        Dim good As Integer = AddGood(m_Database, "W1", "Washer " & m_Key, 0.5)
+        m_Database.ExecuteNonQuery("UPDATE goods SET Barcode1 = NULL, Description = '' WHERE ID = ?", good)
+        ImportItems({New Object() {"W1-" & m_Key, "Washer " & m_Key, "pcs", 0.8, 1.5}},
+                    New Configuration() With {.ActiveUserID = 1, .Country = TCountry.Bulgaria, .MustLogAdvancedData = True})
+        Assert.Equal(0.8, CDbl(m_Database.ExecuteScalar("SELECT PriceIn FROM goods WHERE ID = ?", good)))
+    End Sub
+
     <Fact>
     Public Sub DeliveryFromAWorkbook_WithNewItems_MakesTheGoodsAndOpensTheDocument()
         ' A workbook of three goods this warehouse has not got: code, name, quantity and purchase price (rows 2 to 4).

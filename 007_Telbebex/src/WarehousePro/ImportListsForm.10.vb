@@ -184,14 +184,17 @@ Partial Public Class ImportListsForm
                     ' the user chose not to overwrite them.
                     Dim reader As IDataReader = dbApplication.ExecuteReader("SELECT IsRecipe, Deleted, Barcode1, Code, Name FROM goods WHERE ID = ?", _
                                                                             New Object() {CInt(row("NomenclatureID"))})
-                    While (reader.Read())
-                        isRecipe = If(reader("IsRecipe") Is Nothing, 0, CInt(reader("IsRecipe")))
-                        deleted = If(reader("Deleted") Is Nothing, 0, CInt(reader("Deleted")))
-                        barcode1 = If(reader("Barcode1") Is Nothing, String.Empty, CStr(reader("Barcode1")))
-                        oldCode = If(reader("Code") Is Nothing, String.Empty, CStr(reader("Code")))
-                        oldName = If(reader("Name") Is Nothing, String.Empty, CStr(reader("Name")))
-                    End While
-                    reader.Close()
+                    Try
+                        While (reader.Read())
+                            isRecipe = If(reader("IsRecipe") Is Nothing OrElse IsDBNull(reader("IsRecipe")), 0, CInt(reader("IsRecipe")))
+                            deleted = If(reader("Deleted") Is Nothing OrElse IsDBNull(reader("Deleted")), 0, CInt(reader("Deleted")))
+                            barcode1 = If(reader("Barcode1") Is Nothing OrElse IsDBNull(reader("Barcode1")), String.Empty, CStr(reader("Barcode1")))
+                            oldCode = If(reader("Code") Is Nothing OrElse IsDBNull(reader("Code")), String.Empty, CStr(reader("Code")))
+                            oldName = If(reader("Name") Is Nothing OrElse IsDBNull(reader("Name")), String.Empty, CStr(reader("Name")))
+                        End While
+                    Finally
+                        reader.Close()
+                    End Try
                 End If
 
                 'update key fields depending on user's choice
@@ -200,10 +203,10 @@ Partial Public Class ImportListsForm
                     ' with the ID last.
                     Dim updateParams As New ArrayList()
                     If Not chbKeyField1.Checked Then
-                        updateParams.Add(CStr(row("Barcode1")))
+                        updateParams.Add(row("Barcode1").ToString)
                         ' The logged key values are overwritten with the imported ones, so the log
                         ' shows the state after the import.
-                        barcode1 = CStr(row("Barcode1"))
+                        barcode1 = row("Barcode1").ToString
                     End If
                     If Not chbKeyField2.Checked Then
                         updateParams.Add(code)
