@@ -44,8 +44,9 @@ Partial Public Class ImportListsForm
                 objWorkbook = xlsApp.OpenInMemory _
                     (tbImportFile.Text, xlsApp.helpers.ILockBytes_New, CType(3, xls.enumExcelTargetVersion))
                 isExcelObjectInit = True
+                Return True
             End If
-            Return True
+            Return False
         Catch comEx As COMException
             MIMessageBox.Show(Dictionary.GetResource("strInvalidExcelFile"), _
                               Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Warning)
