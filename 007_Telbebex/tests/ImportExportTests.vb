@@ -484,6 +484,22 @@ Public Class ImportExportTests
     End Sub
 
     <Fact>
+    Public Sub ItemsList_WhoseSecondGoodATriggerRefuses_LeavesNoGood()
+        ' A trigger of the database refuses the second good; the first must not stay in an open transaction.
+        Dim trigger As String = "refuse_" & m_Key
+        m_Database.ExecuteNonQuery("CREATE TRIGGER " & trigger & " BEFORE INSERT ON goods FOR EACH ROW " &
+                                   "IF NEW.Code = 'W2-" & m_Key & "' THEN SIGNAL SQLSTATE '45000' SET MESSAGE_TEXT = 'Refused'; END IF")
+        Try
+            ImportItems({New Object() {"W1-" & m_Key, "Washer " & m_Key, "pcs", 0.5, 1.2}, New Object() {"W2-" & m_Key, "Bolt " & m_Key, "kg", 7.25, 11.0}},
+                        New Configuration() With {.ActiveUserID = 1, .Country = TCountry.Bulgaria})
+            Assert.Contains(m_Messages, Function(message) message.Contains("Refused"))
+            Assert.Equal(0, CInt(m_Database.ExecuteScalar("SELECT COUNT(*) FROM goods WHERE Code LIKE ?", "W_-" & m_Key)))
+        Finally
+            m_Database.ExecuteNonQuery("DROP TRIGGER IF EXISTS " & trigger)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub DeliveryFromAWorkbook_WithNewItems_MakesTheGoodsAndOpensTheDocument()
         ' A workbook of three goods this warehouse has not got: code, name, quantity and purchase price (rows 2 to 4).
         Dim ids As Integer() = AddNomenclatures(m_Database)

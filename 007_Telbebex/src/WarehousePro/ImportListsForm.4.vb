@@ -101,6 +101,7 @@ Partial Public Class ImportListsForm
         strUnimportedPartnerData &= drUnimportedPartnerData("Fax").ToString & "; "
         strUnimportedPartnerData &= drUnimportedPartnerData("Email").ToString & "; "
         strUnimportedPartnerData &= drUnimportedPartnerData("Bulstat").ToString & "; "
+        If config.Country = TCountry.Kazakhstan Then strUnimportedPartnerData &= drUnimportedPartnerData("BankVATName").ToString & "; "
         strUnimportedPartnerData &= drUnimportedPartnerData("VATNumber").ToString & "; "
         strUnimportedPartnerData &= drUnimportedPartnerData("BankName").ToString & "; "
         strUnimportedPartnerData &= drUnimportedPartnerData("BankCode").ToString & "; "
@@ -319,23 +320,28 @@ Partial Public Class ImportListsForm
             End If
 
         Catch ex As DatabaseConnectionException
+            dbApplication.RollBackTransaction()
             WriteError(ex, "ImportListsForm.InsertImportData")
             MIMessageBox.Show(Dictionary.GetResource("strNoConnection"), Dictionary.GetResource("strWarning"), MIMessageBoxButtons.OK, MIMessageBoxIcon.Exclamation)
         Catch ex As DatabaseNoSpaceException
+            dbApplication.RollBackTransaction()
             WriteError(ex, "ImportListsForm.InsertImportData")
             MIMessageBox.Show(Dictionary.GetResource("strDatabaseSpaceIsFull"), Dictionary.GetResource("strWarning"), MIMessageBoxButtons.OK, MIMessageBoxIcon.Exclamation)
         Catch ex As DatabaseCorruptedException
+            dbApplication.RollBackTransaction()
             WriteError(ex, "ImportListsForm.InsertImportData")
             MIMessageBox.Show(Dictionary.GetResource("strDatabaseIsCorrupted"), Dictionary.GetResource("strWarning"), MIMessageBoxButtons.OK, MIMessageBoxIcon.Exclamation)
         Catch ex As ReplicationIdentityRangeException
+            dbApplication.RollBackTransaction()
             WriteError(ex, "ImportListsForm.InsertImportData")
             MIMessageBox.Show(Dictionary.GetResource("strReplicationIdentityRangeException"), Dictionary.GetResource("strWarning"), MIMessageBoxButtons.OK, MIMessageBoxIcon.Exclamation)
         Catch ex As DatabaseTriggerMessageException
+            dbApplication.RollBackTransaction()
             WriteError(ex, "ImportListsForm.InsertImportData")
             MIMessageBox.Show(ex.Message, Dictionary.GetResource("strWarning"), MIMessageBoxButtons.OK, MIMessageBoxIcon.Exclamation)
         Catch ex As Exception
-            ' Only this handler calls RollBackTransaction. The database-specific handlers above
-            ' log and show a message without a rollback call.
+            ' Every handler calls RollBackTransaction. The database-specific handlers above
+            ' also log and show a message.
             dbApplication.RollBackTransaction()
             ShowError(ex, "ImportListsForm.InsertImportData", Dictionary.GetResource("strImportError"))
         End Try
