@@ -139,12 +139,15 @@ Partial Class ImportListsForm
                     ' The stored key values are read before any overwrite, so the log shows the
                     ' current Bulstat, Code and Company unless the import replaces them below.
                     reader = dbApplication.ExecuteReader("SELECT Bulstat, Code, Company FROM partners WHERE ID = ?", CInt(row("NomenclatureID")))
-                    While reader.Read()
-                        partnerBulstat = If(reader("Bulstat") Is Nothing, String.Empty, CStr(reader("Bulstat")))
-                        partnerCode = If(reader("Code") Is Nothing, String.Empty, CStr(reader("Code")))
-                        partnerName = If(reader("Company") Is Nothing, String.Empty, CStr(reader("Company")))
-                    End While
-                    reader.Close()
+                    Try
+                        While reader.Read()
+                            partnerBulstat = If(reader("Bulstat") Is Nothing OrElse IsDBNull(reader("Bulstat")), String.Empty, CStr(reader("Bulstat")))
+                            partnerCode = If(reader("Code") Is Nothing OrElse IsDBNull(reader("Code")), String.Empty, CStr(reader("Code")))
+                            partnerName = If(reader("Company") Is Nothing OrElse IsDBNull(reader("Company")), String.Empty, CStr(reader("Company")))
+                        End While
+                    Finally
+                        reader.Close()
+                    End Try
                 End If
 
                 If hasKeyField Then
@@ -153,12 +156,12 @@ Partial Class ImportListsForm
                     ' Each value is assigned to the log variables here as well, so the history
                     ' records the new key value instead of the old one.
                     If Not chbKeyField1.Checked Then
-                        updateAttributes.Add(CStr(row("Bulstat")))
-                        partnerBulstat = CStr(row("Bulstat"))
+                        updateAttributes.Add(row("Bulstat").ToString)
+                        partnerBulstat = row("Bulstat").ToString
                     End If
                     If Not chbKeyField2.Checked Then
-                        updateAttributes.Add(CStr(row("Code")))
-                        partnerCode = CStr(row("Code"))
+                        updateAttributes.Add(row("Code").ToString)
+                        partnerCode = row("Code").ToString
                     End If
                     If Not chbKeyField3.Checked Then
                         updateAttributes.Add(CStr(row("Name")))
