@@ -685,7 +685,7 @@ Public Class DocumentsSource
                                      "d.ExternalInvoiceNumber AS ToInvoiceDocNo, CONVERT(char, d.ExternalInvoiceDate, 104) AS ToInvoiceDate, d.Recipient, d.EGN, " &
                                      "{4} AS IssuedBy, d.Reason, d.Description AS [Description], {5} AS Place, '{6}' AS ReceiptsInfo, '{7}' AS OperDescription, " &
                                      "'{8}' AS VATToWords",
-                              GetNoteExpression(isInvoice, operType, params), resultTotal, resultToWords, resultToWordsEnglish,
+                              GetNoteExpression(isInvoice, operType, params), resultTotal.ToString(System.Globalization.CultureInfo.InvariantCulture), resultToWords, resultToWordsEnglish,
                               issuedByExpression, placeExpression, receiptsInfo.ToString, GetOperDescription(operType), resultVATToWords, srcDocID)
 
     ' Every non-aggregated header column is listed here, so all line rows of one operation
@@ -1078,7 +1078,7 @@ Public Class DocumentsSource
     Dim paidAmountStatement As String
     ' A sum over no rows comes back as DBNull, whose ToString is empty, so it prints as 0.00.
     If Not paidAmountSum Is Nothing AndAlso Not String.IsNullOrEmpty(paidAmountSum.ToString) Then
-      paidAmountStatement = Format(paidAmountSum, "0.00") & " AS PaidAmount, "
+      paidAmountStatement = Convert.ToDouble(paidAmountSum).ToString("0.00", System.Globalization.CultureInfo.InvariantCulture) & " AS PaidAmount, "
     Else
       paidAmountStatement = "0.00 AS PaidAmount, "
     End If
@@ -1098,7 +1098,7 @@ Public Class DocumentsSource
     Dim balanceSum As Object = dbConnection.ExecuteScalar("SELECT SUM(Qtty * Mode * Sign) FROM payments WHERE PartnerID = ?", objPartner)
     Dim balanceStatement As String
     If Not balanceSum Is Nothing AndAlso Not String.IsNullOrEmpty(balanceSum.ToString) Then
-      balanceStatement = Format(balanceSum, "0.00") & " AS Balance, "
+      balanceStatement = Convert.ToDouble(balanceSum).ToString("0.00", System.Globalization.CultureInfo.InvariantCulture) & " AS Balance, "
     Else
       balanceStatement = "0.00 AS Balance, "
     End If
@@ -1108,7 +1108,7 @@ Public Class DocumentsSource
                         " AND Acct IN (" & GetParamsStatement(objNumbers) & ") AND Mode = -1", objNumbers)
     Dim advancePaymentStatement As String
     If Not advancePaymentSum Is Nothing AndAlso Not (advancePaymentSum Is System.DBNull.Value) Then
-      advancePaymentStatement = Format(advancePaymentSum, "0.00") & " AS AdvancePayment, "
+      advancePaymentStatement = Convert.ToDouble(advancePaymentSum).ToString("0.00", System.Globalization.CultureInfo.InvariantCulture) & " AS AdvancePayment, "
     Else
       advancePaymentStatement = "0.00 AS AdvancePayment, "
     End If
@@ -1117,7 +1117,7 @@ Public Class DocumentsSource
                         " AND PartnerID IN (" & GetParamsStatement(objPartnerID) & ")", objPartnerID)
     Dim partnerAdvanceBalanceStatement As String
     If Not partnerAdvanceBalanceSum Is Nothing AndAlso Not (partnerAdvanceBalanceSum Is System.DBNull.Value) Then
-      partnerAdvanceBalanceStatement = Format(partnerAdvanceBalanceSum, "0.00") & " AS PartnerAdvanceBalance, "
+      partnerAdvanceBalanceStatement = Convert.ToDouble(partnerAdvanceBalanceSum).ToString("0.00", System.Globalization.CultureInfo.InvariantCulture) & " AS PartnerAdvanceBalance, "
     Else
       partnerAdvanceBalanceStatement = "0.00 AS PartnerAdvanceBalance, "
     End If

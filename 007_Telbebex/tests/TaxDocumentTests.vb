@@ -77,4 +77,22 @@ Public Class TaxDocumentTests
         Assert.Equal(5.0, Number(data.Descendants("VatGroups").Single().Element("VATSubTotal")), 2)
     End Sub
 
+    <Fact>
+    Public Sub CustomInvoiceData_UnderACommaCulture_GivesThePaidAmount()
+        Dim invoiceNumber As String = m_Key.ToString("0000000000")
+        m_Database.ExecuteNonQuery("INSERT INTO documents (Acct, OperType, InvoiceNumber) VALUES (?, ?, ?)", m_Key, CInt(TOperType.Sale), invoiceNumber)
+        m_Database.ExecuteNonQuery("INSERT INTO payments (Acct, OperType, PartnerID, Qtty, Mode, Sign, Type) VALUES (?, ?, ?, ?, ?, ?, ?)",
+                                   m_Key, CInt(TOperType.Sale), m_Key, 12.5, 1, -1, m_Key)
+        Dim culture As CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New CultureInfo("bg-BG")
+        Try
+            Dim config As Configuration = DocumentsTestData.NewConfig(m_Database, m_Key, Configuration.TStandartPrint.Never)
+            Dim data As DataSet = New WarehousePro.PrintCustomDocuments(m_Database, config).GetInvoiceData(TOperType.Sale, invoiceNumber)
+            Assert.Equal(12.5, CDbl(data.Tables("Payment").Rows(0)("PaidAmount")), 2)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+            m_Database.ExecuteNonQuery("DELETE FROM payments WHERE Acct = ? AND PartnerID = ?", m_Key, m_Key)
+        End Try
+    End Sub
+
 End Class

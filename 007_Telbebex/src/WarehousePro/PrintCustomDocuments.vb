@@ -25,7 +25,7 @@ Public Class PrintCustomDocuments
     ''' <returns>System.Data.Dataset.</returns>
     Public Function GetInvoiceData(ByVal operType As TOperType, ByVal docNumber As String) As Dataset
         Dim sql As String
-        Dim reader As IDataReader
+        Dim reader As IDataReader = Nothing
         Dim objArray As New List(Of Integer)
         Dim objDates As New List(Of Date)
         Dim objPartnerID As New List(Of Integer)
@@ -40,13 +40,15 @@ Public Class PrintCustomDocuments
 
             reader.Close()
 
-            For Each objNumber As Integer In objArray
+            For Each objNumber As Integer In objArray.ToArray
                 sql = "SELECT [Date], PartnerID FROM operations WHERE OperType = ? AND Acct = ? GROUP BY [Date], PartnerID"
                 reader = dbConnection.ExecuteReader(sql, New Object() {CInt(operType), objNumber})
 
                 If reader.Read Then
                     objDates.Add(reader("Date"))
                     objPartnerID.Add(reader("PartnerID"))
+                Else
+                    objArray.Remove(objNumber)
                 End If
 
                 reader.Close()
@@ -54,6 +56,9 @@ Public Class PrintCustomDocuments
             Next
         Catch ex As Exception
             'for debugging purposes
+            Throw
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
 
         Return GetDocumentData(operType, objArray.ToArray, objDates.ToArray, objPartnerID.ToArray, True)
@@ -144,7 +149,7 @@ Public Class PrintCustomDocuments
                                      "d.InvoiceNumber AS InvoiceNo, CONVERT(char, d.InvoiceDate, 104) AS InvoiceDate, " & _
                                      "d.TaxDate, d.ExternalInvoiceNumber AS ToInvoiceDocNo, d.ExternalInvoiceDate AS ToInvoiceDate, " & _
                                      "d.Recipient, d.EGN, d.Provider AS IssuedBy, d.Reason, d.Description AS [Description], " & _
-                                     "d.Place, '{3}' AS ReceiptsInfo", total, totalInText, totalInTextEnglish, docNumbersAndDates.ToString)
+                                     "d.Place, '{3}' AS ReceiptsInfo", total.ToString(System.Globalization.CultureInfo.InvariantCulture), totalInText, totalInTextEnglish, docNumbersAndDates.ToString)
 
         groupByClause = " GROUP BY o.OperType, o.Acct, o.Date, o.Note, obj.Name, u.Name, o.SrcDocID, d.InvoiceNumber, " & _
             "d.InvoiceDate, d.TaxDate, d.ExternalInvoiceNumber, d.ExternalInvoiceDate, d.Recipient, d.EGN, d.Provider, " & _
@@ -240,7 +245,7 @@ Public Class PrintCustomDocuments
         paidAmount = dbConnection.ExecuteScalar(sql, objNumbers)
 
         If paidAmount IsNot Nothing AndAlso Not String.IsNullOrEmpty(paidAmount.ToString) Then
-            result = Format(paidAmount, "0.00") & " AS PaidAmount, "
+            result = Convert.ToDouble(paidAmount).ToString("0.00", System.Globalization.CultureInfo.InvariantCulture) & " AS PaidAmount, "
         Else
             result = "0.00 AS PaidAmount, "
         End If
@@ -252,7 +257,7 @@ Public Class PrintCustomDocuments
         balance = dbConnection.ExecuteScalar(sql, partnerParams)
 
         If balance IsNot Nothing AndAlso Not String.IsNullOrEmpty(balance.ToString) Then
-            result &= Format(balance, "0.00") & " AS Balance, "
+            result &= Convert.ToDouble(balance).ToString("0.00", System.Globalization.CultureInfo.InvariantCulture) & " AS Balance, "
         Else
             result &= "0.00 AS Balance, "
         End If
@@ -262,7 +267,7 @@ Public Class PrintCustomDocuments
         balance = dbConnection.ExecuteScalar(sql, objNumbers)
 
         If balance IsNot Nothing AndAlso balance IsNot DBNull.Value Then
-            result &= Format(balance, "0.00") & " AS AdvancePayment, "
+            result &= Convert.ToDouble(balance).ToString("0.00", System.Globalization.CultureInfo.InvariantCulture) & " AS AdvancePayment, "
         Else
             result &= "0.00 AS AdvancePayment, "
         End If
@@ -273,7 +278,7 @@ Public Class PrintCustomDocuments
         balance = dbConnection.ExecuteScalar(sql, objPartnerID)
 
         If balance IsNot Nothing AndAlso balance IsNot DBNull.Value Then
-            result &= Format(balance, "0.00") & " AS PartnerAdvanceBalance"
+            result &= Convert.ToDouble(balance).ToString("0.00", System.Globalization.CultureInfo.InvariantCulture) & " AS PartnerAdvanceBalance"
         Else
             result &= "0.00 AS PartnerAdvanceBalance"
         End If
@@ -344,7 +349,7 @@ Public Class PrintCustomDocuments
 
 
         Try
-            sql = String.Format("SELECT SUM(Qtty * {0}) FROM operations WHERE OperType = " & CStr(CInt(operType)) & _
+            sql = String.Format("SELECT SUM(Qtty * {0}) FROM operations WHERE " & GetOperTypeStatement("operations", operType) & _
                                 " AND Acct IN (" & GetParamsStatement(objNumbers) & ")", _
                                 priceCalcStatementNoVat)
             result = MIRound(dbConnection.ExecuteScalar(sql, objNumbers), 2)
