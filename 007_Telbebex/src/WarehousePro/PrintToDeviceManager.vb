@@ -132,11 +132,14 @@ Public Class PrintToDeviceManager
     Dim SQL As String = "SELECT TOP 1 u.Name as UName, u.Code AS UCode " +
                         "FROM users u WHERE u.ID = ? "
     Dim dataReader = m_dbApp.ExecuteReader(SQL, m_Config.ActiveUserID)
-    While dataReader.Read()
-      printManager.OperatorName = dataReader("UName").ToString().Trim()
-      printManager.OperatorCode = dataReader("UCode").ToString().Trim()
-    End While
-    dataReader.Close()
+    Try
+      While dataReader.Read()
+        printManager.OperatorName = dataReader("UName").ToString().Trim()
+        printManager.OperatorCode = dataReader("UCode").ToString().Trim()
+      End While
+    Finally
+      dataReader.Close()
+    End Try
 
     printManager.PrintReport(reportType, from, [to])
   End Sub
