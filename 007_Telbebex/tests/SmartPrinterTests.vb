@@ -86,4 +86,50 @@ Public Class SmartPrinterTests
         End Using
     End Sub
 
+    ''' <summary>Prints the sale of key as a partial payment of the given total and gives the receipt the printer was sent.</summary>
+    Private Shared Function PrintPartial(ByVal db As Data.Database, ByVal key As Integer, ByVal server As SmartPrinterServer,
+                                         ByVal total As Double, ByVal isLastPayment As Boolean) As XElement
+        Dim userID As Integer = TestData.AddUser(db, key)
+        TestData.AddSale(db, key, userID)
+        Dim config As New Configuration() With {.ActiveUserID = userID, .VATPrice = True, .Country = TCountry.Bulgaria,
+                                                .FPPrintSource = Configuration.TPrintReceiptSource.PrintToSmartPrinter,
+                                                .SmartPrinterAddress = server.Address}
+        Dim printer As New PrintToSmartPrinter(db, config)
+        Dim receipt As CashReceipt = printer.GetReceiptData(TOperType.Sale, {CLng(key)}, config)
+        receipt.Total = total
+        receipt.PaidCash = total
+        Assert.True(printer.PrintPartialReceipt(receipt, printer.GetECRReceiptsData(TOperType.Sale, {CLng(key)}, config), isLastPayment))
+        Return XDocument.Parse(File.ReadAllText(Path.Combine(server.Folder, "000001.xml"), Text.Encoding.UTF8)).Root
+    End Function
+
+    <Fact>
+    Public Sub LastPartialPayment_AboveTheLineSum_AddsTheDifferenceAsALine_WithNoDiscount()
+        Dim key As Integer = TestData.UniqueNumber()
+        Using db = TestData.OpenDatabase(), server As New SmartPrinterServer()
+            Try
+                ' The lines sum 7.20; the payment closes 7.25.
+                Dim sent As XElement = PrintPartial(db, key, server, 7.25, True)
+                Assert.Equal(0.05D, CDec(sent.Element("Items").Elements("Item").Last().Element("Price")))
+                Assert.Equal(0D, CDec(sent.Element("Discount")))
+            Finally
+                TestData.Remove(db, key)
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PartialPayment_NotTheLast_SendsTheVATRateAsAPercent()
+        Dim key As Integer = TestData.UniqueNumber()
+        Using db = TestData.OpenDatabase(), server As New SmartPrinterServer()
+            Try
+                Dim sent As XElement = PrintPartial(db, key, server, 5, False)
+                Dim payment As XElement = sent.Element("Items").Elements("Item").First()
+                Assert.Equal("B", payment.Element("TaxGroup").Value)
+                Assert.Equal(20D, CDec(payment.Element("TaxPercent")))
+            Finally
+                TestData.Remove(db, key)
+            End Try
+        End Using
+    End Sub
+
 End Class

@@ -366,11 +366,11 @@ Namespace WarehousePro
 
                     'Adds VAT item if total print sum is lower than ecrData sum VAT items rounding
                     If Not smartReceipt.Opertype = TOperType.PaymentOffset AndAlso mtotal < receipt.Total And Math.Abs(MIRound(receipt.Total - mtotal, 2)) > 0 Then
-                        mtotal = Math.Abs(MIRound(receipt.Total - mtotal, 2))
                         smartReceiptItem = New ReceiptItem
                         smartReceiptItem.Code = ""
                         smartReceiptItem.Name = Resources.Dictionary.GetResource("strCashReceiptAddition")
-                        smartReceiptItem.Price = CDec(mtotal)
+                        smartReceiptItem.Price = CDec(Math.Abs(MIRound(receipt.Total - mtotal, 2)))
+                        mtotal += CDbl(smartReceiptItem.Price)
                         smartReceiptItem.Quantity = 1
                         'BUG- 11304 В опаковката за служебен бон, полетата "група ДДС" и "ДДС - %" са празни
                         smartReceiptItem.TaxGroup = itemVATCode.ToString()
@@ -398,8 +398,8 @@ Namespace WarehousePro
                     End If
                     smartReceipt.PortMonitor = Command.ToLowerInvariant().Contains("portmon")
                     ' Discount is mtotal minus the receipt total. mtotal is the rounded line sum,
-                    ' unless the addition line above was added, in which case it now holds that
-                    ' shortfall. Example: lines summing 100.00 on a total of 95.00 add no line and
+                    ' including the addition line above when it was added.
+                    ' Example: lines summing 100.00 on a total of 95.00 add no line and
                     ' send a Discount of 5.00.
                     smartReceipt.Discount = CDec(IIf(isLastPayment, mtotal - receipt.Total, 0))
                     Dim result = SendData(smartReceipt)
@@ -435,8 +435,8 @@ Namespace WarehousePro
                         smartReceiptItem.Quantity = CDec(1)
                         smartReceiptItem.TaxGroup = CStr(row.Item("VATCode"))
                         ' The VATValue column is vg.VATValue/100 from GetOperationGroupedByVAT and
-                        ' is passed as stored, whereas the itemized paths send rl.VATValue * 100.
-                        smartReceiptItem.TaxPercent = CDec(row.Item("VATValue"))
+                        ' is scaled back to a percent, as the itemized paths send rl.VATValue * 100.
+                        smartReceiptItem.TaxPercent = CDec(CDbl(row.Item("VATValue")) * 100)
                         smartReceiptItem.Discount = CDec(0)
 
                         smartReceipt.Items.Add(smartReceiptItem)
