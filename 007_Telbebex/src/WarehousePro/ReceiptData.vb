@@ -39,8 +39,8 @@ Public Class ReceiptItem
       Return doc.CreateCDataSection(Base64Encode(CStr(IIf(ItemIdentifier Is Nothing, String.Empty, ItemIdentifier))))
     End Get
     Set(value As XmlCDataSection)
-      ' The value read is stored as found, without Base64 decoding.
-      ItemIdentifier = value.Value
+      ' The value read is Base64 decoded before it is stored.
+      ItemIdentifier = System.Text.Encoding.UTF8.GetString(Convert.FromBase64String(value.Value))
     End Set
   End Property
 
@@ -60,7 +60,7 @@ Public Class ReceiptItem
       Return doc.CreateCDataSection(Base64Encode(CStr(IIf(Serial Is Nothing, String.Empty, Serial))))
     End Get
     Set(value As XmlCDataSection)
-      Serial = value.Value
+      Serial = System.Text.Encoding.UTF8.GetString(Convert.FromBase64String(value.Value))
     End Set
   End Property
 End Class
