@@ -8,13 +8,15 @@ Public Class ScalesDeviceManager
     Protected disposedValue As Boolean
 
     Public Sub New(db As Telbebex.Data.Database, cfg As Telbebex.Setup.Configuration)
-        ' Any start-up failure is swallowed, so construction always succeeds; if HardwareWrapper's
-        ' constructor throws, m_Wrapper stays Nothing.
+        ' Any start-up failure releases the partly built wrapper and is passed on to the caller,
+        ' so no half-initialized manager is handed out.
         Try
             m_Wrapper = New HardwareWrapper(db, cfg)
             m_Wrapper.InitScale()
         Catch ex As Exception
-
+            If m_Wrapper IsNot Nothing Then m_Wrapper.Dispose()
+            m_Wrapper = Nothing
+            Throw
         End Try
 
     End Sub
