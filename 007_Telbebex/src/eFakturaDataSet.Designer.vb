@@ -549,7 +549,7 @@ Partial Public Class eFakturaDataSet
     
     <Global.System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Friend Overloads Sub InitVars(ByVal initTable As Boolean)
-        Me.tableAddressDelivery = CType(MyBase.Tables("AddressDeilivery"),AddressDataTable)
+        Me.tableAddressDelivery = CType(MyBase.Tables("AddressDelivery"),AddressDataTable)
         If (initTable = true) Then
             If (Not (Me.tableAddressDelivery) Is Nothing) Then
                 Me.tableAddressDelivery.InitVars
