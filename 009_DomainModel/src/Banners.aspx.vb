@@ -27,7 +27,7 @@ Partial Class Store_Admin_Banners
         Dim publishDate As DateTime = Date.Parse(tbExpiredDate.Text)
         Dim keywordList As DropDownList = CType(bannersFormView.FindControl("cmbKeyword"), DropDownList)
 
-        If Not tbUrl.Text.Trim.StartsWith("http://") Then
+        If Not (tbUrl.Text.Trim.StartsWith("http://") OrElse tbUrl.Text.Trim.StartsWith("https://")) Then
             tbUrl.Text = "http://" & tbUrl.Text
         End If
         ' Positions above MAX_BANNER_POSITION are capped, so 35 is saved as 20. Lower values,
@@ -66,9 +66,9 @@ Partial Class Store_Admin_Banners
         ' _banners.
         _banners = New Banners(m_usrData.userDatabase)
         If CInt(Configuration.ConfigurationManager.AppSettings("Demo")) = 1 Then
-            ' With endResponse False the page lifecycle keeps running, so the Else branch is what
-            ' stops binding after the redirect.
-            Response.Redirect("Demo.aspx", False)
+            ' With endResponse True the response ends here, so no postback event handlers run
+            ' after the redirect.
+            Response.Redirect("Demo.aspx", True)
         Else
             If Not IsPostBack Then
                 FormViewDataBind()
@@ -193,6 +193,7 @@ Partial Class Store_Admin_Banners
                 messageBox.Visible = True
                 messageBox.Text = Resources.Dictionary.strAlertStoreImageFile
                 messageBox.Mode = Controls_MessageBox.MessageMode.Alert
+                Exit Sub
             End If
         End If
 
