@@ -10,7 +10,7 @@ Partial Class Store_Admin_ConfigUpload
         Dim ResManager As New ResourceManager("Resources.Dictionary", GetType(Resources.Dictionary).Assembly)
         If upl.HasFile Then
             Dim path As String = upl.PostedFile.FileName.Substring(upl.PostedFile.FileName.LastIndexOf("\") + 1)
-            If path.ToLower <> "app.config" And upl.PostedFile.ContentType <> "application/xml" Then
+            If path.ToLower <> "app.config" Then
                 msgBox.Visible = True
                 msgBox.Text = ResManager.GetString("strAlertStoreImageFile")
                 msgBox.Mode = Controls_MessageBox.MessageMode.Warning

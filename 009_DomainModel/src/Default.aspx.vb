@@ -22,9 +22,8 @@ Public Partial Class _Default
             ' Keeps the text after the last backslash, e.g. "C:\x\app.config" gives "app.config";
             ' with no backslash, index -1 + 1 = 0 keeps the whole name.
             fname = upl.PostedFile.FileName.Substring(upl.PostedFile.FileName.LastIndexOf("\") + 1)
-            ' Rejected only when both the name and the content type fail; either one matching lets
-            ' the file through.
-            If (fname.ToLower <> "app.config" And upl.PostedFile.ContentType <> "application/xml") Then
+            ' Rejected unless the file is named app.config, whatever content type the browser gives.
+            If (fname.ToLower <> "app.config") Then
                 lblAlert.Visible = True
                 lblAlert.Text = m_locator.GetString("strAlertStoreImageFile")
                 Return

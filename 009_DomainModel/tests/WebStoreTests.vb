@@ -231,6 +231,21 @@ Public Class WebStoreTests
     End Sub
 
     <Fact>
+    Public Sub ConfigUploadRefusesAFileNotNamedAppConfig()
+        m_store.Db.ExecuteNonQuery("INSERT INTO users (Name, Password, UserLevel) VALUES (?, ?, 1)",
+                                   "Keeper " & m_store.RunTag, Telbebex.Common.Crypto.EncryptText("pass"))
+        Dim admin As New Visit(m_store.BaseUrl)
+        admin.Get("/Store/Admin/Login.aspx")
+        admin.Post("/Store/Admin/Login.aspx", New Dictionary(Of String, String) From {
+                   {"tbUser", "Keeper " & m_store.RunTag}, {"tbPassword", "pass"}, {"btnLogin", "Sign in"}})
+        admin.Get("/Store/Admin/ConfigUpload.aspx")
+        admin.Post("/Store/Admin/ConfigUpload.aspx", New Dictionary(Of String, String) From {{admin.FieldName("btnUpload"), "Upload"}},
+                   admin.FieldName("upl"), "notes.xml", "application/xml", Text.Encoding.UTF8.GetBytes("<notes />"))
+        Assert.Equal(HttpStatusCode.OK, admin.Status)
+        Assert.Contains("The file is not accepted.", admin.Html)
+    End Sub
+
+    <Fact>
     Public Sub DeliveryCalculatorListsTheCouriersPlacesAndPutsItsPriceOnTheOrder()
         Dim group As Integer = m_store.AddGroup("Parcel")
         m_store.AddGood("Parcel", group, 10, 5)
