@@ -44,9 +44,9 @@ Public Class ECommerceConfiguration
             End If
         End Get
         Set(ByVal value As String)
-            If (_smtpHost.Contains(":")) Then
+            If (value.Contains(":")) Then
                 Dim arr As String() = _
-                    _smtpHost.Split(":")
+                    value.Split(":")
                 If (arr.Length = 2) Then
                     _smtpPort = CShort(arr(1))
                     _smtpHost = _
