@@ -14,7 +14,7 @@ Partial Public Class Controls_Button
 
     Public Property Text() As String
         Get
-            Text = mainButton.Text
+            Text = mainButtonText.InnerText
         End Get
         Set(ByVal value As String)
             mainButtonText.InnerText = value
