@@ -48,13 +48,16 @@ Public Class ECommerceCurrency
             Me.CurrencyInformation.CurrencyName = ds.Tables(0).Rows(0)("Currency").ToString()
             ' CDbl parses the string with the current culture's number format.
             Me.CurrencyInformation.CurrencyRate = CDbl(ds.Tables(0).Rows(0)("ExchangeRate").ToString())
+            Return True
         End If
+        Return False
     End Function
 
     Public Function SaveState(ByVal db As Database, ByVal currencyName As String) As Boolean
 
         ' Stores this instance itself, so later changes to it are seen through the session.
         System.Web.HttpContext.Current.Session("ECommerceCurrency") = Me
+        Return True
     End Function
 End Class
 End Namespace
