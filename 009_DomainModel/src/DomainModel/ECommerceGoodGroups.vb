@@ -163,6 +163,7 @@ Public Class ECommerceGoodGroups
         db.ExecuteNonQuery("DELETE FROM StoreHiddenGoodGroups WHERE GroupCode = ?", GroupCode)
         HttpContext.Current.Cache.Remove("HiddenGroupsRepository")
         LoadHiddenGoodsGroups(db)
+        Return True
     End Function
 
     Public Function HideGroup(ByVal db As Database, ByVal GroupCode As String) As Boolean
@@ -176,6 +177,7 @@ Public Class ECommerceGoodGroups
 
         HttpContext.Current.Cache.Remove("HiddenGroupsRepository")
         LoadHiddenGoodsGroups(db)
+        Return True
 
     End Function
 
