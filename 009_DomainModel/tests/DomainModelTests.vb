@@ -282,4 +282,16 @@ Public Class DomainModelTests
         Assert.Equal("3 Side St", CStr(stored.Rows(1)("DeliveryAddress")))
     End Sub
 
+    <Fact>
+    Public Sub OrderWhoseLaterRowFailsLeavesNoRowsInStoreOrders()
+        Dim kettle As Integer = m_store.AddGood("Kettle", m_store.AddGroup("Failed"), 11, 5)
+        Dim order As New ECommerceOrder(m_store.Db, m_store.Db, New Telbebex.Setup.Configuration())
+        ' The second good has no measure, which StoreOrders does not take.
+        order.Products = New List(Of Product) From {CartProduct(kettle, 1), NewProduct(kettle, 11, 1, 1)}
+        Dim code As String = "F" & m_store.RunTag
+
+        Assert.False(order.SaveEcommerceOrder(New EcommerceOrderData With {.CustomerID = 1, .OrderRealTime = Date.Now, .OrderCode = code}))
+        Assert.Equal(0L, CLng(m_store.Db.ExecuteScalar("SELECT COUNT(*) FROM StoreOrders WHERE OrderCode = ?", code)))
+    End Sub
+
 End Class

@@ -76,6 +76,11 @@ Public Class ECommerceOrder
         Catch ex As Exception
             ErrorReport.LogErrorEx(ex, "ECommerceOrder:SaveEcommerceOrder()")
             success = False
+            Try
+                DatabaseApplication.RollbackTransaction()
+            Catch rbEx As Exception
+                ErrorReport.LogErrorEx(rbEx, "ECommerceOrder:SaveEcommerceOrder()")
+            End Try
         End Try
         Return success
     End Function
