@@ -64,10 +64,9 @@ Public Class ECommercePage
             Dim pages As New List(Of ECommercePage)
             Dim repository As DataTable
 
-            If (HttpContext.Current.Cache("PagesRepository") Is Nothing) Then
+            repository = TryCast(HttpContext.Current.Cache("PagesRepository"), DataTable)
+            If repository Is Nothing Then
                 repository = ECommercePage.Load(db)
-            Else
-                repository = TryCast(HttpContext.Current.Cache("PagesRepository"), DataTable)
             End If
 
             For Each pageRow As DataRow In repository.Rows
