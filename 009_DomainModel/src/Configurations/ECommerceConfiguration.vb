@@ -224,8 +224,9 @@ Public Class ECommerceConfiguration
     ''' Creates an instance of type Configuration
     ''' </summary>
     Public Sub New(ByVal db As Database)
-        If System.Web.HttpContext.Current.Cache("ECommerceConfiguration") IsNot Nothing Then
-            With CType(CType(System.Web.HttpContext.Current.Cache("ECommerceConfiguration"), ECommerceConfiguration).Clone(), ECommerceConfiguration)
+        Dim cachedConfiguration As ECommerceConfiguration = TryCast(System.Web.HttpContext.Current.Cache("ECommerceConfiguration"), ECommerceConfiguration)
+        If cachedConfiguration IsNot Nothing Then
+            With CType(cachedConfiguration.Clone(), ECommerceConfiguration)
 
                 SmtpHost = .SmtpHost
                 _smtpPort = .SmtpPort

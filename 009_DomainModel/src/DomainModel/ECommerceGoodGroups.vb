@@ -48,24 +48,21 @@ Public Class ECommerceGoodGroups
         Dim timeInCashInMinutes As Long = 0L
 
 #Region "Loading Goods Groups"
-        If (System.Web.HttpContext.Current.Cache("GoodsGroupsRepository") Is Nothing) Then
+        _dtGroups = TryCast(HttpContext.Current.Cache("GoodsGroupsRepository"), DataTable)
+        If (_dtGroups Is Nothing) Then
 
             Long.TryParse(ConfigurationManager.AppSettings("CacheExpiredInMinutes"), timeInCashInMinutes)
             _dtGroups = db.ExecuteDataset("SELECT * FROM GoodsGroups").Tables(0)
             HttpContext.Current.Cache.Insert("GoodsGroupsRepository", _dtGroups, Nothing, DateTime.Now.AddMinutes(CDbl(timeInCashInMinutes)), TimeSpan.Zero)
 
-        Else
-            _dtGroups = TryCast(HttpContext.Current.Cache("GoodsGroupsRepository"), DataTable)
-
         End If
 #End Region
 
 #Region "Hidden Goods Groups Loading"
-        If (HttpContext.Current.Cache("HiddenGroupsRepository") Is Nothing) Then
+        _dtHiddenGroups = TryCast(HttpContext.Current.Cache("HiddenGroupsRepository"), DataTable)
+        If (_dtHiddenGroups Is Nothing) Then
             LoadHiddenGoodsGroups(db)
             HttpContext.Current.Cache.Insert("HiddenGroupsRepository", _dtHiddenGroups)
-        Else
-            _dtHiddenGroups = TryCast(HttpContext.Current.Cache("HiddenGroupsRepository"), DataTable)
         End If
 
         ' HiddenGoodsGroupsList is filled only here. It is not refreshed by ShowGroup or

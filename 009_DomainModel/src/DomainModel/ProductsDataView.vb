@@ -36,7 +36,8 @@ Public Class ProductsDataView
     ''' </summary>
     Public Sub New(ByVal db As Telbebex.Data.Database, Optional ByVal objectID As Int64 = -1)
         'if there is no data source then load it
-        If HttpContext.Current.Cache("ProductsDataView") Is Nothing Then
+        Dim cachedProductsView As ProductsDataView = TryCast(HttpContext.Current.Cache("ProductsDataView"), ProductsDataView)
+        If cachedProductsView Is Nothing Then
 
             'read the amount of time the objects will be kept in cache
             Dim cacheExpirationTimePeriod As Long = 0
@@ -52,7 +53,6 @@ Public Class ProductsDataView
             HttpContext.Current.Cache.Insert("ProductsDataView", Me, Nothing, DateTime.Now.AddMinutes(cacheExpirationTimePeriod), TimeSpan.Zero)
         Else
             'load the datasource from cache
-            Dim cachedProductsView As ProductsDataView = TryCast(HttpContext.Current.Cache("ProductsDataView"), ProductsDataView)
             Me.Load(cachedProductsView.Table)
         End If
     End Sub

@@ -93,11 +93,10 @@ Namespace PageModel
         End Sub
 
         Public Sub New(ByVal db As Database)
-            If (HttpContext.Current.Cache("BannersRepository") Is Nothing) Then
+            dtBannersRepository = TryCast(HttpContext.Current.Cache("BannersRepository"), DataTable)
+            If (dtBannersRepository Is Nothing) Then
                 dtBannersRepository = db.ExecuteDataset("SELECT * FROM StoreBanners WHERE ExpiredDate >= ?", Date.Now).Tables(0)
                 HttpContext.Current.Cache.Insert("BannersRepository", dtBannersRepository)
-            Else
-                dtBannersRepository = TryCast(HttpContext.Current.Cache("BannersRepository"), DataTable)
             End If
             LoadAcceptableMimeTypes()
         End Sub
