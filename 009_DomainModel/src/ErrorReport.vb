@@ -63,6 +63,9 @@ Public Class ErrorReport
 
             Return False
 
+        Finally
+            streamError.Dispose()
+
         End Try
 
         Return True
