@@ -110,8 +110,10 @@ Partial Public Class Store_Admin_Pages
         Next
 
         If treeImages.Nodes.Count = 0 Then
-            ' This only disables the button and never enables it.
+            ' The button is enabled only while the tree lists images.
             btnDelImages.Enabled = False
+        Else
+            btnDelImages.Enabled = True
         End If
     End Sub
 
