@@ -154,6 +154,11 @@ Partial Public Class Store_Register
     Protected WithEvents RegularExpressionValidator3 As Global.System.Web.UI.WebControls.RegularExpressionValidator
 
     '''<summary>
+    '''rfvCompanyPassword control.
+    '''</summary>
+    Protected WithEvents rfvCompanyPassword As Global.System.Web.UI.WebControls.RequiredFieldValidator
+
+    '''<summary>
     '''tbCompanyConfirmPassword control.
     '''</summary>
     '''<remarks>
@@ -269,6 +274,11 @@ Partial Public Class Store_Register
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
     Protected WithEvents RegularExpressionValidator2 As Global.System.Web.UI.WebControls.RegularExpressionValidator
+
+    '''<summary>
+    '''rfvPassword control.
+    '''</summary>
+    Protected WithEvents rfvPassword As Global.System.Web.UI.WebControls.RequiredFieldValidator
 
     '''<summary>
     '''tbConfirmPassword control.

@@ -31,8 +31,8 @@ Partial Public Class Store_Register
                         tbBulstat.Text = customer.Bulstat
                         tbMOL.Text = customer.MOL
                         tbCompanyUsername.Text = customer.Username
-                        tbCompanyPassword.Attributes.Add("value", customer.Password)
-                        tbCompanyConfirmPassword.Attributes.Add("value", customer.Password)
+                        tbCompanyPassword.Attributes.Add("value", String.Empty)
+                        tbCompanyConfirmPassword.Attributes.Add("value", String.Empty)
                     Case UserType.Person
                         pnlCompanyForm.Visible = False
                         pnlPersonForm.Visible = True
@@ -42,13 +42,16 @@ Partial Public Class Store_Register
                         tbEmail.Text = customer.Email
                         tbPhone.Text = customer.Phone
                         tbUsername.Text = customer.Username
-                        tbPassword.Attributes.Add("value", customer.Password)
-                        tbConfirmPassword.Attributes.Add("value", customer.Password)
+                        tbPassword.Attributes.Add("value", String.Empty)
+                        tbConfirmPassword.Attributes.Add("value", String.Empty)
                 End Select
                 rblUserType.SelectedValue = CStr(CInt(customer.UserType))
                 rblUserType.Enabled = False
                 btnSave.Visible = True 'Save changes
                 btnRegister.Visible = False 'Register
+                'An empty password keeps the stored one
+                rfvCompanyPassword.Enabled = False
+                rfvPassword.Enabled = False
                 lblRegisterFormTitle.Text = Resources.Dictionary.strUserProfileUpdateTitle
                 trUsername.Visible = False
                 trEmail.Visible = False
@@ -161,7 +164,7 @@ Partial Public Class Store_Register
                                                          tbPhone.Text, _
                                                          tbEmail.Text, _
                                                          tbUsername.Text, _
-                                                         tbPassword.Text)
+                                                         "********")
                             Case UserType.Company
                                 .Message = String.Format(Resources.Dictionary.strAlertNewUserRegEmailMessageCompany, _
                                                          tbCompanyName.Text, _
@@ -173,7 +176,7 @@ Partial Public Class Store_Register
                                                          tbBulstat.Text, _
                                                          tbMOL.Text, _
                                                          tbCompanyUsername.Text, _
-                                                         tbCompanyPassword.Text)
+                                                         "********")
                         End Select
                     End With
                     mailer.SendAdminEmail(config)
@@ -205,10 +208,10 @@ Partial Public Class Store_Register
                     params(5) = DBNull.Value
                     params(6) = DBNull.Value
                     params(7) = DBNull.Value
-                    params(8) = tbPassword.Text
+                    params(8) = If(tbPassword.Text.Length = 0, customer.Password, tbPassword.Text)
 
                     lResult = customer.UpdateCustomerProfile(params)
-                    customer.Load(customer.Username, tbPassword.Text)
+                    customer.Load(customer.Username, CStr(params(8)))
 
                 Case UserType.Company
                     params(0) = tbCompanyName.Text
@@ -219,10 +222,10 @@ Partial Public Class Store_Register
                     params(5) = tbVatNumber.Text
                     params(6) = tbBulstat.Text
                     params(7) = tbMOL.Text
-                    params(8) = tbCompanyPassword.Text
+                    params(8) = If(tbCompanyPassword.Text.Length = 0, customer.Password, tbCompanyPassword.Text)
 
                     lResult = customer.UpdateCustomerProfile(params)
-                    customer.Load(customer.Username, tbCompanyPassword.Text)
+                    customer.Load(customer.Username, CStr(params(8)))
             End Select
             customer.SaveState()
         Catch ex As Exception

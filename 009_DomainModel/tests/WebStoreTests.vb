@@ -83,6 +83,17 @@ Public Class WebStoreTests
     End Sub
 
     <Fact>
+    Public Sub SignedInCustomersProfileFormLeavesThePasswordOut()
+        Dim group As Integer = m_store.AddGroup("Profile")
+        m_store.AddGood("Mug", group, 3, 5)
+        Dim visit As Visit = CustomerWithCart("Profile Buyer", "6 Main St", "p" & m_store.RunTag, group)
+
+        visit.Get("/Store/Register.aspx")
+        Assert.Contains("Profile Buyer", visit.Html)
+        Assert.DoesNotContain("secret", visit.Html)
+    End Sub
+
+    <Fact>
     Public Sub OrderPlacedOnTheOrderPageIsMailedAndReadInTheReports()
         Dim group As Integer = m_store.AddGroup("Checkout")
         m_store.AddGood("Kettle", group, 11, 5)

@@ -21,7 +21,7 @@
       <asp:RegularExpressionValidator ID="RegularExpressionValidator4" runat="server" ControlToValidate="tbCompanyUsername" ValidationExpression="^[A-Za-z0-9_.@-]{3,30}$" ErrorMessage="3 to 30 letters, digits or _ . @ -" Display="Dynamic" /></td></tr>
     <tr><td>Password:</td><td><asp:TextBox ID="tbCompanyPassword" runat="server" TextMode="Password" />
       <asp:RegularExpressionValidator ID="RegularExpressionValidator3" runat="server" ControlToValidate="tbCompanyPassword" ValidationExpression="^.{4,30}$" ErrorMessage="4 to 30 characters." Display="Dynamic" />
-      <asp:RequiredFieldValidator runat="server" ControlToValidate="tbCompanyPassword" ErrorMessage="Fill in the password." Display="Dynamic" /></td></tr>
+      <asp:RequiredFieldValidator ID="rfvCompanyPassword" runat="server" ControlToValidate="tbCompanyPassword" ErrorMessage="Fill in the password." Display="Dynamic" /></td></tr>
     <tr><td>Password again:</td><td><asp:TextBox ID="tbCompanyConfirmPassword" runat="server" TextMode="Password" />
       <asp:CompareValidator runat="server" ControlToValidate="tbCompanyConfirmPassword" ControlToCompare="tbCompanyPassword" ErrorMessage="The passwords differ." Display="Dynamic" /></td></tr>
   </table>
@@ -36,7 +36,7 @@
       <asp:RegularExpressionValidator ID="RegularExpressionValidator1" runat="server" ControlToValidate="tbUsername" ValidationExpression="^[A-Za-z0-9_.@-]{3,30}$" ErrorMessage="3 to 30 letters, digits or _ . @ -" Display="Dynamic" /></td></tr>
     <tr><td>Password:</td><td><asp:TextBox ID="tbPassword" runat="server" TextMode="Password" />
       <asp:RegularExpressionValidator ID="RegularExpressionValidator2" runat="server" ControlToValidate="tbPassword" ValidationExpression="^.{4,30}$" ErrorMessage="4 to 30 characters." Display="Dynamic" />
-      <asp:RequiredFieldValidator runat="server" ControlToValidate="tbPassword" ErrorMessage="Fill in the password." Display="Dynamic" /></td></tr>
+      <asp:RequiredFieldValidator ID="rfvPassword" runat="server" ControlToValidate="tbPassword" ErrorMessage="Fill in the password." Display="Dynamic" /></td></tr>
     <tr><td>Password again:</td><td><asp:TextBox ID="tbConfirmPassword" runat="server" TextMode="Password" />
       <asp:CompareValidator runat="server" ControlToValidate="tbConfirmPassword" ControlToCompare="tbPassword" ErrorMessage="The passwords differ." Display="Dynamic" /></td></tr>
   </table>
