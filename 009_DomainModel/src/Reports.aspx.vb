@@ -101,11 +101,9 @@ Partial Class Store_Admin_Reports
 
         If sortExpr <> "" Then
             If CStr(Session("SortDirection")) = " DESC" Then
-                orders.DefaultView.Sort = sortExpr + " ASC"
-                Session("SortDirection") = " ASC"
-            Else
                 orders.DefaultView.Sort = sortExpr + " DESC"
-                Session("SortDirection") = " DESC"
+            Else
+                orders.DefaultView.Sort = sortExpr + " ASC"
             End If
         End If
 
@@ -238,6 +236,12 @@ Partial Class Store_Admin_Reports
     End Sub
 
     Protected Sub gvOrders_Sorting(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.GridViewSortEventArgs) Handles gvOrders.Sorting
+
+        If CStr(Session("SortDirection")) = " DESC" Then
+            Session("SortDirection") = " ASC"
+        Else
+            Session("SortDirection") = " DESC"
+        End If
 
         BindOrders(e.SortExpression, CStr((Session("filter"))))
 

@@ -127,6 +127,37 @@ Public Class WebStoreTests
         Assert.Matches("<td>" & code & "</td><td>[^<]*</td><td>Web Buyer " & m_store.RunTag & "</td><td>" & good & "</td>", admin.Html)
     End Sub
 
+    <Fact>
+    Public Sub OrdersSortedInTheReportsKeepTheirOrderWhenListedAgain()
+        Dim good As Integer = m_store.AddGood("Globe", m_store.AddGroup("Sorted"), 4, 5)
+        Dim buyer As String = "Sort Buyer " & m_store.RunTag
+        Dim customer As New DomainModel.ECommerceCustomer(m_store.Db)
+        customer.CreateCustomer(New Object() {buyer, "9 Main St", "1000", "555", "r" & m_store.RunTag & "@example.com",
+                                              DBNull.Value, DBNull.Value, DBNull.Value, CInt(UserType.Person), 1, "r" & m_store.RunTag, "secret"})
+        Dim customerID As Integer = CInt(m_store.Db.ExecuteScalar("SELECT ID FROM StoreCustomers WHERE Username = ?", "r" & m_store.RunTag))
+        For Each code As String In {"R" & m_store.RunTag & "1", "R" & m_store.RunTag & "2"}
+            m_store.Db.ExecuteNonQuery("INSERT INTO StoreOrders (CustomerID, GoodID, Qtty, Measure, OrderRealTime, OrderCode, Price) VALUES (?, ?, 1, 'pcs', ?, ?, 4)",
+                                       customerID, good, Date.Now, code)
+        Next
+        m_store.Db.ExecuteNonQuery("INSERT INTO users (Name, Password, UserLevel) VALUES (?, ?, 0)",
+                                   "Sorter " & m_store.RunTag, Telbebex.Common.Crypto.EncryptText("pass"))
+        Dim admin As New Visit(m_store.BaseUrl)
+        admin.Get("/Store/Admin/Login.aspx")
+        admin.Post("/Store/Admin/Login.aspx", New Dictionary(Of String, String) From {
+                   {"tbUser", "Sorter " & m_store.RunTag}, {"tbPassword", "pass"}, {"btnLogin", "Sign in"}})
+        admin.Get("/Store/Admin/Reports.aspx")
+        Dim searchOrders As New Dictionary(Of String, String) From {
+            {admin.FieldName("tbSearchOrder"), buyer}, {admin.FieldName("btnSearchOrder"), "Search"}}
+        admin.Post("/Store/Admin/Reports.aspx", searchOrders)
+
+        ' The order's header sorts descending, and the search listed again keeps that.
+        admin.Post("/Store/Admin/Reports.aspx", New Dictionary(Of String, String) From {
+                   {"__EVENTTARGET", "ctl00$ContentPlaceHolder1$gvOrders"}, {"__EVENTARGUMENT", "Sort$OrderCode"}})
+        Assert.Matches("(?s)R" & m_store.RunTag & "2<.*R" & m_store.RunTag & "1<", admin.Html)
+        admin.Post("/Store/Admin/Reports.aspx", searchOrders)
+        Assert.Matches("(?s)R" & m_store.RunTag & "2<.*R" & m_store.RunTag & "1<", admin.Html)
+    End Sub
+
     ''' <summary>A standard banner at position 1 and a large one, saved for the test (tagged with its RunTag); their IDs.</summary>
     Private Function SaveBanners(ByVal banners As PageModel.Banners) As Integer()
         Dim tag As String = m_store.RunTag
