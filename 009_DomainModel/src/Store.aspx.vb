@@ -115,6 +115,7 @@ Partial Class Store
         pageStateInfo.CustomerSearchText = Nothing
         ' The page index goes back to 0 so a page number from the previous group is not reused.
         ctrlItemsList.PageIndex = 0
+        pageStateInfo.PageIndex = 0
         m_dvGoods.ApplyFilters()
 
         pageStateInfo.ItemsListTitle = groupsModel.GetGroupName(groupID, "")
@@ -154,7 +155,7 @@ Partial Class Store
                 pageStateInfo.SearchMode = False
             End If
 
-            If (pageStateInfo.GroupID = 0) Then
+            If (pageStateInfo.GroupID = 0) AndAlso Not pageStateInfo.SearchMode Then
                 pageStateInfo.GroupID = m_configuration.DefaultGroupID
             End If
 
@@ -207,11 +208,11 @@ Partial Class Store
         ' Session("Sort") holds the last sorted column and is compared with the clicked one.
         If (Not IsNothing(Session("Sort"))) Then
             'Check if the last sorting is the same header to change the sort direction
-            If ((IsNothing(Session("SortDirection")) Or Session("SortDirection").ToString.Trim = "DESC") _
-                And Session("Sort").ToString.Trim = e.SortExpression) Then
-                Session("SortDirection") = "ASC"
-            Else
+            If (Session("Sort").ToString.Trim = e.SortExpression AndAlso Not IsNothing(Session("SortDirection")) _
+                AndAlso Session("SortDirection").ToString.Trim = "ASC") Then
                 Session("SortDirection") = "DESC"
+            Else
+                Session("SortDirection") = "ASC"
             End If
         Else
             Session("SortDirection") = "ASC"
@@ -235,7 +236,7 @@ Partial Class Store
             m_dvGoods.SearchFilter = String.Format(pageStateInfo.SearchFilter, pageStateInfo.CustomerSearchText, pageStateInfo.CustomerSearchText)
         End If
 
-        LoadItems(pageStateInfo.SortExpression)
+        LoadItems(pageStateInfo.SortExpression, Convert.ToString(Session("SortDirection")))
     End Sub
 
     Protected Sub AddToCart() Handles ctrlItemsList.AddToTheCart
@@ -343,7 +344,7 @@ Partial Class Store
         pageStateInfo.CustomerSearchText = searchText
         pageStateInfo.SearchMode = True
 
-        LoadItems(pageStateInfo.SortExpression)
+        LoadItems(pageStateInfo.SortExpression, Convert.ToString(Session("SortDirection")))
 
         ' This is reset after LoadItems. In search mode, PreRender then looks for child groups of
         ' group 0, and the title comes from ItemsListTitle rather than a group name.

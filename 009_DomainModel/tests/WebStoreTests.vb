@@ -70,6 +70,31 @@ Public Class WebStoreTests
     End Sub
 
     <Fact>
+    Public Sub GoodsSortedDescendingStayDescendingInASearchAndOnItsNextPage()
+        Dim group As Integer = m_store.AddGroup("Shelf")
+        Dim prefix As String = "Shelf" & m_store.RunTag
+        For i As Integer = 0 To 10
+            m_store.AddGood(prefix & ChrW(65 + i), group, 3, 5)
+        Next
+        Dim grid As String = "ctl00$ContentPlaceHolder1$ctrlItemsList$gvItems"
+        Dim visit As New Visit(m_store.BaseUrl)
+        visit.Get("/ClearCache.aspx")
+        visit.Get("/Store/Default.aspx?groupid=" & group)
+        ' The name's header twice sorts descending; the search and its second page (10 goods a page) keep it.
+        For i As Integer = 1 To 2
+            visit.Post("/Store/Default.aspx", New Dictionary(Of String, String) From {{"__EVENTTARGET", grid}, {"__EVENTARGUMENT", "Sort$Name"}})
+        Next
+        Dim search As String = visit.FieldName("btnSearch")
+        visit.Post("/Store/Default.aspx", New Dictionary(Of String, String) From {
+                   {visit.FieldName("tbSearchGood"), prefix}, {search & ".x", "1"}, {search & ".y", "1"}})
+        Assert.Matches("(?s)" & prefix & "K .*" & prefix & "B ", visit.Html)
+        Assert.DoesNotContain(prefix & "A ", visit.Html)
+        visit.Post("/Store/Default.aspx", New Dictionary(Of String, String) From {{"__EVENTTARGET", grid}, {"__EVENTARGUMENT", "Page$2"}})
+        Assert.Contains(prefix & "A ", visit.Html)
+        Assert.DoesNotContain(prefix & "K ", visit.Html)
+    End Sub
+
+    <Fact>
     Public Sub EmptyRegistrationGetsThePagesOwnMessages()
         Dim visit As New Visit(m_store.BaseUrl)
         visit.Get("/Store/Register.aspx")
