@@ -1,4 +1,5 @@
 Imports System.Resources
+Imports System.Globalization
 
 Public Class Store_ePay
     Inherits PageBase
@@ -48,9 +49,9 @@ Public Class Store_ePay
         mText += "<input type=hidden name=PAGE value=""paylogin"">"
         mText += "<input type=hidden name=MIN value=""" & paymentData.KIN & """>"
         mText += "<input type=hidden name=INVOICE value="""">"
-        ' TOTAL uses the default string conversion of Total, not the "0.00" format shown to the
-        ' visitor above.
-        mText += "<input type=hidden name=TOTAL value=""" & paymentData.Total & """>"
+        ' TOTAL uses the "0.00" format shown to the visitor above, in the invariant culture so the
+        ' decimal separator is always a point.
+        mText += "<input type=hidden name=TOTAL value=""" & String.Format(CultureInfo.InvariantCulture, "{0:0.00}", paymentData.Total) & """>"
         mText += "<input type=hidden name=DESCR value=""" & ln & " | Order code: " & paymentData.OrderCode & """>"
         mText += "<input type=hidden name=URL_OK value=""" & ln & """>"
         mText += "<input type=hidden name=URL_CANCEL value=""" & ln & """>"

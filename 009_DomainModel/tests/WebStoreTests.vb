@@ -183,6 +183,29 @@ Public Class WebStoreTests
         Assert.Matches("(?s)R" & m_store.RunTag & "2<.*R" & m_store.RunTag & "1<", admin.Html)
     End Sub
 
+    <Fact>
+    Public Sub EPayFormSendsTheTotalAsShownWithTwoDecimals()
+        Dim group As Integer = m_store.AddGroup("Lamps")
+        m_store.AddGood("Lamp", group, 9.99, 5)
+        Dim kin As Object = m_store.Db.ExecuteScalar("SELECT KIN FROM StoreConfigurations")
+        m_store.Db.ExecuteNonQuery("UPDATE StoreConfigurations SET KIN = ?", "K" & m_store.RunTag)
+        Try
+            Dim visit As Visit = CustomerWithCart("Lamp Buyer", "8 Main St", "e" & m_store.RunTag, group)
+            visit.Get("/Store/order.aspx")
+            Threading.Thread.Sleep(2500)
+            visit.Post("/Store/order.aspx", New Dictionary(Of String, String) From {
+                       {"__EVENTTARGET", "ctl00$ContentPlaceHolder1$btnOrder$mainButton"}, {"__EVENTARGUMENT", ""}})
+
+            ' Two at the customer's 10.99 with 20% VAT come to 26.376: shown and sent as 26.38.
+            visit.Get("/Store/ePay.aspx")
+            Assert.Contains("<b>26.38 ", visit.Html)
+            Assert.Contains("name=TOTAL value=""26.38""", visit.Html)
+        Finally
+            m_store.Db.ExecuteNonQuery("UPDATE StoreConfigurations SET KIN = ?", kin)
+            Call New Visit(m_store.BaseUrl).Get("/ClearCache.aspx")
+        End Try
+    End Sub
+
     ''' <summary>A standard banner at position 1 and a large one, saved for the test (tagged with its RunTag); their IDs.</summary>
     Private Function SaveBanners(ByVal banners As PageModel.Banners) As Integer()
         Dim tag As String = m_store.RunTag
