@@ -21,20 +21,22 @@ Public Class ImageTransform
             Dim w As Integer
 
             If img.Height > img.Width Then
-                w = CInt(Math.Ceiling(WebCommon.ImageWidth * (img.Width / img.Height)))
+                w = CInt(Math.Ceiling(WebCommon.ImageHeight * (img.Width / img.Height)))
                 h = WebCommon.ImageHeight
                 If w > WebCommon.ImageWidth Then
                     w = WebCommon.ImageWidth
+                    h = CInt(Math.Ceiling(WebCommon.ImageWidth / (img.Width / img.Height)))
                 End If
                 oThumbNail = img.GetThumbnailImage(w, h, Nothing, IntPtr.Zero)
             ElseIf img.Height = img.Width Then
-                ' A square image uses ImageHeight for both sides.
-                oThumbNail = img.GetThumbnailImage(WebCommon.ImageHeight, WebCommon.ImageHeight, Nothing, IntPtr.Zero)
+                ' A square image uses the smaller of ImageWidth and ImageHeight for both sides.
+                oThumbNail = img.GetThumbnailImage(Math.Min(WebCommon.ImageWidth, WebCommon.ImageHeight), Math.Min(WebCommon.ImageWidth, WebCommon.ImageHeight), Nothing, IntPtr.Zero)
             Else
                 w = WebCommon.ImageWidth
-                h = CInt(Math.Ceiling(WebCommon.ImageHeight / (img.Width / img.Height)))
+                h = CInt(Math.Ceiling(WebCommon.ImageWidth / (img.Width / img.Height)))
                 If h > WebCommon.ImageHeight Then
                     h = WebCommon.ImageHeight
+                    w = CInt(Math.Ceiling(WebCommon.ImageHeight * (img.Width / img.Height)))
                 End If
                 oThumbNail = img.GetThumbnailImage(w, h, Nothing, IntPtr.Zero)
             End If
