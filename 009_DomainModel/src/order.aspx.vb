@@ -349,14 +349,14 @@ Public Class Store_order
             Dim check As Boolean
 
             ' One setting controls both mails. The same EmailConfiguration is reused, and
-            ' Recipients is swapped between the staff list and the customer. Only the customer
-            ' send result is kept in check. When mailing is off, check is True and the success
+            ' Recipients is swapped between the staff list and the customer. Both send results
+            ' are kept in check. When mailing is off, check is True and the success
             ' message is shown.
             If CType(ConfigurationManager.AppSettings("sendCustomerEmailOrder"), Boolean) Then
                 email.Recipients = m_configuration.MailsList
                 check = mailSender.SendAdminEmail(email)
                 email.Recipients = lblEmail.Text
-                check = mailSender.SendCustommerEmail(email)
+                check = mailSender.SendCustommerEmail(email) And check
             Else
                 check = True
             End If

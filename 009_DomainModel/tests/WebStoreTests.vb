@@ -388,4 +388,14 @@ Public Class WebStoreTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub StaffMailFailsWhenAnEarlierAddressOfTheListFails()
+        m_store.NewRequest()
+        Dim mail As New Tools.EmailConfiguration With {
+            .SmtpHost = "127.0.0.1", .SmtpPort = CInt(StoreDatabase.Setting("STORE_TEST_SMTP_PORT", "2526")),
+            .SmtpSender = "store@localhost", .SmtpSubject = "Feedback", .Message = "Hello",
+            .Recipients = "orders,orders@localhost"}
+        Assert.False(New Tools.Mailer().SendAdminEmail(mail))
+    End Sub
+
 End Class

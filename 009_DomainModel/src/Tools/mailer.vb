@@ -7,9 +7,10 @@ Public Class Mailer
         Dim to_mail As String() = _
          _emailConfiguration.Recipients.Split(","c)
 
+        SendAdminEmail = True
         For i = 0 To to_mail.Length - 1
             _emailConfiguration.Recipients = to_mail(i)
-            SendAdminEmail = SendMail(_emailConfiguration)
+            SendAdminEmail = SendMail(_emailConfiguration) And SendAdminEmail
         Next
 
     End Function
@@ -21,7 +22,7 @@ Public Class Mailer
     End Function
 
     Private Function SendMail(ByVal _emailConfiguration As EmailConfiguration) As Boolean
-        Dim smtp_client As New Net.Mail.SmtpClient
+        Using smtp_client As New Net.Mail.SmtpClient
         Try
             Dim SMTPUserInfo As New _
              System.Net.NetworkCredential(_emailConfiguration.SmtpUser, _emailConfiguration.SmtpPassword)
@@ -37,6 +38,7 @@ Public Class Mailer
             SendMail = False
             ErrorReport.LogErrorEx(ex, "mailer:SendMail")
         End Try
+        End Using
     End Function
 End Class
 End Namespace
