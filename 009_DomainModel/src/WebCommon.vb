@@ -125,6 +125,8 @@ Public Class UserData
                 End If
             End If
         Catch ex As Exception
+            ErrorReport.LogErrorEx(ex, "UserData")
+            Throw
         End Try
     End Sub
 
@@ -165,6 +167,7 @@ Public Class UserData
 
     Private Sub SaveState()
         HttpContext.Current.Items(Me) = Me
+        If HttpContext.Current.Session Is Nothing Then Return
         HttpContext.Current.Session("ECommerceProUserData") = Me
     End Sub
 
