@@ -132,12 +132,12 @@ Partial Class Controls_Menu
     ''' </summary>
     Private Sub RecursiveFillNodes(ByVal tTreeView As TreeView, ByVal node As TreeNode, _
     ByRef prevLevel As Byte, ByRef prevCode As String)
-        While loadCounter < m_datasource.Table.Rows.Count
+        While loadCounter < m_datasource.Count
             loadCounter += 1
             ' Casting a DBNull column to String throws InvalidCastException. Such a row is skipped
             ' but still counted as read.
             Try
-                Dim tcode As String = CType(m_datasource(loadCounter - 1)("Code"), String)
+                Dim tcode As String = CType(m_datasource(loadCounter - 1)(m_dataBuildField), String)
                 Dim tText As String = CType(m_datasource(loadCounter - 1)(m_dataTextField), String)
                 Dim tNode As New TreeNode(tText)
 
@@ -158,7 +158,7 @@ Partial Class Controls_Menu
                     If prevCode = tcode.Substring(0, tcode.Length - 3) Then
                         node.ChildNodes.Add(tNode)
                         prevLevel = CType(tcode.Length / MaxTreeLen, Byte)
-                        prevCode = CType(m_datasource(loadCounter - 1)("Code"), String)
+                        prevCode = CType(m_datasource(loadCounter - 1)(m_dataBuildField), String)
                         Me.RecursiveFillNodes(tTreeView, tNode, prevLevel, prevCode)
                     End If
                 Else
@@ -182,7 +182,7 @@ Partial Class Controls_Menu
                         End If
                     End If
                     prevLevel = CType(tcode.Length / MaxTreeLen, Byte)
-                    prevCode = CType(m_datasource(loadCounter - 1)("Code"), String)
+                    prevCode = CType(m_datasource(loadCounter - 1)(m_dataBuildField), String)
                     Me.RecursiveFillNodes(tTreeView, tNode, prevLevel, prevCode)
                 End If
             Catch ex As InvalidCastException
@@ -195,10 +195,10 @@ Partial Class Controls_Menu
     ''' </summary>
     Private Sub RecursiveFillNodes(ByVal menuCtrl As Menu, ByVal node As MenuItem, _
    ByRef prevLevel As Byte, ByRef prevCode As String)
-        While loadCounter < m_datasource.Table.Rows.Count
+        While loadCounter < m_datasource.Count
             loadCounter += 1
             Try
-                Dim tcode As String = CType(m_datasource(loadCounter - 1)("Code"), String)
+                Dim tcode As String = CType(m_datasource(loadCounter - 1)(m_dataBuildField), String)
                 Dim tText As String = CType(m_datasource(loadCounter - 1)(m_dataTextField), String)
                 Dim tNode As New MenuItem(tText)
 
@@ -215,7 +215,7 @@ Partial Class Controls_Menu
                     If prevCode = tcode.Substring(0, tcode.Length - 3) Then
                         node.ChildItems.Add(tNode)
                         prevLevel = CType(tcode.Length / MaxTreeLen, Byte)
-                        prevCode = CType(m_datasource(loadCounter - 1)("Code"), String)
+                        prevCode = CType(m_datasource(loadCounter - 1)(m_dataBuildField), String)
                         Me.RecursiveFillNodes(menuCtrl, tNode, prevLevel, prevCode)
                     End If
                 Else
@@ -234,7 +234,7 @@ Partial Class Controls_Menu
                         End If
                     End If
                     prevLevel = CType(tcode.Length / MaxTreeLen, Byte)
-                    prevCode = CType(m_datasource(loadCounter - 1)("Code"), String)
+                    prevCode = CType(m_datasource(loadCounter - 1)(m_dataBuildField), String)
                     Me.RecursiveFillNodes(menuCtrl, tNode, prevLevel, prevCode)
                 End If
             Catch ex As InvalidCastException
@@ -248,8 +248,8 @@ Partial Class Controls_Menu
         Dim node As New TreeNode
         Dim initItem As New MenuItem
 
-        ' Sorting by Code puts parents before children, which the recursion depends on.
-        m_datasource.Sort = "Code"
+        ' Sorting by the build field puts parents before children, which the recursion depends on.
+        m_datasource.Sort = m_dataBuildField
 
         Select Case m_viewmode
             Case ViewModeOptions.Menu
