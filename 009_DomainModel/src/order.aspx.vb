@@ -129,13 +129,13 @@ Public Class Store_order
             Environment.NewLine
 
         content += m_locator.GetString("strPostCode") & ": " & _
-            CommonModule.QualifySQL(lblPostcode.Text) & Environment.NewLine
+            lblPostcode.Text & Environment.NewLine
 
         content += m_locator.GetString("Address") & ": " & _
            tbDeliveryAddress.Text & Environment.NewLine
 
         content += m_locator.GetString("strNames") & ": " & _
-            CommonModule.QualifySQL(lblNames.Text) & Environment.NewLine
+            lblNames.Text & Environment.NewLine
 
         content += m_locator.GetString("Telephone") & ": " & _
             lblPhone.Text & Environment.NewLine
@@ -154,7 +154,7 @@ Public Class Store_order
            lblBulstat.Text & Environment.NewLine
 
         content += m_locator.GetString("MOL") & ": " & _
-           CommonModule.QualifySQL(lblMOL.Text) & Environment.NewLine
+           lblMOL.Text & Environment.NewLine
 
         content += "________________________________________________________________________________________" _
             & Environment.NewLine
@@ -166,10 +166,11 @@ Public Class Store_order
 
         ' A zero delivery price puts the configured delivery note in the mail instead. For
         ' example, 7.5 is written as "7.50" followed by the currency.
-        If (deliveryPrice = 0) Then
+        Dim sessionDeliveryPrice As Decimal = Convert.ToDecimal(Session("DeliveryPrice"))
+        If (sessionDeliveryPrice = 0) Then
             content += m_configuration.DeliveryNote
         Else
-            content += Resources.Dictionary.strDeliveryPrice & " " & Format(deliveryPrice, "0.00") & " " & m_configuration.Currency
+            content += Resources.Dictionary.strDeliveryPrice & " " & Format(sessionDeliveryPrice, "0.00") & " " & m_configuration.Currency
         End If
 
         Return content
@@ -283,6 +284,7 @@ Public Class Store_order
             ErrorReport.LogErrorEx(ex, Page.Request.PhysicalPath)
             myMsgDlg.Mode = Controls_MessageBox.MessageMode.Alert
             myMsgDlg.Text = m_locator.GetString("strSaveOrderError")
+            Return
         Catch ex As Exception
             ErrorReport.LogErrorEx(ex, Page.Request.PhysicalPath)
             myMsgDlg.Mode = Controls_MessageBox.MessageMode.Alert
@@ -437,24 +439,24 @@ Public Class Store_order
         If (Session("DeliveryCalculationDetails") Is Nothing) Then
             Session.Add("CalculatedWeight", details.CalculatedWeight)
             deliveryPrice = Convert.ToDecimal(Session("DeliveryPrice"))
-
-            If (deliveryPrice > 0) Then
-                lblDeliveryPrice.Text = Resources.Dictionary.strDeliveryPrice & " " + Format(deliveryPrice, "0.00") & " " & m_configuration.Currency
-            End If
         Else
             ' The stored weight is compared with the current cart weight. If it differs, the
-            ' delivery price and the saved details are dropped, so the next render takes the first
-            ' branch again and starts over with no delivery price shown.
+            ' delivery price is dropped and the current weight is stored, so no delivery price is
+            ' shown until a new one is calculated.
             If CType(Session("CalculatedWeight"), Double) <> details.CalculatedWeight Then
                 Session.Remove("DeliveryPrice")
                 Session.Remove("DeliveryCalculationDetails")
+                Session("CalculatedWeight") = details.CalculatedWeight
                 deliveryPrice = Nothing
                 lblDeliveryPrice.Text = ""
                 lblTotalPrice.Text = ""
+            Else
+                deliveryPrice = Convert.ToDecimal(Session("DeliveryPrice"))
             End If
         End If
 
         If deliveryPrice > 0 Then
+            lblDeliveryPrice.Text = Resources.Dictionary.strDeliveryPrice & " " + Format(deliveryPrice, "0.00") & " " & m_configuration.Currency
             ' The total is the delivery price plus the cart value, for example 5.00 + 120.50 shown
             ' as "125.50". No space is added after strTotal.
             lblTotalPrice.Text = Resources.Dictionary.strTotal & Format(Decimal.Add(deliveryPrice, details.CalculatedPrice), "0.00")

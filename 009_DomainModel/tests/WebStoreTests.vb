@@ -367,6 +367,38 @@ Public Class WebStoreTests
     End Sub
 
     <Fact>
+    Public Sub DeliveryPriceStaysInTheOrdersTotalAndGoesIntoItsMail()
+        Dim group As Integer = m_store.AddGroup("Crates")
+        m_store.AddGood("Crate", group, 10, 5)
+        Dim buyer As String = "Crate Buyer " & m_store.RunTag
+        Dim visit As Visit = CustomerWithCart(buyer, "7 Main St", "c" & m_store.RunTag, group)
+        visit.Get("/Store/order.aspx")
+        visit.Get("/Store/DeliveryCalculator.aspx")
+        Dim submit As String = Regex.Match(visit.Html, "__doPostBack\(&#39;([^&]*Submit\$mainButton)&#39;").Groups(1).Value
+        visit.Post("/Store/DeliveryCalculator.aspx", New Dictionary(Of String, String) From {
+                   {visit.FieldName("$RCPT"), "56784"}, {visit.FieldName("$SERVICE"), "2"}, {visit.FieldName("$WEIGHT"), "1"},
+                   {"__EVENTTARGET", submit}, {"__EVENTARGUMENT", ""}})
+        visit.Post("/Store/DeliveryCalculator.aspx", New Dictionary(Of String, String) From {
+                   {"__EVENTTARGET", submit.Replace("Submit", "btnBack")}, {"__EVENTARGUMENT", ""}})
+
+        ' The order page shown again still shows the 5.40 delivery and adds it to the cart's 26.40.
+        visit.Get("/Store/order.aspx")
+        visit.Get("/Store/order.aspx")
+        Assert.Contains("Delivery: 5.40 BGN", visit.Html)
+        Assert.Contains("Total: 31.80", visit.Html)
+
+        Threading.Thread.Sleep(2500)
+        visit.Post("/Store/order.aspx", New Dictionary(Of String, String) From {
+                   {"__EVENTTARGET", "ctl00$ContentPlaceHolder1$btnOrder$mainButton"}, {"__EVENTARGUMENT", ""}})
+        Dim code As String = Regex.Match(visit.Html, "Your order code is (\d+)\.").Groups(1).Value
+        Assert.NotEqual("", code)
+        Dim mail As String = Regex.Match(File.ReadAllText(Path.Combine(m_store.RunFolder, "smtp.log")),
+                                         "(?s)Order: " & code & ".*?END MESSAGE").Value
+        Assert.Contains(buyer, mail)
+        Assert.Contains("Delivery: 5.40 BGN", mail)
+    End Sub
+
+    <Fact>
     Public Sub StoresMasterLinksTheContentPagesByPosition()
         m_store.NewRequest()
         Dim page As New DomainModel.ECommercePage() With {.MenuText = "Tea guide " & m_store.RunTag, .PageHtml = "<p>Steep it.</p>", .Position = 1}
