@@ -500,6 +500,38 @@ Public Class ImportExportTests
     End Sub
 
     <Fact>
+    Public Sub PartnersListInBulgaria_StoresTheVATNumberAndBankOfTheirOwnColumns()
+        ' One partner: code, company, identity number, VAT number and bank (columns A to E, row 2), mapped to the
+        ' parameter rows 4, 5, 12, 13 and 14 as AddPartnersParameters lists them outside Kazakhstan.
+        Dim workbook As String = Path.Combine(m_Folder, "partners.xls")
+        Dim book As xlsgen.IXlsWorkbook = New xlsgen.CoXlsEngine().[New](workbook)
+        Dim sheet As xlsgen.IXlsWorksheet = book.AddWorksheet("Partners")
+        Dim cells As String() = {"P-" & m_Key, "Partner " & m_Key, "E" & m_Key, "BG" & m_Key, "Bank " & m_Key}
+        For c As Integer = 0 To cells.Length - 1
+            sheet.Label(2, c + 1) = cells(c)
+        Next
+        book.Close()
+        Using messages As Timer = DocumentsTestData.CloseMessages(m_Messages)
+            Using form As New ImportListsForm(m_Database, New Configuration() With {.ActiveUserID = 1, .Country = TCountry.Bulgaria})
+                form.Show()
+                Part(Of TextBox)(form, "tbImportFile").Text = workbook
+                Part(Of RadioButton)(form, "rdbPartners").Checked = True
+                Part(Of ComboBox)(form, "cmbImportMode").SelectedIndex = 0
+                Part(Of Button)(form, "btnNext").PerformClick()
+                Dim parameters As DataGridView = Part(Of DataGridView)(form, "dgParams")
+                For Each value As String() In {({"1", "2"}), ({"2", "2"}), ({"4", "A"}), ({"5", "B"}), ({"12", "C"}), ({"13", "D"}), ({"14", "E"})}
+                    parameters.Rows(CInt(value(0))).Cells("Value").Value = value(1)
+                Next
+                Part(Of Button)(form, "btnNext").PerformClick()
+                Part(Of Button)(form, "btnFinish").PerformClick()
+                WaitClosed(form)
+            End Using
+        End Using
+        Dim partner As DataRow = m_Database.ExecuteDataset("SELECT Bulstat, TaxNo, BankName FROM partners WHERE Code = ?", "P-" & m_Key).Tables(0).Rows(0)
+        Assert.Equal({"E" & m_Key, "BG" & m_Key, "Bank " & m_Key}, {partner("Bulstat"), partner("TaxNo"), partner("BankName")})
+    End Sub
+
+    <Fact>
     Public Sub DeliveryFromAWorkbook_WithNewItems_MakesTheGoodsAndOpensTheDocument()
         ' A workbook of three goods this warehouse has not got: code, name, quantity and purchase price (rows 2 to 4).
         Dim ids As Integer() = AddNomenclatures(m_Database)

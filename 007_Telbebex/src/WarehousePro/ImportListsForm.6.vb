@@ -179,13 +179,13 @@ Partial Public Class ImportListsForm
         '/BulVat/
         '---------
         rowOffset = m_rowIndices.Name + 7
-        ' BankVATName exists only for Bulgaria and uses parameter row Name + 8. That moves
+        ' BankVATName exists only for Kazakhstan (its BIN row) and uses parameter row Name + 8. That moves
         ' rowOffset one row further, so every later field shifts down by one row. Example: with
         ' Name at 10, VATNumber is read from row 18 for other countries and from row 19 for
-        ' Bulgaria.
+        ' Kazakhstan.
         Dim iTempCountry As TCountry = config.Country
         Select Case iTempCountry
-            Case Telbebex.Common.CommonModule.TCountry.Bulgaria
+            Case Telbebex.Common.CommonModule.TCountry.Kazakhstan
                 'BankVATName
                 strColumnParameter = dtParameters.Rows(m_rowIndices.Name + 8).Item("Value").ToString().Trim()
                 If strColumnParameter <> String.Empty Then
