@@ -394,62 +394,19 @@ Public Class ImportExportTests
         Assert.Equal(-2.0, CDbl(m_Database.ExecuteScalar("SELECT SUM(Qtty) FROM store WHERE ObjectID = ? AND GoodID = ?", ids(0), nails)))
     End Sub
 
-    <Fact>
-    Public Sub ItemsListOfTwoRows_IsImportedFromAWorkbook()
-        ' A workbook of two items: code, name, measure, purchase and retail price (columns A to E, from row 2).
-        Dim workbook As String = Path.Combine(m_Folder, "items.xls")
+    ''' <summary>The item list's parameter rows of code (4), name (5), measure (13), purchase price (16) and retail price (18), in columns A to E.</summary>
+    Private Shared ReadOnly ItemColumns As String()() = {({"4", "A"}), ({"5", "B"}), ({"13", "C"}), ({"16", "D"}), ({"18", "E"})}
+
+    ''' <summary>
+    ''' Imports the rows, written from row 2 of the sheet named as the list, in the mode Add: the parameters as the user
+    ''' types them, first and last row, then each parameter row's column.
+    ''' </summary>
+    Private Sub ImportList(ByVal list As String, ByVal rows As Object()(), ByVal columns As String()(), ByVal config As Configuration)
+        Dim workbook As String = Path.Combine(m_Folder, list & ".xls")
         Dim book As xlsgen.IXlsWorkbook = New xlsgen.CoXlsEngine().[New](workbook)
-        Dim sheet As xlsgen.IXlsWorksheet = book.AddWorksheet("Items")
-        Dim rows As Object()() = {New Object() {"Code", "Name", "Measure", "Purchase", "Retail"},
-                                  New Object() {"W1-" & m_Key, "Washer " & m_Key, "pcs", 0.5, 1.2},
-                                  New Object() {"W2-" & m_Key, "Bolt " & m_Key, "kg", 7.25, 11.0}}
+        Dim sheet As xlsgen.IXlsWorksheet = book.AddWorksheet(list)
         For r As Integer = 0 To rows.Length - 1
-            For c As Integer = 0 To 4
-                If TypeOf rows(r)(c) Is Double Then sheet.Float(r + 1, c + 1) = CDbl(rows(r)(c)) Else sheet.Label(r + 1, c + 1) = CStr(rows(r)(c))
-            Next
-        Next
-        book.Close()
-        Dim config As New Configuration() With {.ActiveUserID = 1, .Country = TCountry.Bulgaria}
-
-        Using messages As Timer = DocumentsTestData.CloseMessages(m_Messages)
-            Using form As New ImportListsForm(m_Database, config)
-                form.Show()
-                Part(Of TextBox)(form, "tbImportFile").Text = workbook
-                Part(Of RadioButton)(form, "rdbItems").Checked = True
-                Part(Of ComboBox)(form, "cmbImportMode").SelectedIndex = 0
-                Part(Of Button)(form, "btnNext").PerformClick()
-
-                ' The parameters as the user types them: first and last row, then the columns of
-                ' code (row 4), name (5), measure (13), purchase price (16) and retail price (18).
-                Dim parameters As DataGridView = Part(Of DataGridView)(form, "dgParams")
-                Assert.Equal("Items", CStr(parameters.Rows(0).Cells("Value").Value))
-                For Each value As KeyValuePair(Of Integer, String) In {New KeyValuePair(Of Integer, String)(1, "2"), New KeyValuePair(Of Integer, String)(2, "3"),
-                                                                        New KeyValuePair(Of Integer, String)(4, "A"), New KeyValuePair(Of Integer, String)(5, "B"),
-                                                                        New KeyValuePair(Of Integer, String)(13, "C"), New KeyValuePair(Of Integer, String)(16, "D"),
-                                                                        New KeyValuePair(Of Integer, String)(18, "E")}
-                    parameters.Rows(value.Key).Cells("Value").Value = value.Value
-                Next
-                Part(Of Button)(form, "btnNext").PerformClick()
-                Part(Of Button)(form, "btnFinish").PerformClick()
-                WaitClosed(form)
-            End Using
-        End Using
-
-        Dim items As DataTable = m_Database.ExecuteDataset("SELECT Code, Name, Measure1, PriceIn, PriceOut2 FROM goods WHERE Code LIKE ? ORDER BY Code", "W_-" & m_Key).Tables(0)
-        Assert.Equal(2, items.Rows.Count)
-        Assert.Equal({"W1-" & m_Key, "Washer " & m_Key, "pcs"}, {items.Rows(0)("Code"), items.Rows(0)("Name"), items.Rows(0)("Measure1")})
-        Assert.Equal({0.5, 1.2}, {CDbl(items.Rows(0)("PriceIn")), CDbl(items.Rows(0)("PriceOut2"))})
-        Assert.Equal({"W2-" & m_Key, "Bolt " & m_Key, "kg"}, {items.Rows(1)("Code"), items.Rows(1)("Name"), items.Rows(1)("Measure1")})
-        Assert.Equal({7.25, 11.0}, {CDbl(items.Rows(1)("PriceIn")), CDbl(items.Rows(1)("PriceOut2"))})
-    End Sub
-
-    ''' <summary>Imports the rows (code, name, measure, purchase and retail price) from a workbook in the mode Add, as the test above.</summary>
-    Private Sub ImportItems(ByVal rows As Object()(), ByVal config As Configuration)
-        Dim workbook As String = Path.Combine(m_Folder, "items.xls")
-        Dim book As xlsgen.IXlsWorkbook = New xlsgen.CoXlsEngine().[New](workbook)
-        Dim sheet As xlsgen.IXlsWorksheet = book.AddWorksheet("Items")
-        For r As Integer = 0 To rows.Length - 1
-            For c As Integer = 0 To 4
+            For c As Integer = 0 To rows(r).Length - 1
                 If TypeOf rows(r)(c) Is Double Then sheet.Float(r + 2, c + 1) = CDbl(rows(r)(c)) Else sheet.Label(r + 2, c + 1) = CStr(rows(r)(c))
             Next
         Next
@@ -458,11 +415,12 @@ Public Class ImportExportTests
             Using form As New ImportListsForm(m_Database, config)
                 form.Show()
                 Part(Of TextBox)(form, "tbImportFile").Text = workbook
-                Part(Of RadioButton)(form, "rdbItems").Checked = True
+                Part(Of RadioButton)(form, "rdb" & list).Checked = True
                 Part(Of ComboBox)(form, "cmbImportMode").SelectedIndex = 0
                 Part(Of Button)(form, "btnNext").PerformClick()
                 Dim parameters As DataGridView = Part(Of DataGridView)(form, "dgParams")
-                For Each value As String() In {({"1", "2"}), ({"2", CStr(rows.Length + 1)}), ({"4", "A"}), ({"5", "B"}), ({"13", "C"}), ({"16", "D"}), ({"18", "E"})}
+                Assert.Equal(list, CStr(parameters.Rows(0).Cells("Value").Value))
+                For Each value As String() In {({"1", "2"}), ({"2", CStr(rows.Length + 1)})}.Concat(columns)
                     parameters.Rows(CInt(value(0))).Cells("Value").Value = value(1)
                 Next
                 Part(Of Button)(form, "btnNext").PerformClick()
@@ -473,13 +431,28 @@ Public Class ImportExportTests
     End Sub
 
     <Fact>
+    Public Sub ItemsListOfTwoRows_IsImportedFromAWorkbook()
+        ' A workbook of two items: code, name, measure, purchase and retail price (columns A to E, from row 2).
+        ImportList("Items", {New Object() {"W1-" & m_Key, "Washer " & m_Key, "pcs", 0.5, 1.2},
+                             New Object() {"W2-" & m_Key, "Bolt " & m_Key, "kg", 7.25, 11.0}},
+                   ItemColumns, New Configuration() With {.ActiveUserID = 1, .Country = TCountry.Bulgaria})
+
+        Dim items As DataTable = m_Database.ExecuteDataset("SELECT Code, Name, Measure1, PriceIn, PriceOut2 FROM goods WHERE Code LIKE ? ORDER BY Code", "W_-" & m_Key).Tables(0)
+        Assert.Equal(2, items.Rows.Count)
+        Assert.Equal({"W1-" & m_Key, "Washer " & m_Key, "pcs"}, {items.Rows(0)("Code"), items.Rows(0)("Name"), items.Rows(0)("Measure1")})
+        Assert.Equal({0.5, 1.2}, {CDbl(items.Rows(0)("PriceIn")), CDbl(items.Rows(0)("PriceOut2"))})
+        Assert.Equal({"W2-" & m_Key, "Bolt " & m_Key, "kg"}, {items.Rows(1)("Code"), items.Rows(1)("Name"), items.Rows(1)("Measure1")})
+        Assert.Equal({7.25, 11.0}, {CDbl(items.Rows(1)("PriceIn")), CDbl(items.Rows(1)("PriceOut2"))})
+    End Sub
+
+    <Fact>
     Public Sub ItemsList_WithAdvancedLogging_UpdatesAGoodThatHasNoBarcode()
         ' A good stored with no barcode (NULL, and a description as the goods editor writes one) is matched by code and
         ' name; its purchase price becomes 0.8.
         Dim good As Integer = AddGood(m_Database, "W1", "Washer " & m_Key, 0.5)
         m_Database.ExecuteNonQuery("UPDATE goods SET Barcode1 = NULL, Description = '' WHERE ID = ?", good)
-        ImportItems({New Object() {"W1-" & m_Key, "Washer " & m_Key, "pcs", 0.8, 1.5}},
-                    New Configuration() With {.ActiveUserID = 1, .Country = TCountry.Bulgaria, .MustLogAdvancedData = True})
+        ImportList("Items", {New Object() {"W1-" & m_Key, "Washer " & m_Key, "pcs", 0.8, 1.5}}, ItemColumns,
+                   New Configuration() With {.ActiveUserID = 1, .Country = TCountry.Bulgaria, .MustLogAdvancedData = True})
         Assert.Equal(0.8, CDbl(m_Database.ExecuteScalar("SELECT PriceIn FROM goods WHERE ID = ?", good)))
     End Sub
 
@@ -490,8 +463,8 @@ Public Class ImportExportTests
         m_Database.ExecuteNonQuery("CREATE TRIGGER " & trigger & " BEFORE INSERT ON goods FOR EACH ROW " &
                                    "IF NEW.Code = 'W2-" & m_Key & "' THEN SIGNAL SQLSTATE '45000' SET MESSAGE_TEXT = 'Refused'; END IF")
         Try
-            ImportItems({New Object() {"W1-" & m_Key, "Washer " & m_Key, "pcs", 0.5, 1.2}, New Object() {"W2-" & m_Key, "Bolt " & m_Key, "kg", 7.25, 11.0}},
-                        New Configuration() With {.ActiveUserID = 1, .Country = TCountry.Bulgaria})
+            ImportList("Items", {New Object() {"W1-" & m_Key, "Washer " & m_Key, "pcs", 0.5, 1.2}, New Object() {"W2-" & m_Key, "Bolt " & m_Key, "kg", 7.25, 11.0}},
+                       ItemColumns, New Configuration() With {.ActiveUserID = 1, .Country = TCountry.Bulgaria})
             Assert.Contains(m_Messages, Function(message) message.Contains("Refused"))
             Assert.Equal(0, CInt(m_Database.ExecuteScalar("SELECT COUNT(*) FROM goods WHERE Code LIKE ?", "W_-" & m_Key)))
         Finally
@@ -503,30 +476,8 @@ Public Class ImportExportTests
     Public Sub PartnersListInBulgaria_StoresTheVATNumberAndBankOfTheirOwnColumns()
         ' One partner: code, company, identity number, VAT number and bank (columns A to E, row 2), mapped to the
         ' parameter rows 4, 5, 12, 13 and 14 as AddPartnersParameters lists them outside Kazakhstan.
-        Dim workbook As String = Path.Combine(m_Folder, "partners.xls")
-        Dim book As xlsgen.IXlsWorkbook = New xlsgen.CoXlsEngine().[New](workbook)
-        Dim sheet As xlsgen.IXlsWorksheet = book.AddWorksheet("Partners")
-        Dim cells As String() = {"P-" & m_Key, "Partner " & m_Key, "E" & m_Key, "BG" & m_Key, "Bank " & m_Key}
-        For c As Integer = 0 To cells.Length - 1
-            sheet.Label(2, c + 1) = cells(c)
-        Next
-        book.Close()
-        Using messages As Timer = DocumentsTestData.CloseMessages(m_Messages)
-            Using form As New ImportListsForm(m_Database, New Configuration() With {.ActiveUserID = 1, .Country = TCountry.Bulgaria})
-                form.Show()
-                Part(Of TextBox)(form, "tbImportFile").Text = workbook
-                Part(Of RadioButton)(form, "rdbPartners").Checked = True
-                Part(Of ComboBox)(form, "cmbImportMode").SelectedIndex = 0
-                Part(Of Button)(form, "btnNext").PerformClick()
-                Dim parameters As DataGridView = Part(Of DataGridView)(form, "dgParams")
-                For Each value As String() In {({"1", "2"}), ({"2", "2"}), ({"4", "A"}), ({"5", "B"}), ({"12", "C"}), ({"13", "D"}), ({"14", "E"})}
-                    parameters.Rows(CInt(value(0))).Cells("Value").Value = value(1)
-                Next
-                Part(Of Button)(form, "btnNext").PerformClick()
-                Part(Of Button)(form, "btnFinish").PerformClick()
-                WaitClosed(form)
-            End Using
-        End Using
+        ImportList("Partners", {New Object() {"P-" & m_Key, "Partner " & m_Key, "E" & m_Key, "BG" & m_Key, "Bank " & m_Key}},
+                   {({"4", "A"}), ({"5", "B"}), ({"12", "C"}), ({"13", "D"}), ({"14", "E"})}, New Configuration() With {.ActiveUserID = 1, .Country = TCountry.Bulgaria})
         Dim partner As DataRow = m_Database.ExecuteDataset("SELECT Bulstat, TaxNo, BankName FROM partners WHERE Code = ?", "P-" & m_Key).Tables(0).Rows(0)
         Assert.Equal({"E" & m_Key, "BG" & m_Key, "Bank " & m_Key}, {partner("Bulstat"), partner("TaxNo"), partner("BankName")})
     End Sub

@@ -39,16 +39,26 @@ Public Class SmartPrinterTests
         End Sub
     End Class
 
+    ''' <summary>Adds a user and a sale of key by that user; the settings of that user with the receipts sent to the server.</summary>
+    Private Shared Function SaleForTheSmartPrinter(ByVal db As Data.Database, ByVal key As Integer, ByVal server As SmartPrinterServer) As Configuration
+        Dim userID As Integer = TestData.AddUser(db, key)
+        TestData.AddSale(db, key, userID)
+        Return New Configuration() With {.ActiveUserID = userID, .VATPrice = True, .Country = TCountry.Bulgaria,
+                                         .FPPrintSource = Configuration.TPrintReceiptSource.PrintToSmartPrinter,
+                                         .SmartPrinterAddress = server.Address}
+    End Function
+
+    ''' <summary>The first receipt the server was sent: its body is UTF-8 under the utf-16 declaration that serializing to a StringWriter writes.</summary>
+    Private Shared Function FirstReceipt(ByVal server As SmartPrinterServer) As XElement
+        Return XDocument.Parse(File.ReadAllText(Path.Combine(server.Folder, "000001.xml"), Text.Encoding.UTF8)).Root
+    End Function
+
     <Fact>
     Public Sub SaleReceipt_GoesToTheSmartPrinterAsReceiptXml_AndIsRecorded()
         Dim key As Integer = TestData.UniqueNumber()
         Using db = TestData.OpenDatabase(), server As New SmartPrinterServer()
             Try
-                Dim userID As Integer = TestData.AddUser(db, key)
-                TestData.AddSale(db, key, userID)
-                Dim config As New Configuration() With {.ActiveUserID = userID, .VATPrice = True, .Country = TCountry.Bulgaria,
-                                                        .FPPrintSource = Configuration.TPrintReceiptSource.PrintToSmartPrinter,
-                                                        .SmartPrinterAddress = server.Address}
+                Dim config As Configuration = SaleForTheSmartPrinter(db, key, server)
 
                 Dim printer As New PrintToSmartPrinter(db, config)
                 Dim receipt As CashReceipt = printer.GetReceiptData(TOperType.Sale, {CLng(key)}, config)
@@ -57,8 +67,7 @@ Public Class SmartPrinterTests
                 Dim ecrData As ECRReceipt = printer.GetECRReceiptsData(TOperType.Sale, {CLng(key)}, config)
                 Assert.True(printer.PrintReceipt(receipt, ecrData))
 
-                ' The body is UTF-8 under the utf-16 declaration that serializing to a StringWriter writes.
-                Dim sent As XElement = XDocument.Parse(File.ReadAllText(Path.Combine(server.Folder, "000001.xml"), Text.Encoding.UTF8)).Root
+                Dim sent As XElement = FirstReceipt(server)
                 Assert.Equal("Receipt", sent.Name.LocalName)
                 Assert.Equal("1", sent.Element("ReceiptType").Value)
                 Assert.Equal(key.ToString(), sent.Element("Acct").Value)
@@ -89,17 +98,13 @@ Public Class SmartPrinterTests
     ''' <summary>Prints the sale of key as a partial payment of the given total and gives the receipt the printer was sent.</summary>
     Private Shared Function PrintPartial(ByVal db As Data.Database, ByVal key As Integer, ByVal server As SmartPrinterServer,
                                          ByVal total As Double, ByVal isLastPayment As Boolean) As XElement
-        Dim userID As Integer = TestData.AddUser(db, key)
-        TestData.AddSale(db, key, userID)
-        Dim config As New Configuration() With {.ActiveUserID = userID, .VATPrice = True, .Country = TCountry.Bulgaria,
-                                                .FPPrintSource = Configuration.TPrintReceiptSource.PrintToSmartPrinter,
-                                                .SmartPrinterAddress = server.Address}
+        Dim config As Configuration = SaleForTheSmartPrinter(db, key, server)
         Dim printer As New PrintToSmartPrinter(db, config)
         Dim receipt As CashReceipt = printer.GetReceiptData(TOperType.Sale, {CLng(key)}, config)
         receipt.Total = total
         receipt.PaidCash = total
         Assert.True(printer.PrintPartialReceipt(receipt, printer.GetECRReceiptsData(TOperType.Sale, {CLng(key)}, config), isLastPayment))
-        Return XDocument.Parse(File.ReadAllText(Path.Combine(server.Folder, "000001.xml"), Text.Encoding.UTF8)).Root
+        Return FirstReceipt(server)
     End Function
 
     <Fact>

@@ -40,6 +40,17 @@ Public Class WebStoreTests
         Return visit
     End Function
 
+    ''' <summary>A warehouse user of the level, named name and the run's tag, added and signed in at the administrators' sign-in.</summary>
+    Private Function SignedInAdmin(ByVal name As String, ByVal level As Integer) As Visit
+        m_store.Db.ExecuteNonQuery("INSERT INTO users (Name, Password, UserLevel) VALUES (?, ?, ?)",
+                                   name & " " & m_store.RunTag, Telbebex.Common.Crypto.EncryptText("pass"), level)
+        Dim admin As New Visit(m_store.BaseUrl)
+        admin.Get("/Store/Admin/Login.aspx")
+        admin.Post("/Store/Admin/Login.aspx", New Dictionary(Of String, String) From {
+                   {"tbUser", name & " " & m_store.RunTag}, {"tbPassword", "pass"}, {"btnLogin", "Sign in"}})
+        Return admin
+    End Function
+
     <Fact>
     Public Sub StoreIsInstalledListsAGroupOpensAGoodAndFillsTheCart()
         Dim group As Integer = m_store.AddGroup("Web")
@@ -139,12 +150,7 @@ Public Class WebStoreTests
         Assert.Contains("To: " & username & "@example.com", File.ReadAllText(Path.Combine(m_store.RunFolder, "smtp.log")))
 
         ' A warehouse user of level 0 signs in and is led to the reports, which list the order.
-        m_store.Db.ExecuteNonQuery("INSERT INTO users (Name, Password, UserLevel) VALUES (?, ?, 0)",
-                                   "Clerk " & m_store.RunTag, Telbebex.Common.Crypto.EncryptText("pass"))
-        Dim admin As New Visit(m_store.BaseUrl)
-        admin.Get("/Store/Admin/Login.aspx")
-        admin.Post("/Store/Admin/Login.aspx", New Dictionary(Of String, String) From {
-                   {"tbUser", "Clerk " & m_store.RunTag}, {"tbPassword", "pass"}, {"btnLogin", "Sign in"}})
+        Dim admin As Visit = SignedInAdmin("Clerk", 0)
         Assert.Equal(HttpStatusCode.Found, admin.Status)
         Assert.Equal("/Store/Admin/Reports.aspx", admin.Location)
         admin.Get("/Store/Admin/Reports.aspx")
@@ -164,12 +170,7 @@ Public Class WebStoreTests
             m_store.Db.ExecuteNonQuery("INSERT INTO StoreOrders (CustomerID, GoodID, Qtty, Measure, OrderRealTime, OrderCode, Price) VALUES (?, ?, 1, 'pcs', ?, ?, 4)",
                                        customerID, good, Date.Now, code)
         Next
-        m_store.Db.ExecuteNonQuery("INSERT INTO users (Name, Password, UserLevel) VALUES (?, ?, 0)",
-                                   "Sorter " & m_store.RunTag, Telbebex.Common.Crypto.EncryptText("pass"))
-        Dim admin As New Visit(m_store.BaseUrl)
-        admin.Get("/Store/Admin/Login.aspx")
-        admin.Post("/Store/Admin/Login.aspx", New Dictionary(Of String, String) From {
-                   {"tbUser", "Sorter " & m_store.RunTag}, {"tbPassword", "pass"}, {"btnLogin", "Sign in"}})
+        Dim admin As Visit = SignedInAdmin("Sorter", 0)
         admin.Get("/Store/Admin/Reports.aspx")
         Dim searchOrders As New Dictionary(Of String, String) From {
             {admin.FieldName("tbSearchOrder"), buyer}, {admin.FieldName("btnSearchOrder"), "Search"}}
@@ -281,13 +282,8 @@ Public Class WebStoreTests
     <Fact>
     Public Sub PictureUploadedInTheGalleriesShowsOnTheCardAndIsDeleted()
         Dim id As Integer = m_store.AddGood("Vase", m_store.AddGroup("Gallery"), 9, 1)
-        m_store.Db.ExecuteNonQuery("INSERT INTO users (Name, Password, UserLevel) VALUES (?, ?, 1)",
-                                   "Editor " & m_store.RunTag, Telbebex.Common.Crypto.EncryptText("pass"))
-        Dim admin As New Visit(m_store.BaseUrl)
-        admin.Get("/ClearCache.aspx") ' the goods another test's requests left in the store's cache
-        admin.Get("/Store/Admin/Login.aspx")
-        admin.Post("/Store/Admin/Login.aspx", New Dictionary(Of String, String) From {
-                   {"tbUser", "Editor " & m_store.RunTag}, {"tbPassword", "pass"}, {"btnLogin", "Sign in"}})
+        Call New Visit(m_store.BaseUrl).Get("/ClearCache.aspx") ' the goods another test's requests left in the store's cache
+        Dim admin As Visit = SignedInAdmin("Editor", 1)
         Assert.Equal("/Store/Admin/Default.aspx", admin.Location)
 
         ' The galleries page: the good is searched for by its name and chosen, then a picture is uploaded.
@@ -322,12 +318,7 @@ Public Class WebStoreTests
 
     <Fact>
     Public Sub ConfigUploadRefusesAFileNotNamedAppConfig()
-        m_store.Db.ExecuteNonQuery("INSERT INTO users (Name, Password, UserLevel) VALUES (?, ?, 1)",
-                                   "Keeper " & m_store.RunTag, Telbebex.Common.Crypto.EncryptText("pass"))
-        Dim admin As New Visit(m_store.BaseUrl)
-        admin.Get("/Store/Admin/Login.aspx")
-        admin.Post("/Store/Admin/Login.aspx", New Dictionary(Of String, String) From {
-                   {"tbUser", "Keeper " & m_store.RunTag}, {"tbPassword", "pass"}, {"btnLogin", "Sign in"}})
+        Dim admin As Visit = SignedInAdmin("Keeper", 1)
         admin.Get("/Store/Admin/ConfigUpload.aspx")
         admin.Post("/Store/Admin/ConfigUpload.aspx", New Dictionary(Of String, String) From {{admin.FieldName("btnUpload"), "Upload"}},
                    admin.FieldName("upl"), "notes.xml", "application/xml", Text.Encoding.UTF8.GetBytes("<notes />"))

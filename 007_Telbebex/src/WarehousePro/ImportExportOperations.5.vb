@@ -373,22 +373,15 @@ Partial Public Class ImportExportOperations
 					removableDisks.Sort()
 					removableDisks.Reverse()
 					Try
-						If (removableDisks.Count > 0) Then
-							If (IO.Directory.Exists(removableDisks(0).ToString())) Then
-								Dim fileToCopy As String = IO.Path.Combine(removableDisks(0).ToString(), operationsFile)
-								If IO.File.Exists(fileToCopy) Then
-									' File.Move throws when the destination exists, so an older
-									' transfer file is removed first. After the move, no local
-									' copy remains.
-									IO.File.Delete(fileToCopy)
-								End If
-								IO.File.Move(IO.Path.Combine(GetApplicationDataPath(), operationsFile), fileToCopy)
-							Else
-								dsImportExport.Tables.Clear()
-								dtDescription.Clear()
-								MIMessageBox.Show(Resources.Dictionary.GetResource("strDriveNotReady"), Resources.Dictionary.GetResource("strErrorCaption"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Error)
-								Return False
+						If removableDisks.Count > 0 AndAlso IO.Directory.Exists(removableDisks(0).ToString()) Then
+							Dim fileToCopy As String = IO.Path.Combine(removableDisks(0).ToString(), operationsFile)
+							If IO.File.Exists(fileToCopy) Then
+								' File.Move throws when the destination exists, so an older
+								' transfer file is removed first. After the move, no local
+								' copy remains.
+								IO.File.Delete(fileToCopy)
 							End If
+							IO.File.Move(IO.Path.Combine(GetApplicationDataPath(), operationsFile), fileToCopy)
 						Else
 							dsImportExport.Tables.Clear()
 							dtDescription.Clear()

@@ -190,21 +190,12 @@ Partial Public Class ImportExportOperations
                     removableDrivesList.Sort()
                     removableDrivesList.Reverse()
                     Try
-                        If removableDrivesList.Count > 0 Then
-                            If Directory.Exists(removableDrivesList(0).ToString) Then
-                                Dim destinationSha As String = Path.Combine(removableDrivesList(0).ToString, invoicesFile)
-                                If File.Exists(destinationSha) Then
-                                    File.Delete(destinationSha)
-                                End If
-                                File.Move(Path.Combine(GetApplicationDataPath(), invoicesFile), destinationSha)
-                            Else
-                                dsImportExport.Tables.Clear()
-                                dtDescription.Clear()
-                                MIMessageBox.Show(Dictionary.GetResource("strDriveNotReady"), _
-                                     Dictionary.GetResource("strErrorCaption"), _
-                                     MIMessageBoxButtons.OK, MIMessageBoxIcon.Error)
-                                Return False
+                        If removableDrivesList.Count > 0 AndAlso Directory.Exists(removableDrivesList(0).ToString) Then
+                            Dim destinationSha As String = Path.Combine(removableDrivesList(0).ToString, invoicesFile)
+                            If File.Exists(destinationSha) Then
+                                File.Delete(destinationSha)
                             End If
+                            File.Move(Path.Combine(GetApplicationDataPath(), invoicesFile), destinationSha)
                         Else
                             dsImportExport.Tables.Clear()
                             dtDescription.Clear()
