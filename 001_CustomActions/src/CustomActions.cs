@@ -17,7 +17,7 @@ namespace CustomActions
     public class CustomActions : System.Configuration.Install.Installer
     {
         private const String LOG_FILE = "EcommerceProSetup.log";
-        private const String MESBOX_TITLE = "Telbebex E-commerce Pro Setup";
+        private const String MESSAGE_BOX_TITLE = "Telbebex E-commerce Pro Setup";
         private const String APP_POOL_NAME = "ecommercepro";
         private const String WEBSITE_NAME = "ecommercepro";
         private const String WEBSITE_ID = "100";
@@ -311,7 +311,7 @@ namespace CustomActions
             return OSVer;
         }
 
-        private String EscapeIntervals(String path)
+        private String QuotePath(String path)
         {
             // Quoting keeps paths with spaces, such as the "Web Content" setup folder, as a single
             // argument.
@@ -323,7 +323,7 @@ namespace CustomActions
             message = DateTime.Now.ToString() + ": " + message;
             if (prompt)
             {
-                MessageBox.Show(message, MESBOX_TITLE, MessageBoxButtons.OK);                
+                MessageBox.Show(message, MESSAGE_BOX_TITLE, MessageBoxButtons.OK);                
             }
             StreamWriter logFile;
             try
@@ -337,11 +337,11 @@ namespace CustomActions
             }
             catch
             {
-                MessageBox.Show(message, MESBOX_TITLE, MessageBoxButtons.OK);                
+                MessageBox.Show(message, MESSAGE_BOX_TITLE, MessageBoxButtons.OK);                
             }            
         }
 
-        private void CreateINIT()
+        private void CreateIISAnswerFile()
         {
             // Despite the .Bat extension, this is an INI-style answer file that StartSysOcMgr
             // passes to SysOcMgr through /u. The section and key lines must stay in this form.
@@ -380,9 +380,9 @@ namespace CustomActions
                 // /q runs the component manager unattended, and /i points it at sysoc.inf in the
                 // Windows directory, found by stripping "system32" from the system path.
                 RunCommandLineTask(Environment.SystemDirectory + "\\SysOcMgr.exe",
-                                        " /i:" + EscapeIntervals(Environment.SystemDirectory.Replace("system32", "")
+                                        " /i:" + QuotePath(Environment.SystemDirectory.Replace("system32", "")
                                                 + "inf\\sysoc.inf")
-                                        + " /u:" + EscapeIntervals(Context.Parameters["setupdir"] + "SetupIIS.Bat")
+                                        + " /u:" + QuotePath(Context.Parameters["setupdir"] + "SetupIIS.Bat")
                                         + " /q"
                     );
             }
@@ -416,8 +416,8 @@ namespace CustomActions
 
         private void GrantDirectoryPermissionsIIS7(String dirName)
         {
-            String[] identities2 = new String[] { "NETWORK SERVICE", "IIS_IUSRS" };
-            foreach (String identity in identities2)
+            String[] identities = new String[] { "NETWORK SERVICE", "IIS_IUSRS" };
+            foreach (String identity in identities)
             {
                 try
                 {
@@ -588,7 +588,7 @@ namespace CustomActions
                             Object val = Registry.GetValue("HKEY_LOCAL_MACHINE\\SYSTEM\\CurrentControlSet\\Services\\W3SVC\\Parameters", "MajorVersion", null);
                             if (val == null)
                             {
-                                CreateINIT();
+                                CreateIISAnswerFile();
                                 StartSysOcMgr();                                                                                       
                             }
                         }
