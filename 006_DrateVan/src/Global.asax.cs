@@ -25,7 +25,7 @@ namespace DrateVan
         /// <summary>
         /// Registering couriers service - creation stuff and available services
         /// </summary>
-        private void RegisterShippigServices()
+        private void RegisterShippingServices()
         {
             // The post and courier services share these same repository instances for the life of
             // the application.
@@ -93,7 +93,7 @@ namespace DrateVan
                     ControllerBuilder.Current.SetControllerFactory(new NinjectControllerFactory());
                     // Registered before the first request, so the factory can resolve any delivery
                     // method.
-                    RegisterShippigServices();
+                    RegisterShippingServices();
 
                     Localization localization = new Localization();
                     localization.SetCulture(ECommerceProDataContext.LanguageID);

@@ -70,7 +70,7 @@ namespace DrateVan.Controllers
         /// Builds the model shared by every gallery action; an itemID of -1 means no item is
         /// selected.
         /// </summary>
-        private WarehouseProItemGallery InitGaleryDataHelper(int itemID, int groupID)
+        private WarehouseProItemGallery InitGalleryDataHelper(int itemID, int groupID)
         {
             WarehouseProItemGallery G = new WarehouseProItemGallery();
             G.SelectedItemID = itemID;
@@ -137,12 +137,12 @@ namespace DrateVan.Controllers
 
         public ActionResult Galleries(int groupID = -1)
         {
-            return View(InitGaleryDataHelper(itemID: -1, groupID: groupID));
+            return View(InitGalleryDataHelper(itemID: -1, groupID: groupID));
         }
 
         public ActionResult SelectGallery(int itemID, int groupID)
         {
-            return View("Galleries", InitGaleryDataHelper(itemID, groupID));
+            return View("Galleries", InitGalleryDataHelper(itemID, groupID));
         }
 
         public ActionResult AddImage(int itemID, int groupID, HttpPostedFileBase imageFile)
@@ -151,20 +151,20 @@ namespace DrateVan.Controllers
             // "~/Content/Gallery/42/".
             var status = mediaService.AddImage(imageFile, Server.MapPath("~/Content/Gallery/" + itemID.ToString() + "/"));
             ViewData["Message"] = status.Message;
-            return View("Galleries", InitGaleryDataHelper(itemID, groupID));
+            return View("Galleries", InitGalleryDataHelper(itemID, groupID));
         }
 
         public ActionResult DeleteImage(int itemID, int groupID, string imageFileName)
         {
             mediaService.DeleteImage(imageFileName, Server.MapPath("~/Content/Gallery/" + itemID.ToString() + "/"));
-            return View("Galleries", InitGaleryDataHelper(itemID, groupID));
+            return View("Galleries", InitGalleryDataHelper(itemID, groupID));
         }
 
         [HttpPost]
         public ActionResult SetMainImage(string imgFileName, int itemID, int groupID)
         {
             mediaService.SetMainImage(imgFileName, Server.MapPath("~/Content/Gallery/" + itemID.ToString() + "/"));
-            return View("Galleries", InitGaleryDataHelper(itemID, groupID));
+            return View("Galleries", InitGalleryDataHelper(itemID, groupID));
         }
 
         /// <summary>

@@ -28,16 +28,16 @@ namespace DrateVan.Infrastructure.Services
         /// </summary>
         private List<StoreMenuItem> InitializeMenuTreeHelper(int currentRootID, List<StoreMenuItem> menuItemsList)
         {
-            var childrens = menuItemsList.Where(x => x.ParentID == currentRootID).ToList();
+            var children = menuItemsList.Where(x => x.ParentID == currentRootID).ToList();
 
-            if (childrens.Count > 0)
+            if (children.Count > 0)
             {
-                foreach (var child in childrens)
+                foreach (var child in children)
                 {
                     child.StoreMenuChild = InitializeMenuTreeHelper(child.ID, menuItemsList);
                 }
 
-                return childrens.OrderBy(x => x.Position).ToList();
+                return children.OrderBy(x => x.Position).ToList();
             }
             else
             {
@@ -176,9 +176,9 @@ namespace DrateVan.Infrastructure.Services
 
             // Positions are assigned across menu group 1 as a whole, shallower levels first and
             // then by text, so siblings keep ascending but not consecutive numbers.
-            var alllItems = storeMenuItemsRepo.FindBy(x => x.MenuGroupID == 1).OrderBy(x => x.Code.Length).ThenBy(x => x.Text);
+            var allItems = storeMenuItemsRepo.FindBy(x => x.MenuGroupID == 1).OrderBy(x => x.Code.Length).ThenBy(x => x.Text);
             int position = 1;
-            foreach (var item in alllItems)
+            foreach (var item in allItems)
             {
                 item.Position = position++;
             }

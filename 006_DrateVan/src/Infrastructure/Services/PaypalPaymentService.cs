@@ -35,7 +35,7 @@ namespace DrateVan.Infrastructure.Services
 
             OperationStatus stat = new OperationStatus();
 
-            if (PaypalCommunicationAthenticate(paypalTransactionId))
+            if (PaypalCommunicationAuthenticate(paypalTransactionId))
             {
                 ErrorReport.LogMessage("Paypal auth was established successfull [" + DateTime.Now.ToShortDateString() + "]");
                 CustomMailer mailer = new CustomMailer();
@@ -72,7 +72,7 @@ namespace DrateVan.Infrastructure.Services
             }
         }
 
-        private bool PaypalCommunicationAthenticate(string paypalTransactionId)
+        private bool PaypalCommunicationAuthenticate(string paypalTransactionId)
         {
             using (WebClient webClient = new WebClient())
             {

@@ -45,7 +45,7 @@ namespace DrateVan.Models.Configuration
                 XmlTextReader reader = new XmlTextReader(configFilePath);
                 // No external entities or DTDs are fetched while reading the file.
                 reader.XmlResolver = null;
-                bool inAppSettigsNode = false;
+                bool inAppSettingsNode = false;
                 try
                 {
                     reader.WhitespaceHandling = WhitespaceHandling.None;
@@ -56,7 +56,7 @@ namespace DrateVan.Models.Configuration
                         // are read wherever they appear in the file.
                         if (reader.Name == "appSettings")
                         {
-                            inAppSettigsNode = true;
+                            inAppSettingsNode = true;
                         }
                         if (reader.Name == "add")
                         {
@@ -119,7 +119,7 @@ namespace DrateVan.Models.Configuration
                     };
                 }
                 // A file that reads without errors still fails if it has no appSettings element.
-                if (!inAppSettigsNode) 
+                if (!inAppSettingsNode) 
                 {
                     return new Common.OperationStatus
                     {

@@ -30,15 +30,15 @@ namespace DrateVan.Models.Configuration
         {
             // This changes the current thread's culture object itself, so later formatting on the
             // thread also uses dot separators and dd.MM.yyyy dates.
-            CultureInfo culltureInfo = Thread.CurrentThread.CurrentCulture;
-            culltureInfo.NumberFormat.NumberDecimalSeparator = ".";
-            culltureInfo.NumberFormat.CurrencyDecimalSeparator = ".";
-            culltureInfo.DateTimeFormat.DateSeparator = ".";
-            culltureInfo.DateTimeFormat.LongDatePattern = "dd.MM.yyyy";
-            culltureInfo.DateTimeFormat.ShortDatePattern = "dd.MM.yyyy";
-            culltureInfo.DateTimeFormat.TimeSeparator = ":";
-            culltureInfo.DateTimeFormat.LongTimePattern = "HH:mm:ss";
-            culltureInfo.DateTimeFormat.ShortTimePattern = "HH:mm:ss";
+            CultureInfo cultureInfo = Thread.CurrentThread.CurrentCulture;
+            cultureInfo.NumberFormat.NumberDecimalSeparator = ".";
+            cultureInfo.NumberFormat.CurrencyDecimalSeparator = ".";
+            cultureInfo.DateTimeFormat.DateSeparator = ".";
+            cultureInfo.DateTimeFormat.LongDatePattern = "dd.MM.yyyy";
+            cultureInfo.DateTimeFormat.ShortDatePattern = "dd.MM.yyyy";
+            cultureInfo.DateTimeFormat.TimeSeparator = ":";
+            cultureInfo.DateTimeFormat.LongTimePattern = "HH:mm:ss";
+            cultureInfo.DateTimeFormat.ShortTimePattern = "HH:mm:ss";
             PropertyInfo[] props = GetType().GetProperties();
             for (int index = 0; index < props.Length; ++index)
             {

@@ -14,7 +14,7 @@ namespace DrateVan.Models.Couriers
     /// </summary>
     public class CouriersSettings : KeyValueEntity
     {
-        private static CouriersSettings _courerSettings;
+        private static CouriersSettings _couriersSettings;
 
         /// <summary>
         /// Loads again on the next call whenever the instance is not marked loaded. Callers share
@@ -22,15 +22,15 @@ namespace DrateVan.Models.Couriers
         /// </summary>
         public static CouriersSettings GetInstance()
         {
-            if (_courerSettings == null)
+            if (_couriersSettings == null)
             {
-                _courerSettings = new CouriersSettings();
+                _couriersSettings = new CouriersSettings();
             }
 
-            if (!_courerSettings._loaded)
-                _courerSettings.Load();
+            if (!_couriersSettings._loaded)
+                _couriersSettings.Load();
 
-            return _courerSettings;
+            return _couriersSettings;
         }
 
         public override void Save()

@@ -352,7 +352,7 @@ namespace DrateVan.Models.DBContext
             // usersProceeded counts every row read; the other counter counts only the accounts
             // created.
             int usersProceeded = 0;
-            int ssuccessfullyImported = 0;
+            int successfullyImported = 0;
 
             try
             {
@@ -407,7 +407,7 @@ namespace DrateVan.Models.DBContext
 
                             Roles.AddUserToRole(user.Username, "User");
 
-                            ssuccessfullyImported++;
+                            successfullyImported++;
                         }
                         catch (MembershipCreateUserException ex)
                         {
@@ -421,7 +421,7 @@ namespace DrateVan.Models.DBContext
                 }
             }
 
-            result.Message = string.Format(Resources.Dictionary.strAlertNumberOfImportedUsers, ssuccessfullyImported, usersProceeded);
+            result.Message = string.Format(Resources.Dictionary.strAlertNumberOfImportedUsers, successfullyImported, usersProceeded);
             result.Status = true;
 
             return result;

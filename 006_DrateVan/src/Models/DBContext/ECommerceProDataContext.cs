@@ -222,18 +222,18 @@ namespace DrateVan.Models.DBContext
             var dbConnectionProperty = sender.GetType().GetProperties(BindingFlags.Instance | BindingFlags.Public).Where(p => p.Name == "Connection").Select(p => p.GetValue(sender, null));
             // The cast throws if the sender's Connection is not an EntityConnection, and
             // SingleOrDefault gives null if there is no such property.
-            var dbConnnection = (EntityConnection)dbConnectionProperty.SingleOrDefault();
+            var dbConnection = (EntityConnection)dbConnectionProperty.SingleOrDefault();
 
             // Get current objects state manager
             var objectStateManager = (ObjectStateManager)sender.GetType().GetProperty("ObjectStateManager", BindingFlags.Instance | BindingFlags.Public).GetValue(sender, null);
 
             // This dereference fails when the sender had no Connection property.
-            var metadataWs = dbConnnection.GetMetadataWorkspace();
+            var metadataWs = dbConnection.GetMetadataWorkspace();
 
             // This is a non-public Entity Framework type found by its name, so it works only while
             // that assembly keeps the type and this constructor shape.
             var updateTransType = sender.GetType().Assembly.GetType("System.Data.Mapping.Update.Internal.UpdateTranslator");
-            var updateTranslator = Activator.CreateInstance(updateTransType, BindingFlags.Instance | BindingFlags.NonPublic, null, new object[] { objectStateManager, metadataWs, dbConnnection, dbConnnection.ConnectionTimeout }, CultureInfo.InvariantCulture);
+            var updateTranslator = Activator.CreateInstance(updateTransType, BindingFlags.Instance | BindingFlags.NonPublic, null, new object[] { objectStateManager, metadataWs, dbConnection, dbConnection.ConnectionTimeout }, CultureInfo.InvariantCulture);
             var s = updateTranslator.GetType().GetMethod("ProduceCommands", BindingFlags.Instance | BindingFlags.NonPublic);
             // ProduceCommands is also non-public and is called by reflection with no arguments.
             var commands = (System.Collections.Generic.IEnumerable<object>)s.Invoke(updateTranslator, null);

@@ -16,7 +16,7 @@ namespace DrateVan.Models.WarehousePro
         private static bool _isVatIncluded;
         private static bool _isInLotMode;
         private static int _priceFormatIndex = 2;
-        private static int _priceIndexFormttingAsString = 2;
+        private static int _priceIndexFormattingAsString = 2;
 
         public static void Init(ECommerceProDataContext dbContext)
         {
@@ -50,7 +50,7 @@ namespace DrateVan.Models.WarehousePro
                 if(priceFormatIndex > 0)
                 {
                     _priceFormatIndex = priceFormatIndex - 1;
-                    _priceIndexFormttingAsString  = priceFormatIndex;
+                    _priceIndexFormattingAsString  = priceFormatIndex;
                 }
             }
         }
@@ -95,10 +95,10 @@ namespace DrateVan.Models.WarehousePro
         {
             get
             {
-                if(_priceIndexFormttingAsString > 0)
+                if(_priceIndexFormattingAsString > 0)
                 {
                     //If the format index is 1 we return a format without decimals
-                    if(_priceIndexFormttingAsString == 1)
+                    if(_priceIndexFormattingAsString == 1)
                     {
                         return "0";
                     }
@@ -107,7 +107,7 @@ namespace DrateVan.Models.WarehousePro
                     var sb = new StringBuilder("0.");
 
                     // Appends one zero for each decimal place. With 2 this gives "0.00".
-                    for(var i = 1; i <= _priceIndexFormttingAsString; i++)
+                    for(var i = 1; i <= _priceIndexFormattingAsString; i++)
                     {
                         sb.Append("0");
                     }
