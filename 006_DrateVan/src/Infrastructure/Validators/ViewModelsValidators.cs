@@ -46,17 +46,17 @@ namespace DrateVan.Infrastructure.Validators
 
     public class PasswordAttribute : RegularExpressionAttribute
     {
-        private static int minPasswordLenght;
-        private static int maxPasswordLenght;
+        private static int minPasswordLength;
+        private static int maxPasswordLength;
 
-        public static int MinPasswordLenght
+        public static int MinPasswordLength
         {
-            get { return minPasswordLenght; }
+            get { return minPasswordLength; }
         }
 
-        public static int MaxPasswordLenght
+        public static int MaxPasswordLength
         {
-            get { return maxPasswordLenght; }
+            get { return maxPasswordLength; }
         }
 
         /// <summary>
@@ -66,19 +66,19 @@ namespace DrateVan.Infrastructure.Validators
         static PasswordAttribute()
         {
             DataAnnotationsModelValidatorProvider.RegisterAdapter(typeof(PasswordAttribute), typeof(RegularExpressionAttributeAdapter));
-            minPasswordLenght = Convert.ToInt16(ConfigurationManager.AppSettings["MinPasswordLenght"]);
-            maxPasswordLenght = Convert.ToInt16(ConfigurationManager.AppSettings["MaxPasswordLenght"]);
+            minPasswordLength = Convert.ToInt16(ConfigurationManager.AppSettings["MinPasswordLenght"]);
+            maxPasswordLength = Convert.ToInt16(ConfigurationManager.AppSettings["MaxPasswordLenght"]);
         }
 
         /// <summary>
         /// With a minimum of 6 and a maximum of 20 this builds ^.{6,20}$.
         /// </summary>
-        public PasswordAttribute() : base(@"^.{" + MinPasswordLenght + "," + MaxPasswordLenght + "}$")
+        public PasswordAttribute() : base(@"^.{" + MinPasswordLength + "," + MaxPasswordLength + "}$")
         { }
 
         public override string FormatErrorMessage(string name)
         {
-            return string.Format(Resources.Dictionary.strAlertAccountPasswordRequirements, MinPasswordLenght, MaxPasswordLenght);
+            return string.Format(Resources.Dictionary.strAlertAccountPasswordRequirements, MinPasswordLength, MaxPasswordLength);
         }
 
     }
