@@ -10,7 +10,7 @@ namespace DrateVan.Models.ViewModels
     public class LayoutConfigViewModel
     {
         public String StoredConfiguration;
-        public List<LayoutItem> AvaluableViews;
+        public List<LayoutItem> AvailableViews;
     }
 
     public class LayoutItem
