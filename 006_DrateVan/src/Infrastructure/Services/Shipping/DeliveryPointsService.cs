@@ -33,12 +33,12 @@ namespace DrateVan.Infrastructure.Services.Shipping
         }
 
         /// <summary>The price of the chosen point; an unknown point throws.</summary>
-        public override decimal CalculateDeliveryPrice(Address destionatonAddress, ShoppingCart cart)
+        public override decimal CalculateDeliveryPrice(Address destinationAddress, ShoppingCart cart)
         {
-            var point = GetDeliveryPoint(destionatonAddress.DeliveryPointID);
+            var point = GetDeliveryPoint(destinationAddress.DeliveryPointID);
             if (point == null)
             {
-                throw new ArgumentException("Delivery point " + destionatonAddress.DeliveryPointID + " was not found.");
+                throw new ArgumentException("Delivery point " + destinationAddress.DeliveryPointID + " was not found.");
             }
             return point.DeliveryPrice;
         }

@@ -24,12 +24,12 @@ namespace DrateVan.Infrastructure.Services.Shipping
         /// <summary>
         /// Price for delivering the given cart to an address, in decimal.
         /// </summary>
-        decimal CalculateDeliveryPrice(Address destionatonAddress, ShoppingCart cart);
+        decimal CalculateDeliveryPrice(Address destinationAddress, ShoppingCart cart);
 
         /// <summary>
         /// Same calculation returned as a JSON message string.
         /// </summary>
-        string CalculateDeliveryPriceAsJsonMessage(Address destionatonAddress, ShoppingCart cart);
+        string CalculateDeliveryPriceAsJsonMessage(Address destinationAddress, ShoppingCart cart);
 
         OperationStatus StartDeliveryProcess(int orderID);
 

@@ -22,7 +22,7 @@ namespace DrateVan.Infrastructure.Services.Shipping
             get { return "Post"; }
         }
 
-        public override decimal CalculateDeliveryPrice(Address destionatonAddress, ShoppingCart cart)
+        public override decimal CalculateDeliveryPrice(Address destinationAddress, ShoppingCart cart)
         {
             var settings = CouriersSettings.GetInstance();
             return settings.Use_DDP() ? (decimal)settings.ddp_Price : 0m;

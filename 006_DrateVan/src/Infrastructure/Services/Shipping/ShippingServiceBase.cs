@@ -38,15 +38,15 @@ namespace DrateVan.Infrastructure.Services.Shipping
         /// <summary>The courier name written into the bills of lading of this method.</summary>
         protected abstract string CourierName { get; }
 
-        public abstract decimal CalculateDeliveryPrice(Address destionatonAddress, ShoppingCart cart);
+        public abstract decimal CalculateDeliveryPrice(Address destinationAddress, ShoppingCart cart);
 
         /// <summary>{"Status":true,"Message":"4.50"}, or the error text with Status false.</summary>
-        public string CalculateDeliveryPriceAsJsonMessage(Address destionatonAddress, ShoppingCart cart)
+        public string CalculateDeliveryPriceAsJsonMessage(Address destinationAddress, ShoppingCart cart)
         {
             var status = new OperationStatus();
             try
             {
-                status.Message = CalculateDeliveryPrice(destionatonAddress, cart).ToString("0.00");
+                status.Message = CalculateDeliveryPrice(destinationAddress, cart).ToString("0.00");
                 status.Status = true;
             }
             catch (Exception ex)

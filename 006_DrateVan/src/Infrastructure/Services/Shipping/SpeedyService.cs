@@ -87,10 +87,10 @@ namespace DrateVan.Infrastructure.Services.Shipping
             };
         }
 
-        public override decimal CalculateDeliveryPrice(Address destionatonAddress, ShoppingCart cart)
+        public override decimal CalculateDeliveryPrice(Address destinationAddress, ShoppingCart cart)
         {
             var settings = CouriersSettings.GetInstance();
-            return RequireClient().CalculateShippingPrice(GetPackages(cart), settings.GetShipmentInfo(), settings.GetSourceAddress(), destionatonAddress);
+            return RequireClient().CalculateShippingPrice(GetPackages(cart), settings.GetShipmentInfo(), settings.GetSourceAddress(), destinationAddress);
         }
 
         public override BillOfLadingViewModel GetBillOfLadingViewModel(int orderId)
