@@ -50,12 +50,12 @@ namespace SpeedyServices
 
         public Speedy_Services.Speedy_Soap_Service.paramLanguage Language { get; private set; }
 
-        public decimal CalculateShippingPrice(List<Package> packageItems, ShipmentInfo shipmentInfo, Address sourceAddress, Address destionationAddress)
+        public decimal CalculateShippingPrice(List<Package> packageItems, ShipmentInfo shipmentInfo, Address sourceAddress, Address destinationAddress)
         {
             throw new InvalidOperationException(Unreachable);
         }
 
-        public OperationStatus CreateBillofLading(List<Package> packageItems, ShipmentInfo shipmentInfo, Address sourceAddress, Address destinationAddress, out object bolResult, object courierSpecificaParams = null)
+        public OperationStatus CreateBillofLading(List<Package> packageItems, ShipmentInfo shipmentInfo, Address sourceAddress, Address destinationAddress, out object bolResult, object courierSpecificParams = null)
         {
             bolResult = null;
             return new OperationStatus { Status = false, Message = Unreachable };
