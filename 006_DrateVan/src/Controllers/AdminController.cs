@@ -72,10 +72,10 @@ namespace DrateVan.Controllers
         /// </summary>
         private WarehouseProItemGallery InitGalleryDataHelper(int itemID, int groupID)
         {
-            WarehouseProItemGallery G = new WarehouseProItemGallery();
-            G.SelectedItemID = itemID;
-            G.SelectedGroupID = groupID;
-            G.WarehouseProItemsGroups = this.nomenclaturesService.ItemGroupsList;
+            WarehouseProItemGallery gallery = new WarehouseProItemGallery();
+            gallery.SelectedItemID = itemID;
+            gallery.SelectedGroupID = groupID;
+            gallery.WarehouseProItemsGroups = this.nomenclaturesService.ItemGroupsList;
             // Each item's gallery is initialised so the view can list its images; a groupID of -1
             // is passed unchanged to GetAllItemsInGroup.
             List<StoreItem> items = this.storeService.GetAllItemsInGroup(itemsGroupId: groupID).ToList();
@@ -84,8 +84,8 @@ namespace DrateVan.Controllers
                 mediaService.InitializeItemGallery(item);
             }
 
-            G.Items = items;
-            return G;
+            gallery.Items = items;
+            return gallery;
         }
 
         public ActionResult ProductDescription(int itemId = 1)

@@ -566,15 +566,15 @@ namespace DrateVan.HtmlHelpers
 
         public static MvcHtmlString DefaultPageSelect(Dictionary<string, object> pages)
         {
-            var pagesLL = new LinkedList<string>();
+            var pageNames = new LinkedList<string>();
 
             foreach (var page in pages)
             {
                 if (page.Key.Equals("globalSettings")) continue;
-                pagesLL.AddFirst(page.Key);
+                pageNames.AddFirst(page.Key);
             }
 
-            return new MvcHtmlString("<div><b>" + translate("DefaultPage") + " :</b>" + Table(new string[,] { { "", Select("defaultPage", pagesLL.ToArray()) } }) + "</div><br/>");
+            return new MvcHtmlString("<div><b>" + translate("DefaultPage") + " :</b>" + Table(new string[,] { { "", Select("defaultPage", pageNames.ToArray()) } }) + "</div><br/>");
         }
 
         // loginRequired

@@ -265,16 +265,16 @@ namespace DrateVan.Models.Configuration
         {
             // Both arrays come from GetProperties and are paired by index, which assumes the same
             // order on both sides. That holds when conf has the same type.
-            var PropsOne = this.GetType().GetProperties();
-            var PropsTwo = conf.GetType().GetProperties();
+            var ownProperties = this.GetType().GetProperties();
+            var confProperties = conf.GetType().GetProperties();
 
-            for (int i = 0; i < PropsOne.Length; i++)
+            for (int i = 0; i < ownProperties.Length; i++)
             {
                 // Check whether the property is decorated with the attribute [StoreSetting]
-                if (Attribute.IsDefined(PropsOne[i], typeof(StoreSetting)))
+                if (Attribute.IsDefined(ownProperties[i], typeof(StoreSetting)))
                 {
                     // This is a shallow copy, so a list property ends up shared with conf.
-                    PropsOne[i].SetValue(this, PropsTwo[i].GetValue(conf, null), null);
+                    ownProperties[i].SetValue(this, confProperties[i].GetValue(conf, null), null);
                 }
             }
         }

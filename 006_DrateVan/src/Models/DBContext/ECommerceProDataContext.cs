@@ -234,9 +234,9 @@ namespace DrateVan.Models.DBContext
             // that assembly keeps the type and this constructor shape.
             var updateTransType = sender.GetType().Assembly.GetType("System.Data.Mapping.Update.Internal.UpdateTranslator");
             var updateTranslator = Activator.CreateInstance(updateTransType, BindingFlags.Instance | BindingFlags.NonPublic, null, new object[] { objectStateManager, metadataWs, dbConnection, dbConnection.ConnectionTimeout }, CultureInfo.InvariantCulture);
-            var s = updateTranslator.GetType().GetMethod("ProduceCommands", BindingFlags.Instance | BindingFlags.NonPublic);
+            var produceCommands = updateTranslator.GetType().GetMethod("ProduceCommands", BindingFlags.Instance | BindingFlags.NonPublic);
             // ProduceCommands is also non-public and is called by reflection with no arguments.
-            var commands = (System.Collections.Generic.IEnumerable<object>)s.Invoke(updateTranslator, null);
+            var commands = (System.Collections.Generic.IEnumerable<object>)produceCommands.Invoke(updateTranslator, null);
 
             foreach (var updateCommand in commands)
             {

@@ -62,8 +62,8 @@ namespace DrateVan.Models.ViewModels
 
                 // Matching runs after the rewrite, so group 1 is preselected only when
                 // SelectedGroupID is -1.
-                var lsti = returnList.Where(x => x.Value == SelectedGroupID.ToString()).Select(x => x).FirstOrDefault();
-                if (lsti != null) lsti.Selected = true;
+                var selectedGroup = returnList.Where(x => x.Value == SelectedGroupID.ToString()).Select(x => x).FirstOrDefault();
+                if (selectedGroup != null) selectedGroup.Selected = true;
 
                 return returnList;
             }
