@@ -26,7 +26,7 @@ namespace DrateVan.HtmlHelpers
             }
             else
             {
-                name = ((ParameterExpression)expression.Body).Name.ToString();
+                name = ((ParameterExpression)expression.Body).Name;
             }
 
             System.Text.StringBuilder sb = new System.Text.StringBuilder("<ul class='checkboxlist'>");
