@@ -130,8 +130,7 @@ namespace DrateVan.Infrastructure.Services
             source += paymentsService.PaymentConfiguration.InterkassaSecretKey;
             byte[] signatureSource = Encoding.UTF8.GetBytes(source);        // UTF-8 encryption process for source                     
             byte[] md5Hash = MD5.Create().ComputeHash(signatureSource);     // Apply MD5, method for obtaining the signature
-            string computedSignature = Convert.ToBase64String(md5Hash);     // base64-encryption process for results of MD5
-            return computedSignature;
+            return Convert.ToBase64String(md5Hash);     // base64-encryption process for results of MD5
         }
 
         public bool IsReusable

@@ -48,8 +48,7 @@ namespace DrateVan.Infrastructure.Services
 
             // The list is sorted newest first, so the position of the active entry depends on its
             // date.
-            list = list.OrderByDescending(e => e.Version).ToList();
-            return list;
+            return list.OrderByDescending(e => e.Version).ToList();
         }
         
         /**

@@ -461,8 +461,7 @@ namespace DrateVan.Infrastructure.Services
             {
                 // The reference is read back with its StoreItem included; null is returned when
                 // saving failed.
-                dbItemRef = storeItemsRefRepo.FindBy(x => x.ItemID == itemId, "StoreItem").First();
-                return dbItemRef;
+                return storeItemsRefRepo.FindBy(x => x.ItemID == itemId, "StoreItem").First();
             }
 
             return null;
