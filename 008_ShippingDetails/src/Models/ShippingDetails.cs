@@ -21,7 +21,7 @@ namespace ShippingDetails.Models
         /// block, entrance and apartment numbers are strings, so values with letters pass through
         /// unchanged.
         /// </summary>
-        private string _country, _city, _streetName, _streetNo, _blockNo, _entranceNo, _appartamentNo, _note, _phoneNumber, _postCode;
+        private string _country, _city, _streetName, _streetNo, _blockNo, _entranceNo, _apartmentNo, _note, _phoneNumber, _postCode;
 
         /// <summary>
         /// Gets or sets the Site ID.
@@ -93,7 +93,7 @@ namespace ShippingDetails.Models
         /// <value>
         /// The appartament no.
         /// </value>
-        public string AppartamentNo { get { return _appartamentNo; } set { _appartamentNo = value; } }
+        public string AppartamentNo { get { return _apartmentNo; } set { _apartmentNo = value; } }
 
         /// <summary>
         /// Gets or sets the note.
