@@ -605,12 +605,12 @@ namespace DrateVan.Controllers
         #region Store Couriers
         public ActionResult StoreCourierSettings()
         {
-            List<SelectListItem> l = new List<SelectListItem>();
-            l.Add(new SelectListItem() { Text = Resources.Dictionary.strSender, Value = "0" });
+            List<SelectListItem> buyerTypes = new List<SelectListItem>();
+            buyerTypes.Add(new SelectListItem() { Text = Resources.Dictionary.strSender, Value = "0" });
             // The receiver is preselected as the buyer type; the values 0 and 1 are what the view
             // posts back.
-            l.Add(new SelectListItem() { Text = Resources.Dictionary.strReceiver, Value = "1", Selected = true });
-            ViewData["BuyerType"] = l;
+            buyerTypes.Add(new SelectListItem() { Text = Resources.Dictionary.strReceiver, Value = "1", Selected = true });
+            ViewData["BuyerType"] = buyerTypes;
             ViewData["Culture"] = GetCultureName();
             return View(Models.Couriers.CouriersSettings.GetInstance());
         }
