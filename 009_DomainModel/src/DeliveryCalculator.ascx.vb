@@ -20,7 +20,7 @@ Public Class DeliveryCalculator
 
     Public res As New ResourceManager("Resources.Dictionary", GetType(Resources.Dictionary).Assembly)
 
-    Private Const MAX_WEIGHT_STANDART_PACKAGE As Int16 = 1000
+    Private Const MAX_WEIGHT_STANDARD_PACKAGE As Int16 = 1000
     Private Goodsweight As String = "0"
 
 #Region "METHODS"
@@ -240,7 +240,7 @@ Public Class DeliveryCalculator
 
             Me.imgSpeedy.ImageUrl = "~/App_Themes/" + Me.Theme + "/Speedy.gif"
 
-            WEIGHT.DataSource = GetWeight(MAX_WEIGHT_STANDART_PACKAGE)
+            WEIGHT.DataSource = GetWeight(MAX_WEIGHT_STANDARD_PACKAGE)
             WEIGHT.DataTextField = "key"
             WEIGHT.DataValueField = "value"
 
@@ -292,7 +292,7 @@ Public Class DeliveryCalculator
                 lblPAL.Visible = True
                 chkPAL.Visible = True
             Case "2"
-                WEIGHT.DataSource = GetWeight(MAX_WEIGHT_STANDART_PACKAGE)
+                WEIGHT.DataSource = GetWeight(MAX_WEIGHT_STANDARD_PACKAGE)
                 WEIGHT.DataTextField = "key"
                 WEIGHT.DataValueField = "value"
 
@@ -302,7 +302,7 @@ Public Class DeliveryCalculator
                 lblPAL.Visible = False
                 chkPAL.Visible = False
             Case "3"
-                WEIGHT.DataSource = GetWeight(MAX_WEIGHT_STANDART_PACKAGE)
+                WEIGHT.DataSource = GetWeight(MAX_WEIGHT_STANDARD_PACKAGE)
                 WEIGHT.DataTextField = "key"
                 WEIGHT.DataValueField = "value"
 

@@ -74,9 +74,9 @@ Public Class ErrorReport
     ''' <summary>
     ''' In directory mode the returned folder ends with the system's separator.
     ''' </summary>
-    Public Shared Function GetPath2LogFile(Optional ByVal bDirictoryOnly As Boolean = False) As String
+    Public Shared Function GetPath2LogFile(Optional ByVal bDirectoryOnly As Boolean = False) As String
         Dim appPath As String = HttpContext.Current.Server.MapPath("~")
-        If bDirictoryOnly Then
+        If bDirectoryOnly Then
             Return Path.Combine(appPath, "Config") & Path.DirectorySeparatorChar
         End If
 

@@ -14,7 +14,7 @@ Public Class Store_Admin_Galleries
     ''' Position preselected in the next cmbPosition list. A new page instance exists per request,
     ''' so numbering restarts at 1 on every request.
     ''' </summary>
-    Private m_currentImageIndexPostion As Integer = 1
+    Private m_currentImageIndexPosition As Integer = 1
     ''' <summary>
     ''' Set by LoadImages before binding, because GetAllPositions reads it while the list items are
     ''' being bound.
@@ -305,8 +305,8 @@ Public Class Store_Admin_Galleries
         For i As Integer = 1 To m_imagesCount
             listControl.Items.Add(New ListItem(i.ToString, i.ToString))
         Next
-        listControl.SelectedValue = m_currentImageIndexPostion
-        m_currentImageIndexPostion += 1
+        listControl.SelectedValue = m_currentImageIndexPosition
+        m_currentImageIndexPosition += 1
     End Sub
 
     Protected Sub Page_PreRender(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.PreRender

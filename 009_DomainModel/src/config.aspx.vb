@@ -24,9 +24,9 @@ Partial Public Class Store_Admin_Config
         ' in the list.
         cmbObjects.SelectedValue = m_configuration.ObjectID
 
-        Dim partersDataSet As DataSet = m_usrData.userDatabase.ExecuteDataset("SELECT * FROM Partners ORDER BY Company")
+        Dim partnersDataSet As DataSet = m_usrData.userDatabase.ExecuteDataset("SELECT * FROM Partners ORDER BY Company")
 
-        cmbPartners.DataSource = partersDataSet
+        cmbPartners.DataSource = partnersDataSet
         cmbPartners.DataValueField = "ID"
         cmbPartners.DataTextField = "Company"
         cmbPartners.DataBind()

@@ -303,7 +303,7 @@ Public Class ECommerceConfiguration
     ''' into ECommercePro database config table.
     ''' </summary>
     Public Function SaveConfiguration(ByVal db As Database) As Boolean
-        Dim saveSuccessfull As Boolean = True
+        Dim saveSuccessful As Boolean = True
         Dim sql As String = _
             "UPDATE StoreConfigurations " & _
             "SET SmtpHost = ?, " & _
@@ -350,11 +350,11 @@ Public Class ECommerceConfiguration
                                 PageSize, _
                 Columns)
         Catch ex As System.Data.SqlClient.SqlException
-            saveSuccessfull = False
+            saveSuccessful = False
             ErrorReport.LogErrorEx(ex, "ECommerceConfiguration:SaveConfiguration")
         End Try
         HttpContext.Current.Cache.Remove("ECommerceConfiguration")
-        Return saveSuccessfull
+        Return saveSuccessful
     End Function
 
 #End Region

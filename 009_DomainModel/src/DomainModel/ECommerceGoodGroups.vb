@@ -45,15 +45,15 @@ Public Class ECommerceGoodGroups
     ''' </summary>
     Public Sub New(ByVal db As Database)
 
-        Dim timeInCashInMinutes As Long = 0L
+        Dim timeInCacheInMinutes As Long = 0L
 
 #Region "Loading Goods Groups"
         _dtGroups = TryCast(HttpContext.Current.Cache("GoodsGroupsRepository"), DataTable)
         If (_dtGroups Is Nothing) Then
 
-            Long.TryParse(ConfigurationManager.AppSettings("CacheExpiredInMinutes"), timeInCashInMinutes)
+            Long.TryParse(ConfigurationManager.AppSettings("CacheExpiredInMinutes"), timeInCacheInMinutes)
             _dtGroups = db.ExecuteDataset("SELECT * FROM GoodsGroups").Tables(0)
-            HttpContext.Current.Cache.Insert("GoodsGroupsRepository", _dtGroups, Nothing, DateTime.Now.AddMinutes(CDbl(timeInCashInMinutes)), TimeSpan.Zero)
+            HttpContext.Current.Cache.Insert("GoodsGroupsRepository", _dtGroups, Nothing, DateTime.Now.AddMinutes(CDbl(timeInCacheInMinutes)), TimeSpan.Zero)
 
         End If
 #End Region
@@ -78,13 +78,13 @@ Public Class ECommerceGoodGroups
     ''' <summary>
     ''' Returns the default name when no group has this ID.
     ''' </summary>
-    Public Function GetGroupName(ByVal selectedGroupID As Integer, Optional ByVal defultGroupName As String = "") As String
+    Public Function GetGroupName(ByVal selectedGroupID As Integer, Optional ByVal defaultGroupName As String = "") As String
         Dim rows() As DataRow
         rows = _dtGroups.Select("ID = " & selectedGroupID)
         If rows.Length > 0 Then
             Return CStr(rows(0)("Name"))
         End If
-        Return defultGroupName
+        Return defaultGroupName
     End Function
 
     ''' <summary>

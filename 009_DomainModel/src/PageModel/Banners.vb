@@ -102,9 +102,9 @@ Namespace PageModel
         End Sub
 
         Public Function GetBannerPathByID(ByVal id As Integer) As String
-            Dim foundedBanners() As DataRow = dtBannersRepository.Select("ID = " & id)
+            Dim foundBanners() As DataRow = dtBannersRepository.Select("ID = " & id)
 
-            Return foundedBanners(0)("ImageUrl").ToString
+            Return foundBanners(0)("ImageUrl").ToString
         End Function
 
         Public Function CreateBanner(ByVal db As Database, ByVal bannerInfo As Banner) As Boolean
