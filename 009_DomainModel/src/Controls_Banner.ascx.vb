@@ -35,7 +35,7 @@ Partial Public Class Controls_Banner
                     LargeBannerRotator.DataBind()
                 End If
             Case Else
-                cbpDV = bns.GetStandartBanners
+                cbpDV = bns.GetStandardBanners
                 If cbpDV.Count Then
                     StandartBannerPanel.Visible = True
                     StandartBannerPanel.DataSource = cbpDV

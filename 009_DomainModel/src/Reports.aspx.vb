@@ -17,7 +17,7 @@ Partial Class Store_Admin_Reports
 
         If Not String.IsNullOrEmpty(customerName) Then
 
-            customers.ApplyFiter(customerName)
+            customers.ApplyFilter(customerName)
 
         End If
 

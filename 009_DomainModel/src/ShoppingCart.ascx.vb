@@ -69,14 +69,14 @@ Partial Class Controls_ShoppingCart
     ''' Numero di caratteri massimi del nome che deve essere visualizzato
     ''' </summary>
     ''' <value></value>
-    Public Property MaxProductNameLenght() As Integer
+    Public Property MaxProductNameLength() As Integer
         Get
-            Return DomainModel.ShoppingCart.MaxProductNameLenght
+            Return DomainModel.ShoppingCart.MaxProductNameLength
         End Get
         Set(ByVal value As Integer)
             ' Shared on the cart type, so this setting applies to every cart in the application,
             ' not just this control's.
-            DomainModel.ShoppingCart.MaxProductNameLenght = value
+            DomainModel.ShoppingCart.MaxProductNameLength = value
         End Set
     End Property
     Public Property PriceFormat() As String

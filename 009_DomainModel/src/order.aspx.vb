@@ -358,7 +358,7 @@ Public Class Store_order
                 email.Recipients = m_configuration.MailsList
                 check = mailSender.SendAdminEmail(email)
                 email.Recipients = lblEmail.Text
-                check = mailSender.SendCustommerEmail(email) And check
+                check = mailSender.SendCustomerEmail(email) And check
             Else
                 check = True
             End If

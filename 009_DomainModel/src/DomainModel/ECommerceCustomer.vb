@@ -218,7 +218,7 @@ Namespace DomainModel
                 Dim mailer As Tools.Mailer = New Tools.Mailer
                 emailConf.SmtpSubject = System.Web.HttpContext.Current.Request.Url.Host & " - " & Resources.Dictionary.strForgottenPassword
                 emailConf.Message = String.Format(Resources.Dictionary.strMessageForgottenPassword, retrievedData.Tables(0).Rows(0)("Username").ToString, retrievedData.Tables(0).Rows(0)("Password").ToString)
-                If (Not mailer.SendCustommerEmail(emailConf)) Then
+                If (Not mailer.SendCustomerEmail(emailConf)) Then
                     Return PasswordRetrievalStatus.EmailError
                 Else
                     Return PasswordRetrievalStatus.Success

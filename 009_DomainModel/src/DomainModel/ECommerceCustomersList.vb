@@ -15,7 +15,7 @@ Public Class ECommerceCustomersList
                                & "ORDER BY Names")
     End Sub
 
-    Public Sub ApplyFiter(ByVal filter As String)
+    Public Sub ApplyFilter(ByVal filter As String)
         If filter IsNot Nothing Then
             filter = filter.Replace("'", "''")
         End If

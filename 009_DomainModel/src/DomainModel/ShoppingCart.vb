@@ -24,13 +24,13 @@ Public Class ShoppingCart
     ''' <summary>
     ''' Shared by all baskets. Int32.MaxValue means names are never shortened.
     ''' </summary>
-    Private Shared _maxProductNameLenght As Integer = Int32.MaxValue
-    Public Shared Property MaxProductNameLenght() As Integer
+    Private Shared _maxProductNameLength As Integer = Int32.MaxValue
+    Public Shared Property MaxProductNameLength() As Integer
         Get
-            Return ShoppingCart._maxProductNameLenght
+            Return ShoppingCart._maxProductNameLength
         End Get
         Set(ByVal value As Integer)
-            ShoppingCart._maxProductNameLenght = value
+            ShoppingCart._maxProductNameLength = value
         End Set
     End Property
 
@@ -78,8 +78,8 @@ Public Class ShoppingCart
                 row("ProductID") = p.Good.ID
                 ' Example: with a limit of 10, a 15-character name becomes its first 10 characters
                 ' followed by " ... ".
-                If p.Good.Name.Length > MaxProductNameLenght Then
-                    row("ProductName") = p.Good.Name.Substring(0, MaxProductNameLenght) & " ... "
+                If p.Good.Name.Length > MaxProductNameLength Then
+                    row("ProductName") = p.Good.Name.Substring(0, MaxProductNameLength) & " ... "
                 Else
                     row("ProductName") = p.Good.Name
                 End If

@@ -26,13 +26,13 @@ Namespace PageModel
             End Get
         End Property
 
-        Public ReadOnly Property GetStandartBanners() As DataView
+        Public ReadOnly Property GetStandardBanners() As DataView
             Get
                 Return New DataView(dtBannersRepository, " Keyword IS NULL ", "", DataViewRowState.CurrentRows)
             End Get
         End Property
         'Read-Only Indexer property used for getting a collection of banners by their Position.
-        Default Public ReadOnly Property GetStandartBannersByPosition(ByVal position As Integer) As DataView
+        Default Public ReadOnly Property GetStandardBannersByPosition(ByVal position As Integer) As DataView
             Get
                 Return New DataView(dtBannersRepository, " Keyword IS NULL AND Position = " & position, "", DataViewRowState.CurrentRows)
             End Get

@@ -15,9 +15,9 @@ Public Class Mailer
 
     End Function
 
-    Public Function SendCustommerEmail(ByVal _emailConfiguration As EmailConfiguration) As Boolean
+    Public Function SendCustomerEmail(ByVal _emailConfiguration As EmailConfiguration) As Boolean
 
-        SendCustommerEmail = SendMail(_emailConfiguration)
+        SendCustomerEmail = SendMail(_emailConfiguration)
 
     End Function
 
