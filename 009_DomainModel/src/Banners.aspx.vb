@@ -24,7 +24,7 @@ Partial Class Store_Admin_Banners
         Dim tbExpiredDate As TextBox = CType(bannersFormView.FindControl("tbExpiredDate"), TextBox)
         Dim tbPosition As TextBox = CType(bannersFormView.FindControl("tbPosition"), TextBox)
         ' Empty or non-date text makes Date.Parse throw before any banner is built.
-        Dim publishDate As DateTime = Date.Parse(tbExpiredDate.Text)
+        Dim expiredDate As DateTime = Date.Parse(tbExpiredDate.Text)
         Dim keywordList As DropDownList = CType(bannersFormView.FindControl("cmbKeyword"), DropDownList)
 
         If Not (tbUrl.Text.Trim.StartsWith("http://") OrElse tbUrl.Text.Trim.StartsWith("https://")) Then
@@ -55,7 +55,7 @@ Partial Class Store_Admin_Banners
                        .Telephone = tbTelephone.Text, _
                        .Address = tbAddress.Text, _
                        .Email = tbEmail.Text, _
-                       .ExpiredDate = publishDate, _
+                       .ExpiredDate = expiredDate, _
                        .Position = CInt(tbPosition.Text), _
                        .Keyword = CStr(keyword)}
         Return bannerInfo

@@ -21,38 +21,38 @@ Partial Public Class Controls_Banner
     End Property
 
     Public Sub LoadBanners(ByVal db As Telbebex.Data.Database)
-        Dim bns As New PageModel.Banners(db)
+        Dim banners As New PageModel.Banners(db)
 
-        Dim cbpDV As DataView
+        Dim bannersView As DataView
         ' Any mode other than Large shows the standard banners.
         Select Case _bannerMode
             Case BannerMode.Large
-                cbpDV = bns.GetLargeBanners
+                bannersView = banners.GetLargeBanners
                 ' A zero count leaves the panel's Visible setting as it was.
-                If cbpDV.Count Then
+                If bannersView.Count Then
                     LargeBannerPanel.Visible = True
-                    LargeBannerRotator.DataSource = cbpDV
+                    LargeBannerRotator.DataSource = bannersView
                     LargeBannerRotator.DataBind()
                 End If
             Case Else
-                cbpDV = bns.GetStandardBanners
-                If cbpDV.Count Then
+                bannersView = banners.GetStandardBanners
+                If bannersView.Count Then
                     StandartBannerPanel.Visible = True
-                    StandartBannerPanel.DataSource = cbpDV
+                    StandartBannerPanel.DataSource = bannersView
                     StandartBannerPanel.DataBind()
                 End If
         End Select
     End Sub
 
     Protected Sub StandartBannerPanel_ItemDataBound(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.RepeaterItemEventArgs) Handles StandartBannerPanel.ItemDataBound
-        Dim pb As New PageModel.Banners
+        Dim banners As New PageModel.Banners
 
-        Dim bnsDV As DataView = pb(Me._currentBannerPosition)
+        Dim positionBanners As DataView = banners(Me._currentBannerPosition)
 
-        If bnsDV.Count > 0 Then
-            Dim AdRot As System.Web.UI.WebControls.AdRotator = CType(e.Item.FindControl("StandartBannerRotator"), System.Web.UI.WebControls.AdRotator)
-            AdRot.DataSource = bnsDV
-            AdRot.DataBind()
+        If positionBanners.Count > 0 Then
+            Dim rotator As System.Web.UI.WebControls.AdRotator = CType(e.Item.FindControl("StandartBannerRotator"), System.Web.UI.WebControls.AdRotator)
+            rotator.DataSource = positionBanners
+            rotator.DataBind()
         Else
             ' A position with no banners hides its whole item, not just the rotator.
             e.Item.Visible = False

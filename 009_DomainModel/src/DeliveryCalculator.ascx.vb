@@ -30,11 +30,11 @@ Public Class DeliveryCalculator
     ''' none.
     ''' </summary>
     Private Function ReadFile(ByVal url As String) As ListDictionary
-        Dim wrRequest As WebClient = New WebClient()
+        Dim client As WebClient = New WebClient()
         Dim objectsList As New ListDictionary
         Dim myStreamReader As StreamReader
         Try
-            Dim myStream As Stream = wrRequest.OpenRead(url)
+            Dim myStream As Stream = client.OpenRead(url)
             myStreamReader = New StreamReader(myStream, Encoding.GetEncoding(1251), False, 1000)
             ' This entry is added before reading, so a file line with the same key is skipped
             ' below.
@@ -62,11 +62,11 @@ Public Class DeliveryCalculator
     ''' Uses the same line format as ReadFile, with no preset entry.
     ''' </summary>
     Private Function ReadFileServices(ByVal url As String) As ListDictionary
-        Dim wrRequest As WebClient = New WebClient()
+        Dim client As WebClient = New WebClient()
         Dim objectsList As New ListDictionary
         Dim myStreamReader As StreamReader
         Try
-            Dim myStream As Stream = wrRequest.OpenRead(url)
+            Dim myStream As Stream = client.OpenRead(url)
             myStreamReader = New StreamReader(myStream, Encoding.GetEncoding(1251), False, 1000)
             While myStreamReader.Peek >= 0
                 Dim str As String = myStreamReader.ReadLine().ToLower
@@ -102,8 +102,8 @@ Public Class DeliveryCalculator
     ''' whole line is returned.
     ''' </summary>
     Private Function GetString(ByVal str As String) As String
-        Dim f As Integer = str.IndexOf(">") + 1
-        str = str.Remove(0, f)
+        Dim textStart As Integer = str.IndexOf(">") + 1
+        str = str.Remove(0, textStart)
 
         Return str
     End Function

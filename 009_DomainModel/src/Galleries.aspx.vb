@@ -231,11 +231,11 @@ Public Class Store_Admin_Galleries
     End Sub ' end btnUploadImage_Click
 
     Protected Sub btnSearch_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSearch.Click
-        Dim q As String = ""
+        Dim searchText As String = ""
         tbSearch.Text = tbSearch.Text.Trim
         Try
-            q = Telbebex.Common.CommonModule.QualifySQL(tbSearch.Text)
-            Session("SearchFilter") = String.Format("Name like '%{0}%' OR Code = '{1}'", q, q)
+            searchText = Telbebex.Common.CommonModule.QualifySQL(tbSearch.Text)
+            Session("SearchFilter") = String.Format("Name like '%{0}%' OR Code = '{1}'", searchText, searchText)
         Catch ex As Exception
             ' If building the filter fails, the search is reset to show all products.
             tbSearch.Text = ""

@@ -49,9 +49,9 @@ Partial Public Class Store_Admin_Groups
             If Not menuGroups.SelectedNode Is Nothing Then
                 menuGroups.SelectedNode.Selected = False
             End If
-            Dim pr As New DomainModel.ProductsDataView
+            Dim productsView As New DomainModel.ProductsDataView
             ' Cleared after every hide or show so product lists pick up the new visibility.
-            pr.ClearProductsDataViewCache()
+            productsView.ClearProductsDataViewCache()
 
             Me.HiddenGroupsListInit()
         End If
@@ -63,8 +63,8 @@ Partial Public Class Store_Admin_Groups
         If Not menuGroups.SelectedNode Is Nothing Then
             menuGroups.SelectedNode.Selected = False
         End If
-        Dim pr As New DomainModel.ProductsDataView
-        pr.ClearProductsDataViewCache()
+        Dim productsView As New DomainModel.ProductsDataView
+        productsView.ClearProductsDataViewCache()
 
         Me.HiddenGroupsListInit()
     End Sub

@@ -28,8 +28,8 @@ Partial Class Store_Admin_MasterPage
     Protected Sub Page_Init(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Init
         Dim UserData As New UserData
         Dim AllowedPagesList As New ArrayList
-        Dim dsource As List(Of IMenuDatasourceItem) = New List(Of IMenuDatasourceItem)
-        Dim m As New Navigation.DynamicMenu
+        Dim menuItems As List(Of IMenuDatasourceItem) = New List(Of IMenuDatasourceItem)
+        Dim horizontalMenu As New Navigation.DynamicMenu
         AllowedPagesList.Add("reports.aspx")
         AllowedPagesList.Add("help.aspx")
         AllowedPagesList.Add("about.aspx")
@@ -67,95 +67,95 @@ Partial Class Store_Admin_MasterPage
             item.Text = RM.GetString("strPreview")
             ' Opens the public site's home page from one folder up in a new window.
             item.Url = "../Default.aspx?admin_preview=1"
-            dsource.Add(item)
+            menuItems.Add(item)
             ' The restricted menu links only to pages in AllowedPagesList; keep the two in step,
             ' or the menu will lead to a forced logout.
             If CInt(Session("UserLevel")) = 0 Then
                 item = New PageModel.MenuDatasourceItem()
                 item.Text = RM.GetString("mnuInformation")
                 item.Url = "Reports.aspx"
-                dsource.Add(item)
+                menuItems.Add(item)
 
                 item = New PageModel.MenuDatasourceItem()
                 item.Text = RM.GetString("mnuHelp")
                 item.Url = "Help.aspx"
-                dsource.Add(item)
+                menuItems.Add(item)
 
 
                 item = New PageModel.MenuDatasourceItem()
                 item.Text = RM.GetString("Version")
                 item.Url = "About.aspx"
-                dsource.Add(item)
+                menuItems.Add(item)
 
 
                 item = New PageModel.MenuDatasourceItem()
                 item.Text = RM.GetString("Exit")
                 item.Url = "Logout.aspx"
-                dsource.Add(item)
+                menuItems.Add(item)
             else
                 item = New PageModel.MenuDatasourceItem()
                 item.Text = RM.GetString("mnuGalleries")
                 item.Url = "Default.aspx"
-                dsource.Add(item)
+                menuItems.Add(item)
 
                 item = New PageModel.MenuDatasourceItem()
                 item.Text = RM.GetString("mnuPages")
                 item.Url = "Pages.aspx"
-                dsource.Add(item)
+                menuItems.Add(item)
 
                 item = New PageModel.MenuDatasourceItem()
                 item.Text = RM.GetString("mnuInformation")
                 item.Url = "Reports.aspx"
-                dsource.Add(item)
+                menuItems.Add(item)
 
                 item = New PageModel.MenuDatasourceItem()
                 item.Text = RM.GetString("mnuSettings")
                 item.Url = "Config.aspx"
-                dsource.Add(item)
+                menuItems.Add(item)
 
                 item = New PageModel.MenuDatasourceItem()
                 item.Text = RM.GetString("mnuBanners")
                 item.Url = "Banners.aspx"
-                dsource.Add(item)
+                menuItems.Add(item)
 
                 item = New PageModel.MenuDatasourceItem()
                 item.Text = RM.GetString("strLogo")
                 item.Url = "Logo.aspx"
-                dsource.Add(item)
+                menuItems.Add(item)
 
                 item = New PageModel.MenuDatasourceItem()
                 item.Text = RM.GetString("strGroups")
                 item.Url = "Groups.aspx"
-                dsource.Add(Item)
+                menuItems.Add(Item)
 
                 item = New PageModel.MenuDatasourceItem()
                 item.Text = RM.GetString("mnuLicence")
                 item.Url = "Licence.aspx"
-                dsource.Add(item)
+                menuItems.Add(item)
 
 
                 item = New PageModel.MenuDatasourceItem()
                 item.Text = RM.GetString("mnuHelp")
                 item.Url = "Help.aspx"
-                dsource.Add(item)
+                menuItems.Add(item)
 
 
                 item = New PageModel.MenuDatasourceItem()
                 item.Text = RM.GetString("Version")
                 item.Url = "About.aspx"
-                dsource.Add(item)
+                menuItems.Add(item)
 
 
                 item = New PageModel.MenuDatasourceItem()
                 item.Text = RM.GetString("Exit")
                 item.Url = "Logout.aspx"
-                dsource.Add(item)
+                menuItems.Add(item)
 
             end If
-            m.OrientationMode = OrientationMode.Horizontal
-            m.DataSource = dsource
-            m.DataBind()
-            panelHorizontalMenu.Text = m.Render()
+            horizontalMenu.OrientationMode = OrientationMode.Horizontal
+            horizontalMenu.DataSource = menuItems
+            horizontalMenu.DataBind()
+            panelHorizontalMenu.Text = horizontalMenu.Render()
         end If
        
     End Sub

@@ -31,7 +31,7 @@ Public Class Store_ePay
     ''' markup.
     ''' </summary>
     Protected Overrides Sub Render(ByVal writer As System.Web.UI.HtmlTextWriter)
-        Dim mText As String = ""
+        Dim formHtml As String = ""
         Dim paymentData As DomainModel.PaymentData = New DomainModel.PaymentData(True)
         ' Without a KIN there is nothing to put in the MIN field, so this throws before anything
         ' is written.
@@ -40,27 +40,27 @@ Public Class Store_ePay
         End If
         ' Return links use plain http and the bare host, so both URL_OK and URL_CANCEL lead to the
         ' site root.
-        Dim ln As String = "http://" & Request.Url.Host
-        mText = "<center>"
-        mText += "<fieldset style='width:300px'><legend>" & res.GetString("Payment") & "</legend>"
-        mText += "<label>" & res.GetString("strOrderCode") & ": <b>" & paymentData.OrderCode & "</b></label><br />"
-        mText += "<label>" & res.GetString("Sum") & ": <b>" & Format(paymentData.Total, "0.00") & " " & paymentData.Currency & "</b></label><br />"
-        mText += "<form action=""https://www.epay.bg/"" method=post>"
-        mText += "<input type=hidden name=PAGE value=""paylogin"">"
-        mText += "<input type=hidden name=MIN value=""" & paymentData.KIN & """>"
-        mText += "<input type=hidden name=INVOICE value="""">"
+        Dim siteUrl As String = "http://" & Request.Url.Host
+        formHtml = "<center>"
+        formHtml += "<fieldset style='width:300px'><legend>" & res.GetString("Payment") & "</legend>"
+        formHtml += "<label>" & res.GetString("strOrderCode") & ": <b>" & paymentData.OrderCode & "</b></label><br />"
+        formHtml += "<label>" & res.GetString("Sum") & ": <b>" & Format(paymentData.Total, "0.00") & " " & paymentData.Currency & "</b></label><br />"
+        formHtml += "<form action=""https://www.epay.bg/"" method=post>"
+        formHtml += "<input type=hidden name=PAGE value=""paylogin"">"
+        formHtml += "<input type=hidden name=MIN value=""" & paymentData.KIN & """>"
+        formHtml += "<input type=hidden name=INVOICE value="""">"
         ' TOTAL uses the "0.00" format shown to the visitor above, in the invariant culture so the
         ' decimal separator is always a point.
-        mText += "<input type=hidden name=TOTAL value=""" & String.Format(CultureInfo.InvariantCulture, "{0:0.00}", paymentData.Total) & """>"
-        mText += "<input type=hidden name=DESCR value=""" & ln & " | Order code: " & paymentData.OrderCode & """>"
-        mText += "<input type=hidden name=URL_OK value=""" & ln & """>"
-        mText += "<input type=hidden name=URL_CANCEL value=""" & ln & """>"
-        mText += "<input class=epay-button type=submit name=BUTTON:PAY value=""" & res.GetString("Payment") & """>"
-        mText += "</form>"
-        mText += "</fieldset>"
-        mText += "</center>"
+        formHtml += "<input type=hidden name=TOTAL value=""" & String.Format(CultureInfo.InvariantCulture, "{0:0.00}", paymentData.Total) & """>"
+        formHtml += "<input type=hidden name=DESCR value=""" & siteUrl & " | Order code: " & paymentData.OrderCode & """>"
+        formHtml += "<input type=hidden name=URL_OK value=""" & siteUrl & """>"
+        formHtml += "<input type=hidden name=URL_CANCEL value=""" & siteUrl & """>"
+        formHtml += "<input class=epay-button type=submit name=BUTTON:PAY value=""" & res.GetString("Payment") & """>"
+        formHtml += "</form>"
+        formHtml += "</fieldset>"
+        formHtml += "</center>"
 
-        Response.Write(mText)
+        Response.Write(formHtml)
         ' Ending the response stops the rest of the page lifecycle, so only the form above reaches
         ' the client.
         Response.End()

@@ -73,10 +73,10 @@ Public Class Store_feedback
             ' breaks and the visitor's text, all inserted as typed.
             msg.Message = vbCrLf & vbCrLf & Resources.Dictionary.Name & ": " & tbName.Text & vbCrLf & Resources.Dictionary.Telephone & ": " & tbPhone.Text & vbCrLf & Resources.Dictionary.Email & ": " & tbEmail.Text & vbCrLf & vbCrLf & vbCrLf & tbMessage.Text
 
-            Dim eml As New Tools.Mailer
+            Dim mailer As New Tools.Mailer
 
             ' A False result shows the failure alert instead of the sent message.
-            If eml.SendAdminEmail(msg) Then
+            If mailer.SendAdminEmail(msg) Then
                 msgBox.Mode = Controls_MessageBox.MessageMode.Message
                 msgBox.Text = Resources.Dictionary.strMessageSent
             Else

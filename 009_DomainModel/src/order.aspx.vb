@@ -119,7 +119,7 @@ Public Class Store_order
     Private Function FormatCustomerEmailNotification() As String
 
         Dim content As String = ""
-        Dim tablimit As String = "     "
+        Dim separator As String = "     "
 
         content = m_locator.GetString("Order") & ": " & _orderCode & _
             Environment.NewLine & Environment.NewLine
@@ -159,7 +159,7 @@ Public Class Store_order
         content += "________________________________________________________________________________________" _
             & Environment.NewLine
 
-        content += ShoppingCartCtrl.PrintProductsList(tablimit)
+        content += ShoppingCartCtrl.PrintProductsList(separator)
 
         content += Environment.NewLine & "________________________________________________________________________________________" _
             & Environment.NewLine

@@ -116,12 +116,12 @@ Public Class ShoppingCart
     ''' that object itself is not stored.
     ''' </summary>
     Public Sub AddItem(ByVal product As Product)
-        Dim tmpItem As Product = FindProduct(product.ID)
-        If tmpItem Is Nothing Then
+        Dim existingItem As Product = FindProduct(product.ID)
+        If existingItem Is Nothing Then
             _items.Add(product)
         Else
             'Change Qtty of existing Item instead of adding new one
-            tmpItem.Qtty += product.Good.Qtty
+            existingItem.Qtty += product.Good.Qtty
         End If
     End Sub
 

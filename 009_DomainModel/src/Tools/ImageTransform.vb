@@ -17,28 +17,28 @@ Public Class ImageTransform
             oThumbNail = img
         Else
 
-            Dim h As Integer
-            Dim w As Integer
+            Dim height As Integer
+            Dim width As Integer
 
             If img.Height > img.Width Then
-                w = CInt(Math.Ceiling(WebCommon.ImageHeight * (img.Width / img.Height)))
-                h = WebCommon.ImageHeight
-                If w > WebCommon.ImageWidth Then
-                    w = WebCommon.ImageWidth
-                    h = CInt(Math.Ceiling(WebCommon.ImageWidth / (img.Width / img.Height)))
+                width = CInt(Math.Ceiling(WebCommon.ImageHeight * (img.Width / img.Height)))
+                height = WebCommon.ImageHeight
+                If width > WebCommon.ImageWidth Then
+                    width = WebCommon.ImageWidth
+                    height = CInt(Math.Ceiling(WebCommon.ImageWidth / (img.Width / img.Height)))
                 End If
-                oThumbNail = img.GetThumbnailImage(w, h, Nothing, IntPtr.Zero)
+                oThumbNail = img.GetThumbnailImage(width, height, Nothing, IntPtr.Zero)
             ElseIf img.Height = img.Width Then
                 ' A square image uses the smaller of ImageWidth and ImageHeight for both sides.
                 oThumbNail = img.GetThumbnailImage(Math.Min(WebCommon.ImageWidth, WebCommon.ImageHeight), Math.Min(WebCommon.ImageWidth, WebCommon.ImageHeight), Nothing, IntPtr.Zero)
             Else
-                w = WebCommon.ImageWidth
-                h = CInt(Math.Ceiling(WebCommon.ImageWidth / (img.Width / img.Height)))
-                If h > WebCommon.ImageHeight Then
-                    h = WebCommon.ImageHeight
-                    w = CInt(Math.Ceiling(WebCommon.ImageHeight * (img.Width / img.Height)))
+                width = WebCommon.ImageWidth
+                height = CInt(Math.Ceiling(WebCommon.ImageWidth / (img.Width / img.Height)))
+                If height > WebCommon.ImageHeight Then
+                    height = WebCommon.ImageHeight
+                    width = CInt(Math.Ceiling(WebCommon.ImageHeight * (img.Width / img.Height)))
                 End If
-                oThumbNail = img.GetThumbnailImage(w, h, Nothing, IntPtr.Zero)
+                oThumbNail = img.GetThumbnailImage(width, height, Nothing, IntPtr.Zero)
             End If
         End If
 

@@ -4,12 +4,12 @@ Namespace Tools
 Public Class Mailer
     Public Function SendAdminEmail(ByVal _emailConfiguration As EmailConfiguration) As Boolean
 
-        Dim to_mail As String() = _
+        Dim recipients As String() = _
          _emailConfiguration.Recipients.Split(","c)
 
         SendAdminEmail = True
-        For i = 0 To to_mail.Length - 1
-            _emailConfiguration.Recipients = to_mail(i)
+        For i = 0 To recipients.Length - 1
+            _emailConfiguration.Recipients = recipients(i)
             SendAdminEmail = SendMail(_emailConfiguration) And SendAdminEmail
         Next
 
