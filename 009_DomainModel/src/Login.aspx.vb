@@ -30,7 +30,7 @@ Partial Public Class Store_Admin_Login
         Session("userID") = CInt(users.Rows(0)("ID"))
         Session("UserLevel") = If(IsDBNull(users.Rows(0)("UserLevel")), 0, CInt(users.Rows(0)("UserLevel")))
         ' Level 0 may only open the reports; every other level starts at the galleries.
-        Response.Redirect(If(CInt(Session("UserLevel")) = 0, "Reports.aspx", "Default.aspx"), False)
+        Response.Redirect(If(CInt(Session("UserLevel")) = UserLevel.User, "Reports.aspx", "Default.aspx"), False)
     End Sub
 
 End Class

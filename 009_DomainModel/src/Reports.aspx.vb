@@ -128,7 +128,7 @@ Partial Class Store_Admin_Reports
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
 
         '' hide delete button for workers
-        If CInt(Session("UserLevel")) = 0 Then
+        If CInt(Session("UserLevel")) = UserLevel.User Then
             CType(gvOrders.Columns(0), CommandField).ShowDeleteButton = False
         End If
 

@@ -48,7 +48,7 @@ Partial Class Store_Admin_MasterPage
         End If
         ' CInt(Nothing) is 0, so a signed-in user with no UserLevel in session is treated as
         ' restricted.
-        If CInt(Session("UserLevel")) = 0 Then
+        If CInt(Session("UserLevel")) = Telbebex.Common.CommonModule.UserLevel.User Then
             Dim currentPage As String = System.IO.Path.GetFileName(System.Web.HttpContext.Current.Request.FilePath)
             currentPage = currentPage.ToLower
 
@@ -70,7 +70,7 @@ Partial Class Store_Admin_MasterPage
             menuItems.Add(item)
             ' The restricted menu links only to pages in AllowedPagesList; keep the two in step,
             ' or the menu will lead to a forced logout.
-            If CInt(Session("UserLevel")) = 0 Then
+            If CInt(Session("UserLevel")) = Telbebex.Common.CommonModule.UserLevel.User Then
                 item = New PageModel.MenuDatasourceItem()
                 item.Text = RM.GetString("mnuInformation")
                 item.Url = "Reports.aspx"

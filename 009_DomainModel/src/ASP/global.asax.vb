@@ -18,7 +18,7 @@ Public Class global_asax
             Dim httpEx As System.Web.HttpException = CType(err, System.Web.HttpException)
             Dim httpCode As Integer = httpEx.GetHttpCode()
             ' Missing pages return before logging and before anything is written to the response.
-            If httpCode = 404 Then
+            If httpCode = System.Net.HttpStatusCode.NotFound Then
                 'PROPERLY HANDLED
                 Exit Sub
             Else

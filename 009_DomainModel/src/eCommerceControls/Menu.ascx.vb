@@ -155,7 +155,7 @@ Partial Class Controls_Menu
                 ' equals the previous code. For example "001004" goes under "001". Otherwise the
                 ' row is dropped.
                 If prevLevel < tcode.Length / MaxTreeLen Then
-                    If prevCode = tcode.Substring(0, tcode.Length - 3) Then
+                    If prevCode = tcode.Substring(0, tcode.Length - MaxTreeLen) Then
                         node.ChildNodes.Add(tNode)
                         prevLevel = CType(tcode.Length / MaxTreeLen, Byte)
                         prevCode = CType(m_datasource(loadCounter - 1)(m_dataBuildField), String)
@@ -212,7 +212,7 @@ Partial Class Controls_Menu
                 End If
 
                 If prevLevel < tcode.Length / MaxTreeLen Then
-                    If prevCode = tcode.Substring(0, tcode.Length - 3) Then
+                    If prevCode = tcode.Substring(0, tcode.Length - MaxTreeLen) Then
                         node.ChildItems.Add(tNode)
                         prevLevel = CType(tcode.Length / MaxTreeLen, Byte)
                         prevCode = CType(m_datasource(loadCounter - 1)(m_dataBuildField), String)
