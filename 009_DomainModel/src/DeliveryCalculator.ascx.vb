@@ -92,9 +92,7 @@ Public Class DeliveryCalculator
     Private Function GetID(ByVal id As String) As String
         Dim length As Integer = id.Length()
         Dim startIndex As Integer = id.IndexOf("=")
-        id = id.Remove(startIndex, length - startIndex)
-
-        Return id
+        Return id.Remove(startIndex, length - startIndex)
     End Function
 
     ''' <summary>
@@ -103,9 +101,7 @@ Public Class DeliveryCalculator
     ''' </summary>
     Private Function GetString(ByVal str As String) As String
         Dim textStart As Integer = str.IndexOf(">") + 1
-        str = str.Remove(0, textStart)
-
-        Return str
+        Return str.Remove(0, textStart)
     End Function
 
     ''' <summary>
