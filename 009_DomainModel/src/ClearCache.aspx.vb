@@ -6,8 +6,8 @@ Public Partial Class ClearCache
     ''' message.
     ''' </summary>
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        Dim dic As DictionaryEntry
-        Dim keys As Collections.IDictionaryEnumerator
+        Dim entry As DictionaryEntry
+        Dim entries As Collections.IDictionaryEnumerator
         Dim list As New ArrayList()
 
         If Me.Request.IsLocal Then
@@ -16,10 +16,10 @@ Public Partial Class ClearCache
             Try
                 ' Keys are copied into a list first, so entries are removed only after enumeration
                 ' of the cache has finished.
-                keys = Cache.GetEnumerator()
-                While keys.MoveNext()
-                    dic = CType(keys.Current(), DictionaryEntry)
-                    list.Add(dic.Key.ToString())
+                entries = Cache.GetEnumerator()
+                While entries.MoveNext()
+                    entry = CType(entries.Current(), DictionaryEntry)
+                    list.Add(entry.Key.ToString())
                 End While
 
                 For Each cachekey As String In list

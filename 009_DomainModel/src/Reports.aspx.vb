@@ -251,15 +251,15 @@ Partial Class Store_Admin_Reports
 
     Protected Sub btnSearchOrder_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSearchOrder.Click
 
-        Dim customerName As String = QualifySQL(tbSearchOrder.Text.Trim())
+        Dim searchText As String = QualifySQL(tbSearchOrder.Text.Trim())
 
         Dim filter As String = ""
         Dim orderCode As Long
 
-        If Long.TryParse(customerName, orderCode) Then
-            filter = " OrderCode = '" + customerName + "'"
+        If Long.TryParse(searchText, orderCode) Then
+            filter = " OrderCode = '" + searchText + "'"
         Else
-            filter = " Names like '" + customerName + "%' OR g.Name like '" + customerName + "%'"
+            filter = " Names like '" + searchText + "%' OR g.Name like '" + searchText + "%'"
         End If
 
         BindOrders(CStr(Session("SortExpression")), filter)
