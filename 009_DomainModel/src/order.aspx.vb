@@ -245,7 +245,7 @@ Public Class Store_order
     End Sub
 
     Protected Sub btnOrder_Click(sender As Object, e As EventArgs)
-        Dim PhData As New PaymentData(False)
+        Dim paymentData As New PaymentData(False)
         Dim mailSender As New Mailer
 
         ' The bot check comes before every other check. On failure the whole form is hidden, not
@@ -384,11 +384,11 @@ Public Class Store_order
                 Not String.IsNullOrEmpty(CType(Session("KIN"), String)) Then
 
                 'Populate the object
-                PhData.Total = CType(ShoppingCartCtrl.ShoppingCart.ComputeTotalValue, Double)
-                PhData.OrderCode = _orderCode
-                PhData.KIN = Session("KIN").ToString()
-                PhData.Currency = m_configuration.Currency
-                PhData.SaveState()
+                paymentData.Total = CType(ShoppingCartCtrl.ShoppingCart.ComputeTotalValue, Double)
+                paymentData.OrderCode = _orderCode
+                paymentData.KIN = Session("KIN").ToString()
+                paymentData.Currency = m_configuration.Currency
+                paymentData.SaveState()
 
                 'show Payment button
                 Me.btnePay.Visible = True
