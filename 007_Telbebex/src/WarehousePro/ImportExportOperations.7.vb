@@ -681,7 +681,7 @@ Partial Public Class ImportExportOperations
 
             ImportCashBookData()
 
-            ' #6213 Lots: The zero quantity partitions are without real LotOrder after import from another database
+            ' Lots: The zero quantity partitions are without real LotOrder after import from another database
             If config.Lot Then
 
                 ' Fix the partitions with null LotOrder prior t the lots version implimentarion

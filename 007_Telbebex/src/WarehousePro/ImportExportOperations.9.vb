@@ -130,7 +130,7 @@ Partial Public Class ImportExportOperations
     ''' already executed stay applied.
     ''' </summary>
     Private Sub ConvertTable_Store_(ByVal lotMode As Boolean)
-        ''Rev. 20170504: restructure combining 'DAL-TO-CAL' and 'CAL-TO-DAL'.
+        ''restructure combining 'DAL-TO-CAL' and 'CAL-TO-DAL'.
         Busy()
         SetMDIPercent(0)
         SetMDIStatus(Dictionary.GetResource("strQttyUpdate"))

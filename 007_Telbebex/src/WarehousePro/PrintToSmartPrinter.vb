@@ -268,7 +268,7 @@ Namespace WarehousePro
                 smartReceiptItem.Name = Resources.Dictionary.GetResource("strCashReceiptAddition")
                 smartReceiptItem.Price = CDec(mtotal)
                 smartReceiptItem.Quantity = 1
-                'BUG- 11304 В опаковката за служебен бон, полетата "група ДДС" и "ДДС - %" са празни
+                'В опаковката за служебен бон, полетата "група ДДС" и "ДДС - %" са празни
                 smartReceiptItem.TaxGroup = itemVATCode.ToString()
                 smartReceiptItem.TaxPercent = CDec(itemVATValue * 100)
                 smartReceiptItem.Description = ""
@@ -372,7 +372,7 @@ Namespace WarehousePro
                         smartReceiptItem.Price = CDec(Math.Abs(MIRound(receipt.Total - mtotal, 2)))
                         mtotal += CDbl(smartReceiptItem.Price)
                         smartReceiptItem.Quantity = 1
-                        'BUG- 11304 В опаковката за служебен бон, полетата "група ДДС" и "ДДС - %" са празни
+                        'В опаковката за служебен бон, полетата "група ДДС" и "ДДС - %" са празни
                         smartReceiptItem.TaxGroup = itemVATCode.ToString()
                         smartReceiptItem.TaxPercent = CDec(itemVATValue * 100)
                         smartReceiptItem.Description = ""
@@ -709,7 +709,6 @@ Namespace WarehousePro
             reader.Close()
 
             If partner.ID = 0 Then
-                'BUG-11428 "ФПИС - Отстъпка от бон"
                 'Ако имаме отстъпка на ниво обект то името на партньора, не е с празна стойност а с кода на обекта, 
                 'което да предизвика проблем при търсенето на партньор
                 If Partners.Find(partner.ID) = Nomenclatures.INomenclature.SearchResultsType.EmptyResult Then
@@ -718,7 +717,6 @@ Namespace WarehousePro
             End If
 
             If user.ID = 0 Then
-                'BUG-11428 "ФПИС - Отстъпка от бон"
                 'Ако имаме отстъпка на ниво обект то името на партньора, не е с празна стойност а с кода на обекта, 
                 'което да предизвика проблем при търсенето на партньор
                 If Users.Find(user.ID) = Nomenclatures.INomenclature.SearchResultsType.EmptyResult Then
@@ -727,7 +725,6 @@ Namespace WarehousePro
             End If
 
             If location.ID = 0 Then
-                'BUG-11428 "ФПИС - Отстъпка от бон"
                 'Ако имаме отстъпка на ниво обект то името на партньора, не е с празна стойност а с кода на обекта, 
                 'което да предизвика проблем при търсенето на партньор
                 If Locations.Find(location.ID) = Nomenclatures.INomenclature.SearchResultsType.EmptyResult Then
@@ -828,7 +825,7 @@ Namespace WarehousePro
                 saleSum = MIRound((item.Value * percentSum) / 100, 2)
                 vatValue += saleSum
 
-                'BUG-11545 Декларирани платежни средства за частично плащане не отговарят на прогласените
+                'Декларирани платежни средства за частично плащане не отговарят на прогласените
                 If counter = vatGroups.Count - 1 Then
                     If MIRound(vatValue, 2) < MIRound(amount, 2) Then
                         saleSum += MIRound(amount - vatValue, 2)
