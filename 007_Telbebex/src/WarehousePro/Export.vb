@@ -48,7 +48,7 @@ Public Class Export : Implements IDisposable
                     Case DataGridViewContentAlignment.MiddleRight : m_alignment = 4
                 End Select
 
-                m_ColHeaders(i) = CStr(m_ExportDataGridView.Columns(i).HeaderText)
+                m_ColHeaders(i) = m_ExportDataGridView.Columns(i).HeaderText
             Next
 
 

@@ -455,7 +455,7 @@ Partial Public Class ImportFromExcelForm
                 ' Lookup order is barcode, then code, then catalogue number, then name. Each later
                 ' key is tried only when every earlier key that has a column found no good.
                 If barcodeCol <> String.Empty Then
-                    cellValue = CStr(objWorksheet.Label(dataRowCounter, GetColumnNumber(barcodeCol))).Trim
+                    cellValue = objWorksheet.Label(dataRowCounter, GetColumnNumber(barcodeCol)).Trim
                     ' Quotes are doubled to escape the RowFilter literal. The extra "<> ''" test
                     ' stops an empty cell from matching goods that have no barcode.
                     dvGoods.RowFilter = String.Format("Barcode1 = '{0}' AND Barcode1 <> ''", cellValue.Replace("'", "''"))

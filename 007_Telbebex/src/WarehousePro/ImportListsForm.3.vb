@@ -138,7 +138,7 @@ Partial Public Class ImportListsForm
             hasSetupSheet = True
         Else
             objWorksheet = objWorkbook.WorksheetByIndex(1)
-            setupSheetName = CStr(objWorksheet.Name)
+            setupSheetName = objWorksheet.Name
         End If
 
         ' Add the parameter row

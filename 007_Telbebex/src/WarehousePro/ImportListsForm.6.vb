@@ -284,7 +284,7 @@ Partial Public Class ImportListsForm
         '********** Name2 **********
         strColumnParameter = dtParameters.Rows(rowOffset + 11).Item("Value").ToString().Trim()
         If strColumnParameter <> String.Empty Then
-            drPreview.Item("Name2") = CStr(objWorksheet.Label(rowNumber, Me.GetColumnNumber(strColumnParameter)))
+            drPreview.Item("Name2") = objWorksheet.Label(rowNumber, Me.GetColumnNumber(strColumnParameter))
 
         ElseIf partnerID > 0 Then
             drPreview.Item("Name2") = CStr(partnerRowData.Item("Company2"))
@@ -299,7 +299,7 @@ Partial Public Class ImportListsForm
         '********** MOL2 **********
         strColumnParameter = dtParameters.Rows(rowOffset + 12).Item("Value").ToString().Trim()
         If strColumnParameter <> String.Empty Then
-            drPreview.Item("MOL2") = CStr(objWorksheet.Label(rowNumber, Me.GetColumnNumber(strColumnParameter)))
+            drPreview.Item("MOL2") = objWorksheet.Label(rowNumber, Me.GetColumnNumber(strColumnParameter))
 
         ElseIf partnerID > 0 Then
             drPreview.Item("MOL2") = CStr(partnerRowData.Item("MOL2"))
@@ -312,7 +312,7 @@ Partial Public Class ImportListsForm
         '********** City2 **********
         strColumnParameter = dtParameters.Rows(rowOffset + 13).Item("Value").ToString().Trim()
         If strColumnParameter <> String.Empty Then
-            drPreview.Item("City2") = CStr(objWorksheet.Label(rowNumber, Me.GetColumnNumber(strColumnParameter)))
+            drPreview.Item("City2") = objWorksheet.Label(rowNumber, Me.GetColumnNumber(strColumnParameter))
 
         ElseIf partnerID > 0 Then
             drPreview.Item("City2") = CStr(partnerRowData.Item("City2"))
@@ -325,7 +325,7 @@ Partial Public Class ImportListsForm
         '********** Address2 **********
         strColumnParameter = dtParameters.Rows(rowOffset + 14).Item("Value").ToString().Trim()
         If strColumnParameter <> String.Empty Then
-            drPreview.Item("Address2") = CStr(objWorksheet.Label(rowNumber, Me.GetColumnNumber(strColumnParameter)))
+            drPreview.Item("Address2") = objWorksheet.Label(rowNumber, Me.GetColumnNumber(strColumnParameter))
 
         ElseIf partnerID > 0 Then
             drPreview.Item("Address2") = CStr(partnerRowData.Item("Address2"))
@@ -338,7 +338,7 @@ Partial Public Class ImportListsForm
         '********** Phone2 **********
         strColumnParameter = dtParameters.Rows(rowOffset + 15).Item("Value").ToString().Trim()
         If strColumnParameter <> String.Empty Then
-            drPreview.Item("Phone2") = CStr(objWorksheet.Label(rowNumber, Me.GetColumnNumber(strColumnParameter)))
+            drPreview.Item("Phone2") = objWorksheet.Label(rowNumber, Me.GetColumnNumber(strColumnParameter))
 
         ElseIf partnerID > 0 Then
             drPreview.Item("Phone2") = CStr(partnerRowData.Item("Phone2"))
@@ -354,7 +354,7 @@ Partial Public Class ImportListsForm
                 'UserField1
                 strColumnParameter = dtParameters.Rows(rowOffset + 16).Item("Value").ToString().Trim()
                 If strColumnParameter <> String.Empty Then
-                    drPreview.Item("UserField1") = CStr(objWorksheet.Label(rowNumber, Me.GetColumnNumber(strColumnParameter)))
+                    drPreview.Item("UserField1") = objWorksheet.Label(rowNumber, Me.GetColumnNumber(strColumnParameter))
                 ElseIf partnerID > 0 Then
                     drPreview.Item("UserField1") = CStr(partnerRowData.Item("UserField1"))
                 End If
@@ -362,7 +362,7 @@ Partial Public Class ImportListsForm
                 'UserField2
                 strColumnParameter = dtParameters.Rows(rowOffset + 17).Item("Value").ToString().Trim()
                 If strColumnParameter <> String.Empty Then
-                    drPreview.Item("UserField2") = CStr(objWorksheet.Label(rowNumber, Me.GetColumnNumber(strColumnParameter)))
+                    drPreview.Item("UserField2") = objWorksheet.Label(rowNumber, Me.GetColumnNumber(strColumnParameter))
                 ElseIf partnerID > 0 Then
                     drPreview.Item("UserField2") = CStr(partnerRowData.Item("UserField2"))
                 End If
@@ -407,7 +407,7 @@ Partial Public Class ImportListsForm
                 'UserField1
                 strColumnParameter = dtParameters.Rows(rowOffset + 16).Item("Value").ToString().Trim()
                 If strColumnParameter <> String.Empty Then
-                    drPreview.Item("UserField1") = CStr(objWorksheet.Label(rowNumber, Me.GetColumnNumber(strColumnParameter)))
+                    drPreview.Item("UserField1") = objWorksheet.Label(rowNumber, Me.GetColumnNumber(strColumnParameter))
                 ElseIf partnerID > 0 Then
                     drPreview.Item("UserField1") = CStr(partnerRowData.Item("UserField1"))
                 End If
@@ -415,7 +415,7 @@ Partial Public Class ImportListsForm
                 'UserField2
                 strColumnParameter = dtParameters.Rows(rowOffset + 17).Item("Value").ToString().Trim()
                 If strColumnParameter <> String.Empty Then
-                    drPreview.Item("UserField2") = CStr(objWorksheet.Label(rowNumber, Me.GetColumnNumber(strColumnParameter)))
+                    drPreview.Item("UserField2") = objWorksheet.Label(rowNumber, Me.GetColumnNumber(strColumnParameter))
                 ElseIf partnerID > 0 Then
                     drPreview.Item("UserField2") = CStr(partnerRowData.Item("UserField2"))
                 End If

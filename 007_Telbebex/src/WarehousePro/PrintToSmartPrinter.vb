@@ -834,7 +834,7 @@ Namespace WarehousePro
 
                 ' A code grouped with two different rates yields two rows. Their sales were summed
                 ' together above, and the rate is taken from the first row only.
-                Dim itemVATValue = CDbl(tblOper.Select(String.Format("VATCode = '{0}'", CStr(item.Key).Replace("'", "''")))(0)("VATValue"))
+                Dim itemVATValue = CDbl(tblOper.Select(String.Format("VATCode = '{0}'", item.Key.Replace("'", "''")))(0)("VATValue"))
                 Dim newRow As DataRow = returnValue.NewRow()
                 newRow("SaleSum") = saleSum
                 newRow("VATCode") = item.Key
