@@ -188,8 +188,8 @@ new_end:
                     'If there were changes to the operations table,
                     'be sure to update the Invoices Table
                     Dim sign As Integer = CInt(currentOperation("Operations_Sign"))
-                    UpdateInvoicesTable("OperationsRelated", "operations_OperType", 16, TOperType.Sale)
-                    UpdateInvoicesTable("OperationsRelated", "operations_OperType", 42, TOperType.Delivery)
+                    UpdateInvoicesTable("OperationsRelated", "operations_OperType", TOperType.ConsignationAccounting, TOperType.Sale)
+                    UpdateInvoicesTable("OperationsRelated", "operations_OperType", TOperType.ReceiveConsignationAccounting, TOperType.Delivery)
 
                     'load currentAcct
                     docTypes = currentOperation("operations_OperType").ToString() & "_" & currentOperation("operations_Acct").ToString()
