@@ -282,9 +282,7 @@ Partial Public Class ImportFromExcelForm
 
         ' Adds dateNumber whole days to startDate, so 0 returns startDate unchanged and a negative
         ' number goes back.
-        Dim lastRow As DateTime = DateAdd("d", CDbl(dateNumber), startDate)
-
-        Return lastRow
+        Return DateAdd("d", CDbl(dateNumber), startDate)
     End Function
 
 #End Region

@@ -453,12 +453,9 @@ Partial Public Class ImportListsForm
     ''' </summary>
     Private Function GetItemFieldValueByID(ByVal fieldName As String, ByVal itemID As Integer) As Object
         Dim sqlComm As String
-        Dim commandResult As Object
 
         sqlComm = "SELECT " & fieldName & " FROM goods WHERE ID = " & itemID
-        commandResult = Me.dbApplication.ExecuteScalar(sqlComm)
-
-        Return commandResult
+        Return Me.dbApplication.ExecuteScalar(sqlComm)
     End Function
 
     ''' <summary>
