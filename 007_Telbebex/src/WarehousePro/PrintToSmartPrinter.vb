@@ -639,19 +639,19 @@ Namespace WarehousePro
             Dim user As New TUser
             Dim ownerInfo As New TObjectRegistration
             Dim reader As IDataReader
-            Dim nr As String
+            Dim documentNumber As String
             Dim i As Integer
-            Dim qtity As Double = 0
-            Dim opr As Double = 0
-            Dim qspr As Double = 0
+            Dim quantity As Double = 0
+            Dim chargedTotal As Double = 0
+            Dim listTotal As Double = 0
             Dim sign As Integer
 
             ' The owner block always comes from DefaultObjectRegistration, not from the document.
             ownerInfo = DefaultObjectRegistration
 
             If ecrData.SourceDocs(0).OperType <> TOperType.PaymentOffset Then
-                ' TOP 1 limits the loop below to one row. So i ends as 0 or 1, and qtity, qspr and
-                ' opr come from that single operation row.
+                ' TOP 1 limits the loop below to one row. So i ends as 0 or 1, and quantity, listTotal and
+                ' chargedTotal come from that single operation row.
                 query = "  SELECT TOP 1 u.ID as UserID, ob.ID as ObjID, p.ID as PartID, "
                 query &= " o.Qtty, o.Sign, g.PriceOut2 as GPrice,"
                 If Not config.VATPrice Then
@@ -670,7 +670,7 @@ Namespace WarehousePro
                 query &= " AND o.Acct =? and o.Opertype =?"
             Else
                 ' Payment offsets read from payments with quantity 1 and GPrice = OPrice = o.Qtty,
-                ' so disc is 0 apart from the 2-place rounding of qspr. The operator is the
+                ' so disc is 0 apart from the 2-place rounding of listTotal. The operator is the
                 ' partner's UserID rather than an OperatorID.
                 query = "  SELECT TOP 1 u.ID as UserID, ob.ID as ObjID, p.ID as PartID, "
                 query &= " 1 as Qtty, -1 as Sign, o.Qtty as GPrice,"
@@ -692,15 +692,15 @@ Namespace WarehousePro
                     If partner.ID = 0 Then partner.ID = CInt(reader!PartID)
                     If user.ID = 0 Then user.ID = CInt(reader!UserID)
                     If location.ID = 0 Then location.ID = CInt(reader!ObjID)
-                    qtity += CDbl(reader!Qtty)
+                    quantity += CDbl(reader!Qtty)
                     ' Flips the stored sign, so rows stored with Sign -1 count positive.
                     sign = CInt(reader!Sign) * (-1)
                     ' The list price GPrice is taken with VAT, rounded to 2 places, then
-                    ' multiplied by quantity; opr is the price actually charged. Example: GPrice
-                    ' 10, VatValue 1.2, Qtty 2, Sign -1, OPrice 11 gives qspr 24.00, opr 22.00, so
+                    ' multiplied by quantity; chargedTotal is the price actually charged. Example: GPrice
+                    ' 10, VatValue 1.2, Qtty 2, Sign -1, OPrice 11 gives listTotal 24.00, chargedTotal 22.00, so
                     ' disc 2.00 and discPrcnt 8.3.
-                    qspr += CDbl(Format(CDbl(reader!GPrice) * CDbl(reader!VatValue), "0.00")) * CDbl(reader!Qtty) * sign
-                    opr += CDbl(reader!OPrice) * CDbl(reader!Qtty) * sign
+                    listTotal += CDbl(Format(CDbl(reader!GPrice) * CDbl(reader!VatValue), "0.00")) * CDbl(reader!Qtty) * sign
+                    chargedTotal += CDbl(reader!OPrice) * CDbl(reader!Qtty) * sign
                     i += 1
                 Loop
 
@@ -735,32 +735,32 @@ Namespace WarehousePro
 
             Dim disc As Double
             ' Return documents report the discount with the opposite sign; ReturnCash counts as a
-            ' return here only under config.isRegulation18. Example: qspr 24 and opr 22 give 2.00
+            ' return here only under config.isRegulation18. Example: listTotal 24 and chargedTotal 22 give 2.00
             ' on a sale and -2.00 on ReturnServices.
             If ecrData.SourceDocs(0).OperType = TOperType.Refund OrElse
                (config.isRegulation18 AndAlso ecrData.SourceDocs(0).OperType = TOperType.CreditNote) Then
-                disc = CDbl(Format((qspr - opr) * (-1D), "0.00"))
+                disc = CDbl(Format((listTotal - chargedTotal) * (-1D), "0.00"))
             Else
-                disc = CDbl(Format((qspr - opr), "0.00"))
+                disc = CDbl(Format((listTotal - chargedTotal), "0.00"))
             End If
 
             Dim discPrcnt As Double
 
-            ' qspr is 0 when no row was read or the list value is zero. The percentage is then
+            ' listTotal is 0 when no row was read or the list value is zero. The percentage is then
             ' reported as 100 instead of dividing by zero.
-            If qspr <> 0 Then
-                discPrcnt = CDbl(Format(((qspr - opr) / qspr * 100D), "0.0"))
+            If listTotal <> 0 Then
+                discPrcnt = CDbl(Format(((listTotal - chargedTotal) / listTotal * 100D), "0.0"))
             Else
                 discPrcnt = 100
             End If
 
             ' Rounded to 3 places here, but written with 2 in the common block.
-            Dim qttyF As Double = CDbl(Format(qtity, "0.000"))
+            Dim qttyF As Double = CDbl(Format(quantity, "0.000"))
 
             ' Account numbers of up to 10 digits are zero-padded to 10, so 1234 becomes
             ' 0000001234. Longer ones pass unchanged.
-            nr = ecrData.SourceDocs(0).Acct.ToString
-            If nr.Length <= 10 Then nr = Format(ecrData.SourceDocs(0).Acct, "0000000000")
+            documentNumber = ecrData.SourceDocs(0).Acct.ToString
+            If documentNumber.Length <= 10 Then documentNumber = Format(ecrData.SourceDocs(0).Acct, "0000000000")
 
             GenerateCaptionScriptInfo(scriptInfo, ecrData)
             GeneratePartnerScriptInfo(scriptInfo, partner)
@@ -770,7 +770,7 @@ Namespace WarehousePro
             GenerateInvoiceScriptInfo(scriptInfo, ecrData)
             GenerateSDCScriptInfo(scriptInfo, ecrData)
             GenerateUTMScriptInfo(scriptInfo, ecrData)
-            GenerateCommonScriptInfo(scriptInfo, disc, discPrcnt, qttyF, i, nr)
+            GenerateCommonScriptInfo(scriptInfo, disc, discPrcnt, qttyF, i, documentNumber)
             scriptInfo.UniqueSaleNumber = ecrData.SourceDocs(0).UniqueSerialNumber
             ' Refund details are filled only when the source document carries RefundParameters.
             If ecrData.SourceDocs(0).RefundParameters IsNot Nothing Then
