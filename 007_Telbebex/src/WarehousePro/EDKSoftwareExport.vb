@@ -79,27 +79,27 @@ Public Class EDKSoftwareExport
     ''' <param name="dateTo">Ending date of the invoices</param>
     Public Sub FillSaleInvoiceData(ByVal dateFrom As DateTime, ByVal dateTo As DateTime, Optional ByVal objID As Integer = 0) Implements IAccountingExport.FillSaleInvoiceData
         Dim sqlQuery As String
-        Dim sqlFlter As String
+        Dim sqlFilter As String
         Dim queryParams As Object()
 
         ' Placeholders are positional. Both operation-type values must come first because their
-        ' "?" marks appear in the query before sqlFlter, followed by exactly as many values as the
+        ' "?" marks appear in the query before sqlFilter, followed by exactly as many values as the
         ' filter has "?" marks.
         Select Case GetDateFilterState(dateFrom, dateTo)
             Case EnumDocFilter.Both
-                sqlFlter = "AND d.InvoiceDate BETWEEN ? AND ?"
+                sqlFilter = "AND d.InvoiceDate BETWEEN ? AND ?"
                 queryParams = New Object() {CInt(CommonModule.TOperType.Sale), CInt(CommonModule.TOperType.TradeShop), dateFrom, dateTo}
 
             Case EnumDocFilter.From
-                sqlFlter = "AND d.InvoiceDate >= ?"
+                sqlFilter = "AND d.InvoiceDate >= ?"
                 queryParams = New Object() {CInt(CommonModule.TOperType.Sale), CInt(CommonModule.TOperType.TradeShop), dateFrom}
 
             Case EnumDocFilter.To
-                sqlFlter = "AND d.InvoiceDate <= ?"
+                sqlFilter = "AND d.InvoiceDate <= ?"
                 queryParams = New Object() {CInt(CommonModule.TOperType.Sale), CInt(CommonModule.TOperType.TradeShop), dateTo}
 
             Case Else
-                sqlFlter = String.Empty
+                sqlFilter = String.Empty
                 queryParams = New Object() {CInt(CommonModule.TOperType.Sale), CInt(CommonModule.TOperType.TradeShop)}
 
         End Select
@@ -119,7 +119,7 @@ Public Class EDKSoftwareExport
                        & "SUM(o.Qtty * (o.PriceOut - o.VATOut)) AS DocumentAmount " _
                        & "FROM operations o, documents d, partners p " _
                        & "WHERE o.OperType = d.OperType AND o.Acct = d.Acct AND o.PartnerID = p.ID " _
-                       & "AND (o.OperType = ? OR o.OperType = ?) " & sqlFlter & " " _
+                       & "AND (o.OperType = ? OR o.OperType = ?) " & sqlFilter & " " _
                        & "GROUP BY d.InvoiceNumber, d.InvoiceDate, p.Bulstat, p.TaxNo, p.Company, d.PaymentType"
         Else
             sqlQuery = "SELECT 1 AS DocumentType, " _
@@ -132,7 +132,7 @@ Public Class EDKSoftwareExport
                        & "SUM(o.Qtty * o.PriceOut) AS DocumentAmount " _
                        & "FROM operations o, documents d, partners p " _
                        & "WHERE o.OperType = d.OperType AND o.Acct = d.Acct AND o.PartnerID = p.ID " _
-                       & "AND (o.OperType = ? OR o.OperType = ?) " & sqlFlter & " " _
+                       & "AND (o.OperType = ? OR o.OperType = ?) " & sqlFilter & " " _
                        & "GROUP BY d.InvoiceNumber, d.InvoiceDate, p.Bulstat, p.TaxNo, p.Company, d.PaymentType"
         End If
 
@@ -174,26 +174,26 @@ Public Class EDKSoftwareExport
     ''' <param name="docNoTo">Ending number of the document</param>
     Public Sub FillSaleInvoiceData(ByVal docNoFrom As Integer, ByVal docNoTo As Integer, Optional ByVal objID As Integer = 0) Implements IAccountingExport.FillSaleInvoiceData
         Dim sqlQuery As String
-        Dim sqlFlter As String
+        Dim sqlFilter As String
         Dim queryParams As Object()
 
         Select Case GetDocumentsFilterState(docNoFrom, docNoTo)
             Case EnumDocFilter.Both
                 ' The range compares the invoice number cast to float, so "0000000010" counts as
                 ' 10 and sorts after "9". A plain text comparison would put it first.
-                sqlFlter = "AND CAST(d.InvoiceNumber AS float) BETWEEN ? AND ?"
+                sqlFilter = "AND CAST(d.InvoiceNumber AS float) BETWEEN ? AND ?"
                 queryParams = New Object() {CInt(CommonModule.TOperType.Sale), CInt(CommonModule.TOperType.TradeShop), docNoFrom, docNoTo}
 
             Case EnumDocFilter.From
-                sqlFlter = "AND CAST(d.InvoiceNumber AS float) >= ?"
+                sqlFilter = "AND CAST(d.InvoiceNumber AS float) >= ?"
                 queryParams = New Object() {CInt(CommonModule.TOperType.Sale), CInt(CommonModule.TOperType.TradeShop), docNoFrom}
 
             Case EnumDocFilter.To
-                sqlFlter = "AND CAST(d.InvoiceNumber AS float) <= ?"
+                sqlFilter = "AND CAST(d.InvoiceNumber AS float) <= ?"
                 queryParams = New Object() {CInt(CommonModule.TOperType.Sale), CInt(CommonModule.TOperType.TradeShop), docNoTo}
 
             Case Else
-                sqlFlter = String.Empty
+                sqlFilter = String.Empty
                 queryParams = New Object() {CInt(CommonModule.TOperType.Sale), CInt(CommonModule.TOperType.TradeShop)}
 
         End Select
@@ -210,7 +210,7 @@ Public Class EDKSoftwareExport
                        & "SUM(o.Qtty * (o.PriceOut - o.VATOut)) AS DocumentAmount " _
                        & "FROM operations o, documents d, partners p " _
                        & "WHERE o.OperType = d.OperType AND o.Acct = d.Acct AND o.PartnerID = p.ID " _
-                       & "AND (o.OperType = ? OR o.OperType = ?) " & sqlFlter & " " _
+                       & "AND (o.OperType = ? OR o.OperType = ?) " & sqlFilter & " " _
                        & "GROUP BY d.InvoiceNumber, d.InvoiceDate, p.Bulstat, p.TaxNo, p.Company, d.PaymentType"
         Else
             sqlQuery = "SELECT 1 AS DocumentType, " _
@@ -223,7 +223,7 @@ Public Class EDKSoftwareExport
                        & "SUM(o.Qtty * o.PriceOut) AS DocumentAmount " _
                        & "FROM operations o, documents d, partners p " _
                        & "WHERE o.OperType = d.OperType AND o.Acct = d.Acct AND o.PartnerID = p.ID " _
-                       & "AND (o.OperType = ? OR o.OperType = ?) " & sqlFlter & " " _
+                       & "AND (o.OperType = ? OR o.OperType = ?) " & sqlFilter & " " _
                        & "GROUP BY d.InvoiceNumber, d.InvoiceDate, p.Bulstat, p.TaxNo, p.Company, d.PaymentType"
         End If
 
@@ -444,24 +444,24 @@ Public Class EDKSoftwareExport
         ' Same filter logic as the sales invoice methods, except the query filters on one
         ' operation type instead of two.
         Dim sqlQuery As String
-        Dim sqlFlter As String
+        Dim sqlFilter As String
         Dim queryParams As Object()
 
         Select Case GetDateFilterState(dateFrom, dateTo)
             Case EnumDocFilter.Both
-                sqlFlter = "AND d.InvoiceDate BETWEEN ? AND ?"
+                sqlFilter = "AND d.InvoiceDate BETWEEN ? AND ?"
                 queryParams = New Object() {CInt(operType), dateFrom, dateTo}
 
             Case EnumDocFilter.From
-                sqlFlter = "AND d.InvoiceDate >= ?"
+                sqlFilter = "AND d.InvoiceDate >= ?"
                 queryParams = New Object() {CInt(operType), dateFrom}
 
             Case EnumDocFilter.To
-                sqlFlter = "AND d.InvoiceDate <= ?"
+                sqlFilter = "AND d.InvoiceDate <= ?"
                 queryParams = New Object() {CInt(operType), dateTo}
 
             Case Else
-                sqlFlter = String.Empty
+                sqlFilter = String.Empty
                 queryParams = New Object() {CInt(operType)}
 
         End Select
@@ -480,7 +480,7 @@ Public Class EDKSoftwareExport
 
         End Select
 
-        ' The only "?" before sqlFlter is the single operation type, which is why queryParams
+        ' The only "?" before sqlFilter is the single operation type, which is why queryParams
         ' starts with CInt(operType) alone.
         sqlQuery = "SELECT " & sDocumentType & " AS DocumentType, " _
                    & "CAST(d.InvoiceNumber AS float) AS DocumentNumber, " _
@@ -492,7 +492,7 @@ Public Class EDKSoftwareExport
                    & "SUM(o.Qtty * o.PriceOut) AS DocumentAmount " _
                    & "FROM operations o, documents d, partners p " _
                    & "WHERE o.OperType = d.OperType AND o.Acct = d.Acct AND o.PartnerID = p.ID " _
-                   & "AND o.OperType = ? " & sqlFlter & " " _
+                   & "AND o.OperType = ? " & sqlFilter & " " _
                    & "GROUP BY d.InvoiceNumber, d.InvoiceDate, p.Bulstat, p.TaxNo, p.Company, d.PaymentType"
 
         ' The reader is read forward only once, and each row is added to the table as soon as it
@@ -534,24 +534,24 @@ Public Class EDKSoftwareExport
     ''' <param name="docNoTo">Ending number of the notes</param>
     Private Sub FillDebitCreditNoteData(ByVal operType As CommonModule.TOperType, ByVal docNoFrom As Integer, ByVal docNoTo As Integer)
         Dim sqlQuery As String
-        Dim sqlFlter As String
+        Dim sqlFilter As String
         Dim queryParams As Object()
 
         Select Case GetDocumentsFilterState(docNoFrom, docNoTo)
             Case EnumDocFilter.Both
-                sqlFlter = "AND CAST(d.InvoiceNumber AS float) BETWEEN ? AND ?"
+                sqlFilter = "AND CAST(d.InvoiceNumber AS float) BETWEEN ? AND ?"
                 queryParams = New Object() {CInt(operType), docNoFrom, docNoTo}
 
             Case EnumDocFilter.From
-                sqlFlter = "AND CAST(d.InvoiceNumber AS float) >= ?"
+                sqlFilter = "AND CAST(d.InvoiceNumber AS float) >= ?"
                 queryParams = New Object() {CInt(operType), docNoFrom}
 
             Case EnumDocFilter.To
-                sqlFlter = "AND CAST(d.InvoiceNumber AS float) <= ?"
+                sqlFilter = "AND CAST(d.InvoiceNumber AS float) <= ?"
                 queryParams = New Object() {CInt(operType), docNoTo}
 
             Case Else
-                sqlFlter = String.Empty
+                sqlFilter = String.Empty
                 queryParams = New Object() {CInt(operType)}
 
         End Select
@@ -579,7 +579,7 @@ Public Class EDKSoftwareExport
                    & "SUM(o.Qtty * o.PriceOut) AS DocumentAmount " _
                    & "FROM operations o, documents d, partners p " _
                    & "WHERE o.OperType = d.OperType AND o.Acct = d.Acct AND o.PartnerID = p.ID " _
-                   & "AND o.OperType = ? " & sqlFlter & " " _
+                   & "AND o.OperType = ? " & sqlFilter & " " _
                    & "GROUP BY d.InvoiceNumber, d.InvoiceDate, p.Bulstat, p.TaxNo, p.Company, d.PaymentType"
 
         Dim exportReader As IDataReader = dbConnection.ExecuteReader(sqlQuery, queryParams)

@@ -256,7 +256,7 @@ Public Class Export : Implements IDisposable
         Dim ColStartIndex As Integer
         Dim ColEndIndex As Integer
 
-        Dim ExcelAppliation As System.Object = Nothing
+        Dim ExcelApplication As System.Object = Nothing
         Dim ExcelSheet As System.Object
         Dim ExcelBook As System.Object
         Dim i As Integer
@@ -269,15 +269,15 @@ Public Class Export : Implements IDisposable
             CurrentCulture = Threading.Thread.CurrentThread.CurrentCulture
             Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
             Init()
-            ExcelAppliation = CreateObject("Excel.Application")
-            ExcelBook = ExcelAppliation.Workbooks.Add()
+            ExcelApplication = CreateObject("Excel.Application")
+            ExcelBook = ExcelApplication.Workbooks.Add()
             ' Stops one short of the sheet count, so at least one sheet always remains.
             ' DisplayAlerts is off only around the delete so that it does not prompt.
             For i = 1 To (ExcelBook.Worksheets.Count - 1)
                 If ExcelBook.Sheets(i).name.substring(0, 5).ToLowerInvariant() = "sheet" Then
-                    ExcelAppliation.DisplayAlerts = False
+                    ExcelApplication.DisplayAlerts = False
                     ExcelBook.sheets(i).delete()
-                    ExcelAppliation.DisplayAlerts = True
+                    ExcelApplication.DisplayAlerts = True
                 End If
             Next
 
@@ -336,17 +336,17 @@ Public Class Export : Implements IDisposable
                 m_ColumnIndex = m_ColumnIndex + 1
             Next
 
-            ExcelAppliation.DisplayAlerts = False
+            ExcelApplication.DisplayAlerts = False
             ExcelBook.SaveAs(FullPath)
 
             ' Excel is quit and its COM object released before Process.Start, so the saved file is
             ' not held by the automation instance.
-            If Not IsNothing(ExcelAppliation) Then
-                ExcelAppliation.Quit()
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(ExcelAppliation)
+            If Not IsNothing(ExcelApplication) Then
+                ExcelApplication.Quit()
+                System.Runtime.InteropServices.Marshal.ReleaseComObject(ExcelApplication)
                 ExcelSheet = Nothing
                 ExcelBook = Nothing
-                ExcelAppliation = Nothing
+                ExcelApplication = Nothing
 
             End If
             GC.Collect()
@@ -354,14 +354,14 @@ Public Class Export : Implements IDisposable
             System.Diagnostics.Process.Start(FullPath)
 
         Catch ex As Exception
-            ExcelAppliation.DisplayAlerts = False
+            ExcelApplication.DisplayAlerts = False
             MIMessageBox.Show(Resources.Dictionary.GetResource("strExcelError"), Resources.Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Warning)
-            If Not IsNothing(ExcelAppliation) Then
-                ExcelAppliation.Quit()
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(ExcelAppliation)
+            If Not IsNothing(ExcelApplication) Then
+                ExcelApplication.Quit()
+                System.Runtime.InteropServices.Marshal.ReleaseComObject(ExcelApplication)
                 ExcelSheet = Nothing
                 ExcelBook = Nothing
-                ExcelAppliation = Nothing
+                ExcelApplication = Nothing
             End If
             GC.Collect()
             Threading.Thread.CurrentThread.CurrentCulture = CurrentCulture

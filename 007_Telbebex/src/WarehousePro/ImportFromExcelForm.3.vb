@@ -408,54 +408,54 @@ Namespace WarehousePro
             If panelIndex = 1 Then
                 ' check user rights for create nomenclature
                 Dim operType As TOperType = cmbOperation.SelectedValue
-                Dim permisionControlList() As String
+                Dim permissionControlList() As String
                 Select Case operType
                     Case TOperType.Delivery
-                        permisionControlList = New String() {"mnuOperations", "mnuOperDeliveries"}
+                        permissionControlList = New String() {"mnuOperations", "mnuOperDeliveries"}
 
                     Case TOperType.Sale
-                        permisionControlList = New String() {"mnuOperations", "mnuOperSales"}
+                        permissionControlList = New String() {"mnuOperations", "mnuOperSales"}
 
                     Case TOperType.Waste
-                        permisionControlList = New String() {"mnuOperations", "mnuOperWaste"}
+                        permissionControlList = New String() {"mnuOperations", "mnuOperWaste"}
 
                     Case TOperType.Revision
-                        permisionControlList = New String() {"mnuEdit", "mnuEditAdministrate", "mnuEditAdminRevision"}
+                        permissionControlList = New String() {"mnuEdit", "mnuEditAdministrate", "mnuEditAdminRevision"}
 
                     Case TOperType.Transfer
-                        permisionControlList = New String() {"mnuOperations", "mnuOperTransfer"}
+                        permissionControlList = New String() {"mnuOperations", "mnuOperTransfer"}
 
                     Case TOperType.WriteOut
-                        permisionControlList = New String() {"mnuOperations", "mnuOperWriteOut"}
+                        permissionControlList = New String() {"mnuOperations", "mnuOperWriteOut"}
 
                     Case TOperType.Request
-                        permisionControlList = New String() {"mnuOperations", "mnuOperManagement", "mnuOperManagementRequests"}
+                        permissionControlList = New String() {"mnuOperations", "mnuOperManagement", "mnuOperManagementRequests"}
 
                     Case TOperType.Offer
-                        permisionControlList = New String() {"mnuOperations", "mnuOperManagement", "mnuOperManagementOffers"}
+                        permissionControlList = New String() {"mnuOperations", "mnuOperManagement", "mnuOperManagementOffers"}
 
                     Case TOperType.ProformaInvoice
-                        permisionControlList = New String() {"mnuOperations", "mnuOperManagement", "mnuOperManagementProforms"}
+                        permissionControlList = New String() {"mnuOperations", "mnuOperManagement", "mnuOperManagementProforms"}
 
                     Case TOperType.ConsignationGiving
-                        permisionControlList = New String() {"mnuOperations", "mnuOperConsignation", "mnuOperIssueConsign", "mnuOperConsignationGive"}
+                        permissionControlList = New String() {"mnuOperations", "mnuOperConsignation", "mnuOperIssueConsign", "mnuOperConsignationGive"}
 
                     Case TOperType.ReceiveConsignationGiving
-                        permisionControlList = New String() {"mnuOperations", "mnuOperConsignation", "mnuOperReceiveConsign", "mnuOperReceiveConsignationGive"}
+                        permissionControlList = New String() {"mnuOperations", "mnuOperConsignation", "mnuOperReceiveConsign", "mnuOperReceiveConsignationGive"}
 
                     Case TOperType.Order
-                        permisionControlList = New String() {"mnuOperations", "mnuOperManagement", "mnuOperManagementOrders"}
+                        permissionControlList = New String() {"mnuOperations", "mnuOperManagement", "mnuOperManagementOrders"}
 
                     Case TOperType.ReceivedCreditNote
-                        permisionControlList = New String() {"mnuOperations", "mnuOperNotes", "mnuOperReceiveNotes", "mnuOperReceiveCreditNote"}
+                        permissionControlList = New String() {"mnuOperations", "mnuOperNotes", "mnuOperReceiveNotes", "mnuOperReceiveCreditNote"}
 
                     Case Else
-                        permisionControlList = New String() {}
+                        permissionControlList = New String() {}
                 End Select
                 ' Every command listed for the operation type must be accessible; one NoAccess
                 ' entry stops the step. For a sale, both mnuOperations and mnuOperSales are
                 ' checked. Types in Case Else get an empty list and are never blocked.
-                For Each commandName As String In permisionControlList
+                For Each commandName As String In permissionControlList
                     If UserSecurity.Security.GetControlSetting(commandName) = PermisionType.Disabled Then
                         MIMessageBox.Show(Dictionary.GetResource("strCreateOperationDenied"), _
                                             Dictionary.GetResource("strWarning"), _

@@ -39,7 +39,7 @@ Partial Public Class ImportFromExcelForm
 
         cmbUser.DisplayMember = "Name"
         cmbUser.ValueMember = "ID"
-        cmbUser.DataSource = CreareAndFillUsersTable()
+        cmbUser.DataSource = CreateAndFillUsersTable()
 
         dvGoods = CreateAndFillGoodsTable()
 
@@ -143,7 +143,7 @@ Partial Public Class ImportFromExcelForm
     ''' <summary>
     ''' Returns the ID and name of each non-deleted user for the operator combo.
     ''' </summary>
-    Private Function CreareAndFillUsersTable() As DataTable
+    Private Function CreateAndFillUsersTable() As DataTable
         Dim dtUsers As New DataTable("Users")
         dtUsers.Columns.Add("ID", GetType(Int32))
         dtUsers.Columns.Add("Name", GetType(String))

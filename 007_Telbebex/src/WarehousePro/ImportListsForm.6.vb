@@ -471,7 +471,7 @@ Partial Public Class ImportListsForm
         Return returnHashtable
     End Function
 
-    Private Function GetaPartnerFieldValueByID(ByVal fieldName As String, ByVal partnerID As Integer) As Object
+    Private Function GetPartnerFieldValueByID(ByVal fieldName As String, ByVal partnerID As Integer) As Object
         Return dbApplication.ExecuteScalar("SELECT " & fieldName & " FROM partners WHERE ID = " & partnerID)
     End Function
 
