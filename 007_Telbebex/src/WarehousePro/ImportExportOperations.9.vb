@@ -135,16 +135,16 @@ Partial Public Class ImportExportOperations
         SetMDIPercent(0)
         SetMDIStatus(Dictionary.GetResource("strQttyUpdate"))
 
-        Dim mes As String
+        Dim sql As String
         Dim j As Integer
 
         If lotMode Then
             'MODE_CAL_TO_DAL
 
-            mes = "DELETE FROM store " _
+            sql = "DELETE FROM store " _
                   & "WHERE Qtty = 0"
             Try
-                dbApplication.ExecuteNonQuery(mes)
+                dbApplication.ExecuteNonQuery(sql)
                 SetMDIPercent(50)
             Catch ex As Exception
                 Busy(False)
@@ -152,20 +152,20 @@ Partial Public Class ImportExportOperations
                 Return
             End Try
 
-            mes = "UPDATE store " & _
+            sql = "UPDATE store " & _
                   "SET Lot='1'"
             Try
-                dbApplication.ExecuteNonQuery(mes)
+                dbApplication.ExecuteNonQuery(sql)
                 SetMDIPercent(50)
             Catch ex As Exception
                 ErrorReport.ShowError(ex, "ImportExportOperations.ConvertTable_Store", Dictionary.GetResource("strImportError"))
                 Busy(False)
                 Return
             End Try
-            mes = "UPDATE operations " & _
+            sql = "UPDATE operations " & _
                   "SET Lot='1'"
             Try
-                dbApplication.ExecuteNonQuery(mes)
+                dbApplication.ExecuteNonQuery(sql)
                 SetMDIPercent(100)
             Catch ex As Exception
                 ErrorReport.ShowError(ex, "ImportExportOperations.ConvertTable_Store", Dictionary.GetResource("strImportError"))
@@ -181,20 +181,20 @@ Partial Public Class ImportExportOperations
 
             Dim dsGoodsInStore As DataSet
             Dim dsObjectsInStore As DataSet
-            Dim dsGoodsNotInStore As DataSet
+            Dim dsAllGoods As DataSet
             Dim dsObjectsNotInStore As DataSet
 
             Try
                 ' Average price is computed per good across all objects. For example, 10 at 2 and
                 ' 30 at 4 give (20 + 120) / 40 = 3.5. CASE returns 0 instead of dividing by a zero
                 ' total.
-                mes = "SELECT GoodID, CASE SUM(Qtty) WHEN 0 THEN 0 ELSE SUM(Qtty*Price)/SUM(Qtty) END AS AveragePrice FROM store GROUP BY GoodID"
-                dsGoodsInStore = dbApplication.ExecuteDataset(mes)
+                sql = "SELECT GoodID, CASE SUM(Qtty) WHEN 0 THEN 0 ELSE SUM(Qtty*Price)/SUM(Qtty) END AS AveragePrice FROM store GROUP BY GoodID"
+                dsGoodsInStore = dbApplication.ExecuteDataset(sql)
 
                 ' Both groupings are read before the table is emptied, because they are the only
                 ' copy of the quantities once the DELETE runs.
-                mes = "SELECT GoodID, ObjectID, SUM(Qtty) AS ObjectQtty FROM store GROUP BY GoodID, ObjectID"
-                dsObjectsInStore = dbApplication.ExecuteDataset(mes)
+                sql = "SELECT GoodID, ObjectID, SUM(Qtty) AS ObjectQtty FROM store GROUP BY GoodID, ObjectID"
+                dsObjectsInStore = dbApplication.ExecuteDataset(sql)
 
                 dbApplication.ExecuteNonQuery("DELETE FROM store")
 
@@ -203,73 +203,73 @@ Partial Public Class ImportExportOperations
                 For j = 0 To dsObjectsInStore.Tables(0).Rows.Count - 1
                     ' Rows are rebuilt with price 0 and lot ' ' first, then priced per good in the
                     ' next loop.
-                    mes = "INSERT INTO store (ObjectID, GoodID, Qtty, Price, Lot) VALUES (" & dsObjectsInStore.Tables(0).Rows(j)("ObjectID").ToString & "," & dsObjectsInStore.Tables(0).Rows(j)("GoodID").ToString & "," & Convert.ToString(dsObjectsInStore.Tables(0).Rows(j)("ObjectQtty"), System.Globalization.CultureInfo.InvariantCulture) & ",0,' ')"
-                    dbApplication.ExecuteNonQuery(mes)
+                    sql = "INSERT INTO store (ObjectID, GoodID, Qtty, Price, Lot) VALUES (" & dsObjectsInStore.Tables(0).Rows(j)("ObjectID").ToString & "," & dsObjectsInStore.Tables(0).Rows(j)("GoodID").ToString & "," & Convert.ToString(dsObjectsInStore.Tables(0).Rows(j)("ObjectQtty"), System.Globalization.CultureInfo.InvariantCulture) & ",0,' ')"
+                    dbApplication.ExecuteNonQuery(sql)
                     ' Progress runs 0-20 while reading and deleting, 20-40 here, 40-60 for prices,
                     ' 60-80 for empty objects, and 80 upward for empty goods. For example, 4 rows
                     ' at j = 2 give 20 + 20/4*2 = 30.
                     SetMDIPercent(20 + (20 / dsObjectsInStore.Tables(0).Rows.Count * j))
                 Next ' j
                 For j = 0 To dsGoodsInStore.Tables(0).Rows.Count - 1
-                    mes = "UPDATE store SET Price=" & Convert.ToString(dsGoodsInStore.Tables(0).Rows(j)("AveragePrice"), System.Globalization.CultureInfo.InvariantCulture) & " WHERE GoodID=" & dsGoodsInStore.Tables(0).Rows(j)("GoodID").ToString
-                    dbApplication.ExecuteNonQuery(mes)
+                    sql = "UPDATE store SET Price=" & Convert.ToString(dsGoodsInStore.Tables(0).Rows(j)("AveragePrice"), System.Globalization.CultureInfo.InvariantCulture) & " WHERE GoodID=" & dsGoodsInStore.Tables(0).Rows(j)("GoodID").ToString
+                    dbApplication.ExecuteNonQuery(sql)
                     SetMDIPercent(40 + (20 / dsGoodsInStore.Tables(0).Rows.Count * j))
                 Next ' j
 
-                mes = "Select ID FROM objects"
-                dbApplication.ExecuteDataset(mes)
+                sql = "Select ID FROM objects"
+                dbApplication.ExecuteDataset(sql)
 
                 ' Objects with no store row after the rebuild get a zero row for every good.
-                mes = "SELECT objects.ID FROM objects LEFT JOIN store ON objects.ID=store.ObjectID WHERE (store.ID) IS NULL"
-                dsObjectsNotInStore = dbApplication.ExecuteDataset(mes)
+                sql = "SELECT objects.ID FROM objects LEFT JOIN store ON objects.ID=store.ObjectID WHERE (store.ID) IS NULL"
+                dsObjectsNotInStore = dbApplication.ExecuteDataset(sql)
 
-                dsGoodsNotInStore = dbApplication.ExecuteDataset("SELECT ID FROM goods")
+                dsAllGoods = dbApplication.ExecuteDataset("SELECT ID FROM goods")
 
                 ' Goods still without any store row get a zero row in each object that has rows.
                 ' Both sets are read before either fill loop, so the two loops do not see each
                 ' other's inserts.
-                mes = "SELECT goods.ID FROM goods LEFT JOIN store ON goods.ID=store.GoodID WHERE (store.ID) IS NULL"
-                Dim dsGoodsNotInStore_new As DataSet
-                dsGoodsNotInStore_new = dbApplication.ExecuteDataset(mes)
+                sql = "SELECT goods.ID FROM goods LEFT JOIN store ON goods.ID=store.GoodID WHERE (store.ID) IS NULL"
+                Dim dsGoodsNotInStore As DataSet
+                dsGoodsNotInStore = dbApplication.ExecuteDataset(sql)
 
-                mes = "SELECT ObjectID FROM store GROUP BY ObjectID"
+                sql = "SELECT ObjectID FROM store GROUP BY ObjectID"
                 Dim dsStoreObjects As DataSet
-                dsStoreObjects = dbApplication.ExecuteDataset(mes)
+                dsStoreObjects = dbApplication.ExecuteDataset(sql)
 
-                Dim ival As Integer = 60
-                Dim ival1 As Integer = ival
+                Dim startPercent As Integer = 60
+                Dim percent As Integer = startPercent
                 Dim i As Integer
                 For k As Integer = 0 To dsObjectsNotInStore.Tables(0).Rows.Count - 1
-                    For i = 0 To dsGoodsNotInStore.Tables(0).Rows.Count - 1
-                        mes = "INSERT INTO store (ObjectID, GoodID, Qtty, Price, Lot) " & _
+                    For i = 0 To dsAllGoods.Tables(0).Rows.Count - 1
+                        sql = "INSERT INTO store (ObjectID, GoodID, Qtty, Price, Lot) " & _
                               " VALUES ( " & dsObjectsNotInStore.Tables(0).Rows(k)("ID").ToString & ", " & _
-                              dsGoodsNotInStore.Tables(0).Rows(i)("ID").ToString & ", 0, 0, ' ')"
-                        dbApplication.ExecuteNonQuery(mes)
-                        ival1 = CInt(ival + (20 / dsObjectsNotInStore.Tables(0).Rows.Count) / dsGoodsNotInStore.Tables(0).Rows.Count * i)
+                              dsAllGoods.Tables(0).Rows(i)("ID").ToString & ", 0, 0, ' ')"
+                        dbApplication.ExecuteNonQuery(sql)
+                        percent = CInt(startPercent + (20 / dsObjectsNotInStore.Tables(0).Rows.Count) / dsAllGoods.Tables(0).Rows.Count * i)
                         ' The per-object share is capped so this phase never reports past its 80
                         ' limit.
-                        If ival1 > 80 Then
-                            ival1 = 80
+                        If percent > 80 Then
+                            percent = 80
                         End If
-                        SetMDIPercent(ival1)
+                        SetMDIPercent(percent)
                     Next ' i
-                    ival = ival1
+                    startPercent = percent
                 Next ' k
-                ival = 80
-                For k As Integer = 0 To dsGoodsNotInStore_new.Tables(0).Rows.Count - 1
+                startPercent = 80
+                For k As Integer = 0 To dsGoodsNotInStore.Tables(0).Rows.Count - 1
                     For n As Integer = 0 To dsStoreObjects.Tables(0).Rows.Count - 1
-                        mes = "INSERT INTO store (ObjectID, GoodID, Qtty, Price, Lot) " & _
+                        sql = "INSERT INTO store (ObjectID, GoodID, Qtty, Price, Lot) " & _
                               " VALUES ( " & dsStoreObjects.Tables(0).Rows(n)("ObjectID").ToString & ", " & _
-                              dsGoodsNotInStore_new.Tables(0).Rows(k)("ID").ToString & ", 0, 0, ' ')"
-                        dbApplication.ExecuteNonQuery(mes)
-                        If dsGoodsNotInStore_new.Tables(0).Rows.Count = 0 OrElse dsGoodsNotInStore.Tables(0).Rows.Count = 0 Then
-                            ival1 = CInt(ival + (20 / dsObjectsNotInStore.Tables(0).Rows.Count) / dsGoodsNotInStore.Tables(0).Rows.Count * i)
+                              dsGoodsNotInStore.Tables(0).Rows(k)("ID").ToString & ", 0, 0, ' ')"
+                        dbApplication.ExecuteNonQuery(sql)
+                        If dsGoodsNotInStore.Tables(0).Rows.Count = 0 OrElse dsAllGoods.Tables(0).Rows.Count = 0 Then
+                            percent = CInt(startPercent + (20 / dsObjectsNotInStore.Tables(0).Rows.Count) / dsAllGoods.Tables(0).Rows.Count * i)
                         Else
-                            ival1 = ival + 1
+                            percent = startPercent + 1
                         End If
-                        SetMDIPercent(ival1)
+                        SetMDIPercent(percent)
                     Next ' n
-                    ival = ival1
+                    startPercent = percent
                 Next ' k
 
                 SetMDIPercent(100)
