@@ -162,16 +162,16 @@ Public Class Export : Implements IDisposable
                 ' only on a match, so the sheet columns are packed from B without gaps.
                 If m_ExportDataGridView.Columns.Contains(m_DataView.Table.Columns(column - offset).ColumnName) Then
 
-                    Dim r As xlsgen.IXlsRange
+                    Dim columnRange As xlsgen.IXlsRange
 
                     ' Header row 3 plus one row per record. With 5 rows, the second exported
                     ' column gets "C3:C8".
-                    r = ws.NewRange(GetEXCELColumn(offset + Index) + "3" + ":" + GetEXCELColumn(offset + Index) + CStr(3 + m_DataView.Count))
+                    columnRange = ws.NewRange(GetEXCELColumn(offset + Index) + "3" + ":" + GetEXCELColumn(offset + Index) + CStr(3 + m_DataView.Count))
                     ' Format and header come from the grid column whose name matches the table
                     ' column. DirectCast
                     ' throws if that column is not an MIDataGridViewTextBoxColumn.
-                    r.Style.Format = (DirectCast(m_ExportDataGridView.Columns(m_DataView.Table.Columns(column - offset).ColumnName), MIDataGridViewTextBoxColumn)).DefaultCellStyle.Format
-                    r.Style.Apply()
+                    columnRange.Style.Format = (DirectCast(m_ExportDataGridView.Columns(m_DataView.Table.Columns(column - offset).ColumnName), MIDataGridViewTextBoxColumn)).DefaultCellStyle.Format
+                    columnRange.Style.Apply()
 
                     ws.Label(3, Index + 2) = m_ExportDataGridView.Columns(m_DataView.Table.Columns(column - offset).ColumnName).HeaderText
 
@@ -204,20 +204,20 @@ Public Class Export : Implements IDisposable
                 End If
             Next column
 
-            Dim r0 As xlsgen.IXlsRange
+            Dim headerRange As xlsgen.IXlsRange
             ' Spans offset to table_end - 1. With 3 columns that is "B3:D3" (66 to 68, table_end
             ' 69).
-            r0 = ws.NewRange(GetEXCELColumn(offset) + "3:" + GetEXCELColumn(table_end - 1) + "3")
-            r0.Style.Font.Bold = True
-            r0.Style.Font.Size = 12
-            r0.Style.Pattern.BackgroundColor = RGB(192, 192, 192)
-            r0.Apply()
+            headerRange = ws.NewRange(GetEXCELColumn(offset) + "3:" + GetEXCELColumn(table_end - 1) + "3")
+            headerRange.Style.Font.Bold = True
+            headerRange.Style.Font.Size = 12
+            headerRange.Style.Pattern.BackgroundColor = RGB(192, 192, 192)
+            headerRange.Apply()
 
-            Dim r1 As xlsgen.IXlsRange
-            r1 = ws.NewRange(GetEXCELColumn(offset) + CStr(3 + 1) + ":" + GetEXCELColumn(table_end - 1) + CStr(3 + m_DataView.Count))
-            r1.Style.Font.Size = 10
-            r1.Style.Font.Bold = False
-            r1.Apply()
+            Dim dataRange As xlsgen.IXlsRange
+            dataRange = ws.NewRange(GetEXCELColumn(offset) + CStr(3 + 1) + ":" + GetEXCELColumn(table_end - 1) + CStr(3 + m_DataView.Count))
+            dataRange.Style.Font.Size = 10
+            dataRange.Style.Font.Bold = False
+            dataRange.Apply()
 
             ws.Columns(GetEXCELColumn(offset) + "3:" + GetEXCELColumn(table_end) + "3").AutoFit = True
 
@@ -568,47 +568,47 @@ Public Class Export : Implements IDisposable
         m_ExportDataGridView = dg
         Try
             Init()
-            Dim str As String
-            str = String.Empty
-            str = str + "<html>" + ControlChars.CrLf
-            str = str + ControlChars.Tab + "<head>" + ControlChars.CrLf
-            str = str + ControlChars.Tab + ControlChars.Tab + "<title>"
-            str = str + "Test"
-            str = str + ControlChars.Tab + ControlChars.Tab + "</title>" + ControlChars.CrLf
-            str = str + ControlChars.Tab + "</head>" + ControlChars.CrLf
-            str = str + ControlChars.Tab + "<body>" + ControlChars.CrLf
-            str = str + ControlChars.Tab + ControlChars.Tab + "<table border=1>" + ControlChars.CrLf
-            str = str + ControlChars.Tab + ControlChars.Tab + ControlChars.Tab + "<tr>" + ControlChars.CrLf
+            Dim html As String
+            html = String.Empty
+            html = html + "<html>" + ControlChars.CrLf
+            html = html + ControlChars.Tab + "<head>" + ControlChars.CrLf
+            html = html + ControlChars.Tab + ControlChars.Tab + "<title>"
+            html = html + "Test"
+            html = html + ControlChars.Tab + ControlChars.Tab + "</title>" + ControlChars.CrLf
+            html = html + ControlChars.Tab + "</head>" + ControlChars.CrLf
+            html = html + ControlChars.Tab + "<body>" + ControlChars.CrLf
+            html = html + ControlChars.Tab + ControlChars.Tab + "<table border=1>" + ControlChars.CrLf
+            html = html + ControlChars.Tab + ControlChars.Tab + ControlChars.Tab + "<tr>" + ControlChars.CrLf
             For col = 0 To m_ColCount - 1
                 width = CType(m_ExportDataGridView.Columns(col).Width / _
                     m_ExportDataGridView.Width * 100, Integer)
-                str += "<td width=" & width & "%><b>" & m_ColHeaders(col) & "</b></td>"
+                html += "<td width=" & width & "%><b>" & m_ColHeaders(col) & "</b></td>"
             Next
-            str = str + ControlChars.Tab + ControlChars.Tab + ControlChars.Tab + "</tr>" + ControlChars.CrLf
+            html = html + ControlChars.Tab + ControlChars.Tab + ControlChars.Tab + "</tr>" + ControlChars.CrLf
 
             For row = 0 To m_DataView.Count - 1
-                str = str + ControlChars.Tab + ControlChars.Tab + ControlChars.Tab + "<tr>" + ControlChars.CrLf
+                html = html + ControlChars.Tab + ControlChars.Tab + ControlChars.Tab + "<tr>" + ControlChars.CrLf
                 For col = 0 To m_ColCount - 1
                     width = CType(m_ExportDataGridView.Columns(col).Width / _
                         m_ExportDataGridView.Width * 100, Integer)
-                    Dim tmp As String
+                    Dim cellText As String
                     ' DBNull converts to an empty string and so becomes "&nbsp". Unlike the HTML
                     ' file, whitespace-only values are not trimmed here and are kept as they are.
-                    tmp = IIf(m_DataView(row) _
+                    cellText = IIf(m_DataView(row) _
                         (m_ExportDataGridView.Columns(col).DataPropertyName).ToString() = _
                                     String.Empty, "&nbsp", _
                                     m_DataView(row) _
                                     (m_ExportDataGridView.Columns(col).DataPropertyName))
-                    str += "<td width=" & width & "%>" & tmp & "</td>"
+                    html += "<td width=" & width & "%>" & cellText & "</td>"
                 Next
-                str = str + ControlChars.Tab + ControlChars.Tab + ControlChars.Tab + "</tr>" + ControlChars.CrLf
+                html = html + ControlChars.Tab + ControlChars.Tab + ControlChars.Tab + "</tr>" + ControlChars.CrLf
             Next
-            str = str + ControlChars.Tab + ControlChars.Tab + "</table>" + ControlChars.CrLf
-            str = str + ControlChars.Tab + "</body>" + ControlChars.CrLf
-            str = str + "</html>" + ControlChars.CrLf
+            html = html + ControlChars.Tab + ControlChars.Tab + "</table>" + ControlChars.CrLf
+            html = html + ControlChars.Tab + "</body>" + ControlChars.CrLf
+            html = html + "</html>" + ControlChars.CrLf
 
             ' The HTML built above is the message body. The subject is fixed.
-            Dim mail As New System.Net.Mail.MailMessage(From, ToMail, "Telbebex Warehouse Report", str)
+            Dim mail As New System.Net.Mail.MailMessage(From, ToMail, "Telbebex Warehouse Report", html)
             mail.IsBodyHtml = True
             Dim smtp As New System.Net.Mail.SmtpClient(smtpServer)
             smtp.Send(mail)

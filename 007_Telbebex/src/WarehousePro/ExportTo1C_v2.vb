@@ -511,12 +511,12 @@ Public Class ExportTo1C_v2
         ' same day. A dateTo that already carries a time is pushed forward: 12:00 becomes 11:59:59
         ' on the next day.
         Dim dTo As Date = dateTo.AddHours(23).AddMinutes(59)
-        Dim dTo2 As Date = dTo.AddSeconds(59)
+        Dim endTime As Date = dTo.AddSeconds(59)
 
         If VATIncluded Then
-            ' The ? parameters are positional, so dateFrom and dTo2 must stay in this order.
+            ' The ? parameters are positional, so dateFrom and endTime must stay in this order.
             dbConnection.FillDataset("SELECT * FROM Operations WHERE OperType IN (1,2,4,7,8,34,42) AND UserRealTime >= ? AND UserRealTime <= ?", _
-                                     exportDS, {"Operations"}, dateFrom, dTo2)
+                                     exportDS, {"Operations"}, dateFrom, endTime)
         Else
             ' Without VAT included, VAT is added into the exported prices while the VAT columns
             ' stay as stored. PriceIn 10 with VATIn 2 is exported as PriceIn 12, VATIn 2. This
@@ -525,14 +525,14 @@ Public Class ExportTo1C_v2
                                      "PriceIn + VATIn AS PriceIn, PriceOut + VATOut AS PriceOut, VATIn, VATOut, [Discount], [CurrencyID], " & _
                                      "[Date], [Lot], [LotID], [Note], [SrcDocID], [UserID], [UserRealTime] " & _
                                      "FROM operations WHERE OperType IN (1,2,4,7,8,34) AND UserRealTime >= ? AND UserRealTime <= ?",
-                                     exportDS, {"Operations"}, dateFrom, dTo2)
+                                     exportDS, {"Operations"}, dateFrom, endTime)
 
 
         End If
         ' Only payments with Mode=1 are loaded. PaymentTypes is loaded whole, because
         ' ExportPayments resolves each payment's Type name through it.
         dbConnection.FillDataset("SELECT * FROM Payments WHERE OperType IN (1,2,4,7,8,34,42) AND Mode=1 AND UserRealTime >= ? AND UserRealTime <= ?", _
-                                 exportDS, {"Payments"}, dateFrom, dTo2)
+                                 exportDS, {"Payments"}, dateFrom, endTime)
         dbConnection.FillDataset("SELECT * FROM PaymentTypes", exportDS, {"PaymentTypes"})
 
         ' Export reads only this snapshot. A later Fill replaces all tables and drops the

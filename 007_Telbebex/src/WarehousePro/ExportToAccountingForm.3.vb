@@ -285,10 +285,10 @@ tbCashStatementFrom.KeyDown, tbCashStatementTo.KeyDown
     tbSaleDateFrom.DoubleClick, tbSaleDateTo.DoubleClick, tbInvOUTDateFrom.DoubleClick, tbInvOUTDateTo.DoubleClick, _
     tbInvINDateFrom.DoubleClick, tbInvINDateTo.DoubleClick, tbDeliveryDateFrom.DoubleClick, tbDeliveryDateTo.DoubleClick, _
     tbCashStatementFrom.DoubleClick, tbCashStatementTo.DoubleClick
-        Dim dno As MITextBox = TryCast(sender, MITextBox)
+        Dim textBox As MITextBox = TryCast(sender, MITextBox)
         ' NumbersOnly boxes get no calendar on double-click. Unlike F4, double-click does not
         ' check BrowseButton.
-        If dno.NumbersOnly Then
+        If textBox.NumbersOnly Then
             Exit Sub
         End If
         Dim picker As New CalendarForm

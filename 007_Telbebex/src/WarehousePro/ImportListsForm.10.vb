@@ -379,14 +379,14 @@ Partial Public Class ImportListsForm
     ''' The default result is the service group (ID -1, code "-1"), returned for a blank path.
     ''' </summary>
     Private Function GetGroupItem(listName As String, groupPath As String) As TGroupItem
-        Dim tt As TGroupItem
+        Dim groupItem As TGroupItem
 
-        tt.GroupID = -1
-        tt.GroupCode = "-1"
-        tt.GroupName = Telbebex.Resources.Dictionary.GetResource("strServiceGroupName")
+        groupItem.GroupID = -1
+        groupItem.GroupCode = "-1"
+        groupItem.GroupName = Telbebex.Resources.Dictionary.GetResource("strServiceGroupName")
 
         If groupPath.Trim = String.Empty Then
-            Return tt
+            Return groupItem
         End If
 
         ' The cache is keyed on the exact path string, while the tree search ignores case and
@@ -398,26 +398,26 @@ Partial Public Class ImportListsForm
 
             If treeNode IsNot Nothing Then
                 'there is such a node, use its data
-                tt = treeNode.Tag
+                groupItem = treeNode.Tag
             Else
                 'there is no such node, set new status and figure out a group name
-                tt.GroupID = -1
-                tt.GroupCode = String.Empty
-                tt.IsNewGroup = True
+                groupItem.GroupID = -1
+                groupItem.GroupCode = String.Empty
+                groupItem.IsNewGroup = True
 
                 Dim separator() As String = {"/", "\"}
                 Dim strs() As String = groupPath.Split(separator, StringSplitOptions.RemoveEmptyEntries)
                 If strs.Length > 0 Then
-                    tt.GroupName = strs(strs.GetLength(0) - 1)
+                    groupItem.GroupName = strs(strs.GetLength(0) - 1)
                 End If
             End If
 
-            groupPathCache.Add(groupPath, tt)
+            groupPathCache.Add(groupPath, groupItem)
         Else
-            tt = groupPathCache.Item(groupPath)
+            groupItem = groupPathCache.Item(groupPath)
         End If
 
-        Return tt
+        Return groupItem
     End Function
 
     ''' <summary>

@@ -370,10 +370,10 @@ Partial Public Class ImportListsForm
                 'BankVATCode
                 strColumnParameter = dtParameters.Rows(rowOffset + 18).Item("Value").ToString().Trim()
                 If strColumnParameter <> String.Empty Then
-                    Dim xt As enumDataType = objWorksheet.CellType(rowNumber, Me.GetColumnNumber(strColumnParameter))
+                    Dim cellType As enumDataType = objWorksheet.CellType(rowNumber, Me.GetColumnNumber(strColumnParameter))
                     ' A date cell holds a serial day number, not text. Reading it as an integer
                     ' drops any time of day, and the result is written as day.month.year.
-                    If xt = enumDataType.DATETIME Then
+                    If cellType = enumDataType.DATETIME Then
                         drPreview.Item("UserField3") = DateTime.FromOADate(Me.GetCellValueInteger(rowNumber, Me.GetColumnNumber(strColumnParameter))).ToString("dd.MM.yyyy")
                     Else
                         drPreview.Item("UserField3") = objWorksheet.Label(rowNumber, Me.GetColumnNumber(strColumnParameter))
@@ -390,8 +390,8 @@ Partial Public Class ImportListsForm
                 'BankVATCode
                 strColumnParameter = dtParameters.Rows(rowOffset + 16).Item("Value").ToString().Trim()
                 If strColumnParameter <> String.Empty Then
-                    Dim xt As enumDataType = objWorksheet.CellType(rowNumber, Me.GetColumnNumber(strColumnParameter))
-                    If xt = enumDataType.DATETIME Then
+                    Dim cellType As enumDataType = objWorksheet.CellType(rowNumber, Me.GetColumnNumber(strColumnParameter))
+                    If cellType = enumDataType.DATETIME Then
                         drPreview.Item("UserField3") = DateTime.FromOADate(Me.GetCellValueInteger(rowNumber, Me.GetColumnNumber(strColumnParameter))).ToString("dd.MM.yyyy")
                     Else
                         drPreview.Item("UserField3") = objWorksheet.Label(rowNumber, Me.GetColumnNumber(strColumnParameter))
