@@ -483,11 +483,11 @@ Partial Public Class ImportFromExcelForm
 
                 If dvGoods.Count > 0 Then
                     ' Only the first match is used when several goods share the key.
-                    Dim r As DataRow = dvGoods.ToTable().Rows(0)
-                    FillRowPreviewTable(r, dataRowCounter, dgColumns, priceColumnName)
+                    Dim goodRow As DataRow = dvGoods.ToTable().Rows(0)
+                    FillRowPreviewTable(goodRow, dataRowCounter, dgColumns, priceColumnName)
                 ElseIf chbAddNewItems.Checked Then
-                    Dim r As DataRow = NonExistDatabaseGood(dataRowCounter, dgColumns)
-                    FillRowPreviewTable(r, dataRowCounter, dgColumns, priceColumnName)
+                    Dim goodRow As DataRow = NonExistDatabaseGood(dataRowCounter, dgColumns)
+                    FillRowPreviewTable(goodRow, dataRowCounter, dgColumns, priceColumnName)
                 End If
             Next
 
