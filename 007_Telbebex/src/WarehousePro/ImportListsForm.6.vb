@@ -183,8 +183,7 @@ Partial Public Class ImportListsForm
         ' rowOffset one row further, so every later field shifts down by one row. Example: with
         ' Name at 10, VATNumber is read from row 18 for other countries and from row 19 for
         ' Kazakhstan.
-        Dim iTempCountry As TCountry = config.Country
-        Select Case iTempCountry
+        Select Case config.Country
             Case Telbebex.Common.CommonModule.TCountry.Kazakhstan
                 'BankVATName
                 strColumnParameter = dtParameters.Rows(m_rowIndices.Name + 8).Item("Value").ToString().Trim()
