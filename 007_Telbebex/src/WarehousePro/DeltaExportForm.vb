@@ -109,11 +109,11 @@ Public Class DeltaExportForm
         tbInvOUTDateTo.KeyDown, tbInvOUTDateFrom.KeyDown, tbSaleDateTo.KeyDown, tbSaleDateFrom.KeyDown, _
         tbDebitNotesDateTo.KeyDown, tbDebitNotesDateFrom.KeyDown, tbCreditNotesDateTo.KeyDown, tbCreditNotesDateFrom.KeyDown
 
-        Dim TB As MITextBox = sender
+        Dim textBox As MITextBox = sender
 
         Select Case e.KeyCode
             Case Keys.F4
-                If TB.BrowseButton Then
+                If textBox.BrowseButton Then
 
                     Dim frm As New Telbebex.Controls.CalendarForm
 
@@ -133,7 +133,7 @@ Public Class DeltaExportForm
             Case Else
                 ' In date mode every other key is swallowed, so a date can only come from the
                 ' calendar through F4 or a double-click.
-                If TB.BrowseButton Then e.Handled = True
+                If textBox.BrowseButton Then e.Handled = True
         End Select
     End Sub
 #End Region
@@ -163,13 +163,13 @@ Public Class DeltaExportForm
         tbDebitNotesDateTo.DoubleClick, tbDebitNotesDateFrom.DoubleClick, tbCreditNotesDateTo.DoubleClick, tbCreditNotesDateFrom.DoubleClick
 
         If DirectCast(sender, MITextBox).BrowseButton Then
-            Dim f As New CalendarForm
-            f.ShowDialog()
-            If f.DialogResult = DialogResult.OK Then
-                sender.Text = f.MyCalendar.SystemDate
+            Dim picker As New CalendarForm
+            picker.ShowDialog()
+            If picker.DialogResult = DialogResult.OK Then
+                sender.Text = picker.MyCalendar.SystemDate
                 ' Tag is set the same way as in the F4 handler, so validation does not depend on
                 ' which way the date was picked.
-                sender.Tag = f.MyCalendar.Date.ToShortDateString
+                sender.Tag = picker.MyCalendar.Date.ToShortDateString
                 sender.SelectAll()
             End If
         End If

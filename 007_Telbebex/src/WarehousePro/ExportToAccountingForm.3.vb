@@ -260,14 +260,14 @@ tbCashStatementFrom.KeyDown, tbCashStatementTo.KeyDown
             Case Keys.F4
                 ' The calendar opens on F4 only for boxes with a browse button.
                 If tb.BrowseButton Then
-                    Dim c As New CalendarForm
-                    If c.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                    Dim picker As New CalendarForm
+                    If picker.ShowDialog() = Windows.Forms.DialogResult.OK Then
                         ' The shown text uses SystemDTFI, while Tag uses the current culture's
                         ' short date. With different cultures the two strings can differ.
-                        tb.Text = c.MyCalendar.Date.ToString("d", SystemDTFI)
-                        tb.Tag = c.MyCalendar.Date.ToShortDateString
+                        tb.Text = picker.MyCalendar.Date.ToString("d", SystemDTFI)
+                        tb.Tag = picker.MyCalendar.Date.ToShortDateString
                     End If
-                    c.Dispose()
+                    picker.Dispose()
                 End If
                 Exit Sub
         End Select

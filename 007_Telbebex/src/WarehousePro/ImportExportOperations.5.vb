@@ -288,14 +288,14 @@ Partial Public Class ImportExportOperations
 				End If
 				Dim Ht As New Hashtable
 				Ht.Clear()
-				For Each Rw As DataRow In dsImportExport.Tables("OperationsRelated").Rows
+				For Each relatedRow As DataRow In dsImportExport.Tables("OperationsRelated").Rows
 					' All rows of one document must be contiguous for this renumbering to work,
 					' which the ORDER BY on OperType, Acct, ID guarantees. Every new OperType/Acct
 					' pair takes the next number, even a type 1 document that is then left
 					' unchanged. For example, with a highest type 1/42 account of 120 and
 					' documents (2,5), (1,7), (2,9), the numbers are 121, then 122 which goes
 					' unused, then 123.
-					Dim keyDocs As String = Rw("operations_OperType").ToString & "|" & Rw("operations_Acct").ToString
+					Dim keyDocs As String = relatedRow("operations_OperType").ToString & "|" & relatedRow("operations_Acct").ToString
 					If Not Ht.Contains(keyDocs) Then
 						Ht.Add(keyDocs, keyDocs)
 						accountNumber += 1
@@ -303,14 +303,14 @@ Partial Public Class ImportExportOperations
 					' Rows that are already type 1 keep their number. Every other type, 42
 					' included, becomes type 1 with Sign 1 under the shared number of its
 					' document.
-					If CType(Rw("operations_OperType"), Integer) = 1 Then
+					If CType(relatedRow("operations_OperType"), Integer) = 1 Then
 						Continue For
 					Else
-						Rw("operations_OperType") = 1
-						Rw("operations_Acct") = accountNumber
-						Rw("operations_Sign") = 1
+						relatedRow("operations_OperType") = 1
+						relatedRow("operations_Acct") = accountNumber
+						relatedRow("operations_Sign") = 1
 					End If
-				Next Rw
+				Next relatedRow
 				AddRowToDescription(Resources.Dictionary.GetResource("strOperationsAsDeliveries"))
 			End If
 

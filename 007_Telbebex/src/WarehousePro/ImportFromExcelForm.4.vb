@@ -216,20 +216,20 @@ Partial Public Class ImportFromExcelForm
             ' Only IDs up to 99 are considered. Higher IDs are skipped before the enum cast.
             If CInt(rd("ID")) <= 99 Then
                 Dim drOperation As DataRow
-                Dim TOper As TOperType = CType(rd("ID"), TOperType)
+                Dim operType As TOperType = CType(rd("ID"), TOperType)
                 Dim as_item, as_edit, as_edit_gm, as_edit_rev As Boolean
                 drOperation = dtOperations.NewRow
-                drOperation("OperType") = TOper
+                drOperation("OperType") = operType
 
                 ' In English the name comes from code rather than from the localized column.
                 If m_Config.Language = TLanguage.English Then
-                    drOperation("Name") = GetOperationName(TOper)
+                    drOperation("Name") = GetOperationName(operType)
                 Else
                     drOperation("Name") = rd(1)
                 End If
                 ' Operation types without a case here are never offered. The inventory and
                 ' opening-balance cases are empty, so they are dropped as well.
-                Select Case TOper
+                Select Case operType
                     Case TOperType.otInventoryControl
                     Case TOperType.otBeginInput
 
@@ -260,7 +260,7 @@ Partial Public Class ImportFromExcelForm
                         as_edit = UserSecurity.Security.GetControlSetting("mnuOperManagement") = PermisionType.Available
                         as_edit_rev = UserSecurity.Security.GetControlSetting("mnuOperManagementAdvancedPurchase") = PermisionType.Available
                         If as_item AndAlso as_edit AndAlso as_edit_rev Then
-                            dtOperations.Rows.Add(New Object() {TOper, Dictionary.GetResource("mnuEditDocsAdvancedPurchase.Text"), True})
+                            dtOperations.Rows.Add(New Object() {operType, Dictionary.GetResource("mnuEditDocsAdvancedPurchase.Text"), True})
                         End If
 
                     Case TOperType.Sale
@@ -367,7 +367,7 @@ Partial Public Class ImportFromExcelForm
                             as_edit = UserSecurity.Security.GetControlSetting("mnuOperReceiveCreditNoteBySum") = PermisionType.Available
 
                             If (as_adv_pay AndAlso as_edit) Then
-                                dtOperations.Rows.Add(New Object() {TOper, Dictionary.GetResource("strReceivedCreditNote") + Dictionary.GetResource("strNotesBySum"), True})
+                                dtOperations.Rows.Add(New Object() {operType, Dictionary.GetResource("strReceivedCreditNote") + Dictionary.GetResource("strNotesBySum"), True})
                             End If
 
                         End If

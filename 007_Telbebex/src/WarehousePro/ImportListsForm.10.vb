@@ -441,22 +441,22 @@ Partial Public Class ImportListsForm
             For Each row As DataRow In dt.Rows
                 code = CStr(row("Code"))
                 If code = "-1" OrElse code.Length = 3 Then
-                    Dim gi As New TGroupItem
-                    gi.GroupID = CInt(row("ID"))
-                    gi.GroupCode = CStr(row("Code"))
-                    gi.GroupName = CStr(row("Name"))
-                    gi.IsNewGroup = False
+                    Dim groupItem As New TGroupItem
+                    groupItem.GroupID = CInt(row("ID"))
+                    groupItem.GroupCode = CStr(row("Code"))
+                    groupItem.GroupName = CStr(row("Name"))
+                    groupItem.IsNewGroup = False
 
                     treeNode = groupsTreeView.Nodes.Add(CStr(row("Name")))
-                    treeNode.Tag = gi
+                    treeNode.Tag = groupItem
                     FillGroupsRecursively(tableName, groupsTreeView, treeNode)
                 End If
             Next
         Else
             'bring sub-elements of current parent only
-            Dim gi As TGroupItem = parentNode.Tag
+            Dim groupItem As TGroupItem = parentNode.Tag
             Dim parentCode As String
-            parentCode = gi.GroupCode
+            parentCode = groupItem.GroupCode
 
             statement = "SELECT ID, Name, Code FROM " & tableName & " WHERE Code LIKE ?"
 
@@ -468,14 +468,14 @@ Partial Public Class ImportListsForm
             For Each row As DataRow In dt.Rows
                 code = CStr(row("Code"))
                 If code.Length = (parentCode.Length + 3) Then
-                    gi = New TGroupItem
-                    gi.GroupID = CInt(row("ID"))
-                    gi.GroupCode = CStr(row("Code"))
-                    gi.GroupName = CStr(row("Name"))
-                    gi.IsNewGroup = False
+                    groupItem = New TGroupItem
+                    groupItem.GroupID = CInt(row("ID"))
+                    groupItem.GroupCode = CStr(row("Code"))
+                    groupItem.GroupName = CStr(row("Name"))
+                    groupItem.IsNewGroup = False
 
                     treeNode = parentNode.Nodes.Add(CStr(row("Name")))
-                    treeNode.Tag = gi
+                    treeNode.Tag = groupItem
                     FillGroupsRecursively(tableName, groupsTreeView, treeNode)
                 End If
             Next

@@ -481,15 +481,15 @@ Partial Public Class ImportListsForm
         End Using
     End Sub
 
-    Private Function ValidateItemData(ByVal rowX As DataRow) As Boolean
+    Private Function ValidateItemData(ByVal itemRow As DataRow) As Boolean
         Dim success As Boolean = True
 
         ' The preview must have Code and Name columns. Otherwise the DataRow indexer throws.
-        If ContainsSpecialSymbols(rowX("Code").ToString) Then
+        If ContainsSpecialSymbols(itemRow("Code").ToString) Then
             success = False
         End If
 
-        If ContainsSpecialSymbols(rowX("Name").ToString) Then
+        If ContainsSpecialSymbols(itemRow("Name").ToString) Then
             success = False
         End If
 
