@@ -132,10 +132,10 @@ Namespace WarehousePro
                     docNewRow("DocTotal") = MIRound(qtty * CDbl(readerInvoices("InvoicePrice")), sumRounding)
                     invoicePrice = CDbl(readerInvoices("InvoicePrice"))
                 Else
-                    docNewRow("DocTotal") = MIRound(CDbl(qtty * invoicePrice), sumRounding)
+                    docNewRow("DocTotal") = MIRound(qtty * invoicePrice, sumRounding)
                 End If
-                docNewRow("Qtty") = MIRound(CDbl(qtty), qttyRounding)
-                docNewRow("Price") = MIRound(CDbl(invoicePrice), priceRounding)
+                docNewRow("Qtty") = MIRound(qtty, qttyRounding)
+                docNewRow("Price") = MIRound(invoicePrice, priceRounding)
                 ' A missing payment method becomes 0.
                 If Not readerInvoices("PaymentMethod") Is Nothing AndAlso Convert.DBNull IsNot readerInvoices("PaymentMethod") Then
                     docNewRow("PaymentMethod") = readerInvoices("PaymentMethod")
@@ -208,8 +208,8 @@ Namespace WarehousePro
                 docNewRow("DocNo") = Format(readerInvoices("DocNo"), "0000000000")
                 docNewRow("DocDate") = CDate(readerInvoices("DocDate")).ToString("dd.MM.yyyy")
                 docNewRow("DocTotal") = MIRound(qtty * invoicePrice, sumRounding)
-                docNewRow("Qtty") = MIRound(CDbl(qtty), qttyRounding)
-                docNewRow("Price") = MIRound(CDbl(invoicePrice), priceRounding)
+                docNewRow("Qtty") = MIRound(qtty, qttyRounding)
+                docNewRow("Price") = MIRound(invoicePrice, priceRounding)
                 If Not readerInvoices("PaymentMethod") Is Nothing AndAlso Convert.DBNull IsNot readerInvoices("PaymentMethod") Then
                     docNewRow("PaymentMethod") = readerInvoices("PaymentMethod")
                 Else
@@ -288,8 +288,8 @@ Namespace WarehousePro
                 docNewRow("DocNo") = Format(readerDocuments("DocNo"), "0000000000")
                 docNewRow("DocDate") = CDate(readerDocuments("DocDate")).ToString("dd.MM.yyyy")
                 docNewRow("DocTotal") = MIRound(qtty * invoicePrice, sumRounding)
-                docNewRow("Qtty") = MIRound(CDbl(qtty), qttyRounding)
-                docNewRow("Price") = MIRound(CDbl(invoicePrice), priceRounding)
+                docNewRow("Qtty") = MIRound(qtty, qttyRounding)
+                docNewRow("Price") = MIRound(invoicePrice, priceRounding)
                 ' The sub-select yields NULL when no matching payment exists, and that NULL
                 ' becomes 0 here.
                 If Not readerDocuments("PaymentMethod") Is Nothing AndAlso Convert.DBNull IsNot readerDocuments("PaymentMethod") Then
@@ -362,8 +362,8 @@ Namespace WarehousePro
                 docNewRow("DocNo") = Format(readerDocuments("DocNo"), "0000000000")
                 docNewRow("DocDate") = CDate(readerDocuments("DocDate")).ToString("dd.MM.yyyy")
                 docNewRow("DocTotal") = MIRound(qtty * invoicePrice, sumRounding)
-                docNewRow("Qtty") = MIRound(CDbl(qtty), qttyRounding)
-                docNewRow("Price") = MIRound(CDbl(invoicePrice), priceRounding)
+                docNewRow("Qtty") = MIRound(qtty, qttyRounding)
+                docNewRow("Price") = MIRound(invoicePrice, priceRounding)
                 If Not readerDocuments("PaymentMethod") Is Nothing AndAlso Convert.DBNull IsNot readerDocuments("PaymentMethod") Then
                     docNewRow("PaymentMethod") = readerDocuments("PaymentMethod")
                 Else
@@ -436,10 +436,10 @@ Namespace WarehousePro
                     docNewRow("DocTotal") = MIRound(qtty * CDbl(readerInvoices("InvoicePrice")), sumRounding)
                     invoicePrice = CDbl(readerInvoices("InvoicePrice"))
                 Else
-                    docNewRow("DocTotal") = MIRound(CDbl(qtty * invoicePrice), sumRounding)
+                    docNewRow("DocTotal") = MIRound(qtty * invoicePrice, sumRounding)
                 End If
-                docNewRow("Qtty") = MIRound(CDbl(qtty), qttyRounding)
-                docNewRow("Price") = MIRound(CDbl(invoicePrice), priceRounding)
+                docNewRow("Qtty") = MIRound(qtty, qttyRounding)
+                docNewRow("Price") = MIRound(invoicePrice, priceRounding)
                 If Not readerInvoices("PaymentMethod") Is Nothing AndAlso Convert.DBNull IsNot readerInvoices("PaymentMethod") Then
                     docNewRow("PaymentMethod") = readerInvoices("PaymentMethod")
                 Else
@@ -510,10 +510,10 @@ Namespace WarehousePro
                 If isVATIncluded Then
                     docNewRow("DocTotal") = MIRound(qtty * CDbl(readerInvoices("InvoicePrice")), sumRounding)
                 Else
-                    docNewRow("DocTotal") = MIRound(CDbl(qtty * invoicePrice), sumRounding)
+                    docNewRow("DocTotal") = MIRound(qtty * invoicePrice, sumRounding)
                 End If
-                docNewRow("Qtty") = MIRound(CDbl(qtty), qttyRounding)
-                docNewRow("Price") = MIRound(CDbl(invoicePrice), priceRounding)
+                docNewRow("Qtty") = MIRound(qtty, qttyRounding)
+                docNewRow("Price") = MIRound(invoicePrice, priceRounding)
                 If Not readerInvoices("PaymentMethod") Is Nothing AndAlso Convert.DBNull IsNot readerInvoices("PaymentMethod") Then
                     docNewRow("PaymentMethod") = readerInvoices("PaymentMethod")
                 Else
@@ -586,8 +586,8 @@ Namespace WarehousePro
                 docNewRow("DocNo") = Format(readerDocuments("DocNo"), "0000000000")
                 docNewRow("DocDate") = CDate(readerDocuments("DocDate")).ToString("dd.MM.yyyy")
                 docNewRow("DocTotal") = MIRound(qtty * invoicePrice, sumRounding)
-                docNewRow("Qtty") = MIRound(CDbl(qtty), qttyRounding)
-                docNewRow("Price") = MIRound(CDbl(invoicePrice), priceRounding)
+                docNewRow("Qtty") = MIRound(qtty, qttyRounding)
+                docNewRow("Price") = MIRound(invoicePrice, priceRounding)
                 If Not readerDocuments("PaymentMethod") Is Nothing AndAlso Convert.DBNull IsNot readerDocuments("PaymentMethod") Then
                     docNewRow("PaymentMethod") = readerDocuments("PaymentMethod")
                 Else
@@ -657,8 +657,8 @@ Namespace WarehousePro
                 docNewRow("DocNo") = Format(readerDocuments("DocNo"), "0000000000")
                 docNewRow("DocDate") = CDate(readerDocuments("DocDate")).ToString("dd.MM.yyyy")
                 docNewRow("DocTotal") = MIRound(qtty * invoicePrice, sumRounding)
-                docNewRow("Qtty") = MIRound(CDbl(qtty), qttyRounding)
-                docNewRow("Price") = MIRound(CDbl(invoicePrice), priceRounding)
+                docNewRow("Qtty") = MIRound(qtty, qttyRounding)
+                docNewRow("Price") = MIRound(invoicePrice, priceRounding)
                 If Not readerDocuments("PaymentMethod") Is Nothing AndAlso Convert.DBNull IsNot readerDocuments("PaymentMethod") Then
                     docNewRow("PaymentMethod") = readerDocuments("PaymentMethod")
                 Else
@@ -730,10 +730,10 @@ Namespace WarehousePro
                 If isVATIncluded Then
                     docNewRow("DocTotal") = MIRound(qtty * CDbl(readerInvoices("InvoicePrice")), sumRounding)
                 Else
-                    docNewRow("DocTotal") = MIRound(CDbl(qtty * invoicePrice), sumRounding)
+                    docNewRow("DocTotal") = MIRound(qtty * invoicePrice, sumRounding)
                 End If
-                docNewRow("Qtty") = MIRound(CDbl(qtty), qttyRounding)
-                docNewRow("Price") = MIRound(CDbl(invoicePrice), priceRounding)
+                docNewRow("Qtty") = MIRound(qtty, qttyRounding)
+                docNewRow("Price") = MIRound(invoicePrice, priceRounding)
                 If Not readerInvoices("PaymentMethod") Is Nothing AndAlso Convert.DBNull IsNot readerInvoices("PaymentMethod") Then
                     docNewRow("PaymentMethod") = readerInvoices("PaymentMethod")
                 Else
@@ -804,10 +804,10 @@ Namespace WarehousePro
                 If isVATIncluded Then
                     docNewRow("DocTotal") = MIRound(qtty * CDbl(readerInvoices("InvoicePrice")), sumRounding)
                 Else
-                    docNewRow("DocTotal") = MIRound(CDbl(qtty * invoicePrice), sumRounding)
+                    docNewRow("DocTotal") = MIRound(qtty * invoicePrice, sumRounding)
                 End If
-                docNewRow("Qtty") = MIRound(CDbl(qtty), qttyRounding)
-                docNewRow("Price") = MIRound(CDbl(invoicePrice), priceRounding)
+                docNewRow("Qtty") = MIRound(qtty, qttyRounding)
+                docNewRow("Price") = MIRound(invoicePrice, priceRounding)
                 If Not readerInvoices("PaymentMethod") Is Nothing AndAlso Convert.DBNull IsNot readerInvoices("PaymentMethod") Then
                     docNewRow("PaymentMethod") = readerInvoices("PaymentMethod")
                 Else
@@ -878,10 +878,10 @@ Namespace WarehousePro
                 If isVATIncluded Then
                     docNewRow("DocTotal") = MIRound(qtty * CDbl(readerInvoices("InvoicePrice")), sumRounding)
                 Else
-                    docNewRow("DocTotal") = MIRound(CDbl(qtty * invoicePrice), sumRounding)
+                    docNewRow("DocTotal") = MIRound(qtty * invoicePrice, sumRounding)
                 End If
-                docNewRow("Qtty") = MIRound(CDbl(qtty), qttyRounding)
-                docNewRow("Price") = MIRound(CDbl(invoicePrice), priceRounding)
+                docNewRow("Qtty") = MIRound(qtty, qttyRounding)
+                docNewRow("Price") = MIRound(invoicePrice, priceRounding)
                 If Not readerInvoices("PaymentMethod") Is Nothing AndAlso Convert.DBNull IsNot readerInvoices("PaymentMethod") Then
                     docNewRow("PaymentMethod") = readerInvoices("PaymentMethod")
                 Else
@@ -952,10 +952,10 @@ Namespace WarehousePro
                 If isVATIncluded Then
                     docNewRow("DocTotal") = MIRound(qtty * CDbl(readerInvoices("InvoicePrice")), sumRounding)
                 Else
-                    docNewRow("DocTotal") = MIRound(CDbl(qtty * invoicePrice), sumRounding)
+                    docNewRow("DocTotal") = MIRound(qtty * invoicePrice, sumRounding)
                 End If
-                docNewRow("Qtty") = MIRound(CDbl(qtty), qttyRounding)
-                docNewRow("Price") = MIRound(CDbl(invoicePrice), priceRounding)
+                docNewRow("Qtty") = MIRound(qtty, qttyRounding)
+                docNewRow("Price") = MIRound(invoicePrice, priceRounding)
                 If Not readerInvoices("PaymentMethod") Is Nothing AndAlso Convert.DBNull IsNot readerInvoices("PaymentMethod") Then
                     docNewRow("PaymentMethod") = readerInvoices("PaymentMethod")
                 Else
