@@ -626,15 +626,15 @@ Public Class Export : Implements IDisposable
 
         '### Declare the local vars ###
         Dim sCOL_NAME As String
-        Dim dDecPart As Integer
+        Dim firstLetterIndex As Integer
 
         sCOL_NAME = Chr(ASCII_ltr)
 
         If ASCII_ltr > 90 Then
 
-            dDecPart = (ASCII_ltr - 90 - 1) \ 26
+            firstLetterIndex = (ASCII_ltr - 90 - 1) \ 26
 
-            sCOL_NAME = Chr(65 + dDecPart) & Chr(65 + ASCII_ltr - 90 - 1 - (26 * dDecPart))
+            sCOL_NAME = Chr(65 + firstLetterIndex) & Chr(65 + ASCII_ltr - 90 - 1 - (26 * firstLetterIndex))
 
         End If
 

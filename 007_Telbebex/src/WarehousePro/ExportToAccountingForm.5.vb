@@ -392,18 +392,18 @@ Partial Public Class ExportToAccountingForm
 
         ' Deleted locations are excluded. Rows are sorted by IsVeryUsed first and by Name within
         ' each group. Column order ID, Name matches the ordinals read below.
-        Dim r As IDataReader = dbAppl.ExecuteReader("SELECT ID, Name FROM objects WHERE [Deleted] = 0 ORDER BY IsVeryUsed, Name")
+        Dim reader As IDataReader = dbAppl.ExecuteReader("SELECT ID, Name FROM objects WHERE [Deleted] = 0 ORDER BY IsVeryUsed, Name")
 
-        While r.Read()
+        While reader.Read()
             Dim location As ComboItem
             ' GetInt32 and GetString require ID to be an integer column and Name a string column.
-            location = New ComboItem(r.GetInt32(0), r.GetString(1), "")
+            location = New ComboItem(reader.GetInt32(0), reader.GetString(1), "")
             cmbObjects.Items.Add(location)
         End While
 
         ' The reader is closed only after the loop has finished reading every row.
         cmbObjects.SelectedIndex = 0
-        r.Close()
+        reader.Close()
     End Sub
 #End Region
 

@@ -390,15 +390,15 @@ Partial Public Class ImportFromExcelForm
     ''' <param name="colLetter">An arbitrary string containing A-Z letters in English alphabet (with no numbers even leading!)</param>
     ''' <returns>colNumber of colLetter(s)</returns>
     Private Function GetColumnNumber(ByVal colLetter As String) As Integer
-        Dim tmp As String = colLetter.ToUpperInvariant()
+        Dim letters As String = colLetter.ToUpperInvariant()
         If colLetter.Trim() <> String.Empty Then
             ' A single letter maps to its position in the alphabet, so "C" gives 3.
-            If tmp.Length > 0 And tmp.Length < 2 Then
-                Return Asc(CChar(tmp)) - 64
+            If letters.Length > 0 And letters.Length < 2 Then
+                Return Asc(CChar(letters)) - 64
             Else
                 ' Only the first two letters count. "AB" gives 26 * 1 + 2 = 28, "ZZ" gives 702,
                 ' and a third letter is ignored.
-                Return 26 * (Asc(tmp.Substring(0, 1)) - 64) + (Asc(tmp.Substring(1, 1)) - 64)
+                Return 26 * (Asc(letters.Substring(0, 1)) - 64) + (Asc(letters.Substring(1, 1)) - 64)
             End If
         Else
             ' A blank column mapping yields 0.
