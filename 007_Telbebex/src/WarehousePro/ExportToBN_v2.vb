@@ -765,12 +765,12 @@ Public Class ExportToBN_v2
 
         ' Файла трябва да е CP1251
         Dim win1251 As Encoding = Encoding.GetEncoding(1251)
-        ' There is one writer per output file, each opened on the first row of its type. isDebit
+        ' There is one writer per output file, each opened on the first row of its type. swCurrent
         ' always points at the writer for the current row.
-        Dim isSalesFileOpen As StreamWriter = Nothing
-        Dim isNotesFileOpen As StreamWriter = Nothing
-        Dim isDebit As StreamWriter = Nothing
-        Dim isCredit As StreamWriter = Nothing
+        Dim swSales As StreamWriter = Nothing
+        Dim swCreditNotes As StreamWriter = Nothing
+        Dim swCurrent As StreamWriter = Nothing
+        Dim swDebitNotes As StreamWriter = Nothing
 
         Try
         With tableExport
@@ -779,23 +779,23 @@ Public Class ExportToBN_v2
                 ' share the sales file.
                 Select Case CStr(row("DocType"))
                     Case "01", "11"
-                        If isSalesFileOpen Is Nothing Then
+                        If swSales Is Nothing Then
                             ' Append is False, so an existing file is overwritten. A file is
                             ' opened, and so replaced, only when at least one row of its type
                             ' exists; otherwise it keeps its previous content.
-                            isSalesFileOpen = New StreamWriter(SalesFileName, False, win1251)
+                            swSales = New StreamWriter(SalesFileName, False, win1251)
                         End If
-                        isDebit = isSalesFileOpen
+                        swCurrent = swSales
                     Case "03"
-                        If isNotesFileOpen Is Nothing Then
-                            isNotesFileOpen = New StreamWriter(CreditNotesFileName, False, win1251)
+                        If swCreditNotes Is Nothing Then
+                            swCreditNotes = New StreamWriter(CreditNotesFileName, False, win1251)
                         End If
-                        isDebit = isNotesFileOpen
+                        swCurrent = swCreditNotes
                     Case "02"
-                        If isCredit Is Nothing Then
-                            isCredit = New StreamWriter(DebitNotesFileName, False, win1251)
+                        If swDebitNotes Is Nothing Then
+                            swDebitNotes = New StreamWriter(DebitNotesFileName, False, win1251)
                         End If
-                        isDebit = isCredit
+                        swCurrent = swDebitNotes
                 End Select
 
                 ' The last column gets no trailing separator. CStr formats the Double amounts with
@@ -803,19 +803,19 @@ Public Class ExportToBN_v2
                 ' settings.
                 For count As Integer = 0 To .Columns.Count - 1
                     If count = .Columns.Count - 1 Then
-                        isDebit.Write(If(row.IsNull(count), String.Empty, CStr(row(count))))
+                        swCurrent.Write(If(row.IsNull(count), String.Empty, CStr(row(count))))
                     Else
-                        isDebit.Write(If(row.IsNull(count), String.Empty, CStr(row(count))) & fieldSplitter)
+                        swCurrent.Write(If(row.IsNull(count), String.Empty, CStr(row(count))) & fieldSplitter)
                     End If
                 Next
-                isDebit.WriteLine()
+                swCurrent.WriteLine()
             Next
         End With
         Finally
         ' Close flushes the buffered output. Without it, the end of each file could be missing.
-        If isSalesFileOpen IsNot Nothing Then isSalesFileOpen.Close()
-        If isNotesFileOpen IsNot Nothing Then isNotesFileOpen.Close()
-        If isCredit IsNot Nothing Then isCredit.Close()
+        If swSales IsNot Nothing Then swSales.Close()
+        If swCreditNotes IsNot Nothing Then swCreditNotes.Close()
+        If swDebitNotes IsNot Nothing Then swDebitNotes.Close()
         End Try
     End Sub
 #End Region
