@@ -563,24 +563,24 @@ Partial Public Class ImportExportOperations
         ElseIf Not tbFrom.BrowseButton OrElse Not tbTo.BrowseButton Then
             ' "0" counts as no bound, the same as empty text.
             If tbFrom.Text <> String.Empty AndAlso tbFrom.Text <> "0" AndAlso tbTo.Text <> String.Empty AndAlso tbTo.Text <> "0" Then
-                Dim strAcctFrom As Integer
-                Dim strAcctTo As Integer
+                Dim acctFrom As Integer
+                Dim acctTo As Integer
                 ' A text that is not a number is replaced in the box itself: "0" for the lower
                 ' bound, Integer.MaxValue for the upper one.
-                If Not Integer.TryParse(tbFrom.Text, strAcctFrom) Then tbFrom.Text = "0"
-                If Not Integer.TryParse(tbTo.Text, strAcctTo) Then tbTo.Text = Integer.MaxValue.ToString
+                If Not Integer.TryParse(tbFrom.Text, acctFrom) Then tbFrom.Text = "0"
+                If Not Integer.TryParse(tbTo.Text, acctTo) Then tbTo.Text = Integer.MaxValue.ToString
                 res = res & strWhere & " AND operations.Acct BETWEEN " & tbFrom.Text & " AND " & tbTo.Text & ") OR "
                 If addDescription Then AddRowToDescription(GetOperationResource(tbTo) & " " & Dictionary.GetResource("strFrom") _
                                           & Dictionary.GetResource("strDocNum") & tbFrom.Text & Dictionary.GetResource("strRangeTo") & tbTo.Text)
             ElseIf tbFrom.Text <> String.Empty AndAlso tbFrom.Text <> "0" Then
-                Dim strAcctFrom As Integer
-                If Not Integer.TryParse(tbFrom.Text, strAcctFrom) Then tbFrom.Text = "0"
+                Dim acctFrom As Integer
+                If Not Integer.TryParse(tbFrom.Text, acctFrom) Then tbFrom.Text = "0"
                 res = res & strWhere & " AND operations.Acct >= " & tbFrom.Text & ") OR "
                 If addDescription Then AddRowToDescription(GetOperationResource(tbTo) & " " & Dictionary.GetResource("strFrom") _
                                           & Dictionary.GetResource("strDocNum") & tbFrom.Text)
             ElseIf tbTo.Text <> String.Empty AndAlso tbTo.Text <> "0" Then
-                Dim strAcctTo As Integer
-                If Not Integer.TryParse(tbTo.Text, strAcctTo) Then tbTo.Text = Integer.MaxValue.ToString
+                Dim acctTo As Integer
+                If Not Integer.TryParse(tbTo.Text, acctTo) Then tbTo.Text = Integer.MaxValue.ToString
                 res = res & strWhere & " AND operations.Acct <= " & tbTo.Text & ") OR "
                 If addDescription Then AddRowToDescription(GetOperationResource(tbTo) & Dictionary.GetResource("strRangeTo") _
                                           & Dictionary.GetResource("strDocNum") & tbTo.Text)
