@@ -85,7 +85,7 @@ Public Class Export : Implements IDisposable
     ''' Selects the writer by file extension. .txt and .csv both produce the same fixed-width text
     ''' layout, and an unmatched extension writes nothing.
     ''' </summary>
-    Public Overloads Shared Sub be(ByVal FullPath As String, ByVal dg As DataGridView)
+    Public Overloads Shared Sub ExportToFile(ByVal FullPath As String, ByVal dg As DataGridView)
         Dim i As Integer
         i = FullPath.IndexOf(".")
 
@@ -107,7 +107,7 @@ Public Class Export : Implements IDisposable
             Case ".html" : ExportToHTML(FullPath)
         End Select
         Catch ex As Exception
-            ErrorReport.ShowError(ex, "Export.be", "")
+            ErrorReport.ShowError(ex, "Export.ExportToFile", "")
         Finally
         Common.CommonModule.Busy(False)
         End Try
