@@ -28,15 +28,15 @@ Partial Public Class ImportExportOperations
                                     "operations.LotID = lots.ID AND " & _
                                     "documents.OperType = operations.OperType AND " & _
                                     "documents.Acct = operations.Acct "
-        Dim chrDocumentsWhere As String
+        Dim documentsWhere As String
         m_documentsParameters.Clear()
-        chrDocumentsWhere = GenerateDocumentsWHERE(tbSaleInvoiceFrom, tbSaleInvoiceTo)
-        chrDocumentsWhere &= GenerateDocumentsWHERE(tbDeliveryInvoiceFrom, tbDeliveryInvoiceTo)
-        chrDocumentsWhere &= GenerateDocumentsWHERE(tbDebitNoteFrom, tbDebitNoteTo)
-        chrDocumentsWhere &= GenerateDocumentsWHERE(tbCreditNoteFrom, tbCreditNoteTo)
-        If chrDocumentsWhere.Trim <> String.Empty Then
-            chrDocumentsWhere = chrDocumentsWhere.Substring(0, chrDocumentsWhere.Length - 4)
-            whereClause += "AND (" & chrDocumentsWhere & ")"
+        documentsWhere = GenerateDocumentsWHERE(tbSaleInvoiceFrom, tbSaleInvoiceTo)
+        documentsWhere &= GenerateDocumentsWHERE(tbDeliveryInvoiceFrom, tbDeliveryInvoiceTo)
+        documentsWhere &= GenerateDocumentsWHERE(tbDebitNoteFrom, tbDebitNoteTo)
+        documentsWhere &= GenerateDocumentsWHERE(tbCreditNoteFrom, tbCreditNoteTo)
+        If documentsWhere.Trim <> String.Empty Then
+            documentsWhere = documentsWhere.Substring(0, documentsWhere.Length - 4)
+            whereClause += "AND (" & documentsWhere & ")"
         End If
 
         Dim select_operations As String = "SELECT operations.ID AS operations_ID, " & _

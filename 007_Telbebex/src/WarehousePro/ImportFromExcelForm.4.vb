@@ -434,15 +434,15 @@ Partial Public Class ImportFromExcelForm
 
         ' The user ID is passed as a positional parameter, not concatenated into the SQL.
         Dim strQuery As String = "SELECT UserLevel FROM users WHERE ID = ?"
-        Dim intLevel As UserLevel
+        Dim level As UserLevel
         Try
-            intLevel = CType(dbApplication.ExecuteScalar(strQuery, userID), UserLevel)
+            level = CType(dbApplication.ExecuteScalar(strQuery, userID), UserLevel)
         Catch ex As System.Exception
             ' Any failure to read the level falls back to the least privileged role. The operator
             ' combo is then locked to the active user rather than left open.
-            intLevel = UserLevel.User
+            level = UserLevel.User
         End Try
-        Return intLevel
+        Return level
     End Function
 
 #End Region

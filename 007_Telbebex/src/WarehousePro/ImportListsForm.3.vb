@@ -268,8 +268,8 @@ Partial Public Class ImportListsForm
             Return False
         Else
             Dim strFirstRow = dtParameters.Rows(m_rowIndices.FirstRow).Item("Value").ToString()
-            Dim intFirstRow As Double = 0.0F
-            If Not MINumericParse(strFirstRow, intFirstRow) Then
+            Dim firstRowNumber As Double = 0.0F
+            If Not MINumericParse(strFirstRow, firstRowNumber) Then
                 MIMessageBox.Show(String.Format(Dictionary.GetResource("strParamValueNotNumeric"), _
                     dtParameters.Rows(m_rowIndices.FirstRow).Item("Param")), _
                     Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, _
@@ -301,8 +301,8 @@ Partial Public Class ImportListsForm
             Return False
         Else
             Dim strLastRow = dtParameters.Rows(m_rowIndices.LastRow).Item("Value").ToString()
-            Dim intLastRow As Double = 0.0F
-            If Not MINumericParse(strLastRow, intLastRow) Then
+            Dim lastRowNumber As Double = 0.0F
+            If Not MINumericParse(strLastRow, lastRowNumber) Then
                 MIMessageBox.Show(String.Format(Dictionary.GetResource("strParamValueNotNumeric"), _
                     dtParameters.Rows(m_rowIndices.LastRow).Item("Param")), _
                     Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, _

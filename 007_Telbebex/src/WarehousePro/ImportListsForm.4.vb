@@ -407,10 +407,10 @@ Partial Public Class ImportListsForm
 
     Private Function GetIsVeryUsedValue(ByVal databaseValue As String) As String
         If MINumericParse(databaseValue, 0) Then
-            Dim intIsVeryUsed As Double = CDbl(databaseValue)
+            Dim numericValue As Double = CDbl(databaseValue)
             ' -1 counts as yes as well as 1, because a Visual Basic True converts to -1. Any other
             ' number, including 0, means no.
-            If intIsVeryUsed = 1 OrElse intIsVeryUsed = -1 Then
+            If numericValue = 1 OrElse numericValue = -1 Then
                 Return Dictionary.GetResource("strYes")
             Else
                 Return Dictionary.GetResource("strNot")
