@@ -1065,9 +1065,7 @@ Namespace WarehousePro
         Private Function ConvertStringToDate(stringDate As String) As DateTime
             ' Input must be day.month.year followed by the literal time 00:00:00. ParseExact
             ' rejects any other time or separator.
-            Dim strfmt As String = "dd.MM.yyyy 00:00:00"
-            Dim ci As CultureInfo = CultureInfo.InvariantCulture
-            Return DateTime.ParseExact(stringDate, strfmt, ci)
+            Return DateTime.ParseExact(stringDate, "dd.MM.yyyy 00:00:00", CultureInfo.InvariantCulture)
         End Function
 
         ''' <summary>
