@@ -75,17 +75,17 @@ Public Class ExportToBN_v4 : Implements IAccountingExport
 
 #Region "Data load"
     Public Sub FillPurchaseInvoiceData(ByVal dateFrom As Date, ByVal dateTo As Date, Optional ByVal objID As Integer = 0) Implements IAccountingExport.FillPurchaseInvoiceData
-        Dim sqlSumExpr, sqlSumExpr_2 As String
+        Dim sqlSubTotal, sqlTotal As String
         ' With VAT-inclusive prices the stored price already holds VAT, so net subtracts it and
         ' total is the plain price. Otherwise net is the plain price and VAT is added for the
         ' total. Example: 2 items at PriceIn 12 with VATIn 2, VAT included, give net 20, VAT 4,
         ' total 24. At PriceIn 10 with VATIn 2, not included, they give the same 20, 4, 24.
         If isVATIncluded Then
-            sqlSumExpr = "SUM(o.Qtty * (o.PriceIn - o.VATIn))"
-            sqlSumExpr_2 = "SUM(o.Qtty * o.PriceIn)"
+            sqlSubTotal = "SUM(o.Qtty * (o.PriceIn - o.VATIn))"
+            sqlTotal = "SUM(o.Qtty * o.PriceIn)"
         Else
-            sqlSumExpr = "SUM(o.Qtty * o.PriceIn)"
-            sqlSumExpr_2 = "SUM(o.Qtty * (o.PriceIn + o.VATIn))"
+            sqlSubTotal = "SUM(o.Qtty * o.PriceIn)"
+            sqlTotal = "SUM(o.Qtty * (o.PriceIn + o.VATIn))"
         End If
 
         Dim rdReader As IDataReader
@@ -121,7 +121,7 @@ Public Class ExportToBN_v4 : Implements IAccountingExport
                                & "'11' AS DocType, d.InvoiceNumber AS DocNo, d.InvoiceDate AS DocDate, d.PaymentType AS PayType, " _
                                & "u.Code AS UserCode, {0} AS DocSubTotal, SUM(o.Qtty * o.VATIn) AS DocVAT, {1} AS DocTotal " _
                                & "FROM operations o, documents d, partners p, users u " _
-                               & "WHERE o.OperType = d.OperType AND o.Acct = d.Acct AND o.PartnerID = p.ID AND o.OperatorID = u.ID", sqlSumExpr, sqlSumExpr_2)
+                               & "WHERE o.OperType = d.OperType AND o.Acct = d.Acct AND o.PartnerID = p.ID AND o.OperatorID = u.ID", sqlSubTotal, sqlTotal)
         ' An objID of 0 or below means all objects, and no ObjectID condition is added.
         If objID > 0 Then
             strSql += String.Format(" AND o.ObjectID = {0}", objID)
@@ -170,13 +170,13 @@ Public Class ExportToBN_v4 : Implements IAccountingExport
     ''' date.
     ''' </summary>
     Public Sub FillPurchaseInvoiceData(ByVal docNoFrom As Integer, ByVal docNoTo As Integer, Optional ByVal objID As Integer = 0) Implements IAccountingExport.FillPurchaseInvoiceData
-        Dim sqlSumExpr, sqlSumExpr_2 As String
+        Dim sqlSubTotal, sqlTotal As String
         If isVATIncluded Then
-            sqlSumExpr = "SUM(o.Qtty * (o.PriceIn - o.VATIn))"
-            sqlSumExpr_2 = "SUM(o.Qtty * o.PriceIn)"
+            sqlSubTotal = "SUM(o.Qtty * (o.PriceIn - o.VATIn))"
+            sqlTotal = "SUM(o.Qtty * o.PriceIn)"
         Else
-            sqlSumExpr = "SUM(o.Qtty * o.PriceIn)"
-            sqlSumExpr_2 = "SUM(o.Qtty * (o.PriceIn + o.VATIn))"
+            sqlSubTotal = "SUM(o.Qtty * o.PriceIn)"
+            sqlTotal = "SUM(o.Qtty * (o.PriceIn + o.VATIn))"
         End If
 
         Dim rdReader As IDataReader
@@ -207,7 +207,7 @@ Public Class ExportToBN_v4 : Implements IAccountingExport
                                & "'11' AS DocType, d.InvoiceNumber AS DocNo, d.InvoiceDate AS DocDate, d.PaymentType AS PayType, " _
                                & "u.Code AS UserCode, {0} AS DocSubTotal, SUM(o.Qtty * o.VATIn) AS DocVAT, {1} AS DocTotal " _
                                & "FROM operations o, documents d, partners p, users u " _
-                               & "WHERE o.OperType = d.OperType AND o.Acct = d.Acct AND o.PartnerID = p.ID AND o.OperatorID = u.ID", sqlSumExpr, sqlSumExpr_2)
+                               & "WHERE o.OperType = d.OperType AND o.Acct = d.Acct AND o.PartnerID = p.ID AND o.OperatorID = u.ID", sqlSubTotal, sqlTotal)
         If objID > 0 Then
             strSql += String.Format(" AND o.ObjectID = {0}", objID)
         End If
@@ -248,13 +248,13 @@ Public Class ExportToBN_v4 : Implements IAccountingExport
     ''' Sales invoices read the outgoing price and VAT columns and use type code '01'.
     ''' </summary>
     Public Sub FillSaleInvoiceData(ByVal dateFrom As Date, ByVal dateTo As Date, Optional ByVal objID As Integer = 0) Implements IAccountingExport.FillSaleInvoiceData
-        Dim sqlSumExpr, sqlSumExpr_2 As String
+        Dim sqlSubTotal, sqlTotal As String
         If isVATIncluded Then
-            sqlSumExpr = "SUM(o.Qtty * (o.PriceOut - o.VATOut))"
-            sqlSumExpr_2 = "SUM(o.Qtty * o.PriceOut)"
+            sqlSubTotal = "SUM(o.Qtty * (o.PriceOut - o.VATOut))"
+            sqlTotal = "SUM(o.Qtty * o.PriceOut)"
         Else
-            sqlSumExpr = "SUM(o.Qtty * o.PriceOut)"
-            sqlSumExpr_2 = "SUM(o.Qtty * (o.PriceOut + o.VATOut))"
+            sqlSubTotal = "SUM(o.Qtty * o.PriceOut)"
+            sqlTotal = "SUM(o.Qtty * (o.PriceOut + o.VATOut))"
         End If
 
         Dim rdReader As IDataReader
@@ -283,7 +283,7 @@ Public Class ExportToBN_v4 : Implements IAccountingExport
                                & "'01' AS DocType, d.InvoiceNumber AS DocNo, d.InvoiceDate AS DocDate, d.PaymentType AS PayType, " _
                                & "u.Code AS UserCode, {0} AS DocSubTotal, SUM(o.Qtty * o.VATOut) AS DocVAT, {1} AS DocTotal " _
                                & "FROM operations o, documents d, partners p, users u " _
-                               & "WHERE o.OperType = d.OperType AND o.Acct = d.Acct AND o.PartnerID = p.ID AND o.OperatorID = u.ID", sqlSumExpr, sqlSumExpr_2)
+                               & "WHERE o.OperType = d.OperType AND o.Acct = d.Acct AND o.PartnerID = p.ID AND o.OperatorID = u.ID", sqlSubTotal, sqlTotal)
         If objID > 0 Then
             strSql += String.Format(" AND o.ObjectID = {0}", objID)
         End If
@@ -322,13 +322,13 @@ Public Class ExportToBN_v4 : Implements IAccountingExport
     ''' Number-range variant of the sales export. Bounds of 0 or below are open.
     ''' </summary>
     Public Sub FillSaleInvoiceData(ByVal docNoFrom As Integer, ByVal docNoTo As Integer, Optional ByVal objID As Integer = 0) Implements IAccountingExport.FillSaleInvoiceData
-        Dim sqlSumExpr, sqlSumExpr_2 As String
+        Dim sqlSubTotal, sqlTotal As String
         If isVATIncluded Then
-            sqlSumExpr = "SUM(o.Qtty * (o.PriceOut - o.VATOut))"
-            sqlSumExpr_2 = "SUM(o.Qtty * o.PriceOut)"
+            sqlSubTotal = "SUM(o.Qtty * (o.PriceOut - o.VATOut))"
+            sqlTotal = "SUM(o.Qtty * o.PriceOut)"
         Else
-            sqlSumExpr = "SUM(o.Qtty * o.PriceOut)"
-            sqlSumExpr_2 = "SUM(o.Qtty * (o.PriceOut + o.VATOut))"
+            sqlSubTotal = "SUM(o.Qtty * o.PriceOut)"
+            sqlTotal = "SUM(o.Qtty * (o.PriceOut + o.VATOut))"
         End If
 
         Dim rdReader As IDataReader
@@ -355,7 +355,7 @@ Public Class ExportToBN_v4 : Implements IAccountingExport
                                & "'01' AS DocType, d.InvoiceNumber AS DocNo, d.InvoiceDate AS DocDate, d.PaymentType AS PayType, " _
                                & "u.Code AS UserCode, {0} AS DocSubTotal, SUM(o.Qtty * o.VATOut) AS DocVAT, {1} AS DocTotal " _
                                & "FROM operations o, documents d, partners p, users u " _
-                               & "WHERE o.OperType = d.OperType AND o.Acct = d.Acct AND o.PartnerID = p.ID AND o.OperatorID = u.ID", sqlSumExpr, sqlSumExpr_2)
+                               & "WHERE o.OperType = d.OperType AND o.Acct = d.Acct AND o.PartnerID = p.ID AND o.OperatorID = u.ID", sqlSubTotal, sqlTotal)
         If objID > 0 Then
             strSql += String.Format(" AND o.ObjectID = {0}", objID)
         End If
@@ -395,13 +395,13 @@ Public Class ExportToBN_v4 : Implements IAccountingExport
     ''' two. Type code '02' sends the rows to DebitNotesFileName.
     ''' </summary>
     Public Sub FillDebitNoteData(ByVal dateFrom As Date, ByVal dateTo As Date, Optional ByVal objID As Integer = 0) Implements IAccountingExport.FillDebitNoteData
-        Dim sqlSumExpr, sqlSumExpr_2 As String
+        Dim sqlSubTotal, sqlTotal As String
         If isVATIncluded Then
-            sqlSumExpr = "SUM(o.Qtty * (o.PriceOut - o.VATOut))"
-            sqlSumExpr_2 = "SUM(o.Qtty * o.PriceOut)"
+            sqlSubTotal = "SUM(o.Qtty * (o.PriceOut - o.VATOut))"
+            sqlTotal = "SUM(o.Qtty * o.PriceOut)"
         Else
-            sqlSumExpr = "SUM(o.Qtty * o.PriceOut)"
-            sqlSumExpr_2 = "SUM(o.Qtty * (o.PriceOut + o.VATOut))"
+            sqlSubTotal = "SUM(o.Qtty * o.PriceOut)"
+            sqlTotal = "SUM(o.Qtty * (o.PriceOut + o.VATOut))"
         End If
 
         Dim rdReader As IDataReader
@@ -428,7 +428,7 @@ Public Class ExportToBN_v4 : Implements IAccountingExport
                                & "'02' AS DocType, d.InvoiceNumber AS DocNo, d.InvoiceDate AS DocDate, d.PaymentType AS PayType, " _
                                & "u.Code AS UserCode, {0} AS DocSubTotal, SUM(o.Qtty * o.VATOut) AS DocVAT, {1} AS DocTotal " _
                                & "FROM operations o, documents d, partners p, users u " _
-                               & "WHERE o.OperType = d.OperType AND o.Acct = d.Acct AND o.PartnerID = p.ID AND o.OperatorID = u.ID", sqlSumExpr, sqlSumExpr_2)
+                               & "WHERE o.OperType = d.OperType AND o.Acct = d.Acct AND o.PartnerID = p.ID AND o.OperatorID = u.ID", sqlSubTotal, sqlTotal)
         If objID > 0 Then
             strSql += String.Format(" AND o.ObjectID = {0}", objID)
         End If
@@ -469,13 +469,13 @@ Public Class ExportToBN_v4 : Implements IAccountingExport
     ''' lstParameters.
     ''' </summary>
     Public Sub FillDebitNoteData(ByVal docNoFrom As Integer, ByVal docNoTo As Integer, Optional ByVal objID As Integer = 0) Implements IAccountingExport.FillDebitNoteData
-        Dim sqlSumExpr, sqlSumExpr_2 As String
+        Dim sqlSubTotal, sqlTotal As String
         If isVATIncluded Then
-            sqlSumExpr = "SUM(o.Qtty * (o.PriceOut - o.VATOut))"
-            sqlSumExpr_2 = "SUM(o.Qtty * o.PriceOut)"
+            sqlSubTotal = "SUM(o.Qtty * (o.PriceOut - o.VATOut))"
+            sqlTotal = "SUM(o.Qtty * o.PriceOut)"
         Else
-            sqlSumExpr = "SUM(o.Qtty * o.PriceOut)"
-            sqlSumExpr_2 = "SUM(o.Qtty * (o.PriceOut + o.VATOut))"
+            sqlSubTotal = "SUM(o.Qtty * o.PriceOut)"
+            sqlTotal = "SUM(o.Qtty * (o.PriceOut + o.VATOut))"
         End If
 
         Dim rdReader As IDataReader
@@ -502,7 +502,7 @@ Public Class ExportToBN_v4 : Implements IAccountingExport
                                & "'02' AS DocType, d.InvoiceNumber AS DocNo, d.InvoiceDate AS DocDate, d.PaymentType AS PayType, " _
                                & "u.Code AS UserCode, {0} AS DocSubTotal, SUM(o.Qtty * o.VATOut) AS DocVAT, {1} AS DocTotal " _
                                & "FROM operations o, documents d, partners p, users u " _
-                               & "WHERE o.OperType = d.OperType AND o.Acct = d.Acct AND o.PartnerID = p.ID AND o.OperatorID = u.ID", sqlSumExpr, sqlSumExpr_2)
+                               & "WHERE o.OperType = d.OperType AND o.Acct = d.Acct AND o.PartnerID = p.ID AND o.OperatorID = u.ID", sqlSubTotal, sqlTotal)
         If objID > 0 Then
             strSql += String.Format(" AND o.ObjectID = {0}", objID)
         End If
@@ -542,13 +542,13 @@ Public Class ExportToBN_v4 : Implements IAccountingExport
     ''' CreditNotesFileName.
     ''' </summary>
     Public Sub FillCreditNoteData(ByVal dateFrom As Date, ByVal dateTo As Date, Optional ByVal objID As Integer = 0) Implements IAccountingExport.FillCreditNoteData
-        Dim sqlSumExpr, sqlSumExpr_2 As String
+        Dim sqlSubTotal, sqlTotal As String
         If isVATIncluded Then
-            sqlSumExpr = "SUM(o.Qtty * (o.PriceOut - o.VATOut))"
-            sqlSumExpr_2 = "SUM(o.Qtty * o.PriceOut)"
+            sqlSubTotal = "SUM(o.Qtty * (o.PriceOut - o.VATOut))"
+            sqlTotal = "SUM(o.Qtty * o.PriceOut)"
         Else
-            sqlSumExpr = "SUM(o.Qtty * o.PriceOut)"
-            sqlSumExpr_2 = "SUM(o.Qtty * (o.PriceOut + o.VATOut))"
+            sqlSubTotal = "SUM(o.Qtty * o.PriceOut)"
+            sqlTotal = "SUM(o.Qtty * (o.PriceOut + o.VATOut))"
         End If
 
         Dim rdReader As IDataReader
@@ -575,7 +575,7 @@ Public Class ExportToBN_v4 : Implements IAccountingExport
                                & "'03' AS DocType, d.InvoiceNumber AS DocNo, d.InvoiceDate AS DocDate, d.PaymentType AS PayType, " _
                                & "u.Code AS UserCode, {0} AS DocSubTotal, SUM(o.Qtty * o.VATOut) AS DocVAT, {1} AS DocTotal " _
                                & "FROM operations o, documents d, partners p, users u " _
-                               & "WHERE o.OperType = d.OperType AND o.Acct = d.Acct AND o.PartnerID = p.ID AND o.OperatorID = u.ID", sqlSumExpr, sqlSumExpr_2)
+                               & "WHERE o.OperType = d.OperType AND o.Acct = d.Acct AND o.PartnerID = p.ID AND o.OperatorID = u.ID", sqlSubTotal, sqlTotal)
         If objID > 0 Then
             strSql += String.Format(" AND o.ObjectID = {0}", objID)
         End If
@@ -615,13 +615,13 @@ Public Class ExportToBN_v4 : Implements IAccountingExport
     ''' bounds.
     ''' </summary>
     Public Sub FillCreditNoteData(ByVal docNoFrom As Integer, ByVal docNoTo As Integer, Optional ByVal objID As Integer = 0) Implements IAccountingExport.FillCreditNoteData
-        Dim sqlSumExpr, sqlSumExpr_2 As String
+        Dim sqlSubTotal, sqlTotal As String
         If isVATIncluded Then
-            sqlSumExpr = "SUM(o.Qtty * (o.PriceOut - o.VATOut))"
-            sqlSumExpr_2 = "SUM(o.Qtty * o.PriceOut)"
+            sqlSubTotal = "SUM(o.Qtty * (o.PriceOut - o.VATOut))"
+            sqlTotal = "SUM(o.Qtty * o.PriceOut)"
         Else
-            sqlSumExpr = "SUM(o.Qtty * o.PriceOut)"
-            sqlSumExpr_2 = "SUM(o.Qtty * (o.PriceOut + o.VATOut))"
+            sqlSubTotal = "SUM(o.Qtty * o.PriceOut)"
+            sqlTotal = "SUM(o.Qtty * (o.PriceOut + o.VATOut))"
         End If
 
         Dim rdReader As IDataReader
@@ -648,7 +648,7 @@ Public Class ExportToBN_v4 : Implements IAccountingExport
                                & "'03' AS DocType, d.InvoiceNumber AS DocNo, d.InvoiceDate AS DocDate, d.PaymentType AS PayType, " _
                                & "u.Code AS UserCode, {0} AS DocSubTotal, SUM(o.Qtty * o.VATOut) AS DocVAT, {1} AS DocTotal " _
                                & "FROM operations o, documents d, partners p, users u " _
-                               & "WHERE o.OperType = d.OperType AND o.Acct = d.Acct AND o.PartnerID = p.ID AND o.OperatorID = u.ID", sqlSumExpr, sqlSumExpr_2)
+                               & "WHERE o.OperType = d.OperType AND o.Acct = d.Acct AND o.PartnerID = p.ID AND o.OperatorID = u.ID", sqlSubTotal, sqlTotal)
         If objID > 0 Then
             strSql += String.Format(" AND o.ObjectID = {0}", objID)
         End If

@@ -65,7 +65,7 @@ Partial Public Class ImportExportOperations
         Dim strSQL As String
         Dim strPrefix As String
         Dim intOperationsCount As Integer
-        Dim objTemp
+        Dim nextNumber
 
         ' Брояч по-записите в таблица OperationsRelated
         Dim i As Integer = 0
@@ -189,14 +189,14 @@ Partial Public Class ImportExportOperations
                     End If
 
                     ' Следващия номер на операция от същия вид
-                    objTemp = dbApplication.ExecuteScalar(strSQL)
+                    nextNumber = dbApplication.ExecuteScalar(strSQL)
 
                     ' Проверка дали съществува поне един документ от даден вид или не
-                    If IsDBNull(objTemp) Then
+                    If IsDBNull(nextNumber) Then
                         ' Тази проверка се прави, за да се реши куда да започне броене на Ордерите.
                         intOperationsCount = 1
                     Else
-                        intOperationsCount = CType(objTemp, Integer)
+                        intOperationsCount = CType(nextNumber, Integer)
                     End If
 
                     ' Префикса на документите
