@@ -163,7 +163,7 @@ Partial Public Class ImportExportOperations
                     ' Ако това е сторно или рекламация, намираме следващия свободен номер
                     ' като прибавим обема на двата вида. Същото правим за ПКО и РКО.
                     Dim dOperType As Double = Val(drRelatedOps("operations_OperType"))
-                    If dOperType = 7 OrElse dOperType = 8 Then
+                    If dOperType = Common.CommonModule.TOperType.Transfer OrElse dOperType = Common.CommonModule.TOperType.TransferOut Then
                         ' Сторно и Рекламация
                         operType = CInt(Common.CommonModule.TOperType.Transfer) & "," & CInt(Common.CommonModule.TOperType.TransferOut)
                     ElseIf dOperType = Common.CommonModule.TOperType.WPCashPlus Then
