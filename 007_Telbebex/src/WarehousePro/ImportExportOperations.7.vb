@@ -208,7 +208,7 @@ Partial Public Class ImportExportOperations
                     dbApplication.ExecuteNonQuery(strSQL)
 
                     ' Запис на следващия свободен номер в съответния списък INSERT
-                    If Val(drRelatedOps("operations_OperType")) = 7 Or Val(drRelatedOps("operations_OperType")) = 8 Then
+                    If Val(drRelatedOps("operations_OperType")) = CommonModule.TOperType.Transfer Or Val(drRelatedOps("operations_OperType")) = CommonModule.TOperType.TransferOut Then
                         ' Това е Сторно
                         ' Записваме следващия номер на ордер и за двата вида операции
                         ' Същото за Рекламации
