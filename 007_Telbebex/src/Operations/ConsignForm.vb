@@ -45,7 +45,6 @@ Public Class ConsignForm
         InitConsignControls()
         If m_operation.OperState <> TOperationState.Edit Then
             btnOptions.Visible = True
-            ' #6474
             If Not mnuIncludeVAT.Enabled Then
                 'Setup can change the config after operation is loaded
                 mnuIncludeVAT.Checked = False
@@ -126,7 +125,6 @@ Public Class ConsignForm
         Else
             If m_operation.OperState <> TOperationState.Edit Then
                 btnOptions.Visible = True
-                ' #6474
                 If Not mnuIncludeVAT.Enabled Then
                     'Setup can change the config after operation is loaded
                     mnuIncludeVAT.Checked = False
@@ -220,7 +218,6 @@ Public Class ConsignForm
             End If
         Next
 
-        ' #4667
         If isLotActive Then
             dgLots.ReadOnly = m_operation.Options.ReadOnlyLots
         End If

@@ -458,7 +458,7 @@ Namespace Operations
 			If m_config.Lot Then
 				dt.Rows.Add(Dictionary.GetResource("chbDeleteSourceDoc.Text"), TModifySourceDoc.DeleteSourceDoc)
 			Else
-				'10205 - The option 'Delete source document' should work only in case of a changed document resulting from transformation, based on a lot.
+				'The option 'Delete source document' should work only in case of a changed document resulting from transformation, based on a lot.
 				dt.Rows.Add(Dictionary.GetResource("strDeleteChangeSourceDoc"), TModifySourceDoc.DeleteChangeSourceDoc)
 				dt.Rows.Add(Dictionary.GetResource("strDeleteChangeTransformed"), TModifySourceDoc.DeleteChangeTransformed)
 			End If
