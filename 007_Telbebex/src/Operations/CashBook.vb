@@ -8,7 +8,7 @@ Namespace Operations
     Public Class CashBook
         ''' <summary>
         ''' Ten digits, used to pad document numbers in descriptions and exposed through
-        ''' AcctFormatLenght.
+        ''' AcctFormatLength.
         ''' </summary>
         Private Const acctFormat As String = "0000000000"
         Private m_cashBookData As CommonModule.TCashBook
@@ -200,7 +200,7 @@ Namespace Operations
         ''' <value></value>
         ''' <returns>Returns length of 0000000000 format</returns>
         ''' <remarks></remarks>
-        Public ReadOnly Property AcctFormatLenght() As Integer
+        Public ReadOnly Property AcctFormatLength() As Integer
             Get
                 Return acctFormat.Length
             End Get
@@ -677,26 +677,26 @@ Namespace Operations
         ''' <returns>The array with fields' values</returns>
         ''' <remarks></remarks>
         Private Function ConvertFromStructureToArray(ByVal _structure As Object, ByVal userID As String) As String()
-            Dim intialState() As String = Nothing
+            Dim initialState() As String = Nothing
             Try
                 Dim fields() As System.Reflection.FieldInfo = _structure.GetType().GetFields()
-                ReDim intialState(fields.Length - 1)
+                ReDim initialState(fields.Length - 1)
                 For iCntr As Integer = 0 To fields.Length - 1
                     If Not fields(iCntr).GetValue(Me.m_cashBookData) Is Nothing Then
-                        intialState(iCntr) = fields(iCntr).GetValue(Me.m_cashBookData).ToString
+                        initialState(iCntr) = fields(iCntr).GetValue(Me.m_cashBookData).ToString
                     End If
                     ' The UserID slot is set to the caller's userID when the stored value is "0".
                     ' If a field value is Nothing its slot stays Nothing, and an exception here
                     ' returns the array filled only up to that point.
-                    If iCntr = 7 AndAlso intialState(iCntr).Equals("0") Then
-                        intialState(iCntr) = userID
+                    If iCntr = 7 AndAlso initialState(iCntr).Equals("0") Then
+                        initialState(iCntr) = userID
                     End If
                 Next
             Catch ex As Exception
 
             End Try
 
-            Return intialState
+            Return initialState
         End Function
         ''' <summary>
         '''  Deletes the given cash operation and return True if all goes correct

@@ -90,7 +90,7 @@ Partial Public Class ChooseDocumentForm
   Public ReadOnly Property SelectedDocNumber() As Long
     Get
       ' Until assigned, the field keeps the Long default of 0.
-      Return m_SelectedDocNumer
+      Return m_SelectedDocNumber
     End Get
   End Property
 

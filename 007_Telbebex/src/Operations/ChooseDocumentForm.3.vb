@@ -41,7 +41,7 @@ Partial Public Class ChooseDocumentForm
             Else
                 docDate = CDate(CType(dgView.CurrentRow.DataBoundItem, DataRowView)("DocDate"))
             End If
-            m_SelectedDocNumer = CLng(dgView.CurrentRow.Cells("DocumentNo").Value)
+            m_SelectedDocNumber = CLng(dgView.CurrentRow.Cells("DocumentNo").Value)
             ' When the list has no DocumentType column, m_SelectedDocType keeps its previous
             ' value.
             If dgView.Columns.Contains("DocumentType") Then

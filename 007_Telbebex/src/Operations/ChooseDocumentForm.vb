@@ -40,7 +40,7 @@ Partial Public Class ChooseDocumentForm
     Private m_DocData As Document
     Private m_Accounts() As SelectedAccountDetails
 
-    Private m_SelectedDocNumer As Long
+    Private m_SelectedDocNumber As Long
     Private m_SelectedDocDate As Date
     Private m_SelectedOpertype As TOperType
     Private m_SelectedDocType As Integer

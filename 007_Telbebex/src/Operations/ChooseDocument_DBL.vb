@@ -532,18 +532,18 @@ Public Class ChooseDocument_DBL
 
     Private Function GetConsignationsSQL(isConsignBySupplier As Boolean) As String
         Dim sqlSelect As String
-        Dim consignOpetType1, consignOpetType2, consignOpetType3 As TOperType
+        Dim consignOperType1, consignOperType2, consignOperType3 As TOperType
         Dim intObjectId As Integer
         Dim objectsSQL As String
 
         If isConsignBySupplier Then
-            consignOpetType1 = TOperType.ReceiveConsignationGiving
-            consignOpetType2 = TOperType.ReceiveConsignationAccounting
-            consignOpetType3 = TOperType.ReceiveConsignationReturn
+            consignOperType1 = TOperType.ReceiveConsignationGiving
+            consignOperType2 = TOperType.ReceiveConsignationAccounting
+            consignOperType3 = TOperType.ReceiveConsignationReturn
         Else
-            consignOpetType1 = TOperType.ConsignationGiving
-            consignOpetType2 = TOperType.ConsignationAccounting
-            consignOpetType3 = TOperType.ConsignationReturn
+            consignOperType1 = TOperType.ConsignationGiving
+            consignOperType2 = TOperType.ConsignationAccounting
+            consignOperType3 = TOperType.ConsignationReturn
         End If
 
         intObjectId = config.GetObjectID(dbReplication, True)
@@ -587,7 +587,7 @@ Public Class ChooseDocument_DBL
             " GROUP BY o.SrcDocID, p.Company, obj.Name" +
             " ORDER BY 3 DESC"
 
-        Return String.Format(sqlSelect, CInt(consignOpetType1), CInt(consignOpetType2), CInt(consignOpetType3))
+        Return String.Format(sqlSelect, CInt(consignOperType1), CInt(consignOperType2), CInt(consignOperType3))
     End Function
 
     Private Function GetSalesForMergeSQL() As String

@@ -682,7 +682,7 @@ Public Class ConsignationBase
     ''' given. With no matching operations the open quantity is 0, so only a request of 0 or less
     ''' passes.
     ''' </summary>
-    Protected Function ValidateConsigQttyFromOperations(ByVal consignDocNumer As Integer, ByVal goodID As Integer, ByVal qttyToValidate As Double) As Boolean
+    Protected Function ValidateConsigQttyFromOperations(ByVal consignDocNumber As Integer, ByVal goodID As Integer, ByVal qttyToValidate As Double) As Boolean
         Dim sqlQuery As String = "SELECT SUM(CASE o.OperType - " & If(m_isConsignBySupplier, 41, 15) - 1 & " WHEN 1 THEN 1 WHEN 2 THEN - 1 WHEN 3 THEN - 1 END * Qtty)" +
                                  " FROM operations o WHERE o.OperType IN (?, ?, ?)" +
                                  " AND o.SrcDocID = ? AND o.GoodID = ?"
@@ -692,9 +692,9 @@ Public Class ConsignationBase
 
         If m_isConsignBySupplier = True Then
             ' Order follows the placeholders: the three types, then the document, then the good.
-            args = {41, 42, 43, consignDocNumer, goodID}
+            args = {41, 42, 43, consignDocNumber, goodID}
         Else
-            args = {15, 16, 17, consignDocNumer, goodID}
+            args = {15, 16, 17, consignDocNumber, goodID}
         End If
 
         result = dbOperations.ExecuteScalar(sqlQuery, args)
@@ -712,7 +712,7 @@ Public Class ConsignationBase
     ''' Lot-aware variant: the open quantity is also matched on PriceIn, lot name and lot ID. Both
     ''' sides go through MIRound with the configured quantity decimals before comparing.
     ''' </summary>
-    Protected Function ValidateConsigQttyFromOperations(ByVal consignDocNumer As Integer, ByVal goodID As Integer, ByVal qttyToValidate As Double, _
+    Protected Function ValidateConsigQttyFromOperations(ByVal consignDocNumber As Integer, ByVal goodID As Integer, ByVal qttyToValidate As Double, _
                                                         ByVal lotPrice As Double, ByVal lotName As String, lotID As Integer) As Boolean
         Dim sqlQuery As String
         Dim args() As Object
@@ -733,7 +733,7 @@ Public Class ConsignationBase
         sqlQuery = "SELECT SUM(CASE o.OperType - " & If(m_isConsignBySupplier, 41, 15) - 1 & " WHEN 1 THEN 1 WHEN 2 THEN - 1 WHEN 3 THEN - 1 END * Qtty) FROM operations o" +
                    " WHERE " & consignBySupplierSQLCond +
                    " AND o.SrcDocID = ? AND o.GoodID = ? AND o.PriceIn = ? AND o.Lot = ? AND o.LotID = ?"
-        args = {consignDocNumer, goodID, lotPrice, lotName, lotID}
+        args = {consignDocNumber, goodID, lotPrice, lotName, lotID}
         result = dbOperations.ExecuteScalar(sqlQuery, args)
 
         ' No matching operations counts as 0 open.

@@ -399,22 +399,22 @@ Namespace Operations
 
 			' If every weight is one of the defaults (30, 40, 50, 60), this is taken as no saved
 			' layout. A saved weight that happens to equal one of them counts as a default too.
-			Dim isDefaultWeigth As Boolean = True
+			Dim isDefaultWeight As Boolean = True
 			Dim weights As New List(Of Single)
 			For Each column As DataGridViewColumn In dgView.Columns
 				weights.Add(column.FillWeight)
 				If (column.FillWeight <> 30 AndAlso column.FillWeight <> 40 AndAlso column.FillWeight <> 50 AndAlso column.FillWeight <> 60) Then
-					isDefaultWeigth = False
+					isDefaultWeight = False
 				End If
 			Next
 			'due to the fact that NEW!!! culture will set by default the current OS culture we need to set
 			' the column width manually even though just.
-			If isDefaultWeigth Then
+			If isDefaultWeight Then
 				Dim gridGraphics As Graphics = dgView.CreateGraphics()
 
 				Dim strings As String()
 				Dim currentStr As String
-				Dim lenght As Integer
+				Dim length As Integer
 				Dim maxWidth As Integer
 
 				For Each column As DataGridViewColumn In dgView.Columns
@@ -424,9 +424,9 @@ Namespace Operations
 						' Each header word is measured with 13 pixels of padding, and the widest
 						' word sets the minimum width. A word 60 pixels wide gives a minimum of
 						' 73.
-						lenght = CInt(gridGraphics.MeasureString(currentStr, dgView.ColumnHeadersDefaultCellStyle.Font).Width) + 13
-						If lenght > maxWidth Then
-							maxWidth = lenght
+						length = CInt(gridGraphics.MeasureString(currentStr, dgView.ColumnHeadersDefaultCellStyle.Font).Width) + 13
+						If length > maxWidth Then
+							maxWidth = length
 						End If
 					Next
 					column.MinimumWidth = maxWidth

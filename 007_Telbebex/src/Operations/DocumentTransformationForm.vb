@@ -419,16 +419,16 @@ Partial Public Class DocumentTransformationForm
 
         ' If every weight is still one of the defaults (30, 40, 50 or 60), no saved layout is
         ' assumed, and minimum widths are set so each header word fits.
-        Dim isDefaultColunWeights As Boolean = True
+        Dim isDefaultColumnWeights As Boolean = True
         Dim columnsWeights As New List(Of Single)
         For Each col As DataGridViewColumn In dgView.Columns
             columnsWeights.Add(col.FillWeight)
             If col.FillWeight <> 30.0F AndAlso col.FillWeight <> 40.0F AndAlso col.FillWeight <> 50.0F AndAlso col.FillWeight <> 60.0F Then
-                isDefaultColunWeights = False
+                isDefaultColumnWeights = False
             End If
         Next
 
-        If isDefaultColunWeights Then
+        If isDefaultColumnWeights Then
             For Each col As DataGridViewColumn In dgView.Columns
                 Dim columnMinimumWidth As Integer = 0
                 Dim words() As String = col.HeaderText.Split(" "c)
@@ -949,14 +949,14 @@ Partial Public Class DocumentTransformationForm
                     Permissions = New String() {}
             End Select
 
-            ' Stops at the first denied key; an empty list leaves Permited True.
-            Dim Permited As Boolean = True
+            ' Stops at the first denied key; an empty list leaves Permitted True.
+            Dim Permitted As Boolean = True
             For Each ControlKey As String In Permissions
-                Permited = UserSecurity.Security.GetControlSetting(ControlKey) = PermisionType.Available
-                If Not Permited Then Exit For
+                Permitted = UserSecurity.Security.GetControlSetting(ControlKey) = PermisionType.Available
+                If Not Permitted Then Exit For
             Next
 
-            If Permited Then
+            If Permitted Then
                 Me.DialogResult = DialogResult.OK
             Else
                 MIMessageBox.Show(String.Format(Resources.Dictionary.GetResource("strTransformationDenied"), CObj(cbTransformTo.SelectedItem)), Resources.Dictionary.GetResource("strWarning"))

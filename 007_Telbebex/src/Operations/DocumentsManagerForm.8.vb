@@ -49,7 +49,7 @@ Partial Public Class DocumentsManagerForm
                 Dim deleteSourceDocument As TModifySourceDoc
                 Dim dbValue As Object
                 Dim sqlStr As String
-                Dim isAdvancedPurchese As Boolean
+                Dim isAdvancedPurchase As Boolean
 
                 ' Any dialog that is not a QuickTransformationForm is cast to
                 ' DocumentTransformationForm. Another MIForm type throws InvalidCastException, and
@@ -62,14 +62,14 @@ Partial Public Class DocumentsManagerForm
                     ' the standard dialog takes it from the user.
                     deleteSourceDocument = 0
 
-                    isAdvancedPurchese = CType(frmDocTransform, QuickTransformationForm).IsAdvancedPurchase
+                    isAdvancedPurchase = CType(frmDocTransform, QuickTransformationForm).IsAdvancedPurchase
                 Else 'Стандартно оформяне на документи 
                     SourceDocumentNumbers = CType(frmDocTransform, DocumentTransformationForm).DocNumbers
                     SourceDocumentType = CType(frmDocTransform, DocumentTransformationForm).SourceOperType
                     selectedOperationType = CType(frmDocTransform, DocumentTransformationForm).SelectedOperType
                     deleteSourceDocument =
                         CType(frmDocTransform, DocumentTransformationForm).DeleteSourceDocument
-                    isAdvancedPurchese = CType(frmDocTransform, DocumentTransformationForm).IsAdvancedPurchase
+                    isAdvancedPurchase = CType(frmDocTransform, DocumentTransformationForm).IsAdvancedPurchase
                 End If
 
                 ' One source document dated before the lock date aborts the whole transformation,
@@ -126,10 +126,10 @@ Partial Public Class DocumentsManagerForm
                         frmNewSale.MdiParent = Me.MdiParent
                         frmNewSale.Show()
                     Case TOperType.Delivery 'Доставка
-                        ' isAdvancedPurchese chooses both the operation class and the form class.
+                        ' isAdvancedPurchase chooses both the operation class and the form class.
                         ' The casts when the form is created hold only while both If expressions
                         ' test the same flag.
-                        Dim deliveryBase As operations = If(isAdvancedPurchese,
+                        Dim deliveryBase As operations = If(isAdvancedPurchase,
                                                             New AdvancedPurchase(dbApplication, dbReplication, m_config),
                                                             CType(New Delivery(dbApplication, dbReplication, m_config),
                                                                   operations))
@@ -137,7 +137,7 @@ Partial Public Class DocumentsManagerForm
                         deliveryBase.ModifySourceDoc = deleteSourceDocument
 
                         deliveryBase.LoadOperationFromDatabase(SourceDocumentType, SourceDocumentNumbers)
-                        Dim frmNewDelivery As MIForm = If(isAdvancedPurchese,
+                        Dim frmNewDelivery As MIForm = If(isAdvancedPurchase,
                                                           New AdvancedPurchaseForm(CType(deliveryBase, AdvancedPurchase)),
                                                           CType(New DeliveryForm(CType(deliveryBase, Delivery)), MIForm))
                         frmNewDelivery.MdiParent = Me.MdiParent

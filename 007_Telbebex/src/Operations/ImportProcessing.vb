@@ -160,19 +160,19 @@ Namespace Operations
                                     params = New Object() {goodID}
                                     currentPrice = dbOperations.ExecuteScalar(sqlQuery, params)
 
-                                    Dim newAverangeCost As Double
+                                    Dim newAverageCost As Double
 
                                     ' Averaging only happens when there is existing stock. For
                                     ' example, 10 units at 5 plus 10 units at 7 gives 6. With no
                                     ' stock on hand, the new price is used as it is.
                                     If currentQuantity + credit <> 0 And currentQuantity > 0 Then
 
-                                        newAverangeCost = currentQuantity * currentPrice
-                                        newAverangeCost += credit * newPriceIn
-                                        newAverangeCost /= currentQuantity + operationQuantity
+                                        newAverageCost = currentQuantity * currentPrice
+                                        newAverageCost += credit * newPriceIn
+                                        newAverageCost /= currentQuantity + operationQuantity
 
                                     Else
-                                        newAverangeCost = newPriceIn + newPriceIn2
+                                        newAverageCost = newPriceIn + newPriceIn2
                                     End If
 
                                     ' The extra PriceIn condition only writes the price when it
@@ -180,13 +180,13 @@ Namespace Operations
                                     ' meantime, nothing is updated.
                                     sqlQuery = "UPDATE goods SET PriceIn = ? WHERE ID = ? AND " &
                                        "PriceIn = ?"
-                                    params = New Object() {newAverangeCost, goodID, currentPrice}
+                                    params = New Object() {newAverageCost, goodID, currentPrice}
                                     dbOperations.ExecuteNonQuery(sqlQuery, params)
 
                                     ' Only store rows still at the old price take the new average.
                                     sqlQuery = "UPDATE store SET Price = ? WHERE GoodID = ? " &
                       "AND Price = ?"
-                                    params = New Object() {newAverangeCost, goodID, currentPrice}
+                                    params = New Object() {newAverageCost, goodID, currentPrice}
                                     dbOperations.ExecuteNonQuery(sqlQuery, params)
                                 ' Last sets the extra cost plus the original price on the good and
                                 ' on all of its store rows, without averaging.
