@@ -220,7 +220,6 @@ Namespace Operations
                                         ByVal acct As Long, _
                                         Optional ByVal paymentAction As Common.PaymentAction = Nothing) As String
             Dim opDesc As String
-            Dim docName As String
             Dim desc As String = String.Empty
             ' Only edited and deleted payments get a prefix. Any other action leaves desc empty.
             Select Case paymentAction
@@ -286,8 +285,7 @@ Namespace Operations
                     opDesc = String.Empty
             End Select
             ' The account number is zero-padded to ten digits, so acct 123 gives "0000000123".
-            docName = desc + String.Format("{0} No. {1}, {2}", opDesc, Format(acct, acctFormat), GetPartnerName(operType, acct))
-            Return docName
+            Return desc + String.Format("{0} No. {1}, {2}", opDesc, Format(acct, acctFormat), GetPartnerName(operType, acct))
         End Function
         ''' <summary>
         ''' Procudure for print the document for cash book
