@@ -283,7 +283,7 @@ Public Class ConsignationBase
                         " WHEN 1 THEN 1 WHEN 2 THEN - 1 WHEN 3 THEN - 1 END * Qtty)) > 0.0000001) o"
                 docNum = dbOperations.ExecuteScalar(query, args)
 
-                If CType(docNum, Object) Is Convert.DBNull Then
+                If docNum Is Convert.DBNull Then
                     result = -1
                 Else
                     result = CType(docNum, Integer)
@@ -329,7 +329,7 @@ Public Class ConsignationBase
                         " WHEN 1 THEN 1 WHEN 2 THEN - 1 WHEN 3 THEN - 1 END * Qtty)) > 0.0000001) o"
                 docNum = dbOperations.ExecuteScalar(query, args)
 
-                If CType(docNum, Object) Is Convert.DBNull Then
+                If docNum Is Convert.DBNull Then
                     result = -1
                 Else
                     result = CType(docNum, Integer)
@@ -699,7 +699,7 @@ Public Class ConsignationBase
 
         result = dbOperations.ExecuteScalar(sqlQuery, args)
 
-        If CType(result, Object) Is Convert.DBNull Then
+        If result Is Convert.DBNull Then
             qtty = 0
         Else
             qtty = CommonModule.MIRound(CDbl(CType(result, Decimal)), 3)

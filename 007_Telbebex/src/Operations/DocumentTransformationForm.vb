@@ -959,7 +959,7 @@ Partial Public Class DocumentTransformationForm
             If Permitted Then
                 Me.DialogResult = DialogResult.OK
             Else
-                MIMessageBox.Show(String.Format(Resources.Dictionary.GetResource("strTransformationDenied"), CObj(cbTransformTo.SelectedItem)), Resources.Dictionary.GetResource("strWarning"))
+                MIMessageBox.Show(String.Format(Resources.Dictionary.GetResource("strTransformationDenied"), cbTransformTo.SelectedItem), Resources.Dictionary.GetResource("strWarning"))
             End If
         End If
     End Sub

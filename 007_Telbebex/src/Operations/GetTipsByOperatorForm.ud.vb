@@ -206,14 +206,14 @@ Namespace Operations
                         {
                             CInt(p.Acct),
                             CInt(p.OperType),
-                            CInt(p.PartnerID),
+                            p.PartnerID,
                             p.PaymentDate,
                             tempEndDate,
                             CInt(p.PaymentMode),
-                            CInt(p.PaymentTypeID),
+                            p.PaymentTypeID,
                             p.DebtSum,
-                            CStr(p.TransactionNumber),
-                            CInt(p.UserID),
+                            p.TransactionNumber,
+                            p.UserID,
                             p.ID,
                             p.PaymentSign
                         }
