@@ -115,14 +115,14 @@ Public Class AdvancedPurchase
     ''' <returns>String with the columns that are read only.</returns>
     Public Overrides Function GetReadOnlyColumns() As String()
         ' PriceOut is editable only when the configuration allows sale prices to change.
-        Dim rocs As New List(Of String)
-        rocs.AddRange(New String() {"Code", "Barcode1", "Catalog1", _
+        Dim readOnlyColumns As New List(Of String)
+        readOnlyColumns.AddRange(New String() {"Code", "Barcode1", "Catalog1", _
                                     "RowNumber", "SaleSum", "LastPriceIn", _
                                     "StoreQuantity", "VATPercent"})
         If Not m_config.AllowChangeSalePrice Then
-            rocs.Add("PriceOut")
+            readOnlyColumns.Add("PriceOut")
         End If
-        Return rocs.ToArray()
+        Return readOnlyColumns.ToArray()
     End Function
 
     ''' <summary>

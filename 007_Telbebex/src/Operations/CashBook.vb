@@ -334,7 +334,7 @@ Namespace Operations
         ''' </summary>
         ''' <remarks></remarks>
         Private Sub FillPrintData()
-            Dim capt As String = String.Empty
+            Dim caption As String = String.Empty
             Dim sql As String = String.Empty
             Dim paidSum As Double = 0
             Dim reason As String
@@ -342,29 +342,29 @@ Namespace Operations
             ' By default the registration row flagged IsDefault = -1 is used. A positive object
             ' registration ID replaces this filter below.
             Dim filters As String = " WHERE registration.IsDefault = -1"
-            Dim f As New CashOrdersForm
+            Dim orderForm As New CashOrdersForm
 
             If Me.CashBookData.Sign > 0 Then
                 'В приход
-                capt = Telbebex.Resources.Dictionary.GetResource("strHelpCreditOrder")
+                caption = Telbebex.Resources.Dictionary.GetResource("strHelpCreditOrder")
             Else
                 ' В разход
-                capt = Telbebex.Resources.Dictionary.GetResource("strHelpExpenseOrder")
+                caption = Telbebex.Resources.Dictionary.GetResource("strHelpExpenseOrder")
             End If
 
-            f.Text = capt
-            f.tbCreditReason.Text = Me.CashBookData.Desc
-            f.tbCreditSum.Text = Telbebex.Common.CommonModule.MIRound(Me.CashBookData.Profit, 2).ToString
+            orderForm.Text = caption
+            orderForm.tbCreditReason.Text = Me.CashBookData.Desc
+            orderForm.tbCreditSum.Text = Telbebex.Common.CommonModule.MIRound(Me.CashBookData.Profit, 2).ToString
             ' The date is held as a string. The box shows it in the system short format, while Tag
             ' keeps the raw value that is sent as OrderDate.
-            f.tbDate.Text = CDate(Me.CashBookData.Date).ToString("d", Telbebex.Common.CommonModule.SystemDTFI)
-            f.tbDate.Tag = Me.CashBookData.Date
+            orderForm.tbDate.Text = CDate(Me.CashBookData.Date).ToString("d", Telbebex.Common.CommonModule.SystemDTFI)
+            orderForm.tbDate.Tag = Me.CashBookData.Date
 
             Try
-            f.ShowDialog()
+            orderForm.ShowDialog()
             ' On cancel m_printData is cleared; PrintDocument checks for this and stops without
             ' printing.
-            If f.FormResult <> DialogResult.OK Then
+            If orderForm.FormResult <> DialogResult.OK Then
                 m_printData = Nothing
                 Exit Sub
             End If
@@ -375,8 +375,8 @@ Namespace Operations
             End If
 
             ' A sum that is not numeric is printed as 0.
-            If IsNumeric(f.tbCreditSum.Text) Then
-                paidSum = CDbl(f.tbCreditSum.Text)
+            If IsNumeric(orderForm.tbCreditSum.Text) Then
+                paidSum = CDbl(orderForm.tbCreditSum.Text)
             End If
             ' The '?' placeholders are positional. The value array passed to FillDataset must list
             ' the twelve values in exactly this order.
@@ -398,9 +398,9 @@ Namespace Operations
             ' The reason is taken from the credit or the expense box, depending on the direction
             ' of the entry.
             If Me.CashBookData.Sign > 0 Then
-                reason = f.tbCreditReason.Text
+                reason = orderForm.tbCreditReason.Text
             Else
-                reason = f.tbExpenseReason.Text
+                reason = orderForm.tbExpenseReason.Text
             End If
             ' The amount in words is always written for the absolute value, while OrderTotal keeps
             ' the sign as entered.
@@ -412,48 +412,48 @@ Namespace Operations
 
             ' Blank entries are replaced by a single space, so every text parameter sent to the
             ' query is non-empty.
-            If f.tbAcceptedBy.Text.Trim().Length = 0 Then
-                f.tbAcceptedBy.Text = " "
+            If orderForm.tbAcceptedBy.Text.Trim().Length = 0 Then
+                orderForm.tbAcceptedBy.Text = " "
             End If
-            If f.tbNumber.Text.Trim().Length = 0 Then
-                f.tbNumber.Text = " "
+            If orderForm.tbNumber.Text.Trim().Length = 0 Then
+                orderForm.tbNumber.Text = " "
             End If
-            If f.tbCountingTo.Text.Trim().Length = 0 Then
-                f.tbCountingTo.Text = " "
+            If orderForm.tbCountingTo.Text.Trim().Length = 0 Then
+                orderForm.tbCountingTo.Text = " "
             End If
-            If f.tbIdentityDoc.Text.Trim().Length = 0 Then
-                f.tbIdentityDoc.Text = " "
+            If orderForm.tbIdentityDoc.Text.Trim().Length = 0 Then
+                orderForm.tbIdentityDoc.Text = " "
             End If
-            If f.tbIdentityDocPublishedBy.Text.Trim().Length = 0 Then
-                f.tbIdentityDocPublishedBy.Text = " "
+            If orderForm.tbIdentityDocPublishedBy.Text.Trim().Length = 0 Then
+                orderForm.tbIdentityDocPublishedBy.Text = " "
             End If
-            If f.tbAddress.Text.Trim().Length = 0 Then
-                f.tbAddress.Text = " "
+            If orderForm.tbAddress.Text.Trim().Length = 0 Then
+                orderForm.tbAddress.Text = " "
             End If
-            If f.tbAccountant.Text.Trim().Length = 0 Then
-                f.tbAccountant.Text = " "
+            If orderForm.tbAccountant.Text.Trim().Length = 0 Then
+                orderForm.tbAccountant.Text = " "
             End If
 
             m_printData = New DataSet
             dbReplication.FillDataset(sql, m_printData, _
                                        {"registration"}, _
-                                       {f.tbAcceptedBy.Text, _
+                                       {orderForm.tbAcceptedBy.Text, _
                                        reason, _
                                        paidSum, _
                                        wordsSum, _
-                                       CStr(f.tbDate.Tag), _
-                                       f.tbNumber.Text, _
-                                      f.tbCountingTo.Text, _
-                                      f.tbIdentityDoc.Text, _
-                                      CStr(IIf(f.tbIdentityDocDate.Tag Is Nothing, " ", f.tbIdentityDocDate.Tag)), _
-                                      f.tbIdentityDocPublishedBy.Text, _
-                                       f.tbAddress.Text, _
-                                       f.tbAccountant.Text})
+                                       CStr(orderForm.tbDate.Tag), _
+                                       orderForm.tbNumber.Text, _
+                                      orderForm.tbCountingTo.Text, _
+                                      orderForm.tbIdentityDoc.Text, _
+                                      CStr(IIf(orderForm.tbIdentityDocDate.Tag Is Nothing, " ", orderForm.tbIdentityDocDate.Tag)), _
+                                      orderForm.tbIdentityDocPublishedBy.Text, _
+                                       orderForm.tbAddress.Text, _
+                                       orderForm.tbAccountant.Text})
 
 
             ' The form is disposed only after all its values have been read into the parameters.
             Finally
-                f.Dispose()
+                orderForm.Dispose()
             End Try
         End Sub
         ''' <summary>

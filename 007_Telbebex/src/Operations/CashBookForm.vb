@@ -1033,16 +1033,16 @@ Public Class CashBookForm
     End Sub
 
     Private Function GetFirstDayOfTheWeek(ByVal year As Integer, ByVal week As Integer) As DateTime
-        Dim d As DateTime = DateSerial(year, 1, 4)
-        Dim d2 As DateTime = New DateTime(year, 1, 1)
-        ' d3 is the Monday on or before 4 January. Weekday counts Monday as 1, so adding 1 day and
+        Dim january4 As DateTime = DateSerial(year, 1, 4)
+        Dim january1 As DateTime = New DateTime(year, 1, 1)
+        ' weekOneMonday is the Monday on or before 4 January. Weekday counts Monday as 1, so adding 1 day and
         ' then subtracting Weekday steps back to that Monday.
-        Dim d3 As DateTime = d.AddDays(1).AddDays(-Weekday(d, FirstDayOfWeek.Monday))
+        Dim weekOneMonday As DateTime = january4.AddDays(1).AddDays(-Weekday(january4, FirstDayOfWeek.Monday))
 
-        ' Week 1 starts at d3, and week n starts (n - 1) * 7 days later. d2 cancels out, because
-        ' d2 + k - (d2 - d3) = d3 + k. For example, if 4 January is a Thursday, Weekday gives 4
-        ' and d3 is 1 January, so week 3 starts 14 days later, on 15 January.
-        Return d2.AddDays((week - 1) * 7 - DateDiff(DateInterval.DayOfYear, d3, d2, FirstDayOfWeek.Monday, FirstWeekOfYear.FirstFourDays))
+        ' Week 1 starts at weekOneMonday, and week n starts (n - 1) * 7 days later. january1 cancels out, because
+        ' january1 + k - (january1 - weekOneMonday) = weekOneMonday + k. For example, if 4 January is a Thursday, Weekday gives 4
+        ' and weekOneMonday is 1 January, so week 3 starts 14 days later, on 15 January.
+        Return january1.AddDays((week - 1) * 7 - DateDiff(DateInterval.DayOfYear, weekOneMonday, january1, FirstDayOfWeek.Monday, FirstWeekOfYear.FirstFourDays))
     End Function
 
     Private Function GetLastDayOfTheWeek(ByVal year As Integer, ByVal week As Integer) As DateTime

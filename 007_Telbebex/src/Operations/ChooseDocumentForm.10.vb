@@ -113,12 +113,12 @@ Partial Public Class ChooseDocumentForm
                     If m_Config.DocsByObjects Then
                         sqlCmd = " SELECT TOP 1 InvoiceNumber FROM documents " &
                         " WHERE (OperType = ? OR OperType = ?)" & filter
-                        Dim str As String = CStr(dbApplication.ExecuteScalar(sqlCmd, parameters.ToArray))
+                        Dim invoiceNumber As String = CStr(dbApplication.ExecuteScalar(sqlCmd, parameters.ToArray))
                         ' The found number is used as an operations Acct and goes through CLng. A
                         ' missing row gives an empty string, which fails this test and skips the
                         ' call.
-                        If IsNumeric(str) Then
-                            DeleteInvoiceFromOperations(str, selecteddocumentType)
+                        If IsNumeric(invoiceNumber) Then
+                            DeleteInvoiceFromOperations(invoiceNumber, selecteddocumentType)
                         End If
                         ' sqlCmd was overwritten by the lookup above, so the cancel statement has
                         ' to be built again here.
@@ -169,9 +169,9 @@ Partial Public Class ChooseDocumentForm
                     If m_Config.DocsByObjects Then
                         sqlCmd = " SELECT TOP 1 InvoiceNumber FROM documents " &
                         " WHERE (OperType = ? OR OperType = ?)" & filter
-                        Dim str As String = CStr(dbApplication.ExecuteScalar(sqlCmd, parameters.ToArray))
-                        If IsNumeric(str) Then
-                            DeleteInvoiceFromOperations(str)
+                        Dim invoiceNumber As String = CStr(dbApplication.ExecuteScalar(sqlCmd, parameters.ToArray))
+                        If IsNumeric(invoiceNumber) Then
+                            DeleteInvoiceFromOperations(invoiceNumber)
                         End If
                     End If
                     If m_Config.isRegulation18 Then
@@ -189,9 +189,9 @@ Partial Public Class ChooseDocumentForm
                     If m_Config.DocsByObjects Then
                         sqlCmd = " SELECT TOP 1 InvoiceNumber FROM documents " &
                         " WHERE (OperType = ? OR OperType = ?)" & filter
-                        Dim str As String = CStr(dbApplication.ExecuteScalar(sqlCmd, parameters.ToArray))
-                        If IsNumeric(str) Then
-                            DeleteInvoiceFromOperations(str)
+                        Dim invoiceNumber As String = CStr(dbApplication.ExecuteScalar(sqlCmd, parameters.ToArray))
+                        If IsNumeric(invoiceNumber) Then
+                            DeleteInvoiceFromOperations(invoiceNumber)
                         End If
                     End If
                     If m_Config.isRegulation18 Then
@@ -210,9 +210,9 @@ Partial Public Class ChooseDocumentForm
                     If m_Config.DocsByObjects Then
                         sqlCmd = " SELECT TOP 1 InvoiceNumber FROM documents " &
                         " WHERE (OperType = ? OR OperType = ?)" & filter
-                        Dim str As String = CStr(dbApplication.ExecuteScalar(sqlCmd, parameters.ToArray))
-                        If IsNumeric(str) Then
-                            DeleteInvoiceFromOperations(str)
+                        Dim invoiceNumber As String = CStr(dbApplication.ExecuteScalar(sqlCmd, parameters.ToArray))
+                        If IsNumeric(invoiceNumber) Then
+                            DeleteInvoiceFromOperations(invoiceNumber)
                         End If
                     End If
                     Dim PartID As Integer = CInt(CType(dgView.CurrentRow.DataBoundItem, DataRowView).Item("PartID"))
@@ -253,9 +253,9 @@ Partial Public Class ChooseDocumentForm
                     If m_Config.DocsByObjects Then
                         sqlCmd = " SELECT TOP 1 InvoiceNumber FROM documents " &
                         " WHERE (OperType = ? OR OperType = ?)" & filter
-                        Dim str As String = CStr(dbApplication.ExecuteScalar(sqlCmd, parameters.ToArray))
-                        If IsNumeric(str) Then
-                            DeleteInvoiceFromOperations(str)
+                        Dim invoiceNumber As String = CStr(dbApplication.ExecuteScalar(sqlCmd, parameters.ToArray))
+                        If IsNumeric(invoiceNumber) Then
+                            DeleteInvoiceFromOperations(invoiceNumber)
                         End If
                     End If
                     Dim PartID As Integer = CInt(CType(dgView.CurrentRow.DataBoundItem, DataRowView).Item("PartID"))

@@ -58,8 +58,8 @@ Partial Public Class ChooseDocumentForm
 
     'Търси стойността в колона Field
     Private Sub Find(ByVal Field As String, ByVal searchString As String)
-        Dim PrNew As New DataView(viewData.Table)
-        PrNew.Sort = viewData.Sort
+        Dim searchView As New DataView(viewData.Table)
+        searchView.Sort = viewData.Sort
         Dim searchString2 As String = QualifyRowFilter(searchString)
         ' A leading "[*]" left after qualifying becomes %, so the pattern matches anywhere in the
         ' value. For example, "[*]abc" gives LIKE '%abc%'.
@@ -69,45 +69,45 @@ Partial Public Class ChooseDocumentForm
         If Field = "Document" Then
             ' Document is compared as an unquoted number. This path is reached only after
             ' MI_IsNumber accepts the text.
-            PrNew.RowFilter = Field & " = " & searchString
+            searchView.RowFilter = Field & " = " & searchString
         Else
-            PrNew.RowFilter = Field & " LIKE '" & searchString2 & "%'"
+            searchView.RowFilter = Field & " LIKE '" & searchString2 & "%'"
         End If
 
         ' The first match is taken from a separate view with the same sort and no search filter.
         ' Its full key is then looked up in viewData to move the cursor there.
-        If PrNew.Count > 0 Then
-            SearchArray(0) = PrNew.Item(0)("Document")
+        If searchView.Count > 0 Then
+            SearchArray(0) = searchView.Item(0)("Document")
             If m_ChosenDocumentType = DocumentType.DeliveryForInputControl Then
-                SearchArray(1) = PrNew.Item(0)("DocumentDate")
-                SearchArray(2) = PrNew.Item(0)("InvoiceNumber")
-                SearchArray(3) = PrNew.Item(0)("InvoiceDate")
-                SearchArray(4) = PrNew.Item(0)("Partner")
+                SearchArray(1) = searchView.Item(0)("DocumentDate")
+                SearchArray(2) = searchView.Item(0)("InvoiceNumber")
+                SearchArray(3) = searchView.Item(0)("InvoiceDate")
+                SearchArray(4) = searchView.Item(0)("Partner")
             ElseIf isDeliveryForRomania Then
-                SearchArray(1) = PrNew.Item(0)("InvoiceNumber")
-                SearchArray(2) = PrNew.Item(0)("ExternalInvoiceNumber")
+                SearchArray(1) = searchView.Item(0)("InvoiceNumber")
+                SearchArray(2) = searchView.Item(0)("ExternalInvoiceNumber")
 
-                SearchArray(3) = PrNew.Item(0)("Company")
-                SearchArray(4) = PrNew.Item(0)("ObjectName")
-                SearchArray(5) = PrNew.Item(0)("DocDate")
-                SearchArray(6) = PrNew.Item(0)("OperatorName")
+                SearchArray(3) = searchView.Item(0)("Company")
+                SearchArray(4) = searchView.Item(0)("ObjectName")
+                SearchArray(5) = searchView.Item(0)("DocDate")
+                SearchArray(6) = searchView.Item(0)("OperatorName")
             Else
-                SearchArray(1) = PrNew.Item(0)("Company")
-                SearchArray(2) = PrNew.Item(0)("ObjectName")
-                SearchArray(3) = PrNew.Item(0)("DocDate")
-                SearchArray(4) = PrNew.Item(0)("OperatorName")
+                SearchArray(1) = searchView.Item(0)("Company")
+                SearchArray(2) = searchView.Item(0)("ObjectName")
+                SearchArray(3) = searchView.Item(0)("DocDate")
+                SearchArray(4) = searchView.Item(0)("OperatorName")
             End If
             Dim largeResult As Integer
             Dim objSearchArray As Object() = GetSearchArray()
             largeResult = viewData.Find(objSearchArray)
             ' viewData.Find returns -1 when the key is absent, and then the cursor stays where it
             ' is.
-            If Not largeResult > PrNew.Table.Rows.Count _
+            If Not largeResult > searchView.Table.Rows.Count _
                 And Not largeResult < 0 Then
                 Cm.Position = largeResult
             End If
         End If
-        PrNew.Dispose()
+        searchView.Dispose()
     End Sub
 
     'Търси стойността във всички колони
@@ -162,44 +162,44 @@ Partial Public Class ChooseDocumentForm
     ''' Without a wildcard, LIKE here matches only the whole value.
     ''' </summary>
     Private Sub Find(ByVal Field As String, ByVal Value As Long)
-        Dim PrNew As New DataView(viewData.Table)
-        PrNew.Sort = viewData.Sort
+        Dim searchView As New DataView(viewData.Table)
+        searchView.Sort = viewData.Sort
         If Field = "Document" Then
-            PrNew.RowFilter = Field & " = " & Value
+            searchView.RowFilter = Field & " = " & Value
         Else
             ' The value is quoted as text, so it matches only where the column's text equals the
             ' number as written.
-            PrNew.RowFilter = Field & " LIKE '" & Value & "'"
+            searchView.RowFilter = Field & " LIKE '" & Value & "'"
         End If
 
-        If PrNew.Count > 0 Then
-            SearchArray(0) = PrNew.Item(0)("Document")
+        If searchView.Count > 0 Then
+            SearchArray(0) = searchView.Item(0)("Document")
             If m_ChosenDocumentType = DocumentType.DeliveryForInputControl Then
-                SearchArray(1) = PrNew.Item(0)("DocumentDate")
-                SearchArray(2) = PrNew.Item(0)("InvoiceNumber")
-                SearchArray(3) = PrNew.Item(0)("InvoiceDate")
-                SearchArray(4) = PrNew.Item(0)("Partner")
+                SearchArray(1) = searchView.Item(0)("DocumentDate")
+                SearchArray(2) = searchView.Item(0)("InvoiceNumber")
+                SearchArray(3) = searchView.Item(0)("InvoiceDate")
+                SearchArray(4) = searchView.Item(0)("Partner")
             ElseIf isDeliveryForRomania Then
-                SearchArray(1) = PrNew.Item(0)("InvoiceNumber")
-                SearchArray(2) = PrNew.Item(0)("ExternalInvoiceNumber")
-                SearchArray(3) = PrNew.Item(0)("Company")
-                SearchArray(4) = PrNew.Item(0)("ObjectName")
-                SearchArray(5) = PrNew.Item(0)("DocDate")
-                SearchArray(6) = PrNew.Item(0)("OperatorName")
+                SearchArray(1) = searchView.Item(0)("InvoiceNumber")
+                SearchArray(2) = searchView.Item(0)("ExternalInvoiceNumber")
+                SearchArray(3) = searchView.Item(0)("Company")
+                SearchArray(4) = searchView.Item(0)("ObjectName")
+                SearchArray(5) = searchView.Item(0)("DocDate")
+                SearchArray(6) = searchView.Item(0)("OperatorName")
             Else
-                SearchArray(1) = PrNew.Item(0)("Company")
-                SearchArray(2) = PrNew.Item(0)("ObjectName")
-                SearchArray(3) = PrNew.Item(0)("DocDate")
-                SearchArray(4) = PrNew.Item(0)("OperatorName")
+                SearchArray(1) = searchView.Item(0)("Company")
+                SearchArray(2) = searchView.Item(0)("ObjectName")
+                SearchArray(3) = searchView.Item(0)("DocDate")
+                SearchArray(4) = searchView.Item(0)("OperatorName")
             End If
             Dim largeResult As Integer
             largeResult = viewData.Find(GetSearchArray())
-            If Not largeResult > PrNew.Table.Rows.Count _
+            If Not largeResult > searchView.Table.Rows.Count _
                And Not largeResult < 0 Then
                 Cm.Position = largeResult
             End If
         End If
-        PrNew.Dispose()
+        searchView.Dispose()
     End Sub
 
     ''' <summary>

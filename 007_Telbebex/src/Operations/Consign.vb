@@ -613,26 +613,26 @@ Namespace Operations
 
                     Dim regId As Integer
 
-                    Dim strTest As String = ""
+                    Dim query As String = ""
                     Dim dr As IDataReader
 
                     regId = Config.GetObjectRegID(Config.ActiveUserID)
                     ' A positive registration ID selects that registration; otherwise the one
                     ' marked default (IsDefault = -1) is used.
                     If (regId > 0) Then
-                        strTest = "ID = " & regId
+                        query = "ID = " & regId
                     Else
-                        strTest = "IsDefault = -1"
+                        query = "IsDefault = -1"
                     End If
 
-                    strTest = "SELECT Company, MOL, Bulstat, City, Address, Phone, Fax, Email, " & _
+                    query = "SELECT Company, MOL, Bulstat, City, Address, Phone, Fax, Email, " & _
                               "TaxNo AS VatID, BankCode, BankName, BankAcct AS BankAccount, Note1, Note2, " & _
                               " (SELECT Name FROM users WHERE ID=" & Config.ActiveUserID & ") AS UserName " & _
-                              "FROM registration WHERE " & strTest
+                              "FROM registration WHERE " & query
 
                     ' Company data is read from the replication database, not the operations
                     ' database.
-                    dr = dbReplication.ExecuteReader(strTest)
+                    dr = dbReplication.ExecuteReader(query)
                     Try
 
                     While dr.Read()

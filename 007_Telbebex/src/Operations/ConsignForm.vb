@@ -231,8 +231,8 @@ Public Class ConsignForm
         End If
     End Sub
 
-    Private Sub SetDocNumber(ByVal str As Integer)
-        m_docNumber = str
+    Private Sub SetDocNumber(ByVal docNumber As Integer)
+        m_docNumber = docNumber
     End Sub
 
     Public Function GetCaption() As String

@@ -296,8 +296,8 @@ End Class
 Public Class TotalAmountEventArgs
   Inherits EventArgs
 
-  Sub New(ByVal ttlAmnt As Double)
-    m_totalAmount = ttlAmnt
+  Sub New(ByVal totalAmount As Double)
+    m_totalAmount = totalAmount
   End Sub
 
   Private m_totalAmount As Double

@@ -187,30 +187,30 @@ Namespace Operations
         ''' <returns></returns>
         ''' <remarks></remarks>
         Public Overrides Function GetCaptionText() As String
-            Dim ot As String
+            Dim caption As String
             Select Case OperState
                 Case TOperationState.New, TOperationState.Copy
 
-                    ot = Dictionary.GetResource("strDebitNote")
+                    caption = Dictionary.GetResource("strDebitNote")
                     If m_isBySum Then
                         ' Turkish word order puts the by-sum text first, with a space. Other
                         ' cultures append it directly, with no space.
                         If Threading.Thread.CurrentThread.CurrentUICulture.Name = "tr-TR" Then
-                            ot = Dictionary.GetResource("strNotesBySum") & " " & ot
+                            caption = Dictionary.GetResource("strNotesBySum") & " " & caption
                         Else
-                            ot = ot & Dictionary.GetResource("strNotesBySum")
+                            caption = caption & Dictionary.GetResource("strNotesBySum")
                         End If
                     End If
 
                 Case TOperationState.Edit
                     ' The document number is padded to ten digits, so 42 shows as 0000000042. The
                     ' date uses the short date pattern of SystemDTFI.
-                    ot = Dictionary.GetResource("strEditDebitNoteCaption") & " " & Dictionary.GetResource("strNo") _
+                    caption = Dictionary.GetResource("strEditDebitNoteCaption") & " " & Dictionary.GetResource("strNo") _
                & Format(m_docNumber, "0000000000") & " / " & m_docDate.ToString("d", SystemDTFI)
                 Case Else
-                    ot = Dictionary.GetResource("strDebitNote")
+                    caption = Dictionary.GetResource("strDebitNote")
             End Select
-            Return ot
+            Return caption
         End Function
 
 #End Region
@@ -241,7 +241,7 @@ Namespace Operations
             Dim oldGoodName As String
             Dim oldQuantity As Double
 
-            Dim strobj As New StoreRow
+            Dim updateRow As New StoreRow
 
             goodID = OperationTable.Rows(rowIndex)("GoodID")
             goodName = OperationTable.Rows(rowIndex)("Name")
@@ -272,15 +272,15 @@ Namespace Operations
                             ' difference is taken: old 5 and new 8 withdraws 3.
                             If originalObjectID <> ObjectID OrElse goodID <> oldGoodId Then
 
-                                strobj.rowIndex = rowIndex
-                                strobj.objectID = originalObjectID
-                                strobj.goodID = oldGoodId
-                                strobj.goodName = oldGoodName
-                                strobj.qttyToUpdate = oldQuantity
-                                strobj.storeQtty = storeQtty
-                                strobj.GoodType = CType(OperationTable.Rows(rowIndex)("GoodType", DataRowVersion.Original),
+                                updateRow.rowIndex = rowIndex
+                                updateRow.objectID = originalObjectID
+                                updateRow.goodID = oldGoodId
+                                updateRow.goodName = oldGoodName
+                                updateRow.qttyToUpdate = oldQuantity
+                                updateRow.storeQtty = storeQtty
+                                updateRow.GoodType = CType(OperationTable.Rows(rowIndex)("GoodType", DataRowVersion.Original),
                                  GoodType)
-                                FillUpdateTable(strobj)
+                                FillUpdateTable(updateRow)
                                 newStoreQtty = quantity
                             Else
                                 newStoreQtty = quantity - oldQuantity
@@ -293,31 +293,31 @@ Namespace Operations
                     Case DataRowState.Unchanged
                         If m_operState = TOperationState.Edit Then
                             If originalObjectID <> ObjectID Then
-                                strobj.rowIndex = rowIndex
-                                strobj.objectID = originalObjectID
-                                strobj.goodID = goodID
-                                strobj.goodName = goodName
-                                strobj.qttyToUpdate = quantity
-                                strobj.storeQtty = storeQtty
-                                strobj.GoodType = CType(OperationTable.Rows(rowIndex)("GoodType"),
+                                updateRow.rowIndex = rowIndex
+                                updateRow.objectID = originalObjectID
+                                updateRow.goodID = goodID
+                                updateRow.goodName = goodName
+                                updateRow.qttyToUpdate = quantity
+                                updateRow.storeQtty = storeQtty
+                                updateRow.GoodType = CType(OperationTable.Rows(rowIndex)("GoodType"),
                                  GoodType)
-                                FillUpdateTable(strobj)
+                                FillUpdateTable(updateRow)
                                 newStoreQtty = quantity
                             End If
 
                         End If
                 End Select
 
-                strobj.rowIndex = rowIndex
-                strobj.objectID = ObjectID
-                strobj.goodID = goodID
-                strobj.goodName = goodName
+                updateRow.rowIndex = rowIndex
+                updateRow.objectID = ObjectID
+                updateRow.goodID = goodID
+                updateRow.goodName = goodName
                 ' The sign is flipped because a debit note removes stock. This final entry is
                 ' always queued, and it carries zero when nothing changed.
-                strobj.qttyToUpdate = -newStoreQtty
-                strobj.storeQtty = storeQtty
-                strobj.GoodType = CType(OperationTable.Rows(rowIndex)("GoodType"), GoodType)
-                FillUpdateTable(strobj)
+                updateRow.qttyToUpdate = -newStoreQtty
+                updateRow.storeQtty = storeQtty
+                updateRow.GoodType = CType(OperationTable.Rows(rowIndex)("GoodType"), GoodType)
+                FillUpdateTable(updateRow)
             Else
                 Dim priceIn As Double
                 ' The lot price is taken per base unit, for example PriceIn 120 with Ratio 12
@@ -354,18 +354,18 @@ Namespace Operations
                             If originalObjectID <> ObjectID OrElse goodID <> oldGoodId OrElse oldLotName <> lotName OrElse oldPriceIn <> priceIn OrElse
                oldLotID <> lotID Then
 
-                                strobj.rowIndex = rowIndex
-                                strobj.objectID = originalObjectID
-                                strobj.goodID = oldGoodId
-                                strobj.goodName = oldGoodName
-                                strobj.qttyToUpdate = oldQuantity
-                                strobj.lotName = oldLotName
-                                strobj.lotPrice = oldPriceIn
-                                strobj.lotID = oldLotID
-                                strobj.storeQtty = storeQtty
-                                strobj.GoodType = CType(OperationTable.Rows(rowIndex)("GoodType", DataRowVersion.Original),
+                                updateRow.rowIndex = rowIndex
+                                updateRow.objectID = originalObjectID
+                                updateRow.goodID = oldGoodId
+                                updateRow.goodName = oldGoodName
+                                updateRow.qttyToUpdate = oldQuantity
+                                updateRow.lotName = oldLotName
+                                updateRow.lotPrice = oldPriceIn
+                                updateRow.lotID = oldLotID
+                                updateRow.storeQtty = storeQtty
+                                updateRow.GoodType = CType(OperationTable.Rows(rowIndex)("GoodType", DataRowVersion.Original),
                                  GoodType)
-                                FillUpdateTable(strobj)
+                                FillUpdateTable(updateRow)
                                 newStoreQtty = quantity
                             Else
                                 newStoreQtty = quantity - oldQuantity
@@ -375,35 +375,35 @@ Namespace Operations
                         If m_operState = TOperationState.Edit Then
                             If originalObjectID <> ObjectID Then
 
-                                strobj.rowIndex = rowIndex
-                                strobj.objectID = originalObjectID
-                                strobj.goodID = goodID
-                                strobj.goodName = goodName
-                                strobj.qttyToUpdate = quantity
-                                strobj.lotName = lotName
-                                strobj.lotPrice = priceIn
-                                strobj.lotID = lotID
-                                strobj.storeQtty = storeQtty
-                                strobj.GoodType = CType(OperationTable.Rows(rowIndex)("GoodType"),
+                                updateRow.rowIndex = rowIndex
+                                updateRow.objectID = originalObjectID
+                                updateRow.goodID = goodID
+                                updateRow.goodName = goodName
+                                updateRow.qttyToUpdate = quantity
+                                updateRow.lotName = lotName
+                                updateRow.lotPrice = priceIn
+                                updateRow.lotID = lotID
+                                updateRow.storeQtty = storeQtty
+                                updateRow.GoodType = CType(OperationTable.Rows(rowIndex)("GoodType"),
                                 GoodType)
-                                FillUpdateTable(strobj)
+                                FillUpdateTable(updateRow)
                                 newStoreQtty = quantity
 
                             End If
                         End If
                 End Select
 
-                strobj.rowIndex = rowIndex
-                strobj.objectID = ObjectID
-                strobj.goodID = goodID
-                strobj.goodName = goodName
-                strobj.qttyToUpdate = -newStoreQtty
-                strobj.lotName = lotName
-                strobj.lotPrice = priceIn
-                strobj.lotID = lotID
-                strobj.storeQtty = storeQtty
-                strobj.GoodType = CType(OperationTable.Rows(rowIndex)("GoodType"), GoodType)
-                FillUpdateTable(strobj)
+                updateRow.rowIndex = rowIndex
+                updateRow.objectID = ObjectID
+                updateRow.goodID = goodID
+                updateRow.goodName = goodName
+                updateRow.qttyToUpdate = -newStoreQtty
+                updateRow.lotName = lotName
+                updateRow.lotPrice = priceIn
+                updateRow.lotID = lotID
+                updateRow.storeQtty = storeQtty
+                updateRow.GoodType = CType(OperationTable.Rows(rowIndex)("GoodType"), GoodType)
+                FillUpdateTable(updateRow)
             End If
         End Sub
 

@@ -574,35 +574,35 @@ Partial Public Class DocumentTransformationForm
     ''' second DataView with the same sort carries the RowFilter, so viewData keeps its own filter.
     ''' </summary>
     Private Sub Find(ByVal Field As String, ByVal Value As String)
-        Dim cnt As DataView
+        Dim searchView As DataView
         Dim pos As Integer
 
         ' Makes a copy of the viewData DataView.
-        cnt = New DataView(viewData.Table)
+        searchView = New DataView(viewData.Table)
         ' Sort the second DataView identically.
-        cnt.Sort = viewData.Sort
+        searchView.Sort = viewData.Sort
         ' Set Rowfilter
 
-        If cnt.Table.Columns(Field).DataType.FullName = "System.Int32" Then
+        If searchView.Table.Columns(Field).DataType.FullName = "System.Int32" Then
             ' Int32 columns are compared unquoted, so Value must be numeric. Types other than
             ' Int32 and String get no filter, and the first row in sort order is taken.
-            cnt.RowFilter = Field & "=" & Value
-        ElseIf cnt.Table.Columns(Field).DataType.FullName = "System.String" Then
+            searchView.RowFilter = Field & "=" & Value
+        ElseIf searchView.Table.Columns(Field).DataType.FullName = "System.String" Then
             ' Prefix match: "Ab" becomes Company LIKE 'Ab%'.
-            cnt.RowFilter = Field & " LIKE '" & QualifyRowFilter(Value) & "%'"
+            searchView.RowFilter = Field & " LIKE '" & QualifyRowFilter(Value) & "%'"
         End If
 
-        If cnt.Count > 0 Then
-            SearchArray(0) = cnt(0).Item("Acct")
-            SearchArray(1) = cnt(0).Item("Company")
-            SearchArray(2) = cnt(0).Item("DocDate")
-            SearchArray(3) = cnt(0).Item("OperatorName")
-            SearchArray(4) = cnt(0).Item("Total")
+        If searchView.Count > 0 Then
+            SearchArray(0) = searchView(0).Item("Acct")
+            SearchArray(1) = searchView(0).Item("Company")
+            SearchArray(2) = searchView(0).Item("DocDate")
+            SearchArray(3) = searchView(0).Item("OperatorName")
+            SearchArray(4) = searchView(0).Item("Total")
             ' Acquire the corresponding index in viewData.
             pos = viewData.Find(Me.GetSearchArray())
 
             ' Find returns -1 when no row has that key, and the position is left unchanged.
-            If (pos <= cnt.Table.Rows.Count) And (pos >= 0) Then
+            If (pos <= searchView.Table.Rows.Count) And (pos >= 0) Then
                 Cm.Position = pos
             End If
         End If
