@@ -256,7 +256,7 @@ Partial Public Class DocumentsManagerForm
         ' Returning True means the document belongs to a different object than this workstation
         ' while the restriction level is Forbidden. The warning has already been shown at that
         ' point.
-        If CheckObjectRestricttion(Acct, OperType, True) Then
+        If CheckObjectRestriction(Acct, OperType, True) Then
             Exit Sub
         End If
 
@@ -343,10 +343,10 @@ Partial Public Class DocumentsManagerForm
     ''' <param name="currentAcct">Номер на документ</param>
     ''' <param name="showWarningMessage">Показва frmWarning при забранен обект</param>
     ''' <returns>Ако е true се забранява, ако е false не прави нищо.</returns>
-    Private Function CheckObjectRestricttion(currentAcct As Long, currentOpertype As TOperType, Optional showWarningMessage As Boolean = True) As Boolean
+    Private Function CheckObjectRestriction(currentAcct As Long, currentOpertype As TOperType, Optional showWarningMessage As Boolean = True) As Boolean
         ' Only the Forbidden level blocks. At Hide or None the function returns False, whatever
         ' object the document belongs to.
-        If ObjectRestricttion() = ObjectRestrict.Forbidden Then
+        If ObjectRestriction() = ObjectRestrict.Forbidden Then
             Dim conObjID = m_config.GetObjectID(dbApplication, True)
             ' TOP 1 is used because each document row carries the same ObjectID. This takes the
             ' first one.
@@ -360,7 +360,7 @@ Partial Public Class DocumentsManagerForm
         Return False
     End Function
 
-    Private Function ObjectRestricttion() As ObjectRestrict
+    Private Function ObjectRestriction() As ObjectRestrict
         ' Object 0 means the workstation has no object, so nothing is restricted. On a server
         ' database a document from another object is forbidden, and on any other database type it
         ' is only hidden.
