@@ -149,22 +149,22 @@ Public Class AdvancedPurchase
     ''' </summary>
     ''' <returns>String containing the expression.</returns>
     Protected Function GetExpressionPriceIn() As String
-        Dim s As String
+        Dim expression As String
         ' Each case is the inverse of the DisplaySum formula for the same discount mode in
         ' FillSpecificDataInOperationRow.
         Select Case Me.discountMode
             Case Configuration.TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                 ' Quantity 0 or a 100% discount gives 0 instead of dividing by zero. Example: a
                 ' total of 90 with quantity 2 and a 10% discount gives 90*100/(2*90) = 50.
-                s = "IIF(Quantity = 0 OR Discount = 100, 0, (DisplaySum * 100) / (Quantity * (100 - Discount)))"
+                expression = "IIF(Quantity = 0 OR Discount = 100, 0, (DisplaySum * 100) / (Quantity * (100 - Discount)))"
             Case Configuration.TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                 ' Example: a total of 100 with quantity 2 and a 25% discount gives 100*125/200 =
                 ' 62.5.
-                s = "IIF(Quantity = 0, 0, (DisplaySum * (100 + Discount)) / (Quantity * 100))"
+                expression = "IIF(Quantity = 0, 0, (DisplaySum * (100 + Discount)) / (Quantity * 100))"
             Case Else
-                s = "IIF(Quantity = 0, 0, DisplaySum / Quantity)"
+                expression = "IIF(Quantity = 0, 0, DisplaySum / Quantity)"
         End Select
-        Return s
+        Return expression
     End Function
 
     ''' <summary>

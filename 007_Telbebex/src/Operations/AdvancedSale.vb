@@ -133,11 +133,11 @@ Public Class AdvancedSale
         ' A partner change re-rates rows already entered, e.g. a first group of 9 sets VATValue
         ' 0.09 on each row.
         For Each dr As DataRow In OperationTable.Rows
-            Dim odNewOpData As OperationData = GetOperationRow(dr)
-            odNewOpData.VATValue = CType(OSSVATGroups.Item(0)("VATPercent"), Double) / 100
-            odNewOpData.OSSVATPercent = CType(OSSVATGroups.Item(0)("VATPercent"), Double)
-            odNewOpData.OSSVATName = CType(OSSVATGroups.Item(0)("Name"), String)
-            ModifyOperationRow(odNewOpData, dr)
+            Dim opData As OperationData = GetOperationRow(dr)
+            opData.VATValue = CType(OSSVATGroups.Item(0)("VATPercent"), Double) / 100
+            opData.OSSVATPercent = CType(OSSVATGroups.Item(0)("VATPercent"), Double)
+            opData.OSSVATName = CType(OSSVATGroups.Item(0)("Name"), String)
+            ModifyOperationRow(opData, dr)
         Next
 
 

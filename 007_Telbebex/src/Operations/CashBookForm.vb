@@ -1686,7 +1686,7 @@ Public Class CashBookForm
     Private Sub FillLocations()
         Dim ds As DataSet = New DataSet()
         Dim I As Integer
-        Dim s As String
+        Dim query As String
         Dim IDLastDefault As Integer
 
         cbObjects.Items.Clear()
@@ -1695,8 +1695,8 @@ Public Class CashBookForm
         IDLastDefault = m_CashBook.Config.GetObjectID(m_CashBook.DatabaseApplication, True)
 
         Try
-            s = "SELECT ID, Name FROM objects WHERE Deleted = 0 ORDER BY IsVeryUsed, Name"
-            ds = m_CashBook.DatabaseApplication.ExecuteDataset(s)
+            query = "SELECT ID, Name FROM objects WHERE Deleted = 0 ORDER BY IsVeryUsed, Name"
+            ds = m_CashBook.DatabaseApplication.ExecuteDataset(query)
             For I = 0 To ds.Tables(0).Rows.Count - 1
                 cbObjects.Items.Add(New ComboItem(CInt(ds.Tables(0).Rows(I)(0)), CStr(ds.Tables(0).Rows(I)(1)), ""))
                 If IDLastDefault <> 0 AndAlso IDLastDefault = CInt(ds.Tables(0).Rows(I)(0)) Then
@@ -1725,7 +1725,7 @@ Public Class CashBookForm
     Private Sub FillUsers()
         Dim ds As DataSet = New DataSet()
         Dim I As Integer
-        Dim s As String
+        Dim query As String
         Dim IDLastDefault As Integer
 
         cbUsers.Items.Clear()
@@ -1736,8 +1736,8 @@ Public Class CashBookForm
         IDLastDefault = m_CashBook.Config.GetObjectID(m_CashBook.DatabaseApplication, True)
 
         Try
-            s = "SELECT ID, Name FROM users WHERE Deleted = 0 ORDER BY IsVeryUsed, Name"
-            ds = m_CashBook.DatabaseApplication.ExecuteDataset(s)
+            query = "SELECT ID, Name FROM users WHERE Deleted = 0 ORDER BY IsVeryUsed, Name"
+            ds = m_CashBook.DatabaseApplication.ExecuteDataset(query)
             For I = 0 To ds.Tables(0).Rows.Count - 1
                 cbUsers.Items.Add(New ComboItem(CInt(ds.Tables(0).Rows(I)(0)), CStr(ds.Tables(0).Rows(I)(1)), ""))
                 If IDLastDefault <> 0 AndAlso CInt(ds.Tables(0).Rows(I)(0)) = m_CashBook.Config.ActiveUserID Then

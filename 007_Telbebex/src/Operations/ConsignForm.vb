@@ -111,10 +111,10 @@ Public Class ConsignForm
     End Sub
 
     Private Function IsLastPurchase(ByVal docNumber As Integer) As Boolean
-        Dim sel As String = "SELECT ID FROM operations WHERE (OperType = ? OR OperType = ?) AND Acct > ?"
+        Dim query As String = "SELECT ID FROM operations WHERE (OperType = ? OR OperType = ?) AND Acct > ?"
         ' ExecuteScalar returns Nothing when no row matches. The result is therefore True when no
         ' purchase or consign in any object has a higher Acct.
-        Return m_operation.DatabaseApplication.ExecuteScalar(sel, CInt(TOperType.Delivery), CInt(TOperType.ReceiveConsignationGiving), docNumber) Is Nothing
+        Return m_operation.DatabaseApplication.ExecuteScalar(query, CInt(TOperType.Delivery), CInt(TOperType.ReceiveConsignationGiving), docNumber) Is Nothing
     End Function
 
     Protected Overrides Sub OnOperationsFormLoad()

@@ -185,9 +185,9 @@ Public Class LotForm
 
     Private Sub dgView_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles dgView.KeyDown
         Dim searchResult As Integer
-        Dim s As String = String.Empty
-        If OperationsModule.IsBarcodeDetected(e.KeyCode, s) AndAlso barcodeScanMode Then
-            searchResult = Find(s)
+        Dim barcode As String = String.Empty
+        If OperationsModule.IsBarcodeDetected(e.KeyCode, barcode) AndAlso barcodeScanMode Then
+            searchResult = Find(barcode)
             If searchResult > -1 Then
                 ' A scanned barcode replaces the found lot's quantity with weightQtty; it does not
                 ' add to it.
