@@ -1117,16 +1117,16 @@ Namespace Operations
         End Function
 
         Public Overrides Function GetReadOnlyColumns() As String()
-            Dim strResult As New List(Of String)()
+            Dim readOnlyColumns As New List(Of String)()
 
             ' add default readonly columns
-            strResult.AddRange( _
+            readOnlyColumns.AddRange( _
                 New String() {"Code", "Barcode1", "Catalog1", "RowNumber", "DisplaySum", "StoreQuantity"})
 
             ' Lot names are locked only when giving goods with lots active, because those lots
             ' come from the store.
             If IsLotsActive AndAlso OperType = TOperType.ConsignationGiving Then
-                strResult.Add("LotName")
+                readOnlyColumns.Add("LotName")
             End If
 
             ' if we are editing the doc
@@ -1134,17 +1134,17 @@ Namespace Operations
             If m_operState = TOperationState.Edit Then
                 ' In a saved document, goods, prices, discount and currency are locked, and only
                 ' quantities remain editable.
-                strResult.AddRange( _
+                readOnlyColumns.AddRange( _
                      New String() {"Name", "Measure", "PriceIn", "PriceOut", "Discount", "Currency", "ConsigPrice"})
             End If
 
             ' The sale price is locked whenever the configuration forbids changing it, even if it
             ' is already in the list.
             If Not m_config.AllowChangeSalePrice Then
-                strResult.Add("PriceOut")
+                readOnlyColumns.Add("PriceOut")
             End If
 
-            Return strResult.ToArray()
+            Return readOnlyColumns.ToArray()
         End Function
 
         Private Function GetConsigPriceExpression() As String
