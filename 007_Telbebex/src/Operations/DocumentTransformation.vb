@@ -84,10 +84,10 @@ Namespace Operations
 
 #Region "Functions and Subs"
 
-		Private Sub FillCombo(ByRef cmb As Controls.MIComboBox, ByVal ParamArray ind() As CommonModule.TOperType)
+		Private Sub FillCombo(ByRef cmb As Controls.MIComboBox, ByVal ParamArray operTypes() As CommonModule.TOperType)
 			Dim itemIndex As Integer
-			For itemIndex = 0 To ind.GetLength(0) - 1
-				Select Case ind(itemIndex)
+			For itemIndex = 0 To operTypes.GetLength(0) - 1
+				Select Case operTypes(itemIndex)
 					Case CommonModule.TOperType.OPER_DELIVERY
 						cmb.Items.Add(Dictionary.GetResource("strDeliveryOp"))
 						' Only the target list gets the advanced purchase entry, placed right

@@ -126,9 +126,9 @@ Partial Public Class DocumentTransformationForm
     ''' same resource strings, so a new type needs a case in all three places. Items follow the
     ''' argument order, and saved SelectedIndex values refer to that order.
     ''' </summary>
-    Private Sub FillCombo(ByRef cmb As MIComboBox, ByVal ParamArray ind() As TOperType)
-        For i As Integer = 0 To ind.GetLength(0) - 1
-            Select Case ind(i)
+    Private Sub FillCombo(ByRef cmb As MIComboBox, ByVal ParamArray operTypes() As TOperType)
+        For i As Integer = 0 To operTypes.GetLength(0) - 1
+            Select Case operTypes(i)
                 Case TOperType.Delivery
                     cmb.Items.Add(Resources.Dictionary.GetResource("strDeliveryOp"))
                     ' For the target combo, Delivery adds two entries, plain delivery and advanced
