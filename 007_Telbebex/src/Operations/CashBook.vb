@@ -637,13 +637,13 @@ Namespace Operations
             If Not String.IsNullOrEmpty(message) Then
                 ' The entry holds host name, IP address, the edit caption, the third captured
                 ' field's initial value and the list of changes.
-                Dim temp As String
-                temp = String.Format("{0} ({1}) - {2} ({3}) - {4}", Net.Dns.GetHostName, _
+                Dim logEntry As String
+                logEntry = String.Format("{0} ({1}) - {2} ({3}) - {4}", Net.Dns.GetHostName, _
                                                    CommonModule.GetComputerIP, _
                                                    Resources.Dictionary.GetResource("strHelpCashBookEdit"), _
                                                     m_initialState(2), _
                                                    message)
-                dataBase.ApplicationLog(temp, Me.Config.ActiveUserID)
+                dataBase.ApplicationLog(logEntry, Me.Config.ActiveUserID)
             End If
         End Sub
         ''' <summary>

@@ -333,7 +333,7 @@ Namespace Operations
 		Protected Overrides Function GetDataForOperation(ByRef tblImport As ImportOperationTable, Optional ByVal checkPurchasePrice As Boolean = False) As ArrayList
 			Dim result As New ArrayList
 
-			Dim temp As InputControlOperationData
+			Dim rowData As InputControlOperationData
 
 			Dim initialized As Boolean = False
 			For Each curRow As ImportOperationRow In tblImport.Rows
@@ -354,51 +354,51 @@ Namespace Operations
 				End If
 
 				' Fill the operation row data
-				temp = New InputControlOperationData
-				temp.GoodID = curRow.ItemID
-				temp.Code = CStr(Me.dbReplication.ExecuteScalar("SELECT Code FROM goods WHERE ID = ?", New Object() {curRow.ItemID})).Trim()
-				temp.Barcode1 = CStr(Me.dbReplication.ExecuteScalar("SELECT Barcode1 FROM goods WHERE ID = ?", New Object() {curRow.ItemID})).Trim()
-				temp.Catalog1 = CStr(Me.dbReplication.ExecuteScalar("SELECT Catalog1 FROM goods WHERE ID = ?", New Object() {curRow.ItemID})).Trim()
-				temp.Name = CStr(Me.dbReplication.ExecuteScalar("SELECT Name FROM goods WHERE ID = ?", New Object() {curRow.ItemID})).Trim()
-				temp.Measure = CStr(Me.dbReplication.ExecuteScalar("SELECT Measure1 FROM goods WHERE ID = ?", New Object() {curRow.ItemID})).Trim()
-				temp.ItemRatio = CDbl(Me.dbReplication.ExecuteScalar("SELECT [Ratio] FROM goods WHERE ID = ?", New Object() {curRow.ItemID}))
-				temp.Quantity = curRow.Quantity
+				rowData = New InputControlOperationData
+				rowData.GoodID = curRow.ItemID
+				rowData.Code = CStr(Me.dbReplication.ExecuteScalar("SELECT Code FROM goods WHERE ID = ?", New Object() {curRow.ItemID})).Trim()
+				rowData.Barcode1 = CStr(Me.dbReplication.ExecuteScalar("SELECT Barcode1 FROM goods WHERE ID = ?", New Object() {curRow.ItemID})).Trim()
+				rowData.Catalog1 = CStr(Me.dbReplication.ExecuteScalar("SELECT Catalog1 FROM goods WHERE ID = ?", New Object() {curRow.ItemID})).Trim()
+				rowData.Name = CStr(Me.dbReplication.ExecuteScalar("SELECT Name FROM goods WHERE ID = ?", New Object() {curRow.ItemID})).Trim()
+				rowData.Measure = CStr(Me.dbReplication.ExecuteScalar("SELECT Measure1 FROM goods WHERE ID = ?", New Object() {curRow.ItemID})).Trim()
+				rowData.ItemRatio = CDbl(Me.dbReplication.ExecuteScalar("SELECT [Ratio] FROM goods WHERE ID = ?", New Object() {curRow.ItemID}))
+				rowData.Quantity = curRow.Quantity
 				' An imported purchase price is used only when checkPurchasePrice is set and the
 				' row has one. Otherwise the good's stored PriceIn is used.
 				If checkPurchasePrice AndAlso curRow.PriceIn.HasValue Then
-					temp.PriceIn = curRow.PriceIn.Value
+					rowData.PriceIn = curRow.PriceIn.Value
 				Else
-					temp.PriceIn = CDbl(Me.dbReplication.ExecuteScalar("SELECT PriceIn FROM goods WHERE ID = ?", New Object() {curRow.ItemID}))
+					rowData.PriceIn = CDbl(Me.dbReplication.ExecuteScalar("SELECT PriceIn FROM goods WHERE ID = ?", New Object() {curRow.ItemID}))
 				End If
 
 				' Custom price
 				If curRow.PriceOut.HasValue Then
-					temp.PriceOut = curRow.PriceOut.Value
+					rowData.PriceOut = curRow.PriceOut.Value
 				Else
-					temp.PriceOut = CDbl(Me.dbReplication.ExecuteScalar("SELECT PriceOut2 FROM goods WHERE ID = ?", New Object() {curRow.ItemID}))
+					rowData.PriceOut = CDbl(Me.dbReplication.ExecuteScalar("SELECT PriceOut2 FROM goods WHERE ID = ?", New Object() {curRow.ItemID}))
 				End If
 
 				' The VAT group stores a percentage, so 20 becomes 0.2.
-				temp.VATValue = CDbl(Me.dbReplication.ExecuteScalar("SELECT (vatgroups.VATValue / 100) FROM vatgroups, goods WHERE goods.ID = ? AND goods.TaxGroup = vatgroups.ID", New Object() {curRow.ItemID}))
-				temp.Discount = 0
+				rowData.VATValue = CDbl(Me.dbReplication.ExecuteScalar("SELECT (vatgroups.VATValue / 100) FROM vatgroups, goods WHERE goods.ID = ? AND goods.TaxGroup = vatgroups.ID", New Object() {curRow.ItemID}))
+				rowData.Discount = 0
 				' Imported rows are always in currency 1 at rate 1.
-				temp.CurrencyID = 1
-				temp.CurrencyRate = 1
-				temp.Currency = CStr(Me.dbReplication.ExecuteScalar("SELECT [Currency] FROM currencies WHERE ID = 1")).Trim()
-				temp.Lot = curRow.Lot
-				temp.LotID = curRow.LotID
+				rowData.CurrencyID = 1
+				rowData.CurrencyRate = 1
+				rowData.Currency = CStr(Me.dbReplication.ExecuteScalar("SELECT [Currency] FROM currencies WHERE ID = 1")).Trim()
+				rowData.Lot = curRow.Lot
+				rowData.LotID = curRow.LotID
 
 				' Load additional data
 				Dim result2 As Object = Me.dbReplication.ExecuteScalar("SELECT EndDate FROM Lots WHERE ID = ?", New Object() {curRow.LotID})
 				' A lot with no end date gets DateTime.MinValue instead of DBNull.
-				temp.EndDate = If(IsDBNull(result2), DateTime.MinValue, CDate(result2))
-				temp.SerialNo = CStr(Me.dbReplication.ExecuteScalar("SELECT SerialNo FROM Lots WHERE ID = ?", New Object() {curRow.LotID})).Trim()
+				rowData.EndDate = If(IsDBNull(result2), DateTime.MinValue, CDate(result2))
+				rowData.SerialNo = CStr(Me.dbReplication.ExecuteScalar("SELECT SerialNo FROM Lots WHERE ID = ?", New Object() {curRow.LotID})).Trim()
 				' Location and Manufacturer share the single lots.Location column: the first 127
 				' characters are the location and the last 127 are the manufacturer. A
 				' 254-character value splits cleanly. A 10-character value comes back as the same
 				' 10 characters in both fields.
-				temp.Location = CStr(Me.dbReplication.ExecuteScalar("SELECT LEFT(Location, 127) FROM Lots WHERE ID = ?", New Object() {curRow.LotID})).Trim()
-				temp.Manufacturer = CStr(Me.dbReplication.ExecuteScalar("SELECT RIGHT(Location, 127) FROM Lots WHERE ID = ?", New Object() {curRow.LotID})).Trim()
+				rowData.Location = CStr(Me.dbReplication.ExecuteScalar("SELECT LEFT(Location, 127) FROM Lots WHERE ID = ?", New Object() {curRow.LotID})).Trim()
+				rowData.Manufacturer = CStr(Me.dbReplication.ExecuteScalar("SELECT RIGHT(Location, 127) FROM Lots WHERE ID = ?", New Object() {curRow.LotID})).Trim()
 
 				' Note is read only when the source is another input control. For that type,
 				' InsertOperationData writes DocType into Note, so this restores the previous
@@ -406,21 +406,21 @@ Namespace Operations
 				If curRow.OperType = CommonModule.TOperType.InputControl Then
 					'Document field "Note"
 					result2 = Me.dbReplication.ExecuteScalar("SELECT [Note] FROM operations WHERE Acct = ? AND OperType = ?", New Object() {curRow.DocNumber, curRow.OperType})
-					temp.DocType = If(IsDBNull(result2), " ", CStr(result2))
+					rowData.DocType = If(IsDBNull(result2), " ", CStr(result2))
 				Else
-					temp.DocType = " "
+					rowData.DocType = " "
 				End If
 				' After the loop, m_DocType holds the last row's DocType. New and blank rows fall
 				' back to this value.
-				Me.m_DocType = temp.DocType
+				Me.m_DocType = rowData.DocType
 
 				'Getting the DateTime data
 				If curRow.UserRealTime Is Nothing Then
-					temp.UserRealTime = DateTime.Now
+					rowData.UserRealTime = DateTime.Now
 				Else
-					temp.UserRealTime = CDate(curRow.UserRealTime)
+					rowData.UserRealTime = CDate(curRow.UserRealTime)
 				End If
-				result.Add(temp)
+				result.Add(rowData)
 			Next
 
 			Return result
@@ -479,7 +479,7 @@ Namespace Operations
 				query = "SELECT operations.PartnerID AS PartnerID, operations.ObjectID AS ObjectID, operations.OperatorID AS OperatorID," & ControlChars.CrLf & " partners.Company AS PartnerCompany, objects.Name AS ObjectName, users.Name AS OperatorName,operations.Qtty AS Quantity," & ControlChars.CrLf & " operations.GoodID AS GoodID, goods.Code AS GoodCode, goods.Barcode1 AS [Barcode], goods.Catalog1 AS [Catalog]," & ControlChars.CrLf & " goods.Name AS GoodName, goods.Measure1 AS GoodMeasure, operations.Lot AS LotName, operations.LotID AS LotID," & ControlChars.CrLf & " lots.EndDate AS EndDate," & selectSerialNumber & selectLocation & selectManufacturer & ControlChars.CrLf & " operations.PriceIn AS PriceIn, operations.PriceOut AS PriceOut, operations.Discount AS Discount, (vatgroups.VATValue / 100) AS VATVAlue," & ControlChars.CrLf & " operations.VATIn AS VATIn, operations.VATOut AS VATOut, operations.Date AS [Date], operations.Note AS DocNote, operations.CurrencyID, currencies.Currency AS [Currency]" & ControlChars.CrLf & " FROM operations LEFT JOIN lots ON operations.LotID = Lots.ID, partners, objects, users, goods, currencies, vatgroups" & ControlChars.CrLf & " WHERE operations.PartnerID = partners.ID AND operations.ObjectID = objects.ID AND operations.OperatorID = users.ID AND" & ControlChars.CrLf & " operations.GoodID = goods.ID AND operations.CurrencyID = currencies.ID AND operations.OperType = ? AND operations.Acct = ? AND" & ControlChars.CrLf & " vatgroups.ID = goods.TaxGroup" & ControlChars.CrLf & " ORDER BY operations.ID"
 			End If
 			Dim reader As IDataReader = Me.dbOperations.ExecuteReader(query, parameters)
-			Dim temp As InputControlOperationData
+			Dim rowData As InputControlOperationData
 
 			Dim initialized As Boolean = False
 
@@ -500,42 +500,42 @@ Namespace Operations
 					initialized = True
 				End If
 
-				temp = New InputControlOperationData
-				temp.GoodID = CInt(reader("GoodID"))
-				temp.Code = CStr(reader("GoodCode")).Trim()
-				temp.Barcode1 = CStr(reader("Barcode")).Trim()
-				temp.Catalog1 = CStr(reader("Catalog")).Trim()
-				temp.Name = CStr((reader("GoodName"))).Trim()
-				temp.Measure = CStr(reader("GoodMeasure"))
-				temp.Quantity = CDbl(reader("Quantity"))
+				rowData = New InputControlOperationData
+				rowData.GoodID = CInt(reader("GoodID"))
+				rowData.Code = CStr(reader("GoodCode")).Trim()
+				rowData.Barcode1 = CStr(reader("Barcode")).Trim()
+				rowData.Catalog1 = CStr(reader("Catalog")).Trim()
+				rowData.Name = CStr((reader("GoodName"))).Trim()
+				rowData.Measure = CStr(reader("GoodMeasure"))
+				rowData.Quantity = CDbl(reader("Quantity"))
 
 				' Custom price
-				temp.PriceIn = CDbl(reader("PriceIn"))
-				temp.PriceOut = CDbl(reader("PriceOut"))
-				temp.Discount = CDbl(reader("Discount"))
-				temp.VATValue = CDbl(reader("VATValue"))
-				temp.VATIn = CDbl(reader("VATIn"))
-				temp.VATOut = CDbl(reader("VATOut"))
+				rowData.PriceIn = CDbl(reader("PriceIn"))
+				rowData.PriceOut = CDbl(reader("PriceOut"))
+				rowData.Discount = CDbl(reader("Discount"))
+				rowData.VATValue = CDbl(reader("VATValue"))
+				rowData.VATIn = CDbl(reader("VATIn"))
+				rowData.VATOut = CDbl(reader("VATOut"))
 
-				temp.CurrencyID = CInt(reader("CurrencyID"))
-				temp.Currency = CStr(reader("Currency"))
-				temp.Lot = CStr(reader("LotName")).Trim()
-				temp.LotID = CInt(reader("LotID"))
-				temp.EndDate = If(IsDBNull(reader("EndDate")), DateTime.MinValue, CDate(reader("EndDate")))
-				temp.SerialNo = CStr(reader("SerialNo")).Trim()
-				temp.Location = CStr(reader("Location")).Trim()
-				temp.Manufacturer = CStr(reader("Manufacturer")).Trim()
+				rowData.CurrencyID = CInt(reader("CurrencyID"))
+				rowData.Currency = CStr(reader("Currency"))
+				rowData.Lot = CStr(reader("LotName")).Trim()
+				rowData.LotID = CInt(reader("LotID"))
+				rowData.EndDate = If(IsDBNull(reader("EndDate")), DateTime.MinValue, CDate(reader("EndDate")))
+				rowData.SerialNo = CStr(reader("SerialNo")).Trim()
+				rowData.Location = CStr(reader("Location")).Trim()
+				rowData.Manufacturer = CStr(reader("Manufacturer")).Trim()
 
 				' The previous Note is shown as DocType only when reloading an input control.
 				' Other types get a single space.
 				If operType = CommonModule.TOperType.InputControl Then
 					'Document field "Note"
-					temp.DocType = CStr(reader("DocNote")).Trim()
+					rowData.DocType = CStr(reader("DocNote")).Trim()
 				Else
-					temp.DocType = " "
+					rowData.DocType = " "
 				End If
-				Me.m_DocType = temp.DocType
-				result.Add(temp)
+				Me.m_DocType = rowData.DocType
+				result.Add(rowData)
 			End While
 
 			reader.Close()
@@ -596,7 +596,7 @@ Namespace Operations
 				query = "SELECT operations.Acct AS DocNumber, operations.PartnerID AS PartnerID, operations.ObjectID AS ObjectID, operations.OperatorID AS OperatorID," & ControlChars.CrLf & " partners.Company AS PartnerCompany, objects.Name AS ObjectName, users.Name AS OperatorName,operations.Qtty AS Quantity," & ControlChars.CrLf & " operations.GoodID AS GoodID, goods.Code AS GoodCode, goods.Barcode1 AS [Barcode], goods.Catalog1 AS [Catalog]," & ControlChars.CrLf & " goods.Name AS GoodName, goods.Measure1 AS GoodMeasure, goods.PriceIn AS PurchasePrice, documents.InvoiceNumber AS InvoiceNumber, documents.InvoiceDate AS InvoiceDate," & selectSerialNumber & ControlChars.CrLf & " lots.EndDate AS EndDate," & selectLocation & selectManufacturer & " operations.LotID AS LotID, operations.Lot AS LotName, operations.PriceIn AS PriceIn, operations.PriceOut AS PriceOut," & ControlChars.CrLf & " operations.Discount AS Discount, (vatgroups.VATValue / 100) AS VATVAlue, operations.VATIn AS VATIn, operations.VATOut AS VATOut," & ControlChars.CrLf & " operations.Date AS [Date], operations.Note AS DocNote, operations.CurrencyID, currencies.Currency AS [Currency]" & ControlChars.CrLf & " FROM operations LEFT JOIN documents ON operations.OperType = documents.OperType AND operations.Acct = documents.Acct, partners, objects, users, goods, currencies, vatgroups, lots" & ControlChars.CrLf & " WHERE operations.PartnerID = partners.ID AND operations.ObjectID = objects.ID AND operations.OperatorID = users.ID AND" & ControlChars.CrLf & " operations.GoodID = goods.ID AND operations.LotID = lots.ID AND operations.CurrencyID = currencies.ID AND operations.OperType = ? AND operations.Acct IN (" & queryNumbers & ") AND" & ControlChars.CrLf & " vatgroups.ID = goods.TaxGroup" & ControlChars.CrLf & " ORDER BY operations.ID"
 			End If
 			Dim reader As IDataReader = Me.dbOperations.ExecuteReader(query, parameters)
-			Dim temp As InputControlOperationData
+			Dim rowData As InputControlOperationData
 
 			Dim initialized As Boolean = False
 			While reader.Read()
@@ -615,31 +615,31 @@ Namespace Operations
 					initialized = True
 				End If
 
-				temp = New InputControlOperationData
-				temp.GoodID = CInt(reader("GoodID"))
-				temp.Code = CStr(reader("GoodCode")).Trim()
-				temp.Barcode1 = CStr(reader("Barcode")).Trim()
-				temp.Catalog1 = CStr(reader("Catalog")).Trim()
-				temp.Name = CStr((reader("GoodName"))).Trim()
-				temp.Measure = CStr(reader("GoodMeasure"))
-				temp.Quantity = CDbl(reader("Quantity"))
+				rowData = New InputControlOperationData
+				rowData.GoodID = CInt(reader("GoodID"))
+				rowData.Code = CStr(reader("GoodCode")).Trim()
+				rowData.Barcode1 = CStr(reader("Barcode")).Trim()
+				rowData.Catalog1 = CStr(reader("Catalog")).Trim()
+				rowData.Name = CStr((reader("GoodName"))).Trim()
+				rowData.Measure = CStr(reader("GoodMeasure"))
+				rowData.Quantity = CDbl(reader("Quantity"))
 
 				' The price is purchase price instead of sale price.
-				temp.PriceIn = CDbl(reader("PurchasePrice"))
-				temp.PriceOut = CDbl(reader("PriceOut"))
-				temp.Discount = CDbl(reader("Discount"))
-				temp.VATValue = CDbl(reader("VATValue"))
-				temp.VATIn = CDbl(reader("VATIn"))
-				temp.VATOut = CDbl(reader("VATOut"))
+				rowData.PriceIn = CDbl(reader("PurchasePrice"))
+				rowData.PriceOut = CDbl(reader("PriceOut"))
+				rowData.Discount = CDbl(reader("Discount"))
+				rowData.VATValue = CDbl(reader("VATValue"))
+				rowData.VATIn = CDbl(reader("VATIn"))
+				rowData.VATOut = CDbl(reader("VATOut"))
 				' Transformed rows always switch to currency 1, whatever currency the source used.
-				temp.CurrencyID = 1
-				temp.Currency = Nomenclatures.Currency.DefaultCurrency.Currency
-				temp.Lot = CStr(reader("LotName")).Trim()
-				temp.LotID = CInt(reader("LotID"))
-				temp.EndDate = If(IsDBNull(reader("EndDate")), DateTime.MinValue, CDate(reader("EndDate")))
-				temp.SerialNo = If(IsDBNull(reader("SerialNo")), "", CStr(reader("SerialNo")).Trim())
-				temp.Location = If(IsDBNull(reader("Location")), "", CStr(reader("Location")).Trim())
-				temp.Manufacturer = If(IsDBNull(reader("Manufacturer")), "", CStr(reader("Manufacturer")).Trim())
+				rowData.CurrencyID = 1
+				rowData.Currency = Nomenclatures.Currency.DefaultCurrency.Currency
+				rowData.Lot = CStr(reader("LotName")).Trim()
+				rowData.LotID = CInt(reader("LotID"))
+				rowData.EndDate = If(IsDBNull(reader("EndDate")), DateTime.MinValue, CDate(reader("EndDate")))
+				rowData.SerialNo = If(IsDBNull(reader("SerialNo")), "", CStr(reader("SerialNo")).Trim())
+				rowData.Location = If(IsDBNull(reader("Location")), "", CStr(reader("Location")).Trim())
+				rowData.Manufacturer = If(IsDBNull(reader("Manufacturer")), "", CStr(reader("Manufacturer")).Trim())
 
 				' With no invoice, the text is the sales receipt abbreviation, the document
 				' number, "/" and the operation date. Otherwise it is the invoice abbreviation,
@@ -647,23 +647,23 @@ Namespace Operations
 				' abbreviation followed by "125/" and the date. The dates are turned into text
 				' with the current culture.
 				If IsDBNull(reader("InvoiceNumber")) Then
-					temp.DocType = Dictionary.GetResource("strSalesReceiptAbbreviation") & CLng(reader("DocNumber")) & "/" & CDate(reader("Date"))
+					rowData.DocType = Dictionary.GetResource("strSalesReceiptAbbreviation") & CLng(reader("DocNumber")) & "/" & CDate(reader("Date"))
 				Else
-					temp.DocType = Dictionary.GetResource("strInvoiceAbbreviation") & CStr(reader("InvoiceNumber")) & "/" & CDate(reader("InvoiceDate"))
+					rowData.DocType = Dictionary.GetResource("strInvoiceAbbreviation") & CStr(reader("InvoiceNumber")) & "/" & CDate(reader("InvoiceDate"))
 				End If
-				Me.m_DocType = temp.DocType
+				Me.m_DocType = rowData.DocType
 
 				' Only PurchasePrice and PriceOut1 reverse the discount. Any other setting keeps
 				' the prices as read.
 				Select Case Me.priceToDiscount
 					Case CommonModule.DiscountedPrice.PriceIn
-						temp.PriceIn = Me.GetOriginalPrice(temp.PriceIn, temp.Discount)
+						rowData.PriceIn = Me.GetOriginalPrice(rowData.PriceIn, rowData.Discount)
 					Case CommonModule.DiscountedPrice.PriceOut
-						temp.PriceOut = Me.GetOriginalPrice(temp.PriceOut, temp.Discount)
+						rowData.PriceOut = Me.GetOriginalPrice(rowData.PriceOut, rowData.Discount)
 					Case Else
 				End Select
 
-				result.Add(temp)
+				result.Add(rowData)
 			End While
 			reader.Close()
 			reader.Dispose()
@@ -823,51 +823,51 @@ Namespace Operations
 		''' </summary>
 		''' <param name="rowToGet">Operation row to get.</param>
 		Public Function GetInputControlOperationRow(ByVal rowToGet As DataRow) As InputControlOperationData
-			Dim temp As New InputControlOperationData
-			temp.GoodID = CInt(rowToGet("GoodID"))
-			temp.Code = CStr(rowToGet("Code"))
-			temp.Barcode1 = CStr(rowToGet("Barcode1"))
-			temp.Catalog1 = CStr(rowToGet("Catalog1"))
-			temp.Name = CStr(rowToGet("Name"))
-			temp.Measure = CStr(rowToGet("Measure"))
-			temp.Ratio = CDbl(rowToGet("Ratio"))
+			Dim rowData As New InputControlOperationData
+			rowData.GoodID = CInt(rowToGet("GoodID"))
+			rowData.Code = CStr(rowToGet("Code"))
+			rowData.Barcode1 = CStr(rowToGet("Barcode1"))
+			rowData.Catalog1 = CStr(rowToGet("Catalog1"))
+			rowData.Name = CStr(rowToGet("Name"))
+			rowData.Measure = CStr(rowToGet("Measure"))
+			rowData.Ratio = CDbl(rowToGet("Ratio"))
 
-			temp.VATValue = CDbl(rowToGet("VATValue"))
-			temp.Currency = CStr(rowToGet("Currency"))
-			temp.Quantity = CDbl(rowToGet("Quantity"))
-			temp.StoreQuantity = CDbl(rowToGet("StoreQuantity"))
-			temp.PriceIn = CDbl(rowToGet("PriceIn"))
-			temp.PriceOut = CDbl(rowToGet("PriceOut"))
-			temp.Discount = CDbl(rowToGet("Discount"))
-			temp.CurrencyID = CInt(rowToGet("CurrencyID"))
-			temp.CurrencyRate = CDbl(rowToGet("CurrencyRate"))
-			temp.Currency = CStr(rowToGet("Currency"))
-			temp.IsRecipe = CBool(rowToGet("IsRecipe"))
-			temp.IsFixedPrice = CBool(rowToGet("IsFixedPrice"))
-			temp.FixedPrice = CDbl(rowToGet("FixedPrice"))
-			temp.GoodType = CInt(rowToGet("GoodType"))
-			temp.ItemRatio = CDbl(rowToGet("ItemRatio"))
+			rowData.VATValue = CDbl(rowToGet("VATValue"))
+			rowData.Currency = CStr(rowToGet("Currency"))
+			rowData.Quantity = CDbl(rowToGet("Quantity"))
+			rowData.StoreQuantity = CDbl(rowToGet("StoreQuantity"))
+			rowData.PriceIn = CDbl(rowToGet("PriceIn"))
+			rowData.PriceOut = CDbl(rowToGet("PriceOut"))
+			rowData.Discount = CDbl(rowToGet("Discount"))
+			rowData.CurrencyID = CInt(rowToGet("CurrencyID"))
+			rowData.CurrencyRate = CDbl(rowToGet("CurrencyRate"))
+			rowData.Currency = CStr(rowToGet("Currency"))
+			rowData.IsRecipe = CBool(rowToGet("IsRecipe"))
+			rowData.IsFixedPrice = CBool(rowToGet("IsFixedPrice"))
+			rowData.FixedPrice = CDbl(rowToGet("FixedPrice"))
+			rowData.GoodType = CInt(rowToGet("GoodType"))
+			rowData.ItemRatio = CDbl(rowToGet("ItemRatio"))
 			If rowToGet("UserRealTime") IsNot DBNull.Value Then
-				temp.UserRealTime = CDate(rowToGet("UserRealTime"))
+				rowData.UserRealTime = CDate(rowToGet("UserRealTime"))
 			End If
 
 			' Load lot additional data
-			temp.Lot = CStr(rowToGet("LotName"))
-			temp.LotID = CInt(rowToGet("LotID"))
-			temp.SerialNo = CStr(rowToGet("SerialNo"))
+			rowData.Lot = CStr(rowToGet("LotName"))
+			rowData.LotID = CInt(rowToGet("LotID"))
+			rowData.SerialNo = CStr(rowToGet("SerialNo"))
 			' DBNull or any value that is not a date maps to DateTime.MinValue. This is the same
 			' placeholder the loaders use for a null lots.EndDate, so grouping treats both cases
 			' alike.
 			If IsDate(rowToGet("EndDate")) Then
-				temp.EndDate = CDate(rowToGet("EndDate"))
+				rowData.EndDate = CDate(rowToGet("EndDate"))
 			Else
-				temp.EndDate = DateTime.MinValue
+				rowData.EndDate = DateTime.MinValue
 			End If
-			temp.Location = CStr(rowToGet("Location"))
-			temp.Manufacturer = CStr(rowToGet("Manufacturer"))
-			temp.DocType = CStr(rowToGet("DocType"))
+			rowData.Location = CStr(rowToGet("Location"))
+			rowData.Manufacturer = CStr(rowToGet("Manufacturer"))
+			rowData.DocType = CStr(rowToGet("DocType"))
 
-			Return temp
+			Return rowData
 		End Function
 
 #End Region
