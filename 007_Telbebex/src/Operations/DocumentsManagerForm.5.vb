@@ -446,15 +446,15 @@ Partial Public Class DocumentsManagerForm
 				op = Nothing
 			Next
 
-		Catch e1 As DatabaseConnectionException
+		Catch dbConnEx As DatabaseConnectionException
 			MIMessageBox.Show(Dictionary.GetResource("strNoConnection"), Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Warning)
-			ErrorReport.ShowError(e1, "DocumentManager.btnPrint_Click", String.Empty)
-		Catch e2 As DatabaseNoSpaceException
+			ErrorReport.ShowError(dbConnEx, "DocumentManager.btnPrint_Click", String.Empty)
+		Catch dbSpaceEx As DatabaseNoSpaceException
 			MIMessageBox.Show(Dictionary.GetResource("strDatabaseSpaceIsFull"), Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Warning)
-			ErrorReport.ShowError(e2, "DocumentManager.btnPrint_Click", String.Empty)
-		Catch e3 As DatabaseCorruptedException
+			ErrorReport.ShowError(dbSpaceEx, "DocumentManager.btnPrint_Click", String.Empty)
+		Catch dbCorEx As DatabaseCorruptedException
 			MIMessageBox.Show(Dictionary.GetResource("strDatabaseIsCorrupted"), Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Warning)
-			ErrorReport.ShowError(e3, "DocumentManager.btnPrint_Click", String.Empty)
+			ErrorReport.ShowError(dbCorEx, "DocumentManager.btnPrint_Click", String.Empty)
 		Catch ex As Exception
 			ErrorReport.ShowError(ex, "DocumentManager.btnPrint_Click", String.Empty)
 		Finally

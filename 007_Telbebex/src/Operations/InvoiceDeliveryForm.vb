@@ -235,44 +235,44 @@ Public Class InvoiceDeliveryForm
             ' the entered values.
             Me.Close()
 
-        Catch db As DatabaseConnectionException
+        Catch dbConnEx As DatabaseConnectionException
 
             '<EC017>
             ' A lost or not reestablished connection with the database server has been 
             ' detected when executing ValidateData.
 
             ' </EC017>
-            ErrorReport.ShowError(db, "InvoiceDeliveryForm.btnOK", "")
+            ErrorReport.ShowError(dbConnEx, "InvoiceDeliveryForm.btnOK", "")
             MIMessageBox.Show(GetResource("strNoConnection"), _
                       GetResource("strWarning"), MIMessageBoxButtons.OK, MIMessageBoxIcon.Warning)
-        Catch dns As DatabaseNoSpaceException
+        Catch dbSpaceEx As DatabaseNoSpaceException
 
             '<EC020>
             '    Free disk space is not enough to execute the SQL statement.
             '<\EC020>
 
-            ErrorReport.ShowError(dns, "InvoiceDeliveryForm.btnOK", "")
+            ErrorReport.ShowError(dbSpaceEx, "InvoiceDeliveryForm.btnOK", "")
             MIMessageBox.Show(GetResource("strDatabaseSpaceIsFull"), _
                       GetResource("strWarning"), MIMessageBoxButtons.OK, MIMessageBoxIcon.Warning)
-        Catch dc As DatabaseCorruptedException
+        Catch dbCorEx As DatabaseCorruptedException
 
             '<EC021>
             'The SQL statement cannot be completed successfully. 
             'The database is corrupted.
             '<\EC021>
 
-            ErrorReport.ShowError(dc, "InvoiceDeliveryForm.btnOK", "")
+            ErrorReport.ShowError(dbCorEx, "InvoiceDeliveryForm.btnOK", "")
 
             MIMessageBox.Show(GetResource("strDatabaseIsCorrupted"), _
                       GetResource("strWarning"), MIMessageBoxButtons.OK, MIMessageBoxIcon.Warning)
-        Catch rir As ReplicationIdentityRangeException
+        Catch identityRangeEx As ReplicationIdentityRangeException
 
             '<EC023> 
             'Failed to insert or update a record in the database 
             'due to exhausted identity key values. 
             '<\EC023> 
 
-            ErrorReport.ShowError(rir, "InvoiceDeliveryForm.btnOK", "")
+            ErrorReport.ShowError(identityRangeEx, "InvoiceDeliveryForm.btnOK", "")
             MIMessageBox.Show(GetResource("strReplicationIdentityRangeException"), _
                       GetResource("strWarning"), MIMessageBoxButtons.OK, MIMessageBoxIcon.Warning)
         Catch DbTrigMessage As DatabaseTriggerMessageException
