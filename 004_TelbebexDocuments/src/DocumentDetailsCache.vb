@@ -92,7 +92,7 @@ Public Class DocumentDetailsCache
             ' rebuilds the cache from the embedded default. m_saveFlag then forces the rebuilt
             ' table to be written out.
             If Not System.IO.File.Exists(DocumentDetailsCacheFilePath) _
-            Or Not ValideTemplateXMLSchema() _
+            Or Not ValidateTemplateXMLSchema() _
             Or FirstDocumentOutOfDate() Then
                 ' В противен случай създава файл по подразбиране
                 CreateCacheFile()
@@ -634,7 +634,7 @@ Public Class DocumentDetailsCache
 
             Dim dataSetX As New DataSet("DocumentDetailsCache")
 
-            ' ValideTemplateXMLSchema reads the Version written here on the next start.
+            ' ValidateTemplateXMLSchema reads the Version written here on the next start.
             Dim table As New DataTable("CacheProperties")
             table.Columns.Add(New DataColumn("Version"))
             table.Columns.Add(New DataColumn("LastUpdate"))
@@ -665,7 +665,7 @@ Public Class DocumentDetailsCache
     ''' Returns True only if the cache file exists, validates against the schema of the embedded
     ''' default, and has a version no older than DocumentDetailsCacheVersion.
     ''' </summary>
-    Private Function ValideTemplateXMLSchema() As Boolean
+    Private Function ValidateTemplateXMLSchema() As Boolean
         ' A file without a Version element keeps -1, which is below DocumentDetailsCacheVersion,
         ' so it is treated as outdated.
         Dim DocumentDetailsCacheFileXMLVersion As Double = -1.0

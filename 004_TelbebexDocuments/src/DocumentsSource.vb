@@ -12,7 +12,7 @@ Imports System.Text
 ''' configuration.
 ''' </summary>
 Public Class DocumentsSource
-#Region "Fiedls"
+#Region "Fields"
   Private dbConnection As Database
   Private config As Configuration
   ''' <summary>

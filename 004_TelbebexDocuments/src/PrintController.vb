@@ -333,7 +333,7 @@ Public Class PrintController
             Dim key As String = dgOperations.SelectedRows(0).Cells("clnKey").Value
             ' Preview is enabled for every operation except Payment, AdvancePayment and
             ' ChangePrices. With no operation selected, the button keeps its last state.
-            btnPreview.Enabled = IsSourceStandart(key)
+            btnPreview.Enabled = IsSourceStandard(key)
         End If
 
     End Sub
@@ -492,12 +492,12 @@ Public Class PrintController
     '**********************************************************
     'Returns false if the specified stockAction is one of the standart operations
     '**********************************************************
-    Private Function IsSourceStandart(ByVal key As String) As Boolean
+    Private Function IsSourceStandard(ByVal key As String) As Boolean
         ' Returns False only for the three keys below; False disables Preview.
-        IsSourceStandart = True
+        IsSourceStandard = True
         Select Case key
             Case "Payment", "AdvancePayment", "ChangePrices"
-                IsSourceStandart = False
+                IsSourceStandard = False
         End Select
     End Function
 

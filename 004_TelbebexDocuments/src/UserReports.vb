@@ -266,8 +266,8 @@ Public Class UserReportsDocument
 
                     ' Assign report info and additional columns
                     .MetaDocument = repDoc
-                    .TaskPaneResultCommands = repDoc.DinamicCommands
-                    .DinamicColumns = repDoc.Columns
+                    .TaskPaneResultCommands = repDoc.DynamicCommands
+                    .DynamicColumns = repDoc.Columns
 
                     .ShowDialog()
                 End With
@@ -310,8 +310,8 @@ Public Class UserReportsDocument
 
                     ' Assign report info and additional columns
                     .MetaDocument = repDoc
-                    .TaskPaneResultCommands = repDoc.DinamicCommands
-                    .DinamicColumns = repDoc.Columns
+                    .TaskPaneResultCommands = repDoc.DynamicCommands
+                    .DynamicColumns = repDoc.Columns
 
                     result = .ShowDialog()
                 End With

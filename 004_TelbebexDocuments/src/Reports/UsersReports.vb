@@ -56,7 +56,7 @@ Namespace Global.Telbebex.Reports.UsersReports
             End Get
         End Property
 
-        Public ReadOnly Property DinamicCommands() As DataTable
+        Public ReadOnly Property DynamicCommands() As DataTable
             Get
                 Return m_definition.Tables("Command")
             End Get
@@ -107,7 +107,7 @@ Namespace Global.Telbebex.Reports.UsersReports
 
         Public Property TaskPaneResultCommands() As DataTable
 
-        Public Property DinamicColumns() As DataTable
+        Public Property DynamicColumns() As DataTable
 
         Public Property MetaDocument() As MetaDocument
             Get
