@@ -179,8 +179,8 @@ Public Class DocumentDetailsCache
 
                     Dim dv As DataView = New DataView(m_cacheTable)
 
-                    For Each val As PrintCenter.TExternalElementType In types
-                        filter &= "DocumentType = " & CStr(CInt(val)) & " OR "
+                    For Each documentType As PrintCenter.TExternalElementType In types
+                        filter &= "DocumentType = " & CStr(CInt(documentType)) & " OR "
                     Next
 
                     ' Each type adds "DocumentType = n OR ", and the last four characters cut the
@@ -218,27 +218,27 @@ Public Class DocumentDetailsCache
 
     ' Зареждане на Crystal документи
     Private Sub LoadCrystalDocuments()
-        Dim pathX As String = System.IO.Path.Combine(Application.StartupPath, "Documents")
-        If Directory.Exists(pathX) Then
+        Dim folderPath As String = System.IO.Path.Combine(Application.StartupPath, "Documents")
+        If Directory.Exists(folderPath) Then
             Dim docDetails As PrintCenter.DocumentDetails = Nothing
-            Dim docDir As New DirectoryInfo(pathX)
+            Dim docDir As New DirectoryInfo(folderPath)
             Dim row As DataRow
             Dim filesDetails As FileInfo() = docDir.GetFiles("*.rpt")
-            For Each fileX As FileInfo In filesDetails
+            For Each documentFile As FileInfo In filesDetails
                 Telbebex.Common.CommonModule.Busy(True)
                 Try
                     ' The key is the file name only, without its folder. A file in Documents and
                     ' one in Templates with the same name would share one row.
-                    row = m_cacheTable.Rows.Find(fileX.Name)
-                    If row Is Nothing OrElse FileWasModified(fileX, row.Item("LastChange").ToString()) Then
-                        Dim crystalDoc As New CrystalReportsDocument(fileX.FullName)
+                    row = m_cacheTable.Rows.Find(documentFile.Name)
+                    If row Is Nothing OrElse FileWasModified(documentFile, row.Item("LastChange").ToString()) Then
+                        Dim crystalDoc As New CrystalReportsDocument(documentFile.FullName)
                         Try
                             docDetails = CrystalDocumentDetailsToDocumentDetails(crystalDoc.GetCrystalDocumentDetails)
                         Finally
                             crystalDoc.Dispose()
                         End Try
 
-                        WriteDocumentDetails(docDetails, fileX.LastWriteTime)
+                        WriteDocumentDetails(docDetails, documentFile.LastWriteTime)
                         m_saveFlag = True
                     Else
                         row.Item("Available") = True
@@ -246,7 +246,7 @@ Public Class DocumentDetailsCache
                 Catch ex As Exception
                     ErrorReport.ShowError( _
                             ex, _
-                            "Telbebex.Documents.DocumentDetailsCache.LoadCrystalDocuments(" & fileX.Name & ")", "")
+                            "Telbebex.Documents.DocumentDetailsCache.LoadCrystalDocuments(" & documentFile.Name & ")", "")
                 End Try
             Next
         End If
@@ -254,23 +254,23 @@ Public Class DocumentDetailsCache
 
     ' Зареждане на Екселски документи
     Private Sub LoadExcelDocuments()
-        Dim pathX As String = System.IO.Path.Combine(Application.StartupPath, "Templates")
-        If Directory.Exists(pathX) Then
-            Dim templatesDir As New DirectoryInfo(pathX)
+        Dim folderPath As String = System.IO.Path.Combine(Application.StartupPath, "Templates")
+        If Directory.Exists(folderPath) Then
+            Dim templatesDir As New DirectoryInfo(folderPath)
             Dim docDetails As PrintCenter.DocumentDetails
             docDetails = Nothing
             Dim row As DataRow = Nothing
 
             ' Зарежда всички екселски  шаблони
-            For Each fileX As FileInfo In templatesDir.GetFiles("*.xls")
+            For Each documentFile As FileInfo In templatesDir.GetFiles("*.xls")
 
                 Telbebex.Common.CommonModule.Busy(True)
                 Try
-                    row = m_cacheTable.Rows.Find(fileX.Name)
-                    If row Is Nothing OrElse FileWasModified(fileX, row.Item("LastChange").ToString()) Then
-                        docDetails = ExcelDocumentDetailsToDocumentDetails(ExcelDocument.GetExcelDocumentDetails(fileX.FullName, ExcelDocument.DocumentTypeStruct.All))
+                    row = m_cacheTable.Rows.Find(documentFile.Name)
+                    If row Is Nothing OrElse FileWasModified(documentFile, row.Item("LastChange").ToString()) Then
+                        docDetails = ExcelDocumentDetailsToDocumentDetails(ExcelDocument.GetExcelDocumentDetails(documentFile.FullName, ExcelDocument.DocumentTypeStruct.All))
 
-                        WriteDocumentDetails(docDetails, fileX.LastWriteTime)
+                        WriteDocumentDetails(docDetails, documentFile.LastWriteTime)
                         m_saveFlag = True
                     Else
                         row.Item("Available") = True
@@ -278,7 +278,7 @@ Public Class DocumentDetailsCache
                 Catch ex As Exception
                     ErrorReport.ShowError( _
                             ex, _
-                            "Telbebex.Documents.DocumentDetailsCache.LoadExcelDocuments(" & fileX.Name & ")", "")
+                            "Telbebex.Documents.DocumentDetailsCache.LoadExcelDocuments(" & documentFile.Name & ")", "")
                 End Try
             Next
         End If
@@ -286,29 +286,29 @@ Public Class DocumentDetailsCache
 
     'Зареждане на потребителски отчети и потребителски документи
     Private Sub LoadUsersReportsAndDocuments()
-        Dim pathX As String = System.IO.Path.Combine(Application.StartupPath, "UsersReports")
-        If Directory.Exists(pathX) Then
+        Dim folderPath As String = System.IO.Path.Combine(Application.StartupPath, "UsersReports")
+        If Directory.Exists(folderPath) Then
             Dim docDetails As PrintCenter.DocumentDetails = Nothing
-            Dim dir As New DirectoryInfo(pathX)
+            Dim dir As New DirectoryInfo(folderPath)
             Dim row As DataRow
             row = Nothing
 
             ' Зарежда всички кеш файлове
-            For Each fileX As FileInfo In dir.GetFiles
+            For Each documentFile As FileInfo In dir.GetFiles
                 ' The comparison ignores case, so a file ending in ".XML" or ".MUR" is
                 ' loaded as well.
-                If String.Equals(fileX.Extension, ".xml", StringComparison.OrdinalIgnoreCase) Or String.Equals(fileX.Extension, ".mur", StringComparison.OrdinalIgnoreCase) Then
+                If String.Equals(documentFile.Extension, ".xml", StringComparison.OrdinalIgnoreCase) Or String.Equals(documentFile.Extension, ".mur", StringComparison.OrdinalIgnoreCase) Then
                     Telbebex.Common.CommonModule.Busy(True)
                     Try
-                        row = m_cacheTable.Rows.Find(fileX.Name)
-                        If row Is Nothing OrElse FileWasModified(fileX, row.Item("LastChange").ToString()) Then
+                        row = m_cacheTable.Rows.Find(documentFile.Name)
+                        If row Is Nothing OrElse FileWasModified(documentFile, row.Item("LastChange").ToString()) Then
                             ' If a .rpt file with the same base name sits beside the .xml or .mur
                             ' file, the pair is read as a user reports document, otherwise as a
                             ' plain user report. Cutting three characters works because both
                             ' extensions have three letters, so "a.mur" is checked as "a.rpt".
-                            If System.IO.File.Exists(fileX.FullName.Substring(0, fileX.FullName.Length - 3) & "rpt") Then
+                            If System.IO.File.Exists(documentFile.FullName.Substring(0, documentFile.FullName.Length - 3) & "rpt") Then
                                 'Ако е Users Report Document, насочва документа към имплементацията му
-                                Dim document As New UserReportsDocument(fileX.FullName, Nothing, Nothing)
+                                Dim document As New UserReportsDocument(documentFile.FullName, Nothing, Nothing)
                                 Try
                                     docDetails = UserDocumentDetailsToDocumentDetails(document.GetUserDocumentsDetails)
                                     docDetails.DocumentType = PrintCenter.TExternalElementType.UserReportsDocument
@@ -317,7 +317,7 @@ Public Class DocumentDetailsCache
                                 End Try
                             Else
                                 'В противен случай е обикновен потребителски отчет
-                                Dim report As New UserReport(fileX.FullName)
+                                Dim report As New UserReport(documentFile.FullName)
                                 Try
                                     docDetails = UserReportDetailsToDocumentDetails(report.GetUserReportDetails)
                                     docDetails.DocumentType = PrintCenter.TExternalElementType.UsersReport
@@ -326,7 +326,7 @@ Public Class DocumentDetailsCache
                                 End Try
                             End If
 
-                            WriteDocumentDetails(docDetails, fileX.LastWriteTime)
+                            WriteDocumentDetails(docDetails, documentFile.LastWriteTime)
                             m_saveFlag = True
                         Else
                             row.Item("Available") = True
@@ -334,7 +334,7 @@ Public Class DocumentDetailsCache
                     Catch ex As Exception
                         ErrorReport.ShowError( _
                                 ex, _
-                                "Telbebex.Documents.DocumentDetailsCache.LoadUsersReportsAndDocuments(" & fileX.Name & ")", "")
+                                "Telbebex.Documents.DocumentDetailsCache.LoadUsersReportsAndDocuments(" & documentFile.Name & ")", "")
                     End Try
                 End If
             Next
@@ -349,7 +349,7 @@ Public Class DocumentDetailsCache
     Public Function DocumentDetails(ByVal key As String) As PrintCenter.DocumentDetails
         ' When the key is not found, the result holds only default values. This method never
         ' returns Nothing.
-        Dim documentDetailsX As New PrintCenter.DocumentDetails()
+        Dim details As New PrintCenter.DocumentDetails()
 
         If Not m_cacheTable Is Nothing AndAlso m_cacheTable.Rows.Count > 0 Then
 
@@ -359,61 +359,61 @@ Public Class DocumentDetailsCache
             Dim row As DataRow = m_cacheTable.Rows.Find(key)
             ' Ако е намерен го зарежда в резултата
             If Not row Is Nothing Then
-                documentDetailsX.ID = 0
-                documentDetailsX.Path = key
-                documentDetailsX.Name = CType(row("Name"), String)
+                details.ID = 0
+                details.Path = key
+                details.Name = CType(row("Name"), String)
                 If row.IsNull("Group") OrElse String.IsNullOrEmpty(CType(row("Group"), String)) Then
-                    documentDetailsX.Group = String.Empty
+                    details.Group = String.Empty
                 Else
-                    documentDetailsX.Group = CType(row("Group"), String)
+                    details.Group = CType(row("Group"), String)
                 End If
                 If row.IsNull("Description") OrElse String.IsNullOrEmpty(CType(row("Description"), String)) Then
-                    documentDetailsX.Description = String.Empty
+                    details.Description = String.Empty
                 Else
-                    documentDetailsX.Description = CType(row("Description"), String)
+                    details.Description = CType(row("Description"), String)
                 End If
 
                 ' Any stored value not listed below leaves DocumentType at its default.
                 Select Case CInt(row("DocumentType"))
                     Case 0
-                        documentDetailsX.DocumentType = PrintCenter.TExternalElementType.CrystalDocument
+                        details.DocumentType = PrintCenter.TExternalElementType.CrystalDocument
                     Case 1
-                        documentDetailsX.DocumentType = PrintCenter.TExternalElementType.ExcelDocument
+                        details.DocumentType = PrintCenter.TExternalElementType.ExcelDocument
                     Case 2
-                        documentDetailsX.DocumentType = PrintCenter.TExternalElementType.ExternalApplication
+                        details.DocumentType = PrintCenter.TExternalElementType.ExternalApplication
                     Case 3
-                        documentDetailsX.DocumentType = PrintCenter.TExternalElementType.UserReportsDocument
+                        details.DocumentType = PrintCenter.TExternalElementType.UserReportsDocument
                     Case CInt(PrintCenter.TExternalElementType.UsersReport)
-                        documentDetailsX.DocumentType = PrintCenter.TExternalElementType.UsersReport
+                        details.DocumentType = PrintCenter.TExternalElementType.UsersReport
                 End Select
 
 
                 ' Columns added in version 2 may be absent. Their defaults match what the Excel
                 ' and Crystal converters write: VisualStyle 0, DatabaseType -1, UserLevel 0.
                 If m_cacheTable.Columns.Contains("Country") Then
-                    documentDetailsX.Country = CType(row("Country"), String)
+                    details.Country = CType(row("Country"), String)
                 Else
-                    documentDetailsX.Country = String.Empty
+                    details.Country = String.Empty
                 End If
 
                 If m_cacheTable.Columns.Contains("VisualStyle") Then
-                    documentDetailsX.VisualStyle = CType(CInt(row("VisualStyle")), TDocStyles)
+                    details.VisualStyle = CType(CInt(row("VisualStyle")), TDocStyles)
                 Else
-                    documentDetailsX.VisualStyle = CType(0, TDocStyles)
+                    details.VisualStyle = CType(0, TDocStyles)
                 End If
 
                 If m_cacheTable.Columns.Contains("DatabaseType") Then
-                    documentDetailsX.DatabaseType = CType(CInt(row("DatabaseType")), _
+                    details.DatabaseType = CType(CInt(row("DatabaseType")), _
                                                           CommonModule.TDBAccessType)
                 Else
-                    documentDetailsX.DatabaseType = CommonModule.TDBAccessType.dbUnknown
+                    details.DatabaseType = CommonModule.TDBAccessType.dbUnknown
 
                 End If
 
                 If m_cacheTable.Columns.Contains("UserLevel") Then
-                    documentDetailsX.UserLevel = CType(row("UserLevel"), Integer)
+                    details.UserLevel = CType(row("UserLevel"), Integer)
                 Else
-                    documentDetailsX.UserLevel = 0
+                    details.UserLevel = 0
                 End If
 
                 If m_cacheTable.Columns.Contains("Available") Then
@@ -423,7 +423,7 @@ Public Class DocumentDetailsCache
                 End If
             End If
         End If
-        Return documentDetailsX
+        Return details
     End Function
 #End Region
 
@@ -462,7 +462,7 @@ Public Class DocumentDetailsCache
     End Sub
 
     ' Проверява дали файла е променян
-    Private Function FileWasModified(ByVal fileX As FileInfo, ByVal lastChange As String) _
+    Private Function FileWasModified(ByVal documentFile As FileInfo, ByVal lastChange As String) _
                     As Boolean
         ' An empty LastChange always counts as modified, so the file is read again.
         Dim modified As Boolean = True
@@ -472,7 +472,7 @@ Public Class DocumentDetailsCache
 
             Dim format As Globalization.CultureInfo = _
                     Globalization.CultureInfo.InvariantCulture
-            Dim date1 As DateTime = fileX.LastWriteTime
+            Dim date1 As DateTime = documentFile.LastWriteTime
             ' A LastChange value not in TimeStampDateTimeFormat makes ParseExact throw. The
             ' loaders catch this per file, leave that row unavailable, and so drop it on the next
             ' save.
@@ -515,14 +515,14 @@ Public Class DocumentDetailsCache
 
         If m_cacheTable.Rows.Count > 0 Then
             For Each row As DataRow In m_cacheTable.Rows
-                Dim str As String = CType(row("DocumentType"), String)
-                If str = "0" Then
+                Dim documentType As String = CType(row("DocumentType"), String)
+                If documentType = "0" Then
                     templateDir = System.IO.Path.Combine(Application.StartupPath, _
                                                          "Documents")
-                ElseIf str = "1" Then
+                ElseIf documentType = "1" Then
                     templateDir = System.IO.Path.Combine(Application.StartupPath, _
                                                              "Templates")
-                ElseIf str = "3" OrElse str = "4" Then
+                ElseIf documentType = "3" OrElse documentType = "4" Then
                     templateDir = System.IO.Path.Combine(Application.StartupPath, _
                                        "UsersReports")
                 End If
@@ -551,11 +551,11 @@ Public Class DocumentDetailsCache
 
         Try
             If File.Exists(DocumentDetailsCacheFilePath) Then
-                Dim dataSetX As New DataSet
-                dataSetX.ReadXml(DocumentDetailsCacheFilePath)
+                Dim cacheDataSet As New DataSet
+                cacheDataSet.ReadXml(DocumentDetailsCacheFilePath)
 
                 ' A cache written with no documents has no Documents table: no Excel row either.
-                Dim tableX As DataTable = If(dataSetX.Tables("Documents"), New DataTable())
+                Dim documentsTable As DataTable = If(cacheDataSet.Tables("Documents"), New DataTable())
                 Dim lastChange As String = String.Empty
 
                 templatesDir = System.IO.Path.Combine( _
@@ -564,7 +564,7 @@ Public Class DocumentDetailsCache
                 ' Only the first Excel row is checked, as a cheap sign of whether the installed
                 ' documents changed. If there is no Excel row, path stays empty, File.Exists
                 ' fails, and the cache is treated as outdated.
-                For Each row As DataRow In tableX.Rows
+                For Each row As DataRow In documentsTable.Rows
                     If CType(row("DocumentType"), String) = "1" Then
                         path = System.IO.Path.Combine(templatesDir, _
                                                       CType(row("Path"), String))
@@ -583,7 +583,7 @@ Public Class DocumentDetailsCache
                     modified = True
                 End If
 
-                dataSetX.Dispose()
+                cacheDataSet.Dispose()
             End If
         Catch ex As Exception
             ErrorReport.ShowError( _
@@ -601,12 +601,12 @@ Public Class DocumentDetailsCache
     ' в cache таблицата
     Private Sub LoadCacheFile()
         Try
-            Dim dataSetX As New DataSet
-            dataSetX.ReadXml(DocumentDetailsCacheFilePath)
+            Dim cacheDataSet As New DataSet
+            cacheDataSet.ReadXml(DocumentDetailsCacheFilePath)
             ' If loading fails, m_cacheTable stays Nothing. The constructor then fails at the next
             ' step and reports the error there.
-            m_cacheTable = dataSetX.Tables("Documents").Copy
-            dataSetX.Dispose()
+            m_cacheTable = cacheDataSet.Tables("Documents").Copy
+            cacheDataSet.Dispose()
         Catch ex As Exception
             ErrorReport.ShowError( _
                     ex, _
@@ -616,23 +616,23 @@ Public Class DocumentDetailsCache
     End Sub
 
     ' Запис на файл с цялата информация за документите
-    Private Sub SaveCacheFile(ByRef tableX As DataTable)
+    Private Sub SaveCacheFile(ByRef documentsTable As DataTable)
         Try
-            Dim pathX As String = System.IO.Path.Combine(SerializationFolder, CStr(SerializationIndex))
-            If Not Directory.Exists(pathX) Then Directory.CreateDirectory(pathX)
-            If Not Directory.Exists(pathX) Then Directory.CreateDirectory(pathX)
+            Dim folderPath As String = System.IO.Path.Combine(SerializationFolder, CStr(SerializationIndex))
+            If Not Directory.Exists(folderPath) Then Directory.CreateDirectory(folderPath)
+            If Not Directory.Exists(folderPath) Then Directory.CreateDirectory(folderPath)
 
             ' The table passed in is m_cacheTable itself, so saving changes the live cache. It
             ' drops rows still marked unavailable and then the Available column. After a save,
             ' IsThereUnavailableDocs returns False, DocumentDetails no longer sets Available, and
             ' CacheTable returns rows without that column.
-            If tableX.Columns.Contains("Available") Then
-                RemoveUnavailableRows(tableX)
+            If documentsTable.Columns.Contains("Available") Then
+                RemoveUnavailableRows(documentsTable)
 
-                tableX.Columns.Remove(tableX.Columns("Available"))
+                documentsTable.Columns.Remove(documentsTable.Columns("Available"))
             End If
 
-            Dim dataSetX As New DataSet("DocumentDetailsCache")
+            Dim cacheDataSet As New DataSet("DocumentDetailsCache")
 
             ' ValidateTemplateXMLSchema reads the Version written here on the next start.
             Dim table As New DataTable("CacheProperties")
@@ -644,12 +644,12 @@ Public Class DocumentDetailsCache
             row("LastUpdate") = Now.ToString(TimeStampDateTimeFormat)
 
             table.Rows.Add(row)
-            dataSetX.Tables.Add(table)
-            dataSetX.Tables.Add(tableX.Copy)
+            cacheDataSet.Tables.Add(table)
+            cacheDataSet.Tables.Add(documentsTable.Copy)
 
-            dataSetX.WriteXml(DocumentDetailsCacheFilePath)
+            cacheDataSet.WriteXml(DocumentDetailsCacheFilePath)
 
-            dataSetX.Dispose()
+            cacheDataSet.Dispose()
 
         Catch ex As Exception
             ErrorReport.ShowError( _
@@ -782,40 +782,40 @@ Public Class DocumentDetailsCache
     Private Function ExcelDocumentDetailsToDocumentDetails( _
                     ByVal value As ExcelDocument.ExcelDocumentsDetails) _
                 As PrintCenter.DocumentDetails
-        Dim val As New PrintCenter.DocumentDetails()
-        val.Name = value.Caption
-        val.Path = value.FilePath
-        val.Group = value.Type
-        val.Description = value.Description
-        val.DocumentType = PrintCenter.TExternalElementType.ExcelDocument
-        val.Country = value.Country
-        val.VisualStyle = value.VisualStyle
+        Dim details As New PrintCenter.DocumentDetails()
+        details.Name = value.Caption
+        details.Path = value.FilePath
+        details.Group = value.Type
+        details.Description = value.Description
+        details.DocumentType = PrintCenter.TExternalElementType.ExcelDocument
+        details.Country = value.Country
+        details.VisualStyle = value.VisualStyle
         ' Excel and Crystal documents carry no database type or user level, so they get the same
         ' defaults DocumentDetails uses.
-        val.DatabaseType = CommonModule.TDBAccessType.dbUnknown
-        val.UserLevel = 0
-        val.ID = 0
-        val.Author = value.Author
-        Return val
+        details.DatabaseType = CommonModule.TDBAccessType.dbUnknown
+        details.UserLevel = 0
+        details.ID = 0
+        details.Author = value.Author
+        Return details
     End Function
 
     Private Function CrystalDocumentDetailsToDocumentDetails( _
                         ByVal value As CrystalReportsDocument.CrystalDocumentsDetails) _
                     As PrintCenter.DocumentDetails
-        Dim val As New PrintCenter.DocumentDetails()
-        val.Name = value.Caption
-        val.Path = value.FilePath
-        val.Group = value.Type
-        val.Description = value.Description
-        val.DocumentType = PrintCenter.TExternalElementType.CrystalDocument
-        val.Country = value.Country
-        val.VisualStyle = value.VisualStyle
-        val.DatabaseType = CommonModule.TDBAccessType.dbUnknown
-        val.UserLevel = 0
-        val.ID = 0
-        val.Author = value.Author
+        Dim details As New PrintCenter.DocumentDetails()
+        details.Name = value.Caption
+        details.Path = value.FilePath
+        details.Group = value.Type
+        details.Description = value.Description
+        details.DocumentType = PrintCenter.TExternalElementType.CrystalDocument
+        details.Country = value.Country
+        details.VisualStyle = value.VisualStyle
+        details.DatabaseType = CommonModule.TDBAccessType.dbUnknown
+        details.UserLevel = 0
+        details.ID = 0
+        details.Author = value.Author
 
-        Return val
+        Return details
     End Function
 
     Private Function UserDocumentDetailsToDocumentDetails( _
@@ -823,53 +823,53 @@ Public Class DocumentDetailsCache
                     As PrintCenter.DocumentDetails
 
 
-        Dim val As New PrintCenter.DocumentDetails()
-        val.Name = value.Caption
-        val.Path = value.FilePath
-        val.Group = value.Type
-        val.Description = value.Description
-        val.DocumentType = PrintCenter.TExternalElementType.UserReportsDocument
-        val.Country = value.Country
-        val.VisualStyle = value.VisualStyle
-        val.DatabaseType = value.DatabaseType
-        val.UserLevel = value.UserLevel
-        val.ID = 0
-        Return val
+        Dim details As New PrintCenter.DocumentDetails()
+        details.Name = value.Caption
+        details.Path = value.FilePath
+        details.Group = value.Type
+        details.Description = value.Description
+        details.DocumentType = PrintCenter.TExternalElementType.UserReportsDocument
+        details.Country = value.Country
+        details.VisualStyle = value.VisualStyle
+        details.DatabaseType = value.DatabaseType
+        details.UserLevel = value.UserLevel
+        details.ID = 0
+        Return details
     End Function
     Private Function UserReportDetailsToDocumentDetails( _
                         ByVal value As UserReport.UserReportDetails) _
                     As PrintCenter.DocumentDetails
 
-        Dim val As New PrintCenter.DocumentDetails()
-        val.Name = value.Caption
-        val.Path = value.FilePath
-        val.Group = value.Type
-        val.Description = value.Description
-        val.DocumentType = PrintCenter.TExternalElementType.UsersReport
-        val.Country = value.Country
-        val.VisualStyle = CType(0, CommonModule.TDocStyles)
-        val.DatabaseType = value.DatabaseType
-        val.UserLevel = value.UserLevel
-        val.ID = 0
-        val.Author = value.Author
-        Return val
+        Dim details As New PrintCenter.DocumentDetails()
+        details.Name = value.Caption
+        details.Path = value.FilePath
+        details.Group = value.Type
+        details.Description = value.Description
+        details.DocumentType = PrintCenter.TExternalElementType.UsersReport
+        details.Country = value.Country
+        details.VisualStyle = CType(0, CommonModule.TDocStyles)
+        details.DatabaseType = value.DatabaseType
+        details.UserLevel = value.UserLevel
+        details.ID = 0
+        details.Author = value.Author
+        Return details
     End Function
 #End Region
 
 
-    Private Sub RemoveUnavailableRows(ByRef tableX As DataTable)
-        If tableX.Rows.Count > 0 Then
+    Private Sub RemoveUnavailableRows(ByRef documentsTable As DataTable)
+        If documentsTable.Rows.Count > 0 Then
             Dim i As Integer = 0
             Do
                 ' RemoveAt shifts the following rows down, so the index advances only when a row
                 ' is kept. Rows [False, True, False] leave [True]. The Count check is needed
                 ' because Do...Loop While runs its body at least once.
-                If Not CBool(tableX.Rows(i).Item("Available")) Then
-                    tableX.Rows.RemoveAt(i)
+                If Not CBool(documentsTable.Rows(i).Item("Available")) Then
+                    documentsTable.Rows.RemoveAt(i)
                 Else
                     i += 1
                 End If
-            Loop While i < tableX.Rows.Count
+            Loop While i < documentsTable.Rows.Count
         End If
     End Sub
 
