@@ -158,9 +158,9 @@ Public Class Conversion
             Dim dt As DataTable = New DataTable("Properties")
             dt.Columns.Add(New DataColumn("Version", GetType(String)))
 
-            Dim r As DataRow = dt.NewRow
-            r("Version") = version
-            dt.Rows.Add(r)
+            Dim row As DataRow = dt.NewRow
+            row("Version") = version
+            dt.Rows.Add(row)
 
             m_dsConfig.Tables.Add(dt)
         End If
@@ -486,9 +486,9 @@ Public Class Conversion
         If (printerName = "0") Then
             containsFlag = True
         Else
-            Dim str As String
-            For Each str In PrinterSettings.InstalledPrinters
-                If (str = printerName) Then
+            Dim printer As String
+            For Each printer In PrinterSettings.InstalledPrinters
+                If (printer = printerName) Then
                     containsFlag = True
                     Exit For
                 End If

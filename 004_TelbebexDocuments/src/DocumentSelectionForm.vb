@@ -178,28 +178,28 @@ Public Class DocumentSelectionForm
     End Function
 
     Private Function TranslateReportType(ByVal type As String) As String
-        Dim sRes As String
-        Dim sRef As String
+        Dim segment As String
+        Dim translated As String
         Dim sName As String
         Dim words() As String
 
         sName = String.Empty
-        sRef = String.Empty
+        translated = String.Empty
         ' Every segment, including the last, is followed by "\". Example: "strX\Other" becomes
         ' "<text of strX>\Other\", and an empty group becomes "\". FillTree treats a lone "\" as
         ' "no folder".
         words = type.Split("\"c)
-        For Each sRes In words
-            If sRes.StartsWith("str") Then
-                sRef = Dictionary.GetResource(sRes)
+        For Each segment In words
+            If segment.StartsWith("str") Then
+                translated = Dictionary.GetResource(segment)
                 ' A key with no resource is kept as it is.
-                If (sRef = "") Then
-                    sRef = sRes 'To preserve the old behaviour
+                If (translated = "") Then
+                    translated = segment 'To preserve the old behaviour
                 End If
             Else
-                sRef = sRes
+                translated = segment
             End If
-            sName = sName & sRef & "\"
+            sName = sName & translated & "\"
         Next
 
         Return sName
@@ -208,7 +208,7 @@ Public Class DocumentSelectionForm
     ''' <summary>
     ''' Fills a TreeView with documents details
     ''' </summary>
-    Private Sub FillTree(ByRef tvControl As TreeView, ByVal tnBase As TreeNode, ByVal viewX As DocumentDetails, ByVal treeViewMode As Boolean)
+    Private Sub FillTree(ByRef tvControl As TreeView, ByVal tnBase As TreeNode, ByVal details As DocumentDetails, ByVal treeViewMode As Boolean)
         Dim newNode As New TreeNode
         Dim i As Int32
         Dim sGroup As String
@@ -218,11 +218,11 @@ Public Class DocumentSelectionForm
         ' itself with the rest, until Group is empty or just "\". Example: "Sales\Invoices\" makes
         ' folder "Sales", then "Invoices" under it, then the leaf. When treeViewMode is False,
         ' every document is added flat at the given level.
-        If (viewX.Group.Trim = "" Or viewX.Group.Trim = "\") Or Not treeViewMode Then
+        If (details.Group.Trim = "" Or details.Group.Trim = "\") Or Not treeViewMode Then
 
-            newNode.Text = viewX.Name
-            newNode.Name = viewX.Name
-            Select Case viewX.DocumentType
+            newNode.Text = details.Name
+            newNode.Name = details.Name
+            Select Case details.DocumentType
                 Case TExternalElementType.CrystalDocument
                     ' Image indexes follow imgList: 2 Excel, 3 document, 4 cubes, 5 document1.
                     newNode.ImageIndex = 3
@@ -233,7 +233,7 @@ Public Class DocumentSelectionForm
                 Case TExternalElementType.UserReportsDocument
                     newNode.ImageIndex = 5
             End Select
-            newNode.Tag = viewX
+            newNode.Tag = details
             If tnBase Is Nothing Then
                 tvControl.Nodes.Add(newNode)
             Else
@@ -241,14 +241,14 @@ Public Class DocumentSelectionForm
             End If
 
         Else
-            i = viewX.Group.IndexOf("\")
+            i = details.Group.IndexOf("\")
 
             If i > -1 Then
-                sGroup = viewX.Group.Substring(0, i)
-                viewX.Group = viewX.Group.Substring(i + 1)
+                sGroup = details.Group.Substring(0, i)
+                details.Group = details.Group.Substring(i + 1)
             Else
-                sGroup = viewX.Group
-                viewX.Group = ""
+                sGroup = details.Group
+                details.Group = ""
             End If
 
             If tnBase Is Nothing Then
@@ -260,7 +260,7 @@ Public Class DocumentSelectionForm
             End If
 
             If tnChilds.Length > 0 Then
-                FillTree(tvControl, tnChilds(0), viewX, treeViewMode)
+                FillTree(tvControl, tnChilds(0), details, treeViewMode)
             Else
                 newNode.Text = sGroup
                 newNode.Name = sGroup
@@ -273,7 +273,7 @@ Public Class DocumentSelectionForm
                 Else
                     tnBase.Nodes.Add(newNode)
                 End If
-                FillTree(tvControl, newNode, viewX, treeViewMode)
+                FillTree(tvControl, newNode, details, treeViewMode)
             End If
 
         End If

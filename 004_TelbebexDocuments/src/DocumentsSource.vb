@@ -309,27 +309,27 @@ Public Class DocumentsSource
                                      " (SELECT Name FROM users WHERE ID=" & config.ActiveUserID & ") AS UserName " &
                               "FROM registration WHERE " & condition
     ' Each matching registration row becomes its own MyCompany row.
-    Dim drOneDayOper As IDataReader = dbConnection.ExecuteReader(sqlSelect)
-    While drOneDayOper.Read
+    Dim companyReader As IDataReader = dbConnection.ExecuteReader(sqlSelect)
+    While companyReader.Read
       drNewMyCompany = data.MyCompany.NewMyCompanyRow
-      drNewMyCompany.CompanyName = drOneDayOper("Company")
-      drNewMyCompany.MOL = drOneDayOper("MOL")
-      drNewMyCompany.Bulstat = drOneDayOper("Bulstat")
-      drNewMyCompany.City = drOneDayOper("City")
-      drNewMyCompany.Address = drOneDayOper("Address")
-      drNewMyCompany.Phone = drOneDayOper("Phone")
-      drNewMyCompany.Fax = drOneDayOper("Fax")
-      drNewMyCompany.Email = drOneDayOper("Email")
-      drNewMyCompany.VatID = drOneDayOper("VatID")
-      drNewMyCompany.BankCode = drOneDayOper("BankCode")
-      drNewMyCompany.BankName = drOneDayOper("BankName")
-      drNewMyCompany.BankAccount = drOneDayOper("BankAccount")
-      drNewMyCompany.Note1 = drOneDayOper("Note1")
-      drNewMyCompany.Note2 = drOneDayOper("Note2")
-      drNewMyCompany.UserName = drOneDayOper("UserName")
+      drNewMyCompany.CompanyName = companyReader("Company")
+      drNewMyCompany.MOL = companyReader("MOL")
+      drNewMyCompany.Bulstat = companyReader("Bulstat")
+      drNewMyCompany.City = companyReader("City")
+      drNewMyCompany.Address = companyReader("Address")
+      drNewMyCompany.Phone = companyReader("Phone")
+      drNewMyCompany.Fax = companyReader("Fax")
+      drNewMyCompany.Email = companyReader("Email")
+      drNewMyCompany.VatID = companyReader("VatID")
+      drNewMyCompany.BankCode = companyReader("BankCode")
+      drNewMyCompany.BankName = companyReader("BankName")
+      drNewMyCompany.BankAccount = companyReader("BankAccount")
+      drNewMyCompany.Note1 = companyReader("Note1")
+      drNewMyCompany.Note2 = companyReader("Note2")
+      drNewMyCompany.UserName = companyReader("UserName")
       data.MyCompany.Rows.Add(drNewMyCompany)
     End While
-    drOneDayOper.Close()
+    companyReader.Close()
 
     ' Only the first table is read. Each row must have ID, Code, Name and PriceOut1 to
     ' PriceOut10.
@@ -807,16 +807,16 @@ Public Class DocumentsSource
     ' result is rounded to 2 places.
     Dim vatSumValue As Object
     Dim sqlSelect As String = String.Empty
-    Dim isPrValue As Boolean
+    Dim isPurchase As Boolean
 
     Select Case operType
       Case CommonModule.TOperType.Delivery, CommonModule.TOperType.ReceivedDebitNote, CommonModule.TOperType.ReceivedCreditNote
-        isPrValue = True
+        isPurchase = True
       Case Else
-        isPrValue = False
+        isPurchase = False
     End Select
 
-    If isPrValue Then
+    If isPurchase Then
       sqlSelect = "SELECT SUM(o.Qtty * o.VatIn) FROM operations as o WHERE " & GetOperTypeStatement("o", operType, False) & " AND o.Acct IN (" & GetParamsStatement(objNumbers) & ")"
     Else
       sqlSelect = "SELECT SUM(o.Qtty * o.VatOut) FROM operations as o WHERE " & GetOperTypeStatement("o", operType, False) & " AND o.Acct IN (" & GetParamsStatement(objNumbers) & ")"
@@ -1166,11 +1166,11 @@ Public Class DocumentsSource
   ''' <returns>Object From</returns>
   '''--------------------------------------------------------------------------------
   Private Function GetObjectFromStatement(ByVal docNumber As Integer) As String
-    Dim Obj As String
+    Dim objectName As String
     Dim sqlSelect As String = "SELECT obj.Name2 FROM objects obj, operations o WHERE obj.ID = o.ObjectID AND o.OperType = ? AND o.Acct = ? GROUP BY obj.Name2"
-    Obj = CStr(dbConnection.ExecuteScalar(sqlSelect, CInt(TOperType.TransferOut), docNumber))
+    objectName = CStr(dbConnection.ExecuteScalar(sqlSelect, CInt(TOperType.TransferOut), docNumber))
     ' The name is returned already quoted, ready to be embedded as a SQL literal.
-    Return "'" & dbConnection.ParseInputParameter(Obj, False) & "'"
+    Return "'" & dbConnection.ParseInputParameter(objectName, False) & "'"
   End Function
 
   '''--------------------------------------------------------------------------------

@@ -313,8 +313,8 @@ Public Class ExcelDocument
     Private Function ContainsSheet(ByVal name As String) As Boolean
         ' Returns False when no workbook was opened.
         If Not m_xlsWbk Is Nothing Then
-            For Each tmpSheet As MsXcls.Worksheet In m_xlsWbk.Sheets
-                If tmpSheet.Name = name Then Return True
+            For Each sheet As MsXcls.Worksheet In m_xlsWbk.Sheets
+                If sheet.Name = name Then Return True
             Next
         End If
         Return False
