@@ -375,13 +375,13 @@ Public Class DocumentDetailsCache
 
                 ' Any stored value not listed below leaves DocumentType at its default.
                 Select Case CInt(row("DocumentType"))
-                    Case 0
+                    Case CInt(PrintCenter.TExternalElementType.CrystalDocument)
                         details.DocumentType = PrintCenter.TExternalElementType.CrystalDocument
-                    Case 1
+                    Case CInt(PrintCenter.TExternalElementType.ExcelDocument)
                         details.DocumentType = PrintCenter.TExternalElementType.ExcelDocument
-                    Case 2
+                    Case CInt(PrintCenter.TExternalElementType.ExternalApplication)
                         details.DocumentType = PrintCenter.TExternalElementType.ExternalApplication
-                    Case 3
+                    Case CInt(PrintCenter.TExternalElementType.UserReportsDocument)
                         details.DocumentType = PrintCenter.TExternalElementType.UserReportsDocument
                     Case CInt(PrintCenter.TExternalElementType.UsersReport)
                         details.DocumentType = PrintCenter.TExternalElementType.UsersReport

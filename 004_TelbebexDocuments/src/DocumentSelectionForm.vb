@@ -95,16 +95,16 @@ Public Class DocumentSelectionForm
                 ' The stored integers 0 to 3 are mapped explicitly. They must agree with the
                 ' CInt(TExternalElementType) values that ShowDocuments writes into the filter.
                 Select Case CInt(rowView("DocumentType"))
-                    Case 0
+                    Case CInt(TExternalElementType.CrystalDocument)
                         element.DocumentType = TExternalElementType.CrystalDocument
 
-                    Case 1
+                    Case CInt(TExternalElementType.ExcelDocument)
                         element.DocumentType = TExternalElementType.ExcelDocument
 
-                    Case 2
+                    Case CInt(TExternalElementType.ExternalApplication)
                         element.DocumentType = TExternalElementType.ExternalApplication
 
-                    Case 3
+                    Case CInt(TExternalElementType.UserReportsDocument)
                         element.DocumentType = TExternalElementType.UserReportsDocument
 
                 End Select
