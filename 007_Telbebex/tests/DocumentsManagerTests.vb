@@ -49,7 +49,7 @@ Public Class DocumentsManagerTests
 
     Private Sub ChoosePeriod(ByVal fromDate As Date, ByVal toDate As Date)
         Dim period As MIDateFilter = DocumentsTestData.Find(Of MIDateFilter)(m_Form, "dateFilter")
-        period.DateRangeSelectedIndex = TFilterByDateOption.ByChoosenRange
+        period.DateRangeSelectedIndex = TFilterByDateOption.ByChosenRange
         period.DateFrom = fromDate
         period.DateTo = toDate
     End Sub

@@ -154,7 +154,7 @@ Namespace Controls
                 Assert.Equal("|", seen.Last())
 
                 ' In a range of chosen dates, a date chosen by the user is a change too.
-                filter.DateRangeSelectedIndex = TFilterByDateOption.ByChoosenRange
+                filter.DateRangeSelectedIndex = TFilterByDateOption.ByChosenRange
                 filter.DateFrom_Object.Value = New Date(2024, 3, 5)
                 Assert.Equal("2024-03-05 00:00:00", filter.FormattedDateFrom)
                 Assert.Equal(4, seen.Count)

@@ -509,7 +509,7 @@ Partial Public Class DocumentTransformationForm
         End If
         refreshData = True
         ucDateFilter.DateRangeSelectedIndex = CType(m_statePersistency.ReadState("DateFilter", "SelectedIndex", 1), Integer)
-        If ucDateFilter.SelectedDateRange = TFilterByDateOption.ByChoosenRange Then
+        If ucDateFilter.SelectedDateRange = TFilterByDateOption.ByChosenRange Then
             ucDateFilter.DateFrom = CType(m_statePersistency.ReadState("FilterByDate", "DateFrom", DateTime.Now), DateTime)
             ucDateFilter.DateTo = CType(m_statePersistency.ReadState("FilterByDate", "DateTo", DateTime.Now), DateTime)
             LoadData()

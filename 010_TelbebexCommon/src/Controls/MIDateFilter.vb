@@ -11,7 +11,7 @@ Namespace Controls
         ThisMonth = 3
         ThisYear = 4
         ''' <summary>The dates chosen in the two date boxes.</summary>
-        ByChoosenRange = 5
+        ByChosenRange = 5
     End Enum
 
     ''' <summary>
@@ -184,7 +184,7 @@ Namespace Controls
                     Case TFilterByDateOption.ThisYear
                         DateFrom = New Date(today.Year, 1, 1)
                         DateTo = New Date(today.Year, 12, 31)
-                    Case TFilterByDateOption.ByChoosenRange
+                    Case TFilterByDateOption.ByChosenRange
                         ' The dates stay as they were, for the user to change.
                         If m_dateFrom = Date.MinValue Then DateFrom = today
                         If m_dateTo = Date.MinValue Then DateTo = today
@@ -199,7 +199,7 @@ Namespace Controls
         Private Sub Date_ValueChanged(ByVal sender As Object, ByVal e As EventArgs)
             If m_updating Then Return
             If sender Is m_dtpFrom Then m_dateFrom = m_dtpFrom.Value.Date Else m_dateTo = m_dtpTo.Value.Date
-            If m_cmbPeriod.SelectedIndex = TFilterByDateOption.ByChoosenRange Then OnDateFilterChanged(EventArgs.Empty)
+            If m_cmbPeriod.SelectedIndex = TFilterByDateOption.ByChosenRange Then OnDateFilterChanged(EventArgs.Empty)
         End Sub
 
         Protected Overridable Sub OnDateFilterChanged(ByVal e As EventArgs)
@@ -208,7 +208,7 @@ Namespace Controls
 
         ''' <summary>Only a range of chosen dates is typed in the date boxes.</summary>
         Private Sub EnableDates()
-            Dim chosen As Boolean = m_cmbPeriod.SelectedIndex = TFilterByDateOption.ByChoosenRange
+            Dim chosen As Boolean = m_cmbPeriod.SelectedIndex = TFilterByDateOption.ByChosenRange
             m_dtpFrom.Enabled = chosen
             m_dtpTo.Enabled = chosen
         End Sub
