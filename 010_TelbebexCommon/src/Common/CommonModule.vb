@@ -496,7 +496,7 @@ Namespace Common
         End Function
 
         ''' <summary>The SQL expression of the operation type with the Regulation 18 offsets (2000, 3000) taken off.</summary>
-        Public Function GetOperTypeColumnRegualtion18(ByVal databaseType As TDBAccessType, ByVal column As String) As String
+        Public Function GetOperTypeColumnRegulation18(ByVal databaseType As TDBAccessType, ByVal column As String) As String
             If databaseType = TDBAccessType.Access Then Return String.Format("({0} MOD 1000)", column)
             Return String.Format("({0} % 1000)", column)
         End Function

@@ -440,7 +440,7 @@ Namespace Operations.DBLayer
                 Dim dtAccounts As DataTable
                 Dim operType As Integer
 
-                Dim strOperTypeAcct As String = GetOperTypeColumnRegualtion18(cfg.DatabaseType, "OperType")
+                Dim strOperTypeAcct As String = GetOperTypeColumnRegulation18(cfg.DatabaseType, "OperType")
                 'First the logic, the full ACCT IDs, without objectID
                 If cfg.DocsByObjects = False Then
                     ' This takes the highest Acct per operation type, excluding the listed types.
