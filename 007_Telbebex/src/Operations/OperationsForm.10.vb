@@ -504,7 +504,7 @@ Partial Public Class OperationsForm
             ' row give 5 = 4 + 1, so nothing is removed.
             If m_operation.OperationTable.Rows.Count <> rowList.Count + goodrowcount AndAlso rowList.Count <> 0 Then
                 Dim needToRemoveZeroQuantities As Boolean = True
-                If m_operation.Config.WarningSaveChages Then
+                If m_operation.Config.WarningSaveChanges Then
                     If MIMessageBox.Show(String.Format(Resources.Dictionary.GetResource("strWarningRemoveZeroQuantities"), rowList.Count),
                                        m_operation.GetResourceString("strWarning"),
                                        MIMessageBox.MIMessageBoxButtons.YesNo,

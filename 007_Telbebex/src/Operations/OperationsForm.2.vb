@@ -204,7 +204,7 @@ Partial Public Class OperationsForm
 
         ' The prompts appear only when ClosingFlag is set and the save-changes warning is switched
         ' on in the configuration.
-        If ClosingFlag AndAlso m_operation.Config.WarningSaveChages Then
+        If ClosingFlag AndAlso m_operation.Config.WarningSaveChanges Then
             Dim strConfirmExit As String = m_operation.GetResourceString("strConfirmExit")
             Dim strWarning As String = m_operation.GetResourceString("strWarning")
 

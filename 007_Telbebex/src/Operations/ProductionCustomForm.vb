@@ -246,7 +246,7 @@ Public Class ProductionCustomForm
 	Private Sub ProductionCustomForm_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
 		' Closing asks for confirmation only after the user has reached the grids (closingFlag)
 		' and the configuration asks for save warnings.
-		Dim confirmed As Boolean = (closingFlag) AndAlso (m_productionCustom.Config.WarningSaveChages)
+		Dim confirmed As Boolean = (closingFlag) AndAlso (m_productionCustom.Config.WarningSaveChanges)
 		Dim colHeadersWidthMaterials As New System.Collections.Hashtable()
 		Dim colHeadersWidthProducts As New System.Collections.Hashtable()
 

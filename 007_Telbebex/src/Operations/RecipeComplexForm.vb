@@ -900,7 +900,7 @@ Public Class RecipeComplexForm
 
             ' Declining the confirmation aborts without touching the database. The Finally block
             ' still clears the busy state on every early return.
-            If config.WarningSaveChages AndAlso _
+            If config.WarningSaveChanges AndAlso _
                     MIMessageBox.Show(Resources.Dictionary.GetResource("strSaveOper"), _
                     Me.Text, MIMessageBox.MIMessageBoxButtons.YesNo, _
                     MIMessageBox.MIMessageBoxIcon.Question, _

@@ -36,8 +36,8 @@ Partial Public Class TouchScreenNewForm
 
         ' The previous value is kept in originalWarningSaveChanges before the flag is switched
         ' off, so anything that puts it back depends on this order.
-        originalWarningSaveChanges = m_operation.Config.WarningSaveChages
-        m_operation.Config.WarningSaveChages = False
+        originalWarningSaveChanges = m_operation.Config.WarningSaveChanges
+        m_operation.Config.WarningSaveChanges = False
         Dim borderSize As Size = New Size(pxlBorder, pxlBorder)
 
         If SkinManager.ApplySkin Then

@@ -26,9 +26,9 @@ Partial Public Class TouchScreenNewForm
             ' Whether the first grid row holds a name decides if closing asks to save;
             ' OnFormClosing puts the original flag back afterwards.
             If Not String.IsNullOrEmpty(Convert.ToString(DirectCast(dgView, System.Windows.Forms.DataGridView).Rows(0).Cells(2).Value)) Then
-                m_operation.Config.WarningSaveChages = True
+                m_operation.Config.WarningSaveChanges = True
             Else
-                m_operation.Config.WarningSaveChages = False
+                m_operation.Config.WarningSaveChanges = False
             End If
             Close()
         End If
@@ -62,7 +62,7 @@ Partial Public Class TouchScreenNewForm
         ResumeLayout()
         ' This runs even when closing was cancelled, so a flag set by btnExit_Click never outlives
         ' the close attempt.
-        m_operation.Config.WarningSaveChages = originalWarningSaveChanges
+        m_operation.Config.WarningSaveChanges = originalWarningSaveChanges
     End Sub
 
     Protected Sub PerformPaymentOperation(Optional ByVal withFocus As Boolean = False)

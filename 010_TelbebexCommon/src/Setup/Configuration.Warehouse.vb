@@ -580,12 +580,12 @@ Namespace Setup
         End Property
 
         ''' <summary>Closing a changed document asks whether to save it.</summary>
-        Public Property WarningSaveChages() As Boolean
+        Public Property WarningSaveChanges() As Boolean
             Get
-                Return DbBoolean(Key.WarningSaveChages, True)
+                Return DbBoolean(Key.WarningSaveChanges, True)
             End Get
             Set(ByVal value As Boolean)
-                SetDbBoolean(Key.WarningSaveChages, value)
+                SetDbBoolean(Key.WarningSaveChanges, value)
             End Set
         End Property
 

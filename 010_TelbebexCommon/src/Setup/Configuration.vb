@@ -601,7 +601,7 @@ Namespace Setup
             MelsatixPassword = 43
             PrintLot = 44
             AdditionalColumns = 101
-            WarningSaveChages = 102
+            WarningSaveChanges = 102
             SavingDraft = 103
             RestoringDraft = 104
             ChangeAllCurrencies = 105
