@@ -802,9 +802,9 @@ Namespace Operations
             Dim orderStr As String
             ' Sort the lots according to the work method
             Select Case lotWorkType
-                Case Setup.Configuration.TWorkMethod.WORK_METOD_LIFO
+                Case Setup.Configuration.TWorkMethod.WORK_METHOD_LIFO
                     orderStr = " ORDER BY MIN(o.UserRealTime) DESC"
-                Case Setup.Configuration.TWorkMethod.WORK_METOD_FEFO
+                Case Setup.Configuration.TWorkMethod.WORK_METHOD_FEFO
                     orderStr = " ORDER BY ISNULL(l.EndDate, '2050-01-01'), l.EndDate ASC"
                 Case Else
                     orderStr = " ORDER BY MIN(o.UserRealTime) ASC"

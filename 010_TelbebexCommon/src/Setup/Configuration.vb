@@ -90,14 +90,14 @@ Namespace Setup
             Last = 1
             ObjectStore = 1
             LotsLIFO = 1
-            WORK_METOD_LIFO = 1
+            WORK_METHOD_LIFO = 1
             wmLIFO = 1
             wmLastPrice = 1
             wmObjectMethod = 1
             FEFO = 2
             Expiry = 2
             LotsFEFO = 2
-            WORK_METOD_FEFO = 2
+            WORK_METHOD_FEFO = 2
             wmGoodByDate = 2
             Demand = 3
             SevenDayRule = 3
