@@ -57,7 +57,7 @@ Friend Module DocumentsTestData
     ''' documents are printed without asking (Ever) or not at all (Never).
     ''' </summary>
     Public Function NewConfig(ByVal db As Database, ByVal key As Integer, ByVal print As Configuration.TStandartPrint) As Configuration
-        Dim config As New Configuration() With {.ActiveUserID = key, .Country = TCountry.Bulgaria, .VATPrice = False, .StandartPrint = print}
+        Dim config As New Configuration() With {.ActiveUserID = key, .Country = TCountry.Bulgaria, .VATPrice = False, .StandardPrint = print}
         Security.UserSecurity.Security.Database = db
         Security.UserSecurity.Security.ActiveUserID = key
         Common.Delegates.SetMDIStatus = Sub(text As String)

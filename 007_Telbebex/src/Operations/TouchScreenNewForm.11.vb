@@ -42,21 +42,21 @@ Partial Public Class TouchScreenNewForm
             If m_operation.IsOperationDeleted Then
                 printAction = PrintAction.None
             Else
-                ' Config.StandartPrint is swapped for the touch screen's own print setting so that
+                ' Config.StandardPrint is swapped for the touch screen's own print setting so that
                 ' GetPrintAction reads it. The Finally restores the configured value on every
                 ' path, including the Exit Sub for AlwaysAsk.
-                Dim oldStandartPrint As Setup.Configuration.TStandartPrint = m_operation.Config.StandartPrint
+                Dim oldStandardPrint As Setup.Configuration.TStandartPrint = m_operation.Config.StandardPrint
                 Try
                     Try
-                        m_operation.Config.StandartPrint = tempSettings.PrintAction
+                        m_operation.Config.StandardPrint = tempSettings.PrintAction
                         printAction = m_operation.Config.GetPrintAction(True,
                                                                  m_operation.GetResourceString("strWarning"),
                                                                  m_operation.DatabaseApplication,
                                                                  False)
-                        ' GetPrintAction may change StandartPrint, so the result is copied back
+                        ' GetPrintAction may change StandardPrint, so the result is copied back
                         ' into tempSettings before the restore. Settings row 2 is taken to be the
                         ' print-action row.
-                        tempSettings.PrintAction = m_operation.Config.StandartPrint
+                        tempSettings.PrintAction = m_operation.Config.StandardPrint
                         dgViewSettings.Rows(2).Cells("SettingValue").Value = tempSettings.PrintAction
                         dgViewSettings.Rows(2).Cells("Status").Value = StatusDisplayPrint(tempSettings.PrintAction)
                         With CType(dgViewSettings.Rows(2).Cells("Status"), ComboBoxCell)
@@ -71,7 +71,7 @@ Partial Public Class TouchScreenNewForm
                     Catch ex As Exception
                     End Try
                 Finally
-                    m_operation.Config.StandartPrint = oldStandartPrint
+                    m_operation.Config.StandardPrint = oldStandardPrint
                 End Try
             End If
             IsSavingStarted = True

@@ -35,15 +35,15 @@ Namespace Setup
         End Function
 
         ''' <summary>
-        ''' Whether a document is printed, as StandartPrint says: Ever prints, Never does not (a
+        ''' Whether a document is printed, as StandardPrint says: Ever prints, Never does not (a
         ''' reprint asks instead), Question asks the user. For an operation being saved the answers
         ''' are print, do not print and cancel the saving; for other documents print, preview and
-        ''' do not print. An answer given with "do not ask me again" becomes StandartPrint and is
+        ''' do not print. An answer given with "do not ask me again" becomes StandardPrint and is
         ''' saved to db.
         ''' </summary>
         Public Function GetPrintAction(ByVal isOperation As Boolean, ByVal caption As String, ByVal db As Database,
                                        ByVal isReprint As Boolean) As PrintAction
-            Select Case StandartPrint
+            Select Case StandardPrint
                 Case TStandartPrint.Ever
                     Return PrintAction.Print
                 Case TStandartPrint.Never
@@ -68,7 +68,7 @@ Namespace Setup
             End Select
 
             If MIMessageBox.CheckBoxChecked AndAlso (result = PrintAction.Print OrElse result = PrintAction.DontPrint) Then
-                StandartPrint = If(result = PrintAction.Print, TStandartPrint.Ever, TStandartPrint.Never)
+                StandardPrint = If(result = PrintAction.Print, TStandartPrint.Ever, TStandartPrint.Never)
                 SaveChanges(db)
             End If
             Return result

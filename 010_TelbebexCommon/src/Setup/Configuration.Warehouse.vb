@@ -470,12 +470,12 @@ Namespace Setup
             End Set
         End Property
 
-        Public Property StandartPrint() As TStandartPrint
+        Public Property StandardPrint() As TStandartPrint
             Get
-                Return CType(DbInteger(Key.StandartPrint, CInt(TStandartPrint.Question)), TStandartPrint)
+                Return CType(DbInteger(Key.StandardPrint, CInt(TStandartPrint.Question)), TStandartPrint)
             End Get
             Set(ByVal value As TStandartPrint)
-                SetDbInteger(Key.StandartPrint, CInt(value))
+                SetDbInteger(Key.StandardPrint, CInt(value))
             End Set
         End Property
 

@@ -606,7 +606,7 @@ Namespace Setup
             RestoringDraft = 104
             ChangeAllCurrencies = 105
             ExistingInvoiceDuplicate = 106
-            StandartPrint = 107
+            StandardPrint = 107
             Assistant = 108
             UserDiscount = 109
             ObjectRegID = 110
