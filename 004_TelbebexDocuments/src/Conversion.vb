@@ -499,44 +499,44 @@ Public Class Conversion
     End Function
 
     Private Function GetEntryIDToOperTypeDictionary() As Dictionary(Of Integer, Integer)
-        Dim sqlQueryID2OperType As Dictionary(Of Integer, Integer) = _
+        Dim entryIDToOperType As Dictionary(Of Integer, Integer) = _
             New Dictionary(Of Integer, Integer)
-        sqlQueryID2OperType.Add(1, 1)
-        sqlQueryID2OperType.Add(2, 2)
-        sqlQueryID2OperType.Add(3, 3)
-        sqlQueryID2OperType.Add(4, 4)
-        sqlQueryID2OperType.Add(5, 5)
-        sqlQueryID2OperType.Add(6, 5)
-        sqlQueryID2OperType.Add(7, 0)
-        sqlQueryID2OperType.Add(8, 7)
-        sqlQueryID2OperType.Add(9, 11)
-        sqlQueryID2OperType.Add(10, 12)
-        sqlQueryID2OperType.Add(11, 13)
-        sqlQueryID2OperType.Add(12, 14)
-        sqlQueryID2OperType.Add(13, 15)
-        sqlQueryID2OperType.Add(14, 2)
-        sqlQueryID2OperType.Add(15, 17)
-        sqlQueryID2OperType.Add(16, 19)
-        sqlQueryID2OperType.Add(17, 28)
-        sqlQueryID2OperType.Add(18, 34)
-        sqlQueryID2OperType.Add(19, 101)
-        sqlQueryID2OperType.Add(20, 0)
-        sqlQueryID2OperType.Add(21, 0)
-        sqlQueryID2OperType.Add(22, 0)
-        sqlQueryID2OperType.Add(23, 0)
-        sqlQueryID2OperType.Add(24, 0)
-        sqlQueryID2OperType.Add(25, 0)
-        sqlQueryID2OperType.Add(26, 0)
-        sqlQueryID2OperType.Add(27, 0)
-        sqlQueryID2OperType.Add(28, 0)
-        sqlQueryID2OperType.Add(29, 0)
-        sqlQueryID2OperType.Add(30, 0)
-        sqlQueryID2OperType.Add(31, 0)
-        sqlQueryID2OperType.Add(32, 0)
-        sqlQueryID2OperType.Add(33, 0)
-        sqlQueryID2OperType.Add(34, 0)
-        sqlQueryID2OperType.Add(35, 0)
-        Return sqlQueryID2OperType
+        entryIDToOperType.Add(1, 1)
+        entryIDToOperType.Add(2, 2)
+        entryIDToOperType.Add(3, 3)
+        entryIDToOperType.Add(4, 4)
+        entryIDToOperType.Add(5, 5)
+        entryIDToOperType.Add(6, 5)
+        entryIDToOperType.Add(7, 0)
+        entryIDToOperType.Add(8, 7)
+        entryIDToOperType.Add(9, 11)
+        entryIDToOperType.Add(10, 12)
+        entryIDToOperType.Add(11, 13)
+        entryIDToOperType.Add(12, 14)
+        entryIDToOperType.Add(13, 15)
+        entryIDToOperType.Add(14, 2)
+        entryIDToOperType.Add(15, 17)
+        entryIDToOperType.Add(16, 19)
+        entryIDToOperType.Add(17, 28)
+        entryIDToOperType.Add(18, 34)
+        entryIDToOperType.Add(19, 101)
+        entryIDToOperType.Add(20, 0)
+        entryIDToOperType.Add(21, 0)
+        entryIDToOperType.Add(22, 0)
+        entryIDToOperType.Add(23, 0)
+        entryIDToOperType.Add(24, 0)
+        entryIDToOperType.Add(25, 0)
+        entryIDToOperType.Add(26, 0)
+        entryIDToOperType.Add(27, 0)
+        entryIDToOperType.Add(28, 0)
+        entryIDToOperType.Add(29, 0)
+        entryIDToOperType.Add(30, 0)
+        entryIDToOperType.Add(31, 0)
+        entryIDToOperType.Add(32, 0)
+        entryIDToOperType.Add(33, 0)
+        entryIDToOperType.Add(34, 0)
+        entryIDToOperType.Add(35, 0)
+        Return entryIDToOperType
     End Function
 
 #Region " Temp conversion "
@@ -603,7 +603,7 @@ Public Class Conversion
         Dim entryNode As String
         Dim copies As Integer
         Dim extElemKey As String
-        Dim elements, elements1 As String
+        Dim printer, tagName As String
         Dim position As Integer ' shows position in string with <> <>
 
         ds = New DataSet
@@ -634,7 +634,7 @@ Public Class Conversion
 
         copies = 1
         previewKey = m_config.PrintController
-        elements = String.Empty
+        printer = String.Empty
         extElemKey = String.Empty
 
         position = 0
@@ -652,14 +652,14 @@ Public Class Conversion
                         ' entry. Example: "<HP>2</HP><Value>Sales.xls</Value>" gives printer
                         ' HP with 2 copies, then an Excel document Sales.xls.
                         Do While (entryNode.Substring(position).Trim <> String.Empty) And entryNode.Substring(position).StartsWith("<")
-                            elements1 = entryNode.Substring(position + 1, _
+                            tagName = entryNode.Substring(position + 1, _
                                 entryNode.Substring(position).IndexOf(">") - 1)
 
-                            Select Case elements1
+                            Select Case tagName
                                 Case "Sum"
-                                    elements = String.Empty
+                                    printer = String.Empty
                                 Case "Value"
-                                    extElemKey = GetNodeValue(entryNode, elements1).Trim
+                                    extElemKey = GetNodeValue(entryNode, tagName).Trim
                                     If (extElemKey <> String.Empty) Then
                                         ' Child order matters here. AddPrinter only covers
                                         ' documents already present for the entry, and a
@@ -667,25 +667,25 @@ Public Class Conversion
                                         AddDocument(pair.Key, extElemKey, PrintCenter.TExternalElementType.ExcelDocument)
                                     End If
                                 Case "CustomRpt"
-                                    extElemKey = GetNodeValue(entryNode, elements1).Trim
+                                    extElemKey = GetNodeValue(entryNode, tagName).Trim
                                     If (extElemKey <> String.Empty) Then
                                         AddDocument(pair.Key, extElemKey, PrintCenter.TExternalElementType.CrystalDocument)
                                     End If
                                 Case Else
-                                    elements = elements1
+                                    printer = tagName
                                     ' A copies value that is not a number throws. The catch
                                     ' below logs it and skips the rest of this entry only;
                                     ' other entries still convert.
-                                    copies = CInt(GetNodeValue(entryNode, elements1).Trim)
+                                    copies = CInt(GetNodeValue(entryNode, tagName).Trim)
                                     ' Zero or negative copies add no printer row.
                                     If (copies > 0) Then _
-                                    AddPrinter(pair.Key, elements, copies)
+                                    AddPrinter(pair.Key, printer, copies)
                             End Select
 
                             ' This jumps past the closing tag of the current child. Values are
                             ' read from the first tag of this name in the whole node, so two
                             ' children with the same name both read the first one's value.
-                            position = entryNode.IndexOf("</" & elements1 & ">", position) + ("</" & elements1 & ">").Length
+                            position = entryNode.IndexOf("</" & tagName & ">", position) + ("</" & tagName & ">").Length
                         Loop
                     Else
                         ' This entry has no node, so each of its documents gets printer "0"
