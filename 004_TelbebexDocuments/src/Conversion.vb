@@ -227,7 +227,7 @@ Public Class Conversion
             .Item("Type") = CType(documentType, String)
             .Item("EntryID") = entry
             .Item("UserID") = 0
-            .Item("Action") = 1
+            .Item("Action") = CInt(PrintCenter.TDocumentAction.Preview)
         End With
         m_dsConfig.Tables("Document").Rows.Add(row)
 
@@ -431,7 +431,7 @@ Public Class Conversion
             Dim row As DataRow = Nothing
             Dim action As Integer
             Dim rowItemType As DataRow = Nothing
-            action = 1
+            action = CInt(PrintCenter.TDocumentAction.Preview)
 
             row = m_dsConfig.Tables("Document").NewRow
             row("EntryID") = CStr(entryID)
@@ -616,17 +616,17 @@ Public Class Conversion
         ' the older PrintController settings.
         m_dsConfig.Tables("Printer").Clear()
 
-        preview = 0
+        preview = CInt(PrintCenter.TDocumentAction.Print)
 
         If (m_config.PrintPreview) Then _
-            preview = 1
+            preview = CInt(PrintCenter.TDocumentAction.Preview)
 
         Dim currentDocStyle As CommonModule.TDocStyles = m_config.DocStyle
         Dim rowDocument As DataRow
         For Each rowDocument In m_dsConfig.Tables("Document").Rows
             ' Only documents set to action 1 follow the preview setting; other action values
             ' stay as in the defaults.
-            If (CInt(rowDocument("Action")) = 1) Then _
+            If (CInt(rowDocument("Action")) = CInt(PrintCenter.TDocumentAction.Preview)) Then _
                 rowDocument("Action") = preview
 
             rowDocument("FilePath") = GetStyledDocumentName(CStr(rowDocument("FilePath")), currentDocStyle)
