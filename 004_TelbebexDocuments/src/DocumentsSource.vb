@@ -64,7 +64,6 @@ Public Class DocumentsSource
     Dim operatorID As Integer
     Dim invoiceOperatorID As Integer?
 
-    Dim data As DataSet
     Dim params As Object()
     Dim reader As IDataReader
     Dim sqlStatement As String
@@ -133,8 +132,7 @@ Public Class DocumentsSource
 
     End Try
     ' If it is not -> the current operator's ID is used
-    data = GetDocumentData(operType, docNumbers.ToArray, dates.ToArray, partnerID.ToArray, True, groupData, docNumber, invoiceOperatorID)
-    Return data
+    Return GetDocumentData(operType, docNumbers.ToArray, dates.ToArray, partnerID.ToArray, True, groupData, docNumber, invoiceOperatorID)
   End Function
 
   '''--------------------------------------------------------------------------------
@@ -153,7 +151,6 @@ Public Class DocumentsSource
     Dim operatorID As Integer
     Dim invoiceOperatorID As Integer?
 
-    Dim data As DataSet
     Dim params As Object()
     Dim reader As IDataReader
     Dim sqlStatement As String
@@ -210,8 +207,7 @@ Public Class DocumentsSource
 
     End Try
     ' If it is not -> the current operator's ID is used
-    data = GetDocumentData(operType, docNumbers.ToArray, dates.ToArray, partnerIDs.ToArray, True, groupData, docNumber, invoiceOperatorID)
-    Return data
+    Return GetDocumentData(operType, docNumbers.ToArray, dates.ToArray, partnerIDs.ToArray, True, groupData, docNumber, invoiceOperatorID)
   End Function
 
   '''--------------------------------------------------------------------------------
@@ -918,7 +914,6 @@ Public Class DocumentsSource
     ' price match. OperationName labels each line.
     Dim paramsStr As String = GetParamsStatement(objNumbers)
     Dim sqlSelect As String
-    Dim productionDetailsSQL As String
 
     sqlSelect = "SELECT SUM(o.Qtty) AS Qtty, SUM(o.Qtty) AS ActualQtty, " & GetOperationPriceStatement(operType) &
                         ", o.PriceIn AS PriceIn, o.PriceOut, 0 AS VatIn, o.VatOut, o.Discount, MIN(o.Lot) AS Lot, l.SerialNo, CONVERT(char, l.EndDate, 104) AS EndDate, " &
@@ -937,8 +932,7 @@ Public Class DocumentsSource
                           "g.Barcode2, g.Barcode3, g.Catalog1, g.Catalog2, g.Catalog3, g.Measure1, g.Measure2, g.Ratio, g.PriceIn, " &
                            "g.PriceOut1, g.Priceout2, g.PriceOut3, g.PriceOut4, g.PriceOut5, g.PriceOut6, g.PriceOut7, " &
                            "g.PriceOut8, g.PriceOut9, g.PriceOut10, g.MinQtty, g.NormalQtty, o.OperType, vatgroups.Code, vatgroups.VATValue ORDER BY MIN(o.ID) ASC"
-    productionDetailsSQL = sqlSelect
-    Return productionDetailsSQL
+    Return sqlSelect
   End Function
 
   '''--------------------------------------------------------------------------------
@@ -1615,7 +1609,7 @@ Public Class DocumentsSource
   Private Function GetInvoiceRowsCount(ByVal operType As String, ByVal objNumbers() As Object) As String
     ' operType arrives as its numeric text, and the comparisons below convert the enum members
     ' to match.
-    Dim rowsCount, result As String
+    Dim result As String
 
     Try
       Dim sqlSelect As String = String.Empty
@@ -1649,8 +1643,7 @@ Public Class DocumentsSource
       result = " "
     End Try
 
-    rowsCount = result
-    Return rowsCount
+    Return result
   End Function
 
   '''--------------------------------------------------------------------------------
@@ -1661,7 +1654,7 @@ Public Class DocumentsSource
   ''' <param name="objNumbers">Object numbers</param>
   '''--------------------------------------------------------------------------------
   Private Function GetQuantitySum(ByVal operType As String, ByVal objNumbers() As Object) As String
-    Dim quantity, result As String
+    Dim result As String
 
     Try
       Dim sqlSelect As String = String.Empty
@@ -1695,8 +1688,7 @@ Public Class DocumentsSource
       result = " "
     End Try
 
-    quantity = result
-    Return quantity
+    Return result
   End Function
 
   '''--------------------------------------------------------------------------------

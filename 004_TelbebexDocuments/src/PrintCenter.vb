@@ -1065,8 +1065,7 @@ Public Class PrintCenter
             Case PrintCenter.TExternalElementType.UserReportsDocument
                 resultPath = IO.Path.Combine(applicationPath, "UsersReports")
         End Select
-        resultPath = IO.Path.Combine(resultPath, fileName)
-        Return resultPath
+        Return IO.Path.Combine(resultPath, fileName)
     End Function
 #End Region
 
