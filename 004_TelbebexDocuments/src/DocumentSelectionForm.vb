@@ -212,7 +212,7 @@ Public Class DocumentSelectionForm
         Dim newNode As New TreeNode
         Dim i As Int32
         Dim sGroup As String
-        Dim tnChilds() As TreeNode
+        Dim tnChildren() As TreeNode
 
         ' Recursive: takes the part of Group before the first backslash as a folder and calls
         ' itself with the rest, until Group is empty or just "\". Example: "Sales\Invoices\" makes
@@ -254,13 +254,13 @@ Public Class DocumentSelectionForm
             If tnBase Is Nothing Then
                 ' Folder nodes are named after their segment, so Find with searchAllChildren False
                 ' reuses an existing folder at this level only.
-                tnChilds = tvControl.Nodes.Find(sGroup, False)
+                tnChildren = tvControl.Nodes.Find(sGroup, False)
             Else
-                tnChilds = tnBase.Nodes.Find(sGroup, False)
+                tnChildren = tnBase.Nodes.Find(sGroup, False)
             End If
 
-            If tnChilds.Length > 0 Then
-                FillTree(tvControl, tnChilds(0), details, treeViewMode)
+            If tnChildren.Length > 0 Then
+                FillTree(tvControl, tnChildren(0), details, treeViewMode)
             Else
                 newNode.Text = sGroup
                 newNode.Name = sGroup
