@@ -472,21 +472,21 @@ Public Class DocumentDetailsCache
 
             Dim format As Globalization.CultureInfo = _
                     Globalization.CultureInfo.InvariantCulture
-            Dim date1 As DateTime = documentFile.LastWriteTime
+            Dim fileDate As DateTime = documentFile.LastWriteTime
             ' A LastChange value not in TimeStampDateTimeFormat makes ParseExact throw. The
             ' loaders catch this per file, leave that row unavailable, and so drop it on the next
             ' save.
-            Dim date2 As DateTime = Date.ParseExact(lastChange, _
+            Dim cachedDate As DateTime = Date.ParseExact(lastChange, _
                                                     TimeStampDateTimeFormat, _
                                                     format)
 
             ' Премахва частите от секундата,
             ' за да могат датите да бъдат сравнени
             ' 1 секунда има 10 000 000 тика
-            date1 = date1.AddTicks(-(date1.Ticks Mod 10000000))
+            fileDate = fileDate.AddTicks(-(fileDate.Ticks Mod 10000000))
 
             ' Ако дата е по-късна, файла е променян и трябва да се обнови cache
-            modified = date1.CompareTo(date2) > 0
+            modified = fileDate.CompareTo(cachedDate) > 0
         End If
 
         Return modified
