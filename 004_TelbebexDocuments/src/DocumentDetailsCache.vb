@@ -483,7 +483,7 @@ Public Class DocumentDetailsCache
             ' Премахва частите от секундата,
             ' за да могат датите да бъдат сравнени
             ' 1 секунда има 10 000 000 тика
-            fileDate = fileDate.AddTicks(-(fileDate.Ticks Mod 10000000))
+            fileDate = fileDate.AddTicks(-(fileDate.Ticks Mod TimeSpan.TicksPerSecond))
 
             ' Ако дата е по-късна, файла е променян и трябва да се обнови cache
             modified = fileDate.CompareTo(cachedDate) > 0
