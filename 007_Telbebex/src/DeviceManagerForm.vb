@@ -622,17 +622,17 @@ Partial Public Class DeviceManagerForm
     ''' </summary>
     Private Sub TextBoxes_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles tbDateFrom.KeyDown, tbDateTo.KeyDown
         If e.KeyCode = Keys.F4 Then
-            Dim calander As New Telbebex.Controls.CalendarForm
-            calander.ShowDialog()
+            Dim calendar As New Telbebex.Controls.CalendarForm
+            calendar.ShowDialog()
 
             ' Ако е избрана дата 
-            If calander.DialogResult = Windows.Forms.DialogResult.OK Then
-                CType(sender, Telbebex.Controls.MITextBox).Text = calander.MyCalendar.SystemDate
-                CType(sender, Telbebex.Controls.MITextBox).Tag = calander.MyCalendar.Date.ToShortDateString
+            If calendar.DialogResult = Windows.Forms.DialogResult.OK Then
+                CType(sender, Telbebex.Controls.MITextBox).Text = calendar.MyCalendar.SystemDate
+                CType(sender, Telbebex.Controls.MITextBox).Tag = calendar.MyCalendar.Date.ToShortDateString
                 CType(sender, Telbebex.Controls.MITextBox).SelectAll()
             End If
 
-            calander.Dispose()
+            calendar.Dispose()
         End If
 
         ' Откриване на събитието при избор на першона отстраняване

@@ -405,17 +405,17 @@ Namespace Operations.DBLayer
                     ' Sign 0.
                     Dim revisionAmount As Double = (balanceCashbookDebit - revisionCashbookDebit) - (balanceCashbookCredit - revisionCashbookCredit)
                     Dim revisionSign As Integer = Math.Sign(revisionAmount)
-                    Dim expenceType As TExpenceType
+                    Dim expenseType As TExpenceType
 
                     If revisionSign = 1 Then
-                        expenceType = TExpenceType.Revenue
+                        expenseType = TExpenceType.Revenue
                     Else
-                        expenceType = TExpenceType.Expense
+                        expenseType = TExpenceType.Expense
                     End If
 
                     sqlstring = "INSERT INTO cashbook ([Date], [Desc], OperType, Sign, Profit, UserID, ObjectID, UserRealTime) " _
                                      & "VALUES (?, ?, ?, ?, ?, ?, ?, GETDATE())"
-                    args = {toDate, explanation, Math.Abs(expenceType), revisionSign, Math.Abs(revisionAmount), 1, objectID}
+                    args = {toDate, explanation, Math.Abs(expenseType), revisionSign, Math.Abs(revisionAmount), 1, objectID}
                     db.ExecuteNonQuery(sqlstring, args)
 
                     'recalculating in the end
@@ -690,12 +690,12 @@ Namespace Operations.DBLayer
                 Dim docNo As Integer = CInt(dr("Acct"))
                 ' Paid means the Qtty*Mode sum, rounded to 2 decimals, is 0. The results are
                 ' cached per document because each document has several lines.
-                Dim isDocPaied As Boolean = IsDocumentPaid(db, mapDocNoWithPaymentStatus, docNo)
+                Dim isDocPaid As Boolean = IsDocumentPaid(db, mapDocNoWithPaymentStatus, docNo)
                 ' A sale counts as invoiced when any documents row exists for it; the
                 ' InvoiceNumber value itself is not checked.
                 Dim isInvoiced As Boolean = IsSaleInvoiced(db, mapDocNoWithInvoiceStatus, docNo)
 
-                If isDocPaied AndAlso isInvoiced = False Then
+                If isDocPaid AndAlso isInvoiced = False Then
                     Dim hashItem As MergeSalesHelper = Nothing
                     Dim item As MergeSalesItem = New MergeSalesItem()
                     Dim itemID As Integer = CType(dr("ID"), Integer)
@@ -714,24 +714,24 @@ Namespace Operations.DBLayer
                     item.LotID = If(IsDBNull(dr("LotID")), 1, CType(dr("LotID"), Integer))
                     item.Note = If(IsDBNull(dr("Note")), String.Empty, CType(dr("Note"), String))
 
-                    Dim strListOperationProprieties As String
+                    Dim strListOperationProperties As String
 
                     ' Lines merge only when date, object, customer, PriceIn, PriceOut and Discount
                     ' match, plus lot name and ID when lots are on. VAT and Note are not part of
                     ' the key. For example, the key looks like "<date>_1_7_2.5_4_0".
                     If Not cfg.Lot Then
-                        strListOperationProprieties = String.Join("_", item.Date.ToShortDateString(), CType(item.LocationID, String), CType(item.CustomerID, String), CType(item.PriceIn, String), CType(item.PriceOut, String), (CType(item.Discount, String)))
+                        strListOperationProperties = String.Join("_", item.Date.ToShortDateString(), CType(item.LocationID, String), CType(item.CustomerID, String), CType(item.PriceIn, String), CType(item.PriceOut, String), (CType(item.Discount, String)))
                     Else
-                        strListOperationProprieties = String.Join("_", item.Date.ToShortDateString(), CType(item.LocationID, String), CType(item.CustomerID, String), CType(item.PriceIn, String), CType(item.PriceOut, String), CType(item.Discount, String), item.LotName, CType(item.LotID, String))
+                        strListOperationProperties = String.Join("_", item.Date.ToShortDateString(), CType(item.LocationID, String), CType(item.CustomerID, String), CType(item.PriceIn, String), CType(item.PriceOut, String), CType(item.Discount, String), item.LotName, CType(item.LotID, String))
                     End If
 
-                    If Not mergeSales.ContainsKey(strListOperationProprieties) Then
+                    If Not mergeSales.ContainsKey(strListOperationProperties) Then
                         hashItem = New MergeSalesHelper
-                        hashItem.Key = strListOperationProprieties
+                        hashItem.Key = strListOperationProperties
                         hashItem.SaleItemsList.Add(item)
-                        mergeSales.Add(strListOperationProprieties, hashItem)
+                        mergeSales.Add(strListOperationProperties, hashItem)
                     Else
-                        hashItem = CType(mergeSales(strListOperationProprieties), MergeSalesHelper)
+                        hashItem = CType(mergeSales(strListOperationProperties), MergeSalesHelper)
                         ' Within a key, lines of the same good add their quantities. The first
                         ' line keeps its VAT, note and lot values.
                         Dim resultItem As MergeSalesItem = hashItem.SaleItemsList.Find(Function(i) i.ItemID = item.ItemID)

@@ -247,21 +247,21 @@ Public Class PaymentsImportForm
             End If
 
             If CBool(.Rows(e.RowIndex).Cells(e.ColumnIndex).Value) = False Then
-              Dim validted As Boolean = False
+              Dim validated As Boolean = False
 
               For Each p As ExternalPayment In externalPayments
                 If p.PossibleGroups.Count > 0 Then
                   For i As Integer = 0 To p.PossibleGroups.Count - 1
                     If p.PossibleGroups(i).Equals(CStr(CType(.DataSource, DataTable).Rows(e.RowIndex)("Group"))) Then
                       If p.PaidBalance > 0 Then 'CheckBox is just checked - if there is unpaid money
-                        validted = True
+                        validated = True
                       End If
                     End If
                   Next
                 End If
               Next
 
-              If Not validted Then
+              If Not validated Then
                 .CancelEdit()
                 Exit Sub
               End If

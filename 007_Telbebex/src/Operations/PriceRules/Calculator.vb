@@ -160,9 +160,9 @@ Public Class Calculator
             End Select
             'minor offset
             Pf = InStr(Len(delim), expr, sign)
-            Dim sofr As Integer = Pf + Len(GetNumFrom(Pf + 1, expr))
+            Dim rightOperandEnd As Integer = Pf + Len(GetNumFrom(Pf + 1, expr))
             temp = Eval(GetNumFrom(Pf + 1, expr), sign, delim)
-            expr = Left(expr, Ps - 1) & temp & Right(expr, Len(expr) - sofr)
+            expr = Left(expr, Ps - 1) & temp & Right(expr, Len(expr) - rightOperandEnd)
             Return expr
 
         Else
@@ -205,9 +205,9 @@ Public Class Calculator
                 End If
                 ' Position of the last character of the right operand. Everything up to it is
                 ' replaced by the result.
-                Dim sofr As Integer = Pf + Len(GetNumFrom(Pf + 1, expr))
+                Dim rightOperandEnd As Integer = Pf + Len(GetNumFrom(Pf + 1, expr))
                 temp = Eval(GetNumFrom(Pf + 1, expr), sign, temp)
-                expr = Left(expr, Ps - 1) & temp & Right(expr, Len(expr) - sofr)
+                expr = Left(expr, Ps - 1) & temp & Right(expr, Len(expr) - rightOperandEnd)
             Else
                 Return String.Empty
             End If

@@ -78,17 +78,17 @@ Namespace Operations.PriceRules
     End Function
 
     Public Function GlobalTerms() As Microsoft.VisualBasic.Collection
-      Dim oResultColection As New Microsoft.VisualBasic.Collection
+      Dim resultCollection As New Microsoft.VisualBasic.Collection
       For Each oTerm As TPriceRuleTerm In m_termsCollection
         For Each sTerm As String In GlobalProperties
           If Me.CompareTerm(oTerm, sTerm) = True Then
-            oResultColection.Add(oTerm)
+            resultCollection.Add(oTerm)
             ' Stops at the first matching property so a term is added only once.
             Exit For
           End If
         Next
       Next
-      Return oResultColection
+      Return resultCollection
     End Function
 
     ''' <summary>
@@ -124,19 +124,19 @@ Namespace Operations.PriceRules
     End Function
 
     Public Function LocalTerms() As Microsoft.VisualBasic.Collection
-      Dim locctResultColection As New Microsoft.VisualBasic.Collection
+      Dim resultCollection As New Microsoft.VisualBasic.Collection
       For Each locRuleTerm As TPriceRuleTerm In m_termsCollection
         For Each sTerm As String In LocalProperties
           ' Prefix match instead of CompareTerm. The "group" check keeps "good" from claiming
           ' "goodgroup" terms, which match their own entry instead.
           If locRuleTerm.Term.ToLower.Trim.StartsWith(sTerm) And Not locRuleTerm.Term.ToLower.Trim.StartsWith(sTerm.ToLower & "group") Then
-            locctResultColection.Add(locRuleTerm)
+            resultCollection.Add(locRuleTerm)
             ' Stops at the first matching property so a term is added only once.
             Exit For
           End If
         Next
       Next
-      Return locctResultColection
+      Return resultCollection
     End Function
 
     Public Function DeleteTerm(ByVal sName As String, ByVal bLogic As Boolean) As Boolean
