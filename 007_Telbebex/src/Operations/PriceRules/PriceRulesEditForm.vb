@@ -116,13 +116,13 @@ Public Class PriceRulesEditForm
 				Dim newName As String
 				' The first try has no number and later ones add it. If "Promo" and its first copy
 				' name both exist, the result is "Promo - " plus the copy text plus " (2)". In
-				' Copy state DublicateName exempts no name, so the source rule's own name never
+				' Copy state DuplicateName exempts no name, so the source rule's own name never
 				' passes.
 				Do
 					count += 1
 					newName = tbPriceRuleName.Text & " - " & GetResource("strCopy") &
 												(If(count = 1, String.Empty, " (" & count & ")"))
-				Loop While DublicateName(newName)
+				Loop While DuplicateName(newName)
 				tbPriceRuleName.Text = newName
 			End If
 			cbIsActive.Checked = m_priceRule.Enabled
@@ -797,7 +797,7 @@ Public Class PriceRulesEditForm
 		Dim result As Boolean = False
 		' Comparison is trimmed and case-insensitive. On a clash the user is warned, the text box
 		' is trimmed and gets focus back so the rule can be renamed.
-		If Not DublicateName(ruleName) Then
+		If Not DuplicateName(ruleName) Then
 			ruleName = QualifySQL(ruleName)
 			result = True
 		Else
@@ -810,7 +810,7 @@ Public Class PriceRulesEditForm
 		Return result
 	End Function
 
-	Private Function DublicateName(ruleName As String) As Boolean
+	Private Function DuplicateName(ruleName As String) As Boolean
 		ruleName = ruleName.ToLowerInvariant.Trim
 		If m_ruleState = ТRuleState.Edit Then
 			' When editing, the rule's current caption is not a duplicate, so saving without

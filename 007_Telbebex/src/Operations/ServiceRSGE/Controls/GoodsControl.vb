@@ -96,7 +96,7 @@ Namespace Operations.ServiceRSGE.Controls
 #End Region
 
         ' Add a new good to the database.
-        Private Sub AddNewGoodToDatabse()
+        Private Sub AddNewGoodToDatabase()
             ' Nothing to add when the grid has no selected row, for example when it is empty.
             If dataGridView.SelectedRows.Count = 0 Then
                 Return
@@ -127,13 +127,13 @@ Namespace Operations.ServiceRSGE.Controls
         ' Add a new good to the database if selected.
         Private Sub DataGridView_CellMouseDoubleClick(ByVal sender As Object, ByVal e As DataGridViewCellMouseEventArgs) Handles dataGridView.CellMouseDoubleClick
             ' Acts on the current selection and does not look at the clicked cell in e.
-            AddNewGoodToDatabse()
+            AddNewGoodToDatabase()
         End Sub
 
         ' Add a new good to the database if selected.
         Private Sub DataGridView_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles dataGridView.KeyDown
             If e.KeyCode = Keys.Enter Then
-                AddNewGoodToDatabse()
+                AddNewGoodToDatabase()
             End If
         End Sub
 

@@ -4,7 +4,7 @@ Namespace Operations.ServiceRSGE.Enums
     ''' Starts at 1, so Other is 2 and 0 has no name.
     ''' </summary>
     Public Enum WaybillTransports
-        Vahicle = 1                     'ТС
+        Vehicle = 1                     'ТС
         Other                           'Друго
     End Enum
 

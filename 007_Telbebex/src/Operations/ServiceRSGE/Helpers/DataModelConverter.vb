@@ -12,7 +12,7 @@ Namespace Operations.ServiceRSGE.Helpers
 
 		#Region "Methods"
 
-		Friend Shared Function ConvertToGoogs(source As System.Data.DataTable) As List(Of Good)
+		Friend Shared Function ConvertToGoods(source As System.Data.DataTable) As List(Of Good)
 			Dim destination As New List(Of Good)
 
 			For Each dataRow As DataRow In source.Rows

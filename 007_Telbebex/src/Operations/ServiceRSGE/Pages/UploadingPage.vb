@@ -64,7 +64,7 @@ Public Class UploadingPage
         Get
             Dim waybill = New Waybill With
                           {.Id = 0,
-                           .GoodsList = New GoodsList(DataModelConverter.ConvertToGoogs(_detailsSource)),
+                           .GoodsList = New GoodsList(DataModelConverter.ConvertToGoods(_detailsSource)),
                            .Type = SelectedType.ToStringAsIndex,
                            .BuyerTIN = tbBuyerTIN.Text,
                            .BuyerName = tbBuyerName.Text,
@@ -92,7 +92,7 @@ Public Class UploadingPage
             ' Only Vehicle fills the driver and car fields. Other sends TransId "4" with a fixed
             ' text. Any other value leaves every transport field unset.
             Select Case SelectedTransportType
-                Case WaybillTransports.Vahicle
+                Case WaybillTransports.Vehicle
                     waybill.TransId = "1"
                     waybill.DriverTIN = tbDriverTIN.Text
                     waybill.CarNumber = tbVehicle.Text
