@@ -1060,7 +1060,7 @@ Public Class PaymentsImportForm
           'Add if is localized
           If rw.Table.Columns.Contains("Procedure") Then
             ' A Procedure value that does not parse leaves SpecialProcedure unchanged.
-            System.Enum.TryParse(Of eSpecialProcedures)(CStr(rw("Procedure").ToString), .SpecialProcedure)
+            System.Enum.TryParse(Of eSpecialProcedures)(rw("Procedure").ToString, .SpecialProcedure)
           End If
           Exit For
         End If
@@ -1103,10 +1103,10 @@ Public Class PaymentsImportForm
       If sheetRange.Success Then
         With m_TableSize
           ' The captured strings convert implicitly to Integer.
-          .FirstRow = sheetRange.Groups(2).Value.ToString()
-          .FirstColumn = sheetRange.Groups(3).Value.ToString()
-          .LastRow = sheetRange.Groups(4).Value.ToString()
-          .LastColumn = sheetRange.Groups(5).Value.ToString()
+          .FirstRow = sheetRange.Groups(2).Value
+          .FirstColumn = sheetRange.Groups(3).Value
+          .LastRow = sheetRange.Groups(4).Value
+          .LastColumn = sheetRange.Groups(5).Value
         End With
       End If
 

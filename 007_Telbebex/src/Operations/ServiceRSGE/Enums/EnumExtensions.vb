@@ -29,7 +29,7 @@ Namespace Operations.ServiceRSGE.Enums
         ''' </summary>
 		<Extension>
 		Public Function AsOperType(ByVal myEnum As WaybillTypes) As TOperType
-			Return CType(TOperType.otWaybillRSGE, TOperType)
+			Return TOperType.otWaybillRSGE
 		End Function
 
 	End Module
