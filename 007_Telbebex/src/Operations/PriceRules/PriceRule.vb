@@ -630,7 +630,6 @@ Namespace Operations.PriceRules
         '''<param name="dbRepl">Database containing nomenclatures</param>
         ''' <returns>Value of the term as string</returns>
         Private Function GetTermValue(ByVal trmType As TermType, ByVal termValue As String, ByVal dbRepl As Telbebex.Data.Database) As String
-            Dim descriptionResult As String
             ' Strips comparison operators so that only the ID or code is left.
             termValue = termValue.Replace("=", String.Empty)
             termValue = termValue.Replace(">", String.Empty)
@@ -679,8 +678,7 @@ Namespace Operations.PriceRules
                 sTypeName = String.Empty
             End Try
 
-            descriptionResult = "'" & sTypeName & "'"
-            Return descriptionResult
+            Return "'" & sTypeName & "'"
         End Function
 
 

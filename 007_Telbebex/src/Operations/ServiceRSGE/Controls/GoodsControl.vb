@@ -25,9 +25,7 @@ Namespace Operations.ServiceRSGE.Controls
                 ' No error checking here to ensure a good is selected
                 ' because the caller checks that a row is selected first,
                 ' therefore the additional checks would slow down performance
-                Dim selectedGoodDTO As GoodDTO = DirectCast(dataGridView.SelectedRows(0).DataBoundItem, GoodDTO)
-
-                Return selectedGoodDTO
+                Return DirectCast(dataGridView.SelectedRows(0).DataBoundItem, GoodDTO)
             End Get
         End Property
 #End Region
