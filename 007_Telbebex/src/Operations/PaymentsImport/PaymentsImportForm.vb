@@ -284,12 +284,12 @@ Public Class PaymentsImportForm
   Private Sub dgvImportPreview_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvImportPreview.CellValueChanged
     If e.RowIndex >= 0 AndAlso e.ColumnIndex >= 0 Then
       If dgvImportPreview.CurrentCell.GetType Is GetType(DataGridViewCheckBoxCell) Then
-        Dim m As Boolean = CBool(dgvImportPreview.Rows(e.RowIndex).Cells(e.ColumnIndex).Value)
+        Dim isChecked As Boolean = CBool(dgvImportPreview.Rows(e.RowIndex).Cells(e.ColumnIndex).Value)
         Dim dt As DataTable = CType(dgvImportPreview.DataSource, DataTable)
         Dim Group As String = CStr(dt.Rows(e.RowIndex)("Group"))
 
-        If m Then
-          If m = True Then
+        If isChecked Then
+          If isChecked = True Then
             If CType(dt.Rows(e.RowIndex)("Marked"), Boolean) = False Then
               FindAndMarkGroup(Group)
             End If
@@ -655,7 +655,7 @@ Public Class PaymentsImportForm
   End Sub
 
   Private Sub LoadExternalPayments()
-    Dim p As New Nomenclatures.Partners(dbApplication, dbApplication, config)
+    Dim partnersNomenclature As New Nomenclatures.Partners(dbApplication, dbApplication, config)
     Dim PartnerIDs As New List(Of Integer)
     Dim payDate As Date
 
@@ -668,7 +668,7 @@ Public Class PaymentsImportForm
     Dim rowNumber As Integer = 0
 
     externalPayments.Clear()
-    p.Load()
+    partnersNomenclature.Load()
     For Each row As DataRow In dtRawData.Rows
       ' 1101 is the smallest flag that has both a date (1000) and a sum (100) plus an IBAN (10) or
       ' a company (1). For example, date+sum+IBAN = 1110 and date+sum+company = 1101 pass, while
@@ -688,14 +688,14 @@ Public Class PaymentsImportForm
         objectID = 0
         ' The IBAN is tried first, and the company name only when the IBAN gives no single match.
         ' Rows with no match or more than one match are left out of the import.
-        If p.Find(iban, False) = Nomenclatures.INomenclature.SearchResultsType.SingleMatch Then
+        If partnersNomenclature.Find(iban, False) = Nomenclatures.INomenclature.SearchResultsType.SingleMatch Then
           'Try to find IBAN number first
-          objectID = p.Partner.ID
-          company = p.Partner.Company
-        ElseIf p.Find(company, False) = Nomenclatures.INomenclature.SearchResultsType.SingleMatch Then
+          objectID = partnersNomenclature.Partner.ID
+          company = partnersNomenclature.Partner.Company
+        ElseIf partnersNomenclature.Find(company, False) = Nomenclatures.INomenclature.SearchResultsType.SingleMatch Then
           'If company name is given, and connot found payment partner by IBAN - try to find by company name
-          objectID = p.Partner.ID
-          company = p.Partner.Company
+          objectID = partnersNomenclature.Partner.ID
+          company = partnersNomenclature.Partner.Company
         End If
 
         If objectID > 0 Then
@@ -754,28 +754,28 @@ Public Class PaymentsImportForm
 	                        GROUP BY Acct, Opertype, ObjectID, PartnerID, Company, BankAcct
                             HAVING ABS(SUM(Qtty*Mode)) > 0.01
                             ORDER BY Acct ASC, Opertype ASC ", String.Join(",", PartnerIDs))
-      Dim r As IDataReader
+      Dim reader As IDataReader
       Dim ID As Integer
 
       ' The positional values fill the three ? marks in order: the two operation types, then the
       ' selected object. PartnerIDs are formatted into the text; duplicates there do not change an
       ' IN list.
-      r = dbApplication.ExecuteReader(sqlText, 2, 16, CInt(cmbObject.SelectedValue))
+      reader = dbApplication.ExecuteReader(sqlText, 2, 16, CInt(cmbObject.SelectedValue))
 
       'Foreach row create new row in dtPaymentMatrix
       ID = 0
-      While r.Read
+      While reader.Read
         Dim newRow As DataRow = dtPaymentMatrix.NewRow
         With newRow
-          .Item("Acct") = CInt(r(0))
-          .Item("Opertype") = CInt(r(1))
-          .Item("ObjectID") = CInt(r(2))
-          .Item("PartnerID") = CInt(r(3))
-          .Item("IBAN") = CStr(r(4))
-          .Item("Company") = CStr(r(5))
-          .Item("DocumentDate") = CDate(r(6))
-          .Item("EndDate") = CDate(r(7))
-          .Item("Sum") = CDbl(r(8))
+          .Item("Acct") = CInt(reader(0))
+          .Item("Opertype") = CInt(reader(1))
+          .Item("ObjectID") = CInt(reader(2))
+          .Item("PartnerID") = CInt(reader(3))
+          .Item("IBAN") = CStr(reader(4))
+          .Item("Company") = CStr(reader(5))
+          .Item("DocumentDate") = CDate(reader(6))
+          .Item("EndDate") = CDate(reader(7))
+          .Item("Sum") = CDbl(reader(8))
           .Item("Group") = ""
           .Item("Marked") = False
           ' Position is the row's index in dtPaymentMatrix. Group strings store Positions, and
@@ -796,8 +796,8 @@ Public Class PaymentsImportForm
         ID += 1
       End While
 
-      r.Close()
-      r.Dispose()
+      reader.Close()
+      reader.Dispose()
     End If
   End Sub
 

@@ -155,12 +155,12 @@ Public Class PriceRulesPreview
     ''' </summary>
     Private Function LoadGoodRow(ByVal RowData As TRowData) As TGoodsRow
 
-        Dim r As New TGoodsRow
+        Dim previewRow As New TGoodsRow
         Dim RowQueryString As String
         Dim DBParam() As Object
 
         ' Holds the VAT rate in percent read from VATValue, not a unit of measure.
-        Dim measure As Double
+        Dim vatRate As Double
         Dim priceIn As Double
         Dim priceOut As Double
 
@@ -177,70 +177,70 @@ Public Class PriceRulesPreview
             ' If the good has no row joined to a VAT group, name and measure stay unset, the rate
             ' stays 0 and the fallback prices are 0.
             While rdr.Read
-                r.GoodName = CStr(rdr.Item("Name"))
-                r.Measure = CStr(rdr.Item("Measure1"))
-                measure = CDbl(rdr.Item("VATValue"))
+                previewRow.GoodName = CStr(rdr.Item("Name"))
+                previewRow.Measure = CStr(rdr.Item("Measure1"))
+                vatRate = CDbl(rdr.Item("VATValue"))
                 priceIn = CDbl(rdr.Item("PriceIn"))
                 priceOut = CDbl(rdr.Item("PriceOut2"))
             End While
 
-            r.Qtty = RowData.Qtty
+            previewRow.Qtty = RowData.Qtty
 
             If RowData.Price < 0 Then
-                r.PriceOut = priceOut
+                previewRow.PriceOut = priceOut
             Else
-                r.PriceOut = RowData.Price
+                previewRow.PriceOut = RowData.Price
             End If
 
             If RowData.PriceIn < 0 Then
-                r.PriceIn = priceIn
+                previewRow.PriceIn = priceIn
             Else
-                r.PriceIn = RowData.PriceIn
+                previewRow.PriceIn = RowData.PriceIn
             End If
 
-            r.Discount = RowData.Discount
+            previewRow.Discount = RowData.Discount
 
             Dim goodPrice As Double
 
             'определяне на единичета цена, в зависимост от типа на операцията
             If m_OperType = CommonModule.TOperType.Delivery Then
-                goodPrice = r.PriceIn
+                goodPrice = previewRow.PriceIn
             Else
-                goodPrice = r.PriceOut
+                goodPrice = previewRow.PriceOut
             End If
 
             If m_Config.DiscountCalculation = Configuration.TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount Then
                 'Обикновен метод
-                r.Sum = RowData.Qtty * goodPrice * (1 - RowData.Discount / 100)
+                previewRow.Sum = RowData.Qtty * goodPrice * (1 - RowData.Discount / 100)
 
                 If m_Config.VATPrice Then
                     ' Prices include VAT here, so VAT is the discounted price minus that price
                     ' divided by (1 + rate): price 12, no discount, rate 20 gives 12 - 10 = 2 per
                     ' unit.
-                    r.VAT = RowData.Qtty * (goodPrice - goodPrice * (RowData.Discount / 100) - _
-                           (goodPrice - goodPrice * (RowData.Discount / 100)) / (1 + measure / 100))
+                    previewRow.VAT = RowData.Qtty * (goodPrice - goodPrice * (RowData.Discount / 100) - _
+                           (goodPrice - goodPrice * (RowData.Discount / 100)) / (1 + vatRate / 100))
                 Else
                     ' Prices exclude VAT here, so VAT is added on top: discounted price 10 at rate
                     ' 20 gives 2 per unit.
-                    r.VAT = RowData.Qtty * ((goodPrice - goodPrice * (RowData.Discount / 100)) * (measure / 100))
+                    previewRow.VAT = RowData.Qtty * ((goodPrice - goodPrice * (RowData.Discount / 100)) * (vatRate / 100))
                 End If
             Else
 
                 ' Method 2 turns the discount into d/(100+d) of the price: 25% gives 25/125 = 0.2,
                 ' so 2 x 10.00 gives a sum of 16.00 instead of 15.00 under method 1.
-                r.Sum = RowData.Qtty * goodPrice * (1 - RowData.Discount / (100 + RowData.Discount))
+                previewRow.Sum = RowData.Qtty * goodPrice * (1 - RowData.Discount / (100 + RowData.Discount))
 
                 If m_Config.VATPrice Then
-                    r.VAT = RowData.Qtty * (goodPrice - goodPrice * (RowData.Discount / (100 + RowData.Discount)) - _
-                           (goodPrice - (goodPrice) * (RowData.Discount / (100 + RowData.Discount))) / (1 + measure / 100))
+                    previewRow.VAT = RowData.Qtty * (goodPrice - goodPrice * (RowData.Discount / (100 + RowData.Discount)) - _
+                           (goodPrice - (goodPrice) * (RowData.Discount / (100 + RowData.Discount))) / (1 + vatRate / 100))
                 Else
-                    r.VAT = RowData.Qtty * ((goodPrice - goodPrice * (RowData.Discount / (100 + RowData.Discount))) * (measure / 100))
+                    previewRow.VAT = RowData.Qtty * ((goodPrice - goodPrice * (RowData.Discount / (100 + RowData.Discount))) * (vatRate / 100))
                 End If
             End If
 
             ' Every row's VAT is lowered by this fixed amount, so row VAT and the VAT total are
             ' never exactly the computed value, and a row with zero VAT shows a tiny negative one.
-            r.VAT -= 0.000000000009
+            previewRow.VAT -= 0.000000000009
 
         Catch ex As Exception
             Telbebex.Controls.ErrorReport.ShowError(ex, "PriceRulesPreview.LoadGoodRow()", "")
@@ -251,7 +251,7 @@ Public Class PriceRulesPreview
             End If
         End Try
 
-        Return r
+        Return previewRow
 
     End Function
 
@@ -270,15 +270,15 @@ Public Class PriceRulesPreview
 
             lbAppliedRules.Items.Clear()
 
-            Dim rr As TResultStructure
+            Dim ruleResult As TResultStructure
 
             ' Items must be TResultStructure; any other item type throws, and the outer Try then
             ' stops filling the grid and totals.
-            For Each rr In Me.m_PRResults
+            For Each ruleResult In Me.m_PRResults
 
                 ' Only rules that changed something are listed.
-                If rr.RuleResult <> Result.NotAffected Then
-                    lbAppliedRules.Items.Add(rr.RuleName)
+                If ruleResult.RuleResult <> Result.NotAffected Then
+                    lbAppliedRules.Items.Add(ruleResult.RuleName)
                 End If
 
             Next

@@ -767,27 +767,27 @@ Partial Public Class PriceRulesValueForm
     Private Function ValidateTime(ByVal time As String) As String
         Dim resultTime As String = String.Empty
         If time.Length > 0 Then
-            Dim h As String = time.Substring(0, time.IndexOf(":"))
-            Dim m As String = time.Substring(time.IndexOf(":") + 1)
+            Dim hours As String = time.Substring(0, time.IndexOf(":"))
+            Dim minutes As String = time.Substring(time.IndexOf(":") + 1)
 
-            If Val(h) < 0 Then
-                h = "00"
+            If Val(hours) < 0 Then
+                hours = "00"
             End If
-            If Val(h) > 23 Then
-                h = "23"
+            If Val(hours) > 23 Then
+                hours = "23"
             End If
 
-            If Val(m) < 0 Then
-                m = "00"
+            If Val(minutes) < 0 Then
+                minutes = "00"
             End If
-            If Val(m) > 59 Then
-                m = "59"
+            If Val(minutes) > 59 Then
+                minutes = "59"
             End If
-            If m.Trim <> String.Empty Or h.Trim <> String.Empty Then
-                If m.Trim = String.Empty Then m = "00"
-                If h.Trim = String.Empty Then h = "00"
+            If minutes.Trim <> String.Empty Or hours.Trim <> String.Empty Then
+                If minutes.Trim = String.Empty Then minutes = "00"
+                If hours.Trim = String.Empty Then hours = "00"
             End If
-            resultTime = h & ":" & m
+            resultTime = hours & ":" & minutes
         End If
         Return resultTime
     End Function
