@@ -1199,7 +1199,7 @@ Namespace Operations.PriceRules
             ItemToAdd.CurrencyRate = 1
         End Function
 
-        Private Function ValidateExpression(ByVal sExpresion As StrVar) As BolVar
+        Private Function ValidateExpression(ByVal sExpression As StrVar) As BolVar
             ValidateExpression = True
         End Function
 

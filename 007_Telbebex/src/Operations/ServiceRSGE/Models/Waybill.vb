@@ -175,28 +175,28 @@ Namespace Operations.ServiceRSGE.Models
 		''' as written.
 		''' </summary>
 		<System.Xml.Serialization.XmlElement(ElementName:="TRANSPORT_COAST")> _
-		Public Property TransportCoast() As String
+		Public Property TransportCost() As String
 			Get
-				Return _TransportCoast
+				Return _TransportCost
 			End Get
 			Set(ByVal value As String)
-				_TransportCoast = value
+				_TransportCost = value
 			End Set
 		End Property
-		Private _TransportCoast As String
+		Private _TransportCost As String
 		''' <summary>
 		''' Renaming this property does not change the XML. Only RECEPTION_INFO is matched.
 		''' </summary>
 		<System.Xml.Serialization.XmlElement(ElementName:="RECEPTION_INFO")> _
-		Public Property ReceprionInfo() As String
+		Public Property ReceptionInfo() As String
 			Get
-				Return _ReceprionInfo
+				Return _ReceptionInfo
 			End Get
 			Set(ByVal value As String)
-				_ReceprionInfo = value
+				_ReceptionInfo = value
 			End Set
 		End Property
-		Private _ReceprionInfo As String
+		Private _ReceptionInfo As String
 		<System.Xml.Serialization.XmlElement(ElementName:="RECEIVER_INFO")> _
 		Public Property ReceiverInfo() As String
 			Get

@@ -75,7 +75,7 @@ Public Class UploadingPage
                            .StartAddress = tbTransportStart.Text,
                            .EndAddress = tbTransportEnd.Text,
                            .CheckDriverTIN = "1",
-                           .TransportCoast = "0",
+                           .TransportCost = "0",
                            .TranConstPayer = "2",
                            .Comment = tbNote.Text}
 
