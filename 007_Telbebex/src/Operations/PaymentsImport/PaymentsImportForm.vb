@@ -1300,21 +1300,21 @@ Public Class PaymentsImportForm
   End Sub
 
   ''' <summary>
-  ''' Marks one group of debts as settled by pe. Each listed row gets Paid, PaymentDate and
+  ''' Marks one group of debts as settled by payment. Each listed row gets Paid, PaymentDate and
   ''' PaymentID (the payment's index). A group is skipped when a marked row already carries exactly
   ''' that group. When selectedGroup is given, every other group is skipped as well.
   ''' </summary>
-  Private Sub MarkPossibleGroupByPayment(ByVal pe As ExternalPayment, Optional selectedGroup As String = "")
-    For g As Integer = 0 To pe.PossibleGroups.Count - 1
-      Dim checkLines() As String = pe.PossibleGroups(g).Split(";"c)
+  Private Sub MarkPossibleGroupByPayment(ByVal payment As ExternalPayment, Optional selectedGroup As String = "")
+    For g As Integer = 0 To payment.PossibleGroups.Count - 1
+      Dim checkLines() As String = payment.PossibleGroups(g).Split(";"c)
 
-      If IsSelectableGroup(pe.PossibleGroups(g)) Then
+      If IsSelectableGroup(payment.PossibleGroups(g)) Then
         'If in this possible group is not mark any payment, the mark it
         'Method is new because in excel if you have the payment in one group,
         'but in another group you have the whole payment, it marks it in both groups,
         'which is not desired
         If selectedGroup.Length > 0 Then
-          If pe.PossibleGroups(g).Equals(selectedGroup) = False Then
+          If payment.PossibleGroups(g).Equals(selectedGroup) = False Then
             Continue For
           End If
         End If
@@ -1322,16 +1322,16 @@ Public Class PaymentsImportForm
         ' PaidBalance is recomputed from PaidTotal for the chosen group. Because group sums equal
         ' PaidTotal, a marked payment ends at 0 and FindAndMarkGroup passes it over. Example:
         ' 100.00 − 30.00 − 70.00 = 0.
-        pe.PaidBalance = pe.PaidTotal
+        payment.PaidBalance = payment.PaidTotal
         For Each sSplit As String In checkLines 'Mark group
           dtPaymentMatrix.Rows(CInt(sSplit))("Marked") = True
           dtPaymentMatrix.Rows(CInt(sSplit))("Value") = True
-          pe.PaidBalance -= CDbl(dtPaymentMatrix.Rows(CInt(sSplit))("Sum"))
+          payment.PaidBalance -= CDbl(dtPaymentMatrix.Rows(CInt(sSplit))("Sum"))
           dtPaymentMatrix.Rows(CInt(sSplit))("Paid") = CDbl(dtPaymentMatrix.Rows(CInt(sSplit))("Sum"))
           ' Paid was just set to Sum, so this always yields FullPayment here.
           dtPaymentMatrix.Rows(CInt(sSplit))("PaymentSize") = IIf(CDbl(dtPaymentMatrix.Rows(CInt(sSplit))("Sum")) = CDbl(dtPaymentMatrix.Rows(CInt(sSplit))("Paid")), EPaymentSize.FullPayment, EPaymentSize.PartialPayment)
-          dtPaymentMatrix.Rows(CInt(sSplit))("PaymentDate") = pe.PaymentDate
-          dtPaymentMatrix.Rows(CInt(sSplit))("PaymentID") = pe.RowNumber
+          dtPaymentMatrix.Rows(CInt(sSplit))("PaymentDate") = payment.PaymentDate
+          dtPaymentMatrix.Rows(CInt(sSplit))("PaymentID") = payment.RowNumber
         Next
 
         ' Each call marks only the first selectable or requested group.

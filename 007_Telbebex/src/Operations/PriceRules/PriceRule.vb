@@ -715,7 +715,7 @@ Namespace Operations.PriceRules
                 ' A factor of "* 1" means the plain price, so only the price name before "*" is
                 ' shown. In the example, Substring(0, 10) gives " goodprcin".
                 If sActionValue.EndsWith("* 1") Then
-                    priceValue = GetActionDescriptoonWord(sActionValue.Substring(0, sActionValue.IndexOf("*") - 1))
+                    priceValue = GetActionDescriptionWord(sActionValue.Substring(0, sActionValue.IndexOf("*") - 1))
 
                 Else
                     'cut formula in some parts
@@ -724,7 +724,7 @@ Namespace Operations.PriceRules
                     ' goodprcout02 * 1.1" gives an empty token, a price name, "*" and "1.1".
                     ' Operators and numbers pass through unchanged.
                     For Each sPart As String In formulaParts
-                        priceValue &= GetActionDescriptoonWord(sPart) & " "
+                        priceValue &= GetActionDescriptionWord(sPart) & " "
                     Next
                 End If
                 ' Drops the single trailing space that the loop adds after every token.
@@ -738,12 +738,12 @@ Namespace Operations.PriceRules
                 sActionValue = sActionValue.Trim.Replace("=", String.Empty)
                 Dim priceValue As String = String.Empty
                 If sActionValue.EndsWith("* 1") Then
-                    priceValue = GetActionDescriptoonWord(sActionValue.Substring(0, sActionValue.IndexOf("*") - 1))
+                    priceValue = GetActionDescriptionWord(sActionValue.Substring(0, sActionValue.IndexOf("*") - 1))
                 Else
                     'cut formula in some parts
                     Dim formulaParts As String() = sActionValue.Split(" "c)
                     For Each sPart As String In formulaParts
-                        priceValue &= GetActionDescriptoonWord(sPart) & " "
+                        priceValue &= GetActionDescriptionWord(sPart) & " "
                     Next
                 End If
                 actionDescription = String.Format(GetResource("strRulePurchasePrice"), priceValue.Substring(0, priceValue.Length - 1))
@@ -751,7 +751,7 @@ Namespace Operations.PriceRules
             Return actionDescription
         End Function
 
-        Private Function GetActionDescriptoonWord(ByVal s As String) As String
+        Private Function GetActionDescriptionWord(ByVal s As String) As String
             Dim result As String = String.Empty
 
             Select Case s.ToLower.Trim
