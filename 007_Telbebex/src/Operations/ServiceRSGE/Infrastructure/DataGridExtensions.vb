@@ -84,10 +84,10 @@ Namespace Operations.ServiceRSGE.Infrastructure
 
             ' Runs after binding because the adapters read the generated columns'
             ' DataPropertyName. Each column must match a property of T.
-            ApplyCustomAttribures(dataGridView, New IDTOAdapter() {New ColumnSizeDTOAdapter(Of T)()})
+            ApplyCustomAttributes(dataGridView, New IDTOAdapter() {New ColumnSizeDTOAdapter(Of T)()})
         End Sub
 
-        Private Sub ApplyCustomAttribures(ByRef dataGridView As DataGridView, dtoAdapters As IDTOAdapter())
+        Private Sub ApplyCustomAttributes(ByRef dataGridView As DataGridView, dtoAdapters As IDTOAdapter())
             ' Adapters run in array order, so a later adapter can overwrite a column setting made
             ' by an earlier one.
             For Each dtoAdapter As IDTOAdapter In dtoAdapters

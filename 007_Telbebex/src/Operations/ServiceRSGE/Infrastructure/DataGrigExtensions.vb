@@ -28,12 +28,12 @@ Module DataGrigExtensions
         dataGridView.DataSource = New BindingSource With {
                                                 .DataSource = New SortableBindingList(Of T)(source)
                                          }
-        ApplyCustomAttribures(dataGridView, New IDTOAdapter() {
+        ApplyCustomAttributes(dataGridView, New IDTOAdapter() {
                                                              New ColumnSizeDTOAdapter(Of T)()
                                                             })
     End Sub
 
-    Private Sub ApplyCustomAttribures(ByRef dataGridView As DataGridView, ByVal dtoAdapters As IDTOAdapter())
+    Private Sub ApplyCustomAttributes(ByRef dataGridView As DataGridView, ByVal dtoAdapters As IDTOAdapter())
         ' Adapters run in array order, so a later adapter sees the changes made by an earlier one.
         For Each dtoAdapter In dtoAdapters
             dtoAdapter.ApplyCustomAttribute(dataGridView.Columns)
