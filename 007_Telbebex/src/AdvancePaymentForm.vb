@@ -605,7 +605,7 @@ Public Class AdvancePaymentForm
         Double.TryParse(tbDebtSum.Text, amount)
 
         ' Setup the official receipt
-        Dim OFFrcp As New WarehousePro.ECRReceipt()
+        Dim officialReceipt As New WarehousePro.ECRReceipt()
 
         Dim src As New WarehousePro.ReceiptSource()
         ' This takes the account of the payment just written by btnOK_Click, so m_payments must
@@ -613,8 +613,8 @@ Public Class AdvancePaymentForm
         src.Acct = m_payments.AdvancePaymentAcct
         src.OperType = TOperType.AdvancePayment  'True OperType
         src.Total = amount
-        OFFrcp.ReceiptType = DeviceManagerSettings.CommonEnums.ReceiptTypes.Fiscal
-        OFFrcp.SourceDocs.Add(src)
+        officialReceipt.ReceiptType = DeviceManagerSettings.CommonEnums.ReceiptTypes.Fiscal
+        officialReceipt.SourceDocs.Add(src)
 
         Select Case m_config.FPPrintSource
             Case Setup.Configuration.TPrintReceiptSource.PrintToFPServerOld
@@ -644,10 +644,10 @@ Public Class AdvancePaymentForm
 
         If m_config.Country = 0 Then
             'Дай следващия номер на документ        
-            Dim r18 As New Operations.Regulation18(dbApplication, m_config, fp, OFFrcp, 0, 0, True)
+            Dim r18 As New Operations.Regulation18(dbApplication, m_config, fp, officialReceipt, 0, 0, True)
             ' In Country 0, the source document gets the next unique sale number before printing.
             ' The last constructor argument here is True, while Load passes False.
-            OFFrcp.SourceDocs(0).UniqueSerialNumber = r18.GetNextUniqueSaleNumber
+            officialReceipt.SourceDocs(0).UniqueSerialNumber = r18.GetNextUniqueSaleNumber
         End If
 
         ' Bank transfers never produce a receipt line, and a zero amount produces one only when
@@ -700,7 +700,7 @@ Public Class AdvancePaymentForm
                 Case TPaymentType.Other4
                     rcp.PaidOther4 = amount
             End Select
-            receiptPrinted = fp.PrintReceipt(rcp, OFFrcp, False)
+            receiptPrinted = fp.PrintReceipt(rcp, officialReceipt, False)
         End If
 
         Return receiptPrinted
