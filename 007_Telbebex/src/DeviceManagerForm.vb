@@ -198,8 +198,8 @@ Partial Public Class DeviceManagerForm
     ''' </summary>
     Private Sub tbSum_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles tbSum.Validating
         If tbSum.Text.Trim("."c).Equals(String.Empty) Then tbSum.Text = "0"
-        Dim dbl As Double
-        If Double.TryParse(tbSum.Text, dbl) Then
+        Dim parsedSum As Double
+        If Double.TryParse(tbSum.Text, parsedSum) Then
             tbSum.Text = Convert.ToDouble(tbSum.Text).ToString("0.00")
         End If
     End Sub

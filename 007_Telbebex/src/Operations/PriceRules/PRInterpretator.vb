@@ -347,14 +347,14 @@ Namespace Operations.PriceRules
         End Sub
 
         Private Sub RemoveItemQttyAt(ByVal itmRow As IntVar, ByVal qtty As DblVar)
-            Dim gi As TRowData = m_parameter.Goods(itmRow)
+            Dim goodRow As TRowData = m_parameter.Goods(itmRow)
             ' Subtracts only when the row holds at least qtty. Otherwise the row is written back
             ' unchanged.
-            If gi.Qtty >= qtty Then
-                gi.Qtty -= qtty
-                gi.State = RowState.Changed
+            If goodRow.Qtty >= qtty Then
+                goodRow.Qtty -= qtty
+                goodRow.State = RowState.Changed
             End If
-            m_parameter.Goods(itmRow) = gi
+            m_parameter.Goods(itmRow) = goodRow
         End Sub
 
         ''' <summary>

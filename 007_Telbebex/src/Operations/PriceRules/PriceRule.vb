@@ -356,21 +356,21 @@ Namespace Operations.PriceRules
             Dim result As Boolean = True
 
             If m_terms.HasTerm("operation") Then
-                Dim ops As Collection
+                Dim operationTerms As Collection
                 ' Once any operation term exists, the result starts as False. isEnabled is shared
                 ' across all operation terms, so a later term sees the value left by an earlier
                 ' one.
                 Dim isEnabled As Boolean = False
-                Dim t As TPriceRuleTerm
+                Dim operationTerm As TPriceRuleTerm
 
-                ops = m_terms.FindTerms("operation")
+                operationTerms = m_terms.FindTerms("operation")
 
-                For Each t In ops
+                For Each operationTerm In operationTerms
                     ' operation should not use "not" but should use "="
-                    If t.Term.Contains("=") Then
+                    If operationTerm.Term.Contains("=") Then
                         ' Values after the first "=" are comma-separated operation type IDs. A
                         ' value that is not numeric makes CInt throw.
-                        Dim operations() As String = t.Term.Substring(t.Term.IndexOf("=") + 1).Split(","c)
+                        Dim operations() As String = operationTerm.Term.Substring(operationTerm.Term.IndexOf("=") + 1).Split(","c)
                         Dim i As Integer
                         For i = 0 To operations.Length - 1
                             ' Exit For leaves only this inner loop over the listed values. The
@@ -384,7 +384,7 @@ Namespace Operations.PriceRules
                         ' A NOT term inverts the match. For "(NOT operation=1,3)", type 3 gives
                         ' False and type 2 gives True. An operation term with no "=" is skipped,
                         ' yet it still turns off the default True.
-                        If Not t.Logic Then isEnabled = Not isEnabled
+                        If Not operationTerm.Logic Then isEnabled = Not isEnabled
                     End If
                 Next
                 result = isEnabled

@@ -182,8 +182,8 @@ Public Class PriceRulesForm
         ''' </summary>
         Public Sub Swap(ByVal firstRuleID As Integer, ByVal secondRuleID As Integer)
 
-            Dim db1 As TDBRule
-            Dim db2 As TDBRule
+            Dim firstRule As TDBRule
+            Dim secondRule As TDBRule
             Dim index1 As Integer
             Dim index2 As Integer
 
@@ -195,25 +195,25 @@ Public Class PriceRulesForm
                 End If
             Next i
 
-            db1 = DirectCast(Me(index1), TDBRule)
-            db2 = DirectCast(Me(index2), TDBRule)
+            firstRule = DirectCast(Me(index1), TDBRule)
+            secondRule = DirectCast(Me(index2), TDBRule)
 
             ' Both priorities are read from the list before either Edit writes back, so each rule
             ' gets the other's original value. Moving the Edit calls up would give both rules the
             ' same priority.
-            db1.Rule.Priority = DirectCast(Me(index2), TDBRule).Rule.Priority
+            firstRule.Rule.Priority = DirectCast(Me(index2), TDBRule).Rule.Priority
             ' A rule still in NewOne state stays NewOne, so it is inserted rather than updated.
-            If db1.State <> TRuleRowState.NewOne Then
-                db1.State = TRuleRowState.Changed
+            If firstRule.State <> TRuleRowState.NewOne Then
+                firstRule.State = TRuleRowState.Changed
             End If
 
-            db2.Rule.Priority = DirectCast(Me(index1), TDBRule).Rule.Priority
-            If db2.State <> TRuleRowState.NewOne Then
-                db2.State = TRuleRowState.Changed
+            secondRule.Rule.Priority = DirectCast(Me(index1), TDBRule).Rule.Priority
+            If secondRule.State <> TRuleRowState.NewOne Then
+                secondRule.State = TRuleRowState.Changed
             End If
 
-            Me.Edit(index1, db1)
-            Me.Edit(index2, db2)
+            Me.Edit(index1, firstRule)
+            Me.Edit(index2, secondRule)
         End Sub
 
         ''' <summary>

@@ -502,50 +502,50 @@ Partial Public Class PriceRulesValueForm
                 m_valueFrom = weekDayString
 
             Case PriceRulesEditForm.ValueType.AdditionalGoodValue
-                Dim str As String
+                Dim fieldFlags As String
 
                 ' Flag order is Barcode1, Barcode2, Barcode3, Catalog1, Catalog2, Catalog3,
                 ' Description, and each flag's meaning depends on its position.
                 If DirectCast(Controls("chbBarcode1"), MICheckBox).Checked Then
-                    str = "1"
+                    fieldFlags = "1"
                 Else
-                    str = "0"
+                    fieldFlags = "0"
                 End If
                 If DirectCast(Controls("chbBarcode2"), MICheckBox).Checked Then
-                    str &= "1"
+                    fieldFlags &= "1"
                 Else
-                    str &= "0"
+                    fieldFlags &= "0"
                 End If
                 If DirectCast(Controls("chbBarcode3"), MICheckBox).Checked Then
-                    str &= "1"
+                    fieldFlags &= "1"
                 Else
-                    str &= "0"
+                    fieldFlags &= "0"
                 End If
                 If DirectCast(Controls("chbCatalog1"), MICheckBox).Checked Then
-                    str &= "1"
+                    fieldFlags &= "1"
                 Else
-                    str &= "0"
+                    fieldFlags &= "0"
                 End If
                 If DirectCast(Controls("chbCatalog2"), MICheckBox).Checked Then
-                    str &= "1"
+                    fieldFlags &= "1"
                 Else
-                    str &= "0"
+                    fieldFlags &= "0"
                 End If
                 If DirectCast(Controls("chbCatalog3"), MICheckBox).Checked Then
-                    str &= "1"
+                    fieldFlags &= "1"
                 Else
-                    str &= "0"
+                    fieldFlags &= "0"
                 End If
                 If DirectCast(Controls("chbDescription"), MICheckBox).Checked Then
-                    str &= "1"
+                    fieldFlags &= "1"
                 Else
-                    str &= "0"
+                    fieldFlags &= "0"
                 End If
 
                 ' The flag block is always seven characters, so the first ";" separates it from
                 ' the text even when the text itself contains ";". Example: Barcode2 and
                 ' Description checked with "abc" give "0100001;abc".
-                m_valueFrom = str & ";" & DirectCast(Controls("tbAdditionalGoodValue"), MITextBox).Text.Trim
+                m_valueFrom = fieldFlags & ";" & DirectCast(Controls("tbAdditionalGoodValue"), MITextBox).Text.Trim
         End Select
     End Sub
 
