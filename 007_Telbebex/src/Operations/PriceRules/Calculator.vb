@@ -61,12 +61,12 @@ Public Class Calculator
                             m_calculationError = "The expression is missing a parenthesis"
                             Throw New Exception
                         End If
-                        Dim temp As Double
+                        Dim bracketValue As Double
                         Dim Pf As Integer = Ps
-                        temp = Val(givePrecedence(Mid(expr, bracket + 1, Pf - bracket - 1)))
+                        bracketValue = Val(givePrecedence(Mid(expr, bracket + 1, Pf - bracket - 1)))
                         ' Str puts a space before non-negative values ("(2+3)" becomes " 5"). Val
                         ' and GetNumFrom both accept spaces.
-                        expr = Left(expr, bracket - 1) & Str(temp) & Right(expr, Len(expr) - Pf)
+                        expr = Left(expr, bracket - 1) & Str(bracketValue) & Right(expr, Len(expr) - Pf)
                         bracket = Nothing
                         Pf = Nothing
                         ' Setting Ps to 0 makes the scan restart at position 1 after each pair is
@@ -97,34 +97,34 @@ Public Class Calculator
     '''</summary>
     '''<param name="expr">Expression to be calculated.</param> 
     Private Function givePrecedence(ByVal expr As String) As String
-        Dim temp As String = String.Empty
+        Dim reducedExpr As String = String.Empty
         Dim Cycles As Integer = 0
         While InStr(expr, "!") Or InStr(expr, "*") Or InStr(expr, "/") Or InStr(expr, "^") _
               Or InStr(expr, "+") Or InStr(expr, "-") Or InStr(expr, "\") Or InStr(expr, "%")
             Cycles += 1
             ' Each cycle resolves exactly one operator. The fixed order is !, ^, /, *, +, -, \, %.
             If InStr(expr, "!") Then
-                temp = solveFor("!", expr)
+                reducedExpr = solveFor("!", expr)
             ElseIf InStr(expr, "^") Then
-                temp = solveFor("^", expr)
+                reducedExpr = solveFor("^", expr)
             ElseIf InStr(expr, "/") Then
-                temp = solveFor("/", expr)
+                reducedExpr = solveFor("/", expr)
             ElseIf InStr(expr, "*") Then
-                temp = solveFor("*", expr)
+                reducedExpr = solveFor("*", expr)
             ElseIf InStr(expr, "+") Then
-                temp = solveFor("+", expr)
+                reducedExpr = solveFor("+", expr)
             ElseIf InStr(expr, "-") Then
-                temp = solveFor("-", expr)
+                reducedExpr = solveFor("-", expr)
             ElseIf InStr(expr, "\") Then
-                temp = solveFor("\", expr)
+                reducedExpr = solveFor("\", expr)
             ElseIf InStr(expr, "%") Then
-                temp = solveFor("%", expr)
+                reducedExpr = solveFor("%", expr)
             End If
             ' solveFor returns empty when only a signed number such as "-5" is left. Without this
             ' exit, the "-" would keep the loop running until the operation limit throws.
-            If temp = String.Empty Then Exit While
+            If reducedExpr = String.Empty Then Exit While
             If Cycles > MAXOPERATIONS Then Throw New Exception("Incorect formula or too many operations.")
-            expr = temp
+            expr = reducedExpr
         End While
         Return expr
     End Function
