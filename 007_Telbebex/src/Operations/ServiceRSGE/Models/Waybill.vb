@@ -275,15 +275,15 @@ Namespace Operations.ServiceRSGE.Models
 		''' element name is matched.
 		''' </summary>
 		<System.Xml.Serialization.XmlElement(ElementName:="TRAN_COST_PAYER")> _
-		Public Property TranConstPayer() As String
+		Public Property TranCostPayer() As String
 			Get
-				Return _TranConstPayer
+				Return _TranCostPayer
 			End Get
 			Set(ByVal value As String)
-				_TranConstPayer = value
+				_TranCostPayer = value
 			End Set
 		End Property
-		Private _TranConstPayer As String
+		Private _TranCostPayer As String
 		<System.Xml.Serialization.XmlElement(ElementName:="TRANS_ID")> _
 		Public Property TransId() As String
 			Get

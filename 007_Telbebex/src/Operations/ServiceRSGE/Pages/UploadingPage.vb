@@ -76,7 +76,7 @@ Public Class UploadingPage
                            .EndAddress = tbTransportEnd.Text,
                            .CheckDriverTIN = "1",
                            .TransportCost = "0",
-                           .TranConstPayer = "2",
+                           .TranCostPayer = "2",
                            .Comment = tbNote.Text}
 
             ' An Inner waybill is sent with an empty buyer TIN. A Transport waybill keeps the TIN
