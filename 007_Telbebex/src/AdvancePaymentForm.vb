@@ -422,7 +422,7 @@ Public Class AdvancePaymentForm
                 fp.Partners = m_partners
                 fp.Locations = m_objects
 
-                If m_config.Country = 0 Then
+                If m_config.Country = TCountry.Bulgaria Then
                     'Дай следващия номер на документ
                     Dim r18 As New Operations.Regulation18(dbApplication, m_config, fp, rcp, m_config.ActiveUserID, 0, False)
                     chbPrintReceipt.Text = $"УНП: {r18.GetNextUniqueSaleNumber}"
@@ -642,7 +642,7 @@ Public Class AdvancePaymentForm
 
         'Регистрирай продажбата и вземи следващия номер на документ
 
-        If m_config.Country = 0 Then
+        If m_config.Country = TCountry.Bulgaria Then
             'Дай следващия номер на документ        
             Dim r18 As New Operations.Regulation18(dbApplication, m_config, fp, officialReceipt, 0, 0, True)
             ' In Country 0, the source document gets the next unique sale number before printing.
