@@ -47,10 +47,7 @@ Public Class ImportProcessing
     End Function
 
     Public Overrides Function GetSpecificColumns() As String()
-        Dim cols = New String() {"BasePrice", "CalculatedPrice"}
-
-
-        Return cols
+        Return New String() {"BasePrice", "CalculatedPrice"}
     End Function
 
     ''' <summary>
