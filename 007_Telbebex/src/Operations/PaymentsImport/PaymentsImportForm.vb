@@ -909,9 +909,9 @@ Public Class PaymentsImportForm
 
     ' Auto-marking runs in externalPayments order, so when two payments can settle the same group,
     ' the one earlier in the statement claims it.
-    For Each pe As ExternalPayment In externalPayments
-      If pe.PossibleGroups.Count > 0 Then
-        MarkPossibleGroupByPayment(pe)
+    For Each payment As ExternalPayment In externalPayments
+      If payment.PossibleGroups.Count > 0 Then
+        MarkPossibleGroupByPayment(payment)
       End If
     Next
 
@@ -1345,12 +1345,12 @@ Public Class PaymentsImportForm
   ''' Payments already used up are passed over.
   ''' </summary>
   Private Sub FindAndMarkGroup(ByVal group As String)
-    For Each pe As ExternalPayment In externalPayments
-      If pe.PossibleGroups.Count > 0 Then
-        For g As Integer = 0 To pe.PossibleGroups.Count - 1
-          If pe.PossibleGroups(g).Equals(group) Then
-            If pe.PaidBalance > 0 Then
-              MarkPossibleGroupByPayment(pe, group)
+    For Each payment As ExternalPayment In externalPayments
+      If payment.PossibleGroups.Count > 0 Then
+        For g As Integer = 0 To payment.PossibleGroups.Count - 1
+          If payment.PossibleGroups(g).Equals(group) Then
+            If payment.PaidBalance > 0 Then
+              MarkPossibleGroupByPayment(payment, group)
               Exit Sub
             Else
               'Prevents the loop to detect when to mark first group in the payment
