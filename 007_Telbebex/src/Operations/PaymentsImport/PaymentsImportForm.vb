@@ -249,11 +249,11 @@ Public Class PaymentsImportForm
             If CBool(.Rows(e.RowIndex).Cells(e.ColumnIndex).Value) = False Then
               Dim validated As Boolean = False
 
-              For Each p As ExternalPayment In externalPayments
-                If p.PossibleGroups.Count > 0 Then
-                  For i As Integer = 0 To p.PossibleGroups.Count - 1
-                    If p.PossibleGroups(i).Equals(CStr(CType(.DataSource, DataTable).Rows(e.RowIndex)("Group"))) Then
-                      If p.PaidBalance > 0 Then 'CheckBox is just checked - if there is unpaid money
+              For Each payment As ExternalPayment In externalPayments
+                If payment.PossibleGroups.Count > 0 Then
+                  For i As Integer = 0 To payment.PossibleGroups.Count - 1
+                    If payment.PossibleGroups(i).Equals(CStr(CType(.DataSource, DataTable).Rows(e.RowIndex)("Group"))) Then
+                      If payment.PaidBalance > 0 Then 'CheckBox is just checked - if there is unpaid money
                         validated = True
                       End If
                     End If
