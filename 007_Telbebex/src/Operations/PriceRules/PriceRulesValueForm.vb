@@ -561,54 +561,54 @@ Partial Public Class PriceRulesValueForm
 
         ' RowNumber starts at 1 and is read-only. This gives every row a fixed number that the
         ' duplicate check uses to leave one row out of the comparison.
-        Dim dataColumn1 As New DataColumn("RowNumber", GetType(Integer))
-        dataColumn1.AutoIncrement = True
-        dataColumn1.AutoIncrementSeed = 1
-        dataColumn1.AutoIncrementStep = 1
-        dataColumn1.ReadOnly = True
-        goodsPromotion.Columns.Add(dataColumn1)
+        Dim rowNumberColumn As New DataColumn("RowNumber", GetType(Integer))
+        rowNumberColumn.AutoIncrement = True
+        rowNumberColumn.AutoIncrementSeed = 1
+        rowNumberColumn.AutoIncrementStep = 1
+        rowNumberColumn.ReadOnly = True
+        goodsPromotion.Columns.Add(rowNumberColumn)
 
         ' ID 0 marks a row without a good. FillData skips such rows, and validation refuses them
         ' in the first row.
-        Dim dataColumn2 As New DataColumn("ID", GetType(Integer))
-        dataColumn2.DefaultValue = 0
-        goodsPromotion.Columns.Add(dataColumn2)
+        Dim idColumn As New DataColumn("ID", GetType(Integer))
+        idColumn.DefaultValue = 0
+        goodsPromotion.Columns.Add(idColumn)
 
-        Dim dataColumn3 As New DataColumn("Name", GetType(String))
-        dataColumn3.DefaultValue = " "
-        goodsPromotion.Columns.Add(dataColumn3)
+        Dim nameColumn As New DataColumn("Name", GetType(String))
+        nameColumn.DefaultValue = " "
+        goodsPromotion.Columns.Add(nameColumn)
 
-        Dim dataColumn4 As New DataColumn("OriginalGoodName", GetType(String))
-        dataColumn4.DefaultValue = " "
-        goodsPromotion.Columns.Add(dataColumn4)
+        Dim originalGoodNameColumn As New DataColumn("OriginalGoodName", GetType(String))
+        originalGoodNameColumn.DefaultValue = " "
+        goodsPromotion.Columns.Add(originalGoodNameColumn)
 
-        Dim dataColumn5 As New DataColumn("Measure", GetType(String))
-        dataColumn5.DefaultValue = Resources.Dictionary.GetResource("strMeasureNumber")
-        goodsPromotion.Columns.Add(dataColumn5)
+        Dim measureColumn As New DataColumn("Measure", GetType(String))
+        measureColumn.DefaultValue = Resources.Dictionary.GetResource("strMeasureNumber")
+        goodsPromotion.Columns.Add(measureColumn)
 
-        Dim dataColumn6 As New DataColumn("Ratio", GetType(Double))
-        dataColumn6.DefaultValue = 0
-        goodsPromotion.Columns.Add(dataColumn6)
+        Dim ratioColumn As New DataColumn("Ratio", GetType(Double))
+        ratioColumn.DefaultValue = 0
+        goodsPromotion.Columns.Add(ratioColumn)
 
-        Dim dataColumn7 As New DataColumn("Quantity", GetType(Double))
-        dataColumn7.DefaultValue = 0
-        goodsPromotion.Columns.Add(dataColumn7)
+        Dim quantityColumn As New DataColumn("Quantity", GetType(Double))
+        quantityColumn.DefaultValue = 0
+        goodsPromotion.Columns.Add(quantityColumn)
 
-        Dim dataColumn9 As New DataColumn("PriceIn", GetType(Double))
-        dataColumn9.DefaultValue = 0
-        goodsPromotion.Columns.Add(dataColumn9)
+        Dim priceInColumn As New DataColumn("PriceIn", GetType(Double))
+        priceInColumn.DefaultValue = 0
+        goodsPromotion.Columns.Add(priceInColumn)
 
-        Dim dataColumn10 As New DataColumn("PriceOut", GetType(Double))
-        dataColumn10.DefaultValue = 0
-        goodsPromotion.Columns.Add(dataColumn10)
+        Dim priceOutColumn As New DataColumn("PriceOut", GetType(Double))
+        priceOutColumn.DefaultValue = 0
+        goodsPromotion.Columns.Add(priceOutColumn)
 
-        Dim dataColumn11 As New DataColumn("PaintDuplicate", GetType(Boolean))
-        dataColumn11.DefaultValue = False
-        goodsPromotion.Columns.Add(dataColumn11)
+        Dim paintDuplicateColumn As New DataColumn("PaintDuplicate", GetType(Boolean))
+        paintDuplicateColumn.DefaultValue = False
+        goodsPromotion.Columns.Add(paintDuplicateColumn)
 
-        Dim dataColumn12 As New DataColumn("PriceDisparity", GetType(Boolean))
-        dataColumn12.DefaultValue = False
-        goodsPromotion.Columns.Add(dataColumn12)
+        Dim priceDisparityColumn As New DataColumn("PriceDisparity", GetType(Boolean))
+        priceDisparityColumn.DefaultValue = False
+        goodsPromotion.Columns.Add(priceDisparityColumn)
 
         AddEmptyRow()
 
