@@ -701,26 +701,26 @@ Namespace Operations.PriceRules
         Private Function CompareParameterAdditionalGoodValue(ByVal rowData As TRowData, ByVal colTerms As VB.Collection) As BolVar
             For Each trm As TPriceRuleTerm In colTerms
                 Dim operPos As Integer = trm.Term.IndexOf("=")
-                Dim term1Length As Integer = trm.Term.IndexOf(";") - operPos - 2
-                Dim term1 As String = trm.Term.Substring(operPos + 2, term1Length).Trim
-                Dim term2 As String = trm.Term.Substring(operPos + term1Length + 3).Trim.ToLower
+                Dim fieldFlagsLength As Integer = trm.Term.IndexOf(";") - operPos - 2
+                Dim fieldFlags As String = trm.Term.Substring(operPos + 2, fieldFlagsLength).Trim
+                Dim fieldValue As String = trm.Term.Substring(operPos + fieldFlagsLength + 3).Trim.ToLower
                 Dim comparisonResult As Boolean = False
-                If term1(0) = "1" Then comparisonResult = rowData.Barcode1.ToLower = term2
-                If Not comparisonResult AndAlso term1(1) = "1" Then comparisonResult = rowData.Barcode2.ToLower = term2
-                If Not comparisonResult AndAlso term1(2) = "1" Then
+                If fieldFlags(0) = "1" Then comparisonResult = rowData.Barcode1.ToLower = fieldValue
+                If Not comparisonResult AndAlso fieldFlags(1) = "1" Then comparisonResult = rowData.Barcode2.ToLower = fieldValue
+                If Not comparisonResult AndAlso fieldFlags(2) = "1" Then
                     ' Barcode3 may hold several codes separated by commas, and each one is
                     ' compared on its own.
                     Dim barcodes() As String = rowData.Barcode3.ToLower.Split(","c)
                     For Each barcode As String In barcodes
-                        If barcode.Trim.ToLower = term2 Then
+                        If barcode.Trim.ToLower = fieldValue Then
                             comparisonResult = True
                             Exit For
                         End If
                     Next
                 End If
-                If Not comparisonResult AndAlso term1(3) = "1" Then comparisonResult = rowData.Catalog1.ToLower = term2
-                If Not comparisonResult AndAlso term1(4) = "1" Then comparisonResult = rowData.Catalog2.ToLower = term2
-                If Not comparisonResult AndAlso term1(5) = "1" Then
+                If Not comparisonResult AndAlso fieldFlags(3) = "1" Then comparisonResult = rowData.Catalog1.ToLower = fieldValue
+                If Not comparisonResult AndAlso fieldFlags(4) = "1" Then comparisonResult = rowData.Catalog2.ToLower = fieldValue
+                If Not comparisonResult AndAlso fieldFlags(5) = "1" Then
                     ' Catalog3 is read as 15-character slots. A value shorter than 105 that does
                     ' not start with a space is left-padded up to the next multiple of 15. For
                     ' example, 20 characters become 30, with 10 leading spaces.
@@ -736,13 +736,13 @@ Namespace Operations.PriceRules
                     Next
                     Dim catalogList() As String = rowData.Catalog3.Split(","c)
                     For Each value As String In catalogList
-                        If value.Trim.ToLower = term2 Then
+                        If value.Trim.ToLower = fieldValue Then
                             comparisonResult = True
                             Exit For
                         End If
                     Next
                 End If
-                If Not comparisonResult AndAlso term1(6) = "1" Then comparisonResult = rowData.Description.ToLower = term2
+                If Not comparisonResult AndAlso fieldFlags(6) = "1" Then comparisonResult = rowData.Description.ToLower = fieldValue
                 If trm.Logic Xor comparisonResult Then Return False
             Next
             Return True

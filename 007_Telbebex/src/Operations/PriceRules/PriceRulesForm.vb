@@ -322,12 +322,12 @@ Public Class PriceRulesForm
         Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements IComparer.Compare
             Dim retVal As Integer
 
-            Dim rule1 As Integer = DirectCast(x, TDBRule).Rule.Priority
-            Dim rule2 As Integer = DirectCast(y, TDBRule).Rule.Priority
+            Dim firstPriority As Integer = DirectCast(x, TDBRule).Rule.Priority
+            Dim secondPriority As Integer = DirectCast(y, TDBRule).Rule.Priority
 
-            If rule1 > rule2 Then
+            If firstPriority > secondPriority Then
                 retVal = 1
-            ElseIf rule1 < rule2 Then
+            ElseIf firstPriority < secondPriority Then
                 retVal = -1
             Else
                 retVal = 0

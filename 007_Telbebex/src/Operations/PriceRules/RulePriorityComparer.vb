@@ -5,11 +5,11 @@ Public Class RulePriorityComparer
         IComparer.Compare
         ' Orders rules by ascending Priority. Equal priorities return 0, so .NET's unstable sorts
         ' keep no particular order among them.
-        Dim val1 As Integer = CType(x, TRuleStructure).Priority
-        Dim val2 As Integer = CType(y, TRuleStructure).Priority
-        If val1 > val2 Then
+        Dim firstPriority As Integer = CType(x, TRuleStructure).Priority
+        Dim secondPriority As Integer = CType(y, TRuleStructure).Priority
+        If firstPriority > secondPriority Then
             Return 1
-        ElseIf val1 < val2 Then
+        ElseIf firstPriority < secondPriority Then
             Return -1
         Else
             Return 0
