@@ -5,7 +5,7 @@ Imports System.Runtime.InteropServices
 Imports System.Threading
 Imports System.Windows.Forms
 Imports Telbebex.Controls
-Imports MsXcls = Microsoft.Office.Interop.Excel
+Imports Excel = Microsoft.Office.Interop.Excel
 
 ''' <summary>
 ''' Wraps an Excel automation instance and one opened workbook. While an instance is alive the
@@ -21,8 +21,8 @@ Public Class ExcelDocument
     ''' nothing is restored then.
     ''' </summary>
     Private currentCulture As CultureInfo
-    Private m_xlsApp As MsXcls.Application
-    Private m_xlsWbk As MsXcls.Workbook
+    Private m_xlsApp As Excel.Application
+    Private m_xlsWbk As Excel.Workbook
     Private m_ownsApp As Boolean = False
 
     ''' <summary>
@@ -59,11 +59,11 @@ Public Class ExcelDocument
                 Thread.CurrentThread.CurrentCulture = CultureInfo.CreateSpecificCulture("en-US")
                 Try
                     ' Check if excel.application object is created
-                    m_xlsApp = CType(System.Runtime.InteropServices.Marshal.GetActiveObject("Excel.Application"), MsXcls.Application)
+                    m_xlsApp = CType(System.Runtime.InteropServices.Marshal.GetActiveObject("Excel.Application"), Excel.Application)
                 Catch eX As Exception When TypeOf eX Is COMException OrElse TypeOf eX Is NotImplementedException
                     ' Create excel.application object if not created already (Mono has no running
                     ' object table: GetActiveObject is not implemented there)
-                    m_xlsApp = New MsXcls.Application()
+                    m_xlsApp = New Excel.Application()
                     m_ownsApp = True
                 End Try
                 ' Set application visible
@@ -170,7 +170,7 @@ Public Class ExcelDocument
                 ' Sheets.Add on the application adds to the active workbook, while
                 ' ContainsSheet looks in m_xlsWbk. Both refer to the same workbook only while
                 ' it stays active.
-                Dim sheet As MsXcls.Worksheet = CType(m_xlsApp.Sheets.Add(), MsXcls.Worksheet)
+                Dim sheet As Excel.Worksheet = CType(m_xlsApp.Sheets.Add(), Excel.Worksheet)
                 sheet.Name = "PrintSettings"
 
                 With sheet.Cells
@@ -184,7 +184,7 @@ Public Class ExcelDocument
                 End With
                 ' Hidden so it is not shown to the user, while macros in the workbook can
                 ' still read it.
-                sheet.Visible = MsXcls.XlSheetVisibility.xlSheetHidden
+                sheet.Visible = Excel.XlSheetVisibility.xlSheetHidden
             End If
         Catch ex As Exception
             ' Unlike the macro step, errors while writing the sheet reach the caller.
@@ -313,7 +313,7 @@ Public Class ExcelDocument
     Private Function ContainsSheet(ByVal name As String) As Boolean
         ' Returns False when no workbook was opened.
         If Not m_xlsWbk Is Nothing Then
-            For Each sheet As MsXcls.Worksheet In m_xlsWbk.Sheets
+            For Each sheet As Excel.Worksheet In m_xlsWbk.Sheets
                 If sheet.Name = name Then Return True
             Next
         End If
