@@ -18,9 +18,8 @@ Partial Public Class OperationsForm
     'to disable dgView_DataGridViewKeyDown action
 
     'remember from setup
-    '29.08.2017. task 89873
 
-    '30.04.2020 task 129908 < workaround for error crush, example: select index 533 in dgView for database at Demo 8
+    'workaround for error crush, example: select index 533 in dgView for database at Demo 8
     Private Sub dgView_DataError(sender As Object, e As DataGridViewDataErrorEventArgs) Handles dgView.DataError
         ' An index of -1 is a header cell, which has no bound value to reset.
         If (e.ColumnIndex <> -1) AndAlso (e.RowIndex <> -1) Then
@@ -63,10 +62,8 @@ Partial Public Class OperationsForm
         Dim retailPrice As String
         Dim scaleWeight As String = Nothing
 
-        'bug 34588
         If IsNothing(dgView.EditingControl) = False Then
             myItem = dgView.EditingControl.Text
-            '20220718 task 185854
             If ((e.KeyCode = Keys.Enter) AndAlso (dgView.CurrentCell.Tag IsNot Nothing)) Then
                 ' The characters stored in the cell's Tag go through the same detector as typed
                 ' keys, so they build up the barcode before the Enter key is processed. The Tag is
@@ -81,8 +78,7 @@ Partial Public Class OperationsForm
 
         End If
 
-        'task 24591
-        'Task 67705: Барет кода на кутии с др. датой истечения = эскиз с карточки
+        'Барет кода на кутии с др. датой истечения = эскиз с карточки
         'original name of well be passed to find in goods
         Dim originalName As String = CType(dgView.CurrentRow.DataBoundItem, DataRowView)("OriginalName")
 
@@ -165,7 +161,7 @@ Partial Public Class OperationsForm
                         disableKeys = True
                         ' Enter does nothing when the text still equals the row's original name.
                         ' An empty cell opens the full nomenclature instead.
-                        If (originalName <> myItem) Then '<--task 67705
+                        If (originalName <> myItem) Then
                             ' disabled executing several times in a row 
                             Busy(True)
                             fromKeyDown = True
@@ -184,7 +180,6 @@ Partial Public Class OperationsForm
                                     searchText = myItem
                                 End If
                                 Dim barcodeItem = bcProvider.Find(m_goods.NomenclatureDataSet.Tables("Goods").DefaultView, searchText, m_operation.Config.Country)
-                                '20200601 task 135009
                                 If ((Not barcodeItem Is Nothing) AndAlso (barcodeItem.LabeledItemData.Excise <> "") _
                                     AndAlso (CheckExciseDuplication(barcodeItem.LabeledItemData.Excise, barcodeItem.LabeledItemData.LabelType))) Then
                                     MIMessageBox.Show(Dictionary.GetResource("strExciseDuplicated"), Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Warning)
@@ -197,7 +192,6 @@ Partial Public Class OperationsForm
                                 ' applies only to sale and retail operations.
                                 If (Not barcodeItem Is Nothing) AndAlso Len(m_goods.Good.Catalog3) >= 150 AndAlso (m_operation.OperType = TOperType.Sale Or
                                     m_operation.OperType = TOperType.TradeShop) Then
-                                    '20191011 task 121234
                                     barcodeItem.LabeledItemData.Excise = IIf(barcodeItem.LabeledItemData.Excise Is Nothing, "", barcodeItem.LabeledItemData.Excise)
                                     If ((Trim(Mid(m_goods.Good.Catalog3, 136, 15)) = "2") _
                                         AndAlso (CountryGroup(m_operation.Config.Country, TCountryGroups.eCountryGroupLabeledItemsExport)) _
@@ -244,7 +238,7 @@ Partial Public Class OperationsForm
 
                                     Dim row As OperationData = m_operation.GetOperationRow(CType(dgView.CurrentRow.DataBoundItem, DataRowView).Row)
 
-                                    If m_operation.Config.Lot Then 'task 19280
+                                    If m_operation.Config.Lot Then
                                         If m_operation.Options.SplitLots Then
                                             Dim lotBarcodeShort As String
                                             ' The lot number is the lot key when present;
@@ -264,15 +258,10 @@ Partial Public Class OperationsForm
                                             ' only when the current row is the last one, so
                                             ' editing a middle row does not add rows.
                                             If m_goods.FindByLot(lotBarcodeShort) Then
-                                                'task 17476 
-                                                'task 17537
                                                 m_operation.FillGoodLots(barcodeItem.goodID, barcodeItem.measure, barcodeItem.measureRatio, _
                                                     barcodeItem.qtty, barcodeItem.measure, CType(dgView.CurrentRow.DataBoundItem, DataRowView).Row, False)
-                                                'task 17537
                                                 m_operation.SplitByLotCriteria(row, CType(dgView.CurrentRow.DataBoundItem, DataRowView).Row, lotBarcodeShort, ExpiryDate,
-                                                                               ProductionDate, StorLocation, barcodeItem.qtty) '20250216 task 294951
-                                                'task 17476 
-                                                'task 24288
+                                                                               ProductionDate, StorLocation, barcodeItem.qtty)
                                                 If dgView.CurrentCell.RowIndex = (dgView.Rows.Count - 1) Then
                                                     m_operation.AddEmptyRow()
 
@@ -280,7 +269,6 @@ Partial Public Class OperationsForm
                                                     DisableInvalidRow()
                                                     FocusOnCell((dgView.Rows.Count - 1), "Name")
                                                 End If
-                                                'task 24288
                                             ElseIf barcodeItem.IsWeightBarcode AndAlso (m_operation.Config.WorkMethod = TWorkMethod.Demand) Then
                                                 'Barcode is weighted and lot is not found
 
@@ -293,15 +281,11 @@ Partial Public Class OperationsForm
                                                     ChooseLots(barcodeItem.goodID, barcodeItem.goodName, previousMeasure)
                                                 Else
 
-                                                    'task 38342
                                                     Dim lotSelectionForm As New LotForm(m_operation.LotsInOperation, barcodeItem.goodID,
                                                                             barcodeItem.goodName, m_operation.Config, barcodeItem.qtty, previousMeasure)
-                                                    'task 38342
 
                                                     If lotSelectionForm.ShowDialog = Windows.Forms.DialogResult.OK Then
-                                                        'task 17537
                                                         m_operation.SplitByLots(row, CType(dgView.CurrentRow.DataBoundItem, DataRowView).Row, dgView.CurrentRow.Index, False)
-                                                        'task 17537
                                                         m_operation.AddEmptyRow()
                                                         dgView.AllowNewRow = False
                                                         DisableInvalidRow()
@@ -313,8 +297,7 @@ Partial Public Class OperationsForm
 
                                             Else
                                                 dgView.EndEdit()
-                                                '19943
-                                                If barcodeItem.lot.Trim() = String.Empty AndAlso (barcodeItem.serialNumber.Trim() = String.Empty) Then 'task 21861
+                                                If barcodeItem.lot.Trim() = String.Empty AndAlso (barcodeItem.serialNumber.Trim() = String.Empty) Then
                                                     Dim qtyQtty As Double = barcodeItem.qtty
                                                     If qtty.HasValue Then
                                                         qtyQtty = qtty.Value
@@ -322,25 +305,20 @@ Partial Public Class OperationsForm
                                                     Dim lotName As String = dgView.Rows(previousRow).Cells("LotName").Value
                                                     Dim newGoodExpression As String
                                                     newGoodExpression = dgView.Rows(previousRow).Cells("Name").Value
-                                                    'task 20988
                                                     Dim goodID As Integer = CInt(CType(dgView.Rows(previousRow).DataBoundItem, DataRowView)("GoodID"))
                                                     If qtyQtty > 0 AndAlso (lotName.Trim() = String.Empty) Then
                                                         m_goods.Find(goodID)
                                                         m_operation.FillGoodLots(goodID, m_goods.Good.Measure1, m_goods.Good.Ratio, qtyQtty, previousMeasure, CType(dgView.CurrentRow.DataBoundItem, DataRowView).Row, False)
-                                                        '19943
                                                         If scaleWeight = "q" Then
                                                             m_operation.SplitByLots(row, CType(dgView.CurrentRow.DataBoundItem, DataRowView).Row, dgView.CurrentRow.Index, False)
                                                         Else
-                                                            'task 20988
                                                             Dim result As DialogResult = DialogResult.OK
                                                             If m_operation.Config.WorkMethod = TWorkMethod.Demand Then
                                                                 If isTouchScreen Then
                                                                     ChooseLots(goodID, newGoodExpression, previousMeasure)
                                                                 Else
-                                                                    'task 38342
                                                                     Dim lotSelectionForm As New LotForm(m_operation.LotsInOperation, goodID,
                                                                                     newGoodExpression, m_operation.Config, previousMeasure)
-                                                                    'task 38342
                                                                     result = lotSelectionForm.ShowDialog
                                                                 End If
                                                             End If
@@ -348,24 +326,17 @@ Partial Public Class OperationsForm
                                                             ' over, so splitting and appending a row are skipped
                                                             ' here.
                                                             If (Not isTouchScreen) OrElse (m_operation.Config.WorkMethod <> TWorkMethod.Demand) Then
-                                                                '19943
                                                                 row = m_operation.GetOperationRow(CType(dgView.CurrentRow.DataBoundItem, DataRowView).Row)
                                                                 If result = DialogResult.OK Then
-                                                                    'task 17476
                                                                     m_operation.SplitByLots(row, CType(dgView.CurrentRow.DataBoundItem, DataRowView).Row, dgView.CurrentRow.Index, False)
-                                                                    'task 17476
                                                                 End If
-                                                                '19943
                                                             End If
                                                         End If
-                                                        '19943
-                                                        'task 20988
                                                         If (Not isTouchScreen) OrElse (m_operation.Config.WorkMethod <> TWorkMethod.Demand) Then
                                                             m_operation.AddEmptyRow()
                                                             dgView.AllowNewRow = False
                                                             DisableInvalidRow()
                                                         End If
-                                                        'task 20988
                                                         If (Not isTouchScreen) Then
                                                             FocusOnCell((dgView.Rows.Count - 1), "Name")
                                                         End If
@@ -376,10 +347,7 @@ Partial Public Class OperationsForm
                                                     ' manual entry.
                                                     FocusOnCell("Quantity")
                                                 End If
-                                                '19943
-                                                'task 19280
                                             End If
-                                            'task 19280
                                             '20161101   
                                         ElseIf barcodeItem.lot.Trim() <> String.Empty OrElse (barcodeItem.serialNumber.Trim() <> String.Empty) _
                                             OrElse (barcodeItem.expiryDate <> Nothing) OrElse (barcodeItem.productionDate <> Nothing) _
@@ -397,34 +365,28 @@ Partial Public Class OperationsForm
                                                 'regression 201404
                                                 row.Lot = "NA"
                                             End If
-                                            If Not m_operation.Options.IgnoreLots Then 'task 37396
+                                            If Not m_operation.Options.IgnoreLots Then
                                                 m_operation.AddLotsDataOnly(row, CType(dgView.CurrentRow.DataBoundItem, DataRowView).Row)
                                             End If
                                             '20160606 20160816
                                             m_operation.AddEmptyRow()
                                             dgView.AllowNewRow = False
                                             DisableInvalidRow()
-                                            'task 17204
                                             FocusOnCell((dgView.Rows.Count - 1), "Name")
-                                            'task 17204
                                         Else
                                             ' Lot splitting is on but the barcode gave no lot
                                             ' data, so the user enters the lot by hand.
                                             If m_operation.Options.SplitLots Then
                                                 FocusOnCell(dgView.CurrentRow.Index, "LotName")
                                             Else
-                                                'task 119097
                                                 If Not isTouchScreen AndAlso barcodeItem.IsWeightBarcode AndAlso (m_operation.Config.WorkMethod = TWorkMethod.Demand) _
                                                     AndAlso ((m_operation.OperType = TOperType.Delivery) OrElse (m_operation.OperType = TOperType.otConsignment)) Then
                                                     FocusOnCell(dgView.CurrentRow.Index, "LotName")
                                                 Else
-                                                    'task 119097
                                                     m_operation.AddEmptyRow()
                                                     dgView.AllowNewRow = False
                                                     DisableInvalidRow()
-                                                    'task 17204
                                                     FocusOnCell((dgView.Rows.Count - 1), "Name")
-                                                    'task 17204
                                                 End If
                                             End If
                                         End If
@@ -435,14 +397,11 @@ Partial Public Class OperationsForm
                                         m_operation.AddEmptyRow()
                                         dgView.AllowNewRow = False
                                         DisableInvalidRow()
-                                        'task 17204
                                         FocusOnCell((dgView.Rows.Count - 1), "Name")
-                                        'task 17204
                                     End If
 
                                     RefreshSummaryLabels()
-                                    m_operation.CheckForDuplicatedGoods() 'task 9347
-                                    'task 21432
+                                    m_operation.CheckForDuplicatedGoods()
                                     If isTouchScreen Then
                                         If isGroupSimilarItems Then
                                             ' List change events are held back during grouping, so
@@ -462,14 +421,12 @@ Partial Public Class OperationsForm
                                             DisableInvalidRow()
                                         End If
                                     End If
-                                    'task 21432
 
                                 ElseIf m_operation.Options.SplitLots Then
                                     ' The barcode lookup found nothing, so the typed text is tried
                                     ' as a lot number with quantity 1.
                                     If m_goods.FindByLot(myItem) Then
                                         AddSelectedGoods(m_goods.Good, 0, True)
-                                        '20160606 task 16654 20160816
                                         m_operation.FillGoodLots(m_goods.Good.ID, m_goods.Good.Measure1, m_goods.Good.Ratio, 1, m_goods.Good.Measure1, CType(dgView.CurrentRow.DataBoundItem, DataRowView).Row, False)
                                         Dim row As OperationData = m_operation.GetOperationRow(CType(dgView.CurrentRow.DataBoundItem, DataRowView).Row)
                                         m_operation.SplitByLotCriteria(row, CType(dgView.CurrentRow.DataBoundItem, DataRowView).Row, myItem, Date.MinValue, Date.MinValue, String.Empty, 1)
@@ -478,9 +435,7 @@ Partial Public Class OperationsForm
                                             RefreshRowNumberDisplay(True)
                                             dgView.AllowNewRow = False
                                             DisableInvalidRow()
-                                            'task 17204
                                             FocusOnCell((dgView.Rows.Count - 1), "Name")
-                                            'task 17204
                                         End If
                                     Else
                                         ' CR and LF are removed and single quotes are doubled for
@@ -514,7 +469,6 @@ Partial Public Class OperationsForm
                         End If
                         disableKeys = False
 
-                        '20180312 task 106495
                     Case Keys.F9
                         ' On touch screens, F9 is left unhandled for other handlers.
                         If isTouchScreen Then
@@ -536,13 +490,11 @@ Partial Public Class OperationsForm
                         End If
                     ' Any key that leaves the quantity cell re-splits the row by lots.
                     Case Keys.Enter, Keys.Return, Keys.Right, Keys.Left, Keys.Down, Keys.Up, Keys.Tab, Keys.F4
-                        If m_operation.Options.SplitLots Then 'task 19280
-                            'bug 18698
+                        If m_operation.Options.SplitLots Then
                             Dim result As DialogResult = DialogResult.OK
                             ' The old quantity must be read before EndEdit commits the edited
                             ' value; newQtty below is read after the commit.
                             Dim previousQtty As Double = dgView.Rows(previousRow).Cells("Quantity").Value
-                            'bug 18698
                             'Force the new value to be commited to the table
                             dgView.SuspendLayout()
                             dgView.Enabled = False
@@ -553,7 +505,6 @@ Partial Public Class OperationsForm
                             Dim newQtty As Double = dgView.Rows(previousRow).Cells("Quantity").Value
                             Dim lotName As String = dgView.Rows(previousRow).Cells("LotName").Value
                             Dim newGoodExpression As String = dgView.Rows(previousRow).Cells("Name").Value
-                            'task 20988
                             Dim goodID As Integer = CInt(CType(dgView.Rows(previousRow).DataBoundItem, DataRowView)("GoodID"))
                             Dim itemGoodType As GoodType = CInt(CType(dgView.Rows(previousRow).DataBoundItem, DataRowView)("GoodType"))
 
@@ -565,45 +516,32 @@ Partial Public Class OperationsForm
                             ' it regardless. A quantity of zero or less never re-splits.
                             If newQtty > 0 AndAlso (lotName.Trim() = String.Empty OrElse (e.KeyCode = Keys.F4) OrElse Not ((previousQtty = newQtty) OrElse (m_operation.OperType = TOperType.otInventory _
                                                                                OrElse m_operation.OperState = TOperationState.osWeb) OrElse (Not m_operation.Options.ReadOnlyLots) OrElse (m_operation.Options.IgnoreLots) OrElse (Not isTouchScreen AndAlso m_operation.Config.WorkMethod = TWorkMethod.Demand))) Then
-                                'bug 18698
                                 m_goods.Find(goodID)
                                 m_operation.FillGoodLots(goodID, m_goods.Good.Measure1, m_goods.Good.Ratio, newQtty, previousMeasure, CType(dgView.CurrentRow.DataBoundItem, DataRowView).Row, False)
-                                'bug 18698
                                 If m_operation.Config.WorkMethod = TWorkMethod.Demand Then
                                     If isTouchScreen Then
                                         ChooseLots(goodID, newGoodExpression, previousMeasure)
                                     Else
-                                        '20191014 task 121651
                                         If Not IsNonInventoriableItem(itemGoodType) Then
 
 
-                                            'task 38342
                                             Dim lotSelectionForm As New LotForm(m_operation.LotsInOperation, goodID,
                                                                     newGoodExpression, m_operation.Config, previousMeasure)
-                                            'task 38342
 
                                             result = lotSelectionForm.ShowDialog
                                         End If
                                     End If
                                 End If
-                                'bug 18698
-                                'task 20988
                                 If (Not isTouchScreen) OrElse (m_operation.Config.WorkMethod <> TWorkMethod.Demand) Then
-                                    '19943
                                     Dim row As OperationData = m_operation.GetOperationRow(CType(dgView.CurrentRow.DataBoundItem, DataRowView).Row)
                                     ' Row counts before and after the split decide whether an
                                     ' empty row is needed. One is appended only when the split
                                     ' changed the count, the last row holds a good and new rows
                                     ' are allowed.
                                     Dim rowCount As Integer = m_operation.OperationTable.Rows.Count
-                                    'task 20988
-                                    '20160411 bug 14190
-                                    'task 17204
                                     If result = DialogResult.OK Then
-                                        '20171018 bug 93402
                                         BindingSourceOperations.RaiseListChangedEvents = False
                                         m_operation.SplitByLots(row, CType(dgView.CurrentRow.DataBoundItem, DataRowView).Row, dgView.CurrentRow.Index, False)
-                                        '20171018 bug 93402
                                         BindingSourceOperations.RaiseListChangedEvents = True
                                         ' The column is remembered before ResetBindings, so focus
                                         ' returns to the same column afterwards.
@@ -612,14 +550,12 @@ Partial Public Class OperationsForm
                                         FocusOnCell(dgView.Columns(tmpCurCellColumnIndex).Name)
                                     End If
                                     Dim rowCountAft As Integer = m_operation.OperationTable.Rows.Count
-                                    '20160411 bug 14190
                                     If dgView.AllowNewRow AndAlso (CInt(m_operation.OperationTable.Rows(m_operation.OperationTable.Rows.Count - 1)("GoodID")) <> 0) AndAlso (rowCount <> rowCountAft) Then
 
                                         m_operation.AddEmptyRow()
                                         dgView.AllowNewRow = False
                                         DisableInvalidRow()
                                     End If
-                                    'task 17204
                                     RefreshRowNumberDisplay(False)
                                 End If
 
@@ -627,18 +563,15 @@ Partial Public Class OperationsForm
 
                         End If
 
-                        '20160608 task 19292
                     Case Keys.F
                         If e.Control Then
                             ' Ctrl+F writes the scale reading into the current row.
                             dgView.EndEdit() ' an edit of the quantity ends first, so its text does not overwrite the weight
                             m_operation.GetQttyFromScale(CType(dgView.CurrentRow.DataBoundItem, DataRowView).Row)
                         End If
-                        '20160608 task 19292
                 End Select
 
         End Select
-        'task 19280
         If isTouchScreen AndAlso (dgView.CurrentCell.ColumnIndex = dgView.Columns("Discount").Index AndAlso e.KeyCode = Keys.Enter) Then
             ' On touch screens, Enter in Discount moves to the next row's Name, appending an empty
             ' row first when on the last row. The method returns here.
@@ -652,7 +585,6 @@ Partial Public Class OperationsForm
             e.Handled = True
             Exit Sub
         End If
-        'task 19280
     End Sub
 
     ''' <summary>
