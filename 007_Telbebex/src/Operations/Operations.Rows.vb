@@ -27,7 +27,6 @@ Partial Public MustInherit Class operations
         ' Ratio defaults to 1 and a zero Ratio is then forced to 1. Quantity is multiplied by it
         ' and every price and VAT below is divided by it, so zero would divide by zero.
         opData.Ratio = IIf(IsDBNull(rowToGet("Ratio")), 1, rowToGet("Ratio"))
-        'FIX #33471:
         opData.Ratio = IIf(opData.Ratio = 0, 1, opData.Ratio)
         opData.VATValue = IIf(IsDBNull(rowToGet("VATValue")), 0, rowToGet("VATValue"))
         opData.VATPercent = opData.VATValue
@@ -50,7 +49,7 @@ Partial Public MustInherit Class operations
         opData.ItemRatio = IIf(IsDBNull(rowToGet("ItemRatio")), 1, rowToGet("ItemRatio"))
         opData.Note = Truncate(IIf(IsDBNull(rowToGet("Note")), String.Empty, rowToGet("Note")), 255)
 
-        If rowToGet("UserRealTime") IsNot DBNull.Value Then        'FIX #38837
+        If rowToGet("UserRealTime") IsNot DBNull.Value Then
             opData.UserRealTime = rowToGet("UserRealTime")
         End If
 
@@ -63,7 +62,6 @@ Partial Public MustInherit Class operations
 
                 'Sales in WarehousePro - only PriceOut is discounted
             Case CommonModule.DiscountedPrice.PriceOut
-                'FIX #35792:
                 opData.PriceIn = RecalculatePrice(IIf(IsDBNull(rowToGet("PriceIn")), 0, rowToGet("PriceIn")), 1, 0) / opData.Ratio
 
                 ' PriceIn above is passed rate 1 and no discount, so in sales only PriceOut
@@ -274,7 +272,7 @@ Partial Public MustInherit Class operations
 
             .Item("VATFlag") = VATFlag
 
-            If operOptions.DoNotApplyDiscount Then     'FIX #39212
+            If operOptions.DoNotApplyDiscount Then
                 ' ignore discount
                 .Item("Discount") = 0
             Else
@@ -398,7 +396,7 @@ Partial Public MustInherit Class operations
     End Sub
 
     ''' <summary>
-    ''' The fix for Mantis issue #0039306 "Sales: Нерални броеве места за ТСА".
+    ''' The fix for "Sales: Нерални броеве места за ТСА".
     ''' </summary>
     Public Sub ResetOperationsTableSorting()
         ' Rows with a name and a positive GoodID get SortIndex 0, and all others get 1.

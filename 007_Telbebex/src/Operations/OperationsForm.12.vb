@@ -181,7 +181,6 @@ Partial Public Class OperationsForm
             End If
         End If
 
-        'change support for #12143
         If operatorLock = OperatorLockMode.OperatorLockOff Then
             ' The operator is first looked up exactly. Only numeric input gets a second, broader
             ' search when the lookup is ambiguous; ambiguous text fails at once.
@@ -348,7 +347,7 @@ Partial Public Class OperationsForm
         ' -1 means there is no other document; the number is set before loading, and the caption
         ' is refreshed from the loaded data.
         If nextDocNumber > -1 Then
-            'Task 14388: Navigation through documents.
+            'Navigation through documents.
             m_operation.DocNumber = nextDocNumber
             m_operation.LoadOperationFromDatabase(m_operation.DocNumber)
             FillOperationFields()
@@ -414,7 +413,6 @@ Partial Public Class OperationsForm
             ' A ratio of 0 skips any price conversion, which also keeps the division below from
             ' ever running with 0.
             If m_goods.Good.Ratio <> 0 Then
-                'change support for #12143
                 ratio = m_goods.Good.Ratio
                 If m_IsJalrilor Then
                     bHikCapped = True

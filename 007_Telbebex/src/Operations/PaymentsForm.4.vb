@@ -128,7 +128,6 @@ Partial Public Class PaymentsForm
                 ' F4 is taken and does nothing.
                 Exit Sub
             Case Keys.F5
-                '#3735 -->
                 Dim acct As Long
                 Dim operType As Common.CommonModule.TOperType
                 If m_Dataview.Table.Rows.Count > 0 AndAlso dgView.CurrentRow IsNot Nothing Then
@@ -141,7 +140,6 @@ Partial Public Class PaymentsForm
                 If m_Dataview.Table.Rows.Count > 0 Then
                     Find(acct, operType)
                 End If
-                '#3735 <--
                 Exit Sub
         End Select
     End Sub

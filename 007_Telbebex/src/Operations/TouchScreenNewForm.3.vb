@@ -436,13 +436,12 @@ Namespace Operations
                     m_partners.Find(Me.tempSettings.OldPartnerID)
                     m_operation.PartnerID = tempSettings.OldPartnerID
                     PerformPartnerChange(m_operation.PartnerID)
-                End If   ' Split for XF-475 fix
+                End If
 
                 ' More than one item row, or a single item whose DisplaySum/PriceOut ratio exceeds
                 ' 1 (DisplaySum 30 with PriceOut 10 gives 3), resets the register label. This is
                 ' the counterpart of the ratio-equals-1 check in RefreshRowNumberDisplay.
                 If dgView.Rows.Count > 2 OrElse (dgView.Rows.Count = 2 AndAlso String.IsNullOrEmpty(dgView.Item("Name", 1).Value) AndAlso CDbl(dgView.Item("DisplaySum", 0).Value) / CDbl(dgView.Item("PriceOut", 0).Value) > 1) Then
-                    ' issue 896
                     Me.lblUSNTS.Text = Dictionary.GetResource("strIsPing")
                     Me.lblUSNTS.ForeColor = Me.lblMode.ForeColor
                     Me.lblUSNTS.Visible = m_operation.Config.isRegulation18

@@ -82,7 +82,7 @@ Partial Public MustInherit Class operations
                     Dim drOValues(OperationTable.Columns.Count - 1) As Object
                     Dim drNValues(OperationTable.Columns.Count - 1) As Object
 
-                    ' 30.07.2010 MID 26969 Remove moving row error
+                    ' Remove moving row error
                     dropRow = dr_1
                     ' The row is rebuilt as a new row and inserted one place higher rather than
                     ' moved, carrying its values and row state across.
@@ -290,7 +290,6 @@ No_Match:
         If Not IsVATIncluded Then
             vat = price * VATValue
         Else
-            ' MID21282
             ' The usual approach price / (1 + VATValue) * VATValue is not precise enough
             vat = price - (price / (1 + VATValue))
         End If
@@ -386,18 +385,15 @@ No_Match:
             ' The discounted unit amount is rounded to 2 places before multiplying by quantity,
             ' and the row is rounded again after.
             result = MIRound(MIRound(price * currencyRate * (1 - discount / 100), 2) * qtty, 2)
-            ' 20230404.142073
             ' The amount should be adapted some countries to be not only to right number of decimal places but also to acceptable value
             result = GetAdaptedRowAmount(result)
             result = result / qtty / (1 - discount / 100)
         Else
             result = MIRound(MIRound(price * currencyRate * (1 + vatValue) * (1 - discount / 100), 2) * qtty, 2)
-            ' 20230404.142073
             ' The amount should be adapted some countries to be not only to right number of decimal places but also to acceptable value
             result = GetAdaptedRowAmount(result)
             result = result / qtty / (1 - discount / 100) / (1 + vatValue)
         End If
-        ' 20080925.MID23547
         ' The price should be reduced by discount
         result = result - (result * discount / 100)
         Return result
@@ -417,8 +413,7 @@ No_Match:
 
         Select Case Config.Country
             Case TCountry.Azerbaijan, TCountry.Mongolia, TCountry.Kazakhstan, TCountry.Uzbekistan
-                ' 20250526.171541
-                ' The rule was changed orginaly forb Montenegro (defaultly) in accordance with MYF-12391
+                ' The rule was changed orginaly forb Montenegro (defaultly)
                 numberOfDecimalPlaces = 0
                 numberBase = 10
             Case TCountry.Kyrgyzstan
@@ -435,7 +430,6 @@ No_Match:
             numberToCompare = CLng(numberToCompare) \ stepToRound
             numberToCompare *= stepToRound
 
-            ' 20240802.156890
             If (rowAmount - numberToCompare >= stepToRound / 2) Then
                 numberToCompare += stepToRound
             End If
@@ -453,7 +447,6 @@ No_Match:
     ''' <returns>Quantity of goods in base unit of measure</returns>
     ''' <remarks></remarks>
     Public Function CalculateBaseMeasureQuantity() As Double
-        ' 20080710.MID21021
         'Wrong computation with filter due to GoodID > 0 AND Name <> '' 
         ' Since the conditions are within the beginning of the grid to disable computations for calculated rows this filter should be removed
         Return CDbl(OperationTable.Compute("SUM(Quantity)", String.Empty))
@@ -516,7 +509,6 @@ No_Match:
             ' SQL errors are rethrown as DatabaseConnectionException with the same message.
             Throw New DatabaseConnectionException(ex.Message)
         Catch ex As InvalidCastException
-            ' 20211230.MCF-3432
             ' If the document is the first one of its type
             result = 1
         End Try
@@ -567,7 +559,6 @@ No_Match:
         ' S125. DeleteOperationFromNextAcct removes it in the same form, so both must build it
         ' through GetPrefix.
         Dim insertQuery As String = "INSERT INTO nextacct (NextAcct) VALUES ('" & prefix & currAcct & "')"
-        ' SDT-14872
         Dim selectQuery As String = "SELECT COUNT(Acct) FROM operations WHERE Acct = " & currAcct & " AND OperType IN (" & GetOperTypesInRegulation18(operType) & ")"
 
         Dim finishTime As DateTime = DateTime.Now.AddSeconds(150)
@@ -590,7 +581,6 @@ No_Match:
             Catch Ex As DatabaseTriggerMessageException
                 Throw Ex
             Catch ex As Exception
-                ' ICS0022822
                 ' if the exception occurs after 2 min from requesting new number and before the total delay time (2.5 min) 
                 ' and there are no committed record with new acct, throw exception and escape
                 ' else get new number
@@ -641,7 +631,6 @@ No_Match:
         Try
             result = CInt(dbOperations.ExecuteScalar(query))
         Catch ex As InvalidCastException
-            ' 20211230.MCF-3432
             ' if the document is the first one in database 
             result = 1
         Catch ex As Exception
