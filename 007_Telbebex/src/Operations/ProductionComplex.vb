@@ -868,7 +868,7 @@ ByVal productQtty As Double, ByVal goodType As GoodType, ByVal priceIn As Double
                     rowRaw("Quantity") = updateData.RemainingQtty
                     rowRaw("RecipeID") = RecipeID
                     rowRaw("ProductID") = CInt(updateData.ProductID)
-                    rowRaw("MaterialName") = CStr(updateData.MaterialName)
+                    rowRaw("MaterialName") = updateData.MaterialName
                     rowRaw("UnitPrice") = 0
                     rowRaw("LotName") = " "
                     rowRaw("IsEnoughQtty") = False

@@ -534,7 +534,7 @@ Public Class ProductionCustom
             ' 2.9999999 against 3 does not fail the check.
             resultQtty = MIRound(CDbl(resultScalar), m_config.DecimalPlacesQuantity)
         End If
-        qttyToValidate = MIRound(CDbl(qttyToValidate), m_config.DecimalPlacesQuantity)
+        qttyToValidate = MIRound(qttyToValidate, m_config.DecimalPlacesQuantity)
 
         Return resultQtty >= qttyToValidate
     End Function

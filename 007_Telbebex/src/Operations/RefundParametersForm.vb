@@ -398,7 +398,7 @@ Friend Class RefundParametersForm
             ' Description is read as "serial-operator-sale", the same layout CombineUSN writes to
             ' lblUSN.
             _operatorCode = fiscalReceiptNum.Split("-")(1)
-            _operatorCode = If(TypeOf _operatorCode Is String, _operatorCode.ToString, "1")
+            _operatorCode = If(TypeOf _operatorCode Is String, _operatorCode, "1")
             saleNum = fiscalReceiptNum.Split("-")(2)
             ' Operator codes are forced to 4 characters: "7" becomes "0007", "12345" becomes
             ' "2345".

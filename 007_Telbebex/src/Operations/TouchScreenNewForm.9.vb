@@ -34,9 +34,9 @@ Partial Public Class TouchScreenNewForm
       If oldPartnerID = 0 Then Return True
       ' FindWithGroupChange changes the current partner, so the old partner is kept before the new
       ' one is looked up.
-      m_partners.FindWithGroupChange(CInt(oldPartnerID))
+      m_partners.FindWithGroupChange(oldPartnerID)
       Dim oldPartner As TPartner = m_partners.Partner
-      m_partners.FindWithGroupChange(CInt(newPartnerID))
+      m_partners.FindWithGroupChange(newPartnerID)
       If oldPartner.Discount <> m_partners.Partner.Discount OrElse
          oldPartner.PriceGroup <> m_partners.Partner.PriceGroup Then
         MIMessageBox.Show(m_operation.GetResourceString("strCannotChangePartner"),
