@@ -288,7 +288,7 @@ Partial Public Class OperationsForm
                         ' The branches are tried in order. Calculation mode 2 wins over all the
                         ' others. Only the last branch prints through FPPrint with the ECR data
                         ' and honours suppressPrint.
-                        If m_operation.Config.FiscalReceiptCalculationMode = 2 Then
+                        If m_operation.Config.FiscalReceiptCalculationMode = Setup.Configuration.TFiscalReceiptCalculationMode.ByTotalAmounts Then
                             m_operation.CashReceipt.Total = CashReceiptTotal
                             m_operation.Payment.ExternalDocNumber = m_operation.DocNumber
                             ' In mode 2 the receipt total is replaced by the sum actually paid,

@@ -120,7 +120,7 @@ Partial Public Class OperationsForm
     ''' the controls are filled, and the columns must exist before the data source is bound.
     ''' </summary>
     Protected Overridable Sub OnOperationsFormLoad()
-        If m_operation.OperState = 3 Then
+        If m_operation.OperState = TOperationState.Transformation Then
             ClosingFlag = True
         End If
 

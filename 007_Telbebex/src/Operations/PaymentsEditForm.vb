@@ -87,7 +87,7 @@ Partial Public Class PaymentsEditForm
 
         tbTotalBalance.Text = Format(currPayment.CalculatePartnerBalanceFromDatabase(currPayment.PaymentTable.Rows(0).Item("PartnerID")), SumFormat)
         tbTotalDue.Text = Format(currPayment.CalculatePartnerDueFromDatabase(currPayment.PaymentTable.Rows(0).Item("PartnerID"), currPayment.PaymentTable.Rows(0).Item("OperType")), SumFormat)
-        If editPayment.Config.PaymentMethod = 2 Then 'по фактура
+        If editPayment.Config.PaymentMethod = Configuration.TPaymentMethod.PaymentPerInvoice Then 'по фактура
             Select Case editPayment.PaymentCalculationMode
                 Case Payments.CalculationMode.SingleDocument
                     ' In SingleDocument the amount lives in the last row's Qtty. In the group
@@ -118,7 +118,7 @@ Partial Public Class PaymentsEditForm
                     tbPaidSum.Text = Format(0, SumFormat)
                 Else
                     editPayment.AddAdvancePayment(absAdvancedPayment)
-                    If editPayment.Config.PaymentMethod = 2 Then 'по фактура
+                    If editPayment.Config.PaymentMethod = Configuration.TPaymentMethod.PaymentPerInvoice Then 'по фактура
                         tbPaidSum.Text = Format(currDebt - absAdvancedPayment, SumFormat)
                     Else
                         tbPaidSum.Text = Format(0, SumFormat)
@@ -152,7 +152,7 @@ Partial Public Class PaymentsEditForm
     Private Sub PaymentsEditForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Select Case editPayment.PaymentCalculationMode
             ' Case 0 is SingleDocument.
-            Case 0
+            Case Payments.CalculationMode.SingleDocument
                 SetHelpKeyword(Me, Dictionary.GetResource("strPaymentToolbar"))
                 lblPartner.Text = editPayment.PaymentTable.Rows(0)("PartnerName").ToString()
                 If CInt(editPayment.PaymentTable.Rows(0)("OperType")) = TOperType.ProductIncome Then
@@ -160,7 +160,7 @@ Partial Public Class PaymentsEditForm
                 Else
                     lblPartner.Visible = True
                 End If
-            Case 1, 2
+            Case Payments.CalculationMode.MultipleDocuments, Payments.CalculationMode.Deduction
                 '1 = Payments.CalculationMode.MultipleDocuments, 
                 '2 = Payments.CalculationMode.Deduction
                 Me.Text = Dictionary.GetResource("strGroupPayments")
@@ -204,7 +204,7 @@ Partial Public Class PaymentsEditForm
         End If
 
         Select Case editPayment.PaymentCalculationMode
-            Case 0
+            Case Payments.CalculationMode.SingleDocument
                 ' The calculation of days for overdue payments
                 tbPayDate.Text = CDate(editPayment.PaymentTable.Rows(0)("EndDate")).ToString("d", SystemDTFI)
                 tbPayDate.Tag = CDate(editPayment.PaymentTable.Rows(0)("EndDate")).ToShortDateString()
@@ -472,7 +472,7 @@ Partial Public Class PaymentsEditForm
         MINumericParse(tbPaidSum.Text, dSum)
 
         Select Case editPayment.PaymentCalculationMode
-            Case 0  'SingleDocument
+            Case Payments.CalculationMode.SingleDocument  'SingleDocument
                 editPayment.CashReceiptPaidAmount = dSum
                 Dim payAmount As Double = dSum
                 Dim salesAmount As Double

@@ -267,9 +267,9 @@ Partial Public Class PaymentsForm
                     ' PrintReceipt is nullable. Operation types 2 and 16, and 34 when the country
                     ' is KZ, preset it to False. All other types leave it as Nothing.
                     Select Case lOperType
-                        Case 2, 16
+                        Case TOperType.Sale, TOperType.ConsignationAccounting
                             formEdit.PrintReceipt = False
-                        Case 34
+                        Case TOperType.Refund
                             If config.Country = TCountry.Kazakhstan Then
                                 formEdit.PrintReceipt = False
                             Else

@@ -31,16 +31,16 @@ Partial Public Class PaymentsForm
                 & "operationtype." + currentCulture + " AS OperType, objects.Name as ObjectName, " _
                 & "ISNULL(Remaining,0) AS Remaining, payments.OperType as OperationType, " _
                 & "payments.EndDate, payments.ObjectID " _
-                & "FROM (((((payments " & IIf(dbApplication.DatabaseType = 1, "WITH (NOLOCK)", "") _
-                & " LEFT JOIN partners " & IIf(dbApplication.DatabaseType = 1, "WITH (NOLOCK)", "") _
+                & "FROM (((((payments " & IIf(dbApplication.DatabaseType = Database.DatabaseTypes.SQLServer, "WITH (NOLOCK)", "") _
+                & " LEFT JOIN partners " & IIf(dbApplication.DatabaseType = Database.DatabaseTypes.SQLServer, "WITH (NOLOCK)", "") _
                 & " ON payments.PartnerID = partners.ID) " _
-                & "LEFT JOIN operationtype " & IIf(dbApplication.DatabaseType = 1, "WITH (NOLOCK)", "") _
+                & "LEFT JOIN operationtype " & IIf(dbApplication.DatabaseType = Database.DatabaseTypes.SQLServer, "WITH (NOLOCK)", "") _
                 & " ON payments.OperType = operationtype.ID) " _
-                & "LEFT JOIN objects " & IIf(dbApplication.DatabaseType = 1, "WITH (NOLOCK)", "") _
+                & "LEFT JOIN objects " & IIf(dbApplication.DatabaseType = Database.DatabaseTypes.SQLServer, "WITH (NOLOCK)", "") _
                 & " ON payments.ObjectID = objects.ID) " _
-                & "LEFT JOIN documents " & IIf(dbApplication.DatabaseType = 1, "WITH (NOLOCK)", "") _
+                & "LEFT JOIN documents " & IIf(dbApplication.DatabaseType = Database.DatabaseTypes.SQLServer, "WITH (NOLOCK)", "") _
                 & " ON (payments.OperType = documents.OperType AND payments.Acct = documents.Acct)) " _
-                & "LEFT JOIN (SELECT Opertype, Acct, SUM(p.Qtty * p.Mode * (-1)) AS Remaining FROM payments p " & IIf(dbApplication.DatabaseType = 1, "WITH (NOLOCK)", "") & " GROUP BY Opertype, Acct ) AS debt " _
+                & "LEFT JOIN (SELECT Opertype, Acct, SUM(p.Qtty * p.Mode * (-1)) AS Remaining FROM payments p " & IIf(dbApplication.DatabaseType = Database.DatabaseTypes.SQLServer, "WITH (NOLOCK)", "") & " GROUP BY Opertype, Acct ) AS debt " _
                 & "ON (debt.OperType = payments.OperType AND debt.Acct = payments.Acct)" _
                 & ") WHERE payments.OperType <> " & CStr(36) & " AND payments.OperType < 1000"
 
@@ -353,7 +353,7 @@ Partial Public Class PaymentsForm
             Return ObjectRestrict.None
         End If
 
-        If dbApplication.DatabaseType = 0 Then
+        If dbApplication.DatabaseType = Database.DatabaseTypes.MSAccess Then
             Return ObjectRestrict.Forbidden
         Else
             Return ObjectRestrict.Hide
