@@ -33,25 +33,25 @@ Namespace Operations
             Try
                 Dim path = GetBarcodePrinterProInstallPath()
                 If IO.File.Exists(path) Then
-                    Dim barcodeRegesterKey As String
-                    Dim barcodeRegesterValue As String = String.Empty
-                    barcodeRegesterKey = "HKEY_LOCAL_MACHINE\SOFTWARE\Telbebex\Barcode Printer Pro"
+                    Dim barcodeRegisterKey As String
+                    Dim barcodeRegisterValue As String = String.Empty
+                    barcodeRegisterKey = "HKEY_LOCAL_MACHINE\SOFTWARE\Telbebex\Barcode Printer Pro"
                     ' A failed registry write (HKLM usually needs administrator rights) is ignored
                     ' and the printer is still started, reading whatever values the key already
                     ' holds.
                     Try
-                        barcodeRegesterValue = "WHPdatabasetype"
-                        My.Computer.Registry.SetValue(barcodeRegesterKey, barcodeRegesterValue, EncryptText(CInt(m_operation.Config.DatabaseType).ToString))
-                        barcodeRegesterValue = "WHPdatabasepath"
-                        My.Computer.Registry.SetValue(barcodeRegesterKey, barcodeRegesterValue, EncryptText(m_operation.Config.DatabasePath))
-                        barcodeRegesterValue = "WHPdatabasename"
-                        My.Computer.Registry.SetValue(barcodeRegesterKey, barcodeRegesterValue, EncryptText(m_operation.Config.DatabaseName))
-                        barcodeRegesterValue = "WHPservername"
-                        My.Computer.Registry.SetValue(barcodeRegesterKey, barcodeRegesterValue, EncryptText(m_operation.Config.ServerName))
-                        barcodeRegesterValue = "WHPusername"
-                        My.Computer.Registry.SetValue(barcodeRegesterKey, barcodeRegesterValue, EncryptText(m_operation.Config.UserName))
-                        barcodeRegesterValue = "WHPuserpassword"
-                        My.Computer.Registry.SetValue(barcodeRegesterKey, barcodeRegesterValue, EncryptText(m_operation.Config.UserPassword))
+                        barcodeRegisterValue = "WHPdatabasetype"
+                        My.Computer.Registry.SetValue(barcodeRegisterKey, barcodeRegisterValue, EncryptText(CInt(m_operation.Config.DatabaseType).ToString))
+                        barcodeRegisterValue = "WHPdatabasepath"
+                        My.Computer.Registry.SetValue(barcodeRegisterKey, barcodeRegisterValue, EncryptText(m_operation.Config.DatabasePath))
+                        barcodeRegisterValue = "WHPdatabasename"
+                        My.Computer.Registry.SetValue(barcodeRegisterKey, barcodeRegisterValue, EncryptText(m_operation.Config.DatabaseName))
+                        barcodeRegisterValue = "WHPservername"
+                        My.Computer.Registry.SetValue(barcodeRegisterKey, barcodeRegisterValue, EncryptText(m_operation.Config.ServerName))
+                        barcodeRegisterValue = "WHPusername"
+                        My.Computer.Registry.SetValue(barcodeRegisterKey, barcodeRegisterValue, EncryptText(m_operation.Config.UserName))
+                        barcodeRegisterValue = "WHPuserpassword"
+                        My.Computer.Registry.SetValue(barcodeRegisterKey, barcodeRegisterValue, EncryptText(m_operation.Config.UserPassword))
                     Catch
                     End Try
                     Shell(path & " " & CStr(m_operation.OperType) & " " & m_operation.DocNumber)

@@ -338,24 +338,24 @@ Partial Public Class OperationsForm
         If m_IsHikovi AndAlso CLng(DirectCast(m_operation.OperationTable.Rows(previousRow), DataRow)("GoodID")) <> 0 Then
             m_goods.Find(CLng(DirectCast(m_operation.OperationTable.Rows(previousRow), DataRow)("GoodID")))
 
-            Dim TileDimesions As String = m_goods.Good.Catalog3
+            Dim TileDimensions As String = m_goods.Good.Catalog3
 
             ' Catalog3 holds fixed 15-character fields. A value under 105 characters that does not
             ' start with a space is padded on the left to a multiple of 15, so the last field
             ' lines up. A length already divisible by 15 still gets a full 15 spaces, which only
             ' adds an empty-looking leading field.
-            If TileDimesions.Length < 105 AndAlso TileDimesions.Length > 0 AndAlso TileDimesions.Substring(0, 1) <> " " Then
-                Dim difference As Integer = 15 - TileDimesions.Length Mod 15
-                TileDimesions = TileDimesions.PadLeft(TileDimesions.Length + difference)
+            If TileDimensions.Length < 105 AndAlso TileDimensions.Length > 0 AndAlso TileDimensions.Substring(0, 1) <> " " Then
+                Dim difference As Integer = 15 - TileDimensions.Length Mod 15
+                TileDimensions = TileDimensions.PadLeft(TileDimensions.Length + difference)
             End If
             ' The end bound is evaluated once, before any comma is inserted. Each insert shifts
             ' the rest right by one, so stepping by 16 puts a comma after every 15-character
             ' field. For example, 90 characters get commas at 15, 31, 47, 63 and 79, giving six
             ' fields.
-            For char_counter As Integer = 15 To TileDimesions.Length - 1 Step 16
-                TileDimesions = TileDimesions.Insert(char_counter, ",")
+            For char_counter As Integer = 15 To TileDimensions.Length - 1 Step 16
+                TileDimensions = TileDimensions.Insert(char_counter, ",")
             Next
-            check_data_array = TileDimesions.Split(",")
+            check_data_array = TileDimensions.Split(",")
 
             Dim check_data As String
             Dim check_decimal_4 As Decimal

@@ -77,9 +77,9 @@ Partial Public Class OperationsForm
     ''' <param name="acDictionary">Collections of TAdditionalColumns and it name </param>
     Private Sub SetSpecificContextMenuColumn(ByRef acDictionary As Dictionary(Of TAdditionalColumns, String))
         ' Names already in the dictionary are kept; only specific columns with new keys are added.
-        Dim sdicSpecificColumms As Dictionary(Of TAdditionalColumns, String) = m_operation.GetSpecificContextMenuColumn()
+        Dim sdicSpecificColumns As Dictionary(Of TAdditionalColumns, String) = m_operation.GetSpecificContextMenuColumn()
 
-        For Each s As KeyValuePair(Of TAdditionalColumns, String) In sdicSpecificColumms
+        For Each s As KeyValuePair(Of TAdditionalColumns, String) In sdicSpecificColumns
             If Not acDictionary.ContainsKey(s.Key) Then
                 acDictionary.Add(s.Key, s.Value)
             End If

@@ -1258,11 +1258,11 @@ Public Class Payments
             ' amounts is written at once as a new row of type 1. Example: due 100.00 and card
             ' 70.00 give a 30.00 row; a card amount above the due gives a negative row.
             If m_paymentTable.Rows.Count = 2 AndAlso m_config.MixedPayment AndAlso CLng(m_paymentTable.Rows(0)("ID")) = 0 AndAlso pt.GetPaymentMethodByID(CInt(m_paymentTable.Rows(1)("Type"))) = TPaymentType.card Then
-                Dim descrepancy As Double = If(IsDBNull(m_paymentTable.Rows(0)("Qtty")), 0, CDbl(m_paymentTable.Rows(0)("Qtty"))) - If(IsDBNull(m_paymentTable.Rows(1)("Qtty")), 0, CDbl(m_paymentTable.Rows(1)("Qtty")))
-                descrepancy = MIRound(descrepancy, 2)
-                If descrepancy <> 0 Then
+                Dim discrepancy As Double = If(IsDBNull(m_paymentTable.Rows(0)("Qtty")), 0, CDbl(m_paymentTable.Rows(0)("Qtty"))) - If(IsDBNull(m_paymentTable.Rows(1)("Qtty")), 0, CDbl(m_paymentTable.Rows(1)("Qtty")))
+                discrepancy = MIRound(discrepancy, 2)
+                If discrepancy <> 0 Then
                     AddNew()
-                    m_paymentTable.Rows(m_paymentTable.Rows.Count - 1)("Qtty") = descrepancy
+                    m_paymentTable.Rows(m_paymentTable.Rows.Count - 1)("Qtty") = discrepancy
                     AddRecord(m_paymentTable.Rows(m_paymentTable.Rows.Count - 1))
                 End If
             End If

@@ -32,20 +32,20 @@ Partial Public Class PaymentsForm
             btnNotice.Enabled = False
             If btnGroupPayment.Enabled AndAlso btnGroupPayment.Visible Then
 
-                Dim arrUnequalPartmers As New List(Of Integer), totalRow As Integer
+                Dim arrUnequalPartners As New List(Of Integer), totalRow As Integer
                 For rowIndex As Integer = 0 To dgView.SelectedRows.Count - 1
                     ' Selected rows must be bound to DataRowView items that have PartnerID and
                     ' Remaining columns. A DBNull in either column makes CInt or CDbl throw.
                     totalRow = CInt(CType(dgView.SelectedRows(rowIndex).DataBoundItem, DataRowView)("PartnerID"))
-                    If Not arrUnequalPartmers.Contains(totalRow) Then
-                        arrUnequalPartmers.Add(totalRow)
+                    If Not arrUnequalPartners.Contains(totalRow) Then
+                        arrUnequalPartners.Add(totalRow)
                     End If
                 Next
 
                 ' Each distinct partner's remaining amounts are summed separately, and the loop
                 ' stops at the first partner whose net total is not zero. For example, partner 1
                 ' with +50 and -50 nets to 0, so the loop goes on, and partner 2 with 10 stops it.
-                For Each key As Integer In arrUnequalPartmers
+                For Each key As Integer In arrUnequalPartners
                     totalRemainder = 0
                     For rowIndex As Integer = 0 To dgView.SelectedRows.Count - 1
                         If CInt(CType(dgView.SelectedRows(rowIndex).DataBoundItem, DataRowView)("PartnerID")) = key Then

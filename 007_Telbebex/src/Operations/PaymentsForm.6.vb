@@ -142,9 +142,9 @@ Partial Public Class PaymentsForm
 
     Private Sub Find(ByVal Field As String, ByVal searchString As String)
         ' A separate view is used so the search filter never changes the rows shown in the grid.
-        Dim localDatavew As New DataView(m_Dataview.Table)
-        localDatavew.Sort = m_Dataview.Sort
-        localDatavew.RowFilter = m_Dataview.RowFilter
+        Dim localDataView As New DataView(m_Dataview.Table)
+        localDataView.Sort = m_Dataview.Sort
+        localDataView.RowFilter = m_Dataview.RowFilter
         Dim oldFilter As String = QualifyRowFilter(searchString)
         ' A leading "[*]" from QualifyRowFilter becomes a "%" wildcard, so the pattern can match
         ' anywhere instead of only as a prefix.
@@ -152,7 +152,7 @@ Partial Public Class PaymentsForm
             oldFilter = "%" & oldFilter.Substring(3)
         End If
         Dim filter As String
-        If localDatavew.RowFilter.Trim() = String.Empty Then filter = String.Empty Else filter = localDatavew.RowFilter & " AND "
+        If localDataView.RowFilter.Trim() = String.Empty Then filter = String.Empty Else filter = localDataView.RowFilter & " AND "
         Select Case Field
             Case "Document"
                 ' Document is compared numerically with the raw search string, so this case needs
@@ -164,22 +164,22 @@ Partial Public Class PaymentsForm
             Case Else
                 filter += Field & " LIKE '" & oldFilter & "%'"
         End Select
-        localDatavew.RowFilter = filter
-        If localDatavew.Count > 0 Then
+        localDataView.RowFilter = filter
+        If localDataView.Count > 0 Then
             ' SearchArray slots 0 to 6 always hold Document, OperType, InvoiceNo,
             ' ExternalInvoiceNo, Company, ObjectName and Remaining. GetSearchArray reorders them
             ' to match the sort.
-            SearchArray(0) = localDatavew(0)("Document")
-            SearchArray(1) = localDatavew(0)("OperType")
-            SearchArray(2) = localDatavew(0)("InvoiceNo")
-            SearchArray(3) = localDatavew(0)("ExternalInvoiceNo")
-            SearchArray(4) = localDatavew(0)("Company")
-            SearchArray(5) = localDatavew(0)("ObjectName")
-            SearchArray(6) = localDatavew(0)("Remaining")
+            SearchArray(0) = localDataView(0)("Document")
+            SearchArray(1) = localDataView(0)("OperType")
+            SearchArray(2) = localDataView(0)("InvoiceNo")
+            SearchArray(3) = localDataView(0)("ExternalInvoiceNo")
+            SearchArray(4) = localDataView(0)("Company")
+            SearchArray(5) = localDataView(0)("ObjectName")
+            SearchArray(6) = localDataView(0)("Remaining")
             ' A result of -1 means the row is not in m_Dataview, and the current position is then
             ' left unchanged.
             Dim position As Integer = m_Dataview.Find(GetSearchArray())
-            If position <= localDatavew.Table.Rows.Count And position >= 0 Then
+            If position <= localDataView.Table.Rows.Count And position >= 0 Then
                 Cm.Position = position
             End If
         End If
@@ -187,22 +187,22 @@ Partial Public Class PaymentsForm
     ' Finds by the first document ID, that matches the argument search string and makes it the current document. Applies only to "Partner" sorting. Not case-sensitive.
 
     Private Function FindByCardNo(ByVal searchString As String) As Boolean
-        Dim localDatavew As New DataView(m_Dataview.Table)
-        localDatavew.Sort = m_Dataview.Sort
-        localDatavew.RowFilter = m_Dataview.RowFilter
+        Dim localDataView As New DataView(m_Dataview.Table)
+        localDataView.Sort = m_Dataview.Sort
+        localDataView.RowFilter = m_Dataview.RowFilter
         Dim oldFilter As String = QualifyRowFilter(searchString)
         ' Card numbers must match exactly, with no wildcard.
-        If localDatavew.RowFilter.Trim() = String.Empty Then localDatavew.RowFilter = "CardNo = '" & oldFilter & "'" Else localDatavew.RowFilter &= " AND CardNo = '" & oldFilter & "'"
-        If localDatavew.Count > 0 Then
-            SearchArray(0) = localDatavew(0)("Document")
-            SearchArray(1) = localDatavew(0)("OperType")
-            SearchArray(2) = localDatavew(0)("InvoiceNo")
-            SearchArray(3) = localDatavew(0)("ExternalInvoiceNo")
-            SearchArray(4) = localDatavew(0)("Company")
-            SearchArray(5) = localDatavew(0)("ObjectName")
-            SearchArray(6) = localDatavew(0)("Remaining")
+        If localDataView.RowFilter.Trim() = String.Empty Then localDataView.RowFilter = "CardNo = '" & oldFilter & "'" Else localDataView.RowFilter &= " AND CardNo = '" & oldFilter & "'"
+        If localDataView.Count > 0 Then
+            SearchArray(0) = localDataView(0)("Document")
+            SearchArray(1) = localDataView(0)("OperType")
+            SearchArray(2) = localDataView(0)("InvoiceNo")
+            SearchArray(3) = localDataView(0)("ExternalInvoiceNo")
+            SearchArray(4) = localDataView(0)("Company")
+            SearchArray(5) = localDataView(0)("ObjectName")
+            SearchArray(6) = localDataView(0)("Remaining")
             Dim position As Integer = m_Dataview.Find(GetSearchArray())
-            If position <= localDatavew.Table.Rows.Count And position >= 0 Then
+            If position <= localDataView.Table.Rows.Count And position >= 0 Then
                 Cm.Position = position
                 ' True is returned only when the current row has actually moved.
                 Return True
@@ -263,23 +263,23 @@ Partial Public Class PaymentsForm
     Private Sub Find(ByVal Field As String, ByVal Value As Long)
         ' This search ignores the current RowFilter, so a match that is hidden in m_Dataview gives
         ' -1 and the position does not move.
-        Dim localDatavew As New DataView(m_Dataview.Table)
-        localDatavew.Sort = m_Dataview.Sort
+        Dim localDataView As New DataView(m_Dataview.Table)
+        localDataView.Sort = m_Dataview.Sort
         If Field = "Document" Then
-            localDatavew.RowFilter = Field & " = " & Value
+            localDataView.RowFilter = Field & " = " & Value
         Else
-            localDatavew.RowFilter = Field & " LIKE '" & Value & "'"
+            localDataView.RowFilter = Field & " LIKE '" & Value & "'"
         End If
-        If localDatavew.Count > 0 Then
-            SearchArray(0) = localDatavew(0)("Document")
-            SearchArray(1) = localDatavew(0)("OperType")
-            SearchArray(2) = localDatavew(0)("InvoiceNo")
-            SearchArray(3) = localDatavew(0)("ExternalInvoiceNo")
-            SearchArray(4) = localDatavew(0)("Company")
-            SearchArray(5) = localDatavew(0)("ObjectName")
-            SearchArray(6) = localDatavew(0)("Remaining")
+        If localDataView.Count > 0 Then
+            SearchArray(0) = localDataView(0)("Document")
+            SearchArray(1) = localDataView(0)("OperType")
+            SearchArray(2) = localDataView(0)("InvoiceNo")
+            SearchArray(3) = localDataView(0)("ExternalInvoiceNo")
+            SearchArray(4) = localDataView(0)("Company")
+            SearchArray(5) = localDataView(0)("ObjectName")
+            SearchArray(6) = localDataView(0)("Remaining")
             Dim position As Integer = m_Dataview.Find(GetSearchArray())
-            If position <= localDatavew.Table.Rows.Count And position >= 0 Then
+            If position <= localDataView.Table.Rows.Count And position >= 0 Then
                 Cm.Position = position
             End If
         End If
@@ -289,25 +289,25 @@ Partial Public Class PaymentsForm
 
     Private Sub Find(ByVal Value As Long, ByVal Oper As CommonModule.TOperType)
         Dim SearchPosition As Integer
-        Dim localDatavew As New DataView(m_Dataview.Table)
-        localDatavew.Sort = m_Dataview.Sort
+        Dim localDataView As New DataView(m_Dataview.Table)
+        localDataView.Sort = m_Dataview.Sort
         ' OperationType holds the numeric operation id. OperType holds the localized name.
-        localDatavew.RowFilter = "Document = " & Value & " AND OperationType = " & CType(Oper, Int32)
-        If localDatavew.Count > 0 Then
-            SearchArray(0) = localDatavew(0)("Document")
-            SearchArray(1) = localDatavew(0)("OperType")
-            SearchArray(2) = localDatavew(0)("InvoiceNo")
-            SearchArray(3) = localDatavew(0)("ExternalInvoiceNo")
-            SearchArray(4) = localDatavew(0)("Company")
-            SearchArray(5) = localDatavew(0)("ObjectName")
-            SearchArray(6) = localDatavew(0)("Remaining")
+        localDataView.RowFilter = "Document = " & Value & " AND OperationType = " & CType(Oper, Int32)
+        If localDataView.Count > 0 Then
+            SearchArray(0) = localDataView(0)("Document")
+            SearchArray(1) = localDataView(0)("OperType")
+            SearchArray(2) = localDataView(0)("InvoiceNo")
+            SearchArray(3) = localDataView(0)("ExternalInvoiceNo")
+            SearchArray(4) = localDataView(0)("Company")
+            SearchArray(5) = localDataView(0)("ObjectName")
+            SearchArray(6) = localDataView(0)("Remaining")
             Try
                 ' If Find throws, SearchPosition stays 0, and the first row becomes current.
                 SearchPosition = m_Dataview.Find(GetSearchArray())
             Catch ex As Exception
 
             End Try
-            If SearchPosition <= localDatavew.Table.Rows.Count And SearchPosition >= 0 Then
+            If SearchPosition <= localDataView.Table.Rows.Count And SearchPosition >= 0 Then
                 Cm.Position = SearchPosition
             End If
         End If

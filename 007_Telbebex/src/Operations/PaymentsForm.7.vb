@@ -38,22 +38,22 @@ Partial Public Class PaymentsForm
 
     Private Sub ExecuteDatFileInExcel(ByVal fileNameDat As String)
         excelFileStarted = False
-        Dim newInvoiceTemplaeFileName As String
+        Dim newInvoiceTemplateFileName As String
         Dim finvoiceTemplatePath As String
         ' Swaps the last three characters for "xls", so "PaymentStatement.dat" becomes
         ' "PaymentStatement.xls". A name shorter than three characters throws here.
         Dim withNewExtension As String = fileNameDat.Substring(0, fileNameDat.Length - 3) & "xls"
         finvoiceTemplatePath = System.IO.Path.Combine(System.IO.Path.Combine(Application.StartupPath, "Templates"), fileNameDat)
-        newInvoiceTemplaeFileName = System.IO.Path.Combine(System.IO.Path.Combine(Application.StartupPath, "Templates"), withNewExtension)
+        newInvoiceTemplateFileName = System.IO.Path.Combine(System.IO.Path.Combine(Application.StartupPath, "Templates"), withNewExtension)
 
         If System.IO.File.Exists(finvoiceTemplatePath) Then
             Busy(True)
             Try
                 ' Overwrites the previous copy. This fails with an IOException while that copy is
                 ' still open, and then nothing is launched.
-                System.IO.File.Copy(finvoiceTemplatePath, newInvoiceTemplaeFileName, True)
+                System.IO.File.Copy(finvoiceTemplatePath, newInvoiceTemplateFileName, True)
             Catch exIO As System.IO.IOException
-                MIMessageBox.Show(GetResStringWithParams(Dictionary.GetResource("strFileOpenError"), New String() {newInvoiceTemplaeFileName}), Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Error)
+                MIMessageBox.Show(GetResStringWithParams(Dictionary.GetResource("strFileOpenError"), New String() {newInvoiceTemplateFileName}), Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Error)
                 Busy(False)
                 Exit Sub
             End Try
@@ -61,7 +61,7 @@ Partial Public Class PaymentsForm
             Try
                 ' Opens the file with its associated program. A missing association raises
                 ' Win32Exception.
-                System.Diagnostics.Process.Start(newInvoiceTemplaeFileName)
+                System.Diagnostics.Process.Start(newInvoiceTemplateFileName)
                 excelFileStarted = True
             Catch w32Ex As System.ComponentModel.Win32Exception
                 MIMessageBox.Show(Dictionary.GetResource("strExcelError"), Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Error)
@@ -70,7 +70,7 @@ Partial Public Class PaymentsForm
             End Try
             Busy(False)
         Else
-            MIMessageBox.Show(GetResStringWithParams(Dictionary.GetResource("strFileOpenError"), New String() {newInvoiceTemplaeFileName}), Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Error)
+            MIMessageBox.Show(GetResStringWithParams(Dictionary.GetResource("strFileOpenError"), New String() {newInvoiceTemplateFileName}), Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Error)
         End If
 
     End Sub

@@ -223,9 +223,9 @@ Namespace Operations
             dcUnitPrice.DefaultValue = 0
             rawMaterialsTable.Columns.Add(dcUnitPrice)
 
-            Dim dcLotNameForTabel As New DataColumn("LotName", GetType(String))
-            dcLotNameForTabel.DefaultValue = " "
-            rawMaterialsTable.Columns.Add(dcLotNameForTabel)
+            Dim dcLotNameForTable As New DataColumn("LotName", GetType(String))
+            dcLotNameForTable.DefaultValue = " "
+            rawMaterialsTable.Columns.Add(dcLotNameForTable)
 
             Dim dcLotEndDate As New DataColumn("LotEndDate", GetType(Date))
             dcLotEndDate.DefaultValue = Nothing

@@ -310,11 +310,11 @@ Namespace Operations
                 Dim currentGoodType As GoodType = dr("GoodType")
                 ' Remaining demand per material is carried across that material's lot rows. The
                 ' first row seeds it with the full OperationQtty.
-                Dim foundMateriID As Boolean = hTableRemainings.Contains(currentMaterialID)
+                Dim foundMaterialID As Boolean = hTableRemainings.Contains(currentMaterialID)
 
                 materialData.ProductID = 0
                 materialData.MaterialName = String.Empty
-                If foundMateriID = False Then
+                If foundMaterialID = False Then
                     materialData.RemainingQtty = currentQuantity
                     materialData.skipRemaining = False
                     materialData.GoodType = currentGoodType
@@ -353,7 +353,7 @@ Namespace Operations
                     End If
                     ' The updated remainder is written back to the table after each row, so the
                     ' next lot row of the same material sees it.
-                    If foundMateriID = False Then
+                    If foundMaterialID = False Then
                         hTableRemainings.Add(currentMaterialID, materialData)
                     Else
                         hTableRemainings(currentMaterialID) = materialData

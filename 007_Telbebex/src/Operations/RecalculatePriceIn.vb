@@ -755,10 +755,10 @@ Public Class RecalculatePriceIn
             End If
         End Try
 
-        Dim creditNoteRemaingQty As Double
+        Dim creditNoteRemainingQty As Double
         ' The starting quantity is the signed sum of all operations of the item up to the credit
         ' note date, with Acct up to the credit note's Acct.
-        creditNoteRemaingQty = dbApplication.ExecuteScalar("SELECT SUM(ISNULL(Qtty * Sign, 0)) FROM operations WHERE GoodID = ? AND [Date] <= ? AND Acct <= ?", {goodID, cnDate, cnAcct})
+        creditNoteRemainingQty = dbApplication.ExecuteScalar("SELECT SUM(ISNULL(Qtty * Sign, 0)) FROM operations WHERE GoodID = ? AND [Date] <= ? AND Acct <= ?", {goodID, cnDate, cnAcct})
         For Each rec As DataRowView In dv
             If Integer.TryParse(rec("OperType").ToString, operType) AndAlso _
                 [Enum].IsDefined(GetType(TOperType), operType) Then
@@ -773,24 +773,24 @@ Public Class RecalculatePriceIn
                         Dim newPriceIn As Double
                         ' Same weighted average as above, starting from the credit note price. The
                         ' running price stays inside this loop, and only the quantity is returned.
-                        If MIRound(Math.Abs(creditNoteRemaingQty + qty), 3) > 0.1 And creditNoteRemaingQty > 0 Then
-                            newPriceIn = creditNoteRemaingQty * cnPriceIn
+                        If MIRound(Math.Abs(creditNoteRemainingQty + qty), 3) > 0.1 And creditNoteRemainingQty > 0 Then
+                            newPriceIn = creditNoteRemainingQty * cnPriceIn
                             newPriceIn += qty * pIn
-                            newPriceIn /= creditNoteRemaingQty + qty
+                            newPriceIn /= creditNoteRemainingQty + qty
                         Else
                             newPriceIn = cnPriceIn
                         End If
                         cnPriceIn = newPriceIn
-                        creditNoteRemaingQty += qty
+                        creditNoteRemainingQty += qty
                     Case TOperType.Invoice2
-                        creditNoteRemaingQty += qty
+                        creditNoteRemainingQty += qty
                     Case Else
-                        creditNoteRemaingQty += qty * opSign
+                        creditNoteRemainingQty += qty * opSign
                         rec("PriceIn") = 0
                 End Select
             End If
         Next
-        Return creditNoteRemaingQty
+        Return creditNoteRemainingQty
     End Function
 
 #End Region

@@ -60,27 +60,27 @@ Public Class ReceiveDebitNote : Inherits Operations
     End Function
 
     Public Overrides Function GetHelpKeyword() As String
-        Dim helpKword As String
+        Dim helpKeyword As String
 
         Select Case OperState
             Case TOperationState.New, TOperationState.Copy
                 If m_isBySum Then
-                    helpKword = GetResource("strReceiveDebitNoteBySum")
+                    helpKeyword = GetResource("strReceiveDebitNoteBySum")
                 Else
-                    helpKword = GetResource("strReceiveDebitNote")
+                    helpKeyword = GetResource("strReceiveDebitNote")
                 End If
 
             Case TOperationState.Edit
-                helpKword = GetResource("strHelpEditReceivedDebitNotes")
+                helpKeyword = GetResource("strHelpEditReceivedDebitNotes")
             Case Else
                 If m_isBySum Then
-                    helpKword = GetResource("strReceiveDebitNoteBySum")
+                    helpKeyword = GetResource("strReceiveDebitNoteBySum")
                 Else
-                    helpKword = GetResource("strReceiveDebitNote")
+                    helpKeyword = GetResource("strReceiveDebitNote")
                 End If
         End Select
 
-        Return helpKword
+        Return helpKeyword
     End Function
 
     ''' <summary>
@@ -217,9 +217,9 @@ Public Class ReceiveDebitNote : Inherits Operations
             Dim originalLotname As String
             Dim originalLotID As Integer
             Dim newDiscount As Double = CDbl(OperationTable.Rows(rowIndex).Item("Discount"))
-            Dim currenciRate As Double = CDbl(OperationTable.Rows(rowIndex).Item("CurrencyRate"))
+            Dim currencyRate As Double = CDbl(OperationTable.Rows(rowIndex).Item("CurrencyRate"))
 
-            newPriceIn = RecalculatePrice(newPriceIn, currenciRate, newDiscount)
+            newPriceIn = RecalculatePrice(newPriceIn, currencyRate, newDiscount)
 
             newLotname = CStr(OperationTable.Rows(rowIndex).Item("LotName"))
             newLotID = CInt(OperationTable.Rows(rowIndex).Item("LotID"))
@@ -325,14 +325,14 @@ Public Class ReceiveDebitNote : Inherits Operations
                     Dim paramValues() As Object
                     ' Ratio divides the price, so a zero ratio gives an infinite or NaN price.
                     Dim newRatio As Double = CDbl(OperationTable.Rows(rowIndex).Item("Ratio"))
-                    Dim currenciRate As Double = CDbl(OperationTable.Rows(rowIndex).Item("CurrencyRate"))
+                    Dim currencyRate As Double = CDbl(OperationTable.Rows(rowIndex).Item("CurrencyRate"))
                     Dim GoodID As Integer = CInt(OperationTable.Rows(rowIndex).Item("GoodID"))
                     Dim newQuantity As Double = CDbl(OperationTable.Rows(rowIndex).Item("Quantity")) * newRatio
                     Dim newDiscount As Double = CDbl(OperationTable.Rows(rowIndex).Item("Discount"))
                     ' This is the price per base unit after rate and discount. For example, 12 per
                     ' box with ratio 12 gives 1 per unit.
                     Dim newPriceIn As Double = RecalculatePrice(CDbl(OperationTable.Rows(rowIndex).
-                                                                     Item("PriceIn")), currenciRate, _
+                                                                     Item("PriceIn")), currencyRate, _
                                                                      newDiscount) / newRatio
                     Dim usedNewQuantity As Double = newQuantity
                     ' A by-sum note brings no quantity into stock, so it adds nothing to the

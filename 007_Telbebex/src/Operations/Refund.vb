@@ -247,7 +247,7 @@ Public Class Refund
     ''' operation table.
     ''' </summary>
     Protected Overrides Function GetExpressionDisplaySum() As String
-        Dim caclDiscount As String = "PriceOut"
+        Dim calcDiscount As String = "PriceOut"
         Select Case calcMode
             ' Fiscal device mode always uses the percentage discount and includes CurrencyRate,
             ' whatever discountMode is.
@@ -258,12 +258,12 @@ Public Class Refund
                 Select Case discountMode
                     Case Setup.Configuration.TDiscountMethod.dmBasedOnDocumentPriceExcludeVatIncludeDiscount
                         ' PriceOut 10 with Discount 20 gives 10 - 2 = 8 per unit.
-                        Return String.Format("Quantity * ({0} - ({0} * (Discount / 100)))", caclDiscount)
+                        Return String.Format("Quantity * ({0} - ({0} * (Discount / 100)))", calcDiscount)
                     Case Setup.Configuration.TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                         ' PriceOut 10 with Discount 25 gives 10 - 10 * 25 / 125 = 8 per unit.
-                        Return String.Format("Quantity * ({0} - ({0} * (Discount / (100 + Discount))))", caclDiscount)
+                        Return String.Format("Quantity * ({0} - ({0} * (Discount / (100 + Discount))))", calcDiscount)
                     Case Else
-                        Return String.Format("Quantity * {0}", caclDiscount)
+                        Return String.Format("Quantity * {0}", calcDiscount)
                 End Select
         End Select
     End Function
