@@ -392,13 +392,13 @@ Partial Public Class OperationsForm
         If refreshPrice Then
             Dim dec6 As Decimal
             Dim goodID As Integer
-            Dim strHik As String
-            Dim colHik() As String
+            Dim tileDimensions As String
+            Dim tileFields() As String
             Dim iLen As Integer
             Dim i As Integer
             Dim dec3 As Decimal
-            Dim bHikCapped As Boolean
-            Dim sHikPart As String
+            Dim tileFieldsValid As Boolean
+            Dim tileField As String
 
             ' Whole-number measures round with banker's rounding, so 2.5 becomes 2 and 3.5 becomes
             ' 4.
@@ -415,49 +415,49 @@ Partial Public Class OperationsForm
             If m_goods.Good.Ratio <> 0 Then
                 ratio = m_goods.Good.Ratio
                 If m_IsJalrilor Then
-                    bHikCapped = True
-                    strHik = m_goods.Good.Catalog3
+                    tileFieldsValid = True
+                    tileDimensions = m_goods.Good.Catalog3
                     ' A non-blank string shorter than 105 is padded on the left to the next
                     ' multiple of 15. For example, a length of 80 gets 10 spaces and becomes 90.
-                    If strHik.Length < 105 AndAlso strHik.Length > 0 AndAlso strHik.Substring(0, 1) <> " " Then
-                        iLen = 15 - (strHik.Length Mod 15)
-                        strHik = strHik.PadLeft(strHik.Length + iLen)
+                    If tileDimensions.Length < 105 AndAlso tileDimensions.Length > 0 AndAlso tileDimensions.Substring(0, 1) <> " " Then
+                        iLen = 15 - (tileDimensions.Length Mod 15)
+                        tileDimensions = tileDimensions.PadLeft(tileDimensions.Length + iLen)
                     End If
                     ' Catalog3 holds fixed fields 15 characters wide. Every insert shifts the text
                     ' right by one, so the step is 16: a comma goes after each 15-character field.
                     ' For example, 90 characters become six fields.
-                    For i = 15 To strHik.Length - 1 Step 16
-                        strHik = strHik.Insert(i, ",")
+                    For i = 15 To tileDimensions.Length - 1 Step 16
+                        tileDimensions = tileDimensions.Insert(i, ",")
                     Next
-                    colHik = strHik.Split(","c)
-                    For i = 0 To colHik.Length - 1
-                        sHikPart = colHik(i).Trim
+                    tileFields = tileDimensions.Split(","c)
+                    For i = 0 To tileFields.Length - 1
+                        tileField = tileFields(i).Trim
                         ' Every checked field must parse within its width and range, otherwise the
                         ' catalog ratio is kept. Fields 0 and 1 hold 0 to 999.9, field 3 and field
                         ' 4 are whole numbers, and field 5 holds 0 to 999.99999.
                         Select Case i
                             Case 0, 1
-                                If sHikPart.Length > 5 OrElse Not Decimal.TryParse(sHikPart, dec3) OrElse CDbl(dec3) > 999.9 OrElse dec3 < 0 Then
-                                    bHikCapped = False
+                                If tileField.Length > 5 OrElse Not Decimal.TryParse(tileField, dec3) OrElse CDbl(dec3) > 999.9 OrElse dec3 < 0 Then
+                                    tileFieldsValid = False
                                 End If
                             ' Field 2, from 0 to 9.99999, becomes the ratio when all fields pass.
                             Case 2
-                                If sHikPart.Length > 7 OrElse Not Decimal.TryParse(sHikPart, dec6) OrElse CDbl(dec6) > 9.99999 OrElse dec6 < 0 Then
-                                    bHikCapped = False
+                                If tileField.Length > 7 OrElse Not Decimal.TryParse(tileField, dec6) OrElse CDbl(dec6) > 9.99999 OrElse dec6 < 0 Then
+                                    tileFieldsValid = False
                                 End If
                             Case 3, 4
-                                If Not IsNumeric(sHikPart) OrElse sHikPart.Contains(".") OrElse sHikPart.Contains(",") Then
-                                    bHikCapped = False
+                                If Not IsNumeric(tileField) OrElse tileField.Contains(".") OrElse tileField.Contains(",") Then
+                                    tileFieldsValid = False
                                 End If
                             Case 5
-                                If sHikPart.Length > 9 OrElse Not Decimal.TryParse(sHikPart, dec3) OrElse CDbl(dec3) > 999.99999 OrElse dec3 < 0 Then
-                                    bHikCapped = False
+                                If tileField.Length > 9 OrElse Not Decimal.TryParse(tileField, dec3) OrElse CDbl(dec3) > 999.99999 OrElse dec3 < 0 Then
+                                    tileFieldsValid = False
                                 End If
                             Case Else
                                 Exit For
                         End Select
                     Next
-                    If bHikCapped AndAlso dec6 <> 0 Then
+                    If tileFieldsValid AndAlso dec6 <> 0 Then
                         ratio = CDbl(dec6)
                     End If
                 End If

@@ -99,12 +99,12 @@ Partial Public Class OperationsForm
     ''' <param name="configAddColumns">Enum of selected additional columns in Configuration</param>
     ''' <param name="acList">List of additional column names </param>
     Protected Sub SetSpecificAdditionalColumn(ByRef configAddColumns As TAdditionalColumns, ByRef acList As List(Of String))
-        Dim aqAColumns As TAdditionalColumns() = m_operation.GetSpecificAdditionalColumn()
+        Dim specificAdditionalColumns As TAdditionalColumns() = m_operation.GetSpecificAdditionalColumn()
 
         ' Only columns that are both specific to this operation and set in the configuration flags
         ' are listed. For example, with Code and Note set, a specific list containing Code, Note
         ' and Currency yields "acStdCode" and "acStdNote".
-        For Each ac As TAdditionalColumns In aqAColumns
+        For Each ac As TAdditionalColumns In specificAdditionalColumns
             If (configAddColumns And ac) <> 0 Then
                 acList.Add(ac.ToString())
             End If

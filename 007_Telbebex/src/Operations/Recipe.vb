@@ -493,8 +493,8 @@ Namespace Operations
         Private Function GetNextAcct(ByVal OperType As TOperType) As Integer
 
             Dim qNum As Integer
-            Dim Qxt As String
-            Dim Qxt2 As String
+            Dim prefix As String
+            Dim insertQuery As String
             Dim AcctTry As Integer
             Dim Success As Boolean
             Dim TimeOut As Date
@@ -507,9 +507,9 @@ Namespace Operations
                 Return 0
             End If
 
-            ' Код интересующей нас Qxt в nextacct имеет вид "RI" & qNum.toString()
-            Qxt = "RI"
-            Qxt2 = "INSERT INTO nextacct (NextAcct) VALUES ('" & Qxt & qNum.ToString & "')"
+            ' Код интересующей нас prefix в nextacct имеет вид "RI" & qNum.toString()
+            prefix = "RI"
+            insertQuery = "INSERT INTO nextacct (NextAcct) VALUES ('" & prefix & qNum.ToString & "')"
 
             ' запис в nextacct у нетранзакційному режимі з перевіркою наявності такого ж значення acct у базі та контролем часу очікування
             AcctTry = qNum
@@ -521,7 +521,7 @@ Namespace Operations
             ' False) or after 150 seconds. Timing out returns 0.
             While Date.Compare(TimeOut, Date.Now) > 0 And Success
                 Try
-                    dbApplication.ExecuteNonQuery(Qxt2)   ' запис має бути без лапок, бо в ньому є апостроф
+                    dbApplication.ExecuteNonQuery(insertQuery)   ' запис має бути без лапок, бо в ньому є апостроф
                     Success = False
                 Catch ex As DatabaseConnectionException
                     Throw ex
@@ -544,7 +544,7 @@ Namespace Operations
                         End If
                     End If
                     AcctTry = GetNextAcctA(OperType)
-                    Qxt2 = "INSERT INTO nextacct (NextAcct) VALUES ('" & Qxt & AcctTry.ToString & "')"
+                    insertQuery = "INSERT INTO nextacct (NextAcct) VALUES ('" & prefix & AcctTry.ToString & "')"
                 End Try
             End While
 
@@ -558,14 +558,14 @@ Namespace Operations
 
         Private Function GetNextAcctA(ByVal OperType As TOperType) As Integer
 
-            Dim Qxt As String
+            Dim selectQuery As String
             Dim qNum As Integer
 
             ' Формируем запрос SQL
-            Qxt = "SELECT MAX(Acct)+1 FROM operations WHERE OperType = " & CInt(OperType).ToString()
+            selectQuery = "SELECT MAX(Acct)+1 FROM operations WHERE OperType = " & CInt(OperType).ToString()
 
             Try
-                qNum = CInt(dbApplication.ExecuteScalar(Qxt))
+                qNum = CInt(dbApplication.ExecuteScalar(selectQuery))
             Catch ex As InvalidCastException
                 qNum = 1
             Catch ex As Exception

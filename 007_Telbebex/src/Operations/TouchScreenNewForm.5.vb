@@ -361,18 +361,18 @@ Partial Public Class TouchScreenNewForm
 							' before it names the file. If the highest code is 57, the picture
 							' becomes "58.jpg".
 							If IsNullOrWhiteSpace(m_goods.Good.Code) Then
-								Dim expNumb As TGood = m_goods.Good
-								expNumb.Code = m_goods.GetMaxCode + 1
-								m_goods.Good = expNumb
+								Dim editedGood As TGood = m_goods.Good
+								editedGood.Code = m_goods.GetMaxCode + 1
+								m_goods.Good = editedGood
 								m_goods.Edit()
 							End If
 							picName = m_goods.Good.Code & ".jpg"
 						Case TMode.Partner, TMode.Partner Or TMode.Operation
 							m_partners.Find(CType(DirectCast(sender, ToolStripMenuItem).Tag, DataRowView).Item("ID"))
 							If IsNullOrWhiteSpace(m_partners.Partner.Code) Then
-								Dim expNumb As TPartner = m_partners.Partner
-								expNumb.Code = m_partners.GetMaxCode + 1
-								m_partners.Partner = expNumb
+								Dim editedPartner As TPartner = m_partners.Partner
+								editedPartner.Code = m_partners.GetMaxCode + 1
+								m_partners.Partner = editedPartner
 								m_partners.Edit()
 							End If
 							' The "P" prefix keeps a partner's picture apart from a good's picture

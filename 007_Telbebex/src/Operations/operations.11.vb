@@ -32,7 +32,7 @@ Partial Public MustInherit Class operations
         End If
 
         Dim columnValue As Integer
-        Dim vrsq As DataRow
+        Dim lotDataRow As DataRow
         Dim oprRow As DataRow = OperationTable.Rows(rowIndex)
 
         ' Outside goods entering, only rows whose LotID is -1 or lower are resolved. This includes
@@ -42,10 +42,10 @@ Partial Public MustInherit Class operations
 
         If OperType = TOperType.GoodsEntering Then
             'gasit lotul in store, il inseram
-            vrsq = oprRow
+            lotDataRow = oprRow
         Else
             ' Assumes the row has at least one "GoodLots" child, and uses only the first one.
-            vrsq = oprRow.GetChildRows("GoodLots")(0)
+            lotDataRow = oprRow.GetChildRows("GoodLots")(0)
         End If
 
         ' A blank serial is stored as a single space, so blank lots match rows that were saved the
@@ -55,41 +55,41 @@ Partial Public MustInherit Class operations
         Dim productionDate As String
         Dim location As String
 
-        If IsDBNull(vrsq.Item("SerialNo")) Then
+        If IsDBNull(lotDataRow.Item("SerialNo")) Then
             serialNumber = " "
         Else
-            serialNumber = vrsq.Item("SerialNo")
+            serialNumber = lotDataRow.Item("SerialNo")
         End If
 
         ' A default Date value in the row counts as no date, the same as DBNull.
-        If IsDBNull(vrsq.Item("EndDate")) OrElse CDate(vrsq.Item("EndDate")) = CDate(Nothing) Then
+        If IsDBNull(lotDataRow.Item("EndDate")) OrElse CDate(lotDataRow.Item("EndDate")) = CDate(Nothing) Then
             endDate = Nothing
         Else
-            endDate = CDate(vrsq.Item("EndDate")).ToShortDateString()
+            endDate = CDate(lotDataRow.Item("EndDate")).ToShortDateString()
         End If
 
         ' On goods entering, the production date is always treated as empty, so those lots are
         ' looked up and inserted with a NULL ProductionDate.
-        If OperType = TOperType.GoodsEntering OrElse IsDBNull(vrsq.Item("ProductionDate")) OrElse CDate(vrsq.Item("ProductionDate")) = CDate(Nothing) Then
+        If OperType = TOperType.GoodsEntering OrElse IsDBNull(lotDataRow.Item("ProductionDate")) OrElse CDate(lotDataRow.Item("ProductionDate")) = CDate(Nothing) Then
             productionDate = Nothing
         Else
-            productionDate = CDate(vrsq.Item("ProductionDate")).ToShortDateString()
+            productionDate = CDate(lotDataRow.Item("ProductionDate")).ToShortDateString()
         End If
         If OperType = TOperType.GoodsEntering Then
-            If IsDBNull(vrsq.Item("Location")) AndAlso IsDBNull(vrsq.Item("Manufacturer")) Then
+            If IsDBNull(lotDataRow.Item("Location")) AndAlso IsDBNull(lotDataRow.Item("Manufacturer")) Then
                 location = " "
             Else
                 ' Location and Manufacturer are each left-padded to 127 characters and joined, so
                 ' "A" becomes 126 spaces followed by "A". The lookup below matches on this
                 ' combined 254-character value, so it must be built the same way wherever these
                 ' lots are searched.
-                location = vrsq.Item("Location").ToString().PadLeft(127) & vrsq.Item("Manufacturer").ToString().PadLeft(127)
+                location = lotDataRow.Item("Location").ToString().PadLeft(127) & lotDataRow.Item("Manufacturer").ToString().PadLeft(127)
             End If
         Else
-            If IsDBNull(vrsq.Item("Location")) Then
+            If IsDBNull(lotDataRow.Item("Location")) Then
                 location = " "
             Else
-                location = vrsq.Item("Location")
+                location = lotDataRow.Item("Location")
             End If
         End If
         Dim sql As String = "SELECT ID FROM lots"
@@ -506,10 +506,10 @@ Partial Public MustInherit Class operations
             ' The turnover start of 1 January 1990 stands for all past turnover.
             .TurnoverSum = GetTurnoverSum(m_partnerID, New Date(1990, 1, 1), Now)
             .MonthTurnoverSum = GetTurnoverSum(m_partnerID, New Date(Now.Year, Now.Month, 1), Now)
-            Dim vrsq As Date = Now.AddMonths(-1)
+            Dim lastMonth As Date = Now.AddMonths(-1)
             ' This covers the previous calendar month. On 15 March, it runs from 1 February to the
             ' last day of February.
-            .LastMonthTurnoverSum = GetTurnoverSum(m_partnerID, New Date(vrsq.Year, vrsq.Month, 1), New Date(vrsq.Year, vrsq.Month, Date.DaysInMonth(vrsq.Year, vrsq.Month)))
+            .LastMonthTurnoverSum = GetTurnoverSum(m_partnerID, New Date(lastMonth.Year, lastMonth.Month, 1), New Date(lastMonth.Year, lastMonth.Month, Date.DaysInMonth(lastMonth.Year, lastMonth.Month)))
             .UserGroupCode = GetGroupCode(m_operatorID, "users")
             .UserID = m_operatorID
 

@@ -302,8 +302,8 @@ Partial Public MustInherit Class operations : Implements IDisposable
             Dim data As OperationData = opData
             If data.GoodID > 0 And Not (IsDBNull(data.LabeledItemData)) AndAlso
                         (Not (data.LabeledItemData.LabelType = -1) And data.LabeledItemData.LabelType <> 0) Then
-                Dim datemtrx As New ExciseLabeling.ExciseStructure
-                With datemtrx
+                Dim datamatrix As New ExciseLabeling.ExciseStructure
+                With datamatrix
                     .Excise = data.LabeledItemData.Excise
                     .GTIN = data.LabeledItemData.GTIN
                     .ItemType = data.LabeledItemData.LabelType
@@ -320,7 +320,7 @@ Partial Public MustInherit Class operations : Implements IDisposable
                             .Excise = .Excise
                     End Select
                 End With
-                excise.SaveDatamatrixIntoEgaisExcisesTable(data.GoodID, ObjectID, datemtrx, operType)
+                excise.SaveDatamatrixIntoEgaisExcisesTable(data.GoodID, ObjectID, datamatrix, operType)
             End If
             data = Nothing
         Catch ex As Exception
