@@ -55,7 +55,7 @@ Partial Public Class PaymentsForm
                         Dim intRowPartnerID As Integer = CType(dgView.SelectedRows(i).DataBoundItem, DataRowView)("PartnerID")
                         ' One restricted document cancels the whole group payment. Nothing has
                         ' been collected or committed at this point.
-                        If CheckObjectRestricttion(lDocumentNo, lOperType, True) Then Exit Sub
+                        If CheckObjectRestriction(lDocumentNo, lOperType, True) Then Exit Sub
 
                         Dim docData As DocumentData
                         docData.DocNo = Convert.ToInt32(lDocumentNo)
@@ -73,7 +73,7 @@ Partial Public Class PaymentsForm
                 Else
                     lOperType = dvGrid(dgView.CurrentRow.Index)("OperationType")
                     lDocumentNo = dvGrid(dgView.CurrentRow.Index)("Document")
-                    If CheckObjectRestricttion(lDocumentNo, lOperType, True) Then Exit Sub
+                    If CheckObjectRestriction(lDocumentNo, lOperType, True) Then Exit Sub
 
                     If CDbl(dgView.SelectedRows(0).Cells("Remaining").Value) > 0 Then
 
@@ -244,7 +244,7 @@ Partial Public Class PaymentsForm
                 Dim lDocumentNo As Long = dvGrid(dgView.CurrentRow.Index)("Document")
                 Dim lOperType As TOperType = dvGrid(dgView.CurrentRow.Index)("OperationType")
                 ' Restricted documents cannot be paid or edited from here.
-                If CheckObjectRestricttion(lDocumentNo, lOperType, True) Then Exit Sub
+                If CheckObjectRestriction(lDocumentNo, lOperType, True) Then Exit Sub
 
                 Dim payment As New Payments(dbApplication, dbReplication, _
                                             config, lDocumentNo, lOperType, _

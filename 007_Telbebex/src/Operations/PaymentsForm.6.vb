@@ -104,7 +104,7 @@ Partial Public Class PaymentsForm
         'Filter by object and by date
         Dim query = String.Empty
         ' In Hide mode only payments of the configured object are loaded.
-        If ObjectRestricttion() = ObjectRestrict.Hide Then
+        If ObjectRestriction() = ObjectRestrict.Hide Then
             query = " AND payments.ObjectID = " & config.GetObjectID(dbApplication, True).ToString()
         End If
 
@@ -342,13 +342,13 @@ Partial Public Class PaymentsForm
     End Function
 #End Region
 
-#Region "ObjectRestricttion"
+#Region "ObjectRestriction"
 
     ''' <summary>
     ''' An object ID of 0 means no restriction. Otherwise DatabaseType 0 forbids opening other
     ''' objects' documents, and any other type hides them in the query.
     ''' </summary>
-    Private Function ObjectRestricttion() As ObjectRestrict
+    Private Function ObjectRestriction() As ObjectRestrict
         If config.GetObjectID(dbApplication, True) = 0 Then
             Return ObjectRestrict.None
         End If
@@ -360,10 +360,10 @@ Partial Public Class PaymentsForm
         End If
     End Function
 
-    Private Function CheckObjectRestricttion(currentAcct As Long, currentOpertype As TOperType, Optional showWarningMessage As Boolean = True) As Boolean
+    Private Function CheckObjectRestriction(currentAcct As Long, currentOpertype As TOperType, Optional showWarningMessage As Boolean = True) As Boolean
         ' Only Forbidden mode needs this check, because Hide mode never loads other objects'
         ' documents.
-        If ObjectRestricttion() <> ObjectRestrict.Forbidden Then Return False
+        If ObjectRestriction() <> ObjectRestrict.Forbidden Then Return False
 
         Dim temp = config.GetObjectID(dbApplication, True)
         Dim objectID As Integer = CInt(dbReplication.ExecuteScalar("SELECT TOP 1 ObjectID FROM operations WHERE Acct = ? AND OperType = ?", currentAcct, CInt(currentOpertype)))

@@ -178,7 +178,7 @@ Partial Public Class PaymentsForm
     ''' <summary>
     ''' rowData is either a DataRow or a grid row bound to a DataRowView. Returns False, adding
     ''' nothing, for another partner, for a zero balance when checkRemaining is set, or when
-    ''' CheckObjectRestricttion returns True.
+    ''' CheckObjectRestriction returns True.
     ''' </summary>
     Private Function AddDocumentData(ByRef partnerID As Integer, _
                                      ByRef Acct As Long, _
@@ -203,7 +203,7 @@ Partial Public Class PaymentsForm
         operType = CType(data("OperationType"), TOperType)
         partnerID = CInt(data("PartnerID"))
 
-        If Me.CheckObjectRestricttion(Acct, operType, False) Then Return False
+        If Me.CheckObjectRestriction(Acct, operType, False) Then Return False
 
         docData.DocNo = CInt(Acct)
         docData.OperType = operType
@@ -230,7 +230,7 @@ Partial Public Class PaymentsForm
             If IsDBNull(data("PartnerID")) Then data("PartnerID") = 1
             If CDbl(data("Remaining")) > 0.0000001 OrElse CDbl(data("Remaining")) < -0.0000001 Then
                 If CInt(data("PartnerID")) = partID Then
-                    If Not CheckObjectRestricttion(CInt(data("Document")), CType(data("OperationType"), TOperType), False) Then
+                    If Not CheckObjectRestriction(CInt(data("Document")), CType(data("OperationType"), TOperType), False) Then
                         dblRemaining += CDbl(data("Remaining"))
                     End If
                 End If

@@ -78,7 +78,7 @@ Public Class ProductionCustom
         m_config = currentConfig
         InitializeProductionDataSets()
         InitLotsInOperationTable()
-        LoadOperatoLockMode()
+        LoadOperatorLockMode()
     End Sub
 
     Public ReadOnly Property DatabaseApplication() As Database
@@ -719,7 +719,7 @@ Public Class ProductionCustom
     ''' Locked when the configuration fixes a location, and Special for operator-level users.
     ''' ClearOperation uses this mode to decide what to keep.
     ''' </summary>
-    Private Sub LoadOperatoLockMode()
+    Private Sub LoadOperatorLockMode()
         operatorLock = OperatorLockMode.OperatorLockOff
 
         If m_config.GetObjectID(m_dbApplication, True) > 0 Then

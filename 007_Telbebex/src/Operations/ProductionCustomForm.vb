@@ -855,10 +855,10 @@ Public Class ProductionCustomForm
 
 	Private Sub LoadConfiguration()
 		splitByLots = m_productionCustom.Config.Lot
-		LoadOperatoLockMode()
+		LoadOperatorLockMode()
 	End Sub
 
-	Private Sub LoadOperatoLockMode()
+	Private Sub LoadOperatorLockMode()
 		operatorLock = OperatorLockMode.OperatorLockOff
 		Dim locationID As Integer = m_productionCustom.Config.GetObjectID(m_productionCustom.DatabaseReplication, True)
 

@@ -729,7 +729,7 @@ Partial Public MustInherit Class operations
         ' Subclass columns are added here, before the row and display sums, so GetExpressionRowSum
         ' and the other expression functions can refer to them. Moving this call lower would make
         ' those expressions fail on unknown columns.
-        AddAditionalTableColumns()
+        AddAdditionalTableColumns()
 
         tmpCol = New DataColumn("RowSum", GetType(Double))
         tmpCol.Expression = GetExpressionRowSum()
@@ -786,7 +786,7 @@ Partial Public MustInherit Class operations
         tmpCol.Dispose()
     End Sub
     '/// Добавяне на допълнителни колони към таблицата с Артикули в ДО
-    Protected Overridable Sub AddAditionalTableColumns()
+    Protected Overridable Sub AddAdditionalTableColumns()
     End Sub
 
     Private Sub InitLotsTable()
