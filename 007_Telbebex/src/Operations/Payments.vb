@@ -2163,8 +2163,8 @@ Public Class Payments
 
             For Each r1 As DataRow In dt1.DefaultView.ToTable(True, "VATCode").Rows
                 If Not dic.ContainsKey(CStr(r1("VATCode"))) Then
-                    totalSaleSum += MIRound(CDbl(dt1.Compute("SUM([SaleSum])", String.Format("VATCode = '{0}'", CStr(r1("VATCode"))).ToString)), 2)
-                    dic.Add(CStr(r1("VATCode")), MIRound(CDbl(dt1.Compute("SUM([SaleSum])", String.Format("VATCode = '{0}'", CStr(r1("VATCode"))).ToString)), 2))
+                    totalSaleSum += MIRound(CDbl(dt1.Compute("SUM([SaleSum])", String.Format("VATCode = '{0}'", CStr(r1("VATCode"))))), 2)
+                    dic.Add(CStr(r1("VATCode")), MIRound(CDbl(dt1.Compute("SUM([SaleSum])", String.Format("VATCode = '{0}'", CStr(r1("VATCode"))))), 2))
                 End If
             Next
 

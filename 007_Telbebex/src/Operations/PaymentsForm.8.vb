@@ -139,7 +139,7 @@ Namespace Operations
 
                 ' The total goes one blank row below the last payment. For example, with 3
                 ' payments the rows are 17-19 and the total is in I21.
-                xlSheet.Range("I" & (row + dtExcel.Rows.Count + 1)).Value = Format(Sum, "0.00").ToString
+                xlSheet.Range("I" & (row + dtExcel.Rows.Count + 1)).Value = Format(Sum, "0.00")
 
                 ' Stops Excel from prompting when SaveAs overwrites the file the workbook was
                 ' opened from.

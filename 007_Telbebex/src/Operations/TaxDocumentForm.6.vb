@@ -225,7 +225,7 @@ Namespace Operations
                                 ' number longer than 10 characters is reset to "0", which keeps
                                 ' the StrDup count from going negative.
                                 If .Number.Length > 10 Then .Number = "0"
-                                tbNumber.Text = StrDup(10 - .Number.Length, "0") & .Number.ToString()
+                                tbNumber.Text = StrDup(10 - .Number.Length, "0") & .Number
                         End Select
 
                         tbDate.Text = .Date.ToString("d", SystemDTFI)

@@ -51,7 +51,7 @@ Namespace Operations
         Protected Function ConvertIntToString(intParameter As Integer) As String
             ' The number is padded to ten digits, for example 42 becomes "0000000042". Integer has
             ' at most ten digits, so the width is never exceeded.
-            Return Format(intParameter, "0000000000").ToString
+            Return Format(intParameter, "0000000000")
         End Function
 
         Private Function HasLossPrice() As Boolean
