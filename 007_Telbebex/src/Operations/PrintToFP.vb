@@ -178,7 +178,7 @@ Public Class PrintToFP
             ' overwritten, using the system ANSI code page.
             swTextOut = New StreamWriter(System.IO.Path.Combine(Me.applicationPath, "F" + Right("0000000" & m_DocNum(0).ToString, 8) + ".BON"), False, System.Text.Encoding.Default)
             ' The payment command goes before Init and only for a nonzero payment type.
-            If PaymentType <> 0 Then
+            If PaymentType <> TPaymentType.Cash Then
                 CommandStructure.Command = FPCommands.POSPayment
                 CommandStructure.CaseNumber = m_CaseNumber
                 CommandStructure.GoodCode = "0"
@@ -240,7 +240,7 @@ Public Class PrintToFP
             ' Same file name rule as the database variant: "F" plus the first document number
             ' padded to 8 digits.
             swTextOut = New StreamWriter(System.IO.Path.Combine(Me.applicationPath, "F" + Right("0000000" & m_DocNum(0).ToString, 8) + ".BON"), False, System.Text.Encoding.Default)
-            If PaymentType <> 0 Then
+            If PaymentType <> TPaymentType.Cash Then
                 CommandStructure.Command = FPCommands.POSPayment
                 CommandStructure.CaseNumber = m_CaseNumber
                 CommandStructure.GoodCode = "0"
@@ -322,7 +322,7 @@ Public Class PrintToFP
         Dim CommandStructure As TCommandLine
         Try
             ' A zero payment type sends no payment command.
-            If PaymentType <> 0 Then
+            If PaymentType <> TPaymentType.Cash Then
                 CommandStructure.Command = FPCommands.POSPayment
                 CommandStructure.CaseNumber = m_CaseNumber
                 CommandStructure.GoodCode = "0"
@@ -383,7 +383,7 @@ Public Class PrintToFP
                                      ByVal DataArray As ArrayList) As Boolean
         Try
             Dim CommandStructure As TCommandLine
-            If PaymentType <> 0 Then
+            If PaymentType <> TPaymentType.Cash Then
                 CommandStructure.Command = FPCommands.POSPayment
                 CommandStructure.CaseNumber = m_CaseNumber
                 CommandStructure.GoodCode = "0"

@@ -199,7 +199,7 @@ Namespace Operations
 
                         'check the uniqueserialnumber in the source operation
                         'so that can be used when print ANNULMENT OF SALE(28)
-                        If m_UniqueSaleNumber = String.Empty And m_ECRData.SourceDocs(0).SourceOpertype <> 0 _
+                        If m_UniqueSaleNumber = String.Empty And m_ECRData.SourceDocs(0).SourceOpertype <> TOperType.None _
                         AndAlso m_ECRData.SourceDocs(0).SourceAcct <> 0 Then
                             ' The return value is ignored; the call leaves the source operation's
                             ' number in m_UniqueSaleNumber, or empty.

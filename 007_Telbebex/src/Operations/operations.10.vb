@@ -170,7 +170,7 @@ Namespace Operations
                 ' In state 2, currentRow must not be Nothing, because its LotName is read here.
                 ' Moving the current lot to the front makes the loop below fill it before any
                 ' other lot.
-                If m_operState = 2 Then
+                If m_operState = TOperationState.Copy Then
                     ' reorganize usedLots so that the current lot is at the beginning
                     Dim reorganized As DataTable = m_usedLotsInOperation.Clone
                     For Each usedLot As DataRow In m_usedLotsInOperation.Select(String.Format("LotName = '{0}'", currentRow("LotName").ToString().Replace("'", "''")))
