@@ -551,9 +551,9 @@ Partial Public Class OperationsForm
         If dgView.Rows.Count > 0 Then dgView.CurrentCell = dgView.Rows(0).Cells("Name")
         Me.ClearControls()
 
-        aw = String.Empty
-        ax = String.Empty
-        ay = String.Empty
+        customerEmail = String.Empty
+        customerPhone = String.Empty
+        customerTaxNumber = String.Empty
 
         ' The note form is created once and reused, so its note carries into the next document.
         If frmNote Is Nothing Then

@@ -229,11 +229,11 @@ Partial Public Class OperationsForm
                                 ' A phone number takes precedence over email. The email variant
                                 ' also puts "mailfrom:<registration email>;" at the very start,
                                 ' giving for example "mailfrom:a@b;userid:7#Name;mailto:c@d".
-                                If Not IsNullOrWhiteSpace(ax) Then
-                                    messageText.AppendFormat(";phone:{0}", ax.Trim())
-                                ElseIf Not IsNullOrWhiteSpace(aw) Then
+                                If Not IsNullOrWhiteSpace(customerPhone) Then
+                                    messageText.AppendFormat(";phone:{0}", customerPhone.Trim())
+                                ElseIf Not IsNullOrWhiteSpace(customerEmail) Then
                                     messageText.Insert(0, "mailfrom:" & FPPrint.DefaultObjectRegistration.email.Trim() & ";")
-                                    messageText.AppendFormat(";mailto:{0}", aw.Trim())
+                                    messageText.AppendFormat(";mailto:{0}", customerEmail.Trim())
                                 End If
                                 ' Buyer fields are added only when the partner's Bulstat passes
                                 ' INN validation.
@@ -243,8 +243,8 @@ Partial Public Class OperationsForm
                                     messageText.AppendFormat(";clientPhone:{0}", m_partners.Partner.Phone.Trim())
                                 End If
                             Case Common.TCountry.Belarus
-                                If Not IsNullOrWhiteSpace(ay) Then
-                                    messageText.AppendFormat("taxno: {0}", ay.Trim())
+                                If Not IsNullOrWhiteSpace(customerTaxNumber) Then
+                                    messageText.AppendFormat("taxno: {0}", customerTaxNumber.Trim())
                                 End If
                             Case Common.TCountry.Kazakhstan
                                 m_users.Load()
@@ -254,8 +254,8 @@ Partial Public Class OperationsForm
                                     ' present, unlike the Russian format.
                                     messageText.AppendFormat(";userid:{0}#{1}", m_users.User.Code.Trim, m_users.User.DisplayName)
                                 End If
-                                If Not IsNullOrWhiteSpace(ay) Then
-                                    messageText.AppendFormat(";taxno:{0}", ay.Trim())
+                                If Not IsNullOrWhiteSpace(customerTaxNumber) Then
+                                    messageText.AppendFormat(";taxno:{0}", customerTaxNumber.Trim())
                                 End If
                         End Select
                         FPPrint.Message = messageText.ToString

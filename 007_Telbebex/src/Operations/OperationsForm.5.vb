@@ -400,9 +400,9 @@ Partial Public Class OperationsForm
                     disableKeys = False
             End Select
 
-            ' This runs after every handled key, including arrows and keys without a case, so ay
+            ' This runs after every handled key, including arrows and keys without a case, so customerTaxNumber
             ' follows whatever partner m_partners holds at that point.
-            If m_partners IsNot Nothing AndAlso m_partners.Partner.TaxNo IsNot Nothing Then ay = m_partners.Partner.TaxNo.Trim
+            If m_partners IsNot Nothing AndAlso m_partners.Partner.TaxNo IsNot Nothing Then customerTaxNumber = m_partners.Partner.TaxNo.Trim
         End If
     End Sub
 

@@ -72,9 +72,9 @@ Partial Public Class OperationsForm
 
     Private fromKeyDown As Boolean
     Private disableKeys As Boolean
-    Protected aw As String
-    Protected ax As String
-    Protected ay As String
+    Protected customerEmail As String
+    Protected customerPhone As String
+    Protected customerTaxNumber As String
 
     Protected goodsLoaded As Boolean
     Protected isTouchScreen As Boolean

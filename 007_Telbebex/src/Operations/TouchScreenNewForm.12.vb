@@ -33,13 +33,13 @@ Partial Public Class TouchScreenNewForm
     ''' Re-entrancy guard that makes PingECR skip a call arriving while an earlier one is still
     ''' updating the label.
     ''' </summary>
-    Private at As Boolean
+    Private isPingRunning As Boolean
 
     Private Sub PingECR()
-        If at Then
+        If isPingRunning Then
             Return
         End If
-        at = True
+        isPingRunning = True
 
         Dim usnText = GetUSNLabelText()
 
@@ -64,7 +64,7 @@ Partial Public Class TouchScreenNewForm
             lblUSNTS.ForeColor = lblMode.ForeColor
             lblUSNTS.Visible = m_Operation.Config.isRegulation18
         End If
-        at = False
+        isPingRunning = False
     End Sub
 
 #End Region

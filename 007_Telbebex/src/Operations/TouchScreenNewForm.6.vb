@@ -187,9 +187,9 @@ Partial Public Class TouchScreenNewForm
                     ' confirmed with OK.
                     note = m_operation.DocNote
                     '  service info
-                    m_email = aw
-                    m_phone = ax
-                    m_VATNumber = ay
+                    m_email = customerEmail
+                    m_phone = customerPhone
+                    m_VATNumber = customerTaxNumber
                     RestoreFromNotePanel()
                 Case state And CType(5, TMode)
                     RestoreFromLotsPanel()
@@ -254,12 +254,12 @@ Partial Public Class TouchScreenNewForm
                 Case state And CType(67, TMode)
                     m_operation.DocNote = tbNote.Text.Trim()
                     'Сервисная информация
-                    aw = m_email
-                    ax = m_phone
+                    customerEmail = m_email
+                    customerPhone = m_phone
                     If chbVATNumber.Checked Then
-                        ay = m_VATNumber
+                        customerTaxNumber = m_VATNumber
                     Else
-                        ay = String.Empty
+                        customerTaxNumber = String.Empty
                     End If
                     ' Clears bit 64 and keeps every other flag. Cancel restores the saved values
                     ' but does not change state.
