@@ -595,11 +595,11 @@ Partial Public Class OperationsForm
     Private Sub dgView_CellValidated(sender As Object, e As DataGridViewCellEventArgs) Handles dgView.CellValidated
         If Not dgView.CurrentCell Is Nothing AndAlso (dgView.Columns.Contains("Discount")) Then
             If (dgView.CurrentCell.ColumnIndex = dgView.Columns("Discount").Index) Then
-                Dim nom As Double
-                If Double.TryParse(dgView.Rows(e.RowIndex).Cells("Discount").Value.ToString(), nom) Then
-                    If nom > 100 Then
+                Dim discount As Double
+                If Double.TryParse(dgView.Rows(e.RowIndex).Cells("Discount").Value.ToString(), discount) Then
+                    If discount > 100 Then
                         dgView.Rows(e.RowIndex).Cells("Discount").Value = 100
-                    ElseIf nom < -100 Then
+                    ElseIf discount < -100 Then
                         dgView.Rows(e.RowIndex).Cells("Discount").Value = -100
                     End If
                     PriceCorrection(e.RowIndex)

@@ -520,9 +520,9 @@ Partial Public Class PaymentsEditForm
                 tbDays.Text = "0"
                 tbDays.Focus()
             End If
-            Dim datTest As Date = CDate(editPayment.PaymentTable.Rows(0)("CurrentDate")).AddDays(dCountDays)
-            tbPayDate.Text = datTest.ToString("d", SystemDTFI)
-            tbPayDate.Tag = datTest.Date.ToShortDateString()
+            Dim payDate As Date = CDate(editPayment.PaymentTable.Rows(0)("CurrentDate")).AddDays(dCountDays)
+            tbPayDate.Text = payDate.ToString("d", SystemDTFI)
+            tbPayDate.Tag = payDate.Date.ToShortDateString()
             editPayment.ChangeEnddate(tbPayDate.Tag)
             If dCountDays > 0 Then
                 ' Setting the text fires tbPaidSum_TextChanged, which records a payment of 0.

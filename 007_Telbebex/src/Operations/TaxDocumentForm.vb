@@ -63,28 +63,28 @@ Partial Public Class TaxDocumentForm
         m_Document = docClass
         ' Only the type, payment type, accounts, operation type and partner carry over from the
         ' incoming details; number, dates and names start again from fixed defaults.
-        Dim tmpinfo As TaxDocument.DocumentDetails = Nothing
-        tmpinfo.Number = "0000000000"
-        tmpinfo.Date = Common.CommonModule.statusBarTag()
-        tmpinfo.Type = docClass.Details.Type
-        tmpinfo.ExternalInvoiceDate = DateTime.Now.Date
-        tmpinfo.ExternalInvoiceNo = "000000000"
-        tmpinfo.PaymentTypeID = docClass.Details.PaymentTypeID
-        tmpinfo.Recipient = " "
-        tmpinfo.EGN = " "
-        tmpinfo.Provider = " "
-        tmpinfo.Acct = docClass.Details.Acct
-        tmpinfo.Accts = docClass.Details.Accts
+        Dim newDetails As TaxDocument.DocumentDetails = Nothing
+        newDetails.Number = "0000000000"
+        newDetails.Date = Common.CommonModule.statusBarTag()
+        newDetails.Type = docClass.Details.Type
+        newDetails.ExternalInvoiceDate = DateTime.Now.Date
+        newDetails.ExternalInvoiceNo = "000000000"
+        newDetails.PaymentTypeID = docClass.Details.PaymentTypeID
+        newDetails.Recipient = " "
+        newDetails.EGN = " "
+        newDetails.Provider = " "
+        newDetails.Acct = docClass.Details.Acct
+        newDetails.Accts = docClass.Details.Accts
         ' Accts is never Nothing after construction: when the caller gave no list, it becomes a
         ' one-element list holding Acct, so code that walks Accts still sees the primary account.
-        If tmpinfo.Accts Is Nothing Then
-            tmpinfo.Accts = New List(Of Int64) From {tmpinfo.Acct}
+        If newDetails.Accts Is Nothing Then
+            newDetails.Accts = New List(Of Int64) From {newDetails.Acct}
         End If
-        tmpinfo.OperType = docClass.Details.OperType
-        tmpinfo.PartnerID = docClass.Details.PartnerID
+        newDetails.OperType = docClass.Details.OperType
+        newDetails.PartnerID = docClass.Details.PartnerID
         ' Replaces the document's details with the reset set built above, so any earlier number or
         ' dates on the document are not kept.
-        m_Document.Details = tmpinfo
+        m_Document.Details = newDetails
         '
         m_PayTypes = New PaymentTypes(m_Document.DatabaseApplication, m_Document.DatabaseReplication)
         m_Partners = New Nomenclatures.Partners(Me.m_Document.DatabaseApplication, Me.m_Document.DatabaseReplication, Me.m_Document.Config)

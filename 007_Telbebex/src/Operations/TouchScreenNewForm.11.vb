@@ -168,16 +168,16 @@ Partial Public Class TouchScreenNewForm
             Busy(True)
             PostUpdatePrices()
             m_operation.TrackSourceDocumentChanges()
-            Dim rk As Common.CommonModule.ReportsResultStructure
+            Dim reportResult As Common.CommonModule.ReportsResultStructure
             If m_operation.PriceRulesConfirmed Then
                 If createNewOperationFlag OrElse createAdvancedPaymentFlag Then
                     ' An advanced payment takes precedence over a plain follow-up sale.
                     If createAdvancedPaymentFlag Then
-                        rk = m_operation.GetNewOperationDataFromPriceRule(CommonModule.TOperType.AdvancePayment)
+                        reportResult = m_operation.GetNewOperationDataFromPriceRule(CommonModule.TOperType.AdvancePayment)
                     Else
-                        rk = m_operation.GetNewOperationDataFromPriceRule(CommonModule.TOperType.Sale)
+                        reportResult = m_operation.GetNewOperationDataFromPriceRule(CommonModule.TOperType.Sale)
                     End If
-                    Telbebex.Common.Delegates.CreateOperationFromReportResult.Invoke(rk)
+                    Telbebex.Common.Delegates.CreateOperationFromReportResult.Invoke(reportResult)
                 End If
             End If
 
