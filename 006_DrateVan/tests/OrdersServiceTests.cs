@@ -21,6 +21,7 @@ using static Telbebex.Common.CommonModule;
 
 namespace DrateVan.Tests
 {
+    [Collection("ErrorReport")]
     public class OrdersServiceTests
     {
         private static ShoppingCart Cart()

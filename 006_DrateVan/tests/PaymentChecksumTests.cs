@@ -1,14 +1,23 @@
 using System;
 using System.Globalization;
+using System.IO;
 using System.Linq;
+using System.Reflection;
+using System.Runtime.Serialization;
 using System.Security.Cryptography;
 using System.Text;
+using System.Web;
+using DrateVan.Infrastructure;
+using DrateVan.Infrastructure.Services;
+using DrateVan.Infrastructure.Services.Payments;
 using DrateVan.Models.Configuration;
 using DrateVan.Models.Payments;
 using Xunit;
 
 namespace DrateVan.Tests
 {
+    /// <summary>In one collection with OrdersServiceTests, as both set the shared log file.</summary>
+    [Collection("ErrorReport")]
     public class PaymentChecksumTests
     {
         private static StorePaymentsConfiguration Configuration()
@@ -26,6 +35,57 @@ namespace DrateVan.Tests
                 InterkassaErrorUrl = "http://127.0.0.1/fail",
                 InterkassaSecretKey = "IKSECRET"
             };
+        }
+
+        /// <summary>The payment service over the configuration above and one open order of 150 RUB, invoice 42.</summary>
+        private static PaymentsService Payments(StorePaymentDetails order)
+        {
+            var configurations = new ListRepository<StorePaymentsConfiguration>();
+            configurations.Rows.Add(Configuration());
+            var details = new ListRepository<StorePaymentDetails>();
+            details.Rows.Add(order);
+            return new PaymentsService(configurations, details);
+        }
+
+        /// <summary>Posts a form to a payment service handler as the site would; gives the response status.</summary>
+        private static int Notify<T>(PaymentsService payments, string form) where T : IHttpHandler
+        {
+            ErrorReport.LogFilePath = Path.GetTempFileName();
+            var handler = (T)FormatterServices.GetUninitializedObject(typeof(T));
+            typeof(T).GetField("paymentsService", BindingFlags.NonPublic | BindingFlags.Instance).SetValue(handler, payments);
+            var request = new HttpRequest("", "http://127.0.0.1/Infrastructure/Services/" + typeof(T).Name + ".ashx", "")
+            {
+                ContentEncoding = Encoding.UTF8,
+                ContentType = "application/x-www-form-urlencoded"
+            };
+            var body = Encoding.UTF8.GetBytes(form);
+            typeof(HttpRequest).GetField("input_stream", BindingFlags.NonPublic | BindingFlags.Instance).SetValue(request, new MemoryStream(body, 0, body.Length, false, true));
+            var response = new HttpResponse(new StringWriter());
+            handler.ProcessRequest(new HttpContext(request, response));
+            File.Delete(ErrorReport.LogFilePath);
+            return response.StatusCode;
+        }
+
+        /// <summary>A signed Interkassa notice of a successful payment of the amount given for invoice 42.</summary>
+        private static string InterkassaNotice(string amount)
+        {
+            var sign = Convert.ToBase64String(MD5.Create().ComputeHash(Encoding.UTF8.GetBytes(amount + ":KASSA1:RUB:success:42:IKSECRET")));
+            return "ik_am=" + amount + "&ik_co_id=KASSA1&ik_cur=RUB&ik_inv_st=success&ik_pm_no=42&ik_sign=" + Uri.EscapeDataString(sign);
+        }
+
+        [Fact]
+        public void AnInterkassaNoticeForLessThanTheTotalOrForAPaidOrderLeavesTheOrderAsItIs()
+        {
+            var order = new StorePaymentDetails { ProformaInvoiceNumber = 42, Total = 150m, Currency = "RUB", Status = (byte)PaymentStatus.Open };
+            var payments = Payments(order);
+
+            Assert.Equal(400, Notify<InterkassaPaymentService>(payments, InterkassaNotice("100.00")));
+            Assert.Equal((byte)PaymentStatus.Open, order.Status);
+
+            order.Status = (byte)PaymentStatus.Paid;
+            order.PaymentProcessorResponseData = "First notice";
+            Assert.Equal(400, Notify<InterkassaPaymentService>(payments, InterkassaNotice("150.00")));
+            Assert.Equal("First notice", order.PaymentProcessorResponseData);
         }
 
         [Fact]

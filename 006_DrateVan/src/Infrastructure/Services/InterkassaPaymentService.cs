@@ -3,6 +3,7 @@ using DrateVan.Models.Configuration;
 using DrateVan.Models.Payments;
 using System;
 using System.Collections.Generic;
+using System.Globalization;
 using System.Web;
 using System.Security.Cryptography;
 using System.Text;
@@ -52,6 +53,18 @@ namespace DrateVan.Infrastructure.Services
 
                 // Retrieve Payment Invoice number
                 long.TryParse(context.Request["ik_pm_no"], out paymentId);
+
+                // Verify the order is not paid yet and the paid amount covers its total in RUB.
+                var orderDetails = paymentsService.GetPaymentDetailsByInvoiceNumber(paymentId);
+                decimal paidAmount;
+                decimal.TryParse(context.Request["ik_am"], NumberStyles.Number, CultureInfo.InvariantCulture, out paidAmount);
+                decimal rate = Convert.ToDecimal(new CurrencyService().GetCurrencyRate(orderDetails.Currency, "RUB"));
+                if (orderDetails.Status == (byte)PaymentStatus.Paid || rate == 0 || paidAmount < decimal.Round(rate * orderDetails.Total, 2))
+                {
+                    success = false;
+                    ErrorReport.LogMessage("Payment not accepted! Order status : " + (PaymentStatus)orderDetails.Status +
+                        ". Request amount : " + context.Request["ik_am"]);
+                }
 
                 // Save to database
                 if (success == true)
