@@ -89,6 +89,24 @@ namespace DrateVan.Tests
         }
 
         [Fact]
+        public void AnEpayNoticeIsCheckedWithTheConfiguredKeyWhateverPaymentWasBuiltBefore()
+        {
+            var order = new StorePaymentDetails { ProformaInvoiceNumber = 42, Total = 12.5m, Currency = "BGN", Status = (byte)PaymentStatus.Open };
+            var payments = Payments(order);
+            payments.PaymentConfiguration.EPaySecretKey = "NEWSECRET";
+            var encoded = Convert.ToBase64String(Encoding.UTF8.GetBytes("INVOICE=42:STATUS=PAID:PAY_TIME=20240101120000:STAN=123456:BCODE=AB12\n"));
+            string checksum;
+            using (var mac = new HMACSHA1(Encoding.UTF8.GetBytes("NEWSECRET")))
+            {
+                checksum = string.Concat(mac.ComputeHash(Encoding.UTF8.GetBytes(encoded)).Select(b => b.ToString("X2")));
+            }
+
+            Notify<EPayPaymentService>(payments, "encoded=" + Uri.EscapeDataString(encoded) + "&checksum=" + checksum);
+
+            Assert.Equal((byte)PaymentStatus.Paid, order.Status);
+        }
+
+        [Fact]
         public void EpayFormDataIsSignedWithHmacSha1OfTheSecretKey()
         {
             var payment = new EpayPayment(Configuration(), 42, 12.5m, 12.5m, "BGN", "Order No 7", 0m, false);
@@ -103,8 +121,8 @@ namespace DrateVan.Tests
             }
             Assert.Equal(expected, payment.CheckSum);
             // The ePay callback compares the posted checksum, upper-cased, with this one.
-            Assert.Equal(expected, EpayPayment.GetCheckSum(payment.Encoded));
-            Assert.NotEqual(expected, EpayPayment.GetCheckSum(payment.Encoded + "x"));
+            Assert.Equal(expected, EpayPayment.GetCheckSum(payment.Encoded, "EPAYSECRET"));
+            Assert.NotEqual(expected, EpayPayment.GetCheckSum(payment.Encoded + "x", "EPAYSECRET"));
             Assert.Equal(PaymentStatus.Paid, EpayPayment.ConvertInvoiceStatus("PAID"));
             Assert.Equal(PaymentStatus.Other, EpayPayment.ConvertInvoiceStatus("paid"));
         }

@@ -47,7 +47,7 @@ namespace DrateVan.Infrastructure.Services
                     return;
                 }
 
-                if (CHECKSUM.ToUpper() != EpayPayment.GetCheckSum(encoded))
+                if (CHECKSUM.ToUpper() != EpayPayment.GetCheckSum(encoded, paymentsService.PaymentConfiguration.EPaySecretKey))
                 {
                     result = "INVOICE=" + paymentId + ":STATUS=ERR";
                 }

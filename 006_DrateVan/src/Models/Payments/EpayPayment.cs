@@ -15,8 +15,7 @@ namespace DrateVan.Models.Payments
         private String epayPaymentMode;
 
         /// <summary>
-        /// Static, so every instance and the static GetCheckSum share the values set by the last
-        /// constructor run.
+        /// Static, so every instance shares the values set by the last constructor run.
         /// </summary>
         private static String min;
 
@@ -95,14 +94,13 @@ namespace DrateVan.Models.Payments
 
 
         /// <summary>
-        /// Checks incoming encoded data; SecretKey is null until an EpayPayment has been
-        /// constructed.
+        /// Checks incoming encoded data with the configured secret key.
         /// </summary>
-        public static String GetCheckSum(String encodedParam)
+        public static String GetCheckSum(String encodedParam, String secretKey)
         {
 
             EncodingTools encT = new EncodingTools();
-            return encT.hmac(cryptoAlgorithm.SHA_1, encodedParam, SecretKey);
+            return encT.hmac(cryptoAlgorithm.SHA_1, encodedParam, secretKey);
         }
 
         public static PaymentStatus ConvertInvoiceStatus(String invStatus)
