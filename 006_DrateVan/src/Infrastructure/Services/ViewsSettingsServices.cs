@@ -32,9 +32,9 @@ namespace DrateVan.Infrastructure.Services
         /// </summary>
         private static void initViews(string path)
         {
-            // The list is assigned before any file is read, so if one file throws, later calls get
-            // the partly filled list and never retry.
-            _views = new List<StoreLayoutView>();
+            // The list is kept only once every file has been read, so if one file throws, the next
+            // call reads the folder again.
+            List<StoreLayoutView> views = new List<StoreLayoutView>();
 
             string[] files = Directory.GetFiles(path);
             XmlReaderSettings settings = new XmlReaderSettings();
@@ -49,7 +49,7 @@ namespace DrateVan.Infrastructure.Services
                 {
                     doc = new XmlDocument();
                     doc.Load(reader);
-                    _views.Add(new StoreLayoutView(doc));
+                    views.Add(new StoreLayoutView(doc));
                 }
                 finally
                 {
@@ -59,6 +59,7 @@ namespace DrateVan.Infrastructure.Services
                     }
                 }
             }
+            _views = views;
         }
     }
 }
