@@ -258,6 +258,7 @@ Public Class UserReportsDocument
             If repDoc Is Nothing Or String.IsNullOrEmpty(repDoc.Caption) Then
                 Throw New IOException(String.Format("I/O error occurred while attempting to read {0}.", reportFilePath))
             Else
+                Dim result As DialogResult = DialogResult.Cancel
                 ' Show filter form
                 Dim filterForm As New UsersReportsFilterForm(m_database, m_database, m_config)
 
@@ -269,21 +270,24 @@ Public Class UserReportsDocument
                     .TaskPaneResultCommands = repDoc.DynamicCommands
                     .DynamicColumns = repDoc.Columns
 
-                    .ShowDialog()
+                    result = .ShowDialog()
                 End With
 
                 Busy(True)
 
-                dsReportResults = New DataSet("ReportsResult")
-                dsReportResults = m_database.ExecuteDataset(filterForm.ExecutedSQL)
-                ' The first result table is renamed "SourceTable" before it is handed to the
-                ' Crystal document.
-                dsReportResults.Tables(0).TableName = "SourceTable"
+                ' As in Preview, the query runs only when the filter dialog returns OK with SQL.
+                If result = DialogResult.OK AndAlso Not filterForm.ExecutedSQL = String.Empty Then
+                    dsReportResults = New DataSet("ReportsResult")
+                    dsReportResults = m_database.ExecuteDataset(filterForm.ExecutedSQL)
+                    ' The first result table is renamed "SourceTable" before it is handed to the
+                    ' Crystal document.
+                    dsReportResults.Tables(0).TableName = "SourceTable"
 
-                users = New CrystalReportsDocument(documentFilePath, dsReportResults, m_config)
-                users.PrintDocument(printerName, copies)
+                    users = New CrystalReportsDocument(documentFilePath, dsReportResults, m_config)
+                    users.PrintDocument(printerName, copies)
 
-                If users IsNot Nothing Then users.Dispose()
+                    If users IsNot Nothing Then users.Dispose()
+                End If
             End If
         Catch ex As Exception
             ErrorReport.ShowError(ex, "Documents.UserReportsDocument.Print()")

@@ -90,6 +90,34 @@ Public Class PrintCenterTests
                                              End Sub)
     End Sub
 
+    <Fact>
+    Public Sub UserReportPrint_FilterDialogCancelled_RunsNoQueryAndPrintsNothing()
+        Dim output As String = NewFolder()
+        Environment.SetEnvironmentVariable("CRYSTAL_REPORTS_OUTPUT", output)
+        Dim definition As String = Path.Combine(NewFolder(), "Sales.xml")
+        Dim report As New DataSet("UserReport")
+        report.Tables.Add("Report").Columns.Add("Caption")
+        report.Tables("Report").Columns.Add("SQL")
+        report.Tables("Report").Rows.Add("Sales", "SELECT 1 AS Total")
+        report.WriteXml(definition)
+        File.WriteAllText(Path.ChangeExtension(definition, "rpt"), String.Empty)
+
+        ' The user closes the filter dialog without OK.
+        Dim shown As New List(Of String)
+        Using messages As Windows.Forms.Timer = CloseMessages(shown), cancel As New Windows.Forms.Timer() With {.Interval = 50, .Enabled = True}, db As Telbebex.Data.Database = OpenDatabase()
+            AddHandler cancel.Tick, Sub()
+                                        For Each dialog As Windows.Forms.Form In Windows.Forms.Application.OpenForms.OfType(Of Telbebex.Reports.UsersReports.UsersReportsFilterForm)().ToList()
+                                            If dialog.Visible Then dialog.Close()
+                                        Next
+                                    End Sub
+            Dim document As New Telbebex.Documents.UserReportsDocument(definition, New Configuration(), db)
+            document.Print("Reports", 1)
+        End Using
+
+        Assert.Empty(shown)
+        Assert.Empty(Printed(output))
+    End Sub
+
     Private Shared Function Document(ByVal entryID As Integer, ByVal filePath As String, ByVal action As Integer, ByVal userID As Integer,
                                      ByVal printer As String, ByVal copies As Integer) As XElement
         Return New XElement("Document",
