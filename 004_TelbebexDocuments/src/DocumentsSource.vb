@@ -1708,9 +1708,9 @@ Public Class DocumentsSource
     Dim culture As System.Globalization.CultureInfo
     Dim region As System.Globalization.RegionInfo
     For Each culture In System.Globalization.CultureInfo.GetCultures(System.Globalization.CultureTypes.InstalledWin32Cultures)
-      ' LCID 127 is skipped and no RegionInfo is built for it.
-      If culture.LCID <> 127 Then
-        region = New System.Globalization.RegionInfo(culture.LCID)
+      ' LCID 127 (invariant) and the neutral cultures have no region, so no RegionInfo is built for them.
+      If culture.LCID <> 127 AndAlso Not culture.IsNeutralCulture Then
+        region = New System.Globalization.RegionInfo(culture.Name)
         defaultCurrencySymbol = region.ISOCurrencySymbol
         ' BGL is mapped to BGN so region data that reports BGL still matches a stored BGN.
         If (defaultCurrencySymbol = "BGL") Then
