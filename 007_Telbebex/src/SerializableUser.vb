@@ -20,7 +20,9 @@ Friend Class SerializableUser
             un_id = user.un_id
             s_user_id = user.s_user_id
             UserName = user.UserName
-            Password = user.Password
+            Password = Common.Crypto.DecryptText(user.Password)
+            ' A file written before the password was encrypted holds it as typed.
+            If Password = Common.Crypto.BadData Then Password = user.Password
         End If
     End Sub
 
@@ -33,14 +35,16 @@ Friend Class SerializableUser
     Friend Property Password As String
 
     ''' <summary>
-    ''' Serializes this instance.
+    ''' Serializes this instance, with the password encrypted (Telbebex.Common.Crypto).
     ''' </summary>
     ''' <remarks></remarks>
     Friend Sub Serialize()
 
+        Dim stored As SerializableUser = DirectCast(MemberwiseClone(), SerializableUser)
+        stored.Password = Common.Crypto.EncryptText(Password)
         Dim inputStream As FileStream = File.Open(SerializationFileName, FileMode.Create)
         Dim serializer As New SoapFormatter()
-        serializer.Serialize(inputStream, Me)
+        serializer.Serialize(inputStream, stored)
         inputStream.Close()
         inputStream.Dispose()
     End Sub

@@ -322,6 +322,22 @@ Public Class StockDocumentFormsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub RSGEServiceUser_IsKeptWithItsPasswordEncrypted_AndReadBack()
+        ' The service user that the RS.GE settings keep between runs, in ServiceUserRSGE.xml of the working folder.
+        Dim type As Type = GetType(MainForm).Assembly.GetType("Telbebex.SerializableUser")
+        Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        Dim user As Object = Activator.CreateInstance(type, True)
+        type.GetProperty("Password", flags).SetValue(user, "s-pass")
+        type.GetMethod("Serialize", flags).Invoke(user, Nothing)
+        Try
+            Assert.DoesNotContain("s-pass", IO.File.ReadAllText("ServiceUserRSGE.xml"))
+            Assert.Equal("s-pass", type.GetProperty("Password", flags).GetValue(Activator.CreateInstance(type, True)))
+        Finally
+            IO.File.Delete("ServiceUserRSGE.xml")
+        End Try
+    End Sub
+
     ''' <summary>
     ''' The buyer's download in the RS.GE window (questions answered Yes): the main window opens the advanced purchase
     ''' from the seller with both goods, saved and closed. Its goods.
