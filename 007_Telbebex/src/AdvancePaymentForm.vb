@@ -206,6 +206,7 @@ Public Class AdvancePaymentForm
                 MIMessageBox.Show(msgEx.Message, Resources.Dictionary.GetResource("strWarning"),
                                   MIMessageBoxButtons.OK, MIMessageBoxIcon.Warning)
             Catch ex As Exception
+                dbApplication.RollBackTransaction()
                 ErrorReport.ShowError(ex, "AdvancePaymentForm.btnOK_Click",
                                       Resources.Dictionary.GetResource("strAdvancePaymentError"))
             End Try
@@ -300,6 +301,7 @@ Public Class AdvancePaymentForm
                               MIMessageBoxButtons.OK, MIMessageBoxIcon.Warning)
 
         Catch ex As Exception
+            dbApplication.RollBackTransaction()
             ErrorReport.ShowError(ex, "AdvancePaymentForm.btnDeleteDoc_Click", "")
 
             MIMessageBox.Show(Resources.Dictionary.GetResource("strAdvancePaymentError"),

@@ -190,6 +190,25 @@ Public Class PaymentsTests
     End Sub
 
     <Fact>
+    Public Sub AdvancePayment_WhoseReceiptFailsToPrint_IsNotKept()
+        ' Receipts are printed, but no fiscal printer is chosen to print them.
+        m_Config.PrintToFP = True
+        Dim closer As Timer = CloseMessages(m_Messages)
+        Using form As New AdvancePaymentForm(m_Database, m_Database, m_Config, m_PartnerID)
+            form.Show()
+            Find(Of TextBox)(form, "tbDebtSum").Text = "5.00"
+            Find(Of ComboBox)(form, "cbPaymentType").SelectedValue = 1
+            Find(Of ComboBox)(form, "cbVATGroup").SelectedValue = CInt(m_Database.ExecuteScalar("SELECT ID FROM vatgroups WHERE Name = ?", "VAT " & m_Key))
+            Find(Of CheckBox)(form, "chbPrintReceipt").Checked = True
+            Find(Of Button)(form, "btnOK").PerformClick()
+        End Using
+        closer.Dispose()
+
+        Assert.NotEmpty(m_Messages)
+        Assert.Equal(0, CInt(m_Database.ExecuteScalar("SELECT COUNT(*) FROM payments WHERE PartnerID = ?", m_PartnerID)))
+    End Sub
+
+    <Fact>
     Public Sub BankStatement_OfTwoRows_IsImportedAsTwoPayments()
         SaveSale(m_Key, 7.2)
         SaveSale(m_Key + 1, 12.3)
