@@ -139,4 +139,19 @@ Public Class DocumentEditTests
         Assert.Equal(3.0, CDbl(m_Database.ExecuteScalar("SELECT SUM(Qtty * VATOut) FROM operations WHERE OperType = ? AND Acct = ?", CInt(TOperType.Refund), refund.DocNumber)), 6)
     End Sub
 
+    <Fact>
+    Public Sub Delete_InTheChooserOfSalesToMerge_LeavesTheSale()
+        ' A sale in the chooser of the sales to merge, a list that deletes no document; its Delete handler runs.
+        DocumentsTestData.AddDocument(m_Database, m_Key, m_Key, Date.Today)
+        Using form As New ChooseDocumentForm(m_Main.DatabaseApplication, m_Main.DatabaseReplication, m_Main.Config) With {.ChosenDocumentType = DocumentType.UnionSales}
+            form.Show()
+            Dim grid As DataGridView = DocumentsTestData.Find(Of DataGridView)(form, "dgView")
+            Dim sale As Func(Of DataGridViewRow) = Function() grid.Rows.Cast(Of DataGridViewRow)().FirstOrDefault(Function(r) CStr(r.Cells("DocumentNo").Value) = CStr(m_Key))
+            DocumentsTestData.WaitUntil(Function() sale() IsNot Nothing)
+            grid.CurrentCell = sale().Cells("DocumentNo")
+            GetType(Button).GetMethod("OnClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(DocumentsTestData.Find(Of Button)(form, "btnDeleteDoc"), New Object() {EventArgs.Empty})
+        End Using
+        Assert.Equal(2, CInt(m_Database.ExecuteScalar("SELECT COUNT(*) FROM operations WHERE OperType = ? AND Acct = ?", CInt(TOperType.Sale), m_Key)))
+    End Sub
+
 End Class

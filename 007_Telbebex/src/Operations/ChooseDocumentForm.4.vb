@@ -177,6 +177,9 @@ Partial Public Class ChooseDocumentForm
 
             Case Else
                 operationObj = Nothing
+                Busy(False)
+
+                Exit Sub
 
         End Select
 
