@@ -352,6 +352,20 @@ Public Class StockDocumentsTests
     End Sub
 
     <Fact>
+    Public Sub InputControl_OfALotWithNoLocation_IsLoaded()
+        ' A lot with a serial number and no location (the column left NULL).
+        m_Database.ExecuteNonQuery("INSERT INTO lots (SerialNo, Location) VALUES (?, NULL)", "L" & m_Key)
+        Dim lot As Integer = CInt(m_Database.ExecuteScalar("SELECT MAX(ID) FROM lots WHERE SerialNo = ?", "L" & m_Key))
+        Try
+            Dim loaded As InputControl = SavedAndLoaded(Function() New InputControl(m_Database, m_Database, m_Config), "IC", 10, 5,
+                                                        Function() New InputControlOperationData With {.DocType = "Checked", .LotID = lot})
+            Assert.Equal("", CStr(loaded.OperationTable.Rows(0)("Location")))
+        Finally
+            m_Database.ExecuteNonQuery("DELETE FROM lots WHERE ID = ?", lot)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ZeroQuantity_OrTooLittleStock_IsRefusedAndMovesNothing()
         Dim zero As Sale = Fill(New Sale(m_Database, m_Database, m_Config, TOperType.Sale), 0, 1)
         Assert.False(zero.Validate())

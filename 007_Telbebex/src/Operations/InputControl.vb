@@ -522,9 +522,9 @@ Namespace Operations
 				rowData.Lot = CStr(reader("LotName")).Trim()
 				rowData.LotID = CInt(reader("LotID"))
 				rowData.EndDate = If(IsDBNull(reader("EndDate")), DateTime.MinValue, CDate(reader("EndDate")))
-				rowData.SerialNo = CStr(reader("SerialNo")).Trim()
-				rowData.Location = CStr(reader("Location")).Trim()
-				rowData.Manufacturer = CStr(reader("Manufacturer")).Trim()
+				rowData.SerialNo = If(IsDBNull(reader("SerialNo")), "", CStr(reader("SerialNo")).Trim())
+				rowData.Location = If(IsDBNull(reader("Location")), "", CStr(reader("Location")).Trim())
+				rowData.Manufacturer = If(IsDBNull(reader("Manufacturer")), "", CStr(reader("Manufacturer")).Trim())
 
 				' The previous Note is shown as DocType only when reloading an input control.
 				' Other types get a single space.
