@@ -431,6 +431,20 @@ Public Class ImportExportTests
     End Sub
 
     <Fact>
+    Public Sub MelsatixSettings_TypedIn_AreSavedWithTheSaveButton()
+        Dim config As New Configuration() With {.ActiveUserID = 1}
+        Using form As New Operations.MelsatixSettingsForm(m_Database, config)
+            form.Show()
+            Part(Of TextBox)(form, "tbEmail").Text = "shop" & m_Key & "@example.com"
+            Part(Of TextBox)(form, "tbPassword").Text = "secret"
+            Part(Of Button)(form, "btnSave").PerformClick()
+            Assert.Equal(DialogResult.OK, form.DialogResult)
+        End Using
+        Assert.Equal("shop" & m_Key & "@example.com", config.MelsatixEmail)
+        Assert.Equal("secret", config.MelsatixPassword)
+    End Sub
+
+    <Fact>
     Public Sub ItemsListOfTwoRows_IsImportedFromAWorkbook()
         ' A workbook of two items: code, name, measure, purchase and retail price (columns A to E, from row 2).
         ImportList("Items", {New Object() {"W1-" & m_Key, "Washer " & m_Key, "pcs", 0.5, 1.2},

@@ -31,7 +31,7 @@ Partial Public Class MelsatixSettingsForm
         'btnSave
         '
         Me.btnSave.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.btnSave.Enabled = False
+        Me.btnSave.Enabled = True
         Me.btnSave.FlatStyle = System.Windows.Forms.FlatStyle.System
         Me.btnSave.ImeMode = System.Windows.Forms.ImeMode.NoControl
         Me.btnSave.IsComboButton = False
