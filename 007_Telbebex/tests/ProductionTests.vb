@@ -118,6 +118,23 @@ Public Class ProductionTests
     End Sub
 
     <Fact>
+    Public Sub Production_UnderFIFOWithoutLots_PricesTheProductsStock()
+        m_Config.WorkMethod = Configuration.TWorkMethod.FIFO
+        ' The cake's stock row has a number of its own, not the cake's.
+        m_Database.ExecuteNonQuery("UPDATE store SET ID = ? WHERE GoodID = ?", -m_CakeID, m_CakeID)
+        SaveCakeRecipe()
+        ' The flour costs more by the time the cakes are made: 0.5 x 4.00 + 0.25 x 3.00.
+        m_Database.ExecuteNonQuery("UPDATE goods SET PriceIn = ? WHERE ID = ?", 4.0, m_FlourID)
+        Dim production As ProductionStandard = ProduceCakes(4)
+
+        Assert.True(production.Validate())
+        Assert.True(production.Save())
+
+        Assert.Equal(2.75, PriceIn(m_CakeID), 6)
+        Assert.Equal(2.75, CDbl(m_Database.ExecuteScalar("SELECT Price FROM store WHERE GoodID = ?", m_CakeID)), 6)
+    End Sub
+
+    <Fact>
     Public Sub ComplexRecipe_ProducedForHalfItsQuantity_UnderACommaDecimalCulture_IsAccepted()
         ' A complex recipe as the complex recipe form stores it: 1 flour gives 2 cakes.
         For Each line As Object() In {New Object() {TOperType.ComplexRecipeIn, m_FlourID, 1.0}, New Object() {TOperType.ComplexRecipeOut, m_CakeID, 2.0}}

@@ -653,7 +653,7 @@ Namespace Operations
                             parameterValues = New Object() {priceIn, goodID}
                             dbOperations.ExecuteNonQuery(sql, parameterValues)
 
-                            sql = "UPDATE store SET Price = ? WHERE ID = ?"
+                            sql = "UPDATE store SET Price = ? WHERE GoodID = ?"
                             parameterValues = New Object() {priceIn, goodID}
                             dbOperations.ExecuteNonQuery(sql, parameterValues)
                     End Select
