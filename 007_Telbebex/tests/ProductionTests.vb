@@ -251,4 +251,22 @@ Public Class ProductionTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub CustomProduction_ItemByBarcode_TakesTheItemsSalePrice()
+        m_Config.ObjectID = m_LocationID
+        ' The flour's third barcode and its sale price in the location's price group (the first).
+        m_Database.ExecuteNonQuery("UPDATE goods SET BarCode3 = ?, PriceOut1 = ? WHERE ID = ?", "380" & m_Key, 2.5, m_FlourID)
+        Using form As New ProductionCustomForm(m_Database, m_Database, m_Config)
+            form.Show()
+            Dim materials As Controls.MIDataGridViewOperations = Find(Of Controls.MIDataGridViewOperations)(form, "dgMaterials")
+            materials.CurrentCell = materials.Rows(0).Cells("ItemName")
+            materials.BeginEdit(False)
+            materials.EditingControl.Text = "380" & m_Key
+            materials.ProcessDgvDialogKey(Keys.Enter)
+            Dim row As DataRowView = CType(materials.Rows(0).DataBoundItem, DataRowView)
+            Assert.Equal(m_FlourID, CInt(row("ItemID")))
+            Assert.Equal(2.5, CDbl(row("PriceOut")), 6)
+        End Using
+    End Sub
+
 End Class

@@ -1435,7 +1435,7 @@ Public Class ProductionCustomForm
         tableRow.ItemName = itemDetails.goodName
         tableRow.Quantity = If(selectedItemQtty = 0, m_productionCustom.Config.DefaultQtty, selectedItemQtty)
         tableRow.Price = itemDetails.priceIn
-        tableRow.PriceOut = m_items.Good.Qtty
+        tableRow.PriceOut = m_items.Good.PriceOut
         tableRow.VATValue = itemDetails.vatValue
         ' Rows filled from a barcode are always given the Good item type.
         tableRow.ItemType = Common.CommonModule.GoodType.Standard
