@@ -237,6 +237,28 @@ Public Class PaymentsTests
     End Sub
 
     <Fact>
+    Public Sub BankStatement_OfTwoEqualPaymentsForOneDebt_GivesTheDebtToTheFirstOnly()
+        SaveSale(m_Key, 7.2)
+        Dim statement As String = Path.Combine(m_Folder, "statement.xls")
+        WriteStatement(statement, New Object() {Date.Today.ToString("dd.MM.yyyy"), 7.2, Iban, "Client " & m_Key, "Invoice " & m_Key},
+                                  New Object() {Date.Today.ToString("dd.MM.yyyy"), 7.2, Iban, "Client " & m_Key, "Invoice " & m_Key})
+
+        Dim closer As Timer = CloseMessages(m_Messages)
+        Using form As New PaymentsImportForm(m_Database, m_Config)
+            form.Show()
+            Find(Of TextBox)(form, "tbImportFile").Text = statement
+            Find(Of ComboBox)(form, "cmbBankName").SelectedIndex = 0
+            Find(Of Button)(form, "btnNext").PerformClick()
+
+            ' The debt is the one group of both payments (listed once) and is marked for the first of them only.
+            Dim debt As DataRow = CType(Find(Of DataGridView)(form, "dgvImportPreview").DataSource, DataTable).Rows(0)
+            Assert.Equal("0", CStr(debt("Group")))
+            Assert.Equal(0, CInt(debt("PaymentID")))
+        End Using
+        closer.Dispose()
+    End Sub
+
+    <Fact>
     Public Sub BankPaymentsImport_FromThePaymentsMenu_IsClosedByCancel()
         Using main As MainForm = TestData.OpenMainWindow(m_UserID)
             Dim payments As ToolStripMenuItem = main.MainMenuStrip.Items.OfType(Of ToolStripMenuItem)().First(Function(menu) menu.Text = "P&ayments")

@@ -891,11 +891,11 @@ Public Class PaymentsImportForm
         For Each gr As String In grp
           itm = Split(gr, ";", -1)
           For Each valSplit In itm
-            If CInt(dtPaymentMatrix.Rows(i)("Position")) = CInt(valSplit) Then
+            If CInt(dtPaymentMatrix.Rows(i)("Position")) = CInt(valSplit) AndAlso Not CStr(dtPaymentMatrix.Rows(i)("Group")).Split("|"c).Contains(gr) Then
               ' A row can belong to several groups. Its Group column then holds them joined with
-              ' "|", e.g. "0|0;1". Code that compares Group with a single group string
-              ' (IsSelectableGroup, UnMarkGroup, the checkbox handlers) sees only rows that belong
-              ' to exactly one group.
+              ' "|", e.g. "0|0;1", each group once, however many payments share it. Code that
+              ' compares Group with a single group string (IsSelectableGroup, UnMarkGroup, the
+              ' checkbox handlers) sees only rows that belong to exactly one group.
               dtPaymentMatrix.Rows(i)("Group") = (String.Join("|", CStr(dtPaymentMatrix.Rows(i)("Group")), gr)).Trim("|"c)
             End If
           Next
