@@ -82,6 +82,12 @@ Public Class DeviceManagerTests
     End Sub
 
     <Fact>
+    Public Sub CashRegisterReceipt_OfACaseNumber_IsMadeWithTheSettings()
+        Dim config As New Configuration() With {.ActiveUserID = m_UserID, .VATPrice = True}
+        Assert.NotNull(New Operations.PrintToFP(1, m_Database, config))
+    End Sub
+
+    <Fact>
     Public Sub PayIn_PrintedAndRecordedInTheCashBook()
         m_Form.Controls.Find("tbSum", True)(0).Text = "12.50"
         Click("btnPayIn")

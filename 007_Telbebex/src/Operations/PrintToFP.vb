@@ -34,7 +34,8 @@ Public Class PrintToFP
         LoadConfiguration()
     End Sub
     Public Sub New(ByVal CaseNumber As Integer, _
-                   ByVal db As Database)
+                   ByVal db As Database, _
+                   ByVal currentConfig As Configuration)
         ' Only case numbers 1 to 6 are passed on; anything else becomes 0.
         If (CaseNumber <= 6) And (CaseNumber >= 1) Then
             m_CaseNumber = CaseNumber
@@ -42,6 +43,7 @@ Public Class PrintToFP
             m_CaseNumber = 0
         End If
         dbApplication = db
+        config = currentConfig
         LoadConfiguration()
     End Sub
 #End Region
