@@ -57,6 +57,11 @@ Public Class ProductionTests
 
     ''' <summary>Saves the cake's recipe as the recipe form does (materials table, Validate, Save).</summary>
     Private Sub SaveCakeRecipe()
+        Assert.True(CakeRecipe().Save())
+    End Sub
+
+    ''' <summary>The cake's recipe as the recipe form fills it (materials table), validated.</summary>
+    Private Function CakeRecipe() As Recipe
         Dim recipe As New Recipe(m_Database, m_Config)
         recipe.RecipeGoods.Load()
         recipe.RecipeGoods.Find(m_CakeID)
@@ -73,8 +78,8 @@ Public Class ProductionTests
         Next
         recipe.RawMaterialsCost = 0.5 * 2.0 + 0.25 * 3.0
         Assert.True(recipe.Validate())
-        Assert.True(recipe.Save())
-    End Sub
+        Return recipe
+    End Function
 
     ''' <summary>Produces qtty cakes in the location as the production form does (a product row, Validate, Save).</summary>
     Private Function ProduceCakes(ByVal qtty As Double) As ProductionStandard
@@ -160,6 +165,21 @@ Public Class ProductionTests
         Assert.True(production.Save())
         Assert.Equal(9.5, StoreQtty(m_FlourID), 6)
         Assert.Equal(1.0, StoreQtty(m_CakeID), 6)
+    End Sub
+
+    <Fact>
+    Public Sub Recipe_WhenNoNewNumberCanBeReserved_IsNotSaved()
+        ' The last recipe number is the largest a number can be, so there is no next one.
+        m_Database.ExecuteNonQuery("INSERT INTO operations (OperType, Acct, GoodID, PartnerID, ObjectID, OperatorID, Qtty, Sign, UserID) VALUES (?, ?, ?, 1, 1, ?, 1, 0, ?)",
+                                   CInt(TOperType.RecipeIn), Integer.MaxValue, m_FlourID, m_UserID, m_UserID)
+        Dim recipe As Recipe = CakeRecipe()
+        Dim messages As New List(Of String)
+
+        Using DocumentsTestData.CloseMessages(messages)
+            Assert.False(recipe.Save())
+        End Using
+
+        Assert.Equal(0, CInt(m_Database.ExecuteScalar("SELECT COUNT(*) FROM operations WHERE GoodID = ? AND OperType = ?", m_CakeID, CInt(TOperType.RecipeOut))))
     End Sub
 
     <Fact>

@@ -390,6 +390,11 @@ Namespace Operations
                     Else
 
                         Acct = GetNextAcct(TOperType.RecipeIn)
+                        If Acct = 0 Then
+                            dbApplication.RollBackTransaction()
+                            MIMessageBox.Show(Dictionary.GetResource("strOperSaveError"), Dictionary.GetResource("strWarning"), MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Error, MIMessageBox.MessageBoxDefaultButtonEx.Button2)
+                            Return False
+                        End If
 
                     End If
                     sqlRecipeInsert = "INSERT INTO operations (OperType, Acct, GoodID, PartnerID, ObjectID, OperatorID, Qtty, Sign, PriceIn, PriceOut, VATIn, VATOut, Discount, CurrencyID, CurrencyRate, [Date], Lot, LotID, [Note], SrcDocID, UserID, UserRealTime) VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, GETDATE())"

@@ -987,6 +987,11 @@ Public Class RecipeComplexForm
                 ' Only a new recipe takes a fresh number. recipeName is empty here because
                 ' ValidateName cleared it or btnApply_Click reset the form.
                 nAcct = GetNextAcct(TOperType.ComplexRecipeIn)
+                If nAcct = 0 Then
+                    dbApplication.RollBackTransaction()
+                    MIMessageBox.Show(Resources.Dictionary.GetResource("strOperSaveError"), Me.Text, MIMessageBox.MIMessageBoxButtons.OK, MIMessageBox.MIMessageBoxIcon.Error, MIMessageBox.MessageBoxDefaultButtonEx.Button2)
+                    Return False
+                End If
             End If
 
             Dim PartStr As String = "INSERT INTO operations (OperType, Acct, GoodID, PartnerID, ObjectID, OperatorID, Qtty, Sign, PriceIn, PriceOut, VATIn, VATOut, Discount, CurrencyID, CurrencyRate, [Date], Lot, LotID, [Note], SrcDocID, UserID, UserRealTime) "
@@ -1134,7 +1139,7 @@ Public Class RecipeComplexForm
     ''' MAX(Acct) of 41 gives 42, which is reserved as "RCI42". A failed insert is treated as the
     ''' number being taken by another writer, and the number is recomputed. This repeats for up to
     ''' 150 seconds. Returns 0 when no number could be computed or reserved, and the caller then
-    ''' saves under Acct 0.
+    ''' does not save.
     ''' </summary>
     Public Function GetNextAcct(ByVal OperType As TOperType) As Integer
         Dim AllAccts As Integer = GetNextAcctA(OperType)
