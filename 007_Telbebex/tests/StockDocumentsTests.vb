@@ -55,7 +55,7 @@ Public Class StockDocumentsTests
         m_Database.ExecuteNonQuery("DELETE FROM operations WHERE GoodID IN (?, ?)", goods)
         m_Database.ExecuteNonQuery("DELETE FROM store WHERE GoodID IN (?, ?)", goods)
         m_Database.ExecuteNonQuery("DELETE FROM goods WHERE ID IN (?, ?)", goods)
-        m_Database.ExecuteNonQuery("DELETE FROM objects WHERE ID IN (?, ?)", m_LocationID, m_SecondLocationID)
+        m_Database.ExecuteNonQuery("DELETE FROM objects WHERE ID IN (?, ?) OR Code = ?", m_LocationID, m_SecondLocationID, "R" & m_Key)
         m_Database.ExecuteNonQuery("DELETE FROM partners WHERE ID = ?", m_PartnerID)
         m_Database.ExecuteNonQuery("DELETE FROM users WHERE ID = ?", m_UserID)
         m_Database.Dispose()
@@ -172,6 +172,28 @@ Public Class StockDocumentsTests
         Dim loaded As Transfer = Load(New Transfer(m_Database, m_Database, m_Config), transfer.DocNumber)
         Assert.Equal(m_SecondLocationID, loaded.ObjectToID)
         Assert.Equal(New Object() {New Object() {m_BreadID, 3.0}, New Object() {m_CheeseID, 2.0}}, Rows(loaded))
+    End Sub
+
+    <Fact>
+    Public Sub Transfer_EditedToAnotherDestination_TakesTheStockBackFromTheFirstDestination()
+        Dim transfer As Transfer = Fill(New Transfer(m_Database, m_Database, m_Config), 3, 2)
+        transfer.ObjectToID = m_SecondLocationID
+        Save(transfer, "T")
+        Dim thirdLocationID As Integer = Insert("objects", "INSERT INTO objects (Code, Name, Name2) VALUES (?, ?, ?)", "R" & m_Key, "Depot " & m_Key, "Depot " & m_Key)
+        m_Database.ExecuteNonQuery("INSERT INTO store (ObjectID, GoodID, Qtty, Price) VALUES (?, ?, 0, 1), (?, ?, 0, 3)", thirdLocationID, m_BreadID, thirdLocationID, m_CheeseID)
+
+        ' Opened again for editing: another destination, 4 bread instead of 3, the cheese line as it was.
+        Dim edited As Transfer = Load(New Transfer(m_Database, m_Database, m_Config), transfer.DocNumber)
+        edited.ObjectToID = thirdLocationID
+        edited.OperationTable.Rows(0)("Quantity") = 4.0
+        Save(edited, "T")
+
+        Assert.Equal(6.0, StoreQtty(m_LocationID, m_BreadID), 6)
+        Assert.Equal(3.0, StoreQtty(m_LocationID, m_CheeseID), 6)
+        Assert.Equal(0.0, StoreQtty(m_SecondLocationID, m_BreadID), 6)
+        Assert.Equal(0.0, StoreQtty(m_SecondLocationID, m_CheeseID), 6)
+        Assert.Equal(4.0, StoreQtty(thirdLocationID, m_BreadID), 6)
+        Assert.Equal(2.0, StoreQtty(thirdLocationID, m_CheeseID), 6)
     End Sub
 
     <Fact>

@@ -568,7 +568,7 @@ Namespace Operations
 						If m_operState = TOperationState.Edit Then
 							If (originalObjectToID <> ObjectToID OrElse goodId <> GoodOldID) Then
 								storeEntry.rowIndex = rowIndex
-								storeEntry.objectID = originalObjectID
+								storeEntry.objectID = originalObjectToID
 								storeEntry.goodID = GoodOldID
 								storeEntry.goodName = GoodOldName
 								storeEntry.qttyToUpdate = -OperationOrigQtty
@@ -584,7 +584,7 @@ Namespace Operations
 						If m_operState = TOperationState.Edit AndAlso _
 							originalObjectToID <> ObjectToID Then
 							storeEntry.rowIndex = rowIndex
-							storeEntry.objectID = originalObjectID
+							storeEntry.objectID = originalObjectToID
 							storeEntry.goodID = goodId
 							storeEntry.goodName = origGoodName
 							storeEntry.qttyToUpdate = -OperationQtty
@@ -709,7 +709,7 @@ Namespace Operations
 						If Me.originalObjectToID <> Me.ObjectToID OrElse goodId <> GoodOldID OrElse _
 						  Lot <> LotOriginal OrElse LotPrice <> LotPriceOrig OrElse LotID <> LotOriginalID Then
 							storeEntry.rowIndex = rowIndex
-							storeEntry.objectID = originalObjectID
+							storeEntry.objectID = originalObjectToID
 							storeEntry.goodID = GoodOldID
 							storeEntry.goodName = GoodOldName
 							storeEntry.qttyToUpdate = -OperationOrigQtty
@@ -727,7 +727,7 @@ Namespace Operations
 				Case DataRowState.Unchanged
 					If originalObjectToID <> ObjectToID Then
 						storeEntry.rowIndex = rowIndex
-						storeEntry.objectID = originalObjectID
+						storeEntry.objectID = originalObjectToID
 						storeEntry.goodID = goodId
 						storeEntry.goodName = origGoodName
 						storeEntry.qttyToUpdate = -OperationQtty
