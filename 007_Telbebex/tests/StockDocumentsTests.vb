@@ -197,6 +197,25 @@ Public Class StockDocumentsTests
     End Sub
 
     <Fact>
+    Public Sub Transfer_EditedToAnotherSource_LeavesTheDestination()
+        Dim transfer As Transfer = Fill(New Transfer(m_Database, m_Database, m_Config), 3, 2)
+        transfer.ObjectToID = m_SecondLocationID
+        Save(transfer, "T")
+        Dim thirdLocationID As Integer = Insert("objects", "INSERT INTO objects (Code, Name, Name2) VALUES (?, ?, ?)", "R" & m_Key, "Depot " & m_Key, "Depot " & m_Key)
+        m_Database.ExecuteNonQuery("INSERT INTO store (ObjectID, GoodID, Qtty, Price) VALUES (?, ?, 5, 1), (?, ?, 5, 3)", thirdLocationID, m_BreadID, thirdLocationID, m_CheeseID)
+
+        ' Opened again for editing, only the source is changed: its rows stay as they were.
+        Dim edited As Transfer = Load(New Transfer(m_Database, m_Database, m_Config), transfer.DocNumber)
+        edited.ObjectID = thirdLocationID
+        Save(edited, "T")
+
+        Assert.Equal(10.0, StoreQtty(m_LocationID, m_BreadID), 6)
+        Assert.Equal(2.0, StoreQtty(thirdLocationID, m_BreadID), 6)
+        Assert.Equal(3.0, StoreQtty(m_SecondLocationID, m_BreadID), 6)
+        Assert.Equal(2.0, StoreQtty(m_SecondLocationID, m_CheeseID), 6)
+    End Sub
+
+    <Fact>
     Public Sub Waste_OfTwoGoods_SavedAndLoaded_TakesTheStockOut()
         Dim waste As Waste = Fill(New Waste(m_Database, m_Database, m_Config), 1, 2)
         Save(waste, "WA")

@@ -558,6 +558,7 @@ Namespace Operations
 				FillUpdateTable(storeEntry)
 
 				rowState = OperationTable.Rows(rowIndex).RowState
+				NewQuantity = 0
 				Select Case rowState
 					Case DataRowState.Added
 						NewQuantity = OperationQtty
