@@ -183,6 +183,30 @@ Public Class ProductionTests
     End Sub
 
     <Fact>
+    Public Sub Production_ValidatedTwice_MakesOnlyTheMissingSugar()
+        SaveCakeRecipe()
+        ' Sugar is made of 1 flour, 0.5 of it is in stock, and a production may make what is missing.
+        m_Database.ExecuteNonQuery("UPDATE goods SET IsRecipe = -1 WHERE ID = ?", m_SugarID)
+        m_Database.ExecuteNonQuery("UPDATE store SET Qtty = 0.5 WHERE GoodID = ?", m_SugarID)
+        For Each line As Object() In {New Object() {TOperType.RecipeIn, m_FlourID}, New Object() {TOperType.RecipeOut, m_SugarID}}
+            m_Database.ExecuteNonQuery("INSERT INTO operations (OperType, Acct, GoodID, PartnerID, ObjectID, OperatorID, Qtty, Sign, UserID) VALUES (?, ?, ?, 1, 1, ?, 1, 0, ?)",
+                                       CInt(line(0)), m_Key, line(1), m_UserID, m_UserID)
+        Next
+        m_Config.AutoProduceMode = 1
+        Dim production As ProductionStandard = ProduceCakes(4)
+
+        ' Validated, then validated again, as after the user changed a row back.
+        Assert.True(production.Validate())
+        Assert.True(production.Validate())
+        Assert.True(production.Save())
+
+        ' 4 cakes take 2 flour and 1 sugar, the missing 0.5 sugar made of 0.5 flour.
+        Assert.Equal(7.5, StoreQtty(m_FlourID), 6)
+        Assert.Equal(0.0, StoreQtty(m_SugarID), 6)
+        Assert.Equal(4.0, StoreQtty(m_CakeID), 6)
+    End Sub
+
+    <Fact>
     Public Sub Production_WithTooFewMaterials_IsRefusedAndMovesNothing()
         SaveCakeRecipe()
         Dim production As ProductionStandard = ProduceCakes(30)

@@ -53,9 +53,9 @@ Namespace Operations
         End Property
 
         ''' <summary>
-        ''' Remaining store quantity per material GoodID, kept across FillProductionData calls and
-        ''' recursion. It is created on first use and seeded from the database the first time a
-        ''' material is met.
+        ''' Remaining store quantity per material GoodID, kept across the FillProductionData calls and
+        ''' recursion of one PrepareOperation. It is created anew there and seeded from the database
+        ''' the first time a material is met.
         ''' </summary>
         Dim storeQttyByMaterials As Generic.Dictionary(Of Integer, Double)
 
@@ -486,6 +486,8 @@ Namespace Operations
         ''Prepares the production table
         Protected Overrides Sub PrepareOperation()
             productionTable.Clear()
+            ' Reset so each preparation reads the store balances again.
+            storeQttyByMaterials = New Generic.Dictionary(Of Integer, Double)
 
             Dim goodID As Integer
             Dim currentQtty As Double
