@@ -229,6 +229,17 @@ Public Class ProductionTests
     End Sub
 
     <Fact>
+    Public Sub RecalculatedComplexProductionCost_OfADocumentWithoutMaterials_IsZero()
+        ' A complex production of 2 cakes at 5.00 that took no materials in.
+        m_Database.ExecuteNonQuery("INSERT INTO operations (OperType, Acct, GoodID, PartnerID, ObjectID, OperatorID, Qtty, Sign, PriceIn, PriceOut, SrcDocID, UserID) VALUES (?, ?, ?, 1, ?, ?, 2, 1, 5, 0, ?, ?)",
+                                   CInt(TOperType.ComplexProductionOut), m_Key, m_CakeID, m_LocationID, m_UserID, m_Key, m_UserID)
+
+        Call New RecalculatePriceIn(m_Database, m_Config).RecalculateComplexProductionCost()
+
+        Assert.Equal(0.0, CDbl(m_Database.ExecuteScalar("SELECT PriceIn FROM operations WHERE GoodID = ?", m_CakeID)), 6)
+    End Sub
+
+    <Fact>
     Public Sub Revaluation_FromTheProductionMenu_RaisesThePurchasePriceOfTheGoodsAndTheirStock()
         Dim config As Configuration = TestData.MainWindowConfig(m_UserID)
         Dim messages As New List(Of String)

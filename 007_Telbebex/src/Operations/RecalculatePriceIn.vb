@@ -578,7 +578,8 @@ Public Class RecalculatePriceIn
         Dim operationList As New List(Of UpdateOperationsHelper)
         For Each rec As RecipeData In recipesList
             cmd = "SELECT SUM(Qtty * PriceIn) FROM operations WHERE OperType = ? AND Acct = ? AND SrcDocID = ?"
-            totalRecipeInputPriceIn = dbApplication.ExecuteScalar(cmd, {TOperType.ComplexProduction, rec.DocNo, rec.SrcDocID})
+            Dim input As Object = dbApplication.ExecuteScalar(cmd, {TOperType.ComplexProduction, rec.DocNo, rec.SrcDocID})
+            totalRecipeInputPriceIn = CDbl(IIf(IsDBNull(input), 0, input))
 
             cmd = "SELECT SUM(Qtty * CASE PriceOut WHEN 0 THEN PriceIn ELSE PriceOut END) FROM operations WHERE OperType = ? AND Acct = ? AND SrcDocID = ?"
             totalOutputPriceOut = dbApplication.ExecuteScalar(cmd, {TOperType.ComplexProductionOut, rec.DocNo, rec.SrcDocID})
