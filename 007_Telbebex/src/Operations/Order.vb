@@ -174,8 +174,8 @@ Namespace Operations
         ''' <returns></returns>
 		Protected Overrides Function GetExpressionDisplaySum() As String
 			' Same cases as GetExpressionRowSum but without CurrencyRate, so the amount stays in
-			' document currency. In the PriceAdjust branch, other discount modes also go through
-			' GetAmountExpression with False.
+			' document currency. In the PriceAdjust branch, other discount modes take the plain
+			' product, as the row sum does.
 			Dim price As String = "PriceOut"
 			Select Case calcMode
 				Case CalculationMode.PriceAdjust
@@ -185,7 +185,7 @@ Namespace Operations
 						Case TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                             Return GetAmountExpression(price, True)
 						Case Else
-                            Return GetAmountExpression(price, False)
+                            Return String.Format("Quantity * {0}", price)
 					End Select
 				Case CalculationMode.FiscalDevices
                     Return String.Format("Quantity * {0} * (1 - (Discount / 100))", price)

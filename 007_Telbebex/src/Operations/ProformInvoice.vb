@@ -125,7 +125,7 @@ Namespace Operations
                         Case TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                             Return GetAmountExpression(price, True)
                         Case Else
-                            Return GetAmountExpression(price, False)
+                            Return String.Format("Quantity * {0}", price)
                     End Select
                 Case CalculationMode.FiscalDevices
                     Return String.Format("Quantity * {0} * (1 - (Discount / 100))", price)

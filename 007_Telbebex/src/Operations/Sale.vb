@@ -109,10 +109,9 @@ Public Class Sale : Inherits operations
                         Return GetAmountExpression(field, False)
                     Case Telbebex.Setup.Configuration.TDiscountMethod.dmBasedOnDocumentPriceIncludeVatExcludeDiscount
                         Return GetAmountExpression(field, True)
-                    ' Here the default method still uses the non-Plus amount expression, unlike
-                    ' the row sum, which drops the discount.
+                    ' Other methods take the plain product, as the row sum does.
                     Case Else
-                        Return GetAmountExpression(field, False)
+                        Return String.Format("Quantity * {0}", field)
                 End Select
 
             Case CalculationMode.FiscalDevices
