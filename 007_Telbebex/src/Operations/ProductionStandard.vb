@@ -373,8 +373,8 @@ Namespace Operations
 
             Next
 
-            ' Demand left after the last lot is added to the first Sign -1 row with that GoodID in
-            ' productionTable. For example, lots 4 and 3 for demand 10 become 7 and 3. This
+            ' Demand left after the last lot is added to this product's first Sign -1 row with that
+            ' GoodID in productionTable. For example, lots 4 and 3 for demand 10 become 7 and 3. This
             ' happens after the cost was summed at 304, so the extra quantity is not priced into
             ' the product.
             For Each h As DictionaryEntry In hTableRemainings
@@ -383,7 +383,7 @@ Namespace Operations
 
                     For Each mRow As DataRow In productionTable.Rows
                         ' material row
-                        If CInt(mRow("GoodID")) = CInt(h.Key) And CInt(mRow("Sign")) = -1 Then 'if the material was already put in the table.
+                        If CInt(mRow("GoodID")) = CInt(h.Key) And CInt(mRow("Sign")) = -1 And CInt(mRow("ProductRowIndex")) = rowIndex Then 'if the material was already put in the table.
                             mRow("Quantity") = CDbl(mRow("Quantity")) + hashvalue.RemainingQtty ' add optional input
                             Exit For
                         End If
