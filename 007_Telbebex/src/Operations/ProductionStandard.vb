@@ -434,6 +434,7 @@ Namespace Operations
                 filter = "GoodID=" & CStr(drMain("GoodID")) & " AND LotName='" & CStr(drMain("LotName")).Replace("'", "''") & _
                          "' AND PriceIn=" & CDbl(drMain("PriceIn")).ToString(System.Globalization.CultureInfo.InvariantCulture) & " AND LotID=" & CStr(drMain("LotID")) & " AND IsRecipe=False"
                 i = 0
+                materialToProduce = 0
                 dtMaterials.DefaultView.RowFilter = filter
 
                 ' The filter does not involve StoreQtty or IsProcessed, so editing those keeps the
