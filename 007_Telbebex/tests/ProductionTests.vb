@@ -240,6 +240,23 @@ Public Class ProductionTests
     End Sub
 
     <Fact>
+    Public Sub RecalculatedComplexProductionCost_OfTwoOutputs_PricesEachGoodByItsOwnShare()
+        ' 25 flour at 2.00 made 1 cake (sold at 20.00) and 1 sugar (sold at 5.00): 50.00 shared 20 : 5.
+        m_Database.ExecuteNonQuery("UPDATE goods SET PriceOut2 = 5 WHERE ID = ?", m_SugarID)
+        For Each line As Object() In {New Object() {TOperType.ComplexProduction, m_FlourID, 25.0, 2.0, 0.0},
+                                      New Object() {TOperType.ComplexProductionOut, m_CakeID, 1.0, 0.0, 20.0},
+                                      New Object() {TOperType.ComplexProductionOut, m_SugarID, 1.0, 0.0, 5.0}}
+            m_Database.ExecuteNonQuery("INSERT INTO operations (OperType, Acct, GoodID, PartnerID, ObjectID, OperatorID, Qtty, Sign, PriceIn, PriceOut, SrcDocID, UserID) VALUES (?, ?, ?, 1, ?, ?, ?, 1, ?, ?, ?, ?)",
+                                       CInt(line(0)), m_Key, line(1), m_LocationID, m_UserID, line(2), line(3), line(4), m_Key, m_UserID)
+        Next
+
+        Call New RecalculatePriceIn(m_Database, m_Config).RecalculateComplexProductionCost()
+
+        Assert.Equal(40.0, PriceIn(m_CakeID), 6)
+        Assert.Equal(10.0, PriceIn(m_SugarID), 6)
+    End Sub
+
+    <Fact>
     Public Sub Revaluation_FromTheProductionMenu_RaisesThePurchasePriceOfTheGoodsAndTheirStock()
         Dim config As Configuration = TestData.MainWindowConfig(m_UserID)
         Dim messages As New List(Of String)

@@ -586,11 +586,12 @@ Public Class RecalculatePriceIn
             recipeOutputCount = dbApplication.ExecuteScalar("SELECT COUNT(1) FROM operations WHERE OperType = ? AND Acct = ? AND SrcDocID = ?", {TOperType.ComplexProductionOut, rec.DocNo, rec.SrcDocID})
             ' The per-row output price comes from goods.PriceOut2, or from PriceIn when that is 0.
             ' The total above uses the operation's PriceOut instead.
-            cmd = "SELECT o.ID, o.Qtty, CASE g.PriceOut2 WHEN 0 THEN g.PriceIn ELSE g.PriceOut2 END AS PriceOut FROM operations o, goods g WHERE o.GoodID = g.ID AND o.OperType = ? AND o.Acct = ? AND o.SrcDocID = ?"
+            cmd = "SELECT o.ID, o.Qtty, o.GoodID, CASE g.PriceOut2 WHEN 0 THEN g.PriceIn ELSE g.PriceOut2 END AS PriceOut FROM operations o, goods g WHERE o.GoodID = g.ID AND o.OperType = ? AND o.Acct = ? AND o.SrcDocID = ?"
             Dim r As IDataReader = dbApplication.ExecuteReader(cmd, {TOperType.ComplexProductionOut, rec.DocNo, rec.SrcDocID})
             Dim priceOut As Double
             Dim qty As Double
             Dim newPrice As Double
+            Dim goodPrice As Double
             While r.Read
                 priceOut = CDbl(r("PriceOut"))
                 qty = CDbl(r("Qtty"))
@@ -618,6 +619,7 @@ Public Class RecalculatePriceIn
                     End If
                 End If
                 operationList.Add(New UpdateOperationsHelper() With {.PriceIn = newPrice, .ID = CInt(r("ID"))})
+                If CInt(r("GoodID")) = rec.GoodID Then goodPrice = newPrice
             End While
             r.Close()
 
@@ -643,10 +645,10 @@ Public Class RecalculatePriceIn
             dbApplication.ExecuteNonQuery(cmd)
 
             'Update goods and store
-            cmd = "UPDATE goods SET PriceIn = " & newPrice & " WHERE ID = ?"
+            cmd = "UPDATE goods SET PriceIn = " & goodPrice & " WHERE ID = ?"
             dbApplication.ExecuteNonQuery(cmd, {rec.GoodID})
 
-            cmd = "UPDATE store SET Price = " & newPrice & " WHERE GoodID = ?"
+            cmd = "UPDATE store SET Price = " & goodPrice & " WHERE GoodID = ?"
             dbApplication.ExecuteNonQuery(cmd, {rec.GoodID})
         Next
     End Sub
