@@ -183,6 +183,28 @@ Public Class ProductionTests
     End Sub
 
     <Fact>
+    Public Sub RecipeForm_SaveAnsweredNo_LeavesTheStoredRecipe()
+        SaveCakeRecipe()
+        m_Config.WarningSaveChanges = True
+        Dim goods As New Nomenclatures.Goods(m_Database, m_Database, m_Config)
+        goods.Load()
+        goods.Find(m_CakeID)
+        Dim messages As New List(Of String)
+        Using form As New RecipeForm(m_Database, m_Database, m_Config)
+            form.SetExternalItem(goods.Good)
+            form.Show()
+            ' The cake's recipe opens; its flour made 1, Save, and No to "Save operation".
+            CType(Find(Of DataGridView)(form, "dgView").DataSource, DataTable).Select("ID = " & m_FlourID)(0)("Quantity") = 1.0
+            Using DocumentsTestData.Answer("No", messages)
+                Find(Of Button)(form, "btnSave").PerformClick()
+            End Using
+        End Using
+
+        Assert.Contains("Save operation", Assert.Single(messages))
+        Assert.Equal(0.5, CDbl(m_Database.ExecuteScalar("SELECT Qtty FROM operations WHERE GoodID = ? AND OperType = ?", m_FlourID, CInt(TOperType.RecipeIn))), 6)
+    End Sub
+
+    <Fact>
     Public Sub Production_ValidatedTwice_MakesOnlyTheMissingSugar()
         SaveCakeRecipe()
         ' Sugar is made of 1 flour, 0.5 of it is in stock, and a production may make what is missing.

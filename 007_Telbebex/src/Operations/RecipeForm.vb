@@ -884,7 +884,7 @@ Public Class RecipeForm
         Next
 
         ' Save raw material table as new recipe
-        If m_Config.WarningSaveChanges AndAlso MIMessageBox.Show(GetResource("strSaveOper"), Me.Text, MIMessageBox.MIMessageBoxButtons.YesNoCancel, MIMessageBox.MIMessageBoxIcon.Question, MIMessageBox.MessageBoxDefaultButtonEx.Button2) = MIMessageBox.DialogResult.Cancel Then
+        If m_Config.WarningSaveChanges AndAlso MIMessageBox.Show(GetResource("strSaveOper"), Me.Text, MIMessageBox.MIMessageBoxButtons.YesNoCancel, MIMessageBox.MIMessageBoxIcon.Question, MIMessageBox.MessageBoxDefaultButtonEx.Button2) <> MIMessageBox.DialogResult.Yes Then
             Return False
         End If
 
