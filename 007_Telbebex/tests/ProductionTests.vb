@@ -183,6 +183,23 @@ Public Class ProductionTests
     End Sub
 
     <Fact>
+    Public Sub Recipe_SavedWithAllItsMaterialsRemoved_IsDeletedOnYes()
+        SaveCakeRecipe()
+        Dim recipe As Recipe = CakeRecipe()
+        Dim cake As TGood = recipe.ProductGood
+        cake.RecipeAcct = CInt(m_Database.ExecuteScalar("SELECT Acct FROM operations WHERE GoodID = ? AND OperType = ?", m_CakeID, CInt(TOperType.RecipeOut)))
+        recipe.ProductGood = cake
+        recipe.RawMaterialsTable.Clear()
+        Dim messages As New List(Of String)
+
+        Using DocumentsTestData.Answer("Yes", messages)
+            Assert.True(recipe.Save())
+        End Using
+
+        Assert.Equal(0, CInt(m_Database.ExecuteScalar("SELECT COUNT(*) FROM operations WHERE GoodID IN (?, ?)", m_CakeID, m_FlourID)))
+    End Sub
+
+    <Fact>
     Public Sub RecipeForm_SaveAnsweredNo_LeavesTheStoredRecipe()
         SaveCakeRecipe()
         m_Config.WarningSaveChanges = True

@@ -298,9 +298,11 @@ Namespace Operations
                     Return False
                 End If
 
-                ' A total quantity of zero means the user emptied the recipe. It is deleted after
-                ' confirmation. Declining returns False and leaves the database unchanged.
-                If CDbl(RawMaterialsTable.Compute("SUM(Quantity)", "")) = 0 Then
+                ' A total quantity of zero, or no rows at all, means the user emptied the recipe. It
+                ' is deleted after confirmation. Declining returns False and leaves the database
+                ' unchanged.
+                Dim totalQuantity As Object = RawMaterialsTable.Compute("SUM(Quantity)", "")
+                If IsDBNull(totalQuantity) OrElse CDbl(totalQuantity) = 0 Then
 
 
                     If MIMessageBox.Show(Dictionary.GetResource("strDeleteRecipeRaw"), Dictionary.GetResource("strDeleteRecipe"), MIMessageBox.MIMessageBoxButtons.YesNo, MIMessageBox.MIMessageBoxIcon.Question) = MIMessageBox.DialogResult.Yes Then
