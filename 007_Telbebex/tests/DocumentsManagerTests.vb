@@ -117,6 +117,13 @@ Public Class DocumentsManagerTests
     End Sub
 
     <Fact>
+    Public Sub SortMergedOperations_PutsTheNumbersInAscendingOrder()
+        Dim accts As New ArrayList From {m_Key + 2, m_Key, m_Key + 1}
+        accts.Sort(New SortMergedOperationsHelper())
+        Assert.Equal(New Object() {m_Key, m_Key + 1, m_Key + 2}, accts.ToArray())
+    End Sub
+
+    <Fact>
     Public Sub QuickTransformation_FromTheMainWindow_OpensTheOrderAsANewOffer()
         DocumentsTestData.AddDocument(m_Database, m_Key, m_Key + 4, Date.Today, TOperType.Order)
         Using main As MainForm = TestData.OpenMainWindow(m_Key)
