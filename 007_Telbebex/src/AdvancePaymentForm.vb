@@ -726,11 +726,10 @@ Public Class AdvancePaymentForm
 
         ' Delete NextAcct
         Dim prefix As String = "AP"
-        ' This query has no PartnerID filter, so it removes the nextacct entries for the advance
-        ' accounts of every partner, not only the selected one. The accounts are read through
-        ' dbReplication and deleted through dbApplication.
-        command = "SELECT Acct FROM payments WHERE OperType = ? GROUP BY Acct"
-        Dim dt As DataTable = dbReplication.ExecuteDataset(command, New Object() {CInt(TOperType.AdvancePayment)}).Tables(0)
+        ' Only the nextacct entries for the advance accounts of the selected partner are removed.
+        ' The accounts are read through dbReplication and deleted through dbApplication.
+        command = "SELECT Acct FROM payments WHERE OperType = ? AND PartnerID = ? GROUP BY Acct"
+        Dim dt As DataTable = dbReplication.ExecuteDataset(command, New Object() {CInt(TOperType.AdvancePayment), partnerID}).Tables(0)
         For Each row As DataRow In dt.Rows
             command = "DELETE FROM nextacct WHERE NextAcct = ?"
             If Not IsDBNull(row("Acct")) Then

@@ -209,6 +209,33 @@ Public Class PaymentsTests
     End Sub
 
     <Fact>
+    Public Sub AnnullingTheAdvancesOfAPartner_KeepsTheAdvanceNumberOfAnotherPartner()
+        Using form As New AdvancePaymentForm(m_Database, m_Database, m_Config, m_PartnerID)
+            form.Show()
+            Find(Of TextBox)(form, "tbDebtSum").Text = "5.00"
+            Find(Of ComboBox)(form, "cbPaymentType").SelectedValue = 1
+            Find(Of ComboBox)(form, "cbVATGroup").SelectedValue = CInt(m_Database.ExecuteScalar("SELECT ID FROM vatgroups WHERE Name = ?", "VAT " & m_Key))
+            Find(Of Button)(form, "btnOK").PerformClick()
+        End Using
+        ' Another partner's advance, number m_Key.
+        m_Database.ExecuteNonQuery("INSERT INTO partners (Code, Company, Company2) VALUES (?, ?, ?)", "Q" & m_Key, "Other " & m_Key, "Other " & m_Key)
+        Dim other As Integer = CInt(m_Database.ExecuteScalar("SELECT ID FROM partners WHERE Code = ?", "Q" & m_Key))
+        m_Database.ExecuteNonQuery("INSERT INTO payments (Acct, OperType, PartnerID, Qtty, Mode, ObjectID) VALUES (?, ?, ?, ?, ?, ?)", m_Key, CInt(TOperType.AdvancePayment), other, 3.0, 1, m_ObjectID)
+        m_Database.ExecuteNonQuery("INSERT INTO nextacct (NextAcct) VALUES (?)", "AP" & m_Key)
+
+        ' Annul: the advances of this partner only.
+        Using answers As Timer = DocumentsTestData.Answer("Yes", m_Messages), form As New AdvancePaymentForm(m_Database, m_Database, m_Config, m_PartnerID)
+            form.Show()
+            Find(Of Button)(form, "btnDeleteDoc").PerformClick()
+        End Using
+        Dim kept As Integer = CInt(m_Database.ExecuteScalar("SELECT COUNT(*) FROM nextacct WHERE NextAcct = ?", "AP" & m_Key))
+        m_Database.ExecuteNonQuery("DELETE FROM nextacct WHERE NextAcct = ?", "AP" & m_Key)
+        m_Database.ExecuteNonQuery("DELETE FROM partners WHERE ID = ?", other)
+
+        Assert.Equal(1, kept)
+    End Sub
+
+    <Fact>
     Public Sub BankStatement_OfTwoRows_IsImportedAsTwoPayments()
         SaveSale(m_Key, 7.2)
         SaveSale(m_Key + 1, 12.3)
