@@ -137,6 +137,25 @@ Public Class PaymentsTests
     End Sub
 
     <Fact>
+    Public Sub PaymentInElectronicPoints_Lowered_TakesTheDifferenceOutOfTheCashBook()
+        SaveSale(m_Key, 7.2)
+        ' Paid in full in electronic points (type 5), then the payment lowered to 3.60.
+        Using payment As New Payments(m_Database, m_Database, m_Config, m_Key, TOperType.Sale, m_PartnerID, m_ObjectID, m_UserID)
+            Dim paid As DataRow = payment.PaymentTable.Rows(payment.PaymentTable.Rows.Count - 1)
+            paid("Qtty") = 7.2
+            paid("Type") = 5
+            payment.CommitChanges()
+        End Using
+        Using payment As New Payments(m_Database, m_Database, m_Config, m_Key, TOperType.Sale, m_PartnerID, m_ObjectID, m_UserID)
+            payment.PaymentTable.Select("Mode = 1 AND Type = 5")(0)("Qtty") = 3.6
+            payment.CommitChanges()
+        End Using
+
+        Assert.Equal(3.6, Paid(m_Key, 5), 6)
+        Assert.Equal(3.6, CashBalance(), 6)
+    End Sub
+
+    <Fact>
     Public Sub MixedPayment_SplitsTheSaleInCashAndCard()
         AddSale(m_Key, 7.2)
 

@@ -687,7 +687,7 @@ Public Class Payments
         sql = "UPDATE payments SET ObjectID = ? WHERE OperType = ? AND Acct = ?"
         prm = New Object() {_objectID, PaymentRow("OperType"), PaymentRow("Acct")}
         DbApplication.ExecuteNonQuery(sql, prm)
-        Dim oldHasCash As Boolean = oldGroupType.PaymentMethod = TPaymentType.CASH OrElse oldGroupType.PaymentMethod = TPaymentType.voucher
+        Dim oldHasCash As Boolean = oldGroupType.PaymentMethod = TPaymentType.CASH OrElse oldGroupType.PaymentMethod = TPaymentType.electronicPoints OrElse oldGroupType.PaymentMethod = TPaymentType.voucher
         Dim newHasCash As Boolean = newGroupType.PaymentMethod = TPaymentType.CASH OrElse newGroupType.PaymentMethod = TPaymentType.electronicPoints OrElse newGroupType.PaymentMethod = TPaymentType.voucher
         If oldHasCash Then
             If newHasCash Then
