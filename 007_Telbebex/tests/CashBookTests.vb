@@ -121,4 +121,29 @@ Public Class CashBookTests
         Assert.Equal(-50.0, CDbl(m_Database.ExecuteScalar("SELECT SUM(Profit * Sign) FROM cashbook WHERE ObjectID = ?", m_ObjectID)), 6)
     End Sub
 
+    <Fact>
+    Public Sub Tips_WhoseCashBookEntryIsRefused_KeepTheWindowOpen()
+        m_Database.ExecuteNonQuery("INSERT INTO paymenttypes (Name, PaymentMethod) VALUES (?, ?)", "Tip " & m_Key, CInt(TPaymentType.Cash) + 1)
+        m_Database.ExecuteNonQuery("INSERT INTO payments (Acct, OperType, PartnerID, Qtty, Mode, [Sign], [Date], EndDate, UserID, ObjectID, Type, TransactionNumber) VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?)",
+                                   m_Key, CInt(TOperType.otCashOrder), 1, 30.0, 1, 1, Date.Today, Date.Today, m_UserID, m_ObjectID,
+                                   CInt(m_Database.ExecuteScalar("SELECT ID FROM paymenttypes WHERE Name = ?", "Tip " & m_Key)), "T15")
+        ' A trigger of the database refuses the cash book entry of the payout.
+        Dim trigger As String = "refuse_" & m_Key
+        m_Database.ExecuteNonQuery("CREATE TRIGGER " & trigger & " BEFORE INSERT ON cashbook FOR EACH ROW " &
+                                   "IF NEW.ObjectID = " & m_ObjectID & " THEN SIGNAL SQLSTATE '45000' SET MESSAGE_TEXT = 'Refused'; END IF")
+        Dim closer As Timer = CloseMessages(m_Messages)
+        Try
+            Using form As New GetTipsByOperatorForm(m_Database, m_Database, m_Config)
+                form.Show()
+                Find(Of Button)(form, "btnGetTip").PerformClick()
+                ' Nothing was paid out: no cash order is printed and the window stays open.
+                Assert.False(form.IsDisposed)
+            End Using
+        Finally
+            closer.Dispose()
+            m_Database.ExecuteNonQuery("DROP TRIGGER IF EXISTS " & trigger)
+        End Try
+        Assert.Equal(30.0, CDbl(m_Database.ExecuteScalar("SELECT SUM(Qtty) FROM payments WHERE ObjectID = ?", m_ObjectID)), 6)
+    End Sub
+
 End Class

@@ -87,8 +87,8 @@ Namespace Operations
         ''' </summary>
         Private Sub btnGetTip_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnGetTip.Click
             ' Save runs before print and close. SaveTipsForOperator catches and reports its own
-            ' errors, so printing and closing still go ahead after a rollback.
-            SaveTipsForOperator(CType(cmbOperators.SelectedItem, User).UserID)
+            ' errors; after a rollback nothing is printed and the form stays open.
+            If Not SaveTipsForOperator(CType(cmbOperators.SelectedItem, User).UserID) Then Exit Sub
             PrintCashOrder()
             Me.Close()
         End Sub
@@ -152,9 +152,9 @@ Namespace Operations
         End Function 'end GetTipsAmountByOperator
 
         ''' <summary>
-        ''' Set in cashbook the tips amount for operator
+        ''' Set in cashbook the tips amount for operator. Returns False when the save was rolled back.
         ''' </summary>
-        Private Sub SaveTipsForOperator(ByVal operatorID As Integer)
+        Private Function SaveTipsForOperator(ByVal operatorID As Integer) As Boolean
             Dim query As String
             Dim reader As IDataReader
 
@@ -242,11 +242,13 @@ Namespace Operations
                 ' Nothing is committed until every group is posted. Any failure undoes all
                 ' inserted rows.
                 dbApplication.CommitTransaction()
+                Return True
             Catch ex As Exception
                 dbApplication.RollBackTransaction()
                 ErrorReport.ShowError(ex, "GetTipsByOperator.SaveTipsForOperator", "")
+                Return False
             End Try
-        End Sub 'end SaveTipsForOperator
+        End Function 'end SaveTipsForOperator
 
         ''' <summary>
         ''' print cash order
