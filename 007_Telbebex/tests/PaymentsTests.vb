@@ -305,6 +305,24 @@ Public Class PaymentsTests
     End Sub
 
     <Fact>
+    Public Sub BankStatement_PaymentThatMatchesNoDebt_KeepsItsWholeSumRemaining()
+        SaveSale(m_Key, 7.2)
+        Dim statement As String = Path.Combine(m_Folder, "statement.xls")
+        WriteStatement(statement, New Object() {Date.Today.ToString("dd.MM.yyyy"), 5.0, Iban, "Client " & m_Key, "Invoice " & m_Key})
+
+        Dim closer As Timer = CloseMessages(m_Messages)
+        Using form As New PaymentsImportForm(m_Database, m_Config)
+            form.Show()
+            Find(Of TextBox)(form, "tbImportFile").Text = statement
+            Find(Of ComboBox)(form, "cmbBankName").SelectedIndex = 0
+            Find(Of Button)(form, "btnNext").PerformClick()
+            Dim payment As ExternalPayment = CType(Find(Of DataGridView)(form, "dgvPaymentsPreview").Rows(0).DataBoundItem, ExternalPayment)
+            Assert.Equal(5.0, payment.PaidBalance, 6)
+        End Using
+        closer.Dispose()
+    End Sub
+
+    <Fact>
     Public Sub BankPaymentsImport_FromThePaymentsMenu_IsClosedByCancel()
         Using main As MainForm = TestData.OpenMainWindow(m_UserID)
             Dim payments As ToolStripMenuItem = main.MainMenuStrip.Items.OfType(Of ToolStripMenuItem)().First(Function(menu) menu.Text = "P&ayments")

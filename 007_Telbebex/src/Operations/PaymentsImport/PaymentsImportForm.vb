@@ -719,7 +719,7 @@ Public Class PaymentsImportForm
                                                            .CompanyExt = company, _
                                                            .PaidTotal = paidTotal, _
                                                            .PaymentDate = payDate, _
-                                                           .PaidBalance = 0, _
+                                                           .PaidBalance = paidTotal, _
                                                            .Description = Description, _
                                                            .PossibleGroups = New List(Of String)})
           rowNumber += 1
