@@ -305,6 +305,28 @@ Public Class PaymentsTests
     End Sub
 
     <Fact>
+    Public Sub BankStatement_PaymentOfTwoDebtsWithCents_PaysBoth()
+        ' 1.10 + 2.20 comes out a hair above 3.30 in floating point.
+        SaveSale(m_Key, 1.1)
+        SaveSale(m_Key + 1, 2.2)
+        Dim statement As String = Path.Combine(m_Folder, "statement.xls")
+        WriteStatement(statement, New Object() {Date.Today.ToString("dd.MM.yyyy"), 3.3, Iban, "Client " & m_Key, "Invoices"})
+
+        Dim closer As Timer = CloseMessages(m_Messages)
+        Using form As New PaymentsImportForm(m_Database, m_Config)
+            form.Show()
+            Find(Of TextBox)(form, "tbImportFile").Text = statement
+            Find(Of ComboBox)(form, "cmbBankName").SelectedIndex = 0
+            Find(Of Button)(form, "btnNext").PerformClick()
+            Find(Of Button)(form, "btnFinish").PerformClick()
+        End Using
+        closer.Dispose()
+
+        Assert.Equal(0, Due(m_Key), 6)
+        Assert.Equal(0, Due(m_Key + 1), 6)
+    End Sub
+
+    <Fact>
     Public Sub BankStatement_PaymentThatMatchesNoDebt_KeepsItsWholeSumRemaining()
         SaveSale(m_Key, 7.2)
         Dim statement As String = Path.Combine(m_Folder, "statement.xls")

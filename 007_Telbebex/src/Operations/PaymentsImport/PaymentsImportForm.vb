@@ -848,7 +848,7 @@ Public Class PaymentsImportForm
                 ' Only combinations whose total does not exceed the payment are kept; the exact
                 ' match is tested later. Only the j side is compared with the payment date, and
                 ' the combined entry takes row i's date.
-                If paymentsSum(i) + paymentsSum(j) <= externalPayments(h).PaidTotal Then
+                If MIRound(paymentsSum(i) + paymentsSum(j), 2) <= externalPayments(h).PaidTotal Then
                   'Next line is append new line and rewrite it to arrays.
                   If ids2Lines(j) < i + 1 Then
                     ' ids2Lines holds 0 for an original row, so original rows always pass. For an
@@ -863,7 +863,7 @@ Public Class PaymentsImportForm
                     paymentsPartners(UBound(paymentsPartners, 1)) = paymentsPartners(i)
                     ' All arrays grow by one in lockstep, so the UBound of paymentsPartners is
                     ' also the new slot in the other arrays. paymentsAcct is not extended.
-                    paymentsSum(UBound(paymentsPartners, 1)) = paymentsSum(i) + paymentsSum(j) 'Recalculate sum
+                    paymentsSum(UBound(paymentsPartners, 1)) = MIRound(paymentsSum(i) + paymentsSum(j), 2) 'Recalculate sum
                     rowIDs(UBound(paymentsPartners, 1)) = rowIDs(i) & ";" & rowIDs(j)
                     docDate(UBound(docDate, 1)) = docDate(i)
                     ids2Lines(UBound(paymentsPartners, 1)) = j
@@ -877,8 +877,8 @@ Public Class PaymentsImportForm
 
       For i = 0 To UBound(rowIDs, 1)
         If paymentsPartners(i) = externalPayments(h).PartnerID Then
-          ' Sums must equal PaidTotal exactly as Doubles; near matches are not offered as groups.
-          If paymentsSum(i) = externalPayments(h).PaidTotal Then
+          ' Sums, rounded to cents, must equal PaidTotal; near matches are not offered as groups.
+          If MIRound(paymentsSum(i), 2) = externalPayments(h).PaidTotal Then
             If docDate(i) <= externalPayments(h).PaymentDate Then
               grp.Add(rowIDs(i))
             End If
@@ -1319,14 +1319,14 @@ Public Class PaymentsImportForm
           End If
         End If
 
-        ' PaidBalance is recomputed from PaidTotal for the chosen group. Because group sums equal
-        ' PaidTotal, a marked payment ends at 0 and FindAndMarkGroup passes it over. Example:
+        ' PaidBalance is recomputed from PaidTotal for the chosen group, in cents. Because group sums
+        ' equal PaidTotal, a marked payment ends at 0 and FindAndMarkGroup passes it over. Example:
         ' 100.00 − 30.00 − 70.00 = 0.
         payment.PaidBalance = payment.PaidTotal
         For Each sSplit As String In checkLines 'Mark group
           dtPaymentMatrix.Rows(CInt(sSplit))("Marked") = True
           dtPaymentMatrix.Rows(CInt(sSplit))("Value") = True
-          payment.PaidBalance -= CDbl(dtPaymentMatrix.Rows(CInt(sSplit))("Sum"))
+          payment.PaidBalance = MIRound(payment.PaidBalance - CDbl(dtPaymentMatrix.Rows(CInt(sSplit))("Sum")), 2)
           dtPaymentMatrix.Rows(CInt(sSplit))("Paid") = CDbl(dtPaymentMatrix.Rows(CInt(sSplit))("Sum"))
           ' Paid was just set to Sum, so this always yields FullPayment here.
           dtPaymentMatrix.Rows(CInt(sSplit))("PaymentSize") = IIf(CDbl(dtPaymentMatrix.Rows(CInt(sSplit))("Sum")) = CDbl(dtPaymentMatrix.Rows(CInt(sSplit))("Paid")), EPaymentSize.FullPayment, EPaymentSize.PartialPayment)
