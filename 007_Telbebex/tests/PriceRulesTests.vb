@@ -153,6 +153,17 @@ Public Class PriceRulesTests
     End Sub
 
     <Fact>
+    Public Sub Interpreter_PriceFormula_SubtractingAnIntegerDivision()
+        Dim parameter As New PriceRuleParameter()
+        parameter.Goods.Add(Row(0, 1, 1, 10.0))
+        Dim interpreter As New PRInterpretator(parameter, New ArrayList From {Rule("Minus half of seven", "IF (good>=1) THEN price = price - 7 \ 2")})
+
+        interpreter.GetResult()
+
+        Assert.Equal(7.0, CType(interpreter.Parameter.Goods(0), TRowData).Price, 6)
+    End Sub
+
+    <Fact>
     Public Sub Interpreter_PriceFormula_OfTheGlobalSum()
         Dim parameter As New PriceRuleParameter()
         parameter.Goods.Add(Row(0, 1, 2, 5.0))

@@ -102,7 +102,7 @@ Public Class Calculator
         While InStr(expr, "!") Or InStr(expr, "*") Or InStr(expr, "/") Or InStr(expr, "^") _
               Or InStr(expr, "+") Or InStr(expr, "-") Or InStr(expr, "\") Or InStr(expr, "%")
             Cycles += 1
-            ' Each cycle resolves exactly one operator. The fixed order is !, ^, /, *, +, -, \, %.
+            ' Each cycle resolves exactly one operator. The fixed order is !, ^, /, *, \, %, +, -.
             If InStr(expr, "!") Then
                 reducedExpr = solveFor("!", expr)
             ElseIf InStr(expr, "^") Then
@@ -111,14 +111,14 @@ Public Class Calculator
                 reducedExpr = solveFor("/", expr)
             ElseIf InStr(expr, "*") Then
                 reducedExpr = solveFor("*", expr)
-            ElseIf InStr(expr, "+") Then
-                reducedExpr = solveFor("+", expr)
-            ElseIf InStr(expr, "-") Then
-                reducedExpr = solveFor("-", expr)
             ElseIf InStr(expr, "\") Then
                 reducedExpr = solveFor("\", expr)
             ElseIf InStr(expr, "%") Then
                 reducedExpr = solveFor("%", expr)
+            ElseIf InStr(expr, "+") Then
+                reducedExpr = solveFor("+", expr)
+            ElseIf InStr(expr, "-") Then
+                reducedExpr = solveFor("-", expr)
             End If
             ' solveFor returns empty when only a signed number such as "-5" is left. Without this
             ' exit, the "-" would keep the loop running until the operation limit throws.
