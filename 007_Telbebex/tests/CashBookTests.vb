@@ -122,6 +122,22 @@ Public Class CashBookTests
     End Sub
 
     <Fact>
+    Public Sub Tips_TakenOut_WithPrintingSetToNever_PrintNoCashOrder()
+        m_Database.ExecuteNonQuery("INSERT INTO paymenttypes (Name, PaymentMethod) VALUES (?, ?)", "Tip " & m_Key, CInt(TPaymentType.Cash) + 1)
+        m_Database.ExecuteNonQuery("INSERT INTO payments (Acct, OperType, PartnerID, Qtty, Mode, [Sign], [Date], EndDate, UserID, ObjectID, Type, TransactionNumber) VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?)",
+                                   m_Key, CInt(TOperType.otCashOrder), 1, 30.0, 1, 1, Date.Today, Date.Today, m_UserID, m_ObjectID,
+                                   CInt(m_Database.ExecuteScalar("SELECT ID FROM paymenttypes WHERE Name = ?", "Tip " & m_Key)), "T15")
+        ' The cash order's data is made only to print it; making it shows its status text.
+        Dim statuses As New List(Of String)
+        Common.Delegates.SetMDIStatus = Sub(text As String) statuses.Add(text)
+        Using closer As Timer = CloseMessages(m_Messages), form As New GetTipsByOperatorForm(m_Database, m_Database, m_Config)
+            form.Show()
+            Find(Of Button)(form, "btnGetTip").PerformClick()
+        End Using
+        Assert.Empty(statuses)
+    End Sub
+
+    <Fact>
     Public Sub Tips_WhoseCashBookEntryIsRefused_KeepTheWindowOpen()
         m_Database.ExecuteNonQuery("INSERT INTO paymenttypes (Name, PaymentMethod) VALUES (?, ?)", "Tip " & m_Key, CInt(TPaymentType.Cash) + 1)
         m_Database.ExecuteNonQuery("INSERT INTO payments (Acct, OperType, PartnerID, Qtty, Mode, [Sign], [Date], EndDate, UserID, ObjectID, Type, TransactionNumber) VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?)",

@@ -258,9 +258,9 @@ Namespace Operations
                 Dim ds As DataSet
                 Dim selectedAction As PrintAction = config.GetPrintAction(False, Dictionary.GetResource("strWarning"), dbApplication, False)
 
-                ' Only a real print continues. None and PrintPreview end here without printing.
+                ' Only a real print continues. None, PrintPreview and DontPrint end here without printing.
                 Select Case selectedAction
-                    Case PrintAction.None, PrintAction.Preview
+                    Case PrintAction.None, PrintAction.Preview, PrintAction.DontPrint
                         Return
                     Case Else
                 End Select
