@@ -320,12 +320,21 @@ Public Class DeliveryCalculator
 
         ' The chosen value must match an item value in WEIGHT. Weights up to 0.5 pick "0.5";
         ' others round up to whole kilograms, so 2.3 becomes "3". Band lists hold only band upper
-        ' bounds such as "5" or "20".
+        ' bounds such as "5" or "20", so there the first item at or above the weight is taken: 6
+        ' picks "20". A weight above the list's last item matches no item.
+        Dim weightValue As String
         If (Details.CalculatedWeight <= 0.5) Then
-            WEIGHT.SelectedValue = "0.5"
+            weightValue = "0.5"
         Else
-            WEIGHT.SelectedValue = CStr(CInt(Math.Ceiling(Details.CalculatedWeight)))
+            weightValue = CStr(CInt(Math.Ceiling(Details.CalculatedWeight)))
         End If
+        For Each item As ListItem In WEIGHT.Items
+            If CDbl(item.Value) >= Details.CalculatedWeight Then
+                weightValue = item.Value
+                Exit For
+            End If
+        Next
+        WEIGHT.SelectedValue = weightValue
 
         VAL.Value = Format(Details.CalculatedPrice, "0.00")
     End Sub

@@ -358,6 +358,27 @@ Public Class WebStoreTests
     End Sub
 
     <Fact>
+    Public Sub DeliveryCalculatorPricesTheCityServiceByTheWeightsBand()
+        Dim group As Integer = m_store.AddGroup("Bundle")
+        Dim id As Integer = m_store.AddGood("Bundle", group, 10, 5)
+        m_store.Db.ExecuteNonQuery("UPDATE goods SET Ratio = 3 WHERE ID = ?", id)
+        ' Two pieces of 3 kg: 6 kg in the cart.
+        Dim visit As Visit = CustomerWithCart("Bundle Buyer", "9 Main St", "b" & m_store.RunTag, group)
+        visit.Get("/Store/order.aspx")
+        visit.Get("/Store/DeliveryCalculator.aspx")
+        Dim submit As String = Regex.Match(visit.Html, "__doPostBack\(&#39;([^&]*Submit\$mainButton)&#39;").Groups(1).Value
+
+        ' The city service lists weight bands; 6 kg falls in the 6 - 20 kg band: 3.50 and 0.30 a kilogram of 20.
+        visit.Post("/Store/DeliveryCalculator.aspx", New Dictionary(Of String, String) From {
+                   {visit.FieldName("$RCPT"), "56784"}, {visit.FieldName("$SERVICE"), "9"},
+                   {"__EVENTTARGET", visit.FieldName("$SERVICE")}, {"__EVENTARGUMENT", ""}})
+        visit.Post("/Store/DeliveryCalculator.aspx", New Dictionary(Of String, String) From {
+                   {visit.FieldName("$RCPT"), "56784"}, {visit.FieldName("$SERVICE"), "9"},
+                   {"__EVENTTARGET", submit}, {"__EVENTARGUMENT", ""}})
+        Assert.Contains("Price: 9.50 лв.", visit.Html)
+    End Sub
+
+    <Fact>
     Public Sub DeliveryPriceStaysInTheOrdersTotalAndGoesIntoItsMail()
         Dim group As Integer = m_store.AddGroup("Crates")
         m_store.AddGood("Crate", group, 10, 5)
