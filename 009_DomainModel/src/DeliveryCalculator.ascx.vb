@@ -291,6 +291,7 @@ Public Class DeliveryCalculator
                 WEIGHT.DataSource = GetWeight(MAX_WEIGHT_STANDARD_PACKAGE)
                 WEIGHT.DataTextField = "key"
                 WEIGHT.DataValueField = "value"
+                WEIGHT.DataBind()
 
                 lblVOLUME.Visible = False
                 VOLUME.Visible = False
@@ -301,6 +302,7 @@ Public Class DeliveryCalculator
                 WEIGHT.DataSource = GetWeight(MAX_WEIGHT_STANDARD_PACKAGE)
                 WEIGHT.DataTextField = "key"
                 WEIGHT.DataValueField = "value"
+                WEIGHT.DataBind()
 
                 lblVOLUME.Visible = False
                 VOLUME.Visible = False

@@ -379,6 +379,28 @@ Public Class WebStoreTests
     End Sub
 
     <Fact>
+    Public Sub DeliveryCalculatorListsKilogramsAgainAfterTheCityService()
+        Dim group As Integer = m_store.AddGroup("Sack")
+        Dim id As Integer = m_store.AddGood("Sack", group, 10, 5)
+        m_store.Db.ExecuteNonQuery("UPDATE goods SET Ratio = 3 WHERE ID = ?", id)
+        Dim visit As Visit = CustomerWithCart("Sack Buyer", "11 Main St", "s" & m_store.RunTag, group)
+        visit.Get("/Store/order.aspx")
+        visit.Get("/Store/DeliveryCalculator.aspx")
+        Dim submit As String = Regex.Match(visit.Html, "__doPostBack\(&#39;([^&]*Submit\$mainButton)&#39;").Groups(1).Value
+
+        ' The city service's bands, then the standard service again: its 6 kg, not the band's 20, costs 4.80 and 0.60 a kilogram.
+        For Each service As String In {"9", "2"}
+            visit.Post("/Store/DeliveryCalculator.aspx", New Dictionary(Of String, String) From {
+                       {visit.FieldName("$RCPT"), "56784"}, {visit.FieldName("$SERVICE"), service},
+                       {"__EVENTTARGET", visit.FieldName("$SERVICE")}, {"__EVENTARGUMENT", ""}})
+        Next
+        visit.Post("/Store/DeliveryCalculator.aspx", New Dictionary(Of String, String) From {
+                   {visit.FieldName("$RCPT"), "56784"}, {visit.FieldName("$SERVICE"), "2"},
+                   {"__EVENTTARGET", submit}, {"__EVENTARGUMENT", ""}})
+        Assert.Contains("Price: 8.40 лв.", visit.Html)
+    End Sub
+
+    <Fact>
     Public Sub DeliveryPriceStaysInTheOrdersTotalAndGoesIntoItsMail()
         Dim group As Integer = m_store.AddGroup("Crates")
         m_store.AddGood("Crate", group, 10, 5)
