@@ -251,6 +251,27 @@ Public Class WebStoreTests
     End Sub
 
     <Fact>
+    Public Sub BannersSavedAfterOneThatFailedShowToVisitors()
+        m_store.NewRequest()
+        Dim banners As New PageModel.Banners(m_store.Db)
+        ' An advertiser's address longer than its column's 255 characters: that banner is not saved.
+        Assert.False(banners.CreateBanner(m_store.Db, New PageModel.Banner With {
+                     .Url = "http://example.com/?ref=" & New String("a"c, 300), .ImageUrl = "~/Store/images/banners/long.png",
+                     .Description = "Long", .Impressions = 1, .Company = "Shop", .ContactPerson = "Ann", .Telephone = "555",
+                     .Address = "Street", .Email = "ann@example.com", .ExpiredDate = Date.Now.AddDays(10), .Position = 1}))
+        Dim ids As Integer() = SaveBanners(banners)
+        Try
+            Dim visit As New Visit(m_store.BaseUrl)
+            visit.Get("/ClearCache.aspx")
+            visit.Get("/Store/Default.aspx")
+            Assert.Contains("/Store/images/banners/left" & m_store.RunTag & ".png", visit.Html)
+        Finally
+            banners.DeleteBanner(m_store.Db, ids(0))
+            banners.DeleteBanner(m_store.Db, ids(1))
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub VisitorsAtOnceGetTheirBannersAndVisitorsOneAfterAnotherLeaveNoConnectionOpen()
         m_store.NewRequest()
         Dim banners As New PageModel.Banners(m_store.Db)

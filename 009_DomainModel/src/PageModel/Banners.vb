@@ -132,6 +132,7 @@ Namespace PageModel
             Catch ex As Exception
                 result = False
                 ErrorReport.LogErrorEx(ex, "Banners.CreateBanner")
+                db.RollBackTransaction()
             End Try
 
             If affectedRows <> 2 Then result = False
