@@ -14,11 +14,6 @@ namespace DrateVan.Models.Configuration
     /// </summary>
     public abstract class KeyValueEntity
     {
-        /// <summary>
-        /// One static data context is shared by every instance and thread, so tracked rows persist
-        /// between calls.
-        /// </summary>
-        private static ECommerceProDataContext settingsContext = new ECommerceProDataContext();
         protected Boolean _loaded;
 
         /// <summary>
@@ -28,6 +23,9 @@ namespace DrateVan.Models.Configuration
         /// </summary>
         public virtual void Load()
         {
+            // A data context of its own for each call, as the repositories have: requests do not
+            // share one, and each call reads the rows as they are now.
+            var settingsContext = new ECommerceProDataContext();
             // This changes the current thread's culture object itself, so later formatting on the
             // thread also uses dot separators and dd.MM.yyyy dates.
             CultureInfo cultureInfo = Thread.CurrentThread.CurrentCulture;
@@ -65,6 +63,7 @@ namespace DrateVan.Models.Configuration
         /// </summary>
         public virtual void Save()
         {
+            var settingsContext = new ECommerceProDataContext();
             PropertyInfo[] props = GetType().GetProperties();
             for (int index = 0; index < props.Length; ++index)
             {
