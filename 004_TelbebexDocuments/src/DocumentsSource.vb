@@ -537,10 +537,9 @@ Public Class DocumentsSource
         ' becomes 12.
         Return String.Format("ROUND(g.{1} * {2}, {3})", targetPrice, sourcePrice, 1 + revaluationValue / 100, config.DecimalPlacesPrice)
       Case ArithmeticOperators.aoPercentageDecrease
-        ' aoPercentageDecrease uses the same factor, 1 + value / 100, so the sign of
-        ' revaluationValue sets the direction. A value of -20 gives a factor of 0.8, and 10
-        ' becomes 8.
-        Return String.Format("ROUND(g.{1} * {2}, {3})", targetPrice, sourcePrice, 1 + revaluationValue / 100, config.DecimalPlacesPrice)
+        ' aoPercentageDecrease multiplies by 1 - value / 100, as the program's DiscountPercent
+        ' revaluation does. A value of 20 gives a factor of 0.8, and 10 becomes 8.
+        Return String.Format("ROUND(g.{1} * {2}, {3})", targetPrice, sourcePrice, 1 - revaluationValue / 100, config.DecimalPlacesPrice)
       Case Else
         ' In release builds the assert does nothing. The empty expression then makes the query
         ' fail, and the caller's Catch returns an empty DataSet.

@@ -60,4 +60,28 @@ Public Class DocumentsSourceTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub GetRevaluationPrintDataSet_PercentageDecreaseLowersThePrice()
+        Using db As Database = OpenDatabase()
+            Dim n As Integer = UniqueNumber()
+            Try
+                db.ExecuteNonQuery("INSERT INTO users (ID, Code, Name, Name2) VALUES (?, ?, ?, ?)", n, "U", "Operator", "Operator")
+                db.ExecuteNonQuery("INSERT INTO vatgroups (ID, Code, Name, VATValue) VALUES (?, ?, ?, ?)", n, "B", "B", 20)
+                db.ExecuteNonQuery("INSERT INTO goods (ID, Code, Name, Name2, Measure1, TaxGroup, PriceOut2) VALUES (?, ?, ?, ?, ?, ?, ?)", n, "G1", "Apples", "Apples", "kg", n, 10)
+                db.ExecuteNonQuery("INSERT INTO store (ObjectID, GoodID, Qtty, Price) VALUES (1, ?, 3, 1)", n)
+
+                ' 20% off the retail price of 10 gives 8, as the program's own DiscountPercent revaluation does.
+                Dim data As DataSet = New DocumentsSource(db, New Configuration() With {.ActiveUserID = n}).GetRevaluationPrintDataSet(
+                    "PriceOut2", "PriceOut2", Telbebex.Documents.ArithmeticOperators.aoPercentageDecrease, 20, New TGroupResult(), False, n)
+
+                Assert.Equal(8.0, CDbl(data.Tables("ItemPrices").Rows(0)("OldSelectedPrice")), 2)
+            Finally
+                db.ExecuteNonQuery("DELETE FROM store WHERE GoodID = ?", n)
+                For Each table As String In New String() {"goods", "vatgroups", "users"}
+                    db.ExecuteNonQuery("DELETE FROM " & table & " WHERE ID = ?", n)
+                Next
+            End Try
+        End Using
+    End Sub
+
 End Class
