@@ -298,6 +298,7 @@ Public Class DeliveryCalculator
 
                 lblPAL.Visible = False
                 chkPAL.Visible = False
+                chkPAL.Checked = False
             Case "3"
                 WEIGHT.DataSource = GetWeight(MAX_WEIGHT_STANDARD_PACKAGE)
                 WEIGHT.DataTextField = "key"
@@ -309,6 +310,7 @@ Public Class DeliveryCalculator
 
                 lblPAL.Visible = False
                 chkPAL.Visible = False
+                chkPAL.Checked = False
 
         End Select
 

@@ -422,6 +422,30 @@ Public Class WebStoreTests
     End Sub
 
     <Fact>
+    Public Sub DeliveryCalculatorLeavesThePalletsOfTheCargoServiceOffTheStandardOne()
+        Dim group As Integer = m_store.AddGroup("Drum")
+        Dim id As Integer = m_store.AddGood("Drum", group, 10, 5)
+        m_store.Db.ExecuteNonQuery("UPDATE goods SET Ratio = 3 WHERE ID = ?", id)
+        Dim visit As Visit = CustomerWithCart("Drum Buyer", "13 Main St", "m" & m_store.RunTag, group)
+        visit.Get("/Store/order.aspx")
+        visit.Get("/Store/DeliveryCalculator.aspx")
+        Dim submit As String = Regex.Match(visit.Html, "__doPostBack\(&#39;([^&]*Submit\$mainButton)&#39;").Groups(1).Value
+        Dim service As String = visit.FieldName("$SERVICE")
+
+        ' Cargo with pallets, then the standard service: its 6 kg, without pallets, costs 4.80 and 0.60 a kilogram.
+        visit.Post("/Store/DeliveryCalculator.aspx", New Dictionary(Of String, String) From {
+                   {visit.FieldName("$RCPT"), "56784"}, {service, "4"}, {"__EVENTTARGET", service}, {"__EVENTARGUMENT", ""}})
+        Dim pallets As String = visit.FieldName("$chkPAL")
+        visit.Post("/Store/DeliveryCalculator.aspx", New Dictionary(Of String, String) From {
+                   {visit.FieldName("$RCPT"), "56784"}, {service, "4"}, {pallets, "on"}, {"__EVENTTARGET", pallets}, {"__EVENTARGUMENT", ""}})
+        visit.Post("/Store/DeliveryCalculator.aspx", New Dictionary(Of String, String) From {
+                   {visit.FieldName("$RCPT"), "56784"}, {service, "2"}, {pallets, "on"}, {"__EVENTTARGET", service}, {"__EVENTARGUMENT", ""}})
+        visit.Post("/Store/DeliveryCalculator.aspx", New Dictionary(Of String, String) From {
+                   {visit.FieldName("$RCPT"), "56784"}, {service, "2"}, {"__EVENTTARGET", submit}, {"__EVENTARGUMENT", ""}})
+        Assert.Contains("Price: 8.40 лв.", visit.Html)
+    End Sub
+
+    <Fact>
     Public Sub DeliveryPriceStaysInTheOrdersTotalAndGoesIntoItsMail()
         Dim group As Integer = m_store.AddGroup("Crates")
         m_store.AddGood("Crate", group, 10, 5)
