@@ -98,4 +98,10 @@ Public Class DeviceManagerTests
         Assert.Equal(12.5, CDbl(m_Database.ExecuteScalar("SELECT Profit FROM cashbook WHERE UserID = ? AND Sign = 1", m_UserID)), 6)
     End Sub
 
+    <Fact>
+    Public Sub SerialNumber_OfThePrintServerSource_IsNone()
+        Dim config As New Configuration() With {.ActiveUserID = m_UserID, .FPPrintSource = Configuration.TPrintReceiptSource.PrintToFPServerOld}
+        Assert.Null(New WarehousePro.FiscalPrinterController(m_Database, config).GetFPSerialNumber())
+    End Sub
+
 End Class

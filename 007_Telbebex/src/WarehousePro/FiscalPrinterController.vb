@@ -574,7 +574,7 @@ Public Class FiscalPrinterController
 
 
         ' Uses the same two back ends as PrintReport. A fresh one is created and disposed for each
-        ' read.
+        ' read. Other sources give Nothing, as for a printer that does not answer.
         Select Case m_config.FPPrintSource
             Case Setup.Configuration.TPrintReceiptSource.PrintToDeviceManager
                 PrintReceiptObject = New PrintToDeviceManager(m_dbApplication, m_config)
@@ -584,8 +584,10 @@ Public Class FiscalPrinterController
                 PrintReceiptObject = Nothing
         End Select
 
-        serialNumber = PrintReceiptObject.GetFPSerial()
-        PrintReceiptObject.Dispose()
+        If Not PrintReceiptObject Is Nothing Then
+            serialNumber = PrintReceiptObject.GetFPSerial()
+            PrintReceiptObject.Dispose()
+        End If
 
         Return serialNumber
     End Function
