@@ -104,4 +104,18 @@ Public Class DeviceManagerTests
         Assert.Null(New WarehousePro.FiscalPrinterController(m_Database, config).GetFPSerialNumber())
     End Sub
 
+    <Fact>
+    Public Sub PayIn_OnAPrinterThatDoesNotStart_ShowsItsErrorAndPrintsNothing()
+        ' The journal folder is taken by a file, so the fiscal printer cannot start.
+        Dim taken As String = Path.Combine(m_Folder, "taken")
+        File.WriteAllText(taken, String.Empty)
+        Environment.SetEnvironmentVariable("TELBEBEX_DEVICES_DIR", taken)
+        Dim messages As New List(Of String)
+        Dim config As New Configuration() With {.ActiveUserID = m_UserID, .FPPrintSource = Configuration.TPrintReceiptSource.PrintToDeviceManager}
+        Using DocumentsTestData.CloseMessages(messages)
+            Call New WarehousePro.FiscalPrinterController(m_Database, config).PayInOut(5, True)
+        End Using
+        Assert.Single(messages)
+    End Sub
+
 End Class

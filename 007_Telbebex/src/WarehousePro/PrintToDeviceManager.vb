@@ -25,7 +25,8 @@ Public Class PrintToDeviceManager
     m_dbApp = dbApp
 
     ' Failures are shown to the user, not thrown, so the object is still created. Any field
-    ' assigned after the failing step stays Nothing.
+    ' assigned after the failing step stays Nothing, and the members below then print nothing
+    ' (a receipt returns False).
     Try
       m_Wrapper = New HardwareWrapper(dbApp, currentConfig)
       ' The fiscal printer is initialised before the device manager is built for the configured
@@ -41,6 +42,7 @@ Public Class PrintToDeviceManager
 #Region "PrintReceipt"
   Public Overrides Function PrintReceipt(receipt As CashReceipt, ecrData As ECRReceipt, Optional ByVal dontPrintReceipt As Boolean = False) As Boolean
 
+    If m_Wrapper Is Nothing Then Return False
     ' The wrapper is handed the current Message before every print.
     m_Wrapper.Message = Message
     Dim printingResult As PrintResult = m_Wrapper.PrintReceipt(receipt, ecrData, dontPrintReceipt)
@@ -65,6 +67,7 @@ Public Class PrintToDeviceManager
 
   Public Overrides Function PrintPartialReceipt(receipt As CashReceipt, ecrData As ECRReceipt, ByVal isLastPayment As Boolean) As Boolean
 
+    If m_Wrapper Is Nothing Then Return False
     m_Wrapper.Message = Message
     Dim printingResult As PrintResult = m_Wrapper.PrintPartialReceipt(receipt, ecrData, isLastPayment)
 
@@ -95,34 +98,37 @@ Public Class PrintToDeviceManager
   End Function
 
   Public Function IsKKMToolDriver() As Boolean
-    Return m_Wrapper.IsKKMToolDriver()
+    Return m_Wrapper IsNot Nothing AndAlso m_Wrapper.IsKKMToolDriver()
   End Function
 
   Public Function IsMerckuryDriver() As Boolean
-    Return m_Wrapper.IsMerckuryDriver()
+    Return m_Wrapper IsNot Nothing AndAlso m_Wrapper.IsMerckuryDriver()
   End Function
 
   Public Function IsPrintServerDriver() As Boolean
-    Return m_Wrapper.IsPrintServerDriver()
+    Return m_Wrapper IsNot Nothing AndAlso m_Wrapper.IsPrintServerDriver()
   End Function
 
   Public Overrides Function IsConnected() As Boolean
-    Return m_Wrapper.IsConnectedFP()
+    Return m_Wrapper IsNot Nothing AndAlso m_Wrapper.IsConnectedFP()
   End Function
 
   Public Overrides Function GetFPSerial() As String
+    If m_Wrapper Is Nothing Then Return Nothing
     Return m_Wrapper.GetFPSerial()
   End Function
 
   Public Overrides Function GetFiscalMemory() As String
+    If m_Wrapper Is Nothing Then Return Nothing
     Return m_Wrapper.GetFiscalMemory()
   End Function
 
 #Region "Method PrintReport()"
   Public Overrides Sub ExecuteReport(ByVal reportType As CommonEnums.TReports, ByVal from As String, ByVal [to] As String)
 
-    ' There is no early return, so after the reprint the code still looks up the operator and
-    ' calls PrintReport with the same type.
+    If printManager Is Nothing Then Return
+    ' There is no return after the reprint, so the code still looks up the operator and calls
+    ' PrintReport with the same type.
     If reportType = CommonEnums.TReports.LastReceiptDuplicate Then
       printManager.PrintAgainLastReceipt()
     End If
@@ -147,12 +153,14 @@ Public Class PrintToDeviceManager
 
 #Region "Method PrintPayIn()"
   Public Overrides Sub ExecutePayIn(ByVal sum As Double)
+    If printManager Is Nothing Then Return
     printManager.PayIn(sum)
   End Sub
 #End Region
 
 #Region "Method PrintPayOut()"
   Public Overrides Sub ExecutePayOut(ByVal sum As Double)
+    If printManager Is Nothing Then Return
     printManager.PayOut(sum)
   End Sub
 #End Region
@@ -162,7 +170,7 @@ Public Class PrintToDeviceManager
     ' Only the wrapper is released here; the base call runs either way.
     If Not disposedValue Then
       If disposing Then
-        m_Wrapper.Dispose()
+        If m_Wrapper IsNot Nothing Then m_Wrapper.Dispose()
         m_Wrapper = Nothing
       End If
     End If
