@@ -346,6 +346,30 @@ Public Class ImportExportTests
     End Sub
 
     <Fact>
+    Public Sub AuditorFile_OfPricesWithoutVAT_HasTheVATOfTheOrder()
+        ' 3 cakes sold today at 4.00 and 0.80 VAT each, the prices kept without VAT.
+        Dim ids As Integer() = AddNomenclatures(m_Database)
+        Dim cake As Integer = AddGood(m_Database, "C", "Cake " & m_Key, 2)
+        m_Database.ExecuteNonQuery("INSERT INTO operations (OperType, Acct, GoodID, PartnerID, ObjectID, OperatorID, Qtty, Sign, PriceIn, PriceOut, VATOut, CurrencyID, LotID, [Date], UserID, UserRealTime) " &
+                                   "VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?)", CInt(TOperType.Sale), m_Key, cake, ids(1), ids(0), ids(2), 3, -1, 2, 4, 0.8, 1, 1, Today, ids(2), Now)
+        Dim file As String = Path.Combine(m_Folder, "auditor.xml")
+
+        Using answers As Timer = DocumentsTestData.Answer("Yes", m_Messages), chooser As Timer = ChooseFile(file)
+            Using form As New ImportExportOperations(m_Database, New Configuration() With {.ActiveUserID = ids(2), .Country = TCountry.Bulgaria, .VATPrice = False}, "Tester")
+                form.Show()
+                ShowPage(form, 5)
+                Part(Of TextBox)(form, "tbAuditorExportObject").Text = "Store " & m_Key
+                Part(Of TextBox)(form, "tbAuditorExportDateFrom").Text = Today.ToString("d")
+                Part(Of TextBox)(form, "tbAuditorExportDateTo").Text = Today.ToString("d")
+                Part(Of Button)(form, "btnAuditorExport").PerformClick()
+            End Using
+        End Using
+
+        Dim order As System.Xml.Linq.XElement = Assert.Single(System.Xml.Linq.XDocument.Load(file).Root.Element("order").Elements("orderenum"))
+        Assert.Equal({"2.40", "14.40"}, {order.Element("ord_vat").Value, order.Element("ord_total2").Value})
+    End Sub
+
+    <Fact>
     Public Sub SaleMadeOnMWPLight_IsImportedOnItsDayWithItsAmountDueAndItsPayment()
         ' A sale made on the device at 14:32:10: 2 x nails at 3.00 and 0.60 VAT, paid 7.20, in a transfer file of the
         ' exchange folder (the application data folder, here the test's own).

@@ -231,11 +231,13 @@ Partial Public Class ImportExportOperations
                         DiscountPercent = CDec(CommonModule.MIRound((((PriceOutValue) / (1 - (DiscountValue / 100))) - (PriceOutValue)), 2))  ''discount with vat dds
                     End If
                     orderField.OrderDiscount = (CDec(orderField.OrderDiscount) + CDec(CommonModule.MIRound(CDbl(row.Item("qtty")), 2)) * DiscountPercent).ToString("F2")
-                    ' This accumulates only when VATPrice is set. Otherwise the added term is
-                    ' zero.
-                    orderField.OrderVat = CDec(CDec(orderField.OrderVat) + CommonModule.MIRound(CDbl(row.Item("qtty")), 2) * CommonModule.MIRound(CDbl(IIf(config.VATPrice, row.Item("vatout"), 0)), 2)).ToString("F2")
+                    ' The VAT of the row, as each article's TotalVat, whether or not priceout
+                    ' carries it.
+                    orderField.OrderVat = CDec(CDec(orderField.OrderVat) + CommonModule.MIRound(CDbl(row.Item("qtty")), 2) * CommonModule.MIRound(CDbl(row.Item("vatout")), 2)).ToString("F2")
 
-                    orderField.OrderTotalVat = CDec(CDec(orderField.OrderTotalVat) + CommonModule.MIRound(CDbl(row.Item("qtty")), 2) * CommonModule.MIRound(CDbl(row.Item("priceout")), 2)).ToString("F2")
+                    ' The total with VAT, as each article's Total: vatout is added when priceout
+                    ' is without it.
+                    orderField.OrderTotalVat = CDec(CDec(orderField.OrderTotalVat) + CommonModule.MIRound(CDbl(row.Item("qtty")), 2) * CommonModule.MIRound(CDbl(row.Item("priceout")) + CDbl(IIf(config.VATPrice, 0, row.Item("vatout"))), 2)).ToString("F2")
 
 
                     orderField.Articles.Add(artField)
