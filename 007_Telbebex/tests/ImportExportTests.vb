@@ -422,10 +422,10 @@ Public Class ImportExportTests
     Private Shared ReadOnly ItemColumns As String()() = {({"4", "A"}), ({"5", "B"}), ({"13", "C"}), ({"16", "D"}), ({"18", "E"})}
 
     ''' <summary>
-    ''' Imports the rows, written from row 2 of the sheet named as the list, in the mode Add: the parameters as the user
+    ''' Imports the rows, written from row 2 of the sheet named as the list, in the mode (Add unless said): the parameters as the user
     ''' types them, first and last row, then each parameter row's column.
     ''' </summary>
-    Private Sub ImportList(ByVal list As String, ByVal rows As Object()(), ByVal columns As String()(), ByVal config As Configuration)
+    Private Sub ImportList(ByVal list As String, ByVal rows As Object()(), ByVal columns As String()(), ByVal config As Configuration, Optional ByVal mode As Integer = 0)
         Dim workbook As String = Path.Combine(m_Folder, list & ".xls")
         Dim book As xlsgen.IXlsWorkbook = New xlsgen.CoXlsEngine().[New](workbook)
         Dim sheet As xlsgen.IXlsWorksheet = book.AddWorksheet(list)
@@ -435,12 +435,13 @@ Public Class ImportExportTests
             Next
         Next
         book.Close()
-        Using messages As Timer = DocumentsTestData.CloseMessages(m_Messages)
+        ' Not to open the file of the entries not imported.
+        Using messages As Timer = DocumentsTestData.Answer("No", m_Messages)
             Using form As New ImportListsForm(m_Database, config)
                 form.Show()
                 Part(Of TextBox)(form, "tbImportFile").Text = workbook
                 Part(Of RadioButton)(form, "rdb" & list).Checked = True
-                Part(Of ComboBox)(form, "cmbImportMode").SelectedIndex = 0
+                Part(Of ComboBox)(form, "cmbImportMode").SelectedIndex = mode
                 Part(Of Button)(form, "btnNext").PerformClick()
                 Dim parameters As DataGridView = Part(Of DataGridView)(form, "dgParams")
                 Assert.Equal(list, CStr(parameters.Rows(0).Cells("Value").Value))
@@ -518,6 +519,15 @@ Public Class ImportExportTests
                    {({"4", "A"}), ({"5", "B"}), ({"12", "C"}), ({"13", "D"}), ({"14", "E"})}, New Configuration() With {.ActiveUserID = 1, .Country = TCountry.Bulgaria})
         Dim partner As DataRow = m_Database.ExecuteDataset("SELECT Bulstat, TaxNo, BankName FROM partners WHERE Code = ?", "P-" & m_Key).Tables(0).Rows(0)
         Assert.Equal({"E" & m_Key, "BG" & m_Key, "Bank " & m_Key}, {partner("Bulstat"), partner("TaxNo"), partner("BankName")})
+    End Sub
+
+    <Fact>
+    Public Sub PartnersList_InTheModeLeavingTheExistingOnes_AddsNoSecondPartnerOfTheCode()
+        ' The partner of code P-key is there; the list names it by its code and company.
+        AddNomenclatures(m_Database)
+        ImportList("Partners", {New Object() {"P-" & m_Key, "Supplier " & m_Key}}, {({"4", "A"}), ({"5", "B"})},
+                   New Configuration() With {.ActiveUserID = 1, .Country = TCountry.Bulgaria}, 2)
+        Assert.Equal(1, CInt(m_Database.ExecuteScalar("SELECT COUNT(*) FROM partners WHERE Code = ?", "P-" & m_Key)))
     End Sub
 
     <Fact>

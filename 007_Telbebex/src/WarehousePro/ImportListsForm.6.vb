@@ -42,9 +42,8 @@ Partial Public Class ImportListsForm
 
         tempImportMode = ImportMode.Add
 
-        ' The existing partner is looked up only in Add or Replace mode. In any other mode,
-        ' partnerID stays 0, no database values are filled in, and Add is returned.
-        If currentImportMode = ImportMode.Add OrElse currentImportMode = ImportMode.Replace Then
+        ' The existing partner is looked up in every mode, so that Ignore can leave it as it is.
+        If currentImportMode = ImportMode.Add OrElse currentImportMode = ImportMode.Replace OrElse currentImportMode = ImportMode.Ignore Then
             Dim BULSTAT As String = String.Empty
             Dim code As String = String.Empty
             Dim name As String = String.Empty

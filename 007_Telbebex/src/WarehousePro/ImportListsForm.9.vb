@@ -25,8 +25,8 @@ Partial Public Class ImportListsForm
     ''' <summary>
     ''' Fills one preview row from sheet row rowNumber. Each field takes the mapped sheet column
     ''' when one is set, else the stored item's value when a match was found, else stays as it is.
-    ''' Returns the mode to apply: ImportMode.Add unless Add or Update mode found an existing item,
-    ''' in which case the current mode is returned.
+    ''' Returns the mode to apply: ImportMode.Add unless an existing item was found, in which case
+    ''' the current mode is returned (Ignore leaves the item out).
     ''' </summary>
     Private Function FillItemsData(ByVal rowNumber As Integer, _
         ByRef drPreview As DataRow) As ImportMode
@@ -39,13 +39,13 @@ Partial Public Class ImportListsForm
         Dim currentImportMode As ImportListsForm.ImportMode
 
         currentImportMode = Me.GetImportMode()
-        ' Reset first so a row without a match never keeps an ID, and so other import modes always
-        ' leave it at 0.
+        ' Reset first so a row without a match never keeps an ID.
         drPreview("NomenclatureID") = 0
         FillItemsData = ImportMode.Add
 
         If currentImportMode = ImportMode.Add _
-            OrElse currentImportMode = ImportMode.Replace Then
+            OrElse currentImportMode = ImportMode.Replace _
+            OrElse currentImportMode = ImportMode.Ignore Then
             Dim barcode As String = String.Empty
             Dim code As String = String.Empty
             Dim name As String = String.Empty
