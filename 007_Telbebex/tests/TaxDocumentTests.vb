@@ -78,6 +78,20 @@ Public Class TaxDocumentTests
     End Sub
 
     <Fact>
+    Public Sub ReceivedDebitNote_SavedUnderNeverPrint_IsNotPrinted()
+        DocumentsTestData.AddDocument(m_Database, m_Key, m_Key, Date.Today, TOperType.ReceivedDebitNote)
+        Dim config As Configuration = DocumentsTestData.NewConfig(m_Database, m_Key, Configuration.TStandartPrint.Never)
+        Using DocumentsTestData.CloseMessages(m_Messages)
+            Dim form As New InvoiceDeliveryForm(m_Database, TOperType.ReceivedDebitNote, m_Key, m_Key, config)
+            form.Show()
+            DocumentsTestData.Find(Of TextBox)(form, "tbToInvoiceNo").Text = "17"
+            DocumentsTestData.IssueTaxDocument(form, CStr(m_Key))
+        End Using
+        Assert.Equal(1, CInt(m_Database.ExecuteScalar("SELECT COUNT(*) FROM documents WHERE OperType = ? AND Acct = ?", CInt(TOperType.ReceivedDebitNote), m_Key)))
+        Assert.Empty(Directory.GetFiles(m_Output, "*-print-*.xml"))
+    End Sub
+
+    <Fact>
     Public Sub CustomInvoiceData_UnderACommaCulture_GivesThePaidAmount()
         Dim invoiceNumber As String = m_Key.ToString("0000000000")
         m_Database.ExecuteNonQuery("INSERT INTO documents (Acct, OperType, InvoiceNumber) VALUES (?, ?, ?)", m_Key, CInt(TOperType.Sale), invoiceNumber)

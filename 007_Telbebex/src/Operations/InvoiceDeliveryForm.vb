@@ -225,8 +225,12 @@ Public Class InvoiceDeliveryForm
                         toPrint = PrintAndSendEmail.PrintAndSend
                     End If
 
-                    If _PrintAction = PrintAction.Print OrElse _PrintAction = PrintAction.DontPrint Then
-                        toPrint = If(m_sendEmail, PrintAndSendEmail.Send, PrintAndSendEmail.Print)
+                    ' Print prints (and sends with e-mail); DontPrint only sends with e-mail, else
+                    ' toPrint stays None.
+                    If _PrintAction = PrintAction.Print Then
+                        toPrint = If(m_sendEmail, PrintAndSendEmail.PrintAndSend, PrintAndSendEmail.Print)
+                    ElseIf _PrintAction = PrintAction.DontPrint AndAlso m_sendEmail Then
+                        toPrint = PrintAndSendEmail.Send
                     End If
                     PrintData(toPrint, PartnersNom.Partner.ID)
             End Select
