@@ -338,6 +338,18 @@ Public Class StockDocumentFormsTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub RSGEUploadParticipants_OfASaleToAPartnerWithoutTIN_AreReadAsEmpty()
+        m_Database.ExecuteNonQuery("UPDATE partners SET Bulstat = NULL WHERE ID = ?", m_PartnerID)
+        m_Database.ExecuteNonQuery("INSERT INTO operations (OperType, Acct, GoodID, PartnerID, ObjectID, OperatorID, Qtty, Sign, PriceOut, [Date], UserID) VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?)",
+                                   CInt(TOperType.Sale), m_Key, m_Goods(0), m_PartnerID, m_LocationID, m_UserID, 1, -1, 1.5, Today, m_UserID)
+        Dim helper As Type = GetType(MainForm).Assembly.GetType("Telbebex.Operations.ServiceRSGE.Helpers.DatabaseHelper")
+        Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static
+        helper.GetMethod("Initialize", flags).Invoke(Nothing, {m_Database})
+        Dim participants As Tuple(Of String, String) = CType(helper.GetMethod("LoadOperationParticipant", flags).Invoke(Nothing, {m_Key}), Tuple(Of String, String))
+        Assert.Equal(String.Empty, participants.Item1)
+    End Sub
+
     ''' <summary>
     ''' The buyer's download in the RS.GE window (questions answered Yes): the main window opens the advanced purchase
     ''' from the seller with both goods, saved and closed. Its goods.

@@ -104,9 +104,9 @@ Namespace Operations.ServiceRSGE.Helpers
                                         "FROM Operations, Partners, Registration " &
                                         $"WHERE Operations.PartnerID = Partners.ID AND Operations.Acct = {acct} AND Operations.OperType IN (2, 39, 7)"
             Dim dataReader As System.Data.IDataReader = _database.ExecuteReader(commandText)
-            ' Only the first row is read.
-            dataReader.Read()
-            Dim participantTuple As New Tuple(Of String, String)(dataReader.GetString(0), dataReader.GetString(1))
+            ' Only the first row is read. No row, or a NULL TIN, gives empty text.
+            Dim participantTuple As New Tuple(Of String, String)(String.Empty, String.Empty)
+            If dataReader.Read() Then participantTuple = New Tuple(Of String, String)(dataReader(0).ToString(), dataReader(1).ToString())
             dataReader.Close()
             Return participantTuple
         End Function
