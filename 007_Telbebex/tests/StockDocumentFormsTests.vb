@@ -350,6 +350,15 @@ Public Class StockDocumentFormsTests
         Assert.Equal(String.Empty, participants.Item1)
     End Sub
 
+    <Fact>
+    Public Sub RSGEVATGroup_OfAGoodWithABackslashInItsName_IsItsGroup()
+        m_Database.ExecuteNonQuery("UPDATE goods SET Name = ?, TaxGroup = 2 WHERE ID = ?", "Pipe 1\2 " & m_Letters, m_Goods(0))
+        Dim helper As Type = GetType(MainForm).Assembly.GetType("Telbebex.Operations.ServiceRSGE.Helpers.DatabaseHelper")
+        Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static
+        helper.GetMethod("Initialize", flags).Invoke(Nothing, {m_Database})
+        Assert.Equal(2, CInt(helper.GetMethod("GetGoodVatGroup", flags).Invoke(Nothing, {"Pipe 1\2 " & m_Letters})))
+    End Sub
+
     ''' <summary>
     ''' The buyer's download in the RS.GE window (questions answered Yes): the main window opens the advanced purchase
     ''' from the seller with both goods, saved and closed. Its goods.

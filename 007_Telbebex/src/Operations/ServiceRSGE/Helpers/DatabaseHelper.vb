@@ -35,11 +35,10 @@ Namespace Operations.ServiceRSGE.Helpers
                 Throw New ArgumentNullException(NameOf(partnerDTO))
             End If
 
-            ' The TIN is placed in the SQL literal with its quotes doubled; a Nothing TIN is
-            ' searched for as an empty string.
-            Dim commandText As String = $"SELECT ID FROM Partners WHERE Bulstat = '{EscapeText(partnerDTO.TIN)}'"
+            ' The TIN goes as a parameter; a Nothing TIN is searched for as an empty string.
+            Dim commandText As String = "SELECT ID FROM Partners WHERE Bulstat = ?"
             ' An ID of 0 means no partner has this TIN.
-            Dim id As Integer = CInt(_database.ExecuteScalar(commandText))
+            Dim id As Integer = CInt(_database.ExecuteScalar(commandText, If(partnerDTO.TIN, String.Empty)))
 
             If id = 0 Then
                 ' Adding asks the user first; after a successful add the lookup runs again to read
@@ -74,8 +73,8 @@ Namespace Operations.ServiceRSGE.Helpers
 
         Friend Shared Function GetGoodVatGroup(goodName As String) As Integer
             ' Goods are matched by exact Name here, not by barcode.
-            Dim commandText As String = $"SELECT TaxGroup FROM Goods WHERE [Name] = '{EscapeText(goodName)}'"
-            Dim value As Object = _database.ExecuteScalar(commandText)
+            Dim commandText As String = "SELECT TaxGroup FROM Goods WHERE [Name] = ?"
+            Dim value As Object = _database.ExecuteScalar(commandText, If(goodName, String.Empty))
             Return CType(value, Integer)
         End Function
 
@@ -192,8 +191,8 @@ Namespace Operations.ServiceRSGE.Helpers
             ' Only BarCode1 is searched, while GoodsHelper also matches BarCode2 and BarCode3. A good without a barcode
             ' is the first of its name, the one the downloading page shows (GoodsHelper.FindGoodInDatabase).
             If String.IsNullOrEmpty(barcode) Then Return CType(_database.ExecuteScalar("SELECT TOP 1 ID FROM Goods WHERE [Name] = ? ORDER BY ID", name), Integer)
-            Dim commandText As String = $"SELECT ID FROM Goods WHERE BarCode1 = '{EscapeText(barcode)}'"
-            Return CType(_database.ExecuteScalar(commandText), Integer)
+            Dim commandText As String = "SELECT ID FROM Goods WHERE BarCode1 = ?"
+            Return CType(_database.ExecuteScalar(commandText, barcode), Integer)
         End Function
 
 #End Region
