@@ -197,16 +197,6 @@ Namespace Operations.ServiceRSGE.Helpers
 
 #End Region
 
-#Region "Private methods"
-
-        ''' <summary>Doubles the single quotes of a text value used in a SQL literal.</summary>
-        Private Shared Function EscapeText(value As String) As String
-            ' Nothing becomes an empty string, and a value such as it's becomes it''s.
-            Return If(value, String.Empty).Replace("'", "''")
-        End Function
-
-#End Region
-
     End Class
 
 End Namespace
