@@ -80,6 +80,20 @@ Public Class CashBookTests
     End Sub
 
     <Fact>
+    Public Sub DescriptionEndingFilter_TotalsTheShownEntries()
+        Using form As New CashBookForm(New CashBook(m_Database, m_Database, m_Config))
+            form.Show()
+            AddEntry(form, "Change for the till", "100.00", 8)
+            AddEntry(form, "Hall rent", "20.00", 7)
+            ' A leading "~" looks for descriptions that end with the rest of the text.
+            Find(Of TextBox)(form, "tbDescription").Text = "~rent"
+
+            Assert.Equal(1, CType(Find(Of DataGridView)(form, "dgView").DataSource, DataView).Count)
+            Assert.Equal(20.0, MonthlyBalance(form), 6)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub EntryOfTheFirstType_IsStoredAsThatType()
         Using form As New CashBookForm(New CashBook(m_Database, m_Database, m_Config))
             form.Show()

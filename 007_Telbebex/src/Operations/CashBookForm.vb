@@ -1123,8 +1123,10 @@ Public Class CashBookForm
             'Check Desc
             sFrom = m_CashBook.DatabaseApplication.ParseInputParameter(tbDescription.Text, False).Trim
             If sFrom <> "" Then
+                ' A leading "~" is an ends-with match on the rest of the text, as in FilterData.
+                If tbDescription.Text.StartsWith("~") Then sFrom = "%" + sFrom.Substring(1) Else sFrom += "%"
                 sCriteria = sCriteria + _
-                " [Desc] LIKE '" + sFrom + "%' AND"
+                " [Desc] LIKE '" + sFrom + "' AND"
             End If
 
             'Check objectID
