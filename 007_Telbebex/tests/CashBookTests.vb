@@ -94,6 +94,23 @@ Public Class CashBookTests
     End Sub
 
     <Fact>
+    Public Sub WeeklyTotals_OfAYearStartingOnFriday_NameTheWeekHoldingTheEntry()
+        ' 2 January 2021, a Saturday, is in the week from Monday 28 December 2020.
+        m_Database.ExecuteNonQuery("INSERT INTO cashbook ([Date], [Desc], OperType, [Sign], Profit, ObjectID, UserID) VALUES (?, ?, ?, ?, ?, ?, ?)",
+                                   New Date(2021, 1, 2), "Hall rent", 7, 1, 20.0, m_ObjectID, m_UserID)
+        Using form As New CashBookForm(New CashBook(m_Database, m_Database, m_Config))
+            form.Show()
+            Dim dates As MIDateFilter = Find(Of MIDateFilter)(form, "ucDateFilter")
+            dates.DateFrom = New Date(2021, 1, 1)
+            dates.DateTo = New Date(2021, 1, 10)
+            dates.DateRangeSelectedIndex = TFilterByDateOption.ByChosenRange
+
+            Dim weeks As DataGridView = Find(Of DataGridView)(form, "dgViewTotalWeekly")
+            Assert.Equal("28.12.2020 - 03.01.2021", CStr(weeks.Rows(1).Cells("Period").Value))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub EntryOfTheFirstType_IsStoredAsThatType()
         Using form As New CashBookForm(New CashBook(m_Database, m_Database, m_Config))
             form.Show()

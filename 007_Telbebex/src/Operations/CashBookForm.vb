@@ -1033,15 +1033,14 @@ Public Class CashBookForm
     End Sub
 
     Private Function GetFirstDayOfTheWeek(ByVal year As Integer, ByVal week As Integer) As DateTime
-        Dim january4 As DateTime = DateSerial(year, 1, 4)
         Dim january1 As DateTime = New DateTime(year, 1, 1)
-        ' weekOneMonday is the Monday on or before 4 January. Weekday counts Monday as 1, so adding 1 day and
-        ' then subtracting Weekday steps back to that Monday.
-        Dim weekOneMonday As DateTime = january4.AddDays(1).AddDays(-Weekday(january4, FirstDayOfWeek.Monday))
+        ' weekOneMonday is the Monday on or before 1 January, as the totals query's week 1 holds 1 January. Weekday
+        ' counts Monday as 1, so adding 1 day and then subtracting Weekday steps back to that Monday.
+        Dim weekOneMonday As DateTime = january1.AddDays(1).AddDays(-Weekday(january1, FirstDayOfWeek.Monday))
 
         ' Week 1 starts at weekOneMonday, and week n starts (n - 1) * 7 days later. january1 cancels out, because
-        ' january1 + k - (january1 - weekOneMonday) = weekOneMonday + k. For example, if 4 January is a Thursday, Weekday gives 4
-        ' and weekOneMonday is 1 January, so week 3 starts 14 days later, on 15 January.
+        ' january1 + k - (january1 - weekOneMonday) = weekOneMonday + k. For example, if 1 January is a Saturday, Weekday gives 6
+        ' and weekOneMonday is 27 December, so week 3 starts 14 days later, on 10 January.
         Return january1.AddDays((week - 1) * 7 - DateDiff(DateInterval.DayOfYear, weekOneMonday, january1, FirstDayOfWeek.Monday, FirstWeekOfYear.FirstFourDays))
     End Function
 
