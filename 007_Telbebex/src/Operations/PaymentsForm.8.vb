@@ -155,8 +155,10 @@ Namespace Operations
                 MsgBox(excp.ToString)
                 success = False
             Finally
-                ' Cleanup and culture restore run on both success and failure.
-                If Not xlBook Is Nothing Then xlBook.Close()
+                ' Cleanup and culture restore run on both success and failure. The workbook closes
+                ' without saving: on success SaveAs has saved it, and on failure no save prompt may
+                ' wait in the hidden Excel window.
+                If Not xlBook Is Nothing Then xlBook.Close(False)
 
                 If Not IsNothing(xlApp) Then
                     xlApp.Quit()
