@@ -345,6 +345,33 @@ Public Class PaymentsTests
     End Sub
 
     <Fact>
+    Public Sub BankStatement_OfALayoutWithoutIBAN_FindsThePartnerByCompany()
+        SaveSale(m_Key, 7.2)
+        Dim statement As String = Path.Combine(m_Folder, "statement.xls")
+        WriteStatement(statement, New Object() {Date.Today.ToString("dd.MM.yyyy"), 7.2, "", "Client " & m_Key, "Invoice " & m_Key})
+        ' The bank's layout maps no IBAN column.
+        Dim layouts As String = Path.Combine(GetApplicationDataPath(), "ImportBanks.xml")
+        File.WriteAllText(layouts, "<ImportBanks><Bank><Name>No IBAN</Name><Country>BG</Country><Date>A</Date><Sum>B</Sum><IBAN></IBAN>" &
+                                   "<Company>D</Company><Description1>E</Description1><Description2></Description2></Bank></ImportBanks>")
+
+        Dim closer As Timer = CloseMessages(m_Messages)
+        Try
+            Using form As New PaymentsImportForm(m_Database, m_Config)
+                form.Show()
+                Find(Of TextBox)(form, "tbImportFile").Text = statement
+                Find(Of ComboBox)(form, "cmbBankName").SelectedIndex = 0
+                Find(Of Button)(form, "btnNext").PerformClick()
+                Find(Of Button)(form, "btnFinish").PerformClick()
+            End Using
+        Finally
+            closer.Dispose()
+            File.Delete(layouts)
+        End Try
+
+        Assert.Equal(0, Due(m_Key), 6)
+    End Sub
+
+    <Fact>
     Public Sub BankPaymentsImport_FromThePaymentsMenu_IsClosedByCancel()
         Using main As MainForm = TestData.OpenMainWindow(m_UserID)
             Dim payments As ToolStripMenuItem = main.MainMenuStrip.Items.OfType(Of ToolStripMenuItem)().First(Function(menu) menu.Text = "P&ayments")

@@ -677,9 +677,10 @@ Public Class PaymentsImportForm
       If CInt(row("Flag").ToString) >= 1101 Then
         'Validate payment row requirements
         company = String.Empty
-        ' The mapped IBAN column is read unconditionally, so it must exist in dtRawData. Company,
-        ' Description1 and Description2 are skipped when mapped to "0".
-        iban = row("Column" & m_TableColumnIndexes.IBAN).ToString()
+        ' IBAN, Company, Description1 and Description2 are skipped when mapped to "0".
+        If CInt(m_TableColumnIndexes.IBAN) > 0 Then
+          iban = row("Column" & m_TableColumnIndexes.IBAN).ToString()
+        End If
 
         If CInt(m_TableColumnIndexes.Company) > 0 Then
           company = row("Column" & m_TableColumnIndexes.Company).ToString()
