@@ -228,6 +228,25 @@ Public Class PaymentsTests
     End Sub
 
     <Fact>
+    Public Sub AdvancePayment_WhoseCashBookEntryIsRefused_IsNotKept()
+        ' A trigger of the database refuses the cash book entry of the advance.
+        Dim trigger As String = "refuse_" & m_Key
+        m_Database.ExecuteNonQuery("CREATE TRIGGER " & trigger & " BEFORE INSERT ON cashbook FOR EACH ROW " &
+                                   "IF NEW.ObjectID = " & m_ObjectID & " THEN SIGNAL SQLSTATE '45000' SET MESSAGE_TEXT = 'Refused'; END IF")
+        Dim kept As Integer
+        Try
+            Using payment As New Payments(m_Database, m_Database, m_Config, TOperType.OPER_INCOM_AV_PAY, m_PartnerID, Nothing, False, m_ObjectID)
+                Assert.ThrowsAny(Of Exception)(Sub() payment.AdvancePayment(5.0, TPaymentType.Cash, 1, m_PartnerID, m_ObjectID, 0, 0))
+            End Using
+            kept = CInt(m_Database.ExecuteScalar("SELECT COUNT(*) FROM payments WHERE PartnerID = ?", m_PartnerID))
+        Finally
+            m_Database.ExecuteNonQuery("DROP TRIGGER IF EXISTS " & trigger)
+        End Try
+
+        Assert.Equal(0, kept)
+    End Sub
+
+    <Fact>
     Public Sub AnnullingTheAdvancesOfAPartner_KeepsTheAdvanceNumberOfAnotherPartner()
         Using form As New AdvancePaymentForm(m_Database, m_Database, m_Config, m_PartnerID)
             form.Show()

@@ -1493,57 +1493,61 @@ Public Class Payments
                 "VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, GETDATE(), 1)"
 
         DbApplication.BeginTransaction()
+        Try
+            ' The number is taken after the transaction starts. When none can be reserved, 0 is used
+            ' as the number.
+            Dim newAcct As Integer = GetAdvancePaymentNextAcct()
 
-        ' The number is taken after the transaction starts. When none can be reserved, 0 is used
-        ' as the number.
-        Dim newAcct As Integer = GetAdvancePaymentNextAcct()
+            ' With objectID 0, the object of the table's first document is used.
+            If objectID = 0 Then
+                objectID = GetObjectID(CInt(m_paymentTable.Rows(0)("Acct")), CType(CInt(m_paymentTable.Rows(0)("OperType")), TOperType))
+            End If
 
-        ' With objectID 0, the object of the table's first document is used.
-        If objectID = 0 Then
-            objectID = GetObjectID(CInt(m_paymentTable.Rows(0)("Acct")), CType(CInt(m_paymentTable.Rows(0)("OperType")), TOperType))
-        End If
+            Dim prm() As Object = New Object(10) {newAcct, _
+                                                  CInt(TOperType.AdvancePayment), _
+                                                  partnerID, _
+                                                  statusBarTag, _
+                                                  Date.Now.Date, _
+                                                   1, _
+                                                  paymentTypeID, _
+                                                  amount, _
+                                                  objectID.ToString, _
+                                                  String.Empty, _
+                                                  m_config.ActiveUserID}
 
-        Dim prm() As Object = New Object(10) {newAcct, _
-                                              CInt(TOperType.AdvancePayment), _
-                                              partnerID, _
-                                              statusBarTag, _
-                                              Date.Now.Date, _
-                                               1, _
-                                              paymentTypeID, _
-                                              amount, _
-                                              objectID.ToString, _
-                                              String.Empty, _
-                                              m_config.ActiveUserID}
+            DbApplication.ExecuteNonQuery(sql, prm)
 
-        DbApplication.ExecuteNonQuery(sql, prm)
+            Dim good As Integer = 1
+            Dim qtty As Double = 0
+            Dim priceIn As Double = 0
+            Dim vatIn As Double = 0
+            Dim sign As Double = amount
+            ' This is the VAT contained in the gross amount. Example: 120.00 at 20 gives 120 -
+            ' 120*100/120 = 20.00. A rate of 0 or less gives 0.
+            Dim VATOut As Double = If(vatValue > 0, amount - amount * 100 / (100 + vatValue), 0)
 
-        Dim good As Integer = 1
-        Dim qtty As Double = 0
-        Dim priceIn As Double = 0
-        Dim vatIn As Double = 0
-        Dim sign As Double = amount
-        ' This is the VAT contained in the gross amount. Example: 120.00 at 20 gives 120 -
-        ' 120*100/120 = 20.00. A rate of 0 or less gives 0.
-        Dim VATOut As Double = If(vatValue > 0, amount - amount * 100 / (100 + vatValue), 0)
+            sql = "INSERT INTO operations (OperType, Acct, PartnerID, ObjectID, OperatorID, GoodID, Qtty, Sign, PriceIn, PriceOut, VATIn, VATOut, Discount, CurrencyID, CurrencyRate, [Date], Lot, LotID, [Note], SrcDocID, UserID, UserRealTime) " & _
+            " VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, GETDATE())"
+            ' The operations row has quantity 0, good 1, the amount in PriceOut (the local named
+            ' sign), and currency 1 at rate 1. The VAT group ID goes into SrcDocID.
+            prm = New Object() {CInt(TOperType.AdvancePayment), newAcct, partnerID, objectID, m_config.ActiveUserID, good, qtty, 0, priceIn, sign, vatIn, VATOut, 0, 1, 1, statusBarTag, " ", 1, " ", vatGroupID, m_config.ActiveUserID}
+            DbApplication.ExecuteNonQuery(sql, prm)
 
-        sql = "INSERT INTO operations (OperType, Acct, PartnerID, ObjectID, OperatorID, GoodID, Qtty, Sign, PriceIn, PriceOut, VATIn, VATOut, Discount, CurrencyID, CurrencyRate, [Date], Lot, LotID, [Note], SrcDocID, UserID, UserRealTime) " & _
-        " VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, GETDATE())"
-        ' The operations row has quantity 0, good 1, the amount in PriceOut (the local named
-        ' sign), and currency 1 at rate 1. The VAT group ID goes into SrcDocID.
-        prm = New Object() {CInt(TOperType.AdvancePayment), newAcct, partnerID, objectID, m_config.ActiveUserID, good, qtty, 0, priceIn, sign, vatIn, VATOut, 0, 1, 1, statusBarTag, " ", 1, " ", vatGroupID, m_config.ActiveUserID}
-        DbApplication.ExecuteNonQuery(sql, prm)
+            If paymentTypeMethod = TPaymentType.CASH Then
+                Dim cashbook As New CashBook(DbApplication, dbReplication, m_config, TOperType.AdvancePayment, CLng(newAcct), Date.Now.Date.ToShortDateString, amount, objectID, PaymentAction.Insert)
+                cashbook.Save()
+            End If
 
-        If paymentTypeMethod = TPaymentType.CASH Then
-            Dim cashbook As New CashBook(DbApplication, dbReplication, m_config, TOperType.AdvancePayment, CLng(newAcct), Date.Now.Date.ToShortDateString, amount, objectID, PaymentAction.Insert)
-            cashbook.Save()
-        End If
+            If isCommitTransaction Then
+                DbApplication.CommitTransaction()
+            End If
 
-        If isCommitTransaction Then
-            DbApplication.CommitTransaction()
-        End If
-
-        acct = newAcct
-        _advancePaymentAcct = newAcct
+            acct = newAcct
+            _advancePaymentAcct = newAcct
+        Catch
+            DbApplication.RollBackTransaction()
+            Throw
+        End Try
     End Sub
 
     Private _advancePaymentAcct As Integer
