@@ -156,6 +156,28 @@ Public Class PaymentsTests
     End Sub
 
     <Fact>
+    Public Sub PartPaymentOfASale_OutsideBulgaria_PrintsItsReceiptByTheDocumentNumber()
+        SaveSale(m_Key, 7.2)
+        ' Receipts go to the fiscal printer of the device manager (its journal in the test's folder).
+        Environment.SetEnvironmentVariable("TELBEBEX_DEVICES_DIR", m_Folder)
+        m_Config.Country = TCountry.Croatia
+        m_Config.FPPrintSource = Configuration.TPrintReceiptSource.PrintToDeviceManager
+        Dim closer As Timer = CloseMessages(m_Messages)
+        Try
+            Using payment As New Payments(m_Database, m_Database, m_Config, m_Key, TOperType.Sale, m_PartnerID, m_ObjectID, m_UserID)
+                payment.PaymentTable.Rows(payment.PaymentTable.Rows.Count - 1)("Qtty") = 3.6
+                Assert.True(payment.PrintReceipt())
+            End Using
+        Finally
+            closer.Dispose()
+            Environment.SetEnvironmentVariable("TELBEBEX_DEVICES_DIR", Nothing)
+            m_Database.ExecuteNonQuery("DELETE FROM ecrreceipts WHERE UserID = ?", m_UserID)
+        End Try
+
+        Assert.Contains("Paid by document " & m_Key.ToString("0000000000"), File.ReadAllText(Path.Combine(m_Folder, "fiscal-printer.txt")))
+    End Sub
+
+    <Fact>
     Public Sub MixedPayment_SplitsTheSaleInCashAndCard()
         AddSale(m_Key, 7.2)
 

@@ -2100,7 +2100,7 @@ Public Class Payments
 
                             result = cfc.PrintPartialPaymentReceipt(paymentAmount, paymentType, OperationType, CInt(docNumber), receipt, ECRLine, True)
                         Else
-                            Dim paymentText As String = String.Format(Dictionary.GetResource("strPaidByDocNumber") & " " & Format(docNumber, acctFormat))
+                            Dim paymentText As String = String.Format(Dictionary.GetResource("strPaidByDocNumber"), Format(docNumber, acctFormat))
                             result = cfc.PrintSingleLineReceipt(paymentText, paidAmount, paymentAmount, paymentType, OperationType, CInt(docNumber), receipt, ECRLine)
                         End If
                     End If
