@@ -178,6 +178,16 @@ Public Class PaymentsTests
     End Sub
 
     <Fact>
+    Public Sub PaymentOfThePartnersDocuments_GivenNone_PrintsItsPaymentDocument()
+        SaveSale(m_Key, 7.2)
+        ' No documents chosen: the payment takes every document of the partner that is still due.
+        Using payment As New Payments(m_Database, m_Database, m_Config, TOperType.Sale, m_PartnerID, New List(Of DocumentData), False, m_ObjectID)
+            Assert.Equal(7.2, CDbl(payment.PaymentTable.Rows(0)("Qtty")), 6)
+            payment.PrintDocument("GroupPayment")
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub MixedPayment_SplitsTheSaleInCashAndCard()
         AddSale(m_Key, 7.2)
 

@@ -422,14 +422,16 @@ Public Class Payments
                   " ORDER By [Acct]"
 
             dtSource = dbReplication.ExecuteDataset(sql, "accts", partnerID).Tables(0)
-            ' The list built here is local; m_DocData keeps the list the caller passed.
+            ' The list built here becomes m_DocData, so printing finds the documents.
             docs = New List(Of DocumentData)
             For Each dr As DataRow In dtSource.Rows
                 Dim doc As New DocumentData
                 doc.DocNo = CInt(dr("Acct"))
                 doc.OperType = CType(CInt(dr("OperType")), TOperType)
+                doc.PartnerID = partnerID
                 docs.Add(doc)
             Next
+            m_DocData = docs
         End If
         For Each doc In docs
             sql = "  " & _
