@@ -255,6 +255,10 @@ Public Class DeliveryCalculator
         Me.Submit.Text = res.GetString("btnCalculate")
         Me.btnBack.Text = res.GetString("Back")
 
+        ' The weight the user chose in the list shown last; kept below when the same list is shown again.
+        Dim shownWeights As String = String.Join(";", From item As ListItem In WEIGHT.Items Select item.Value)
+        Dim chosenWeight As String = WEIGHT.SelectedValue
+
         ' This runs on every request, so the weight list follows the service picked before the
         ' last postback. Service codes are the values read from the services file.
         Select Case Me.SERVICE.SelectedValue
@@ -325,7 +329,8 @@ Public Class DeliveryCalculator
         ' The chosen value must match an item value in WEIGHT. Weights up to 0.5 pick "0.5";
         ' others round up to whole kilograms, so 2.3 becomes "3". Band lists hold only band upper
         ' bounds such as "5" or "20", so there the first item at or above the weight is taken: 6
-        ' picks "20". A weight above the list's last item matches no item.
+        ' picks "20". A weight above the list's last item matches no item. A postback showing the
+        ' same list again keeps the weight the user chose in it.
         Dim weightValue As String
         If (Details.CalculatedWeight <= 0.5) Then
             weightValue = "0.5"
@@ -338,9 +343,14 @@ Public Class DeliveryCalculator
                 Exit For
             End If
         Next
+        If Page.IsPostBack AndAlso shownWeights = String.Join(";", From item As ListItem In WEIGHT.Items Select item.Value) Then
+            weightValue = chosenWeight
+        End If
         WEIGHT.SelectedValue = weightValue
 
-        VAL.Value = Format(Details.CalculatedPrice, "0.00")
+        If (Page.IsPostBack = False) Then
+            VAL.Value = Format(Details.CalculatedPrice, "0.00")
+        End If
     End Sub
 
     Protected Sub btnSelectPrice_Click(ByVal sender As Object, ByVal e As EventArgs)

@@ -446,6 +446,22 @@ Public Class WebStoreTests
     End Sub
 
     <Fact>
+    Public Sub DeliveryCalculatorPricesTheWeightAndValueTheUserChose()
+        Dim group As Integer = m_store.AddGroup("Box")
+        m_store.AddGood("Box", group, 10, 5)
+        Dim visit As Visit = CustomerWithCart("Box Buyer", "15 Main St", "x" & m_store.RunTag, group)
+        visit.Get("/Store/order.aspx")
+        visit.Get("/Store/DeliveryCalculator.aspx")
+        Dim submit As String = Regex.Match(visit.Html, "__doPostBack\(&#39;([^&]*Submit\$mainButton)&#39;").Groups(1).Value
+
+        ' The cart's 1 kg and value are only offered: 3 kg insured for 100 cost 4.80, 0.60 a kilogram and 1% of the value.
+        visit.Post("/Store/DeliveryCalculator.aspx", New Dictionary(Of String, String) From {
+                   {visit.FieldName("$RCPT"), "56784"}, {visit.FieldName("$SERVICE"), "2"}, {visit.FieldName("$WEIGHT"), "3"},
+                   {visit.FieldName("$chkINS"), "on"}, {visit.FieldName("$VAL"), "100"}, {"__EVENTTARGET", submit}, {"__EVENTARGUMENT", ""}})
+        Assert.Contains("Price: 7.60 лв.", visit.Html)
+    End Sub
+
+    <Fact>
     Public Sub DeliveryPriceStaysInTheOrdersTotalAndGoesIntoItsMail()
         Dim group As Integer = m_store.AddGroup("Crates")
         m_store.AddGood("Crate", group, 10, 5)
