@@ -207,8 +207,8 @@ Public Class Store_Admin_Galleries
                         messageBox.Mode = Controls_MessageBox.MessageMode.Alert
                         messageBox.Text = Resources.Dictionary.strAlertStoreImageFile
                     Else
-                        ' Gives a name like 4821_<ticks>.jpg. Its first character is the slot that
-                        ' btnReorder_Click replaces with the position.
+                        ' Gives a name like 4821_<ticks>.jpg. Its first four characters are the slot
+                        ' that btnReorder_Click replaces with the position.
                         Dim filename As String = rnd.Next(1000, 9999) & "_" & DateTime.Now.Ticks.ToString() & fileExtension
                         imageUpload.PostedFile.SaveAs(strGoodImagesDir & "/" & filename)
                     End If
@@ -265,11 +265,12 @@ Public Class Store_Admin_Galleries
 
                 Dim strPath As String = Server.MapPath(hidImagePath.Value.Replace("../", "~/"))
                 Dim fiImage As New FileInfo(strPath)
-                ' Drops the first character of the name and prepends the chosen position. For
-                ' example, 4821_x.jpg at position 2 becomes 2821_x.jpg.
-                Dim imgName As String = fiImage.Name.Substring(1)
+                ' Drops the first four characters of the name and prepends the chosen position in
+                ' four digits, so the names sort by position. For example, 4821_x.jpg at position 2
+                ' becomes 0002_x.jpg, and at position 10 0010_x.jpg.
+                Dim imgName As String = fiImage.Name.Substring(4)
 
-                imgName = selPosInd.SelectedValue & imgName
+                imgName = CInt(selPosInd.SelectedValue).ToString("0000") & imgName
 
                 If Not fiImage.Name.Equals(imgName) Then
                     ' File.Move throws if the target exists. The error is logged and the remaining

@@ -338,6 +338,40 @@ Public Class WebStoreTests
     End Sub
 
     <Fact>
+    Public Sub TenPicturesReorderedInTheGalleriesSortByTheirPositions()
+        Dim id As Integer = m_store.AddGood("Jug", m_store.AddGroup("Reorder"), 9, 1)
+        Call New Visit(m_store.BaseUrl).Get("/ClearCache.aspx") ' the goods another test's requests left in the store's cache
+        Dim admin As Visit = SignedInAdmin("Sorter", 1)
+        admin.Get("/Store/Admin/Default.aspx")
+        admin.Post("/Store/Admin/Default.aspx", New Dictionary(Of String, String) From {
+                   {admin.FieldName("tbSearch"), "Jug " & m_store.RunTag}, {admin.FieldName("btnSearch"), "Search"}})
+        admin.Post("/Store/Admin/Default.aspx", New Dictionary(Of String, String) From {
+                   {"__EVENTTARGET", "ctl00$ContentPlaceHolder1$gvGoods"}, {"__EVENTARGUMENT", "Select$0"}})
+        Dim picture As New MemoryStream()
+        Using bitmap As New Drawing.Bitmap(40, 30)
+            bitmap.Save(picture, Drawing.Imaging.ImageFormat.Png)
+        End Using
+        For i As Integer = 1 To 10
+            admin.Post("/Store/Admin/Default.aspx", New Dictionary(Of String, String) From {{admin.FieldName("btnUploadImage"), "Upload"}},
+                       admin.FieldName("imageUpload"), "jug.png", "image/png", picture.ToArray())
+        Next
+        Dim shown As String = "<img src='\.\./images/" & id & "/\d+(_\d+)\.png'"
+        Dim listed As List(Of String) = (From m As Match In Regex.Matches(admin.Html, shown) Select m.Groups(1).Value).ToList()
+        Assert.Equal(10, listed.Count)
+
+        ' The pictures as listed take positions 1 to 10; their names then sort in that order.
+        Dim positions As New Dictionary(Of String, String) From {{admin.FieldName("btnReorder"), "Save order"}}
+        Dim lists As MatchCollection = Regex.Matches(admin.Html, "name=""([^""]*\$cmbPosition)""")
+        For i As Integer = 0 To lists.Count - 1
+            positions(WebUtility.HtmlDecode(lists(i).Groups(1).Value)) = CStr(i + 1)
+        Next
+        admin.Post("/Store/Admin/Default.aspx", positions)
+        Dim names As List(Of String) = (From m As Match In Regex.Matches(admin.Html, shown) Select m.Value).ToList()
+        names.Sort(StringComparer.Ordinal)
+        Assert.Equal(listed, From name As String In names Select Regex.Match(name, shown).Groups(1).Value)
+    End Sub
+
+    <Fact>
     Public Sub ConfigUploadRefusesAFileNotNamedAppConfig()
         Dim admin As Visit = SignedInAdmin("Keeper", 1)
         admin.Get("/Store/Admin/ConfigUpload.aspx")
