@@ -190,6 +190,20 @@ Public Class DomainModelTests
         Assert.Null(FindBanner(New Banners(m_store.Db).GetLargeBanners, banner.Url))
     End Sub
 
+    <Fact>
+    Public Sub BannersWithoutADatabaseAreReadFromTheSessionsAfterACreation()
+        Dim user As New UserData() ' the session's, which finds no settings file outside the site
+        user.userDatabase = m_store.Db
+        Dim banner As New Banner With {.Url = "http://example.org/" & m_store.RunTag, .ImageUrl = "~/Store/images/banners/c.jpg",
+                                       .Description = "Autumn sale", .Impressions = 1, .Company = "Shop", .ContactPerson = "Ann",
+                                       .Telephone = "555", .Address = "Street", .Email = "ann@example.com",
+                                       .ExpiredDate = Date.Now.AddDays(10), .Position = 8, .Keyword = Nothing}
+        Assert.True(New Banners(m_store.Db).CreateBanner(m_store.Db, banner))
+
+        Dim read As New Banners()
+        Assert.NotNull(FindBanner(read(8), banner.Url))
+    End Sub
+
     Private Shared Function FindBanner(ByVal view As DataView, ByVal url As String) As DataRowView
         For Each row As DataRowView In view
             If CStr(row("ClientUrl")) = url Then Return row

@@ -89,6 +89,11 @@ Namespace PageModel
 
         Public Sub New()
             dtBannersRepository = TryCast(HttpContext.Current.Cache("BannersRepository"), DataTable)
+            ' A create, save or delete empties the cache; the banners are then read again from the
+            ' session's database.
+            If (dtBannersRepository Is Nothing) Then
+                dtBannersRepository = New Banners(New UserData().userDatabase).dtBannersRepository
+            End If
             LoadAcceptableMimeTypes()
         End Sub
 
