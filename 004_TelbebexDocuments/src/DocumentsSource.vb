@@ -1429,9 +1429,9 @@ Public Class DocumentsSource
           currencyPrice = String.Format("o.{0} / (1 - (o.Discount / (100 + o.Discount))) / o.CurrencyRate", priceColumn)
           price = String.Format("o.{0} / (1 - (o.Discount / (100 + o.Discount)))", priceColumn)
         Case Else
-          ' In the default mode the currency price is not divided by the currency rate, so it
-          ' equals Price.
-          currencyPrice = String.Format("o.{0} / (1 - (o.Discount / 100))", priceColumn)
+          ' In the default mode the currency price is Price divided by the currency rate, as in
+          ' the other modes.
+          currencyPrice = String.Format("o.{0} / (1 - (o.Discount / 100)) / o.CurrencyRate", priceColumn)
           price = String.Format("o.{0} / (1 - (o.Discount / 100))", priceColumn)
       End Select
 
