@@ -44,9 +44,9 @@ namespace DrateVan.Models.Common
         public DateTime EndDate { get; set; }
 
         /// <summary>
-        /// Private, so other code cannot read or set it.
+        /// Public, so that it is mapped, stored and read like the other columns.
         /// </summary>
-        private byte AccentType { get; set; }
+        public byte AccentType { get; set; }
     }
 
     [Table("StoreSubmissions")]
