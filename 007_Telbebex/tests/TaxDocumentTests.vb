@@ -109,4 +109,16 @@ Public Class TaxDocumentTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub CustomInvoiceData_DiscountByValue_GivesTheCurrencyPriceAtTheRate()
+        Dim invoiceNumber As String = m_Key.ToString("0000000000")
+        m_Database.ExecuteNonQuery("INSERT INTO documents (Acct, OperType, InvoiceNumber) VALUES (?, ?, ?)", m_Key, CInt(TOperType.Sale), invoiceNumber)
+        m_Database.ExecuteNonQuery("UPDATE operations SET CurrencyRate = 2 WHERE Acct = ? AND PartnerID = ?", m_Key, m_Key)
+        Dim config As Configuration = DocumentsTestData.NewConfig(m_Database, m_Key, Configuration.TStandartPrint.Never)
+        config.DiscountCalculation = Configuration.TDiscountMethod.Value
+        Dim data As DataSet = New WarehousePro.PrintCustomDocuments(m_Database, config).GetInvoiceData(TOperType.Sale, invoiceNumber)
+        ' The apples, 10 a kilogram, at the rate 2.
+        Assert.Equal(5.0, CDbl(data.Tables("OperationDetails").Select("Qtty = 2").Single()("CurrencyPrice")), 2)
+    End Sub
+
 End Class

@@ -461,7 +461,7 @@ Public Class PrintCustomDocuments
                     notApplyDiscountStatement = String.Format("o.{0} / (1 - (o.Discount / (100 + o.Discount)))", priceField)
                 Case Else
                     'not applicable
-                    applyDiscountStatement = String.Format("o.{0} / (1 - (o.Discount / 100))", priceField)
+                    applyDiscountStatement = String.Format("o.{0} / (1 - (o.Discount / 100)) / o.CurrencyRate", priceField)
                     notApplyDiscountStatement = String.Format("o.{0} / (1 - (o.Discount / 100))", priceField)
             End Select
 
