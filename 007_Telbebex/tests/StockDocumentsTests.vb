@@ -216,6 +216,18 @@ Public Class StockDocumentsTests
     End Sub
 
     <Fact>
+    Public Sub Transfer_OfTwoGoods_Loaded_ShowsEachGoodsOwnStock()
+        Dim transfer As Transfer = Fill(New Transfer(m_Database, m_Database, m_Config), 3, 2)
+        transfer.ObjectToID = m_SecondLocationID
+        Save(transfer, "T")
+
+        ' Left: 7 bread and 3 cheese in the source, 3 bread and 2 cheese in the destination.
+        Dim loaded As Transfer = Load(New Transfer(m_Database, m_Database, m_Config), transfer.DocNumber)
+        Assert.Equal({7.0, 3.0}, loaded.OperationTable.Rows.Cast(Of DataRow)().Select(Function(r) CDbl(r("StoreQuantity"))).ToArray())
+        Assert.Equal({3.0, 2.0}, loaded.OperationTable.Rows.Cast(Of DataRow)().Select(Function(r) CDbl(r("StoreQuantityTo_Transfer"))).ToArray())
+    End Sub
+
+    <Fact>
     Public Sub Waste_OfTwoGoods_SavedAndLoaded_TakesTheStockOut()
         Dim waste As Waste = Fill(New Waste(m_Database, m_Database, m_Config), 1, 2)
         Save(waste, "WA")

@@ -151,8 +151,8 @@ Namespace Operations
 					   "o.GoodID AS GoodID, o.OperatorID AS OperatorID, (vatgroups.VATValue / 100) AS VATVAlue, goods.Code AS GoodCode, goods.Barcode1 AS [Barcode], goods.Catalog1 AS [Catalog], goods.Measure1 AS GoodMeasure, goods.Ratio AS ItemRatio, goods.Name AS GoodName, " & _
 					   "goods.Measure1 AS Measure,users.Name AS OperatorName," & _
 					   " o.Qtty AS Quantity," & _
-					   "(SELECT SUM(Store.Qtty) FROM Store, operations WHERE Store.GoodID = operations.GoodID AND Store.ObjectID = operations.ObjectID AND operations.OperType = " & CInt(TOperType.Transfer) & " AND operations.Acct = " & acct & ") AS [StoreQuantityFrom]," & _
-					   "(SELECT SUM(Store.Qtty) FROM Store, operations WHERE Store.GoodID = operations.GoodID AND Store.ObjectID = operations.ObjectID AND operations.OperType = " & CInt(TOperType.TransferOut) & " AND operations.Acct = " & acct & ") AS [StoreQuantityTo]," & _
+					   "(SELECT SUM(Store.Qtty) FROM Store WHERE Store.GoodID = o.GoodID AND Store.ObjectID = o.ObjectID) AS [StoreQuantityFrom]," & _
+					   "(SELECT SUM(Store.Qtty) FROM Store WHERE Store.GoodID = o.GoodID AND Store.ObjectID = (SELECT MIN(operations.ObjectID) FROM operations WHERE operations.OperType = " & CInt(TOperType.TransferOut) & " AND operations.Acct = " & acct & ")) AS [StoreQuantityTo]," & _
 					   " o.PriceIn AS PriceIn, o.PriceOut AS PriceOut," & _
 					   " o.Discount AS Discount, o.VATIn AS VATIn, o.VATOut AS VATOut," & _
 					   " o.Date AS [Date]," & _
