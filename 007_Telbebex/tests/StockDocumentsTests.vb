@@ -228,6 +228,19 @@ Public Class StockDocumentsTests
     End Sub
 
     <Fact>
+    Public Sub Transfer_LinesReadInTheAddState_TakeTheSourceStock()
+        Dim transfer As Transfer = Fill(New Transfer(m_Database, m_Database, m_Config), 3, 2)
+        transfer.ObjectToID = m_SecondLocationID
+        Save(transfer, "T")
+
+        Dim added As New Transfer(m_Database, m_Database, m_Config) With {.OperState = TOperationState.New}
+        Dim read As Reflection.MethodInfo = GetType(Transfer).GetMethod("GetDataForOperation", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance,
+                                                                         Nothing, {GetType(TOperType), GetType(Integer)}, Nothing)
+        Dim lines As ArrayList = CType(read.Invoke(added, {TOperType.Transfer, transfer.DocNumber}), ArrayList)
+        Assert.Equal({7.0, 3.0}, lines.Cast(Of OperationData)().Select(Function(l) l.StoreQuantity).ToArray())
+    End Sub
+
+    <Fact>
     Public Sub Waste_OfTwoGoods_SavedAndLoaded_TakesTheStockOut()
         Dim waste As Waste = Fill(New Waste(m_Database, m_Database, m_Config), 1, 2)
         Save(waste, "WA")

@@ -129,7 +129,10 @@ Namespace Operations
 					   "(SELECT ID FROM objects WHERE ID = 1) AS ObjectToID, " & _
 					   "o.GoodID AS GoodID, o.OperatorID AS OperatorID, (vatgroups.VATValue / 100) AS VATVAlue, goods.Code AS GoodCode, goods.Barcode1 AS [Barcode], goods.Catalog1 AS [Catalog], goods.Measure1 AS GoodMeasure, goods.Ratio AS ItemRatio, goods.Name AS GoodName, " & _
 					   "goods.Measure1 AS Measure,users.Name AS OperatorName," & _
-					   " o.Qtty AS Quantity, o.PriceIn AS PriceIn, o.PriceOut AS PriceOut," & _
+					   " o.Qtty AS Quantity," & _
+					   "(SELECT SUM(Store.Qtty) FROM Store WHERE Store.GoodID = o.GoodID AND Store.ObjectID = o.ObjectID) AS [StoreQuantityFrom]," & _
+					   "(SELECT SUM(Store.Qtty) FROM Store WHERE Store.GoodID = o.GoodID AND Store.ObjectID = 1) AS [StoreQuantityTo]," & _
+					   " o.PriceIn AS PriceIn, o.PriceOut AS PriceOut," & _
 					   " o.Discount AS Discount, o.VATIn AS VATIn, o.VATOut AS VATOut," & _
 					   " o.Date AS [Date]," & _
 					   " o.Note AS DocNote, o.Lot AS Lot, o.Lot AS LotName, o.LotID AS LotID," & _
