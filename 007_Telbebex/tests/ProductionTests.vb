@@ -222,6 +222,26 @@ Public Class ProductionTests
     End Sub
 
     <Fact>
+    Public Sub RecipeForm_ProductTypedAfterApply_IsTakenByWhatIsTyped()
+        SaveCakeRecipe()
+        Dim messages As New List(Of String)
+        Using form As New RecipeForm(m_Database, m_Database, m_Config), answers As Timer = DocumentsTestData.Answer("Yes", messages)
+            form.Show()
+            Dim product As TextBox = Find(Of TextBox)(form, "tbGood")
+            Dim grid As DataGridView = Find(Of DataGridView)(form, "dgView")
+            ' The cake by its code, into the grid (its recipe opens), Apply and Yes; then the sugar by its code, into the grid.
+            For Each code As String In {"C" & m_Key, "S" & m_Key}
+                product.Focus()
+                product.Text = code
+                grid.Focus()
+                If code.StartsWith("C") Then Find(Of Button)(form, "btnApply").PerformClick()
+            Next
+            Assert.Contains("Save operation", Assert.Single(messages))
+            Assert.Equal("Sugar", product.Text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Production_ValidatedTwice_MakesOnlyTheMissingSugar()
         SaveCakeRecipe()
         ' Sugar is made of 1 flour, 0.5 of it is in stock, and a production may make what is missing.

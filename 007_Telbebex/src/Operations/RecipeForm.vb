@@ -903,8 +903,10 @@ Public Class RecipeForm
             Busy(True)
 
             tbGood.Text = String.Empty
+            recipeGood.ID = 0
             recipeGood.Name = String.Empty
             recipeGood.RecipeAcct = 0
+            isRecipeHandled = False
 
 
             operation.ResetAutoIncrementColumn()
