@@ -316,6 +316,15 @@ Public Class ProductionTests
     End Sub
 
     <Fact>
+    Public Sub CreditNoteDifference_OnADatabaseThatCannotBeReached_IsAnErrorNotZero()
+        Using unreachable As New Data.Database(TestData.Setting("TELBEBEX_DB_HOST", "127.0.0.1"), TestData.Setting("TELBEBEX_DB_USER", "telbebex"),
+                                               TestData.Setting("TELBEBEX_DB_PASSWORD", "telbebex"), "missing" & m_Key, Data.Database.DatabaseTypes.MySQL)
+            Dim recalculation As New RecalculatePriceIn(unreachable, m_Config)
+            Assert.Throws(Of DatabaseConnectionException)(Function() recalculation.GetCreditNoteAmountDifference(Date.Today, "CN" & m_Key, Date.Today, "I" & m_Key))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Revaluation_FromTheProductionMenu_RaisesThePurchasePriceOfTheGoodsAndTheirStock()
         Dim config As Configuration = TestData.MainWindowConfig(m_UserID)
         Dim messages As New List(Of String)

@@ -679,7 +679,7 @@ Public Class RecalculatePriceIn
             End While
             Return amountDiff
         Catch
-            Return 0
+            Throw
         Finally
             If dbReader IsNot Nothing Then
                 dbReader.Close()
