@@ -48,46 +48,20 @@ Public Class DocumentsSourceTests
                 Assert.Equal(New Double() {2, 1}, lines.Select(Function(r) CDbl(r("Qtty"))).ToArray())
                 Dim vat As DataRow = data.Tables("VatGroups").Rows.Cast(Of DataRow)().Single()
                 Assert.Equal(5.0, CDbl(vat("VATSubTotal")), 2)
+
+                ' The same sale in a currency at the rate 2, with discounts by value: the apples cost 5 in it.
+                db.ExecuteNonQuery("UPDATE operations SET CurrencyRate = 2 WHERE OperType = 2 AND Acct = ?", sale)
+                config.DiscountCalculation = Configuration.TDiscountMethod.Value
+                data = New DocumentsSource(db, config).GetInvoiceData(TOperType.Sale, invoice, False, partner, False)
+                Dim apples As DataRow = data.Tables("OperationDetails").Rows(0)
+                Assert.Equal(5.0, CDbl(apples("CurrencyPrice")), 2)
+                Assert.Equal(5.0, CDbl(apples("CurrencyDiscountedPrice")), 2)
             Finally
                 db.ExecuteNonQuery("DELETE FROM documents WHERE OperType = 2 AND Acct IN (?, ?)", sale, otherSale)
                 db.ExecuteNonQuery("DELETE FROM operations WHERE OperType = 2 AND Acct IN (?, ?)", sale, otherSale)
                 db.ExecuteNonQuery("DELETE FROM goods WHERE ID IN (?, ?)", item1, item2)
                 db.ExecuteNonQuery("DELETE FROM partners WHERE ID IN (?, ?)", partner, otherPartner)
                 For Each table As String In New String() {"users", "objects", "vatgroups", "currencies", "lots"}
-                    db.ExecuteNonQuery("DELETE FROM " & table & " WHERE ID = ?", n)
-                Next
-            End Try
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub GetInvoiceData_DiscountByValueGivesTheCurrencyPriceAtTheRate()
-        Using db As Database = OpenDatabase()
-            Dim n As Integer = UniqueNumber()
-            Dim day As New Date(2024, 3, 15)
-            Try
-                db.ExecuteNonQuery("INSERT INTO users (ID, Code, Name, Name2) VALUES (?, ?, ?, ?)", n, "U", "Operator", "Operator")
-                db.ExecuteNonQuery("INSERT INTO objects (ID, Code, Name, Name2) VALUES (?, ?, ?, ?)", n, "O", "Shop", "Shop")
-                db.ExecuteNonQuery("INSERT INTO partners (ID, Code, Company, Company2) VALUES (?, ?, ?, ?)", n, "P1", "Buyer Ltd", "Buyer Ltd")
-                db.ExecuteNonQuery("INSERT INTO vatgroups (ID, Code, Name, VATValue) VALUES (?, ?, ?, ?)", n, "B", "B", 20)
-                db.ExecuteNonQuery("INSERT INTO currencies (ID, Currency) VALUES (?, ?)", n, "EUR")
-                db.ExecuteNonQuery("INSERT INTO lots (ID, SerialNo) VALUES (?, ?)", n, " ")
-                db.ExecuteNonQuery("INSERT INTO goods (ID, Code, Name, Name2, Measure1, TaxGroup) VALUES (?, ?, ?, ?, ?, ?)", n, "G1", "Apples", "Apples", "kg", n)
-                ' A sale of 1 x 10 in a currency at the rate 2, without a discount.
-                db.ExecuteNonQuery("INSERT INTO operations (OperType, Acct, GoodID, PartnerID, ObjectID, OperatorID, Qtty, Sign, PriceOut, VATOut, CurrencyID, CurrencyRate, LotID, [Date]) " &
-                                   "VALUES (2, ?, ?, ?, ?, ?, 1, -1, 10, 2, ?, 2, ?, ?)", n, n, n, n, n, n, n, day)
-                db.ExecuteNonQuery("INSERT INTO documents (OperType, Acct, InvoiceNumber, InvoiceDate, DocumentType) VALUES (2, ?, ?, ?, 0)", n, CStr(n), day)
-
-                Dim config As New Configuration() With {.Country = TCountry.Bulgaria, .ActiveUserID = n, .DiscountCalculation = Configuration.TDiscountMethod.Value}
-                Dim data As DataSet = New DocumentsSource(db, config).GetInvoiceData(TOperType.Sale, CStr(n), False, n, False)
-
-                Dim line As DataRow = data.Tables("OperationDetails").Rows.Cast(Of DataRow)().Single()
-                Assert.Equal(5.0, CDbl(line("CurrencyPrice")), 2)
-                Assert.Equal(5.0, CDbl(line("CurrencyDiscountedPrice")), 2)
-            Finally
-                db.ExecuteNonQuery("DELETE FROM documents WHERE OperType = 2 AND Acct = ?", n)
-                db.ExecuteNonQuery("DELETE FROM operations WHERE OperType = 2 AND Acct = ?", n)
-                For Each table As String In New String() {"goods", "partners", "users", "objects", "vatgroups", "currencies", "lots"}
                     db.ExecuteNonQuery("DELETE FROM " & table & " WHERE ID = ?", n)
                 Next
             End Try

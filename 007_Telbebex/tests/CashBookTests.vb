@@ -152,12 +152,17 @@ Public Class CashBookTests
         Assert.Equal(-50.0, CDbl(m_Database.ExecuteScalar("SELECT SUM(Profit * Sign) FROM cashbook WHERE ObjectID = ?", m_ObjectID)), 6)
     End Sub
 
-    <Fact>
-    Public Sub Tips_TakenOut_WithPrintingSetToNever_PrintNoCashOrder()
+    ''' <summary>30.00 of tips in cash, paid to the active operator.</summary>
+    Private Sub AddTipsOfTheOperator()
         m_Database.ExecuteNonQuery("INSERT INTO paymenttypes (Name, PaymentMethod) VALUES (?, ?)", "Tip " & m_Key, CInt(TPaymentType.Cash) + 1)
         m_Database.ExecuteNonQuery("INSERT INTO payments (Acct, OperType, PartnerID, Qtty, Mode, [Sign], [Date], EndDate, UserID, ObjectID, Type, TransactionNumber) VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?)",
                                    m_Key, CInt(TOperType.otCashOrder), 1, 30.0, 1, 1, Date.Today, Date.Today, m_UserID, m_ObjectID,
                                    CInt(m_Database.ExecuteScalar("SELECT ID FROM paymenttypes WHERE Name = ?", "Tip " & m_Key)), "T15")
+    End Sub
+
+    <Fact>
+    Public Sub Tips_TakenOut_WithPrintingSetToNever_PrintNoCashOrder()
+        AddTipsOfTheOperator()
         ' The cash order's data is made only to print it; making it shows its status text.
         Dim statuses As New List(Of String)
         Common.Delegates.SetMDIStatus = Sub(text As String) statuses.Add(text)
@@ -170,10 +175,7 @@ Public Class CashBookTests
 
     <Fact>
     Public Sub Tips_WhoseCashBookEntryIsRefused_KeepTheWindowOpen()
-        m_Database.ExecuteNonQuery("INSERT INTO paymenttypes (Name, PaymentMethod) VALUES (?, ?)", "Tip " & m_Key, CInt(TPaymentType.Cash) + 1)
-        m_Database.ExecuteNonQuery("INSERT INTO payments (Acct, OperType, PartnerID, Qtty, Mode, [Sign], [Date], EndDate, UserID, ObjectID, Type, TransactionNumber) VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?)",
-                                   m_Key, CInt(TOperType.otCashOrder), 1, 30.0, 1, 1, Date.Today, Date.Today, m_UserID, m_ObjectID,
-                                   CInt(m_Database.ExecuteScalar("SELECT ID FROM paymenttypes WHERE Name = ?", "Tip " & m_Key)), "T15")
+        AddTipsOfTheOperator()
         ' A trigger of the database refuses the cash book entry of the payout.
         Dim trigger As String = "refuse_" & m_Key
         m_Database.ExecuteNonQuery("CREATE TRIGGER " & trigger & " BEFORE INSERT ON cashbook FOR EACH ROW " &

@@ -328,20 +328,8 @@ Public Class ImportExportTests
         Dim cake As Integer = AddGood(m_Database, "C", "Cake " & m_Key, 2)
         m_Database.ExecuteNonQuery("INSERT INTO operations (OperType, Acct, GoodID, PartnerID, ObjectID, OperatorID, Qtty, Sign, PriceIn, PriceOut, VATOut, Discount, CurrencyID, LotID, [Date], UserID, UserRealTime) " &
                                    "VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?)", CInt(TOperType.Sale), m_Key, cake, ids(1), ids(0), ids(2), 3, -1, 2, 4, 0.8, 20, 1, 1, Today, ids(2), Now)
-        Dim file As String = Path.Combine(m_Folder, "auditor.xml")
 
-        Using answers As Timer = DocumentsTestData.Answer("Yes", m_Messages), chooser As Timer = ChooseFile(file)
-            Using form As New ImportExportOperations(m_Database, New Configuration() With {.ActiveUserID = ids(2), .Country = TCountry.Bulgaria}, "Tester")
-                form.Show()
-                ShowPage(form, 5)
-                Part(Of TextBox)(form, "tbAuditorExportObject").Text = "Store " & m_Key
-                Part(Of TextBox)(form, "tbAuditorExportDateFrom").Text = Today.ToString("d")
-                Part(Of TextBox)(form, "tbAuditorExportDateTo").Text = Today.ToString("d")
-                Part(Of Button)(form, "btnAuditorExport").PerformClick()
-            End Using
-        End Using
-
-        Dim order As System.Xml.Linq.XElement = Assert.Single(System.Xml.Linq.XDocument.Load(file).Root.Element("order").Elements("orderenum"))
+        Dim order As System.Xml.Linq.XElement = AuditorOrder(New Configuration() With {.ActiveUserID = ids(2), .Country = TCountry.Bulgaria})
         Assert.Equal("3.00", order.Element("ord_disc").Value)
     End Sub
 
@@ -352,10 +340,16 @@ Public Class ImportExportTests
         Dim cake As Integer = AddGood(m_Database, "C", "Cake " & m_Key, 2)
         m_Database.ExecuteNonQuery("INSERT INTO operations (OperType, Acct, GoodID, PartnerID, ObjectID, OperatorID, Qtty, Sign, PriceIn, PriceOut, VATOut, CurrencyID, LotID, [Date], UserID, UserRealTime) " &
                                    "VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?)", CInt(TOperType.Sale), m_Key, cake, ids(1), ids(0), ids(2), 3, -1, 2, 4, 0.8, 1, 1, Today, ids(2), Now)
-        Dim file As String = Path.Combine(m_Folder, "auditor.xml")
 
+        Dim order As System.Xml.Linq.XElement = AuditorOrder(New Configuration() With {.ActiveUserID = ids(2), .Country = TCountry.Bulgaria, .VATPrice = False})
+        Assert.Equal({"2.40", "14.40"}, {order.Element("ord_vat").Value, order.Element("ord_total2").Value})
+    End Sub
+
+    ''' <summary>The one order of the auditor file that the export window writes for today and the store of the test.</summary>
+    Private Function AuditorOrder(ByVal config As Configuration) As System.Xml.Linq.XElement
+        Dim file As String = Path.Combine(m_Folder, "auditor.xml")
         Using answers As Timer = DocumentsTestData.Answer("Yes", m_Messages), chooser As Timer = ChooseFile(file)
-            Using form As New ImportExportOperations(m_Database, New Configuration() With {.ActiveUserID = ids(2), .Country = TCountry.Bulgaria, .VATPrice = False}, "Tester")
+            Using form As New ImportExportOperations(m_Database, config, "Tester")
                 form.Show()
                 ShowPage(form, 5)
                 Part(Of TextBox)(form, "tbAuditorExportObject").Text = "Store " & m_Key
@@ -364,10 +358,8 @@ Public Class ImportExportTests
                 Part(Of Button)(form, "btnAuditorExport").PerformClick()
             End Using
         End Using
-
-        Dim order As System.Xml.Linq.XElement = Assert.Single(System.Xml.Linq.XDocument.Load(file).Root.Element("order").Elements("orderenum"))
-        Assert.Equal({"2.40", "14.40"}, {order.Element("ord_vat").Value, order.Element("ord_total2").Value})
-    End Sub
+        Return Assert.Single(System.Xml.Linq.XDocument.Load(file).Root.Element("order").Elements("orderenum"))
+    End Function
 
     <Fact>
     Public Sub SaleMadeOnMWPLight_IsImportedOnItsDayWithItsAmountDueAndItsPayment()

@@ -313,15 +313,7 @@ Public Class PaymentsTests
         WriteStatement(statement, New Object() {Date.Today.ToString("dd.MM.yyyy"), 7.2, Iban, "Client " & m_Key, "Invoice " & m_Key},
                                   New Object() {Date.Today.ToString("dd.MM.yyyy"), 12.3, Iban, "Client " & m_Key, "Invoice " & (m_Key + 1)})
 
-        Dim closer As Timer = CloseMessages(m_Messages)
-        Using form As New PaymentsImportForm(m_Database, m_Config)
-            form.Show()
-            Find(Of TextBox)(form, "tbImportFile").Text = statement
-            Find(Of ComboBox)(form, "cmbBankName").SelectedIndex = 0
-            Find(Of Button)(form, "btnNext").PerformClick()
-            Find(Of Button)(form, "btnFinish").PerformClick()
-        End Using
-        closer.Dispose()
+        ImportStatement(statement)
 
         Assert.Equal(0, Due(m_Key), 6)
         Assert.Equal(0, Due(m_Key + 1), 6)
@@ -363,15 +355,7 @@ Public Class PaymentsTests
         Dim statement As String = Path.Combine(m_Folder, "statement.xls")
         WriteStatement(statement, New Object() {Date.Today.ToString("dd.MM.yyyy"), 3.3, Iban, "Client " & m_Key, "Invoices"})
 
-        Dim closer As Timer = CloseMessages(m_Messages)
-        Using form As New PaymentsImportForm(m_Database, m_Config)
-            form.Show()
-            Find(Of TextBox)(form, "tbImportFile").Text = statement
-            Find(Of ComboBox)(form, "cmbBankName").SelectedIndex = 0
-            Find(Of Button)(form, "btnNext").PerformClick()
-            Find(Of Button)(form, "btnFinish").PerformClick()
-        End Using
-        closer.Dispose()
+        ImportStatement(statement)
 
         Assert.Equal(0, Due(m_Key), 6)
         Assert.Equal(0, Due(m_Key + 1), 6)
@@ -405,17 +389,9 @@ Public Class PaymentsTests
         File.WriteAllText(layouts, "<ImportBanks><Bank><Name>No IBAN</Name><Country>BG</Country><Date>A</Date><Sum>B</Sum><IBAN></IBAN>" &
                                    "<Company>D</Company><Description1>E</Description1><Description2></Description2></Bank></ImportBanks>")
 
-        Dim closer As Timer = CloseMessages(m_Messages)
         Try
-            Using form As New PaymentsImportForm(m_Database, m_Config)
-                form.Show()
-                Find(Of TextBox)(form, "tbImportFile").Text = statement
-                Find(Of ComboBox)(form, "cmbBankName").SelectedIndex = 0
-                Find(Of Button)(form, "btnNext").PerformClick()
-                Find(Of Button)(form, "btnFinish").PerformClick()
-            End Using
+            ImportStatement(statement)
         Finally
-            closer.Dispose()
             File.Delete(layouts)
         End Try
 
@@ -461,6 +437,17 @@ Public Class PaymentsTests
         End Using
         Assert.Empty(m_Messages)
         Assert.Equal(CInt(TPaymentType.Card) + 1, CInt(m_Database.ExecuteScalar("SELECT PaymentMethod FROM paymenttypes WHERE Name = ?", "Gift voucher " & m_Key)))
+    End Sub
+
+    ''' <summary>Imports the statement in the bank payments window with the first bank layout: Next, then Finish.</summary>
+    Private Sub ImportStatement(ByVal statement As String)
+        Using closer As Timer = CloseMessages(m_Messages), form As New PaymentsImportForm(m_Database, m_Config)
+            form.Show()
+            Find(Of TextBox)(form, "tbImportFile").Text = statement
+            Find(Of ComboBox)(form, "cmbBankName").SelectedIndex = 0
+            Find(Of Button)(form, "btnNext").PerformClick()
+            Find(Of Button)(form, "btnFinish").PerformClick()
+        End Using
     End Sub
 
     ''' <summary>A bank statement as the bank gives it: a header, then date, sum, IBAN, company and reason a row.</summary>

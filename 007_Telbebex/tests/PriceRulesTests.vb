@@ -141,26 +141,18 @@ Public Class PriceRulesTests
         Assert.Equal("Half", CType(interpreter.Results(1), PRInterpretator.TResultStructure).RuleName)
     End Sub
 
-    <Fact>
-    Public Sub Interpreter_PriceFormula_AddingABracketOfNegativeResult()
+    ' Adding a bracket of negative result; subtracting an integer division.
+    <Theory>
+    <InlineData(5.0, "price + (1 - 3)", 3.0)>
+    <InlineData(10.0, "price - 7 \ 2", 7.0)>
+    Public Sub Interpreter_PriceFormula_WorksOutItsOperatorsInOrder(ByVal price As Double, ByVal formula As String, ByVal expected As Double)
         Dim parameter As New PriceRuleParameter()
-        parameter.Goods.Add(Row(0, 1, 1, 5.0))
-        Dim interpreter As New PRInterpretator(parameter, New ArrayList From {Rule("Minus two", "IF (good>=1) THEN price = price + (1 - 3)")})
+        parameter.Goods.Add(Row(0, 1, 1, price))
+        Dim interpreter As New PRInterpretator(parameter, New ArrayList From {Rule("Formula", "IF (good>=1) THEN price = " & formula)})
 
         interpreter.GetResult()
 
-        Assert.Equal(3.0, CType(interpreter.Parameter.Goods(0), TRowData).Price, 6)
-    End Sub
-
-    <Fact>
-    Public Sub Interpreter_PriceFormula_SubtractingAnIntegerDivision()
-        Dim parameter As New PriceRuleParameter()
-        parameter.Goods.Add(Row(0, 1, 1, 10.0))
-        Dim interpreter As New PRInterpretator(parameter, New ArrayList From {Rule("Minus half of seven", "IF (good>=1) THEN price = price - 7 \ 2")})
-
-        interpreter.GetResult()
-
-        Assert.Equal(7.0, CType(interpreter.Parameter.Goods(0), TRowData).Price, 6)
+        Assert.Equal(expected, CType(interpreter.Parameter.Goods(0), TRowData).Price, 6)
     End Sub
 
     <Fact>

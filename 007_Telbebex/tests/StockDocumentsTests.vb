@@ -172,6 +172,9 @@ Public Class StockDocumentsTests
         Dim loaded As Transfer = Load(New Transfer(m_Database, m_Database, m_Config), transfer.DocNumber)
         Assert.Equal(m_SecondLocationID, loaded.ObjectToID)
         Assert.Equal(New Object() {New Object() {m_BreadID, 3.0}, New Object() {m_CheeseID, 2.0}}, Rows(loaded))
+        ' Each line shows its own good's stock in the source and in the destination.
+        Assert.Equal({7.0, 3.0}, loaded.OperationTable.Rows.Cast(Of DataRow)().Select(Function(r) CDbl(r("StoreQuantity"))).ToArray())
+        Assert.Equal({3.0, 2.0}, loaded.OperationTable.Rows.Cast(Of DataRow)().Select(Function(r) CDbl(r("StoreQuantityTo_Transfer"))).ToArray())
     End Sub
 
     <Fact>
@@ -213,18 +216,6 @@ Public Class StockDocumentsTests
         Assert.Equal(2.0, StoreQtty(thirdLocationID, m_BreadID), 6)
         Assert.Equal(3.0, StoreQtty(m_SecondLocationID, m_BreadID), 6)
         Assert.Equal(2.0, StoreQtty(m_SecondLocationID, m_CheeseID), 6)
-    End Sub
-
-    <Fact>
-    Public Sub Transfer_OfTwoGoods_Loaded_ShowsEachGoodsOwnStock()
-        Dim transfer As Transfer = Fill(New Transfer(m_Database, m_Database, m_Config), 3, 2)
-        transfer.ObjectToID = m_SecondLocationID
-        Save(transfer, "T")
-
-        ' Left: 7 bread and 3 cheese in the source, 3 bread and 2 cheese in the destination.
-        Dim loaded As Transfer = Load(New Transfer(m_Database, m_Database, m_Config), transfer.DocNumber)
-        Assert.Equal({7.0, 3.0}, loaded.OperationTable.Rows.Cast(Of DataRow)().Select(Function(r) CDbl(r("StoreQuantity"))).ToArray())
-        Assert.Equal({3.0, 2.0}, loaded.OperationTable.Rows.Cast(Of DataRow)().Select(Function(r) CDbl(r("StoreQuantityTo_Transfer"))).ToArray())
     End Sub
 
     <Fact>
